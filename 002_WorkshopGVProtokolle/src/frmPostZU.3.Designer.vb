@@ -1,0 +1,4 @@
+Partial Class frmPostZU
+  Inherits Workshop.WSRtmNet.WSFormUC
+
+End Class

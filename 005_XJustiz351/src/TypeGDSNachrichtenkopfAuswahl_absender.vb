@@ -1,0 +1,204 @@
+Imports System.IO
+Imports System.Xml
+Imports System.Xml.Serialization
+
+''' <summary>
+'''<para>
+'''auswahl_absender
+'''</para>
+''' </summary>
+<Serializable> _
+<System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.9037.0")> _
+<System.ComponentModel.DesignerCategoryAttribute("code")> _
+<System.Xml.Serialization.XmlTypeAttribute(AnonymousType:=True, [Namespace]:="http://www.xjustiz.de")> _
+Public Class TypeGDSNachrichtenkopfAuswahl_absender
+
+    ''' <summary>
+    ''' Has no named schema type. Its content is nested inside the header's auswahl_absender
+    ''' element.
+    ''' </summary>
+    Private _shouldSerializeItem As Boolean
+
+    ''' <summary>
+    ''' Holds at most one sender, of one of the four kinds listed on Item.
+    ''' </summary>
+    Private mitem As Object
+
+    Private Shared _serializerXml As XmlSerializer
+
+    ''' <summary>
+    ''' The runtime type of Item picks the element: CodeGDSGerichteTyp3 gives absender.gericht and
+    ''' String gives absender.sonstige. Any type not listed makes Serialize throw
+    ''' InvalidOperationException. On load, the element name decides which type is stored.
+    ''' </summary>
+    <System.Xml.Serialization.XmlElementAttribute("absender.gericht", GetType(CodeGDSGerichteTyp3))> _
+    <System.Xml.Serialization.XmlElementAttribute("absender.polizeibehoerde", GetType(CodeGDSPolizeibehoerdenTyp3))> _
+    <System.Xml.Serialization.XmlElementAttribute("absender.rvTraeger", GetType(CodeGDSRVTraeger))> _
+    <System.Xml.Serialization.XmlElementAttribute("absender.sonstige", GetType(String))> _
+    Public Property Item() As Object
+        Get
+            Return Me.mitem
+        End Get
+        Set
+            Me.mitem = value
+            _shouldSerializeItem = True
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' With Item set to Nothing, no sender element is written inside the choice.
+    ''' </summary>
+    Public Overridable Function ShouldSerializeItem() As Boolean
+        Return Not Object.Equals(Me.mitem, Nothing)
+    End Function
+
+    ''' <summary>
+    ''' Built on first use and shared by all later calls.
+    ''' </summary>
+    Private Shared ReadOnly Property SerializerXml As XmlSerializer
+        Get
+            If _serializerXml Is Nothing Then
+                _serializerXml = (New XmlSerializerFactory).CreateSerializer(GetType(TypeGDSNachrichtenkopfAuswahl_absender))
+            End If
+            Return _serializerXml
+        End Get
+    End Property
+
+    Public Overridable Function Serialize() As String
+        Dim str As String = Nothing
+        Dim Sr As StreamReader = Nothing
+        Dim Ms As MemoryStream = Nothing
+        Try
+            Ms = New MemoryStream
+            Dim Xws As XmlWriterSettings = New XmlWriterSettings()
+            With Xws
+                .Indent = True
+                .IndentChars = ("  ")
+                .NewLineOnAttributes = True
+            End With
+            Dim Xw As XmlWriter = XmlWriter.Create(Ms, Xws)
+            SerializerXml.Serialize(Xw, Me)
+            ' Rewinding is required, or ReadToEnd would start at the end and return an empty
+            ' string.
+            Ms.Seek(0, SeekOrigin.Begin)
+            Sr = New StreamReader(Ms)
+            str = Sr.ReadToEnd()
+        Finally
+            If Not Sr Is Nothing Then
+                Sr.Dispose()
+            End If
+            If Not Ms Is Nothing Then
+                Ms.Dispose()
+            End If
+        End Try
+        Return str
+    End Function
+
+    ''' <summary>
+    ''' Does not throw. A failure yields False, obj Nothing and the cause in exception.
+    ''' </summary>
+    Public Shared Function Deserialize(ByVal input As String, ByRef obj As TypeGDSNachrichtenkopfAuswahl_absender, ByRef exception As System.Exception) As Boolean
+        exception = Nothing
+        obj = Nothing
+        Try
+            obj = Deserialize(input)
+            Return True
+        Catch ex As System.Exception
+            exception = ex
+            Return False
+        End Try
+    End Function
+
+    Public Shared Function Deserialize(ByVal input As String, ByRef obj As TypeGDSNachrichtenkopfAuswahl_absender) As Boolean
+        Dim exception As System.Exception = Nothing
+        Return Deserialize(input, obj, exception)
+    End Function
+
+    Public Shared Function Deserialize(ByVal input As String) As TypeGDSNachrichtenkopfAuswahl_absender
+        Dim Sr As StringReader = Nothing
+        Try
+            Sr = New StringReader(input)
+            Return CType(SerializerXml.Deserialize(XmlReader.Create(Sr)), TypeGDSNachrichtenkopfAuswahl_absender)
+        Finally
+            If Not Sr Is Nothing Then
+                Sr.Dispose()
+            End If
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The caller keeps ownership of the stream. Reading starts at its current position.
+    ''' </summary>
+    Public Shared Function Deserialize(ByVal s As Stream) As TypeGDSNachrichtenkopfAuswahl_absender
+        Return CType(SerializerXml.Deserialize(s), TypeGDSNachrichtenkopfAuswahl_absender)
+    End Function
+
+    Public Overridable Function SaveToFile(ByVal fileName As String, ByRef exception As System.Exception) As Boolean
+        exception = Nothing
+        Try
+            SaveToFile(fileName)
+            Return True
+        Catch ex As System.Exception
+            exception = ex
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Serializing before opening the file means a failure does not truncate an existing file.
+    ''' </summary>
+    Public Overridable Sub SaveToFile(ByVal fileName As String)
+        Dim Sw As StreamWriter = Nothing
+        Try
+            Dim str As String = Serialize
+            Dim Fi As FileInfo = New FileInfo(fileName)
+            Sw = Fi.CreateText
+            Sw.WriteLine(str)
+            Sw.Close()
+        Finally
+            If Not Sw Is Nothing Then
+                Sw.Dispose()
+            End If
+        End Try
+    End Sub
+
+    Public Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As TypeGDSNachrichtenkopfAuswahl_absender, ByRef exception As System.Exception) As Boolean
+        exception = Nothing
+        obj = Nothing
+        Try
+            obj = LoadFromFile(fileName)
+            Return True
+        Catch ex As System.Exception
+            exception = ex
+            Return False
+        End Try
+    End Function
+
+    Public Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As TypeGDSNachrichtenkopfAuswahl_absender) As Boolean
+        Dim exception As System.Exception = Nothing
+        Return LoadFromFile(fileName, obj, exception)
+    End Function
+
+    ''' <summary>
+    ''' The full file is read as text and then handed to Deserialize(String).
+    ''' </summary>
+    Public Shared Function LoadFromFile(ByVal fileName As String) As TypeGDSNachrichtenkopfAuswahl_absender
+        Dim Fs As FileStream = Nothing
+        Dim Sr As StreamReader = Nothing
+        Try
+            Fs = New FileStream(fileName, FileMode.Open, FileAccess.Read)
+            Sr = New StreamReader(Fs)
+            Dim str As String = Sr.ReadToEnd()
+            Sr.Close()
+            Fs.Close()
+            Return Deserialize(str)
+        Finally
+            If Not Fs Is Nothing Then
+                Fs.Dispose()
+            End If
+            If Not Sr Is Nothing Then
+                Sr.Dispose()
+            End If
+        End Try
+    End Function
+End Class

@@ -1,0 +1,213 @@
+Namespace XJustiz.V2_4_0
+<System.Serializable(), _
+ System.ComponentModel.DesignerCategoryAttribute("code"), _
+ System.Diagnostics.DebuggerStepThrough(), _
+ System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.3752.0"), _
+ System.Xml.Serialization.XmlTypeAttribute([TypeName]:="Code.GDS.Rollenbezeichnung", [Namespace]:="http://www.xjustiz.de")> _
+Public Class CodeGDSRollenbezeichnung
+    Inherits Code
+
+
+#Region "Serialize/Deserialize"
+    ''' <summary>
+    ''' Serializes current CodeGDSRollenbezeichnung object into an XML document
+    ''' </summary>
+    ''' <returns>string XML value</returns>
+    Public Overridable Overloads Function Serialize() As String
+        ' With stream
+        Dim reader As System.IO.StreamReader = Nothing
+        Dim ms As System.IO.MemoryStream = Nothing
+
+        Try
+            ' Create a MemoryStream to hold the XML.
+            ms = New System.IO.MemoryStream()
+
+            ' Create an XmlWriter using the MemoryStream.
+            Dim settings As New System.Xml.XmlWriterSettings()
+            Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(ms, settings)
+
+            ' Serialize this instance into the XmlWriter.
+            Serializer.Serialize(writer, Me)
+
+            ' Get the XML as a string.
+            ms.Seek(0, System.IO.SeekOrigin.Begin)
+            ' Reads from the rewound start; StreamReader drops the UTF-8 byte-order mark written
+            ' there.
+            reader = New System.IO.StreamReader(ms)
+            Return reader.ReadToEnd()
+        Finally
+            ' Disposing the reader also closes ms. The second check covers a failure before the
+            ' reader existed, and disposing ms a second time does no harm.
+            If Not reader Is Nothing Then
+                reader.Dispose()
+            End If
+
+            If Not ms Is Nothing Then
+                ms.Dispose()
+            End If
+        End Try
+
+    End Function
+
+
+
+    ''' <summary>
+    ''' Deserializes workflow markup into an CodeGDSRollenbezeichnung object
+    ''' </summary>
+    ''' <param name="input">string workflow markup to deserialize</param>
+    ''' <param name="obj">Output CodeGDSRollenbezeichnung object</param>
+    ''' <param name="exception">output Exception value if deserialize failed</param>
+    ''' <returns>true if this XmlSerializer can deserialize the object; otherwise, false</returns>
+    Public Shared Function Deserialize(ByVal input As String, ByRef obj As CodeGDSRollenbezeichnung, ByRef exception As System.Exception) As Boolean
+        ' Cleared first so that a failed call always leaves obj as Nothing and a successful one
+        ' leaves exception as Nothing.
+        exception = Nothing
+        obj = Nothing
+
+        Try
+            obj = Deserialize(input)
+            Return True
+        Catch ex As System.Exception
+            exception = ex
+            Return False
+        End Try
+    End Function
+
+    Public Shared Function Deserialize(ByVal input As String, ByRef obj As CodeGDSRollenbezeichnung) As Boolean
+        Dim exception As System.Exception = Nothing
+        Return Deserialize(input, obj, exception)
+    End Function
+
+    Public Shared Function Deserialize(ByVal input As String) As CodeGDSRollenbezeichnung
+        Dim stringReader As System.IO.StringReader = Nothing
+        Try
+            ' With Nothing as input this constructor throws before stringReader is assigned, which
+            ' is why the Finally checks it.
+            stringReader = New System.IO.StringReader(input)
+            Return DirectCast(Serializer.Deserialize(System.Xml.XmlReader.Create(stringReader)), CodeGDSRollenbezeichnung)
+        Finally
+            If Not stringReader Is Nothing Then
+                stringReader.Dispose()
+            End If
+        End Try
+    End Function
+
+    Public Shared Function Deserialize(ByVal s As System.IO.Stream) As CodeGDSRollenbezeichnung
+        ' Reading starts at the stream's current position and the stream stays open; closing it is
+        ' up to the caller.
+        Return DirectCast(Serializer.Deserialize(s), CodeGDSRollenbezeichnung)
+    End Function
+
+    ''' <summary>
+    ''' Serializes current CodeGDSRollenbezeichnung object into file
+    ''' </summary>
+    ''' <param name="fileName">full path of outupt xml file</param>
+    ''' <param name="exception">output Exception value if failed</param>
+    ''' <returns>true if can serialize and save into file; otherwise, false</returns>
+    Public Overridable Overloads Function SaveToFile(ByVal fileName As String, ByRef exception As System.Exception) As Boolean
+        exception = Nothing
+
+        Try
+            SaveToFile(fileName)
+            Return True
+        Catch e As System.Exception
+            exception = e
+            Return False
+        End Try
+    End Function
+
+    Public Overridable Overloads Sub SaveToFile(ByVal fileName As String)
+        Dim streamWriter As System.IO.StreamWriter = Nothing
+        Try
+            ' Serialization runs before the file is opened, so if it throws, any existing file at
+            ' fileName is left as it was.
+            Dim xmlString As String = Serialize()
+
+            Dim xmlFile As System.IO.FileInfo = New System.IO.FileInfo(fileName)
+            ' CreateText creates the file or overwrites an existing one.
+            streamWriter = xmlFile.CreateText()
+            streamWriter.WriteLine(xmlString)
+            streamWriter.Close()
+        Finally
+            If Not streamWriter Is Nothing Then
+                streamWriter.Dispose()
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' load (deserialize) worflow markup from file into an CodeGDSRollenbezeichnung object
+    ''' </summary>
+    ''' <param name="fileName">string xml file to load and deserialize</param>
+    ''' <param name="obj">Output CodeGDSRollenbezeichnung object</param>
+    ''' <param name="exception">output Exception value if deserialize failed</param>
+    ''' <returns>true if can load and deserialize; otherwise, false</returns>
+    Public Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As CodeGDSRollenbezeichnung, ByRef exception As System.Exception) As Boolean
+        exception = Nothing
+        obj = Nothing
+
+        Try
+            obj = LoadFromFile(fileName)
+            Return True
+        Catch ex As System.Exception
+            exception = ex
+            Return False
+        End Try
+    End Function
+
+    Public Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As CodeGDSRollenbezeichnung) As Boolean
+        Dim exception As System.Exception = Nothing
+        Return LoadFromFile(fileName, obj, exception)
+    End Function
+
+    Public Shared Function LoadFromFile(ByVal fileName As String) As CodeGDSRollenbezeichnung
+        Dim file As System.IO.FileStream = Nothing
+        Dim sr As System.IO.StreamReader = Nothing
+        Try
+            ' FileMode.Open throws if the file is missing; this method never creates one.
+            file = New System.IO.FileStream(fileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            sr = New System.IO.StreamReader(file)
+            Dim xmlString As String = sr.ReadToEnd()
+            ' The whole file is read and closed before the XML is parsed, so a parse error never
+            ' keeps the file open.
+            sr.Close()
+            file.Close()
+
+            Return Deserialize(xmlString)
+        Finally
+            If Not file Is Nothing Then
+                file.Dispose()
+            End If
+
+            If Not sr Is Nothing Then
+                sr.Dispose()
+            End If
+        End Try
+    End Function
+#End Region
+
+
+    Public Sub New()
+        MyBase.New()
+
+        ' Every new instance starts out with this list's identifier and version, including the one
+        ' XmlSerializer creates through this constructor during deserialization.
+        Me.listURI = "urn:xoev-de:xjustiz:codeliste:gds.rollenbezeichnung"
+        Me.listVersionID = "2.0"
+    End Sub
+
+
+    Private Shared sSerializer As System.Xml.Serialization.XmlSerializer
+    Private Overloads Shared ReadOnly Property Serializer() As System.Xml.Serialization.XmlSerializer
+        Get
+            If sSerializer Is Nothing Then
+                ' Built once on first use and reused by every instance of this class, because
+                ' creating an XmlSerializer is costly.
+                sSerializer = New System.Xml.Serialization.XmlSerializerFactory().CreateSerializer(GetType(CodeGDSRollenbezeichnung))
+            End If
+            Return sSerializer
+        End Get
+    End Property
+
+End Class
+End Namespace

@@ -1,0 +1,77 @@
+Option Explicit On
+
+Imports Workshop.WSRtmNet
+Imports Workshop.WSRtmNet.Plugins
+Imports Workshop.GVDaten.Enums
+
+''' <summary>
+''' Adds the register and print menu entries and creates the component for each entry ID when it is
+''' chosen.
+''' </summary>
+Public Class Start_DR
+    Implements iWSApplicationPlugin, iWSVB6UseablePlugin
+
+    Public Sub GUI_Init(ByRef Args As System.Collections.Generic.Dictionary(Of String, Object), Optional ByVal GUIInitType As Integer = 0) Implements Workshop.WSRtmNet.Plugins.iWSApplicationPlugin.GUI_Init
+        Dim mnuMenu As ToolStripMenuItem
+        Dim mnuMenu_Drucken As ToolStripMenuItem
+
+        Dim VG As eGUIInitType = CType(GUIInitType, eGUIInitType)
+
+        ' Every entry ID added here must also have a Case in GetMenuComponent, or choosing the
+        ' entry gets Nothing back.
+        mnuMenu = WSStart.SetMenuItem(91000, "&Register")
+        mnuMenu_Drucken = WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu, 91002, "Dienstregister &2"))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu_Drucken, 91202, clsRtm.StandardText(Declarations.StringIDs.Drucken),
+                                "Druckt Seiten des Dienstregisters II", , , 91201, , , , , True))
+
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu:=mnuMenu, EntryNo:=91120,
+                                EntryText:="Histor&y", EntryTooltipText:="Zeigt die History zur aktiven Akte an",
+                                Icon:=wsIcons.eIcons.ico_History_24,
+                                ProcedureParams:="/Object:Akte", LinkedTo:=91001, ShortCut:=Keys.Control Or Keys.H))
+
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu, 91007, "&Saldenliste Schuldner", , wsIcons.eIcons.ico_Liste_24, , 91002))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu, 91008, "Anfrage Staatsan&walt", "Hier suchen Sie Schuldner aus dem Register und erzeugen das Anschreiben mit der Liste", wsIcons.eIcons.ico_Zusatz_24))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu, 91006, "Übergabeverhandlung", , wsIcons.eIcons.ico_myClock_24))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu, 91010, "Sa&mmeleintragung BzSt",
+                                 "Hier suchen Sie Schuldner aus dem Register und erstellen eine Sammeleintragung", wsIcons.eIcons.ico_Zusatz_24))
+
+        ' The variable is reused for the top-level print menu, so entries added after this line go
+        ' under "Drucken" and not under "Dienstregister 2".
+        mnuMenu_Drucken = WSStart.SetMenuItem(97000, "&Drucken", , 96000)
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu_Drucken, 97402, "Deckbl&ätter DR drucken",
+                        "Deckblätter für die Dienstregister drucken", , , , , , , , True, "Titelblatt Vorblatt Ausfüllanleitung"))
+    End Sub
+    ''' <summary>
+    ''' Maps a menu entry ID to a new component instance. Any ID without a Case returns Nothing.
+    ''' </summary>
+    Public Function GetMenuComponent(ProgItem As Workshop.WSRtmNet.ProgItem, Args As System.Collections.Generic.Dictionary(Of String, Object)) As Workshop.WSRtmNet.iWSComponent Implements Workshop.WSRtmNet.Plugins.iWSVB6UseablePlugin.GetMenuComponent
+        Select Case ProgItem.ID
+            Case 91202
+                ' The print for register II runs on the Gesperrt register.
+                Return New clsDRDrucken(ProgIDs.DRDrucken2, eSperren.Gesperrt, False)
+            Case 91105
+                Return New clsDRDrucken(ProgIDs.DRDrucken1, eSperren.Offen, False)
+            Case 91120
+                Return New clsShowHistory
+            Case 91007
+                Return New frmSchuldnerSuche(frmSchuldnerSuche.eAnfrageTyp.tpSchuldnerSuche)
+            Case 91008
+                Return New frmSchuldnerSuche(frmSchuldnerSuche.eAnfrageTyp.tpAnfrageStaatsanwalt)
+            Case 91006
+                Return New frmDRList(frmDRList.eDRListTyp.elstUebergabe)
+            Case 91010
+                Return New frmDRList(frmDRList.eDRListTyp.elstSammelEintrag)
+            Case 97402
+                Return New clsGV20
+        End Select
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Always returns True, so the plugin is always activated.
+    ''' </summary>
+    Public Function CheckRequirements() As Boolean Implements Workshop.WSRtmNet.Plugins.iWSVB6UseablePlugin.CheckRequirements
+        'Abhänig von Args überprüfen, ob dieses Plugin aktiviert werden soll (z.B. Bund)
+        Return True
+    End Function
+End Class
