@@ -2,13 +2,12 @@ Option Strict On
 Option Explicit On
 
 
-Namespace XMeld30
 '''<remarks/>
 <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.4084.0"),  _
  System.SerializableAttribute(),  _
  System.Diagnostics.DebuggerStepThroughAttribute(),  _
  System.ComponentModel.DesignerCategoryAttribute("code"),  _
- System.Xml.Serialization.XmlTypeAttribute(TypeName:="type.Personensuche.Abrufdaten.SprengstoffrechtlicheErlaubnis", [Namespace]:="http://www.osci.de/xmeld30")>  _
+ System.Xml.Serialization.XmlTypeAttribute(TypeName:="type.Personensuche.Abrufdaten.SprengstoffrechtlicheErlaubnis", [Namespace]:="http://www.osci.de/xmeld33")>  _
 Public Class typePersonensucheAbrufdatenSprengstoffrechtlicheErlaubnis
     
     Private msprengstoffrechtlicheerlaubnis As typeSprengstoffrechtlicheErlaubnis
@@ -291,7 +290,7 @@ End Class
  System.SerializableAttribute(),  _
  System.Diagnostics.DebuggerStepThroughAttribute(),  _
  System.ComponentModel.DesignerCategoryAttribute("code"),  _
- System.Xml.Serialization.XmlTypeAttribute(TypeName:="type.SprengstoffrechtlicheErlaubnis", [Namespace]:="http://www.osci.de/xmeld30")>  _
+ System.Xml.Serialization.XmlTypeAttribute(TypeName:="type.SprengstoffrechtlicheErlaubnis", [Namespace]:="http://www.osci.de/xmeld33")>  _
 Public Class typeSprengstoffrechtlicheErlaubnis
     
     ''' <summary>
@@ -534,19 +533,19 @@ End Class
  System.SerializableAttribute(),  _
  System.Diagnostics.DebuggerStepThroughAttribute(),  _
  System.ComponentModel.DesignerCategoryAttribute("code"),  _
- System.Xml.Serialization.XmlTypeAttribute(TypeName:="type.Auslandsanschrift.Druckbild", [Namespace]:="http://www.osci.de/xmeld30")>  _
+ System.Xml.Serialization.XmlTypeAttribute(TypeName:="type.Auslandsanschrift.Druckbild", [Namespace]:="http://www.osci.de/xmeld33")>  _
 Public Class typeAuslandsanschriftDruckbild
     
     Private mstaat As CodeGebiet
     
-    Private manschriftzone As System.Collections.Generic.List(Of ZeileAufschrift)
+    Private manschriftzone As System.Collections.Generic.List(Of String)
     
     '''<remarks/>
     Public Sub New()
         MyBase.New
         ' The list starts empty so lines can be added directly. An empty list writes an empty
         ' anschriftzone element, while a list set to Nothing leaves the element out.
-        Me.manschriftzone = New System.Collections.Generic.List(Of ZeileAufschrift)
+        Me.manschriftzone = New System.Collections.Generic.List(Of String)
         ' Created so a new address writes a staat element without a null check.
         Me.mstaat = New CodeGebiet()
     End Sub
@@ -563,7 +562,7 @@ Public Class typeAuslandsanschriftDruckbild
     
     '''<remarks/>
     <System.Xml.Serialization.XmlArrayItemAttribute("zeile.anschrift", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=false)>  _
-    Public Property anschriftzone() As System.Collections.Generic.List(Of ZeileAufschrift)
+    Public Property anschriftzone() As System.Collections.Generic.List(Of String)
         Get
             Return Me.manschriftzone
         End Get
@@ -795,7 +794,7 @@ End Class
  System.SerializableAttribute(),  _
  System.Diagnostics.DebuggerStepThroughAttribute(),  _
  System.ComponentModel.DesignerCategoryAttribute("code"),  _
- System.Xml.Serialization.XmlTypeAttribute(TypeName:="type.FamilienstandMitNachweisOhnePflichtangaben", [Namespace]:="http://www.osci.de/xmeld30")>  _
+ System.Xml.Serialization.XmlTypeAttribute(TypeName:="type.FamilienstandMitNachweisOhnePflichtangaben", [Namespace]:="http://www.osci.de/xmeld33")>  _
 Public Class typeFamilienstandMitNachweisOhnePflichtangaben
     
     Private mfamilienstand As typeFamilienstandOhnePflichtangaben
@@ -1047,4 +1046,3 @@ Public Class typeFamilienstandMitNachweisOhnePflichtangaben
     Private Shared sSerializer As System.Xml.Serialization.XmlSerializer
 End Class
 
-End Namespace

@@ -1,6 +1,5 @@
 Imports System.Xml.Serialization
 
-Namespace XMeld30
 ''' <summary>
 ''' Legal representative in a person-search reply, mapped to the XMeld type named in XmlType. Its
 ''' child elements are read and written in that namespace. DebuggerStepThrough makes the debugger
@@ -10,7 +9,7 @@ Namespace XMeld30
  System.Serializable(),
  System.Diagnostics.DebuggerStepThroughAttribute(),
  System.ComponentModel.DesignerCategoryAttribute("code"),
- System.Xml.Serialization.XmlTypeAttribute(TypeName := "type.Personensuche.Abrufdaten.GesetzlicherVertreter", [Namespace]:="http://www.osci.de/xmeld30")>
+ System.Xml.Serialization.XmlTypeAttribute(TypeName := "type.Personensuche.Abrufdaten.GesetzlicherVertreter", [Namespace]:="http://www.osci.de/xmeld33")>
 Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
 
     Private mname As typeGesetzlicherVertreterName
@@ -21,7 +20,7 @@ Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
 
     Private manschrift As typePersonensucheAbrufdatenAnschriftMelderecht
 
-    Private mgesetzlichervertreterschluessel As Workshop.GV.ExtKom.XMeld30.CodeGesetzlicherVertreter
+    Private mgesetzlichervertreterschluessel As XMeld.XMeld33.CodeGesetzlicherVertreter
 
     Private msterbetag As typeSterbetag
 
@@ -36,11 +35,11 @@ Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
     ''' </summary>
     Public Sub New()
         MyBase.New()
-        Me.msterbetag = New Workshop.GV.ExtKom.XMeld30.typeSterbetag()
-        Me.mgesetzlichervertreterschluessel = New Workshop.GV.ExtKom.XMeld30.CodeGesetzlicherVertreter()
-        Me.manschrift = New Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenAnschriftMelderecht()
-        Me.mgeschlecht = New Workshop.GV.ExtKom.XMeld30.typeGeschlecht()
-        Me.mgeburt = New Workshop.GV.ExtKom.XMeld30.typeGeburtsdatum()
+        Me.msterbetag = New XMeld.XMeld33.typeSterbetag()
+        Me.mgesetzlichervertreterschluessel = New XMeld.XMeld33.CodeGesetzlicherVertreter()
+        Me.manschrift = New XMeld.XMeld33.typePersonensucheAbrufdatenAnschriftMelderecht()
+        Me.mgeschlecht = New XMeld.XMeld33.typeGeschlecht()
+        Me.mgeburt = New XMeld.XMeld33.typeGeburtsdatum()
         Me.mname = New typeGesetzlicherVertreterName()
     End Sub
 
@@ -75,7 +74,7 @@ Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
         End Set
     End Property
 
-    Public Property anschrift() As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenAnschriftMelderecht
+    Public Property anschrift() As XMeld.XMeld33.typePersonensucheAbrufdatenAnschriftMelderecht
         Get
             Return Me.manschrift
         End Get
@@ -84,7 +83,7 @@ Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
         End Set
     End Property
 
-    Public Property gesetzlichervertreterschluessel() As Workshop.GV.ExtKom.XMeld30.CodeGesetzlicherVertreter
+    Public Property gesetzlichervertreterschluessel() As XMeld.XMeld33.CodeGesetzlicherVertreter
         Get
             Return Me.mgesetzlichervertreterschluessel
         End Get
@@ -93,7 +92,7 @@ Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
         End Set
     End Property
 
-    Public Property sterbetag() As Workshop.GV.ExtKom.XMeld30.typeSterbetag
+    Public Property sterbetag() As XMeld.XMeld33.typeSterbetag
         Get
             Return Me.msterbetag
         End Get
@@ -124,7 +123,7 @@ Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
     Private Shared ReadOnly Property Serializer As System.Xml.Serialization.XmlSerializer
         Get
             If sSerializer Is Nothing Then
-                sSerializer = New System.Xml.Serialization.XmlSerializerFactory().CreateSerializer(GetType(Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter))
+                sSerializer = New System.Xml.Serialization.XmlSerializerFactory().CreateSerializer(GetType(XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter))
             End If
 
             Return sSerializer
@@ -200,7 +199,7 @@ Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
     ''' <param name="obj">Output object</param>
     ''' <param name="exception">output Exception value if deserialize failed</param>
     ''' <returns>true if this XmlSerializer can deserialize the object; otherwise, false</returns>
-    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter, ByRef exception As System.Exception) As Boolean
+    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter, ByRef exception As System.Exception) As Boolean
 
         ' Both outputs are cleared first. On failure obj is Nothing and exception holds the cause,
         ' never a value left from an earlier call.
@@ -208,7 +207,7 @@ Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
         obj = Nothing
 
         Try
-            obj = Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter.Deserialize(input)
+            obj = XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter.Deserialize(input)
             Return True
         Catch ex As System.Exception
             exception = ex
@@ -221,12 +220,12 @@ Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
     ''' Same as the overload above, but it drops the failure detail, so only the Boolean tells the
     ''' outcome.
     ''' </summary>
-    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter) As Boolean
+    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter) As Boolean
         Dim exception As System.Exception = Nothing
         Return Deserialize(input, obj, exception)
     End Function
 
-    Public Shared Overloads Function Deserialize(ByVal input As String) As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter
+    Public Shared Overloads Function Deserialize(ByVal input As String) As XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter
         Dim sr As System.IO.StringReader = Nothing
         Try
 
@@ -234,7 +233,7 @@ Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
             ' XmlReader.Create with default settings refuses a DTD, so input carrying a DOCTYPE
             ' fails. The root element must be the one Serialize writes for this class, or the
             ' serializer throws InvalidOperationException.
-            Deserialize = CType(Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter.Serializer.Deserialize(System.Xml.XmlReader.Create(sr)), Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter)
+            Deserialize = CType(XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter.Serializer.Deserialize(System.Xml.XmlReader.Create(sr)), XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter)
         Finally
 
             If sr IsNot Nothing Then
@@ -248,8 +247,8 @@ Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
     ''' Reads from the stream's current position and leaves the stream open. The caller owns the
     ''' stream and disposes it.
     ''' </summary>
-    Public Shared Overloads Function Deserialize(ByVal s As System.IO.Stream) As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter
-        Return CType(Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter.Serializer.Deserialize(s), Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter)
+    Public Shared Overloads Function Deserialize(ByVal s As System.IO.Stream) As XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter
+        Return CType(XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter.Serializer.Deserialize(s), XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter)
     End Function
 
     ''' <summary>
@@ -303,13 +302,13 @@ Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
     ''' <summary>
     ''' On any failure, including a missing file, obj is Nothing and exception carries the cause.
     ''' </summary>
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding, ByRef obj As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter, ByRef exception As System.Exception) As Boolean
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding, ByRef obj As XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter, ByRef exception As System.Exception) As Boolean
 
         exception = Nothing
         obj = Nothing
 
         Try
-            obj = Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter.LoadFromFile(fileName, encoding)
+            obj = XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter.LoadFromFile(fileName, encoding)
             Return True
         Catch ex As System.Exception
             exception = ex
@@ -318,20 +317,20 @@ Public Class typePersonensucheAbrufdatenGesetzlicherVertreter
 
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter, ByRef exception As System.Exception) As Boolean
-        Return Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter.LoadFromFile(fileName, System.Text.Encoding.UTF8, obj, exception)
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter, ByRef exception As System.Exception) As Boolean
+        Return XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter.LoadFromFile(fileName, System.Text.Encoding.UTF8, obj, exception)
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter) As Boolean
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter) As Boolean
         Dim exception As System.Exception = Nothing
         Return LoadFromFile(fileName, obj, exception)
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String) As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String) As XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter
         Return LoadFromFile(fileName, System.Text.Encoding.UTF8)
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding) As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenGesetzlicherVertreter
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding) As XMeld.XMeld33.typePersonensucheAbrufdatenGesetzlicherVertreter
         Dim fs As System.IO.FileStream = Nothing
         Dim sr As System.IO.StreamReader = Nothing
 
@@ -379,7 +378,7 @@ End Class
  System.Serializable(),
  System.Diagnostics.DebuggerStepThroughAttribute(),
  System.ComponentModel.DesignerCategoryAttribute("code"),
- System.Xml.Serialization.XmlTypeAttribute(TypeName := "type.GesetzlicherVertreter.Name", [Namespace]:="http://www.osci.de/xmeld30")>
+ System.Xml.Serialization.XmlTypeAttribute(TypeName := "type.GesetzlicherVertreter.Name", [Namespace]:="http://www.osci.de/xmeld33")>
 Public Class typeGesetzlicherVertreterName
 
     Private mitem As Object
@@ -393,7 +392,7 @@ Public Class typeGesetzlicherVertreterName
     ''' type of Item to tell which choice arrived. Nothing writes neither element.
     ''' </summary>
     <System.Xml.Serialization.XmlElementAttribute("nameJuristischePerson", GetType(String)),
-     System.Xml.Serialization.XmlElementAttribute("nameNatuerlichePerson", GetType(Workshop.GV.ExtKom.XMeld30.typeNameNatuerlichePersonGesetzlicherVertreter))>
+     System.Xml.Serialization.XmlElementAttribute("nameNatuerlichePerson", GetType(XMeld.XMeld33.typeNameNatuerlichePersonGesetzlicherVertreter))>
     Public Property Item() As Object
         Get
             Return Me.mitem
@@ -407,7 +406,7 @@ Public Class typeGesetzlicherVertreterName
         Get
             If sSerializer Is Nothing Then
                 ' Cached once per type, as in the representative class.
-                sSerializer = New System.Xml.Serialization.XmlSerializerFactory().CreateSerializer(GetType(Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName))
+                sSerializer = New System.Xml.Serialization.XmlSerializerFactory().CreateSerializer(GetType(XMeld.XMeld33.typeGesetzlicherVertreterName))
             End If
 
             Return sSerializer
@@ -475,13 +474,13 @@ Public Class typeGesetzlicherVertreterName
     ''' <param name="obj">Output object</param>
     ''' <param name="exception">output Exception value if deserialize failed</param>
     ''' <returns>true if this XmlSerializer can deserialize the object; otherwise, false</returns>
-    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName, ByRef exception As System.Exception) As Boolean
+    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As XMeld.XMeld33.typeGesetzlicherVertreterName, ByRef exception As System.Exception) As Boolean
 
         exception = Nothing
         obj = Nothing
 
         Try
-            obj = Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName.Deserialize(input)
+            obj = XMeld.XMeld33.typeGesetzlicherVertreterName.Deserialize(input)
             Return True
         Catch ex As System.Exception
             exception = ex
@@ -490,18 +489,18 @@ Public Class typeGesetzlicherVertreterName
 
     End Function
 
-    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName) As Boolean
+    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As XMeld.XMeld33.typeGesetzlicherVertreterName) As Boolean
         Dim exception As System.Exception = Nothing
         Return Deserialize(input, obj, exception)
     End Function
 
-    Public Shared Overloads Function Deserialize(ByVal input As String) As Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName
+    Public Shared Overloads Function Deserialize(ByVal input As String) As XMeld.XMeld33.typeGesetzlicherVertreterName
         Dim sr As System.IO.StringReader = Nothing
         Try
 
             sr = New System.IO.StringReader(input)
             ' The root element must be the one this class writes, and a DTD is refused.
-            Deserialize = CType(Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName.Serializer.Deserialize(System.Xml.XmlReader.Create(sr)), Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName)
+            Deserialize = CType(XMeld.XMeld33.typeGesetzlicherVertreterName.Serializer.Deserialize(System.Xml.XmlReader.Create(sr)), XMeld.XMeld33.typeGesetzlicherVertreterName)
         Finally
 
             If sr IsNot Nothing Then
@@ -511,8 +510,8 @@ Public Class typeGesetzlicherVertreterName
         End Try
     End Function
 
-    Public Shared Overloads Function Deserialize(ByVal s As System.IO.Stream) As Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName
-        Return CType(Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName.Serializer.Deserialize(s), Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName)
+    Public Shared Overloads Function Deserialize(ByVal s As System.IO.Stream) As XMeld.XMeld33.typeGesetzlicherVertreterName
+        Return CType(XMeld.XMeld33.typeGesetzlicherVertreterName.Serializer.Deserialize(s), XMeld.XMeld33.typeGesetzlicherVertreterName)
     End Function
 
     Public Overridable Overloads Function SaveToFile(fileName As String, encoding As System.Text.Encoding, ByRef exception As System.Exception) As Boolean
@@ -553,14 +552,14 @@ Public Class typeGesetzlicherVertreterName
         End Try
     End Sub
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding, ByRef obj As Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName, ByRef exception As System.Exception) As Boolean
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding, ByRef obj As XMeld.XMeld33.typeGesetzlicherVertreterName, ByRef exception As System.Exception) As Boolean
 
         exception = Nothing
         ' Cleared first, so failure never leaves an earlier result in obj.
         obj = Nothing
 
         Try
-            obj = Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName.LoadFromFile(fileName, encoding)
+            obj = XMeld.XMeld33.typeGesetzlicherVertreterName.LoadFromFile(fileName, encoding)
             Return True
         Catch ex As System.Exception
             exception = ex
@@ -569,20 +568,20 @@ Public Class typeGesetzlicherVertreterName
 
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName, ByRef exception As System.Exception) As Boolean
-        Return Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName.LoadFromFile(fileName, System.Text.Encoding.UTF8, obj, exception)
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As XMeld.XMeld33.typeGesetzlicherVertreterName, ByRef exception As System.Exception) As Boolean
+        Return XMeld.XMeld33.typeGesetzlicherVertreterName.LoadFromFile(fileName, System.Text.Encoding.UTF8, obj, exception)
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName) As Boolean
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As XMeld.XMeld33.typeGesetzlicherVertreterName) As Boolean
         Dim exception As System.Exception = Nothing
         Return LoadFromFile(fileName, obj, exception)
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String) As Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String) As XMeld.XMeld33.typeGesetzlicherVertreterName
         Return LoadFromFile(fileName, System.Text.Encoding.UTF8)
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding) As Workshop.GV.ExtKom.XMeld30.typeGesetzlicherVertreterName
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding) As XMeld.XMeld33.typeGesetzlicherVertreterName
         Dim fs As System.IO.FileStream = Nothing
         Dim sr As System.IO.StreamReader = Nothing
 
@@ -623,10 +622,10 @@ End Class
  System.Serializable(),
  System.Diagnostics.DebuggerStepThroughAttribute(),
  System.ComponentModel.DesignerCategoryAttribute("code"),
- System.Xml.Serialization.XmlTypeAttribute(TypeName := "type.Geschlecht", [Namespace]:="http://www.osci.de/xmeld30")>
+ System.Xml.Serialization.XmlTypeAttribute(TypeName := "type.Geschlecht", [Namespace]:="http://www.osci.de/xmeld33")>
 Public Class typeGeschlecht
 
-    Private mgeschlecht As Workshop.GV.ExtKom.XMeld30.CodeGeschlecht
+    Private mgeschlecht As XMeld.XMeld33.CodeGeschlecht
 
     Private Shared sSerializer As System.Xml.Serialization.XmlSerializer
 
@@ -636,10 +635,10 @@ Public Class typeGeschlecht
     ''' </summary>
     Public Sub New()
         MyBase.New()
-        Me.mgeschlecht = New Workshop.GV.ExtKom.XMeld30.CodeGeschlecht()
+        Me.mgeschlecht = New XMeld.XMeld33.CodeGeschlecht()
     End Sub
 
-    Public Property geschlecht() As Workshop.GV.ExtKom.XMeld30.CodeGeschlecht
+    Public Property geschlecht() As XMeld.XMeld33.CodeGeschlecht
         Get
             Return Me.mgeschlecht
         End Get
@@ -652,7 +651,7 @@ Public Class typeGeschlecht
         Get
             If sSerializer Is Nothing Then
                 ' Cached once per type and reused by every call.
-                sSerializer = New System.Xml.Serialization.XmlSerializerFactory().CreateSerializer(GetType(Workshop.GV.ExtKom.XMeld30.typeGeschlecht))
+                sSerializer = New System.Xml.Serialization.XmlSerializerFactory().CreateSerializer(GetType(XMeld.XMeld33.typeGeschlecht))
             End If
 
             Return sSerializer
@@ -720,13 +719,13 @@ Public Class typeGeschlecht
     ''' <param name="obj">Output object</param>
     ''' <param name="exception">output Exception value if deserialize failed</param>
     ''' <returns>true if this XmlSerializer can deserialize the object; otherwise, false</returns>
-    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typeGeschlecht, ByRef exception As System.Exception) As Boolean
+    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As XMeld.XMeld33.typeGeschlecht, ByRef exception As System.Exception) As Boolean
 
         exception = Nothing
         obj = Nothing
 
         Try
-            obj = Workshop.GV.ExtKom.XMeld30.typeGeschlecht.Deserialize(input)
+            obj = XMeld.XMeld33.typeGeschlecht.Deserialize(input)
             Return True
         Catch ex As System.Exception
             exception = ex
@@ -735,18 +734,18 @@ Public Class typeGeschlecht
 
     End Function
 
-    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typeGeschlecht) As Boolean
+    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As XMeld.XMeld33.typeGeschlecht) As Boolean
         Dim exception As System.Exception = Nothing
         Return Deserialize(input, obj, exception)
     End Function
 
-    Public Shared Overloads Function Deserialize(ByVal input As String) As Workshop.GV.ExtKom.XMeld30.typeGeschlecht
+    Public Shared Overloads Function Deserialize(ByVal input As String) As XMeld.XMeld33.typeGeschlecht
         Dim sr As System.IO.StringReader = Nothing
         Try
 
             sr = New System.IO.StringReader(input)
             ' The root element must be the one this class writes, and a DTD is refused.
-            Deserialize = CType(Workshop.GV.ExtKom.XMeld30.typeGeschlecht.Serializer.Deserialize(System.Xml.XmlReader.Create(sr)), Workshop.GV.ExtKom.XMeld30.typeGeschlecht)
+            Deserialize = CType(XMeld.XMeld33.typeGeschlecht.Serializer.Deserialize(System.Xml.XmlReader.Create(sr)), XMeld.XMeld33.typeGeschlecht)
         Finally
 
             If sr IsNot Nothing Then
@@ -756,8 +755,8 @@ Public Class typeGeschlecht
         End Try
     End Function
 
-    Public Shared Overloads Function Deserialize(ByVal s As System.IO.Stream) As Workshop.GV.ExtKom.XMeld30.typeGeschlecht
-        Return CType(Workshop.GV.ExtKom.XMeld30.typeGeschlecht.Serializer.Deserialize(s), Workshop.GV.ExtKom.XMeld30.typeGeschlecht)
+    Public Shared Overloads Function Deserialize(ByVal s As System.IO.Stream) As XMeld.XMeld33.typeGeschlecht
+        Return CType(XMeld.XMeld33.typeGeschlecht.Serializer.Deserialize(s), XMeld.XMeld33.typeGeschlecht)
     End Function
 
     Public Overridable Overloads Function SaveToFile(fileName As String, encoding As System.Text.Encoding, ByRef exception As System.Exception) As Boolean
@@ -798,14 +797,14 @@ Public Class typeGeschlecht
         End Try
     End Sub
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding, ByRef obj As Workshop.GV.ExtKom.XMeld30.typeGeschlecht, ByRef exception As System.Exception) As Boolean
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding, ByRef obj As XMeld.XMeld33.typeGeschlecht, ByRef exception As System.Exception) As Boolean
 
         exception = Nothing
         ' Cleared first, so failure never leaves an earlier result in obj.
         obj = Nothing
 
         Try
-            obj = Workshop.GV.ExtKom.XMeld30.typeGeschlecht.LoadFromFile(fileName, encoding)
+            obj = XMeld.XMeld33.typeGeschlecht.LoadFromFile(fileName, encoding)
             Return True
         Catch ex As System.Exception
             exception = ex
@@ -814,20 +813,20 @@ Public Class typeGeschlecht
 
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typeGeschlecht, ByRef exception As System.Exception) As Boolean
-        Return Workshop.GV.ExtKom.XMeld30.typeGeschlecht.LoadFromFile(fileName, System.Text.Encoding.UTF8, obj, exception)
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As XMeld.XMeld33.typeGeschlecht, ByRef exception As System.Exception) As Boolean
+        Return XMeld.XMeld33.typeGeschlecht.LoadFromFile(fileName, System.Text.Encoding.UTF8, obj, exception)
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typeGeschlecht) As Boolean
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As XMeld.XMeld33.typeGeschlecht) As Boolean
         Dim exception As System.Exception = Nothing
         Return LoadFromFile(fileName, obj, exception)
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String) As Workshop.GV.ExtKom.XMeld30.typeGeschlecht
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String) As XMeld.XMeld33.typeGeschlecht
         Return LoadFromFile(fileName, System.Text.Encoding.UTF8)
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding) As Workshop.GV.ExtKom.XMeld30.typeGeschlecht
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding) As XMeld.XMeld33.typeGeschlecht
         Dim fs As System.IO.FileStream = Nothing
         Dim sr As System.IO.StreamReader = Nothing
 
@@ -868,23 +867,23 @@ End Class
  System.Serializable(),
  System.Diagnostics.DebuggerStepThroughAttribute(),
  System.ComponentModel.DesignerCategoryAttribute("code"),
- System.Xml.Serialization.XmlTypeAttribute(TypeName := "type.Personensuche.Abrufdaten.Partner", [Namespace]:="http://www.osci.de/xmeld30")>
+ System.Xml.Serialization.XmlTypeAttribute(TypeName := "type.Personensuche.Abrufdaten.Partner", [Namespace]:="http://www.osci.de/xmeld33")>
 Public Class typePersonensucheAbrufdatenPartner
 
     ''' <summary>
     ''' Written as the partnerschaftstyp element, which comes first among the partner's children.
     ''' </summary>
-    Private mpartnerschaftstyp As Workshop.GV.ExtKom.XMeld30.CodeEhegatteoderLebenspartner
+    Private mpartnerschaftstyp As XMeld.XMeld33.CodeEhegatteoderLebenspartner
 
-    Private mname As Workshop.GV.ExtKom.XMeld30.typeNameNatuerlichePersonPartner
+    Private mname As XMeld.XMeld33.typeNameNatuerlichePersonPartner
 
-    Private mgeburt As Workshop.GV.ExtKom.XMeld30.typeGeburtsdatum
+    Private mgeburt As XMeld.XMeld33.typeGeburtsdatum
 
-    Private mgeschlecht As Workshop.GV.ExtKom.XMeld30.typeGeschlecht
+    Private mgeschlecht As XMeld.XMeld33.typeGeschlecht
 
-    Private mwohnung As System.Collections.Generic.List(Of Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartnerWohnung)
+    Private mwohnung As System.Collections.Generic.List(Of XMeld.XMeld33.typePersonensucheAbrufdatenPartnerWohnung)
 
-    Private msterbetag As Workshop.GV.ExtKom.XMeld30.typeSterbetag
+    Private msterbetag As XMeld.XMeld33.typeSterbetag
 
     Private Shared sSerializer As System.Xml.Serialization.XmlSerializer
 
@@ -894,15 +893,15 @@ Public Class typePersonensucheAbrufdatenPartner
     ''' </summary>
     Public Sub New()
         MyBase.New()
-        Me.msterbetag = New Workshop.GV.ExtKom.XMeld30.typeSterbetag()
-        Me.mwohnung = New System.Collections.Generic.List(Of Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartnerWohnung)()
-        Me.mgeschlecht = New Workshop.GV.ExtKom.XMeld30.typeGeschlecht()
-        Me.mgeburt = New Workshop.GV.ExtKom.XMeld30.typeGeburtsdatum()
-        Me.mname = New Workshop.GV.ExtKom.XMeld30.typeNameNatuerlichePersonPartner()
-        Me.mpartnerschaftstyp = New Workshop.GV.ExtKom.XMeld30.CodeEhegatteoderLebenspartner()
+        Me.msterbetag = New XMeld.XMeld33.typeSterbetag()
+        Me.mwohnung = New System.Collections.Generic.List(Of XMeld.XMeld33.typePersonensucheAbrufdatenPartnerWohnung)()
+        Me.mgeschlecht = New XMeld.XMeld33.typeGeschlecht()
+        Me.mgeburt = New XMeld.XMeld33.typeGeburtsdatum()
+        Me.mname = New XMeld.XMeld33.typeNameNatuerlichePersonPartner()
+        Me.mpartnerschaftstyp = New XMeld.XMeld33.CodeEhegatteoderLebenspartner()
     End Sub
 
-    Public Property partnerschaftstyp() As Workshop.GV.ExtKom.XMeld30.CodeEhegatteoderLebenspartner
+    Public Property partnerschaftstyp() As XMeld.XMeld33.CodeEhegatteoderLebenspartner
         Get
             Return Me.mpartnerschaftstyp
         End Get
@@ -911,7 +910,7 @@ Public Class typePersonensucheAbrufdatenPartner
         End Set
     End Property
 
-    Public Property name() As Workshop.GV.ExtKom.XMeld30.typeNameNatuerlichePersonPartner
+    Public Property name() As XMeld.XMeld33.typeNameNatuerlichePersonPartner
         Get
             Return Me.mname
         End Get
@@ -920,7 +919,7 @@ Public Class typePersonensucheAbrufdatenPartner
         End Set
     End Property
 
-    Public Property geburt() As Workshop.GV.ExtKom.XMeld30.typeGeburtsdatum
+    Public Property geburt() As XMeld.XMeld33.typeGeburtsdatum
         Get
             Return Me.mgeburt
         End Get
@@ -929,7 +928,7 @@ Public Class typePersonensucheAbrufdatenPartner
         End Set
     End Property
 
-    Public Property geschlecht() As Workshop.GV.ExtKom.XMeld30.typeGeschlecht
+    Public Property geschlecht() As XMeld.XMeld33.typeGeschlecht
         Get
             Return Me.mgeschlecht
         End Get
@@ -943,7 +942,7 @@ Public Class typePersonensucheAbrufdatenPartner
     ''' wrapper. An empty list writes none. Reading adds the entries to the list already held here.
     ''' </summary>
     <System.Xml.Serialization.XmlElementAttribute("wohnung")>
-    Public Property wohnung() As System.Collections.Generic.List(Of Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartnerWohnung)
+    Public Property wohnung() As System.Collections.Generic.List(Of XMeld.XMeld33.typePersonensucheAbrufdatenPartnerWohnung)
         Get
             Return Me.mwohnung
         End Get
@@ -952,7 +951,7 @@ Public Class typePersonensucheAbrufdatenPartner
         End Set
     End Property
 
-    Public Property sterbetag() As Workshop.GV.ExtKom.XMeld30.typeSterbetag
+    Public Property sterbetag() As XMeld.XMeld33.typeSterbetag
         Get
             Return Me.msterbetag
         End Get
@@ -965,7 +964,7 @@ Public Class typePersonensucheAbrufdatenPartner
         Get
             If sSerializer Is Nothing Then
                 ' Cached once per type and reused by every call.
-                sSerializer = New System.Xml.Serialization.XmlSerializerFactory().CreateSerializer(GetType(Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner))
+                sSerializer = New System.Xml.Serialization.XmlSerializerFactory().CreateSerializer(GetType(XMeld.XMeld33.typePersonensucheAbrufdatenPartner))
             End If
 
             Return sSerializer
@@ -1033,13 +1032,13 @@ Public Class typePersonensucheAbrufdatenPartner
     ''' <param name="obj">Output object</param>
     ''' <param name="exception">output Exception value if deserialize failed</param>
     ''' <returns>true if this XmlSerializer can deserialize the object; otherwise, false</returns>
-    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner, ByRef exception As System.Exception) As Boolean
+    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As XMeld.XMeld33.typePersonensucheAbrufdatenPartner, ByRef exception As System.Exception) As Boolean
 
         exception = Nothing
         obj = Nothing
 
         Try
-            obj = Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner.Deserialize(input)
+            obj = XMeld.XMeld33.typePersonensucheAbrufdatenPartner.Deserialize(input)
             Return True
         Catch ex As System.Exception
             exception = ex
@@ -1048,18 +1047,18 @@ Public Class typePersonensucheAbrufdatenPartner
 
     End Function
 
-    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner) As Boolean
+    Public Shared Overloads Function Deserialize(ByVal input As String, ByRef obj As XMeld.XMeld33.typePersonensucheAbrufdatenPartner) As Boolean
         Dim exception As System.Exception = Nothing
         Return Deserialize(input, obj, exception)
     End Function
 
-    Public Shared Overloads Function Deserialize(ByVal input As String) As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner
+    Public Shared Overloads Function Deserialize(ByVal input As String) As XMeld.XMeld33.typePersonensucheAbrufdatenPartner
         Dim sr As System.IO.StringReader = Nothing
         Try
 
             sr = New System.IO.StringReader(input)
             ' The root element must be the one this class writes, and a DTD is refused.
-            Deserialize = CType(Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner.Serializer.Deserialize(System.Xml.XmlReader.Create(sr)), Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner)
+            Deserialize = CType(XMeld.XMeld33.typePersonensucheAbrufdatenPartner.Serializer.Deserialize(System.Xml.XmlReader.Create(sr)), XMeld.XMeld33.typePersonensucheAbrufdatenPartner)
         Finally
 
             If sr IsNot Nothing Then
@@ -1069,9 +1068,9 @@ Public Class typePersonensucheAbrufdatenPartner
         End Try
     End Function
 
-    Public Shared Overloads Function Deserialize(ByVal s As System.IO.Stream) As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner
+    Public Shared Overloads Function Deserialize(ByVal s As System.IO.Stream) As XMeld.XMeld33.typePersonensucheAbrufdatenPartner
         ' The stream is read from its current position and left open for the caller.
-        Return CType(Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner.Serializer.Deserialize(s), Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner)
+        Return CType(XMeld.XMeld33.typePersonensucheAbrufdatenPartner.Serializer.Deserialize(s), XMeld.XMeld33.typePersonensucheAbrufdatenPartner)
     End Function
 
     Public Overridable Overloads Function SaveToFile(fileName As String, encoding As System.Text.Encoding, ByRef exception As System.Exception) As Boolean
@@ -1112,14 +1111,14 @@ Public Class typePersonensucheAbrufdatenPartner
         End Try
     End Sub
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding, ByRef obj As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner, ByRef exception As System.Exception) As Boolean
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding, ByRef obj As XMeld.XMeld33.typePersonensucheAbrufdatenPartner, ByRef exception As System.Exception) As Boolean
 
         exception = Nothing
         ' Cleared first, so failure never leaves an earlier result in obj.
         obj = Nothing
 
         Try
-            obj = Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner.LoadFromFile(fileName, encoding)
+            obj = XMeld.XMeld33.typePersonensucheAbrufdatenPartner.LoadFromFile(fileName, encoding)
             Return True
         Catch ex As System.Exception
             exception = ex
@@ -1128,20 +1127,20 @@ Public Class typePersonensucheAbrufdatenPartner
 
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner, ByRef exception As System.Exception) As Boolean
-        Return Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner.LoadFromFile(fileName, System.Text.Encoding.UTF8, obj, exception)
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As XMeld.XMeld33.typePersonensucheAbrufdatenPartner, ByRef exception As System.Exception) As Boolean
+        Return XMeld.XMeld33.typePersonensucheAbrufdatenPartner.LoadFromFile(fileName, System.Text.Encoding.UTF8, obj, exception)
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner) As Boolean
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, ByRef obj As XMeld.XMeld33.typePersonensucheAbrufdatenPartner) As Boolean
         Dim exception As System.Exception = Nothing
         Return LoadFromFile(fileName, obj, exception)
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String) As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String) As XMeld.XMeld33.typePersonensucheAbrufdatenPartner
         Return LoadFromFile(fileName, System.Text.Encoding.UTF8)
     End Function
 
-    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding) As Workshop.GV.ExtKom.XMeld30.typePersonensucheAbrufdatenPartner
+    Public Overloads Shared Function LoadFromFile(ByVal fileName As String, encoding As System.Text.Encoding) As XMeld.XMeld33.typePersonensucheAbrufdatenPartner
         Dim fs As System.IO.FileStream = Nothing
         Dim sr As System.IO.StreamReader = Nothing
 
@@ -1174,4 +1173,3 @@ Public Class typePersonensucheAbrufdatenPartner
     End Function
 
 End Class
-End Namespace

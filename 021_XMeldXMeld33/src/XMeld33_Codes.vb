@@ -7,7 +7,6 @@ Imports System.IO
 Imports System.Text
 Imports System.ComponentModel
 
-Namespace XMeld30
 
     ''' <summary>
     ''' Class for the schema type Code.WiderspruecheUebermittlungssperren.Eintragung.Ergebnis. Only
@@ -19,7 +18,7 @@ Namespace XMeld30
      System.SerializableAttribute(),
      System.Diagnostics.DebuggerStepThroughAttribute(),
      System.ComponentModel.DesignerCategoryAttribute("code"),
-     System.Xml.Serialization.XmlTypeAttribute(TypeName:="Code.WiderspruecheUebermittlungssperren.Eintragung.Ergebnis", Namespace:="http://www.osci.de/xmeld30")>
+     System.Xml.Serialization.XmlTypeAttribute(TypeName:="Code.WiderspruecheUebermittlungssperren.Eintragung.Ergebnis", Namespace:="http://www.osci.de/xmeld33")>
     Public Class CodeWiderspruecheUebermittlungssperrenEintragungErgebnis : Inherits Code
 
         Private Shared sSerializer As System.Xml.Serialization.XmlSerializer
@@ -259,7 +258,7 @@ Namespace XMeld30
      System.SerializableAttribute(),
      System.Diagnostics.DebuggerStepThroughAttribute(),
      System.ComponentModel.DesignerCategoryAttribute("code"),
-     System.Xml.Serialization.XmlTypeAttribute(TypeName:="Code.Wahlausschluss", Namespace:="http://www.osci.de/xmeld30")>
+     System.Xml.Serialization.XmlTypeAttribute(TypeName:="Code.Wahlausschluss", Namespace:="http://www.osci.de/xmeld33")>
     Public Class CodeWahlausschluss : Inherits Code
 
         Private Shared sSerializer As System.Xml.Serialization.XmlSerializer
@@ -445,7 +444,7 @@ Namespace XMeld30
      System.Diagnostics.DebuggerStepThroughAttribute(),
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute(TypeName:="Code.Vorausgefuellter.Meldeschein.Antwortstatus",
-                                                Namespace:="http://www.osci.de/xmeld30")>
+                                                Namespace:="http://www.osci.de/xmeld33")>
     Public Class CodeVorausgefuellterMeldescheinAntwortstatus : Inherits Code
 
         Private Shared sSerializer As System.Xml.Serialization.XmlSerializer
@@ -633,7 +632,7 @@ Namespace XMeld30
      System.Diagnostics.DebuggerStepThroughAttribute(),
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute(TypeName:="Code.VerwaltungspolitischeCodierung.Kreis",
-                                                Namespace:="http://www.osci.de/xmeld30")>
+                                                Namespace:="http://www.osci.de/xmeld33")>
     Public Class CodeVerwaltungspolitischeCodierungKreis : Inherits Code
 
         Private Shared sSerializer As System.Xml.Serialization.XmlSerializer
@@ -815,7 +814,7 @@ Namespace XMeld30
      System.Diagnostics.DebuggerStepThroughAttribute(),
      System.ComponentModel.DesignerCategoryAttribute("code"),
      System.Xml.Serialization.XmlTypeAttribute(TypeName:="Code.VerwaltungspolitischeCodierung.Bundesland",
-                                                Namespace:="http://www.osci.de/xmeld30")>
+                                                Namespace:="http://www.osci.de/xmeld33")>
     Public Class CodeVerwaltungspolitischeCodierungBundesland : Inherits Code
 
         Private Shared sSerializer As System.Xml.Serialization.XmlSerializer
@@ -990,4 +989,3 @@ Namespace XMeld30
         End Function
     End Class
 
-End Namespace

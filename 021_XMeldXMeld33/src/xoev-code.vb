@@ -2,7 +2,6 @@ Imports System.ComponentModel
 Imports System.IO
 Imports System.Xml.Serialization
 
-Namespace XMeld30
     
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "4.8.4084.0"),  _
      System.SerializableAttribute(),  _
@@ -43,12 +42,8 @@ Namespace XMeld30
      System.Xml.Serialization.XmlIncludeAttribute(GetType(CodePassundAusweisdokumente)),  _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(CodePartnerschaftsinformation)),  _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(CodePartnerdatenAnlassderFortschreibung)),  _
-     System.Xml.Serialization.XmlIncludeAttribute(GetType(CodeOnlinediensteNichterstellungGrund)),  _
-     System.Xml.Serialization.XmlIncludeAttribute(GetType(CodeOnlinediensteAbrufErgebnisstatus)),  _
-     System.Xml.Serialization.XmlIncludeAttribute(GetType(CodeMelderegisterauskunftgewerblicherZweck)),  _
-     System.Xml.Serialization.XmlIncludeAttribute(GetType(CodeMelderegisterauskunftZusatzinformation)),  _
-     System.Xml.Serialization.XmlIncludeAttribute(GetType(CodeMelderegisterauskunftOptionen)),  _
-     System.Xml.Serialization.XmlIncludeAttribute(GetType(CodeMelderegisterauskunftNichterstellungGrund)),  _
+     System.Xml.Serialization.XmlIncludeAttribute(GetType(CodeBZStStornierung)),  _
+     System.Xml.Serialization.XmlIncludeAttribute(GetType(CodeAuskunftsfaehlermeld)),  _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(CodeMelderegisterauskunftErgebnisstatus)),  _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(CodeMelderegisterAbweichung)),  _
      System.Xml.Serialization.XmlIncludeAttribute(GetType(CodeMeldebescheinigungZustellvariante)),  _
@@ -351,4 +346,3 @@ Namespace XMeld30
         
         #End Region
     End Class
-End Namespace
