@@ -36,7 +36,7 @@ Public Class CodeGDSUrkundentypTyp3
             xmlWriterSettings.Indent = True
             xmlWriterSettings.IndentChars = "  "
             xmlWriterSettings.NewLineOnAttributes = True
-            Dim xmlWriter = XmlWriter.Create(memstr, xmlWriterSettings)
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(memstr, xmlWriterSettings)
             SerializerXml.Serialize(xmlWriter, Me)
 
             ' The stream must be rewound: the writer leaves it positioned at the end, and reading

@@ -36,7 +36,7 @@ Public Class CodeGDSVerweistyp
             xmlWriterSettings.Indent = True
             xmlWriterSettings.IndentChars = "  "
             xmlWriterSettings.NewLineOnAttributes = True
-            Dim xmlWriter = XmlWriter.Create(memstr, xmlWriterSettings)
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(memstr, xmlWriterSettings)
             SerializerXml.Serialize(xmlWriter, Me)
 
             ' Serialization leaves the position at the end; without this rewind the reader would

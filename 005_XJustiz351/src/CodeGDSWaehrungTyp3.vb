@@ -35,7 +35,7 @@ Public Class CodeGDSWaehrungTyp3
             xmlWriterSettings.Indent = True
             xmlWriterSettings.IndentChars = "  "
             xmlWriterSettings.NewLineOnAttributes = True
-            Dim xmlWriter = XmlWriter.Create(memstr, xmlWriterSettings)
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(memstr, xmlWriterSettings)
             SerializerXml.Serialize(xmlWriter, Me)
 
             ' The writer ends at the stream's end, so without seeking to zero the read would

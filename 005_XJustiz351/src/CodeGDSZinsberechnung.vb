@@ -36,7 +36,7 @@ Public Class CodeGDSZinsberechnung
             xmlWriterSettings.Indent = True
             xmlWriterSettings.IndentChars = "  "
             xmlWriterSettings.NewLineOnAttributes = True
-            Dim xmlWriter = XmlWriter.Create(memstr, xmlWriterSettings)
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(memstr, xmlWriterSettings)
             SerializerXml.Serialize(xmlWriter, Me)
 
             ' Rewind first: the writer leaves the stream positioned at its end, and ReadToEnd

@@ -36,7 +36,7 @@ Public Class CodeGDSZinstyp
             xmlWriterSettings.Indent = True
             xmlWriterSettings.IndentChars = "  "
             xmlWriterSettings.NewLineOnAttributes = True
-            Dim xmlWriter = XmlWriter.Create(memstr, xmlWriterSettings)
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(memstr, xmlWriterSettings)
             SerializerXml.Serialize(xmlWriter, Me)
 
             ' The writer leaves the position at the end; without rewinding, ReadToEnd would return

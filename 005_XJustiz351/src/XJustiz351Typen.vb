@@ -221,7 +221,7 @@ Public Class TypeGVZForderungBuchung
             ' Encoding is left at its UTF-8 default, so the declaration names utf-8 and the stream
             ' starts with a byte order mark. NewLineOnAttributes only takes effect because Indent
             ' is on.
-            Dim xmlWriter = XmlWriter.Create(MemStream, WriterSettings)
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(MemStream, WriterSettings)
             SerializerXml.Serialize(xmlWriter, Me)
             ' Writing leaves the position at the end of the stream. Without this rewind, ReadToEnd
             ' would return an empty string.
@@ -475,7 +475,7 @@ Public Class TypeGVZSonderakteAuftragsart
 .IndentChars = "  ",
 .NewLineOnAttributes = True
 }
-            Dim xmlWriter = XmlWriter.Create(MemStream, WriterSettings)
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(MemStream, WriterSettings)
             SerializerXml.Serialize(xmlWriter, Me)
             ' Rewinding is required here too, otherwise ReadToEnd returns an empty string.
             MemStream.Seek(0, SeekOrigin.Begin)
@@ -808,7 +808,7 @@ Public Class TypeGVZSchuldtitel
 .IndentChars = "  ",
 .NewLineOnAttributes = True
 }
-            Dim xmlWriter = XmlWriter.Create(MemStream, WriterSettings)
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(MemStream, WriterSettings)
             SerializerXml.Serialize(xmlWriter, Me)
             ' Rewinding is required here too, otherwise ReadToEnd returns an empty string.
             MemStream.Seek(0, SeekOrigin.Begin)
@@ -1003,7 +1003,7 @@ Public Class CodeGVZZinsmethode
 .IndentChars = "  ",
 .NewLineOnAttributes = True
 }
-            Dim xmlWriter = XmlWriter.Create(MemStream, WriterSettings)
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(MemStream, WriterSettings)
             SerializerXml.Serialize(xmlWriter, Me)
             MemStream.Seek(0, SeekOrigin.Begin)
             ' Rewinding is required here too, otherwise ReadToEnd returns an empty string.

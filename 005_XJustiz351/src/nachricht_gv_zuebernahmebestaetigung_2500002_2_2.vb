@@ -815,14 +815,14 @@ Public Class TypeGVZForderung
     Public Overridable Function ShouldSerializeverrechnungsart() As Boolean
         ' The setter raises this flag. XmlSerializer also assigns through the setter when reading,
         ' so an object loaded with a verrechnungsart element writes that element back out, even
-        ' when the value is Item.
+        ' when the value is Item367ZPO.
         If _shouldSerializeverrechnungsart Then
             Return true
         End If
         ' This element is left out only while verrechnungsart was never assigned through the
-        ' property and still equals Item. Assigning Item explicitly sets the flag, so Item is then
-        ' written.
-        Return (Not (Me.mverrechnungsart) = TypeGVZForderungVerrechnungsart.Item)
+        ' property and still equals the default Item367ZPO. Assigning Item367ZPO explicitly sets
+        ' the flag, so it is then written.
+        Return (Not (Me.mverrechnungsart) = TypeGVZForderungVerrechnungsart.Item367ZPO)
     End Function
     
     Public Overridable Function Serialize() As String
