@@ -86,7 +86,7 @@ Public Module DataFromDB
         If IsNumeric(HeaderName) Then
             DBIndex = IntVal(HeaderName)
         Else
-            DBIndex = DB.Control.IndexNr(DB.Control.Item(HeaderName))
+            DBIndex = DB.Control.IndexNr(DB.Control.FeldNummer(HeaderName))
         End If
         ' SuchText gesetzt?
         EndPos = stp + 1
@@ -130,7 +130,7 @@ Public Module DataFromDB
                         If IsNumeric(HeaderFeld) Then
                             LineFeld = IntVal(HeaderFeld)
                         Else
-                            LineFeld = DB.Control.Item(HeaderFeld)
+                            LineFeld = DB.Control.FeldNummer(HeaderFeld)
                         End If
                     Else
                         VonF = IntVal(FeldC)
@@ -152,7 +152,7 @@ Public Module DataFromDB
                             If IsNumeric(HeaderName) Then
                                 LineFeld = IntVal(HeaderName)
                             Else
-                                LineFeld = DB.Control.Item(HeaderName)
+                                LineFeld = DB.Control.FeldNummer(HeaderName)
                             End If
                             FeldX = .Fields(LineFeld)
                             If Len(FeldX) > 0 Then FeldC = FeldC & " " & FeldX

@@ -3981,6 +3981,7 @@ Public Class Druck
         wsDurchgestrichen = 8
         wsLinksbuendig = 0
         wsRechtsbuendig = 128
+        wsRechts = 128
         wsZentriert = 256
         wsQuer = 256
         wsDuplex = 512

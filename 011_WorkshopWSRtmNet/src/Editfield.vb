@@ -1235,7 +1235,7 @@ CheckKeyDownError:
                         ' and the length checks see the resulting text.
                         If mSelLength > 0 Then
                             'Teil der SelText wird gelöscht 
-                            mText = Left(mText, mCursorPosition) & Mid(mText, mCursorPosition + mSelLength + 1)
+                            mText = Strings.Left(mText, mCursorPosition) & Mid(mText, mCursorPosition + mSelLength + 1)
                             mSelLength = 0
                         End If
                         Dim SepPos As Integer = InStr(mText, Chr(Zeichen))
@@ -1308,7 +1308,7 @@ CheckKeyDownError:
                                 Else
                                     ' "+" on a negative value removes the sign instead of
                                     ' calculating.
-                                    If Left(mText, 1) = "-" Then
+                                    If Strings.Left(mText, 1) = "-" Then
                                         NewText = Mid(mText, 2)
                                         mCursorPosition = Len(NewText)
                                         mTextChanged = True
@@ -1336,7 +1336,7 @@ CheckKeyDownError:
                                 If mCalcMode Then
                                     InsertOperator("-")
                                 Else
-                                    If Left(mText, 1) <> "-" Then
+                                    If Strings.Left(mText, 1) <> "-" Then
                                         If mDecimals = 0 Then
                                             mAddNumber = mMaxLength
                                         Else
@@ -1600,7 +1600,7 @@ CheckKeyPressError:
                             Term = Replace(Term, vbCr, " ")
                             CursorPosition = .SelectionStart
                             If NurWort Then
-                                .Text = Left(.Text, CursorPosition) & Term &
+                                .Text = Strings.Left(.Text, CursorPosition) & Term &
                                                 Mid(.Text, CursorPosition + .SelectionLength + 1)
                                 .SelectionStart = CursorPosition + Len(Term)
                                 Erfolg = True
@@ -1616,13 +1616,13 @@ CheckKeyPressError:
                             ' With 0 decimals the date is cut to MaxLength, with 1 decimal the
                             ' first two digits are dropped, and with 2 decimals the current time
                             ' is used.
-                            .Text = Left(clsCommon.DateTo6(clsCommon.DA8), mMaxLength)
+                            .Text = Strings.Left(clsCommon.DateTo6(clsCommon.DA8), mMaxLength)
                             .SelectionStart = mMaxLength
                         Case 1
-                            .Text = Left(Mid(clsCommon.DateTo6(clsCommon.DA8), 3), mMaxLength)
+                            .Text = Strings.Left(Mid(clsCommon.DateTo6(clsCommon.DA8), 3), mMaxLength)
                             .SelectionStart = mMaxLength
                         Case 2
-                            .Text = Left(clsCommon.TI_, mMaxLength)
+                            .Text = Strings.Left(clsCommon.TI_, mMaxLength)
                     End Select
                     Erfolg = True
             End Select
@@ -1687,10 +1687,10 @@ CheckKeyPressError:
                                     ElseIf PLen = 6 Then
                                         DT = Mid(clsCommon.DA8, 7, 2)
                                         mVal = clsCommon.NormDatum(mVal)
-                                        If clsRtm.IntVal(Right(clsCommon.DA8, 2)) - clsRtm.IntVal(Mid(mVal, 5)) < -3 Then
-                                            DT = Right(CStr(clsRtm.IntVal(DT) + 99), 2)
+                                        If clsRtm.IntVal(Strings.Right(clsCommon.DA8, 2)) - clsRtm.IntVal(Mid(mVal, 5)) < -3 Then
+                                            DT = Strings.Right(CStr(clsRtm.IntVal(DT) + 99), 2)
                                         End If
-                                        mVal = clsCommon.LokalDatum(Left(mVal, 4) & DT & Right(mVal, 2))
+                                        mVal = clsCommon.LokalDatum(Strings.Left(mVal, 4) & DT & Strings.Right(mVal, 2))
                                         PLen = 8
                                         .Text = mVal
                                     End If
@@ -1719,7 +1719,7 @@ CheckKeyPressError:
                                     ' With two digits only a month was typed, so the year part is
                                     ' filled from today's date.
                                     If PLen = 2 Then
-                                        mVal = mVal & Right(clsCommon.DateTo6(clsCommon.DA8), 4)
+                                        mVal = mVal & Strings.Right(clsCommon.DateTo6(clsCommon.DA8), 4)
                                         PLen = mMaxLength
 
                                         .Text = mVal
@@ -1729,10 +1729,10 @@ CheckKeyPressError:
                                         ' where the year is the last two of four digits.
                                         DT = Mid(clsCommon.DA8, 7, 2)
 
-                                        If clsRtm.IntVal(Right(clsCommon.DA8, 2)) - clsRtm.IntVal(Mid(mVal, 3)) < -3 Then
-                                            DT = Right(CStr(Val(DT) + 99), 2)
+                                        If clsRtm.IntVal(Strings.Right(clsCommon.DA8, 2)) - clsRtm.IntVal(Mid(mVal, 3)) < -3 Then
+                                            DT = Strings.Right(CStr(Val(DT) + 99), 2)
                                         End If
-                                        mVal = Left(mVal, 2) & DT & Right(mVal, 2)
+                                        mVal = Strings.Left(mVal, 2) & DT & Strings.Right(mVal, 2)
                                         PLen = mMaxLength
 
                                         .Text = mVal
@@ -1744,7 +1744,7 @@ CheckKeyPressError:
                                 If PLen < mMaxLength Then
                                     mErr = False
                                 Else
-                                    mMonat = clsRtm.IntVal(Left(mVal, 2))
+                                    mMonat = clsRtm.IntVal(Strings.Left(mVal, 2))
                                     If (mMonat < 1) OrElse (mMonat > 12) Then
                                         mErr = False
                                     End If
@@ -1758,7 +1758,7 @@ CheckKeyPressError:
                             If mErr Then
                                 PLen = CInt(clsRtm.WSVal(mVal))
                                 If (PLen >= 0) AndAlso ((PLen < 24) OrElse (mFaktor > mDecimals + 3)) Then
-                                    PLen = clsRtm.IntVal(Right(mVal, mDecimals))
+                                    PLen = clsRtm.IntVal(Strings.Right(mVal, mDecimals))
                                     If mDecimals = 2 Then
                                         If PLen >= 60 Then mErr = False
                                     Else
@@ -1856,7 +1856,7 @@ CheckKeyPressError:
         Normiere = True
         If Len(A) > 0 Then
             ' A leading separator gets a zero in front so the value always has an integer part.
-            If Left(A, 1) = Sep Then A = "0" & A
+            If Strings.Left(A, 1) = Sep Then A = "0" & A
             mPos = InStr(A, Sep)
             If mPos = 0 Then
                 If Len(A) >= (mMaxLength - mDecimals) Then

@@ -19,6 +19,17 @@ Public Module ErrPtnr
     Private mAnwenderInfo As String
 #End Region
 
+    ''' <summary>
+    ''' What OnError tells the caller's error handler to do: retry the statement, go on with the
+    ''' next one, or leave the procedure. OnError answers issEnde.
+    ''' </summary>
+    Public Enum BerError
+        issResumeImmer = 1
+        issWeiter = 2
+        issEnde = 3
+        issBrowser = 4
+    End Enum
+
 #Region "Events"
     Public Event VB6RaiseError(ByVal Msg As String, ByVal StackTrace As String, ByVal Source As String)
 #End Region
@@ -195,7 +206,7 @@ Public Module ErrPtnr
 
     Public Function OnError(ByVal ClassName As String, ByVal Method As String, Optional ByVal ContBits As Int32 = 65535) As Integer
         MsgBox("Fehler in " & ClassName & ":" & Method, MsgBoxStyle.Critical, "ErrorPartner")
-        Return 3
+        Return BerError.issEnde
     End Function
 #End Region
 

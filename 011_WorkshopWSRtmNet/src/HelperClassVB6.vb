@@ -34,10 +34,10 @@ Public Class HelperClassVB6
     Public Sub New()
         MyBase.New()
         Try
-            Init("")
+            clsRtm.Init("")
             AddHandler ErrPtnr.VB6RaiseError, AddressOf VB6RaiseErrorIntern
         Catch ex As Exception
-            WSMsgBox("Beim Initialisieren der WSRTMNET über " & TypeName(Me) & "ist folgender Fehler aufgetreten" & vbCr & ex.ToString & vbCr & ex.StackTrace, "Fehler bei clsRtm.Init", , TDStandardIcon.Error_Red)
+            WSMsgBox("Beim Initialisieren der WSRTMNET über " & TypeName(Me) & "ist folgender Fehler aufgetreten" & vbCr & ex.ToString & vbCr & ex.StackTrace, "Fehler bei clsRtm.Init", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red)
         End Try
     End Sub
     Private Sub VB6RaiseErrorIntern(Msg As String, StackTrace As String, Source As String)
@@ -49,7 +49,7 @@ Public Class HelperClassVB6
     ReadOnly Property GetStdPicture(IconNr As Integer, Size As Integer) As Object
         Get
             'IconNr ist eine Kompatibilität....
-            Dim img As Image = GetImageIcon(IconNr, Size)
+            Dim img As Image = wsIcons.GetImageIcon(CType(IconNr, wsIcons.eIcons), Size)
             If Not img Is Nothing Then
                 ' Any conversion error is swallowed, so the caller gets Nothing both for a missing
                 ' icon and for a failed conversion.
@@ -72,7 +72,7 @@ Public Class HelperClassVB6
     Property VB6AppPath As String
         Set
             rtmMain.VB6AppPath = Value
-            ReInit()
+            wsIcons.ReInit()
         End Set
         Get
             Return rtmMain.VB6AppPath
@@ -92,7 +92,7 @@ Public Class HelperClassVB6
     Property VB6AppProductName As String
         Set
             rtmMain.VB6AppProductName = Value
-            ReInit() 'Titel abfragen
+            wsIcons.ReInit() 'Titel abfragen
         End Set
         Get
             Return rtmMain.VB6AppProductName
@@ -180,10 +180,10 @@ Public Class HelperClassVB6
     ''' </summary>
     Property VB6AppBundesland As Integer
         Set
-            Bundesland = Value
+            clsCommon.Bundesland = Value
         End Set
         Get
-            Return Bundesland
+            Return clsCommon.Bundesland
         End Get
     End Property
     ''' <summary>

@@ -1,5 +1,5 @@
 Imports System.Runtime.InteropServices
-Imports Workshop.Declarations
+Imports Workshop.WSRtmNet.Declarations
 
 <ComVisible(False)>
 Public Class IOM
@@ -53,6 +53,29 @@ Public Class IOM
   Private mGoParams As GoParams
 
   ''' <summary>
+  ''' Feldtypen (WSIO.Typ) wie frmIOM sie auswertet: MEMO ist das Richtext-Bit (mRTFBox), PICKLIST die
+  ''' Maske, mit der frmIOM Checkboxen (LOGISCH) erkennt, BOOL das unsichtbare Feld, das frmIOM dabei
+  ''' ausnimmt. KETTE und PROPERTIES sind die Typen aus eTyp, HISTORY das Zusatzbit 128, das
+  ''' clsControl bei Memo- und Kettentypen überliest. EXTRA markiert Zusatzfelder.
+  ''' </summary>
+  Private Const MEMO As Integer = &H100
+  Private Const KETTE As Integer = eTyp.wsKette
+  Private Const PROPERTIES As Integer = eTyp.wsProperties
+  Private Const LOGISCH As Integer = eTyp.wsCheckBox
+  Private Const PICKLIST As Integer = 119
+  Private Const BOOL As Integer = eTyp.wsUnsichtbar
+  Private Const HISTORY As Integer = &H80
+  Private Const EXTRA As Integer = &H1000
+
+  ''' <summary>Optionen im Nachkomma eines Feldes (FormatRTF ist das NKRTFTEXT-Bit von frmIOM).</summary>
+  <Flags>
+  Private Enum eFeldOptionen
+    None = 0
+    FormatRTF = &H20
+    CheckboxInverted = &H80
+  End Enum
+
+  ''' <summary>
   ''' These are the command IDs of the chain grid: Show is 0, Close is 1, and New is 2.
   ''' </summary>
   Private Enum eGridButtons
@@ -102,7 +125,7 @@ Public Class IOM
 
 #Region "IBigeditAddinEvents"
 
-  Public Property AddInID(ByVal Index As Integer) As Integer
+  Public Property AddInID(ByVal Index As Integer) As Integer Implements iBigeditAddin.AddInID
     Get
       Return mAddInID(Index)
     End Get
@@ -1110,7 +1133,7 @@ Public Class IOM
     If Not mDBRecord Is Nothing Then
       With mControl.Feld(SourceIndex)
         If .IsMemo Then
-          If (.Typ And PROPERTIES) = String_Renamed Then
+          If (.Typ And PROPERTIES) = PROPERTIES Then
             If frmProperties Is Nothing Then
               ReDim SpaltenObj(2)
               SpaltenObj(1) = New WSIO()
@@ -1195,7 +1218,7 @@ Public Class IOM
         ElseIf .IsKette Then
           ' The grid is only opened for chain fields without a ParameterZeileID property. Other
           ' chain fields fall through to the events below.
-          If Len(.Properties(Properties.ParameterZeileID)) = 0 Then
+          If Len(.Properties("ParameterZeileID")) = 0 Then
             mAktuelleKette = mDBRecord.Kette(DBFeld)
             mAktuelleKetteNr = SourceIndex
             BigeditText = mControl.Feld(SourceIndex).Caption
@@ -1353,7 +1376,7 @@ Public Class IOM
             If Not mDBRecord.Kette(mAktuelleKetteNr) Is Nothing Then
               ' For chains whose field type carries the HISTORY bit, Add is asked to create a
               ' genuinely new entry.
-              ThisReallyNew = ((mDBRecord.Kette(mAktuelleKetteNr).Control.Feld(mAktuelleKetteNr).Typ And Typ.HISTORY) = Typ.HISTORY)
+              ThisReallyNew = ((mDBRecord.Kette(mAktuelleKetteNr).Control.Feld(mAktuelleKetteNr).Typ And HISTORY) = HISTORY)
             End If
             ThisRecord = mDBRecord.Kette(mAktuelleKetteNr).Add(ThisReallyNew)
             ' The new record starts unchanged, so an entry that is added and left untouched is not

@@ -113,6 +113,10 @@ Public Interface iWSComponent
     Function Go(ByVal GoParams As GoParams) As DialogResult
     Function Activate() As Boolean
     ReadOnly Property Wert(ByVal ValType As String) As Double
+    ''' <summary>
+    ''' The program item the component was started for (single-use check in MenuVerteiler).
+    ''' </summary>
+    ReadOnly Property ID As ProgItem
 End Interface
 
 #End Region
@@ -138,6 +142,8 @@ Public Interface iBigeditAddin
     ''' to use.
     ''' </summary>
     Function AddIn(ByVal Index As Integer, ByRef TooltipText As String, ByRef Style As wsToolbar.eItemStyle, ByRef Position As Integer, ByRef Icon As wsIcons.eIcons, ByRef ThisAddIn As iEditAddIn) As Boolean
+    ''' <summary>The toolbar item that shows add-in Index.</summary>
+    Property AddInID(ByVal Index As Integer) As Integer
 End Interface
 
 <ComVisible(False)>

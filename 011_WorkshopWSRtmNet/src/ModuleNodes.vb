@@ -42,10 +42,23 @@ Class DB_INode
          Length = 512
       End Get
    End Property
+
+   ''' <summary>
+   ''' A copy with its own key array, where the index code needs a node as a value (split, merge,
+   ''' node cache).
+   ''' </summary>
+   Public Function Copy() As DB_INode
+      Dim N As DB_INode = DirectCast(MemberwiseClone(), DB_INode)
+      N.Keys = DirectCast(Keys.Clone(), DB_IKey())
+      Return N
+   End Function
 End Class
 
-Class DB_IKey
+''' <summary>
+''' A key is a value, as the index code copies keys by assignment (Keys(j) = Keys(j - 1)).
+''' </summary>
+Structure DB_IKey
    Public Block As Integer
    Public Count As Integer
    Public RecNo As Integer
-End Class
+End Structure

@@ -147,7 +147,7 @@ Public Class WSIO
         End Set
     End Property
 
-    Public Property Extension(ByVal ExtNr As Integer) As String
+    Default Public Property Extension(ByVal ExtNr As Integer) As String
         Get
             Dim i As Integer, j As Integer, Ergebnis As String
 
@@ -546,6 +546,15 @@ Public Class WSIO
         End Set
     End Property
 
+    ''' <summary>
+    ''' Flag bits of Typ that are not in eErweiterung. ioNegiert marks a field whose permission
+    ''' letters after the colon (Extension 9) the user lacks (WSProgramm.CheckPermission).
+    ''' </summary>
+    <Flags()>
+    Public Enum InOut
+        ioNegiert = 512
+    End Enum
+
     '   typ:  0..7 ==> Datentyp; +8 ==> ReadOnly; +16 ==> Lastindex; +32==> Right Justified
     '   vis: char(255) ==> OPTIONAL; 0 == invisible; else Visible
     Public Property Visible() As Boolean
@@ -579,6 +588,32 @@ Public Class WSIO
             Else
                 mvarTyp = mvarTyp And (Not 32)
             End If
+        End Set
+    End Property
+
+    ''' <summary>Ansicht des Tabellenfeldes, die ein Maskenfeld übernimmt (clsControl.InitFromStream).</summary>
+    Public Property Ansicht() As String
+
+    Dim mvarProperties As String
+
+    ''' <summary>
+    ''' Weitere Eigenschaften des Feldes nach Namen (Groß-/Kleinschreibung egal), als Zeilen
+    ''' "NAME=Wert" abgelegt. Nicht gesetzte Eigenschaften sind leer; ein leerer Wert entfernt sie.
+    ''' </summary>
+    Public Property Properties(ByVal Name As String) As String
+        Get
+            For Each Zeile As String In Split(mvarProperties, vbCr)
+                If Zeile.StartsWith(UCase(Name) & "=", StringComparison.Ordinal) Then Return Mid$(Zeile, Len(Name) + 2)
+            Next
+            Return String.Empty
+        End Get
+        Set(ByVal Value As String)
+            Dim Rest As New List(Of String)
+            For Each Zeile As String In Split(mvarProperties, vbCr)
+                If Len(Zeile) > 0 AndAlso Not Zeile.StartsWith(UCase(Name) & "=", StringComparison.Ordinal) Then Rest.Add(Zeile)
+            Next
+            If Len(Value) > 0 Then Rest.Add(UCase(Name) & "=" & Value)
+            mvarProperties = Join(Rest.ToArray, vbCr)
         End Set
     End Property
 

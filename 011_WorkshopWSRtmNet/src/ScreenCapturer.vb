@@ -9,7 +9,7 @@ Imports Workshop.WSRtmNet.MS.API.NativeMethods
       ''' so anything covering the window is captured too.
       ''' </summary>
       Public Function Capture(ByVal WindowhWnd As IntPtr) As Bitmap
-            Dim parentForm As Rectangle
+            Dim parentForm As Win32.RECT
             Dim window As Rectangle
 
             If WindowhWnd = IntPtr.Zero Then
@@ -19,7 +19,7 @@ Imports Workshop.WSRtmNet.MS.API.NativeMethods
                 Me.CursorPosition = Cursor.Position
             Else
                 ' Getting window coordinates.
-                parentForm = New Rectangle
+                parentForm = New Win32.RECT
                 GetWindowRect(WindowhWnd, parentForm)
 
                 ' A zero or negative width or height makes the Bitmap constructor throw.

@@ -15,4 +15,8 @@ Public Enum TaskDialogResult
     Ignore = 64
     [Continue] = 128
     CustomButtonClicked = 256
+    ''' <summary>
+    ''' Bit that WSMsgBox adds to the result when the footer check box was ticked.
+    ''' </summary>
+    tdcVerificationFlagChecked = 2048
 End Enum

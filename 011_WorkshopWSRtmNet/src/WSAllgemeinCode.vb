@@ -90,7 +90,7 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
         Dim sDevice As String = String.Empty
         For Each objDrive As System.IO.DriveInfo In My.Computer.FileSystem.Drives
             ' With ExcludeCDROM True and ThisDriveType CDRom, no drive can match.
-            If objDrive.DriveType = ThisDriveType AndAlso If(ExcludeCDROM, objDrive.DriveType <> DriveType.CDRom, True) Then
+            If objDrive.DriveType = ThisDriveType AndAlso If(ExcludeCDROM, objDrive.DriveType <> IO.DriveType.CDRom, True) Then
                 ' Entries look like "C:\ (C:\)". The same text goes to the list and to the
                 ' returned array.
                 sDevice = objDrive.Name & " (" & objDrive.ToString & ")"

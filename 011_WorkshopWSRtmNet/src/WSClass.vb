@@ -88,7 +88,7 @@ Public Class WSClass
 
     End Function
 
-    Public ReadOnly Property ID() As ProgItem
+    Public ReadOnly Property ID() As ProgItem Implements iWSComponent.ID
         Get
             Return MyID
         End Get

@@ -6,6 +6,8 @@ Public Class WSForm
   Public Enum eButtons
     btnOK = 0
     btnSchliessen = 1
+    ' The privacy-notice button; this form has none, so HideButton leaves it at that.
+    DatenschutzVerbergen = 2
   End Enum
 
   Private Const CS_NOCLOSE = &H200
@@ -346,6 +348,8 @@ Public Class WSForm
       .TabIndex = iTab + 1
       .Tag = New WSButtonAttributes(ID, SetLeft, Tag, DontChangeHeight)
       AddHandler .Click, AddressOf Command_Click
+      AddHandler .GotFocus, AddressOf Command_GotFocus
+      AddHandler .LostFocus, AddressOf Command_LostFocus
     End With
 
     If DefaultButton Then Me.DefaultButton = ID
@@ -698,11 +702,11 @@ Public Class WSForm
     RaiseEvent CommandClick(Me, e)
   End Sub
 
-  Private Sub Command_GotFocus(ByVal sender As Object, e As EventArgs)
+  Private Sub Command_GotFocus(ByVal sender As Object, e As EventArgs) Handles cmdButton0.GotFocus, cmdButton1.GotFocus
     RaiseEvent CommandGotFocus(GetButtonID(CType(sender, Button)))
   End Sub
 
-  Private Sub Command_LostFocus(ByVal sender As Object, e As EventArgs)
+  Private Sub Command_LostFocus(ByVal sender As Object, e As EventArgs) Handles cmdButton0.LostFocus, cmdButton1.LostFocus
     RaiseEvent CommandLostFocus(GetButtonID(CType(sender, Button)))
   End Sub
 

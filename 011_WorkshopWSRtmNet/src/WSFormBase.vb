@@ -253,6 +253,15 @@
         Return Version2 & "|" & FILE_VER & "|" & FILE_VER2
     End Function
 
+    ''' <summary>
+    ''' WSForm and WSFormForUC override this. The base takes the owner and shows the form.
+    ''' </summary>
+    Public Overridable Function Go(ByVal GoParams As GoParams) As DialogResult Implements iWSComponent.Go
+        If GoParams IsNot Nothing AndAlso GoParams.Owner IsNot Nothing Then Owner = GoParams.Owner
+        MyBase.Show()
+        Return DialogResult.OK
+    End Function
+
     Public Function Activate() As Boolean Implements iWSComponent.Activate
         MyBase.Activate()
         ' Always True.
@@ -302,7 +311,7 @@
     End Property
 #End Region
 #Region "Schnittfläche zu WSClass"
-    Public Overridable ReadOnly Property ID As ProgItem
+    Public Overridable ReadOnly Property ID As ProgItem Implements iWSComponent.ID
         Get
             Return Nothing
         End Get

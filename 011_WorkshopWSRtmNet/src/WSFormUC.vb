@@ -903,6 +903,8 @@ Partial Public Class WSFormUC
             .Tag = New WSButtonAttributes(ID, SetLeft, Tag, LastAnchor)
 
             AddHandler .Click, AddressOf Command_Click
+            AddHandler .GotFocus, AddressOf Command_GotFocus
+            AddHandler .LostFocus, AddressOf Command_LostFocus
         End With
 
         ' Set after the Tag so FindButton can find the new button by ID.
@@ -954,11 +956,11 @@ Partial Public Class WSFormUC
 
     End Sub
 
-    Private Sub Command_GotFocus(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub Command_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles cmdButton0.GotFocus, cmdButton1.GotFocus
         RaiseEvent CommandGotFocus(GetButtonID(CType(sender, Button)))
     End Sub
 
-    Private Sub Command_LostFocus(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub Command_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles cmdButton0.LostFocus, cmdButton1.LostFocus
         RaiseEvent CommandLostFocus(GetButtonID(CType(sender, Button)))
     End Sub
 
@@ -1514,7 +1516,7 @@ Partial Public Class WSFormUC
         End Get
     End Property
 
-    Public ReadOnly Property ID() As ProgItem
+    Public ReadOnly Property ID() As ProgItem Implements iWSComponent.ID
         Get
             Return MyID
         End Get

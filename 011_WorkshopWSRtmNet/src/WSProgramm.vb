@@ -716,7 +716,7 @@ FehlerBehandlung:
                 SplashMessage = "Anwendungs-Hauptfenster gestartet."
 
                 With WSStart.MainForm
-                    If Not WSStart.IstIde Then clsRtm.set_MenuItemVisible(.mnuWorkshop, False)
+                    If Not WSStart.IstIde Then clsRtm.MenuItemVisible(.mnuWorkshop) = False
                     ' NextID and Args go in as 0 and Nothing. When Init returns True the main
                     ' form stays hidden. Otherwise it is shown, with the splash kept on top
                     ' until it is closed just below.
@@ -1131,7 +1131,7 @@ FehlerBehandlung:
 
         If (ThisIO Is Nothing) Then Return
 
-        A = ThisIO(rtm_IOID.cPermission)
+        A = ThisIO(Declarations.eExtension.extRIGHTS)
         ' A value without a colon, or with the colon first, leaves Typ unchanged.
         If A.Length > 0 Then
             Dim B As Integer = A.IndexOf(":")
@@ -1319,6 +1319,10 @@ FehlerBehandlung:
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Public Sub MenuVerteiler(ByRef e As MenuVerteilerEventArgs)
+        ' IDs between these bounds (application IDs above the window IDs, test IDs included) get a
+        ' ProgItem of their own when no menu entry registered them, e.g. through CallProgID.
+        Const peRestartDesktop As Integer = WSStart.StdProgIDs.WinIDEnde
+        Const peMaxProg As Integer = WSStart.StdProgIDs.TestEnde + 1
         Dim Form As iWSComponent = Nothing
         Dim ProgItem As ProgItem = Nothing
 
@@ -1399,6 +1403,13 @@ FehlerBehandlung:
 #End Region
 #Region "Theme"
     Private ReadOnly themeHelper As EnableThemingInScope
+
+    ''' <summary>
+    ''' Scope for the visual styles of the common controls. Run calls Application.EnableVisualStyles
+    ''' for the whole process, so the scope needs no activation context of its own.
+    ''' </summary>
+    Private NotInheritable Class EnableThemingInScope
+    End Class
 #End Region
 #Region "MenuList"
     Public MenuExtra() As ToolStripMenuItem

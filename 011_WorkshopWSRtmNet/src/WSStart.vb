@@ -108,6 +108,8 @@ Public Module WSStart
         StdDateTime = 51
         StdKeyboard = 52
         StdShellExecute = 53
+        ShellFavoriteFolder = 54
+        ShellSendToFolder = 55
         ServiceExplorer = 61
         ServicePrinters = 62
         ServiceCmd = 63
@@ -536,9 +538,9 @@ Public Module WSStart
                                 c = F.ActiveControl
                                 If c IsNot Nothing Then
                                     On Error Resume Next
-                                    hid = F(c)
+                                    hid = F.HelpContextID(c)
                                     If hid = 0 Then
-                                        hid = F(c.Parent)
+                                        hid = F.HelpContextID(c.Parent)
                                     End If
                                     On Error GoTo 0
                                     If hid Then i = hid
@@ -1076,7 +1078,7 @@ Public Module WSStart
                 Dim Selstart As Integer = .SelectionStart
                 Dim Text As String
                 Dim NewSelStart As Integer
-                Text = Left$(Textfeld(wsRTF.eTextRueckgabe.NormalerText), Selstart)
+                Text = Left$(Textfeld.Inhalt(wsRTF.eTextRueckgabe.NormalerText), Selstart)
                 NewSelStart = DoKuerzel(Text, Selstart)
                 .SelectionStart = NewSelStart
                 .SelectionLength = Selstart - NewSelStart
@@ -1095,14 +1097,14 @@ Public Module WSStart
         Text = Replace(Text, vbCr, Nothing)
         Text = Trim(Text)
         If Len(Text) <= 4 Then
-            Table(Text)
+            Table(Text, 0)
             If Len(Text) > 0 Then
                 Text = Replace(Text, vbCr, vbCrLf)
                 Text = Replace(Text, "#d", "#D")
                 Text = Replace(Text, "#D", DA8)
             End If
         Else
-            If clsPlzOrt.PLZOrt(Text, , Vorname, Name, , False) Then
+            If clsPlzOrt.PLZOrt(Text, Nothing, Vorname, Name, , False) Then
                 Text = Vorname & " " & Name
             End If
         End If
@@ -1145,14 +1147,14 @@ Public Module WSStart
             If VB6App() Then
                 Return rtmMain.VB6IDEModus
             Else
-                Return GetParam("IDE")
+                Return GetParam("IDE", Nothing)
             End If
         End Get
     End Property
     '
     Public ReadOnly Property IstWS As Boolean
         Get
-            Return GetParam("WS")
+            Return GetParam("WS", Nothing)
         End Get
     End Property
 

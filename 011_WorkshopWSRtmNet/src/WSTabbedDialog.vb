@@ -262,6 +262,8 @@ Public Class WSTabbedDialog : Inherits WSForm
         If Not clsRtm.WSDesignMode(Me) Then
             TabControl.Clear()
         End If
+        ' A tab picked by the user validates the current page first (tabSteps_Selecting).
+        AddHandler TabControl.TabControl1.Selecting, AddressOf tabSteps_Selecting
 
         mKalenderhelper = New clsKalenderHelper()
         mKalenderhelper.AddAll(Me, Nothing)

@@ -55,14 +55,14 @@ Public Class clsBanken
                                 ' A name must match the whole stored name, ignoring case.
                                 If SucheName Then
                                     If Suchbegriff.ToUpper = rec.Fields(FelderBanken.fBANKEN_NAME).ToUpper Then
-                                        res = MyBase.Record(rec.Satznummer, False, False, New clsBank(Me))
+                                        res = MyBase.InternRecord(rec.Satznummer, False, False, New clsBank(Me))
                                     End If
 
                                 Else
                                     ' Exact equality stops an 8-character BIC from returning
                                     ' an 11-character record with the same prefix.
                                     If Suchbegriff = rec.Fields(IndexIndex) Then
-                                        res = MyBase.Record(rec.Satznummer, False, False, New clsBank(Me))
+                                        res = MyBase.InternRecord(rec.Satznummer, False, False, New clsBank(Me))
                                     End If
                                 End If
                             End If
@@ -92,9 +92,9 @@ Public Class clsBanken
         End Get
     End Property
 
-    Default Public ReadOnly Property Record(Optional ByVal SatzNummer As Integer = 0, Optional ByVal Locked As Boolean = False) As clsBank
+    Default Public ReadOnly Property Record(ByVal SatzNummer As Integer, Optional ByVal Locked As Boolean = False) As clsBank
         Get
-            Record = MyBase.Record(SatzNummer, False, False, New clsBank(Me))
+            Record = MyBase.InternRecord(SatzNummer, Locked, False, New clsBank(Me))
 
         End Get
     End Property
@@ -225,7 +225,7 @@ Public Class clsBanken
         Dim rec As clsWSRecord
         rec = clsRtm.DBSelectAt(Records.Index(IndexFeld), "Auswahl Bank", StartPos, Nothing)
         If Not rec Is Nothing Then
-            Return MyBase.Record(rec.Satznummer, False, False, New clsBank(Me))
+            Return MyBase.InternRecord(rec.Satznummer, False, False, New clsBank(Me))
         Else
             Return Nothing
         End If

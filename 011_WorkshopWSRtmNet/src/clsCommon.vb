@@ -220,7 +220,7 @@ Public Module clsCommon
 
     Public ReadOnly Property FF() As String
         Get
-            Return Chr$(255)
+            Return Chr(255)
         End Get
     End Property
 
@@ -769,6 +769,13 @@ Public Module clsCommon
         ' The first of January gives 1. Both calls window a two-digit year the same way.
         Return JulianDay(Datum) - JulianDay(LokalDatum("0101" & Jahr)) + 1
     End Function
+
+    ''' <summary>Values of Date_Form (LOCALE_IDATE as read in Sub New).</summary>
+    Private Enum DateFormat As Integer
+        DateFormat0_dmy = 0
+        DateFormat1_mdy = 1
+        DateFormat2_ymd = 2
+    End Enum
 
     Public ReadOnly Property Date_Form() As Integer
         Get

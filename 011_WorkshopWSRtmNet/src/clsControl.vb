@@ -924,7 +924,7 @@ ExitFunction:
     End Function
 
     Public Sub Save()
-        SaveIntern(If(mIstUniCode, clsWSDB.eDBTyp.DBUnicode, clsWSDB.eDBTyp.DB))
+        SaveIntern(If(mIstUniCode, clsWSDB.eDBTyp.DBUnicode, clsWSDB.eDBTyp.DBAnsi))
     End Sub
     Friend Sub SaveIntern(Version As Workshop.WSRtmNet.clsWSDB.eDBTyp)
         Dim Meld As String = String.Empty

@@ -512,9 +512,9 @@ Public Class clsFeiertage
                                 Case Else 'Bundesland
                                     ' With no state selected, every state-specific holiday counts.
                                     ' State codes are read in pairs, e.g. "0210" gives 2 and 10.
-                                    If IntVal(Bundesland) > 0 Then
+                                    If IntVal(clsCommon.Bundesland) > 0 Then
                                         For Jahr = 1 To Len(mLaender(i)) Step 2
-                                            If Val(Mid(mLaender(i), Jahr, 2)) = IntVal(Bundesland) Then
+                                            If Val(Mid(mLaender(i), Jahr, 2)) = IntVal(clsCommon.Bundesland) Then
                                                 IstFeierTag = True
                                                 Exit Property
                                             End If

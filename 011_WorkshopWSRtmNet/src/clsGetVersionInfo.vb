@@ -510,11 +510,11 @@ Public Class clsGetVersionInfo
 
     Private Sub frmChangeLog_CommandClick(sender As Object, e As WSCommandClickEventArgs) Handles frmChangeLog.CommandClick
         Select Case e.ID
-            Case Worksheet.wsToolbarID.SearchPrevious
+            Case frmVersionInfo.eVersionButtons.btnSuchen
                 'aktuelle Selection Code verwenden
                 SearchData()
-            Case Worksheet.wsToolbarID.wsDruck, Worksheet.wsToolbarID.wsDruckVorschau
-                Call PrintList(e.ID = Worksheet.wsToolbarID.wsDruckVorschau)
+            Case frmVersionInfo.eVersionButtons.btnDrucken, frmVersionInfo.eVersionButtons.btnVorschau
+                Call PrintList(e.ID = frmVersionInfo.eVersionButtons.btnVorschau)
         End Select
     End Sub
 #End Region

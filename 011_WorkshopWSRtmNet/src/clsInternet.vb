@@ -1689,7 +1689,7 @@ Public Class clsInternet
         UpdateAssi = Nothing
 
         If mStartUpdate Then
-            CallProgID(eProgIDs.m0100_InternetUpdate)
+            CallProgID(StdProgIDs.FileEndProgNow)
         End If
     End Sub
 
@@ -2115,7 +2115,7 @@ Public Class clsInternet
 
             Dim Command As String
 
-            If IsUserAdmin And ElevationType = Win32.TOKEN_ELEVATION_TYPE.TokenElevationTypeDefault Then
+            If IsUserAdmin And ElevationType = TOKEN_ELEVATION_TYPE.TokenElevationTypeDefault Then
                 Command = Nothing
             Else
                 Command = "runas"
@@ -2166,13 +2166,13 @@ Public Class clsInternet
                 Erlaubt = True
             Else
 
-                Erlaubt = CheckFileAccess(GetFolderPath(Environment.SpecialFolder.ProgramFiles))
+                Erlaubt = CheckFileAccess(GetFolderPath(Environment.SpecialFolder.ProgramFiles), AccessRights.FILE_ADD_FILE Or AccessRights.FILE_CREATE_PIPE_INSTANCE Or AccessRights.FILE_DELETE_CHILD)
 
                 If Erlaubt Then
-                    Erlaubt = CheckFileAccess(GetFolderPath(Environment.SpecialFolder.CommonProgramFiles))
+                    Erlaubt = CheckFileAccess(GetFolderPath(Environment.SpecialFolder.CommonProgramFiles), AccessRights.FILE_ADD_FILE Or AccessRights.FILE_CREATE_PIPE_INSTANCE Or AccessRights.FILE_DELETE_CHILD)
 
                     If Erlaubt Then
-                        Erlaubt = CheckFileAccess(GetFolderPath(Environment.SpecialFolder.System))
+                        Erlaubt = CheckFileAccess(GetFolderPath(Environment.SpecialFolder.System), AccessRights.FILE_ADD_FILE Or AccessRights.FILE_CREATE_PIPE_INSTANCE Or AccessRights.FILE_DELETE_CHILD)
                         If Erlaubt Then
                             Erlaubt = CheckRegistryAccess(HKeys.HKEY_CLASSES_ROOT, "\", AccessRights.KEY_ALL_ACCESS)
                         End If

@@ -145,7 +145,7 @@ Public Class clsPDF
             End If
 
             ' Every orientation other than Portrait becomes landscape.
-            .PageOrientation = If(page.PageOrientation = PaperOrientation.Portrait, PDFCreatorPilotLib.PaperOrientation.poPortrait, PDFCreatorPilotLib.PaperOrientation.poLandscape)
+            .PageOrientation = If(page.PageOrientation = Druck.ePageOrientation.Portrait, PDFCreatorPilotLib.PaperOrientation.poPortrait, PDFCreatorPilotLib.PaperOrientation.poLandscape)
 
         End With
 

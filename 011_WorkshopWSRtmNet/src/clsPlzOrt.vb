@@ -230,7 +230,7 @@ Public Module clsPlzOrt
 												ElseIf i > 0 Then
 													RecNr = i
 												Else
-													SelectBox(SelectboxConvertTextToItemHelper(DatenBank), RecNr, -1, Declarations.eStartPosition.Standard, 0, False, Declarations.eSelectboxStyle.Liste)
+													SelectBox(SelectboxConvertTextToItemHelper(DatenBank), RecNr, -1, Declarations.eStartPosition.keine, 0, False, Declarations.eSelectboxStyle.Liste)
 												End If
 
 												DatenBank = Nothing
@@ -268,7 +268,7 @@ Public Module clsPlzOrt
 												AuswahlFelder(1) = ZwischenRec.Satznummer
 												ZwischenRec = Nothing
 
-												SelectBox(SelectboxConvertTextToItemHelper(DatenBank), RecNr, -1, Declarations.eStartPosition.Standard, 0, False, Declarations.eSelectboxStyle.Liste)
+												SelectBox(SelectboxConvertTextToItemHelper(DatenBank), RecNr, -1, Declarations.eStartPosition.keine, 0, False, Declarations.eSelectboxStyle.Liste)
 
 												If RecNr > 0 Then
 													AktRec = DB.Records.Record(AuswahlFelder(RecNr - 1), False, False)
@@ -338,7 +338,7 @@ Public Module clsPlzOrt
 								Postleitzahl = AktRec.Fields(eOrteFelder.fOrteZustellPLZ)
 							Else
 								Auswahl = 1
-								SelectBox(SelectboxConvertTextToItemHelper("Zustellung|Straße|Postfach"), Auswahl, -1, Declarations.eStartPosition.Standard, 0, False, Declarations.eSelectboxStyle.Liste)
+								SelectBox(SelectboxConvertTextToItemHelper("Zustellung|Straße|Postfach"), Auswahl, -1, Declarations.eStartPosition.keine, 0, False, Declarations.eSelectboxStyle.Liste)
 
 								If Auswahl < 1 Then
 									RecNr = 0
@@ -420,7 +420,7 @@ Public Module clsPlzOrt
 											If Auswahl < 2 Then
 												RecNr = Auswahl
 											Else
-												SelectBox(SelectboxConvertTextToItemHelper(DatenBank), RecNr, -1, Declarations.eStartPosition.Standard, 0, False, Declarations.eSelectboxStyle.Liste)
+												SelectBox(SelectboxConvertTextToItemHelper(DatenBank), RecNr, -1, Declarations.eStartPosition.keine, 0, False, Declarations.eSelectboxStyle.Liste)
 											End If
 
 											DatenBank = Nothing

@@ -1,6 +1,6 @@
 Imports System.Drawing
 Imports System.Drawing.Printing
-Imports Workshop.Druck
+Imports Workshop.WSRtmNet.Druck
 
 <System.Runtime.InteropServices.ComVisible(False)>
 Public Class clsPrintFunctions
@@ -9,30 +9,30 @@ Public Class clsPrintFunctions
   ''' Accepts either enum type. Values of any other type, and unmatched values, give
   ''' Duplex.Default. Only Nothing throws.
   ''' </summary>
-  Public Shared Function ConvertToDuplex(ByVal value As Object) As Duplex
+  Public Shared Function ConvertToDuplex(ByVal value As Object) As Printing.Duplex
     If value Is Nothing Then Throw New ArgumentNullException("value")
-    Dim dp As Duplex
+    Dim dp As Printing.Duplex
     Dim t As Type = value.GetType
     If t Is GetType(eDruckAttribute) Then
       Select Case CType(value, eDruckAttribute)
         Case eDruckAttribute.Duplex
-          dp = Duplex.Vertical
+          dp = Printing.Duplex.Vertical
         Case eDruckAttribute.DuplexHorizontal
-          dp = Duplex.Horizontal
+          dp = Printing.Duplex.Horizontal
         Case Else
-          dp = Duplex.Default
+          dp = Printing.Duplex.Default
       End Select
     ElseIf t Is GetType(eWSDruckKonstantenVB6) Then
       Select Case CType(value, eWSDruckKonstantenVB6)
         Case eWSDruckKonstantenVB6.wsDuplex
-          dp = Duplex.Vertical
+          dp = Printing.Duplex.Vertical
         Case eWSDruckKonstantenVB6.wsDuplexHorizontal
-          dp = Duplex.Horizontal
+          dp = Printing.Duplex.Horizontal
         Case Else
-          dp = Duplex.Default
+          dp = Printing.Duplex.Default
       End Select
     Else
-      dp = Duplex.Default
+      dp = Printing.Duplex.Default
     End If
     Return dp
   End Function
@@ -55,14 +55,14 @@ Public Class clsPrintFunctions
     End Select
   End Function
 
-  Public Shared Function ExtractFontStyle(ByVal attribute As eDruckKonstanten) As FontStyle
+  Public Shared Function ExtractFontStyle(ByVal attribute As eDruckKonstanten) As System.Drawing.FontStyle
     ' Each style flag is tested on its own and combined with Or, so bold and italic together
     ' give Bold Or Italic.
-    Dim ret As FontStyle = Nothing
-    If IsDruckkonstanteSet(attribute, eDruckKonstanten.Fett) Then ret = ret Or FontStyle.Bold
-    If IsDruckkonstanteSet(attribute, eDruckKonstanten.Unterstrichen) Then ret = ret Or FontStyle.Underline
-    If IsDruckkonstanteSet(attribute, eDruckKonstanten.Kursiv) Then ret = ret Or FontStyle.Italic
-    If IsDruckkonstanteSet(attribute, eDruckKonstanten.Durchgestrichen) Then ret = ret Or FontStyle.Strikeout
+    Dim ret As System.Drawing.FontStyle = Nothing
+    If IsDruckkonstanteSet(attribute, eDruckKonstanten.Fett) Then ret = ret Or System.Drawing.FontStyle.Bold
+    If IsDruckkonstanteSet(attribute, eDruckKonstanten.Unterstrichen) Then ret = ret Or System.Drawing.FontStyle.Underline
+    If IsDruckkonstanteSet(attribute, eDruckKonstanten.Kursiv) Then ret = ret Or System.Drawing.FontStyle.Italic
+    If IsDruckkonstanteSet(attribute, eDruckKonstanten.Durchgestrichen) Then ret = ret Or System.Drawing.FontStyle.Strikeout
     Return ret
   End Function
 

@@ -246,6 +246,10 @@ Partial Public Module clsRtm
         ''' Shares 0 with FILEMODE_RANDOM, so the two cannot be told apart by value.
         ''' </summary>
         FILEMODE_RANDOM_RO = 0
+        ''' <summary>
+        ''' Opens an existing file for reading only, shared with writers (DB_Open).
+        ''' </summary>
+        FILEMODE_RO = 6
     End Enum
 
 #End Region

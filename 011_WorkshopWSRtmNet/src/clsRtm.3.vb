@@ -890,6 +890,7 @@ Fehler:
             BoolOption = (Val(Left(sReg, 2)) <> 0)
         End Get
         Set(ByVal newvalue As Boolean)
+            RegSchreibenEx(Zweig, Subkey, OptName, CInt(newvalue).ToString)
         End Set
     End Property
 

@@ -9,11 +9,6 @@ Imports Workshop.WSRtmNet.MS.API
 Partial Public Module clsRtm
 
 
-    Public WriteOnly Property BoolOption(ByVal Zweig As HKeys, ByVal Subkey As String, ByVal OptName As String) As Boolean
-        Set(ByVal newValue As Boolean)
-            RegSchreibenEx(Zweig, Subkey, OptName, CInt(newValue).ToString)
-        End Set
-    End Property
 
     Public Function BigEdit(ByVal Caption As String, ByRef Text As String, ByRef Position As Integer, ByVal IsRTF As Boolean, Optional ByVal Options As Declarations.eBigEdit = Declarations.eBigEdit.STANDARD, Optional ByVal Referenz As iBigeditAddin = Nothing) As Boolean
         Return BigEdit(Caption, Text, Position, IsRTF, Nothing, 0, Nothing, Options, Referenz)

@@ -582,7 +582,7 @@ Partial Public Module clsRtm
     ''' Msgbox ohne Titelinfos (wie Main-Title, usw.)
     ''' </summary>
     Public Function MsgBoxPrint(Prompt As String, Optional Buttons As WSMsgBoxButtons = WSMsgBoxButtons.OKOnly,
-                                Optional Icon As eIcons = eIcons.NOICON, Optional Title As String = Nothing,
+                                Optional Icon As wsIcons.eIcons = wsIcons.eIcons.NOICON, Optional Title As String = Nothing,
                                 Optional Editable As Boolean = False, Optional CursorAmEnde As Boolean = False,
                                 Optional WordWrap As Boolean = True) As TaskDialogResult
         Dim xMsgBoxTyp As clsAnzeige.AnzeigeTypen
@@ -620,9 +620,15 @@ Partial Public Module clsRtm
         Return WSMsgBox(Text, Caption, Buttons, TDStandardIcon.None, MessageBoxDefaultButton.Button1)
 
     End Function
-    Public Function WSMsgBox(Text As String, Caption As String, Buttons As WSMsgBoxButtons, Icon As TDStandardIcon,
-                             Optional Details As String = Nothing) As TaskDialogResult
+    ''' <remarks>
+    ''' Details is an Object so that a call (..., Icon, Nothing) binds to the overload below, with
+    ''' DefaultButton Nothing (Button1) and no details: the same box. Callers that leave out Icon
+    ''' pass a MessageBoxDefaultButton here, which goes on as the DefaultButton.
+    ''' </remarks>
+    Public Function WSMsgBox(Text As String, Optional Caption As String = "", Optional Buttons As WSMsgBoxButtons = WSMsgBoxButtons.OKOnly,
+                             Optional Icon As TDStandardIcon = TDStandardIcon.None, Optional Details As Object = Nothing) As TaskDialogResult
 
+        If TypeOf Details Is MessageBoxDefaultButton Then Return WSMsgBox(Text, Caption, Buttons, Icon, CType(Details, MessageBoxDefaultButton))
         Return WSMsgBox(Text, Caption, Buttons, Icon, MessageBoxDefaultButton.Button1, Details)
 
     End Function
@@ -864,7 +870,9 @@ Partial Public Module clsRtm
 
     Private Sub TaskDialogBtn_Click(sender As Object, e As EventArgs)
 
-        System.Diagnostics.Debugger.Break()
+        ' A custom button from ID 9 on does not close the dialog by itself; the result is then its
+        ' ID (CustomButtonClickedID).
+        CType(CType(sender, TaskDialogButton).HostingDialog, TaskDialog).Close(TaskDialogResult.CustomButtonClicked)
 
     End Sub
 

@@ -112,10 +112,10 @@ Partial Public Module clsRtm
         If Handle.CanWrite Then
             If Len(A) > 0 Then
                 ' With Unicode, Position counts characters and is doubled into a byte offset.
-                ' Without it, Position is a byte offset and the text is written in the system ANSI
-                ' code page.
+                ' Without it, Position is a byte offset and the text is written in the ANSI code
+                ' page 1252, one byte per character as the fixed-length records need.
                 Handle.Seek(If(Unicode, Position * 2, Position), SeekOrigin.Begin)
-                B = If(Unicode, System.Text.Encoding.Unicode.GetBytes(A), System.Text.Encoding.Default.GetBytes(A))
+                B = If(Unicode, System.Text.Encoding.Unicode.GetBytes(A), System.Text.Encoding.GetEncoding(1252).GetBytes(A))
                 Handle.Write(B, 0, B.Length)
                 Handle.Flush()
             End If
@@ -185,7 +185,7 @@ Partial Public Module clsRtm
                 Handle.Seek(Position, SeekOrigin.Begin)
                 ReDim B(Anzahl - 1)
                 X = Handle.Read(B, 0, Anzahl)
-                Return If(Unicode, System.Text.Encoding.Unicode.GetString(B, 0, Anzahl), System.Text.Encoding.Default.GetString(B, 0, Anzahl))
+                Return If(Unicode, System.Text.Encoding.Unicode.GetString(B, 0, Anzahl), System.Text.Encoding.GetEncoding(1252).GetString(B, 0, Anzahl))
             Else
                 Return String.Empty
             End If
@@ -854,6 +854,41 @@ Partial Public Module clsRtm
         Else
             Return 0
         End If
+    End Function
+
+    ''' <summary>
+    ''' Lets the user pick one of Items in frmSelectBox, whatever the Style. Returns the 1-based
+    ''' number of the choice, also in Nr, and 0 for cancel; KeyCode gets the key that chose
+    ''' (Insert for "Neu", Delete), else 0. Hilfetext shows above the list, each item's Hilfe in
+    ''' the status bar. StartPosition marks the first or last item, else (keine) item Nr.
+    ''' </summary>
+    Public Function SelectBox(ByVal Items As List(Of SelectboxItem), ByVal Caption As String, ByRef Nr As Integer, ByVal Hilfetext As String, Optional ByVal HilfeIndex As Integer = -1, Optional ByVal StartPosition As Declarations.eStartPosition = Declarations.eStartPosition.keine, Optional ByRef KeyCode As Integer = 0, Optional ByVal NeuSchaltflaeche As Boolean = False, Optional ByVal Style As Declarations.eSelectboxStyle = Declarations.eSelectboxStyle.Liste) As Integer
+        Dim I As Integer
+
+        If Items Is Nothing OrElse Items.Count = 0 Then Return 0
+        Using Frm As New frmSelectBox
+            With Frm
+                .Text = Caption
+                .StandardHilfe = Hilfetext
+                .NeuSchaltflaeche = NeuSchaltflaeche
+                For I = 0 To Items.Count - 1
+                    .ListBox.Items.Add(Items(I).Text)
+                    Frm(I + 1) = Items(I).Hilfe
+                Next
+                Select Case StartPosition
+                    Case Declarations.eStartPosition.Erster
+                        .StartPositionListe = 0
+                    Case Declarations.eStartPosition.Letzter
+                        .StartPositionListe = Items.Count - 1
+                    Case Else
+                        .StartPositionListe = Nr - 1
+                End Select
+                .Go(HilfeIndex)
+                KeyCode = .Tastendruck
+                Nr = .Zahl + 1
+            End With
+        End Using
+        Return Nr
     End Function
 
     Private Sub SelectBoxHilfe(ByVal sender As Object, ByVal e As EventArgs)

@@ -9,6 +9,17 @@ Partial Public Module clsRtm
 
 #Region "Verschiedenes"
 
+    ''' <summary>
+    ''' Primary language IDs of Windows, as clsCommon.Language returns them (low byte of the LCID).
+    ''' </summary>
+    Public Enum CommonLanguage
+        GER_DEU = &H7
+        ESP_ESP = &HA
+        FRA_FRA = &HC
+        ITA_ITA = &H10
+        NL_NLD = &H13
+    End Enum
+
     Public Function StandardText(ByVal ID As StringIDs) As String
 
 

@@ -20,7 +20,6 @@ Partial Public Module clsRtm
     Private WithEvents WSInputAssi As frmWSAssistent
     Public Const BUTTON_TESTCAPTION As String = "Abbrechen Abf"
     Public CEFSharpPath As String
-    Private Const SHGSI_ICON As Integer = &H100
     Private Const SHGSI_SMALLICON As Integer = &H1
     '
     '

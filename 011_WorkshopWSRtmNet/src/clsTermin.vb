@@ -67,7 +67,7 @@ Option Explicit On
                 ' The pattern string is TERMINLENGTH characters long, and its shape alone
                 ' decides the series type. If nothing below matches, the result is the enum
                 ' default, ttEinzel.
-                s = mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_TERMIN))
+                s = mRecord.Fields(mFeldNummern(eFeldNummern.fTerminTermin))
                 ' A leading "*" marks an interval series. Any second character other than T or
                 ' M leaves the default ttEinzel.
                 If Left(s, 1) = "*" Then
@@ -205,23 +205,23 @@ Option Explicit On
                     Select Case Typ
                         ' Day views show the subject only.
                         Case eKalenderAnzeigen.TagesAnsicht, eKalenderAnzeigen.TagesDruck
-                            If mFeldNummern(clsTerminKalender.SAT_BETREFF_ZEILE2) > 0 Then
-                                s = .Fields(mFeldNummern(clsTerminKalender.SAT_BETREFF_ZEILE2))
+                            If mFeldNummern(eFeldNummern.fTerminBetreff) > 0 Then
+                                s = .Fields(mFeldNummern(eFeldNummern.fTerminBetreff))
                             End If
                         ' Week and month views prefix the start time and, if the duration is
                         ' positive, the end time. For example: "09:00-10:30 Meeting".
                         Case eKalenderAnzeigen.WochenAnsicht, eKalenderAnzeigen.MonatsAnsicht, eKalenderAnzeigen.WochenDruck, eKalenderAnzeigen.MonatsDruck
-                            If mFeldNummern(clsTerminKalender.SAT_UHRZEIT_VON) > 0 Then
-                                s = .Fields(mFeldNummern(clsTerminKalender.SAT_UHRZEIT_VON))
+                            If mFeldNummern(eFeldNummern.fTerminUhrzeitVon) > 0 Then
+                                s = .Fields(mFeldNummern(eFeldNummern.fTerminUhrzeitVon))
                                 If MinuteDuration > 0 Then
                                     s = s & "-" & UhrzeitBis
                                 End If
                             End If
-                            If mFeldNummern(clsTerminKalender.SAT_BETREFF_ZEILE2) > 0 Then
+                            If mFeldNummern(eFeldNummern.fTerminBetreff) > 0 Then
                                 If Len(s) > 0 Then
                                     s = s & " "
                                 End If
-                                s = s & .Fields(mFeldNummern(clsTerminKalender.SAT_BETREFF_ZEILE2))
+                                s = s & .Fields(mFeldNummern(eFeldNummern.fTerminBetreff))
                             End If
                         ' The year view builds no text of its own, so only the extension can
                         ' provide one.
@@ -288,16 +288,16 @@ Option Explicit On
                 ' A field number of 0 means the calendar has no such field. Reads then return
                 ' the default and writes are ignored. The other field properties follow the
                 ' same rule.
-                If mFeldNummern(clsTerminKalender.SAT_ORT) > 0 Then
-                    Ort = mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_ORT))
+                If mFeldNummern(eFeldNummern.fTerminOrt) > 0 Then
+                    Ort = mRecord.Fields(mFeldNummern(eFeldNummern.fTerminOrt))
                 End If
             End If
         End Get
 
         Set(ByVal value As String)
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_ORT) > 0 Then
-                    mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_ORT)) = value
+                If mFeldNummern(eFeldNummern.fTerminOrt) > 0 Then
+                    mRecord.Fields(mFeldNummern(eFeldNummern.fTerminOrt)) = value
                 End If
             End If
         End Set
@@ -305,17 +305,17 @@ Option Explicit On
     Public Property Prioritaet() As Integer
         Get
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_PRIORITAET) > 0 Then
+                If mFeldNummern(eFeldNummern.fTerminPrioritaet) > 0 Then
                     ' The priority is stored as text and converted on read.
-                    Prioritaet = clsRtm.IntVal(mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_PRIORITAET)))
+                    Prioritaet = clsRtm.IntVal(mRecord.Fields(mFeldNummern(eFeldNummern.fTerminPrioritaet)))
                 End If
             End If
         End Get
 
         Set(ByVal value As Integer)
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_PRIORITAET) > 0 Then
-                    mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_PRIORITAET)) = CStr(value)
+                If mFeldNummern(eFeldNummern.fTerminPrioritaet) > 0 Then
+                    mRecord.Fields(mFeldNummern(eFeldNummern.fTerminPrioritaet)) = CStr(value)
                 End If
             End If
         End Set
@@ -324,15 +324,15 @@ Option Explicit On
         Get
             Memo = ""
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_MEMO) > 0 Then
-                    Memo = mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_MEMO))
+                If mFeldNummern(eFeldNummern.fTerminMemo) > 0 Then
+                    Memo = mRecord.Fields(mFeldNummern(eFeldNummern.fTerminMemo))
                 End If
             End If
         End Get
         Set(ByVal value As String)
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_MEMO) > 0 Then
-                    mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_MEMO)) = value
+                If mFeldNummern(eFeldNummern.fTerminMemo) > 0 Then
+                    mRecord.Fields(mFeldNummern(eFeldNummern.fTerminMemo)) = value
                 End If
             End If
         End Set
@@ -340,15 +340,15 @@ Option Explicit On
     Public Property Betreff() As String
         Get
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_BETREFF_ZEILE2) > 0 Then
-                    Betreff = mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_BETREFF_ZEILE2))
+                If mFeldNummern(eFeldNummern.fTerminBetreff) > 0 Then
+                    Betreff = mRecord.Fields(mFeldNummern(eFeldNummern.fTerminBetreff))
                 End If
             End If
         End Get
         Set(ByVal value As String)
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_BETREFF_ZEILE2) > 0 Then
-                    mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_BETREFF_ZEILE2)) = value
+                If mFeldNummern(eFeldNummern.fTerminBetreff) > 0 Then
+                    mRecord.Fields(mFeldNummern(eFeldNummern.fTerminBetreff)) = value
                 End If
             End If
         End Set
@@ -357,11 +357,11 @@ Option Explicit On
         Get
             UhrzeitBis = ""
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_UHRZEIT_BIS) > 0 Then
-                    UhrzeitBis = mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_UHRZEIT_BIS))
+                If mFeldNummern(eFeldNummern.fTerminUhrzeitBis) > 0 Then
+                    UhrzeitBis = mRecord.Fields(mFeldNummern(eFeldNummern.fTerminUhrzeitBis))
 
-                ElseIf mFeldNummern(clsTerminKalender.SAT_DAUER) > 0 Then
-                    UhrzeitBis = mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_DAUER))
+                ElseIf mFeldNummern(eFeldNummern.fTerminDauer) > 0 Then
+                    UhrzeitBis = mRecord.Fields(mFeldNummern(eFeldNummern.fTerminDauer))
                     ' If there is no start time, the stored duration itself is returned as the
                     ' end time.
                     If Len(UhrzeitBis) > 0 Then
@@ -381,16 +381,16 @@ Option Explicit On
         Set(ByVal value As String)
             If Not mRecord Is Nothing Then
                 Dim s As String
-                If mFeldNummern(clsTerminKalender.SAT_UHRZEIT_BIS) > 0 Then
-                    mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_UHRZEIT_BIS)) = value
-                ElseIf mFeldNummern(clsTerminKalender.SAT_DAUER) > 0 Then
+                If mFeldNummern(eFeldNummern.fTerminUhrzeitBis) > 0 Then
+                    mRecord.Fields(mFeldNummern(eFeldNummern.fTerminUhrzeitBis)) = value
+                ElseIf mFeldNummern(eFeldNummern.fTerminDauer) > 0 Then
                     If Len(value) = 0 Then
-                        mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_DAUER)) = Nothing
+                        mRecord.Fields(mFeldNummern(eFeldNummern.fTerminDauer)) = Nothing
                     Else
                         s = UhrzeitVon
                         If Len(s) > 0 Then
                             On Error Resume Next
-                            mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_DAUER)) = Format(CDate(value) - CDate(s), "Short Time")
+                            mRecord.Fields(mFeldNummern(eFeldNummern.fTerminDauer)) = Format(CDate(value) - CDate(s), "Short Time")
                             On Error GoTo 0
                         End If
                     End If
@@ -404,8 +404,8 @@ Option Explicit On
             Dim v As String
             Dauer = Nothing
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_DAUER) > 0 Then
-                    Dauer = mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_DAUER))
+                If mFeldNummern(eFeldNummern.fTerminDauer) > 0 Then
+                    Dauer = mRecord.Fields(mFeldNummern(eFeldNummern.fTerminDauer))
                 Else
                     v = UhrzeitVon
                     If Len(v) > 0 Then
@@ -423,19 +423,19 @@ Option Explicit On
         End Get
         Set(ByVal value As String)
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_DAUER) > 0 Then
-                    mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_DAUER)) = value
-                ElseIf mFeldNummern(clsTerminKalender.SAT_UHRZEIT_BIS) > 0 Then
+                If mFeldNummern(eFeldNummern.fTerminDauer) > 0 Then
+                    mRecord.Fields(mFeldNummern(eFeldNummern.fTerminDauer)) = value
+                ElseIf mFeldNummern(eFeldNummern.fTerminUhrzeitBis) > 0 Then
                     If Len(value) > 0 Then
                         Dim s As String
                         s = UhrzeitVon
                         If Len(s) > 0 Then
                             On Error Resume Next
-                            mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_UHRZEIT_BIS)) = Format(CDate(s).AddMinutes(ConvertToMinutes(value)), "Short Time")
+                            mRecord.Fields(mFeldNummern(eFeldNummern.fTerminUhrzeitBis)) = Format(CDate(s).AddMinutes(ConvertToMinutes(value)), "Short Time")
                             On Error GoTo 0
                         End If
                     Else
-                        mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_UHRZEIT_BIS)) = Nothing
+                        mRecord.Fields(mFeldNummern(eFeldNummern.fTerminUhrzeitBis)) = Nothing
 
                     End If
                 End If
@@ -445,15 +445,15 @@ Option Explicit On
     Public Property UhrzeitVon() As String
         Get
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_UHRZEIT_VON) > 0 Then
-                    UhrzeitVon = mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_UHRZEIT_VON))
+                If mFeldNummern(eFeldNummern.fTerminUhrzeitVon) > 0 Then
+                    UhrzeitVon = mRecord.Fields(mFeldNummern(eFeldNummern.fTerminUhrzeitVon))
                 End If
             End If
         End Get
         Set(ByVal value As String)
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_UHRZEIT_VON) > 0 Then
-                    mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_UHRZEIT_VON)) = value
+                If mFeldNummern(eFeldNummern.fTerminUhrzeitVon) > 0 Then
+                    mRecord.Fields(mFeldNummern(eFeldNummern.fTerminUhrzeitVon)) = value
                 End If
             End If
         End Set
@@ -461,15 +461,15 @@ Option Explicit On
     Public Property DatumBis() As String
         Get
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_DATUM_BIS) > 0 Then
-                    DatumBis = mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_DATUM_BIS))
+                If mFeldNummern(eFeldNummern.fTerminEndeDatum) > 0 Then
+                    DatumBis = mRecord.Fields(mFeldNummern(eFeldNummern.fTerminEndeDatum))
                 End If
             End If
         End Get
         Set(ByVal value As String)
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_DATUM_BIS) > 0 Then
-                    mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_DATUM_BIS)) = value
+                If mFeldNummern(eFeldNummern.fTerminEndeDatum) > 0 Then
+                    mRecord.Fields(mFeldNummern(eFeldNummern.fTerminEndeDatum)) = value
                 End If
             End If
         End Set
@@ -477,15 +477,15 @@ Option Explicit On
     Public Property DatumVon() As String
         Get
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_DATUM_VON) > 0 Then
-                    DatumVon = mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_DATUM_VON))
+                If mFeldNummern(eFeldNummern.fTerminStartDatum) > 0 Then
+                    DatumVon = mRecord.Fields(mFeldNummern(eFeldNummern.fTerminStartDatum))
                 End If
             End If
         End Get
         Set(ByVal value As String)
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_DATUM_VON) > 0 Then
-                    mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_DATUM_VON)) = value
+                If mFeldNummern(eFeldNummern.fTerminStartDatum) > 0 Then
+                    mRecord.Fields(mFeldNummern(eFeldNummern.fTerminStartDatum)) = value
                 End If
             End If
         End Set
@@ -493,15 +493,15 @@ Option Explicit On
     Public Property Datum() As String
         Get
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_DATUM) > 0 Then
-                    Datum = mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_DATUM))
+                If mFeldNummern(eFeldNummern.fTerminDatum) > 0 Then
+                    Datum = mRecord.Fields(mFeldNummern(eFeldNummern.fTerminDatum))
                 End If
             End If
         End Get
         Set(ByVal value As String)
             If Not mRecord Is Nothing Then
-                If mFeldNummern(clsTerminKalender.SAT_DATUM) > 0 Then
-                    mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_DATUM)) = value
+                If mFeldNummern(eFeldNummern.fTerminDatum) > 0 Then
+                    mRecord.Fields(mFeldNummern(eFeldNummern.fTerminDatum)) = value
                 End If
             End If
         End Set
@@ -511,12 +511,12 @@ Option Explicit On
             If Not mRecord Is Nothing Then
                 ' Unlike the other fields, the pattern field is always read from its
                 ' configured position, without a >0 check.
-                Termin = mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_TERMIN))
+                Termin = mRecord.Fields(mFeldNummern(eFeldNummern.fTerminTermin))
             End If
         End Get
         Set(ByVal value As String)
             If Not mRecord Is Nothing Then
-                mRecord.Fields(mFeldNummern(clsTerminKalender.SAT_TERMIN)) = value
+                mRecord.Fields(mFeldNummern(eFeldNummern.fTerminTermin)) = value
             End If
         End Set
     End Property

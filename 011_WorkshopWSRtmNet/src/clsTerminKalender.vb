@@ -253,7 +253,7 @@ Public Class clsTerminKalender
             With Termin
                 .TerminKalender = Me
                 .Record = Rec
-                If mExtender IsNot Nothing Then .Extension = mExtender.ExtenderCreate(Termin)
+                If mExtender IsNot Nothing Then .Extension = mExtender.Extension(Termin)
             End With
         End If
         Return Termin
@@ -310,7 +310,7 @@ Public Class clsTerminKalender
                             .Betreff = Text
                             .DatumVon = DatumVon
                             .DatumBis = DatumBis
-                            If mExtender IsNot Nothing Then .Extension = mExtender.ExtenderCreate(T)
+                            If mExtender IsNot Nothing Then .Extension = mExtender.Extension(T)
                         End With
                     End If
                 End If
@@ -384,50 +384,50 @@ Public Class clsTerminKalender
         If mKalender IsNot Nothing Then
             Ctrl = mKalender.Control
             ReDim mFeldNummern(12)
-            mFeldNummern(4) = Ctrl.Fld("ID")
-            mFeldNummern(1) = Ctrl.Fld("TERMIN")
+            mFeldNummern(4) = Ctrl.FeldNummer("ID")
+            mFeldNummern(1) = Ctrl.FeldNummer("TERMIN")
             If mFeldNummern(1) <= 0 Then mFeldNummern(1) = FindCaption("Termin")
-            mFeldNummern(2) = Ctrl.Fld("TERMINSTART")
+            mFeldNummern(2) = Ctrl.FeldNummer("TERMINSTART")
             If mFeldNummern(2) <= 0 Then
-                mFeldNummern(2) = Ctrl.Fld("ABDATUM")
+                mFeldNummern(2) = Ctrl.FeldNummer("ABDATUM")
                 If mFeldNummern(2) <= 0 Then mFeldNummern(2) = FindCaption("ab ")
             End If
-            mFeldNummern(3) = Ctrl.Fld("TERMINENDE")
+            mFeldNummern(3) = Ctrl.FeldNummer("TERMINENDE")
             If mFeldNummern(3) <= 0 Then
-                mFeldNummern(3) = Ctrl.Fld("BISDATUM")
+                mFeldNummern(3) = Ctrl.FeldNummer("BISDATUM")
                 If mFeldNummern(3) <= 0 Then mFeldNummern(3) = FindCaption("bis ")
             End If
 
-            mFeldNummern(eFeldNummern.Datum) = Ctrl.Fld("TAG")
-            If mFeldNummern(eFeldNummern.Datum) <= 0 Then
-                mFeldNummern(eFeldNummern.Datum) = Ctrl.Fld("DATUM")
-                If mFeldNummern(eFeldNummern.Datum) <= 0 Then mFeldNummern(eFeldNummern.Datum) = FindCaption("Tag")
+            mFeldNummern(eFeldNummern.fTerminDatum) = Ctrl.FeldNummer("TAG")
+            If mFeldNummern(eFeldNummern.fTerminDatum) <= 0 Then
+                mFeldNummern(eFeldNummern.fTerminDatum) = Ctrl.FeldNummer("DATUM")
+                If mFeldNummern(eFeldNummern.fTerminDatum) <= 0 Then mFeldNummern(eFeldNummern.fTerminDatum) = FindCaption("Tag")
             End If
-            mFeldNummern(eFeldNummern.UhrzeitVon) = Ctrl.Fld("UHRZEIT")
-            If mFeldNummern(eFeldNummern.UhrzeitVon) <= 0 Then
-                mFeldNummern(eFeldNummern.UhrzeitVon) = Ctrl.Fld("UHRZEITVON")
-                If mFeldNummern(eFeldNummern.UhrzeitVon) <= 0 Then mFeldNummern(eFeldNummern.UhrzeitVon) = FindCaption("Uhrzeit")
+            mFeldNummern(eFeldNummern.fTerminUhrzeitVon) = Ctrl.FeldNummer("UHRZEIT")
+            If mFeldNummern(eFeldNummern.fTerminUhrzeitVon) <= 0 Then
+                mFeldNummern(eFeldNummern.fTerminUhrzeitVon) = Ctrl.FeldNummer("UHRZEITVON")
+                If mFeldNummern(eFeldNummern.fTerminUhrzeitVon) <= 0 Then mFeldNummern(eFeldNummern.fTerminUhrzeitVon) = FindCaption("Uhrzeit")
             End If
-            mFeldNummern(eFeldNummern.UhrzeitBis) = Ctrl.Fld("UHRZEITBIS")
-            mFeldNummern(eFeldNummern.Dauer) = Ctrl.Fld("DAUER")
-            If mFeldNummern(eFeldNummern.Dauer) <= 0 Then mFeldNummern(eFeldNummern.Dauer) = FindCaption("Dauer")
+            mFeldNummern(eFeldNummern.fTerminUhrzeitBis) = Ctrl.FeldNummer("UHRZEITBIS")
+            mFeldNummern(eFeldNummern.fTerminDauer) = Ctrl.FeldNummer("DAUER")
+            If mFeldNummern(eFeldNummern.fTerminDauer) <= 0 Then mFeldNummern(eFeldNummern.fTerminDauer) = FindCaption("Dauer")
 
-            mFeldNummern(eFeldNummern.Betreff) = Ctrl.Fld("ANLASS")
-            If mFeldNummern(eFeldNummern.Betreff) <= 0 Then
-                mFeldNummern(eFeldNummern.Betreff) = Ctrl.Fld("BETREFF")
-                If mFeldNummern(eFeldNummern.Betreff) <= 0 Then
-                    mFeldNummern(eFeldNummern.Betreff) = Ctrl.Fld("TEXT")
-                    If mFeldNummern(eFeldNummern.Betreff) <= 0 Then mFeldNummern(eFeldNummern.Betreff) = FindCaption("Anla")
+            mFeldNummern(eFeldNummern.fTerminBetreff) = Ctrl.FeldNummer("ANLASS")
+            If mFeldNummern(eFeldNummern.fTerminBetreff) <= 0 Then
+                mFeldNummern(eFeldNummern.fTerminBetreff) = Ctrl.FeldNummer("BETREFF")
+                If mFeldNummern(eFeldNummern.fTerminBetreff) <= 0 Then
+                    mFeldNummern(eFeldNummern.fTerminBetreff) = Ctrl.FeldNummer("TEXT")
+                    If mFeldNummern(eFeldNummern.fTerminBetreff) <= 0 Then mFeldNummern(eFeldNummern.fTerminBetreff) = FindCaption("Anla")
                 End If
             End If
-            mFeldNummern(eFeldNummern.Memo) = Ctrl.Fld("MEMO")
-            If mFeldNummern(eFeldNummern.Memo) <= 0 Then mFeldNummern(eFeldNummern.Memo) = FindCaption("Bemerkung")
+            mFeldNummern(eFeldNummern.fTerminMemo) = Ctrl.FeldNummer("MEMO")
+            If mFeldNummern(eFeldNummern.fTerminMemo) <= 0 Then mFeldNummern(eFeldNummern.fTerminMemo) = FindCaption("Bemerkung")
 
-            mFeldNummern(eFeldNummern.Prioritaet) = Ctrl.Fld("PRIORITAET")
-            mFeldNummern(eFeldNummern.Ort) = Ctrl.Fld("ORT")
-            If mFeldNummern(eFeldNummern.Ort) <= 0 Then mFeldNummern(eFeldNummern.Ort) = Ctrl.Fld("WO")
+            mFeldNummern(eFeldNummern.fTerminPrioritaet) = Ctrl.FeldNummer("PRIORITAET")
+            mFeldNummern(eFeldNummern.fTerminOrt) = Ctrl.FeldNummer("ORT")
+            If mFeldNummern(eFeldNummern.fTerminOrt) <= 0 Then mFeldNummern(eFeldNummern.fTerminOrt) = Ctrl.FeldNummer("WO")
             Ctrl = Nothing
-            Return mFeldNummern(eFeldNummern.Termin) > 0
+            Return mFeldNummern(eFeldNummern.fTerminTermin) > 0
         End If
     End Function
     Private Function CreateIO(NK As Integer, Zeile As Integer, Spalte As Integer, Laenge As Integer, Typ As Integer, Titel As String) As WSIO
@@ -526,12 +526,12 @@ Public Class clsTerminKalender
             If Not .Deleted Then
                 G = True
 
-                If mFeldNummern(eFeldNummern.DatumVon) > 0 Then
-                    E = .Fields(mFeldNummern(eFeldNummern.DatumVon))
+                If mFeldNummern(eFeldNummern.fTerminStartDatum) > 0 Then
+                    E = .Fields(mFeldNummern(eFeldNummern.fTerminStartDatum))
                     If Len(E) > 0 Then G = JulianDay(E) <= mDatum
                     If G Then
-                        If mFeldNummern(eFeldNummern.DatumBis) > 0 Then
-                            F = .Fields(mFeldNummern(eFeldNummern.DatumBis))
+                        If mFeldNummern(eFeldNummern.fTerminEndeDatum) > 0 Then
+                            F = .Fields(mFeldNummern(eFeldNummern.fTerminEndeDatum))
                             If Len(F) > 0 Then G = JulianDay(F) >= mDatum
                         End If
                     End If
@@ -542,7 +542,7 @@ Public Class clsTerminKalender
                         If Len(E) > 0 Then
                             F = Kalenderday(mDatum)
                             I = IntVal(Mid(F, 5)) * 12 + IntVal(Mid(F, 3, 2))
-                            T = .Fields(mFeldNummern(eFeldNummern.Termin))
+                            T = .Fields(mFeldNummern(eFeldNummern.fTerminTermin))
                             C = IntVal(Mid(T, 3, 6))
                             If C <= 0 Then
                                 G = False
@@ -601,7 +601,7 @@ Public Class clsTerminKalender
         If Me.CacheCount > 0 Then
             With mKalender.Record(SatzNr)
                 Gel = .Deleted
-                Muster = .Fields(mFeldNummern(eFeldNummern.Termin))
+                Muster = .Fields(mFeldNummern(eFeldNummern.fTerminTermin))
             End With
             S = -1
             For P = 0 To Me.CacheCount - 1
@@ -704,11 +704,11 @@ Public Class clsTerminKalender
         If mKalender IsNot Nothing Then
             T = FindTermin(ID)
             If T Is Nothing Then
-                If mFeldNummern(eFeldNummern.TerminId) > 0 Then
+                If mFeldNummern(eFeldNummern.fTerminID) > 0 Then
                     ' MoveTo may stop on a neighbouring key, so the record is kept only on an
                     ' exact ID match. Without an ID field, the ID is taken as the record number.
-                    Rec = mKalender.Records.Index(mFeldNummern(eFeldNummern.TerminId)).MoveTo(ID)
-                    If Rec.Fields(mFeldNummern(eFeldNummern.TerminId)) <> ID Then Rec = Nothing
+                    Rec = mKalender.Records.Index(mFeldNummern(eFeldNummern.fTerminID)).MoveTo(ID)
+                    If Rec.Fields(mFeldNummern(eFeldNummern.fTerminID)) <> ID Then Rec = Nothing
                 Else
                     Rec = mKalender.Record(IntVal(ID))
                 End If
@@ -781,7 +781,7 @@ Public Class clsTerminKalender
                 End If
                 If T Is Nothing Then
                     With mKalender
-                        T = .Records.GetRange(mFeldNummern(eFeldNummern.Termin), Muster, Muster & LastChar, Me)
+                        T = .Records.GetRange(mFeldNummern(eFeldNummern.fTerminTermin), Muster, Muster & LastChar, Me)
                     End With
                     If mCachable Then
                         ' The cache grows in steps of five slots when full.
@@ -798,9 +798,9 @@ Public Class clsTerminKalender
                 ElseIf T.Count > 0 Then
                     R.AddRecords(T)
                 End If
-                If mFeldNummern(eFeldNummern.DatumVon) > 0 Then
+                If mFeldNummern(eFeldNummern.fTerminStartDatum) > 0 Then
                     mErrechneteTermine = True
-                    T = mKalender.Records.GetRange(mFeldNummern(eFeldNummern.Termin), "*", "*" & LastChar, Me)
+                    T = mKalender.Records.GetRange(mFeldNummern(eFeldNummern.fTerminTermin), "*", "*" & LastChar, Me)
                     mErrechneteTermine = False
                     If R Is Nothing Then
                         R = T

@@ -1,5 +1,20 @@
 Imports System.Windows.Forms
 
+' Options for Add: the low three bits select the check (eValidBankingOptions for banking,
+' eValidEAdrOptions for addresses); &H8 makes a failure an error, &H10 an empty field invalid.
+<System.Runtime.InteropServices.ComVisible(False)> Public Enum eValidOptions
+    valEMail = Declarations.eValidEAdrOptions.eaEMail
+    valEGVP = Declarations.eValidEAdrOptions.eaEGVP
+    valEmailorEGVP = Declarations.eValidEAdrOptions.eaEMailOrEGVP
+    valType = &H7
+    ValKonto = Declarations.eValidBankingOptions.btKontoDE
+    ValBLZ = Declarations.eValidBankingOptions.btBLZDE
+    ValIBAN = Declarations.eValidBankingOptions.btIBAN
+    ValBic = Declarations.eValidBankingOptions.btBIC
+    ValKontoorIBAN = Declarations.eValidBankingOptions.btKontoOrIBAN
+    ValBLZBl = Declarations.eValidBankingOptions.btBLZBIC
+End Enum
+
 <System.Runtime.InteropServices.ComVisible(False)> Public Class clsValidationHelper
     Inherits WSDispose
     ''' <summary>

@@ -450,7 +450,7 @@ BLZPruefen:
 							If Mid(Wert, 5, 2) = "DE" Then
 								With clsRtm.Banken
 									If .Valid Then
-										Erg = Not (.Banken(Wert) Is Nothing)
+										Erg = Not (.Record(Wert) Is Nothing)
 										If Not Erg Then mErrorType = 2
 									End If
 								End With
@@ -587,4 +587,202 @@ BLZPruefen:
 		Return Erg
 	End Function
 
+End Class
+''' <summary>
+''' Gemeinsamer Teil der Standard-Validatoren für Zahl, Datum, Muster und E-Mail/EGVP.
+''' Die Optionen folgen clsValidBanking: &amp;H8 macht einen Fehlschlag zum Fehler statt zur Warnung,
+''' &amp;H10 macht ein leeres Feld ungültig.
+''' </summary>
+<System.Runtime.InteropServices.ComVisible(False)>
+Public MustInherit Class clsValidStdBase
+	Implements iValidChecker
+	Implements iValidStd
+
+	Private mFehler As String
+
+	''' <summary>Prüft eine nicht leere Eingabe; liefert validOK oder das Ergebnis von Fehler().</summary>
+	Protected MustOverride Function Pruefen(ByVal Wert As String) As Declarations.eValidResult
+	''' <summary>Beschreibung, wenn keine Description gesetzt ist.</summary>
+	Protected MustOverride ReadOnly Property Hinweis As String
+
+	''' <summary>Merkt den Kurztext und liefert die Stufe nach Bit &amp;H8.</summary>
+	Protected Function Fehler(ByVal Text As String, Optional ByVal Kritisch As Boolean = False) As Declarations.eValidResult
+		mFehler = Text
+		If Kritisch OrElse (Options And &H8) <> 0 Then Return Declarations.eValidResult.validError
+		Return Declarations.eValidResult.validWarning
+	End Function
+
+	Public ReadOnly Property iValidChecker_ErrorMsg() As String Implements iValidChecker.iValidChecker_ErrorMsg
+		Get
+			If Len(ErrorMsg) > 0 Then Return ErrorMsg
+			Return mFehler
+		End Get
+	End Property
+
+	Public ReadOnly Property iValidChecker_Msg() As String Implements iValidChecker.iValidChecker_Msg
+		Get
+			If Len(Description) > 0 Then Return Description
+			Return Hinweis
+		End Get
+	End Property
+
+	Public Property Options As Integer Implements iValidStd.Options
+	Public Property ErrorMsg As String Implements iValidStd.ErrorMsg
+	Public Property Description As String Implements iValidStd.Description
+
+	Public Sub Dispose() Implements iValidChecker.Dispose
+	End Sub
+
+	Public Function iValidChecker_Check(ByVal Ctrl As Control, ByVal Wert As String) As Declarations.eValidResult Implements iValidChecker.iValidChecker_Check
+		mFehler = Nothing
+		Wert = Trim(Wert)
+		If Len(Wert) = 0 Then
+			If (Options And &H10) = 0 Then Return Declarations.eValidResult.validOK
+			Return Fehler("Hier ist eine Eingabe erforderlich.")
+		End If
+		Return Pruefen(Wert)
+	End Function
+End Class
+
+''' <summary>
+''' Prüft eine Zahl und, wenn gesetzt, ihre Grenzen (eValidValueOptions).
+''' </summary>
+<System.Runtime.InteropServices.ComVisible(False)>
+Public Class clsValidValue
+	Inherits clsValidStdBase
+	Public Property Minimum As Double = Double.MinValue
+	Public Property Maximum As Double = Double.MaxValue
+
+	Protected Overrides ReadOnly Property Hinweis As String
+		Get
+			Dim Text As String = "Bitte geben Sie eine Zahl ein."
+			If Minimum > Double.MinValue Then Text &= " Kleinster Wert: " & CStr(Minimum) & "."
+			If Maximum < Double.MaxValue Then Text &= " Größter Wert: " & CStr(Maximum) & "."
+			Return Text
+		End Get
+	End Property
+
+	Protected Overrides Function Pruefen(ByVal Wert As String) As Declarations.eValidResult
+		If Not IsNumeric(Wert) Then Return Fehler("Sie haben keine gültige Zahl eingegeben.")
+		Dim Zahl As Double = clsRtm.WSVal(Wert)
+		If Zahl < Minimum Then Return Fehler("Der Wert darf nicht kleiner als " & CStr(Minimum) & " sein.")
+		If Zahl > Maximum Then Return Fehler("Der Wert darf nicht größer als " & CStr(Maximum) & " sein.")
+		Return Declarations.eValidResult.validOK
+	End Function
+End Class
+
+''' <summary>
+''' Prüft ein Datum, seine Grenzen und den Wochentag (eValidDateOptions).
+''' </summary>
+<System.Runtime.InteropServices.ComVisible(False)>
+Public Class clsValidDate
+	Inherits clsValidStdBase
+	Public Property Minimum As String
+	Public Property Maximum As String
+
+	Protected Overrides ReadOnly Property Hinweis As String
+		Get
+			Dim Text As String = "Bitte geben Sie ein gültiges Datum ein."
+			If DateOK(Minimum) Then Text &= " Frühestes Datum: " & Minimum & "."
+			If DateOK(Maximum) Then Text &= " Spätestes Datum: " & Maximum & "."
+			Return Text
+		End Get
+	End Property
+
+	Protected Overrides Function Pruefen(ByVal Wert As String) As Declarations.eValidResult
+		If Not DateOK(Wert) Then Return Fehler("Sie haben kein gültiges Datum eingegeben.")
+		Dim Tag As Integer = JulianDay(Wert)
+		If DateOK(Minimum) AndAlso Tag < JulianDay(Minimum) Then Return Fehler("Das Datum darf nicht vor dem " & Minimum & " liegen.")
+		If DateOK(Maximum) AndAlso Tag > JulianDay(Maximum) Then Return Fehler("Das Datum darf nicht nach dem " & Maximum & " liegen.")
+		' JulianDay Mod 7: 0 is Monday, 5 Saturday, 6 Sunday.
+		Dim WTag As Integer = Tag Mod 7
+		Dim Ok As Boolean = True
+		Select Case CType(Options And &H7, Declarations.eValidDateOptions)
+			Case Declarations.eValidDateOptions.datMoBisFr
+				Ok = WTag < 5
+			Case Declarations.eValidDateOptions.datMoBisSa
+				Ok = WTag < 6
+			Case Declarations.eValidDateOptions.datSaUndSo
+				Ok = WTag >= 5
+			Case Declarations.eValidDateOptions.datWerktag
+				Ok = WTag < 5 AndAlso Not New clsFeiertage().IstFeierTag(Wert)
+			Case Declarations.eValidDateOptions.datNichtWerktag
+				Ok = WTag >= 5 OrElse New clsFeiertage().IstFeierTag(Wert)
+			Case Declarations.eValidDateOptions.datSonnUndFeiertag
+				Ok = WTag = 6 OrElse New clsFeiertage().IstFeierTag(Wert)
+			Case Declarations.eValidDateOptions.datNichtSUF
+				Ok = WTag <> 6 AndAlso Not New clsFeiertage().IstFeierTag(Wert)
+		End Select
+		If Not Ok Then Return Fehler("Das Datum fällt auf einen nicht zulässigen Tag.", (Options And Declarations.eValidDateOptions.datDayCritical) <> 0)
+		Return Declarations.eValidResult.validOK
+	End Function
+End Class
+
+''' <summary>
+''' Prüft die Eingabe gegen ein Muster: regulärer Ausdruck oder Like (eValidLikeOptions).
+''' </summary>
+<System.Runtime.InteropServices.ComVisible(False)>
+Public Class clsValidLike
+	Inherits clsValidStdBase
+	Public Property Pattern As String
+
+	Protected Overrides ReadOnly Property Hinweis As String
+		Get
+			Return "Die Eingabe muss dem Muster """ & Pattern & """ entsprechen."
+		End Get
+	End Property
+
+	Protected Overrides Function Pruefen(ByVal Wert As String) As Declarations.eValidResult
+		Dim Ok As Boolean
+		Dim IgnoreCase As Boolean = (Options And Declarations.eValidLikeOptions.loIgnoreCase) <> 0
+		If (Options And &H7) = Declarations.eValidLikeOptions.loLike Then
+			If IgnoreCase Then
+				Ok = UCase(Wert) Like UCase(Pattern)
+			Else
+				Ok = Wert Like Pattern
+			End If
+		Else
+			Ok = System.Text.RegularExpressions.Regex.IsMatch(Wert, Pattern, If(IgnoreCase, System.Text.RegularExpressions.RegexOptions.IgnoreCase, System.Text.RegularExpressions.RegexOptions.None))
+		End If
+		If Not Ok Then Return Fehler("Die Eingabe hat nicht die erwartete Form.")
+		Return Declarations.eValidResult.validOK
+	End Function
+End Class
+
+''' <summary>
+''' Prüft eine E-Mail-Adresse, eine EGVP-Adresse (SAFE-ID) oder eins von beiden (eValidEAdrOptions).
+''' </summary>
+<System.Runtime.InteropServices.ComVisible(False)>
+Public Class clsValidEAdr
+	Inherits clsValidStdBase
+	Private Const MUSTER_EMAIL As String = "^[A-Za-z0-9.!#$%&'*+/=?^_{|}~-]+@([A-Za-z0-9-]{2,}\.)+[A-Za-z]{2,}$"
+	Private Const MUSTER_EGVP As String = "^((safe-(s[pt]1|prod)|govello)-[0-9]+-[0-9]+|DE\.[A-Za-z0-9_-]+\.[a-f0-9]{8}-([a-f0-9]{4}-){3}[a-f0-9]{12}\.[a-f0-9]{4})$"
+
+	Protected Overrides ReadOnly Property Hinweis As String
+		Get
+			Select Case CType(Options And &H7, Declarations.eValidEAdrOptions)
+				Case Declarations.eValidEAdrOptions.eaEGVP
+					Return "Eine EGVP-Adresse (SAFE-ID) hat die Form ""safe-sp1-1234567890123-123456789""."
+				Case Declarations.eValidEAdrOptions.eaEMailOrEGVP
+					Return "Geben Sie eine E-Mail-Adresse der Form ""name@domain.de"" oder eine EGVP-Adresse (SAFE-ID) ein."
+				Case Else
+					Return "Eine E-Mail-Adresse hat die Form ""name@domain.de""."
+			End Select
+		End Get
+	End Property
+
+	Protected Overrides Function Pruefen(ByVal Wert As String) As Declarations.eValidResult
+		Dim Art As Declarations.eValidEAdrOptions = CType(Options And &H7, Declarations.eValidEAdrOptions)
+		Dim IstMail As Boolean = System.Text.RegularExpressions.Regex.IsMatch(Wert, MUSTER_EMAIL)
+		Dim IstEGVP As Boolean = System.Text.RegularExpressions.Regex.IsMatch(Wert, MUSTER_EGVP, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+		Select Case Art
+			Case Declarations.eValidEAdrOptions.eaEGVP
+				If Not IstEGVP Then Return Fehler("Sie haben keine gültige EGVP-Adresse eingegeben.")
+			Case Declarations.eValidEAdrOptions.eaEMailOrEGVP
+				If Not (IstMail OrElse IstEGVP) Then Return Fehler("Sie haben weder eine gültige E-Mail- noch eine EGVP-Adresse eingegeben.")
+			Case Else
+				If Not IstMail Then Return Fehler("Sie haben keine gültige E-Mail-Adresse eingegeben.")
+		End Select
+		Return Declarations.eValidResult.validOK
+	End Function
 End Class

@@ -268,7 +268,7 @@ Partial Public Class clsWSDB
                                     ' has RecNo 0.
                                     m = ixCurr.NumKeys - 1
                                     If m + 1 >= k Then
-                                        For u = k To m
+                                        For u = k To m + 1
                                             ixCurr.Keys(u - 1) = ixCurr.Keys(u)
                                         Next
                                     End If
@@ -303,7 +303,7 @@ Partial Public Class clsWSDB
                                             t = d
                                             If rel = 1 Then
                                                 ' RightNode umverteilen:
-                                                ixCurr.Keys(m).RecNo = ixCurr.Keys(j).RecNo
+                                                ixCurr.Keys(m).RecNo = NodeBuffer(h).Keys(j - 1).RecNo
                                                 If d > 1 Then
                                                     For u = 1 To d - 1
                                                         ixCurr.Keys(m + u) = NodeBuffer(1).Keys(u - 1)
@@ -333,7 +333,7 @@ Partial Public Class clsWSDB
                                                 ixCurr.Keys(d - 1).Count = NodeBuffer(1).Keys(z).Count
                                                 If d > 1 Then
                                                     For u = 0 To d - 2
-                                                        ixCurr.Keys(u) = NodeBuffer(1).Keys(z - d + u - 1)
+                                                        ixCurr.Keys(u) = NodeBuffer(1).Keys(z - d + u + 1)
                                                     Next
                                                 End If
                                                 NodeBuffer(h).Keys(j - 2).RecNo = NodeBuffer(1).Keys(z - d).RecNo
@@ -359,11 +359,11 @@ Partial Public Class clsWSDB
                                             With NodeBuffer(M1)
                                                 .Keys(m).RecNo = NodeBuffer(h).Keys(z2 - 1).RecNo
                                                 For u = 0 To z
-                                                    .Keys(m + u - 1) = NodeBuffer(d).Keys(u)
+                                                    .Keys(m + u + 1) = NodeBuffer(d).Keys(u)
                                                 Next
                                                 .NumKeys = m + z + 1
                                             End With
-                                            If M1 = 1 Then NodeBuffer(leftCount) = NodeBuffer(1)
+                                            If M1 = 1 Then NodeBuffer(leftCount) = NodeBuffer(1).Copy()
                                             NodeBuffer(h).Keys(j - 1).Count = NodeBuffer(h).Keys(j - 1).Count + 1 + NodeBuffer(h).Keys(j + -1 + rel).Count
 
                                             ' freipointer in Freiliste einreihen:
@@ -448,7 +448,7 @@ Partial Public Class clsWSDB
                                         If numKeys < BTREE_M Then    ' Hurra!
                                             numKeys += 1
                                             If numKeys >= k Then
-                                                For j = numKeys - 1 To k Step -1
+                                                For j = numKeys To k Step -1
                                                     .Keys(j) = .Keys(j - 1)
                                                 Next
                                             End If
@@ -468,7 +468,7 @@ Partial Public Class clsWSDB
 
                                             toprecord = r
 
-                                            NodeBuffer(1) = NodeBuffer(leftCount)
+                                            NodeBuffer(1) = NodeBuffer(leftCount).Copy()
                                             For j = 0 To 19
                                                 .Keys(j) = NodeBuffer(1).Keys(21 + j)
                                             Next
@@ -635,6 +635,10 @@ IndexFehler:
                     End If
                 End If
             End If
+        Else
+            ' Without sharing no file lock is needed; only the flag is set, as in LockDB.
+            mLocked = Sperren
+            LockDBIntern = True
         End If
         Exit Function
 

@@ -988,7 +988,7 @@ ERR_getKette:
                             For p = 0 To p0
                                 If Tiefe Then
                                     ' In Tiefe mode every row goes to row 0 and is handed to the
-                                    ' caller through KetteIOEvent before the next row overwrites
+                                    ' caller through KetteIO before the next row overwrites
                                     ' it.
                                     m = 0
                                 Else
@@ -1016,7 +1016,7 @@ ERR_getKette:
                             If Tiefe Then
 
                                 ' Nur im Tiefe kopieren
-                                RaiseEvent KetteIOEvent(Feld, i, TabFeld, False)
+                                RaiseEvent KetteIO(Feld, i, TabFeld, False)
 
                             End If
                         Next
@@ -1036,7 +1036,7 @@ ERR_getKette:
                             If Tiefe Then
                                 ' WSW 07.11.2000
                                 ' tief geschrieben, Variable TabFeld musss mit Werten gefüllt sein(!)
-                                RaiseEvent KetteIOEvent(Feld, i, TabFeld, True)
+                                RaiseEvent KetteIO(Feld, i, TabFeld, True)
                                 ' In Tiefe mode the handler must fill row 0 before it is copied.
                                 m = 0
                             Else

@@ -4,7 +4,7 @@ Option Infer Off
 Imports System.IO
 Imports System.Windows.Forms
 Imports Workshop.Extensions
-Imports Workshop.Declarations
+Imports Workshop.WSRtmNet.Declarations
 
 Partial Public Class clsWSDB
     Inherits WSDispose

@@ -3,8 +3,6 @@ Imports System.IO
 Partial Public Class clsWSDB
     Inherits WSDispose
 
-    Private Const MAXCACHESIZE As Integer = &H10000
-
     'mDBTyp=0=ISAM
     'mDBTyp=1=Sequenzial
 

@@ -13,7 +13,6 @@ Partial Public Class clsWSDB
     ''' This value is also the factor in the open-blob key and the memo read limit.
     ''' </summary>
     Const MAXCACHESIZE As Integer = 65536
-    Const DBERR_BADINDEX As Integer = 28
 #End Region
 #Region "Private Variablen"
 #End Region
@@ -346,9 +345,15 @@ L0:     ' Fehlerbehandlung für: On Error GoTo L0
         ' Each index file gets the new record number as a 2-byte entry at (N - 1) * 2. CShort
         ' limits this to 32767; larger numbers throw.
         For index = 1 To mControl.Indizes
-            iFile = OpenBinary(MakeIndexName(index))
-            PutAPI(iFile, CLng((NewSaetze - 1) * 2), CShort(NewSaetze))
-            CloseAPI(iFile)
+            ' An index file that is already open is written through its handle; a second open would
+            ' fail on a database opened for single use.
+            If mIndexFile(index) IsNot Nothing Then
+                PutAPI(mIndexFile(index), CLng((NewSaetze - 1) * 2), CShort(NewSaetze))
+            Else
+                iFile = OpenBinary(MakeIndexName(index))
+                PutAPI(iFile, CLng((NewSaetze - 1) * 2), CShort(NewSaetze))
+                CloseAPI(iFile)
+            End If
         Next index
         ' The count, position and record lock change only when no error occurred.
         If mError = 0 Then

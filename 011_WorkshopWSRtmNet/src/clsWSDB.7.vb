@@ -258,7 +258,7 @@ Partial Public Class clsWSDB
         If mIndexFile(IndexNr) Is Nothing Then
             'Indexdatei mit 0 für Primärindex öffnen oder mIndex(mIndexNr,1) als IndexNr übergeben. Dann ist es ein Sekundärindex
             Dim S As String = MakeIndexName(IndexNr)
-            mIndexFile(IndexNr) = DB_Open(S, mFileMode)
+            mIndexFile(IndexNr) = DB_Open(S, mFileMode, mDBShared, 0, -1)
             'Invalid?
             If mIndexFile(IndexNr) Is Nothing Then
                 Err.Raise(70, "clsWSDB_IndexOpen", "Indexdatei """ + S & """kann nicht geöffnet werden")
@@ -481,7 +481,7 @@ Partial Public Class clsWSDB
             P = -1
         End If
         If P >= 0 Then
-            IndexRead = mNodeCache(P)
+            IndexRead = mNodeCache(P).Copy()
             mNodeCacheState(P).Age = mNodeCacheAge
         Else
             Select Case mHeader(IndexNr).Version
@@ -494,7 +494,7 @@ Partial Public Class clsWSDB
             If mNodeCacheSize > 0 Then
                 P = NodeCacheIndex(0, 0)
                 If P >= 0 Then
-                    mNodeCache(P) = IndexRead
+                    mNodeCache(P) = IndexRead.Copy()
                     With mNodeCacheState(P)
                         .IndexNr = IndexNr
                         .Pointer = Pointer
@@ -521,7 +521,7 @@ Partial Public Class clsWSDB
             P = NodeCacheIndex(IndexNr, Pointer)
             If P < 0 Then P = NodeCacheIndex(0, 0)
             If P >= 0 Then
-                mNodeCache(P) = Node
+                mNodeCache(P) = Node.Copy()
                 With mNodeCacheState(P)
                     .Age = mNodeCacheAge
                     .Dirty = Not mCacheWriteThrough

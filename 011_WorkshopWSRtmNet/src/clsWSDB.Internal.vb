@@ -39,10 +39,9 @@ Partial Public Class clsWSDB
             Return mError
         End If
 
-        ' The path is upper-cased first, so ".dbd" also counts as having the extension.
-        Pfad = UCase(Pfad)
-
-        If Right$(Pfad, 4) <> ".DBD" Then
+        ' The extension is compared without case, so ".dbd" also counts; the path keeps its case
+        ' for file systems that distinguish it.
+        If UCase(Right$(Pfad, 4)) <> ".DBD" Then
             Pfad = Pfad & ".DBD"
         End If
 
@@ -437,7 +436,7 @@ Partial Public Class clsWSDB
         mAktSatz = Record.Satznummer
 
         For i = 1 To mControl.Felder
-            mDataField(i) = Record.Fields(i)
+            mDataField(i) = Record.IndexInhalt(i)
         Next
         ' With this flag set, Update writes only the indexes.
         mUpdateIndexOnly = True

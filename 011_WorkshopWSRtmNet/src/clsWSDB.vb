@@ -13,15 +13,10 @@ Partial Public Class clsWSDB
 
     Public Valid As Boolean
 
-    Const BTREE_M As Int32 = 40 ' Jeder Knoten im B-Tree hat 40 Werte (m)
     Const BTREE_M1 As Int32 = BTREE_M + 1 ' Plus einen Nachbar
-    Const BTREE_M_REORG As Int32 = BTREE_M - 10 ' Level-Aufbau
 
     Const WORK As Int32 = 0
     Const NACHBAR As Int32 = 1
-    Const NODESIZE As Int32 = 512
-    Const MINCACHESIZE As Int32 = 100
-    Const MAXCACHESIZE As Int32 = 65536
     Const LOESCHMERKMAL As String = "*"
     Const BLANK As String = " "
     Const BLOBBLOCKSIZE As Int32 = 128
@@ -32,15 +27,22 @@ Partial Public Class clsWSDB
     Const DBERR_READONLY As Int32 = 5
     Const DBERR_TOOMUCHRECORDS As Int32 = 7
     Const DBERR_BADFIELDNR As Int32 = 9
-    Const DBERR_BADRECORD As Int32 = 63
-    Const DBERR_BADINDEX As Int32 = 28
-    Const FILEMODE_RANDOM As Int32 = 0, FILEMODE_INPUT As Int32 = 1, FILEMODE_OUTPUT As Int32 = 2, FILEMODE_APPEND As Int32 = 3, FILEMODE_BINARY As Int32 = 4, FILEMODE_BINARY_RO As Int32 = 5
+    Const FILEMODE_INPUT As Int32 = 1, FILEMODE_OUTPUT As Int32 = 2, FILEMODE_APPEND As Int32 = 3
     Const FILEMODE_RANDOM_RO As Int32 = 0
 
     Const MAXLEVEL As Int32 = 8
     Const DB_KLEIN As Int32 = 0
     Const DB_GROSS As Int32 = 4
     Const MAXINDEXELEMENTE As Int32 = 3
+    Const DBERR_NOERROR As Int32 = 0
+    ' Index layout by mDBTyp: flat Int16 lists (small) or B-tree files (large)
+    Const DBT_USERSPACE As Int32 = DB_KLEIN
+    Const DBT_BTREE As Int32 = DB_GROSS
+
+    ''' <summary>Wartezeit beim Sperren eines angehängten Satzes: kurz und ohne Rückfrage (siehe DB_Lock).</summary>
+    Private Enum ESperren
+        SperreSatz = -1
+    End Enum
 
 #End Region
 
@@ -287,7 +289,7 @@ Partial Public Class clsWSDB
                         ' The node cache is only built for unshared databases on a network
                         ' drive. Otherwise mNodeCache stays Nothing.
                         If Not mDBShared Then
-                            If clsRtm.DriveType(mPfad) = DriveType.Network Then
+                            If clsRtm.DriveType(mPfad) = IO.DriveType.Network Then
                                 ReadSaetze()
                                 ' One cache slot per 400 \ Total records. With 4 indexes and
                                 ' 25000 records: 400 \ 4 = 100 and 25000 \ 100 = 250 slots,
@@ -397,7 +399,9 @@ Partial Public Class clsWSDB
         Dim sReturn As String = String.Empty
         ' Record numbers are 1-based and may not pass the current record count. Out-of-range
         ' input returns an empty string and sets mError.
-        If SatzNummer <= 0 OrElse SatzNummer > mAnzahlDSaetze Then
+        ' While Update re-sorts a flat index (mIndexNr negative) the count is one lower for the
+        ' search, but the last record must still be readable for the key comparison.
+        If SatzNummer <= 0 OrElse SatzNummer > mAnzahlDSaetze - If(mIndexNr < 0, -1, 0) Then
             mError = DBERR_BADRECORD
             Return String.Empty
         End If

@@ -627,7 +627,7 @@ Major_Index_Problem:
 
         If mIndexFelder(1) > 0 Then
             ' Chr(0) as Such2 searches by the first part only.
-            If Such2 <> Chr$(0) Then
+            If Such2 <> Chr(0) Then
                 ' The comparison with Nothing also treats an empty string as missing.
                 If Such2 <> Nothing Then
                     s = s & " " & Such2

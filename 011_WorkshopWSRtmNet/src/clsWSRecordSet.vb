@@ -654,9 +654,10 @@ Public Class clsWSRecordSet
 						X = mDB.FindRecord(Me, SatzNr)
 					End If
 					If Not X Is Nothing Then
-						X.Deleted = True
+						X.Deleted = newvalue
 					End If
 					mKetteDeleted(SatzNr - 1) = newvalue
+					m_Changed = True
 				End If
 			ElseIf mDB Is Nothing Then
 			ElseIf mIsSelection Then

@@ -91,7 +91,7 @@ Partial Class frmBeenden
       'WSLogo
       '
       Me.WSLogo.Dock = System.Windows.Forms.DockStyle.Top
-      Me.WSLogo.Image = CType(resources.GetObject("WSLogo.Image"), System.Drawing.Image)
+      Me.WSLogo.Image = My.Resources.WSLogo
       Me.WSLogo.Location = New System.Drawing.Point(0, 0)
       Me.WSLogo.Margin = New System.Windows.Forms.Padding(4)
       Me.WSLogo.Name = "WSLogo"

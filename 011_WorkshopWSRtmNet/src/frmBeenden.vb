@@ -27,7 +27,9 @@ Public Class frmBeenden
       Me.Close()
    End Sub
 
-   Private Sub ShowItAgainCheckBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+   Private Sub ShowItAgainCheckBox_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowItAgainCheckBox.CheckedChanged
+      ' The program asks for this dialog at the end only while EndDialog is set.
+      WSOptions.ShowEndeDialog = Not ShowItAgainCheckBox.Checked
    End Sub
 
    ''' <summary>
@@ -83,7 +85,7 @@ Public Class frmBeenden
             - ShowItAgainCheckBox.Height)
    End Sub
 
-   Private Sub WSLogo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+   Private Sub WSLogo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WSLogo.Click
 
    End Sub
 

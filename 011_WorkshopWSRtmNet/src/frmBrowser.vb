@@ -56,7 +56,7 @@ Partial Public Class frmBrowser
     Private Sub frmBrowser_CommandClick(sender As Object, e As WSCommandClickEventArgs) Handles Me.CommandClick
 
         Select Case e.ID
-            Case WSCommand.Button1
+            Case WSForm.eButtons.btnSchliessen
                 mResultButton = 1
             Case Else
                 mResultButton = 0

@@ -246,7 +246,7 @@ Imports System.Runtime.InteropServices
                 mAktIndex = Grid.IndexObj
                 ' The parentheses around Reaktivieren pass it as a value, so ActionLoop cannot
                 ' change the caller's variable even if that parameter is ByRef.
-                mAktIndex.ActionLoop(,, True, (Reaktivieren))
+                mAktIndex.ActionLoop(Nothing, Nothing, True, (Reaktivieren))
                 ' Setting the field back to Nothing unhooks the handler, so later actions on the
                 ' same index no longer change the Deleted flag of records.
                 mAktIndex = Nothing

@@ -274,23 +274,23 @@ Partial Public Class frmIOM
                Laenge = 0
             End If
          Else
-            If Len(.Funk(1)) > 0 Then   'Datenbank
+            If Len(.Extension(1)) > 0 Then   'Datenbank
                ' Werte is pre-filled with Chr(0) as "no value". Only the fields the lookup fills,
                ' indexed by field number, overwrite the current texts.
                ReDim Werte(mFelder)
                For x = 0 To mFelder
                   Werte(x) = Chr(0)
                Next x
-               If DataFromDB.GetDataFromDB(.Funk(1), i, IO(i).Text, Werte, Laenge) Then
+               If DataFromDB.GetDataFromDB(.Extension(1), i, IO(i).Text, Werte, Laenge) Then
                   For x = 0 To mFelder
                      If (Not Werte(x) = Chr(0)) Then
                         IO(x).Text = Werte(x)
                      End If
                   Next
                End If
-            ElseIf Len(.Funk(2)) > 0 Then
+            ElseIf Len(.Extension(2)) > 0 Then
                '--> PopupMenue anzeigen
-               Typ = .Funk(2)
+               Typ = .Extension(2)
                ' A "#" prefix builds a menu. "#Z:start:end:step" lists ToTime values from start to
                ' end. For example, "#Z:480:600:60" gives ToTime(480), ToTime(540) and ToTime(600).
                If Strings.Left(Typ, 1) = "#" Then
@@ -375,14 +375,14 @@ Partial Public Class frmIOM
                End If
 
             Else
-               If Len(.Funk(4)) > 0 Then 'Kette
-                  Typ = GetKetteDataFromDB(.Funk(4), IO(i))
+               If Len(.Extension(4)) > 0 Then 'Kette
+                  Typ = GetKetteDataFromDB(.Extension(4), IO(i))
                   If Len(Typ) > 0 Then
                      IO(i).Text = Typ
                      IO(i).SelStart = Len(IO(i).Text)
                   End If
-               ElseIf Len(.Funk(8)) > 0 Then
-                  Werte = Split(.Funk(8), ">", 3)
+               ElseIf Len(.Extension(8)) > 0 Then
+                  Werte = Split(.Extension(8), ">", 3)
                   If UBound(Werte) >= 2 Then
                      Typ = Werte(2)
                   Else
@@ -568,7 +568,7 @@ Partial Public Class frmIOM
                ' F3 sets focus on the function button first and sets FKeyNumber to 0 so the edit
                ' field does nothing more with the key. Fields without a database, popup or program
                ' function try a postcode and city lookup instead.
-               If (Len(mFeld(Index).Funk(1)) > 0) OrElse (Len(mFeld(Index).Funk(2)) > 0) OrElse (Len(mFeld(Index).Funk(8)) > 0) Then
+               If (Len(mFeld(Index).Extension(1)) > 0) OrElse (Len(mFeld(Index).Extension(2)) > 0) OrElse (Len(mFeld(Index).Extension(8)) > 0) Then
                   clsRtm.WSSetFocus(mcmdFunktion(Index))  '--> sonst Focusverlust
                   cmdFunktion_Click(mcmdFunktion(Index), Nothing)
                   FKeyNumber = 0

@@ -618,7 +618,7 @@ Partial Public Class frmList
                     If lngTxt = 0 Then
                         .TabPages.Add(CStr(i + 1), HeaderItems(i))
                     Else
-                        .TabPages.Add(CStr(i + 1), Left(HeaderItems(i), lngTxt - 1))
+                        .TabPages.Add(CStr(i + 1), Strings.Left(HeaderItems(i), lngTxt - 1))
                         Me.ToolTipText(.TabPages.Item(.TabPages.Count - 1)) = Mid(HeaderItems(i), lngTxt + 1)
                     End If
                 Next
@@ -812,7 +812,7 @@ Partial Public Class frmList
                                 intPos = InStr(s, "@")
                                 If intPos > 0 Then
                                     vtag = Mid(s, intPos + 1)
-                                    s = Left(s, intPos - 1)
+                                    s = Strings.Left(s, intPos - 1)
                                 Else
                                     vtag = Nothing
                                 End If
@@ -1073,13 +1073,13 @@ Partial Public Class frmList
                         lngPos = InStr(strTerms(i), "@")
                         If (lngPos > 0) Then
                             strTab = Mid(strTerms(i), lngPos + 1)
-                            strTerms(i) = Left(strTerms(i), lngPos - 1)
+                            strTerms(i) = Strings.Left(strTerms(i), lngPos - 1)
 
                         End If
                         lngPos = InStr(strTab, "~")
                         If (lngPos > 0) Then
                             iNum = clsRtm.IntVal(Mid(strTab, lngPos + 1))
-                            strTab = Left(strTab, lngPos - 1)
+                            strTab = Strings.Left(strTab, lngPos - 1)
                             lngPos = -1
                             ' Only positive icon numbers add an image. The icon is stored under
                             ' its number as key, and the page gets the index of the image just
@@ -1269,7 +1269,7 @@ Partial Public Class frmList
                     ue = ue & .Columns(iCol).Width & "|"
                 Next
                 If Len(ue) > 1 Then
-                    ue = Left$(ue, Len(ue) - 1)
+                    ue = Strings.Left$(ue, Len(ue) - 1)
                 End If
                 clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, sKey, Me.SPALTENBREITE, ue)
             End With

@@ -576,7 +576,7 @@ Partial Public Class frmMain
         Me.PrintPreviewDialog.AutoScrollMinSize = New System.Drawing.Size(0, 0)
         Me.PrintPreviewDialog.ClientSize = New System.Drawing.Size(400, 300)
         Me.PrintPreviewDialog.Enabled = True
-        Me.PrintPreviewDialog.Icon = CType(resources.GetObject("PrintPreviewDialog.Icon"), System.Drawing.Icon)
+        Me.PrintPreviewDialog.Icon = My.Resources.PrintPreview
         Me.PrintPreviewDialog.Name = "PrintPreviewDialog"
         Me.PrintPreviewDialog.Visible = False
         '

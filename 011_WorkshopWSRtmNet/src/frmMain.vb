@@ -112,6 +112,7 @@ Public Class frmMain
             .Add("nebeneinander")
             .Add("zentriert")
         End With
+        AddHandler BackgroundContextMenuStrip.ItemClicked, AddressOf cms_Background_Items_Click
     End Sub
 
 #End Region
@@ -144,6 +145,8 @@ Public Class frmMain
         Next the_Control
 
         AddHandler ctlMDI.MouseClick, AddressOf MDIDoubleClick
+        ' The background menu (image, layout) opens on the MDI background.
+        ctlMDI.ContextMenuStrip = BackgroundContextMenuStrip
 
     End Sub
 
@@ -445,7 +448,7 @@ Public Class frmMain
         Dim ctrl As String = System.Windows.Forms.Keys.ControlKey.ToString
         ' This button uses FileCloseWindow, which ends the program when no child window is open.
         AddToolButton(wsToolStripItemStyle.Image,
-                      StdProgIDs.FileCloseWindow,
+                      StdProgIDs.FileWinClose,
                       wsIcons.eIcons.PROGRAMM_SCHLIESSEN,
                       CLOSEPROGTOOLTIP,
                       True, True, False)
@@ -527,8 +530,8 @@ Public Class frmMain
         ProgItems = New Dictionary(Of Integer, ProgItem)
 
         AddProgItem(New ProgItemParams(StdProgIDs.FileEndProg, "Programm beenden", StandardText(StringIDs.[End]), "Beendet das laufende Programm"))
-        AddProgItem(New ProgItemParams(StdProgIDs.FileEndProgReady, "Programm sofort beenden", StandardText(StringIDs.[End]), "Beendet das laufende Programm ohne Rückfragen"))
-        AddProgItem(New ProgItemParams(StdProgIDs.FileRestartProg, "Programm neu starten", "&Neu Starten", "Beendet das laufende Programm und startet es sofort neu"))
+        AddProgItem(New ProgItemParams(StdProgIDs.FileEndProgNow, "Programm sofort beenden", StandardText(StringIDs.[End]), "Beendet das laufende Programm ohne Rückfragen"))
+        AddProgItem(New ProgItemParams(StdProgIDs.FileRestart, "Programm neu starten", "&Neu Starten", "Beendet das laufende Programm und startet es sofort neu"))
 
         If WSStart.MainForm.IsMdiContainer Then
             AddProgItem(New ProgItemParams(StdProgIDs.FileNew, "Neue Datei", StandardText(StringIDs.[New])))
@@ -536,23 +539,23 @@ Public Class frmMain
             AddProgItem(New ProgItemParams(StdProgIDs.FileClose, "Datei schließen", CreateDefaultText("#" & CStr(807) & "&c")))
             AddProgItem(New ProgItemParams(StdProgIDs.FileSave, "Datei speichern", CreateDefaultText("#" & CStr(102) & "&s")))
             AddProgItem(New ProgItemParams(StdProgIDs.FileSaveAs, "Datei speichern unter ...", CreateDefaultText("#" & CStr(131) & "...")))
-            AddProgItem(New ProgItemParams(StdProgIDs.FilePrev, "Seitenansicht...", "Seitenansic&ht", Nothing, ProgItem.ConfigTypes.NoConfig, wsIcons.eIcons.DRUCKVORSCHAU, Nothing, False, Nothing, "", False, Nothing))
-            AddProgItem(New ProgItemParams(StdProgIDs.FilePrevOnWork, "Seitenansicht", "Seitenansic&ht", Nothing, ProgItem.ConfigTypes.NoConfig, wsIcons.eIcons.DRUCKVORSCHAU, Nothing, False, Nothing, "", False, Nothing))
+            AddProgItem(New ProgItemParams(StdProgIDs.FilePreview, "Seitenansicht...", "Seitenansic&ht", Nothing, ProgItem.ConfigTypes.NoConfig, wsIcons.eIcons.DRUCKVORSCHAU, Nothing, False, Nothing, "", False, Nothing))
+            AddProgItem(New ProgItemParams(StdProgIDs.FilePreviewNow, "Seitenansicht", "Seitenansic&ht", Nothing, ProgItem.ConfigTypes.NoConfig, wsIcons.eIcons.DRUCKVORSCHAU, Nothing, False, Nothing, "", False, Nothing))
             AddProgItem(New ProgItemParams(StdProgIDs.FilePrint, CreateDefaultText("#" & CStr(100) & "...&-"), CreateDefaultText("#" & CStr(100) & "&d"), Nothing, ProgItem.ConfigTypes.NoConfig, wsIcons.eIcons.DRUCKER, Nothing, False, Nothing, "", False, Nothing))
-            AddProgItem(New ProgItemParams(StdProgIDs.FilePrinting, OptText(StandardText(StringIDs.Print)), CreateDefaultText("#" & CStr(100) & "&d"), Nothing, ProgItem.ConfigTypes.NoConfig, wsIcons.eIcons.DRUCKER, Nothing, False, Nothing, "", False, Nothing))
+            AddProgItem(New ProgItemParams(StdProgIDs.FilePrintNow, OptText(StandardText(StringIDs.Print)), CreateDefaultText("#" & CStr(100) & "&d"), Nothing, ProgItem.ConfigTypes.NoConfig, wsIcons.eIcons.DRUCKER, Nothing, False, Nothing, "", False, Nothing))
             AddProgItem(New ProgItemParams(StdProgIDs.FileVersion, "Version der Programmfunktion anzeigen", "&Version", "Zeigt die Versionsinformationen zu dem gerade offenen Programmfunktionsfenster an"))
-            AddProgItem(New ProgItemParams(StdProgIDs.FileCloseWindow, CLOSEWINDOWTOOLTIP, "F&enster schließen", "Schließt das aktive Programmfunktionsfenster", ProgItem.ConfigTypes.NoConfig, wsIcons.eIcons.PROGRAMM_SCHLIESSEN, Nothing, False, Nothing, "", False, Nothing))
+            AddProgItem(New ProgItemParams(StdProgIDs.FileWinClose, CLOSEWINDOWTOOLTIP, "F&enster schließen", "Schließt das aktive Programmfunktionsfenster", ProgItem.ConfigTypes.NoConfig, wsIcons.eIcons.PROGRAMM_SCHLIESSEN, Nothing, False, Nothing, "", False, Nothing))
             AddProgItem(New ProgItemParams(StdProgIDs.WinCascade, "Fenster überlappend anordnen", "Ü&berlappend", "Stapelt alle Programmfunktionsfenster von oben links nach unten rechts"))
             AddProgItem(New ProgItemParams(StdProgIDs.WinTile, "Fenster anordnen", "&Anordnen", "Versucht alle Fenster vollständig neben- und untereinander zu legen"))
-            AddProgItem(New ProgItemParams(StdProgIDs.WinArrangeIcons, "Symbole anordnen", "&Symbole anordnen", "Legt alle minimierten Programmfunktionsfenster von unten links beginnend nebeneinander"))
-            AddProgItem(New ProgItemParams(StdProgIDs.WinMinAll, "Alle Fenster minimieren", "Alle &minimieren", "Minimiert alle geöffneten Programmfunktionsfenster"))
+            AddProgItem(New ProgItemParams(StdProgIDs.WinArrange, "Symbole anordnen", "&Symbole anordnen", "Legt alle minimierten Programmfunktionsfenster von unten links beginnend nebeneinander"))
+            AddProgItem(New ProgItemParams(StdProgIDs.WinMin, "Alle Fenster minimieren", "Alle &minimieren", "Minimiert alle geöffneten Programmfunktionsfenster"))
             AddProgItem(New ProgItemParams(StdProgIDs.WinCloseAll, "Alle Fenster schließen", "Alle s&chließen", "Schließt alle geöffneten Programmfunktionsfenster und lässt nur das Hauptfenster offen"))
         End If
-        If (MyApplication.DontUseGUIElements And WSProgramm.GUIElements.GUI_ToolBar) = 0 Then AddProgItem(New ProgItemParams(StdProgIDs.WinToolbar, "Werkzeugleiste ein-/ausschalten", "&Werkzeugleiste"))
-        If (MyApplication.DontUseGUIElements And WSProgramm.GUIElements.GUI_StatusBar) = 0 Then AddProgItem(New ProgItemParams(StdProgIDs.WinStatus, "Statusleiste ein-/ausschalten", "Status&leiste"))
-        If (MyApplication.DontUseGUIElements And WSProgramm.GUIElements.GUI_ExpressBar) = 0 Then AddProgItem(New ProgItemParams(StdProgIDs.WinExpress_, "Expressleiste ein-/ausschalten", "&Expressleiste"))
+        If (MyApplication.DontUseGUIElements And WSProgramm.GUIElements.GUI_ToolBar) = 0 Then AddProgItem(New ProgItemParams(StdProgIDs.WinToolState, "Werkzeugleiste ein-/ausschalten", "&Werkzeugleiste"))
+        If (MyApplication.DontUseGUIElements And WSProgramm.GUIElements.GUI_StatusBar) = 0 Then AddProgItem(New ProgItemParams(StdProgIDs.WinStatusState, "Statusleiste ein-/ausschalten", "Status&leiste"))
+        If (MyApplication.DontUseGUIElements And WSProgramm.GUIElements.GUI_ExpressBar) = 0 Then AddProgItem(New ProgItemParams(StdProgIDs.WinExpressState, "Expressleiste ein-/ausschalten", "&Expressleiste"))
 
-        AddProgItem(New ProgItemParams(StdProgIDs.HelpContext, OptText(StandardText(StringIDs.Help)), CreateDefaultText("#" & CStr(808) & "&h")))
+        AddProgItem(New ProgItemParams(StdProgIDs.HelpHelp, OptText(StandardText(StringIDs.Help)), CreateDefaultText("#" & CStr(808) & "&h")))
         AddProgItem(New ProgItemParams(StdProgIDs.HelpContents, "Inhaltsverzeichnis der Hilfe", "I&nhalt"))
 
         ' If a settings call fails, the flags keep False and the entry is not added. Resume Next
@@ -571,7 +574,7 @@ Public Class frmMain
         If tempVideos Then
             tempVideos = Len(WSStart.WSSetting("URL", "AdditionalDocs", Nothing)) > 0
             If tempVideos Then
-                AddProgItem(New ProgItemParams(StdProgIDs.HelpAdditional, "Dokumentation", "&Weitere hilfreiche Dokumentationen", "Öffnet ein Fenster zur Anzeige weiterer hilfreicher Dokumente"))
+                AddProgItem(New ProgItemParams(StdProgIDs.HelpDocumentation, "Dokumentation", "&Weitere hilfreiche Dokumentationen", "Öffnet ein Fenster zur Anzeige weiterer hilfreicher Dokumente"))
             End If
         End If
 
@@ -580,7 +583,7 @@ Public Class frmMain
         AddProgItem(New ProgItemParams(StdProgIDs.HelpMail, "E-Mail an Musterfirma schicken", "E-&Mail"))
         AddProgItem(New ProgItemParams(StdProgIDs.HelpHomepage, "Internetseite von Musterfirma aufrufen", "&Homepage"))
 
-        AddProgItem(New ProgItemParams(StdProgIDs.HelpLnk, "Verknüpfung auf dem Desktop erstellen", "&Verknüpfung auf dem Desktop", "Hiermit wird eine Verknüpfung zum Aufrufen des Programms auf dem Desktop erstellt"))
+        AddProgItem(New ProgItemParams(StdProgIDs.ServiceLinks, "Verknüpfung auf dem Desktop erstellen", "&Verknüpfung auf dem Desktop", "Hiermit wird eine Verknüpfung zum Aufrufen des Programms auf dem Desktop erstellt"))
     End Sub
 
     ''' <summary>
@@ -597,12 +600,12 @@ Public Class frmMain
 
 
         'Mögliche Argumente: ID (Zahl),ParamString (File, Ini,...),Args (ArrayVariable)
-        If e.ProgID = StdProgIDs.Nop Then
+        If e.ProgID = StdProgIDs.NoAction Then
             'Tu nix, Ohne Fehlerausgabe
             e.Handled = True
         ElseIf MyApplication.CriticalSection Then
             Beep()
-        ElseIf e.ProgID = StdProgIDs.ProgWait Then
+        ElseIf e.ProgID = StdProgIDs.StartNextItem Then
             StartNext()
         Else
             ' Depth counts nested calls. The form is closed for a pending application end only
@@ -1046,13 +1049,13 @@ ErrHandlerEvent:
         Dim NewSeparator As ToolStripSeparator
         Dim NewItem As ToolStripItem = Nothing
 
-        If ProgID > StdProgIDs.Nop Then
+        If ProgID > StdProgIDs.NoAction Then
             pi = AddProgItem(New ProgItemParams(ProgID, Nothing, Nothing, ToolTipText, ProgItem.ConfigTypes.NoConfig, ImageNr, Rights, False, PluginOwner, "", False, Nothing))
         End If
 
         ' IDs above Nop need a registered ProgItem. Lower IDs are shown only if the user passes
         ' the rights check.
-        If pi IsNot Nothing Or (ProgID <= StdProgIDs.Nop And WSStart.UserCheck(Rights, Nothing)) Then
+        If pi IsNot Nothing Or (ProgID <= StdProgIDs.NoAction And WSStart.UserCheck(Rights, Nothing)) Then
             If Me.Toolbar IsNot Nothing Then
                 On Error Resume Next
 
@@ -1123,7 +1126,7 @@ ErrHandlerEvent:
                     actCH.FileOperation(CType(e.ProgID, FileOp))
                 End If
 
-            Case WSStart.StdProgIDs.FilePrev, WSStart.StdProgIDs.FilePrevOnWork, WSStart.StdProgIDs.FilePrint, WSStart.StdProgIDs.FilePrinting
+            Case WSStart.StdProgIDs.FilePreview, WSStart.StdProgIDs.FilePreviewNow, WSStart.StdProgIDs.FilePrint, WSStart.StdProgIDs.FilePrintNow
                 If actCH Is Nothing Then
 
                     MVEA = New MenuVerteilerEventArgs(e.ProgID, e.Args)
@@ -1132,9 +1135,9 @@ ErrHandlerEvent:
                 Else
                     ' The second argument selects preview (FilePrev, FilePrevOnWork). The third
                     ' argument is set for FilePrevOnWork and FilePrinting.
-                    actCH.Drucken(actCH, e.ProgID = StdProgIDs.FilePrev Or e.ProgID = StdProgIDs.FilePrevOnWork, e.ProgID = StdProgIDs.FilePrevOnWork Or e.ProgID = StdProgIDs.FilePrinting)
+                    actCH.Drucken(actCH, e.ProgID = StdProgIDs.FilePreview Or e.ProgID = StdProgIDs.FilePreviewNow, e.ProgID = StdProgIDs.FilePreviewNow Or e.ProgID = StdProgIDs.FilePrintNow)
                 End If
-            Case WSStart.StdProgIDs.FileCloseWindow
+            Case WSStart.StdProgIDs.FileWinClose
                 ' With no child window open, closing the window means ending the program. The
                 ' toolbar close button relies on this.
                 If Me.MdiChildren.Length = 0 Then 'Nicht insgesamt schließen sondern nur das aktuelle Child-Fenster
@@ -1154,9 +1157,9 @@ ErrHandlerEvent:
                 Me.LayoutMdi(MdiLayout.Cascade)
             Case WSStart.StdProgIDs.WinTile
                 Me.LayoutMdi(MdiLayout.TileHorizontal)
-            Case WSStart.StdProgIDs.WinArrangeIcons
+            Case WSStart.StdProgIDs.WinArrange
                 Me.LayoutMdi(MdiLayout.ArrangeIcons)
-            Case WSStart.StdProgIDs.WinMinAll
+            Case WSStart.StdProgIDs.WinMin
                 For Each _child As Form In Me.MdiChildren
                     _child.WindowState = FormWindowState.Minimized
                 Next
@@ -1166,13 +1169,13 @@ ErrHandlerEvent:
                 Next
             Case WSStart.StdProgIDs.FileEndProg
                 ProgrammEnde()
-            Case WSStart.StdProgIDs.FileEndProgReady
+            Case WSStart.StdProgIDs.FileEndProgNow
                 ZwangsEnde = True
                 ProgrammEnde()
-            Case WSStart.StdProgIDs.FileRestartProg
+            Case WSStart.StdProgIDs.FileRestart
                 ProgrammRestart()
 
-            Case StdProgIDs.WinDesktop
+            Case StdProgIDs.idDesktop
                 With Me.mnuFenster_Desktop
                     If .Checked Then
                         .Checked = False
@@ -1184,13 +1187,13 @@ ErrHandlerEvent:
                         Me.panDesktop.Visible = True
                     End If
                 End With
-            Case StdProgIDs.WinToolbar
+            Case StdProgIDs.WinToolState
                 ToolBarState(Not Toolbar.Visible)
 
-            Case StdProgIDs.WinStatus
+            Case StdProgIDs.WinStatusState
                 StatusBarState(Not Statusleiste.Visible)
 
-            Case StdProgIDs.WinExpress_
+            Case StdProgIDs.WinExpressState
                 Dim bem As String = "Bitte noch die Expressleiste einbinden. (Code für Routine existiert!)"
                 NotAktiv(bem)
 
@@ -1220,10 +1223,10 @@ ErrHandlerEvent:
                 End If
                 ShellExecute(S)
 
-            Case StdProgIDs.HelpSearch
+            Case StdProgIDs.HelpMenueSuche
                 Dim s1 As String = "Die Menüsuche ist noch nicht implementiert"
                 NotAktiv(s1)
-            Case StdProgIDs.HelpAdditional
+            Case StdProgIDs.HelpDocumentation
                 ' The URL is read from the settings once and kept in a Static variable for later
                 ' calls.
                 If Len(m_DocHelpUrl) = 0 Then
@@ -1239,19 +1242,19 @@ ErrHandlerEvent:
 
             ' Select Case takes the first match, so IDs in this range that are listed in an
             ' earlier Case never reach ShowHelp.
-            Case StdProgIDs.HelpContext To StdProgIDs.HelpAbout
+            Case StdProgIDs.HelpHelp To StdProgIDs.HelpAbout
                 ShowHelp(e.ProgID)
 
-            Case StdProgIDs.HelpFernwartung
+            Case StdProgIDs.ServiceFernwartung
                 Dim bem As String = "Aufruf der Fernwartung ist noch nicht implementiert"
                 NotAktiv(bem)
-            Case StdProgIDs.HelpUpdates
-                MainVerteiler = CInt(WSStart.Internet().Go(New GoParams(New ProgItem(StdProgIDs.HelpUpdates), e.Args, MDITypes.MDIChild, Nothing, wsIcons.eIcons.NOICON, Nothing)))
+            Case StdProgIDs.ServiceUpdate
+                MainVerteiler = CInt(WSStart.Internet().Go(New GoParams(New ProgItem(StdProgIDs.ServiceUpdate), e.Args, MDITypes.MDIChild, Nothing, wsIcons.eIcons.NOICON, Nothing)))
 
-            Case StdProgIDs.ShellExplorer
+            Case StdProgIDs.ServiceExplorer
                 Shell("explorer.exe " & App_DataDir, AppWinStyle.MaximizedFocus)
 
-            Case StdProgIDs.ShellPrinterFolder
+            Case StdProgIDs.ServicePrinters
                 S = Nothing
                 S = e.Args("Printer").ToString
                 If Len(S) > 0 Then
@@ -1262,7 +1265,7 @@ ErrHandlerEvent:
                     Shell("rundll32.exe shell32.dll,SHHelpShortcuts_RunDLL PrintersFolder", AppWinStyle.NormalFocus)
                 End If
 
-            Case StdProgIDs.ShellCmd
+            Case StdProgIDs.ServiceCmd
                 ' COMSPEC names the command interpreter; cmd.exe is used when the variable is
                 ' empty.
                 S = Environ("COMSPEC")
@@ -1272,25 +1275,25 @@ ErrHandlerEvent:
 
             Case StdProgIDs.ShellFavoriteFolder, StdProgIDs.ShellSendToFolder 'geht im Moment nicht, erst Exe starten, dann Browsen.
 
-            Case StdProgIDs.HelpLnk
+            Case StdProgIDs.ServiceLinks
                 CreateDesktopIcon()
 
-            Case StdProgIDs.ProgDateTime 'Datum & UhrzeitEinstellen
+            Case StdProgIDs.StdDateTime 'Datum & UhrzeitEinstellen
                 On Error Resume Next
                 On Error GoTo 0
                 If Not blnZeit Then Shell("rundll32 shell32.dll,Control_RunDLL timedate.cpl", AppWinStyle.NormalFocus)
 
-            Case StdProgIDs.ProgRunDLLMain 'Eigenschaften von Maus, Tastatur und Sound
+            Case StdProgIDs.StdKeyboard 'Eigenschaften von Maus, Tastatur und Sound
                 Shell("rundll32 shell32.dll,Control_RunDLL main.cpl,@1", AppWinStyle.NormalFocus)
 
-            Case StdProgIDs.ProgSysExecute
+            Case StdProgIDs.StdShellExecute
                 DoExecute(e.Args)
 
-            Case StdProgIDs.DebugMenuItems
+            Case StdProgIDs.WSVisible
                 MenuItemVisible(mnuWorkshop) = Not MenuItemVisible(mnuWorkshop)
-            Case StdProgIDs.DebugMTShowForms
+            Case StdProgIDs.WSForms
                 ShowForms()
-            Case StdProgIDs.DebugMTShowControls
+            Case StdProgIDs.WSControls
                 ShowControls()
 
             Case Else
@@ -1369,7 +1372,7 @@ ErrHandlerEvent:
             Else
                 GState = WSStart.GUIStates.GUINormal
             End If
-            SetProgIDState(StdProgIDs.WinToolbar, GState)
+            SetProgIDState(StdProgIDs.WinToolState, GState)
             clsRtm.WSOptions.ToolBar = State
         End If
     End Sub
@@ -1382,7 +1385,7 @@ ErrHandlerEvent:
             Else
                 GState = WSStart.GUIStates.GUINormal
             End If
-            SetProgIDState(StdProgIDs.WinStatus, GState)
+            SetProgIDState(StdProgIDs.WinStatusState, GState)
             clsRtm.WSOptions.StatusBar = State
         End If
     End Sub
@@ -1570,17 +1573,17 @@ NoControlsOnForm:
             If CInt(FF And FileCapabilities.CanPrint) <> 0 Then
                 ' Without the capability, only GUIVisible is set, so the item is shown disabled.
                 SetProgIDState(CInt(StdProgIDs.FilePrint), WSStart.GUIStates.GUINormal)
-                SetProgIDState(CInt(StdProgIDs.FilePrinting), WSStart.GUIStates.GUINormal)
+                SetProgIDState(CInt(StdProgIDs.FilePrintNow), WSStart.GUIStates.GUINormal)
             Else
                 SetProgIDState(CInt(StdProgIDs.FilePrint), WSStart.GUIStates.GUIVisible)
-                SetProgIDState(CInt(StdProgIDs.FilePrinting), WSStart.GUIStates.GUIVisible)
+                SetProgIDState(CInt(StdProgIDs.FilePrintNow), WSStart.GUIStates.GUIVisible)
             End If
             If CInt(FF And FileCapabilities.CanPreview) <> 0 Then
-                SetProgIDState(CInt(StdProgIDs.FilePrev), WSStart.GUIStates.GUINormal)
-                SetProgIDState(CInt(StdProgIDs.FilePrevOnWork), WSStart.GUIStates.GUINormal)
+                SetProgIDState(CInt(StdProgIDs.FilePreview), WSStart.GUIStates.GUINormal)
+                SetProgIDState(CInt(StdProgIDs.FilePreviewNow), WSStart.GUIStates.GUINormal)
             Else
-                SetProgIDState(CInt(StdProgIDs.FilePrev), WSStart.GUIStates.GUIVisible)
-                SetProgIDState(CInt(StdProgIDs.FilePrevOnWork), WSStart.GUIStates.GUIVisible)
+                SetProgIDState(CInt(StdProgIDs.FilePreview), WSStart.GUIStates.GUIVisible)
+                SetProgIDState(CInt(StdProgIDs.FilePreviewNow), WSStart.GUIStates.GUIVisible)
             End If
         End If
 
@@ -1674,9 +1677,9 @@ NoControlsOnForm:
             mnuDatei.DropDownItems.Item(i).Visible = tempdefault
         Next i
         SetProgIDState(CInt(StdProgIDs.FilePrint), WSStart.GUIStates.GUINormal)
-        SetProgIDState(CInt(StdProgIDs.FilePrinting), WSStart.GUIStates.GUINormal)
-        SetProgIDState(CInt(StdProgIDs.FilePrev), WSStart.GUIStates.GUINormal)
-        SetProgIDState(CInt(StdProgIDs.FilePrevOnWork), WSStart.GUIStates.GUINormal)
+        SetProgIDState(CInt(StdProgIDs.FilePrintNow), WSStart.GUIStates.GUINormal)
+        SetProgIDState(CInt(StdProgIDs.FilePreview), WSStart.GUIStates.GUINormal)
+        SetProgIDState(CInt(StdProgIDs.FilePreviewNow), WSStart.GUIStates.GUINormal)
 
         If DefaultFileCaps > 0 Then
             SetStandardFileMenu()
@@ -2079,7 +2082,7 @@ NoControlsOnForm:
                     Case 1
                         WSMsgBox("Jetzt konfigurieren")
                     Case 2
-                        CallProgID(WSStart.StdProgIDs.WinStatus)
+                        CallProgID(WSStart.StdProgIDs.WinStatusState)
                 End Select
             End With
         End If

@@ -62,7 +62,7 @@ Partial Class frmPreview
         '
         Me.ToolStripSplitButton1.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.ToolStripSplitButton1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MillimeterToolStripMenuItem})
-        Me.ToolStripSplitButton1.Image = CType(resources.GetObject("ToolStripSplitButton1.Image"),System.Drawing.Image)
+        Me.ToolStripSplitButton1.Image = My.Resources.Leer16
         Me.ToolStripSplitButton1.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.ToolStripSplitButton1.Name = "ToolStripSplitButton1"
         Me.ToolStripSplitButton1.Size = New System.Drawing.Size(136, 20)
@@ -102,7 +102,7 @@ Partial Class frmPreview
         Me.tsddbZoomLevel.AutoSize = false
         Me.tsddbZoomLevel.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.tsddbZoomLevel.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmiZoomLevel20, Me.tsmiZoomLevel40, Me.tsmiZoomLevel60, Me.tsmiZoomLevel80, Me.tsmiZoomLevel100, Me.tsmiZoomLevel120, Me.tsmiZoomLevel140, Me.tsmiZoomLevel160, Me.tsmiZoomLevel180, Me.tsmiZoomLevel200})
-        Me.tsddbZoomLevel.Image = CType(resources.GetObject("tsddbZoomLevel.Image"),System.Drawing.Image)
+        Me.tsddbZoomLevel.Image = My.Resources.Leer16
         Me.tsddbZoomLevel.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tsddbZoomLevel.Name = "tsddbZoomLevel"
         Me.tsddbZoomLevel.Size = New System.Drawing.Size(79, 20)

@@ -484,6 +484,10 @@ Public Class frmPreview
         Me.PreviewToolbar.CreateToolbarItem(wsToolbar.eItemStyle.tbrDefault, ePreviewProgItem.ZOOM_VERKLEINERN,
                                             wsIcons.eIcons.ZOOM_VERKLEINERN, "Zoom -",
                                             vbNullString, True, False, True)
+        ' The crosshair button and, in the development environment, the dimensions button are plain
+        ' buttons with their own click handler.
+        Me.AddToolBarElement(wsToolStripItemStyle.Image, wsIcons.eIcons.FADENKREUZ, Nothing, CROSSHAIRSTOOLTIP, AddressOf TsbCrosshairs_Click)
+        If WSStart.IstIde Then Me.AddToolBarElement(wsToolStripItemStyle.Text, wsIcons.eIcons.NONE, "mm", "Abmessungen", AddressOf TsbAbmessungen_Click)
         Me.PreviewToolbar.CreateToolbarItem(wsToolbar.eItemStyle.tbrSeparator, 0, wsIcons.eIcons.NONE, "", vbNullString, True, False, True)
 
         Me.PreviewToolbar.CreateToolbarItem(wsToolbar.eItemStyle.tbrDefault, ePreviewProgItem.DRUCKVORSCHAU_NAVIGATION_ERSTE_SEITE,
@@ -778,23 +782,23 @@ Public Class frmPreview
     Private Sub PreviewToolbar_ItemClicked(ItemIndex As Integer, ID As Integer, Args As String) Handles PreviewToolbar.ItemClicked
         Select Case ID
             Case ePreviewProgItem.DRUCKVORSCHAU_GANZE_SEITE
-                Me.SetZoomLevel(eZoomTypes.FullPage)
+                Me.TsbZoomFullPage_Click(Me, EventArgs.Empty)
             Case ePreviewProgItem.DRUCKVORSCHAU_SEITENBREITE
-                Me.SetZoomLevel(eZoomTypes.EntirePageWidth)
+                Me.TsbZoomEntirePageWidth_Click(Me, EventArgs.Empty)
             Case ePreviewProgItem.ZOOM_VERGROESSERN
-                Me.ZoomIn()
+                Me.TsbZoomIn_Click(Me, EventArgs.Empty)
             Case ePreviewProgItem.ZOOM_VERKLEINERN
-                Me.ZoomOut()
+                Me.TsbZoomOut_Click(Me, EventArgs.Empty)
             Case ePreviewProgItem.FADENKREUZ
-                Me.ShowCrosshair = Not Me.ShowCrosshair
+                Me.TsbCrosshairs_Click(Me, EventArgs.Empty)
             Case ePreviewProgItem.DRUCKVORSCHAU_NAVIGATION_ERSTE_SEITE
-                Me.PageNavigation(ePageNavigationTypes.FirstPage)
+                Me.TsbGoToFirstPage_Click(Me, EventArgs.Empty)
             Case ePreviewProgItem.DRUCKVORSCHAU_NAVIGATION_VORHERIGE_SEITE
-                Me.PageNavigation(ePageNavigationTypes.BeforePage)
+                Me.TsbGoToPageBefore_Click(Me, EventArgs.Empty)
             Case ePreviewProgItem.DRUCKVORSCHAU_NAVIGATION_NAECHSTE_SEITE
-                Me.PageNavigation(ePageNavigationTypes.NextPage)
+                Me.TsbGoToNextPage_Click(Me, EventArgs.Empty)
             Case ePreviewProgItem.DRUCKVORSCHAU_NAVIGATION_LETZTE_SEITE
-                Me.PageNavigation(ePageNavigationTypes.LastPage)
+                Me.TsbGoToLastPage_Click(Me, EventArgs.Empty)
             Case ePreviewProgItem.DRUCKVORSCHAU_DRUCKEN_SEITE
                 Me.ThisDruck.Print(Me.ppcPreview.StartPage)
             Case ePreviewProgItem.DRUCKVORSCHAU_DRUCKEN_ALLE_SEITEN
@@ -802,7 +806,7 @@ Public Class frmPreview
             Case ePreviewProgItem.DRUCK_SPEICHERN
                 '
             Case ePreviewProgItem.FORM_SCHLIESSEN
-                Me.Close()
+                Me.TsbClose_Click(Me, EventArgs.Empty)
         End Select
     End Sub
 

@@ -328,7 +328,8 @@ Imports System.IO
     mGoParams = Goparams
     mHID = mGoParams.ProgID
     Args = mGoParams.Args
-    mOwner = mGoParams.Owner
+    ' An owner set before Go (018's clsShowDoku does so) wins, as in WSForm.Go.
+    mOwner = If(Owner, mGoParams.Owner)
 
     If Args IsNot Nothing Then
       If Args.ContainsKey("Add") Then AddDoc(Args)
@@ -1208,6 +1209,10 @@ Handles tvOrdner.DragDrop
   Public Enum eShowDokuTyp
     typEinzelverzeichnis = 0
     typTreeView = 1
+    ''' <summary>The documents of one record or case (018).</summary>
+    DokuForId = typEinzelverzeichnis
+    ''' <summary>The folder tree of the document base (018).</summary>
+    DokuDefault = typTreeView
   End Enum
 
   ''' <summary>

@@ -247,9 +247,9 @@ Public Class frmSpeziNeu
 
         ' A leading digit means an implicit "+". Any other first character is taken as the
         ' operation and stripped before parsing.
-        Select Case Left(A, 1)
+        Select Case Strings.Left(A, 1)
             Case "0" To "9" : C = "+"
-            Case Else : C = Left(A, 1) : A = Mid(A, 2)
+            Case Else : C = Strings.Left(A, 1) : A = Mid(A, 2)
         End Select
 
         B = clsRtm.WSVal(A)

@@ -218,7 +218,7 @@ Public Class frmVersionInfo
         ' Deselection also raises this event. Only a newly selected item replaces the pane text.
         If e.IsSelected Then
             ' Each item needs at least one subitem, or SubItems(1) throws.
-            rtfBox(wsRTF.eTextRueckgabe.NormalerText) = ConvertTextToRTF("~f" + e.Item.Text + ":~f" + vbCr + e.Item.SubItems(1).Text)
+            rtfBox.Text(wsRTF.eTextRueckgabe.NormalerText) = ConvertTextToRTF("~f" + e.Item.Text + ":~f" + vbCr + e.Item.SubItems(1).Text)
         End If
 
     End Sub

@@ -12,7 +12,6 @@ Partial Public Class frmWSAssistent
 
 	Private mPicCount As Integer = 5
 	Private mSymbolSize As wsIcons.eIconSizes = wsIcons.eIconSizes.X32
-	Private AutoTitleWidth As Boolean = True
 	Private Loading As Boolean = False
 
 	''' <summary>
@@ -1065,7 +1064,7 @@ Partial Public Class frmWSAssistent
 		' images.
 		mIconImageList.ImageSize = New Size(16, 16)
 		With mIconImageList.Images
-			For Icon = wsIcons.eIcons.DEFAULT To wsIcons.eIcons.DEFAULTGROSS
+			For Icon = wsIcons.eIcons.DEFAULT To [Enum].GetValues(GetType(wsIcons.eIcons)).Cast(Of wsIcons.eIcons).Max()
 				.Add(CStr(Icon), wsIcons.GetImageIcon(Icon))
 			Next Icon
 		End With
@@ -1208,6 +1207,7 @@ Partial Public Class frmWSAssistent
 	End Sub
 
 
+	Private fl As Boolean
 	Private Sub SetSize()
 		If fl = False Then
 			mStepWidth = 1

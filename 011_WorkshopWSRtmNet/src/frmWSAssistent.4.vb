@@ -230,7 +230,7 @@ Partial Public Class frmWSAssistent
                 ' CreateLabelIcon returns the width the icon takes, and the control moves
                 ' right by that amount. The icon can only push the top down, and only when
                 ' lngTop is above 0.
-                If aUnit.TypeOfControl <> Declarations.assControlType.eNothing AndAlso aUnit.IconID <> IconID.Default Then
+                If aUnit.TypeOfControl <> Declarations.assControlType.eNothing AndAlso aUnit.IconID <> wsIcons.eIcons.DEFAULT Then
                     intLeft = intLeft + CreateLabelIcon(i, aUnit.IconID, intLeft, lngTop, lngIconTop)
                     If lngIconTop > lngTop AndAlso lngTop > 0 Then
                         lngTop = lngIconTop
@@ -1550,7 +1550,7 @@ Partial Public Class frmWSAssistent
                             .Visible = True
                             ' Result is loaded as plain text through the NormalerText indexer,
                             ' before any handler is attached.
-                            wsCtrl(wsRTF.eTextRueckgabe.NormalerText) = aUnit.Result
+                            wsCtrl.Text(wsRTF.eTextRueckgabe.NormalerText) = aUnit.Result
                             AddHandler .GotFocus, AddressOf Control_GotFocus
                             AddHandler .LostFocus, AddressOf Control_LostFocus
                             AddHandler .TextChanged, AddressOf Control_TextChanged

@@ -29,7 +29,7 @@ Partial Public Class frmWSAssistent
 
 		pos = InStr(Rule, ":")
 		If pos > 0 Then
-			TypStr = Left(Rule, pos - 1)
+			TypStr = Strings.Left(Rule, pos - 1)
 			Rule = Mid(Rule, pos + 1)
 		Else
 			TypStr = Rule
@@ -82,7 +82,7 @@ Partial Public Class frmWSAssistent
 			If Len(Rule) > 0 Then
 				pos = InStr(Rule, ":")
 				If pos > 0 Then
-					TypStr = Left(Rule, pos - 1)
+					TypStr = Strings.Left(Rule, pos - 1)
 					Rule = Mid(Rule, pos + 1)
 				Else
 					TypStr = Rule
@@ -191,7 +191,7 @@ Partial Public Class frmWSAssistent
 								End If
 							Next
 							If Len(mData(i).Result) > 0 AndAlso mData(i).Result.EndsWith("|") Then
-								mData(i).Result = Left(mData(i).Result, Len(mData(i).Result) - 1)
+								mData(i).Result = Strings.Left(mData(i).Result, Len(mData(i).Result) - 1)
 							End If
 							mData(i).Result2 = CLB.CheckedItems.Count
 
@@ -466,7 +466,7 @@ Partial Public Class frmWSAssistent
 												p1 = -1
 												p2 = InStr(s, "|")
 												If p2 > 0 Then
-													p1 = IntVal(Left(s, p2 - 1))
+													p1 = IntVal(Strings.Left(s, p2 - 1))
 													s = Mid(s, p2 + 1)
 												Else
 													p1 = IntVal(s)
@@ -588,7 +588,7 @@ Partial Public Class frmWSAssistent
 						w = InStr(1, NewStrings(j), "@")
 						If w > 0 Then
 							s = NewStrings(j).Substring(w)
-							NewStrings(j) = Left(NewStrings(j), w - 1)
+							NewStrings(j) = Strings.Left(NewStrings(j), w - 1)
 
 						End If
 						.Items.Add(NewStrings(j))
@@ -609,7 +609,7 @@ Partial Public Class frmWSAssistent
 						w = InStr(1, NewStrings(j), "@")
 						If w > 0 Then
 							s = NewStrings(j).Substring(w)
-							NewStrings(j) = Left(NewStrings(j), w - 1)
+							NewStrings(j) = Strings.Left(NewStrings(j), w - 1)
 
 						End If
 						.Items.Add(NewStrings(j))

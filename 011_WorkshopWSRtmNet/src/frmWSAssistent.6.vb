@@ -316,6 +316,7 @@ Partial Public Class frmWSAssistent
 #Region "Ereignisprozeduren"
 
 
+    Private fm As Boolean
     Private Sub Control_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
         Dim Ctrl As Control
         Dim i As Integer
@@ -496,6 +497,7 @@ Partial Public Class frmWSAssistent
         End If
     End Sub
     '26/10/2003 Richtiger DblClick statt 2 * Click
+    Private fn As Boolean
     Private Sub Control_DblClick(ByVal sender As Object, ByVal e As EventArgs)
         Dim i As Integer
 
@@ -514,6 +516,7 @@ Partial Public Class frmWSAssistent
         End If
         fn = False
     End Sub
+    Private fo As Boolean
     Private Sub Control_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim Index As Integer
         If fo Then Exit Sub
@@ -533,6 +536,7 @@ Partial Public Class frmWSAssistent
         fo = False
     End Sub
 
+    Private fp As Boolean
     Private Sub Control_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
 
         Select Case True
@@ -563,6 +567,7 @@ Partial Public Class frmWSAssistent
     End Sub
 
 
+    Private fq As Boolean
     Private Sub Control_LostFocus(ByVal sender As Object, ByVal e As EventArgs)
 
         Select Case True

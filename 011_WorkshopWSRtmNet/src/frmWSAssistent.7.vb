@@ -71,6 +71,14 @@ Partial Public Class frmWSAssistent
         TableLayOut = 4
     End Enum
 
+    ' IDs of the wizard's command buttons (see New): finish, cancel, forward, back.
+    Public Enum WSButtons
+        ReadyButton = 0
+        CancelButton = 1
+        WegKnopf = 2
+        HilfeKnopf = 3
+    End Enum
+
     Public Enum ePageStatus
         eNoStatus = -1
         eStatusOK = 1
@@ -100,7 +108,7 @@ Partial Public Class frmWSAssistent
     ''' Liefert eine Command-Button anhand seiner ID.
     ''' </summary>
     ''' <param name="ID">ID des Command-Buttons</param>
-    Default Public ReadOnly Property Command(ID As Int32) As Button
+    Public ReadOnly Property Command(ID As Int32) As Button
         Get
             Dim Btn As Button = Nothing
 
@@ -174,7 +182,7 @@ Partial Public Class frmWSAssistent
     End Sub
 
 
-    Private Sub picControls_MouseUp(sender As Object, e As MouseEventArgs)
+    Private Sub picControls_MouseUp(sender As Object, e As MouseEventArgs) Handles picControls.MouseUp
         If mCalendar IsNot Nothing AndAlso mCalendar.Visible Then
             'Focus zurück zum Control und Kalender zurücksetzen
             clsRtm.WSSetFocus(FindControl(mKalenderFeld, False))

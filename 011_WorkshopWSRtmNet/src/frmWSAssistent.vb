@@ -15,7 +15,7 @@ Partial Public Class frmWSAssistent
         End Get
     End Property
 
-    Public Property AutoTitleWidth As Boolean
+    Public Property AutoTitleWidth As Boolean = True
 
     Public ReadOnly Property ContainerRectangle As Rectangle
         Get

@@ -874,7 +874,7 @@ Public Class wsAdr
 				' The user picks only when more than one address has content; a cancelled choice
 				' leaves mAdr empty.
 				If AnzAdr > 1 Then
-					i = clsRtm.SelectBox(Liste, AdrStr, i, Nothing, -1, -2, 0, False, Declarations.eSelectboxStyle.Liste)
+					i = clsRtm.SelectBox(New SelectboxItemHelper With {.Items = Liste, .Caption = AdrStr}, i, -1, Declarations.eStartPosition.Erster, 0, False, Declarations.eSelectboxStyle.Liste)
 					If i > 0 Then
 						Rec.GetObject("Adresse", mAdr, FeldNrn(i))
 						mAdrNummer = FeldNrn(i)

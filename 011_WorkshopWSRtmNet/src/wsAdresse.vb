@@ -150,6 +150,12 @@ Public Class wsAdresse
         infMAX = 3
     End Enum
     ''' <summary>
+    ''' Spalten von clsControl.Index: idxFeldNr ist das erste Schlüsselfeld eines Index.
+    ''' </summary>
+    Private Enum eIndexFelder
+        idxFeldNr = 1
+    End Enum
+    ''' <summary>
     ''' Welche Ziele können beim Suchen angesteuert werden?
     ''' <see cref="suKein">Keine Suche aktiv</see><br></br>
     ''' <see cref="suAdresse">Suche in Adress-Datenbank</see><br></br>

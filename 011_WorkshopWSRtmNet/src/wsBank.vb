@@ -247,7 +247,7 @@ Public Class wsBank
         mIBAN = txtIBAN.Text
         mBIC = txtBic.Text
         mBank = txtBank.Text
-        PerformIBAN(mVHelper(Nothing))
+        PerformIBAN(mVHelper.Status(Nothing))
     End Sub
 
     ''' <summary>

@@ -103,7 +103,7 @@ Partial Class wsGrid
         '
         'btnSpaltenbreite
         '
-        Me.btnSpaltenbreite.Image = CType(resources.GetObject("btnSpaltenbreite.Image"), System.Drawing.Image)
+        Me.btnSpaltenbreite.Image = My.Resources.Leer16
         Me.btnSpaltenbreite.Location = New System.Drawing.Point(78, 0)
         Me.btnSpaltenbreite.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.btnSpaltenbreite.Name = "btnSpaltenbreite"
@@ -117,7 +117,7 @@ Partial Class wsGrid
         'btnGeheZu
         '
         Me.btnGeheZu.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.btnGeheZu.Image = CType(resources.GetObject("btnGeheZu.Image"), System.Drawing.Image)
+        Me.btnGeheZu.Image = My.Resources.Leer16
         Me.btnGeheZu.Location = New System.Drawing.Point(39, 0)
         Me.btnGeheZu.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.btnGeheZu.Name = "btnGeheZu"
@@ -130,7 +130,7 @@ Partial Class wsGrid
         'btnSearch
         '
         Me.btnSearch.Font = New System.Drawing.Font("Webdings", 15.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(2, Byte))
-        Me.btnSearch.Image = CType(resources.GetObject("btnSearch.Image"), System.Drawing.Image)
+        Me.btnSearch.Image = My.Resources.Leer16
         Me.btnSearch.Location = New System.Drawing.Point(0, 0)
         Me.btnSearch.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.btnSearch.Name = "btnSearch"

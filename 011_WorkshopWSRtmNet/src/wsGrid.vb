@@ -886,25 +886,25 @@ Public Class wsGrid
                         If Indexfeld = True Then
                             mIndexFelder(Feld) = mSource.Control.IndexNr(Feldnummer)
                         End If
-                        If (.TypInfo And &HFF) < Declarations.eTyp.wsHead AndAlso
+                        If (.TypInfo And &HFF) < Declarations.eTyp.wsUnsichtbar AndAlso
                                 .Zeile <> 0 AndAlso
                                 (.TypInfo And 55) = Declarations.eTyp.wsMemo Then
                             If mAnzahlMemos > 0 Then
                                 mnuPopupMemo.Items.Add(SpecialTrim(.Caption)).Tag = Feld.ToString
                             End If
                         End If
-                        J = (.TypInfo <> Declarations.eTyp.wsHead _
+                        J = (.TypInfo <> Declarations.eTyp.wsUnsichtbar _
                                     AndAlso .Zeile <> 0 _
-                                    AndAlso Not (.TypInfo = Declarations.eTyp.wsNotbound))
+                                    AndAlso Not (.TypInfo = Declarations.eTyp.wsKeine_Eingabe))
                         If J = True Then
                             If .Visible = True Then
                                 ColumnHeaderText = Trim(clsRtm.RemoveAcceleratorKey(.Caption))
 
-                                ' The low three bits of Typ hold the display format.
-                                If (.Typ And 7) = eFFormat.wsFormatLinksbuendig Then
+                                ' The low three bits of Typ hold the field type (eEditfieldTypen), bit 32 right alignment.
+                                If (.Typ And 7) = Declarations.eEditfieldTypen.typALLES Then
                                     'REMARK : Dieser Text soll wachsen
                                     Alignment = DataGridViewContentAlignment.MiddleLeft
-                                ElseIf (.Typ And eFlag.wsFLongInt) <> 0 OrElse (.Typ And 7) = eFFormat.wsFormatZahl Then
+                                ElseIf (.Typ And Declarations.eErweiterung.fRechtsbuendig) <> 0 OrElse (.Typ And 7) = Declarations.eEditfieldTypen.typWERT Then
                                     Alignment = DataGridViewContentAlignment.MiddleRight
                                 Else
                                     Alignment = DataGridViewContentAlignment.MiddleLeft

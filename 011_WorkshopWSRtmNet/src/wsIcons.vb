@@ -1,5 +1,5 @@
 Imports System.Runtime.InteropServices
-Imports Workshop.WSRtmNet.TAFactory.IconPack
+Imports TAFactory.IconPack
 
 ''' <summary>
 '''   Zugriffsklasse für die Icons.
@@ -471,6 +471,10 @@ Public Class wsIcons
 		''' The numbers are passed to IconHelper unchanged, so changing or inserting a number
 		''' changes which icon is requested.
 		''' </summary>
+		''' <summary>
+		''' An icon that the caller brings itself, not one of the icon file.
+		''' </summary>
+		Custom = -2
 		NOICON = -1
 		[DEFAULT] = 0
 		PROGRAMM_SCHLIESSEN = 1

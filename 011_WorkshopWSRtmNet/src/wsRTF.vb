@@ -434,6 +434,18 @@ Public Class wsRTF
   End Property
 
 
+  ''' <summary>
+  ''' Default access to the content, as Inhalt.
+  ''' </summary>
+  Default Public Property Item(ByVal RueckgabeAls As eTextRueckgabe) As String
+    Get
+      Return Me.Inhalt(RueckgabeAls)
+    End Get
+    Set(ByVal Value As String)
+      Me.Inhalt(RueckgabeAls) = Value
+    End Set
+  End Property
+
   Public Property Inhalt(Optional ByVal RueckgabeAls As eTextRueckgabe = eTextRueckgabe.None) As String
     Get
       Dim RetVal As String = String.Empty

@@ -110,7 +110,7 @@ Private Sub FPainter()
    ElseIf fPaint = 2 Then
       mTextfeld.ExtendedRTFBox.SelectionFont = fFont
       fPaint = 3
-      Item(eButtons.ebFormat).Checked = False
+      ToolbarButton(eButtons.ebFormat).Checked = False
    ElseIf fPaint = 3 Then
       fPaint = 3
    End If
@@ -167,7 +167,7 @@ Public Property IsRTF() As Boolean
             CreateToolbarItem(wsToolbar.eItemStyle.tbrDefault, eButtons.ebFormat, wsIcons.eIcons.TEXT_FORMAT_UEBERNEHMEN, "Format des markierten Textes übernehmen")
             CreateToolbarItem(wsToolbar.eItemStyle.tbrDefault, eButtons.ebUndo, wsIcons.eIcons.RUECKGAENGIG, "Rückgängig")
             ' Created but hidden, so it still takes a toolbar position.
-            Item(eButtons.ebUndo).Visible = False
+            ToolbarButton(eButtons.ebUndo).Visible = False
             CreateToolbarItem(wsToolbar.eItemStyle.tbrSeparator)
             'Text formatieren
             CreateToolbarItem(wsToolbar.eItemStyle.tbrCheck, eButtons.ebFett, wsIcons.eIcons.SCHRIFT_FETT, "Fettdruck ein/aus")
@@ -223,34 +223,34 @@ Private Sub Textfeld_SelectionChanged(ByVal sender As Object, ByVal e As EventAr
          If m_IsRTF Then
             ' With SelectionFont Nothing the four style buttons keep their previous state.
             If Not .SelectionFont Is Nothing Then
-               Me.Item(eButtons.ebFett).Checked = .SelectionFont.Bold
-               Me.Item(eButtons.ebKursiv).Checked = .SelectionFont.Italic
-               Me.Item(eButtons.ebUnterstrichen).Checked = .SelectionFont.Underline
-               Me.Item(eButtons.ebDurchgestrichen).Checked = .SelectionFont.Strikeout
+               Me.ToolbarButton(eButtons.ebFett).Checked = .SelectionFont.Bold
+               Me.ToolbarButton(eButtons.ebKursiv).Checked = .SelectionFont.Italic
+               Me.ToolbarButton(eButtons.ebUnterstrichen).Checked = .SelectionFont.Underline
+               Me.ToolbarButton(eButtons.ebDurchgestrichen).Checked = .SelectionFont.Strikeout
             End If
             'AUFZÄHLUNGSZEICHEN
-            Me.Item(eButtons.ebBullet).Checked = .SelectionBullet
+            Me.ToolbarButton(eButtons.ebBullet).Checked = .SelectionBullet
             'ABSATZFORMATIERUNG
             Select Case .SelectionAlignment
             Case ExtendedRichTextBox.RichTextAlign.Left
-               Me.Item(eButtons.ebLinksbuendig).Checked = True
+               Me.ToolbarButton(eButtons.ebLinksbuendig).Checked = True
             Case ExtendedRichTextBox.RichTextAlign.Center
-               Me.Item(eButtons.ebZentriert).Checked = True
+               Me.ToolbarButton(eButtons.ebZentriert).Checked = True
             Case ExtendedRichTextBox.RichTextAlign.Right
-               Me.Item(eButtons.ebRechtsbuendig).Checked = True
+               Me.ToolbarButton(eButtons.ebRechtsbuendig).Checked = True
             Case ExtendedRichTextBox.RichTextAlign.Justify
-               Me.Item(eButtons.ebBlocksatz).Checked = True
+               Me.ToolbarButton(eButtons.ebBlocksatz).Checked = True
             End Select
             'HOCH-/TIEFSTELLEN
             If .SelectionCharOffset > 0 Then
-               Me.Item(eButtons.ebHochGestellt).Checked = True
-               Me.Item(eButtons.ebTiefGestellt).Checked = False
+               Me.ToolbarButton(eButtons.ebHochGestellt).Checked = True
+               Me.ToolbarButton(eButtons.ebTiefGestellt).Checked = False
             ElseIf .SelectionCharOffset < 0 Then
-               Me.Item(eButtons.ebTiefGestellt).Checked = True
-               Me.Item(eButtons.ebHochGestellt).Checked = False
+               Me.ToolbarButton(eButtons.ebTiefGestellt).Checked = True
+               Me.ToolbarButton(eButtons.ebHochGestellt).Checked = False
             Else
-               Me.Item(eButtons.ebTiefGestellt).Checked = False
-               Me.Item(eButtons.ebHochGestellt).Checked = False
+               Me.ToolbarButton(eButtons.ebTiefGestellt).Checked = False
+               Me.ToolbarButton(eButtons.ebHochGestellt).Checked = False
             End If
          End If
       End If
@@ -294,10 +294,10 @@ Private Sub wsRTFToolbar_ItemClicked(ByVal ItemIndex As Integer, ByVal ID As Int
             Case eButtons.ebFormat
                If fPaint = 2 Then
                   fPaint = 3
-                  Item(eButtons.ebFormat).Checked = False
+                  ToolbarButton(eButtons.ebFormat).Checked = False
                Else
                   fPaint = 1
-                  Item(eButtons.ebFormat).Checked = True
+                  ToolbarButton(eButtons.ebFormat).Checked = True
                End If
                FPainter()
 
@@ -316,21 +316,21 @@ Private Sub wsRTFToolbar_ItemClicked(ByVal ItemIndex As Integer, ByVal ID As Int
             Case eButtons.ebHochGestellt
                If .SelectionCharOffset = 0 Then
                   .SelectionCharOffset = 5
-                  Item(eButtons.ebTiefGestellt).Checked = False
+                  ToolbarButton(eButtons.ebTiefGestellt).Checked = False
                ElseIf (.SelectionCharOffset = 0) Or (.SelectionCharOffset = -5) Then
-                  Item(eButtons.ebTiefGestellt).Checked = False
+                  ToolbarButton(eButtons.ebTiefGestellt).Checked = False
                   .SelectionCharOffset = 5
                Else
-                  Item(eButtons.ebTiefGestellt).Checked = False
+                  ToolbarButton(eButtons.ebTiefGestellt).Checked = False
                   .SelectionCharOffset = 0
                End If
             Case eButtons.ebTiefGestellt
                ' Offset 0 or 5 becomes -5. Any other offset, including -5, resets to 0.
                If (.SelectionCharOffset = 0) Or (.SelectionCharOffset = 5) Then
-                  Item(eButtons.ebHochGestellt).Checked = False
+                  ToolbarButton(eButtons.ebHochGestellt).Checked = False
                   .SelectionCharOffset = -5
                Else
-                  Item(eButtons.ebHochGestellt).Checked = False
+                  ToolbarButton(eButtons.ebHochGestellt).Checked = False
                   .SelectionCharOffset = 0
                End If
 
@@ -453,7 +453,7 @@ Public Property Referenz() As iBigeditAddin
                   If lIcon = wsIcons.eIcons.NOICON Then lIcon = wsIcons.eIcons.VARIABLENLISTE
                   ' Add-in buttons all get ID ebAddIn (-1). The created item is handed back to the
                   ' reference at the same 1-based position.
-                  mReferenz.Item(nCounter) = CreateToolbarItem(nStyle, eButtons.ebAddIn, lIcon, nKey)
+                  mReferenz.AddInID(nCounter) = CreateToolbarItem(nStyle, eButtons.ebAddIn, lIcon, nKey)
                End If
             Next
          End If

@@ -41,7 +41,7 @@ Partial Class wsTreeView
 		'
 		'imgList
 		'
-		Me.imgList.ImageStream = CType(resources.GetObject("imgList.ImageStream"), System.Windows.Forms.ImageListStreamer)
+		Me.imgList.Images.AddStrip(My.Resources.wsTreeView)
 		Me.imgList.TransparentColor = System.Drawing.Color.Transparent
 		Me.imgList.Images.SetKeyName(0, "FolderClosed.ico")
 		Me.imgList.Images.SetKeyName(1, "FolderOpen.ico")

@@ -165,14 +165,14 @@ Public Class wsVvzYesNo
 			If mIsRTF Then
 				mText = wsRTF.RTF
 			Else
-				mText = wsRTF(wsRTF.eTextRueckgabe.NormalerText)
+				mText = wsRTF.Text(wsRTF.eTextRueckgabe.NormalerText)
 			End If
 			Return mText
 		End Get
 		Set(value As String)
 			' Always writes plain text, whatever IsRTF is.
 			mText = value
-			wsRTF(wsRTF.eTextRueckgabe.NormalerText) = mText
+			wsRTF.Text(wsRTF.eTextRueckgabe.NormalerText) = mText
 		End Set
 	End Property
 
