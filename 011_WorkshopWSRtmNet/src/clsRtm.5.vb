@@ -609,9 +609,9 @@ Partial Public Module clsRtm
 
     End Function
 
-    Public Function WSMsgBox(Text As String, Details As String) As TaskDialogResult
+    Public Function WSMsgBox(Text As String, Caption As String) As TaskDialogResult
 
-        Return WSMsgBox(Text, String.Empty, WSMsgBoxButtons.OKOnly, TDStandardIcon.None, Details)
+        Return WSMsgBox(Text, Caption, WSMsgBoxButtons.OKOnly, TDStandardIcon.None, MessageBoxDefaultButton.Button1)
 
     End Function
 
