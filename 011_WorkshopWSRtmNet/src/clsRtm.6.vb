@@ -549,7 +549,8 @@ Partial Public Module clsRtm
             Start = Start Mod &H100
             Start = ((B(Start) Xor Start) + II) Mod &H100
 
-            BB = Encoding.Default.GetBytes(Text)
+            ' Code page 1252 maps every byte to one character, so the scrambled text survives.
+            BB = Encoding.GetEncoding(1252).GetBytes(Text)
             ' The text is scrambled from the last byte back to the first. Each byte is XORed with
             ' the next table byte, wrapping at 256, so the same Start applied to the bytes
             ' reverses the change.
@@ -557,7 +558,7 @@ Partial Public Module clsRtm
                 BB(I) = BB(I) Xor B(Start)
                 Start = (Start + 1) Mod &H100
             Next
-            Ergebnis = Encoding.Default.GetString(BB)
+            Ergebnis = Encoding.GetEncoding(1252).GetString(BB)
         End If
         Return Ergebnis
     End Function

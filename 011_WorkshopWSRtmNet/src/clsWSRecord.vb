@@ -342,7 +342,10 @@ Public Class clsWSRecord
         If mDB.Sperren(mSatzNummer, Warten) Then
             mLocked = True
             ' Nach dem Sperren den Stand der Platte lesen, falls keine Änderungen offen sind
-            If Not mChanged Then Verwerfen()
+            If Not mChanged Then
+                mGeladen = False
+                mProperties = Nothing
+            End If
         End If
         Return mLocked
     End Function
