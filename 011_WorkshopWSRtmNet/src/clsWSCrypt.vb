@@ -69,7 +69,7 @@ Public Class clsWSCrypt : Inherits WSDispose
         ' CRYPT_STRING_SHORT is handled only here: it is masked out of every API call, forces
         ' NOCRLF and makes the trailing "=" padding get removed.
         If (Method And CryptStringFlags.CRYPT_STRING_SHORT) <> 0 Then Method = Method Or CryptStringFlags.CRYPT_STRING_NOCRLF
-        InputByte = System.Text.Encoding.Default.GetBytes(InputStr)
+        InputByte = System.Text.Encoding.GetEncoding(1252).GetBytes(InputStr)
         ' The first call passes no buffer and only receives the required length in pcchString,
         ' including the terminating null; the second call reuses that length.
         CryptBinaryToString(InputByte(0), Len(InputStr), Method And (Not CryptStringFlags.CRYPT_STRING_SHORT), vbNullString, pcchString) ' Puffergröße ermitteln
@@ -101,7 +101,7 @@ Public Class clsWSCrypt : Inherits WSDispose
         pcbBinary = Len(Base64Str)
         ReDim Ergebnis(pcbBinary)
         CryptStringToBinary(Base64Str, Len(Base64Str), Method, Ergebnis(0), pcbBinary, 0, 0)
-        If pcbBinary > 0 Then FromBase64 = System.Text.Encoding.Default.GetString(Ergebnis).Substring(0, pcbBinary)
+        If pcbBinary > 0 Then FromBase64 = System.Text.Encoding.GetEncoding(1252).GetString(Ergebnis).Substring(0, pcbBinary)
     End Function ' FromBase64
 
     ' Umwandeln von Text in eine Hex-Zahl 

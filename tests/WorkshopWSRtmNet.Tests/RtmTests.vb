@@ -1,0 +1,50 @@
+''' <summary>The clsRtm helpers that the jobs lean on most.</summary>
+Public Class RtmTests
+
+    <Fact>
+    Public Sub Schluessel_ZweimalGibtDenText()
+        ' Longer than the 256-byte table, with umlauts: data files hold German text.
+        Dim Text As String = String.Concat(Enumerable.Repeat("Gerichtsvollzieherin Müller, Äußere Straße 5 ", 8))
+        Dim Verschluesselt As String = clsRtm.Schluessel(Text, 3 * 65536 + 77)
+        Assert.NotEqual(Text, Verschluesselt)
+        Assert.Equal(Text, clsRtm.Schluessel(Verschluesselt, 3 * 65536 + 77))
+    End Sub
+
+    <Fact>
+    Public Sub MakePath_FuegtTeileZusammenUndUebergehtNothing()
+        Assert.Equal(Path.Combine("Daten", "GV", "Akten.DBD"), clsRtm.MakePath("Daten", Nothing, "GV", "Akten.DBD"))
+    End Sub
+
+    <Fact>
+    Public Sub GetParamFromArgs_LiestSchalterUndWert()
+        Dim Arg As String = Nothing
+        Assert.True(clsRtm.GetParamFromArgs("/IDE ""/Daten:C:\Mein Ordner\GV"" /X", "daten", Arg))
+        Assert.Equal("C:\Mein Ordner\GV", Arg)
+        Assert.True(clsRtm.GetParamFromArgs("/IDE /Daten:C:\GV", "IDE", Arg))
+        Assert.Null(Arg)
+        Assert.False(clsRtm.GetParamFromArgs("/IDE /Daten:C:\GV", "WS", Arg))
+    End Sub
+
+    <Fact>
+    Public Sub IntVal_LiestZahlAmAnfangUndNullSonst()
+        Assert.Equal(12, clsRtm.IntVal("12 Stück"))
+        Assert.Equal(0, clsRtm.IntVal(""))
+        Assert.Equal(0, clsRtm.IntVal("99999999999"))
+    End Sub
+
+    <Fact>
+    Public Sub WSStr_WSVal_BetragHinUndZurueck()
+        ' Amounts are shown with WSStr (culture's separators) and read back with WSVal.
+        Assert.Equal(1234567.89, clsRtm.WSVal(clsRtm.WSStr(1234567.89, 2, True)))
+    End Sub
+
+    <Fact>
+    Public Sub JulianDay_Kalenderday_DatumHinUndZurueck()
+        Dim Datum As String = clsCommon.LokalDatum("29022024")
+        Dim Tag As Integer = clsCommon.JulianDay(Datum)
+        Assert.Equal(Datum, clsCommon.Kalenderday(Tag))
+        ' Day numbers count days (deadlines, fees): the leap day is followed by 1 March.
+        Assert.Equal(Tag + 1, clsCommon.JulianDay(clsCommon.LokalDatum("01032024")))
+    End Sub
+
+End Class

@@ -1,0 +1,45 @@
+''' <summary>clsWSDB as the jobs use it: created from a mask, written, found by index, read, deleted.</summary>
+Public Class WSDBTests
+
+    <Fact>
+    Public Sub DatenbankAusMaske_SchreibenFindenLesenLoeschen()
+        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "WSDBTest" & Guid.NewGuid.ToString("N"))
+        Dim DBName As String = Path.Combine(Ordner, "Adressen")
+        Dim Felder() As WSIO = Nothing, AnzahlDS As Integer, Index As String = Nothing
+        ' A mask as the table Masken holds it: fields, then record count and index on Name+Ort.
+        Dim Maske As String = String.Join(vbCrLf, "Adressen,3", "0,1,1,30,1,""Name@@7NAME""", "0,2,1,20,1,""Ort@@7ORT""",
+                                          "2,3,1,10,5,""Betrag@@7BETRAG""", "1,100,1", "1,2,0")
+        Try
+            Assert.Equal(3, CreateIO(Maske, Felder, AnzahlDS, Index))
+            Assert.True(clsRtm.DB_Create(DBName, Felder, AnzahlDS, Index))
+            Dim DB As clsWSDB = clsRtm.OpenWSDB(DBName)
+            For Each Satz As String() In {({"Schulz", "Bonn", "1,5"}), ({"Müller", "Köln", "1234,56"}), ({"Adam", "Aue", "0"})}
+                Dim Rec As clsWSRecord = DB.Add()
+                For i As Integer = 1 To 3
+                    Rec.Fields(i) = Satz(i - 1)
+                Next
+                Rec.Update()
+            Next
+            DB.Dispose()
+
+            DB = clsRtm.OpenWSDB(DBName)
+            Assert.Equal(3, DB.AnzahlDSaetze)
+            Dim Gefunden As clsWSRecord = DB.Records.Index(1).FindRecord("Müller", "Köln")
+            Assert.NotNull(Gefunden)
+            Assert.Equal("Köln", Gefunden.Fields("ORT"))
+            Assert.Equal(1234.56, clsRtm.WSVal(Gefunden.Fields(3)))
+            Assert.Null(DB.Records.Index(1).FindRecord("Müller", "Bonn"))
+            Dim Nr As Integer = Gefunden.Satznummer
+            Gefunden.Deleted = True
+            DB.Dispose()
+
+            DB = clsRtm.OpenWSDB(DBName)
+            Assert.True(DB.Record(Nr).Deleted)
+            Assert.False(DB.Records.Index(1).FindRecord("Schulz", "Bonn").Deleted)
+            DB.Dispose()
+        Finally
+            If Directory.Exists(Ordner) Then Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
+End Class
