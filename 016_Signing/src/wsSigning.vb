@@ -22,7 +22,7 @@ Public Class wsSigning
                             Optional Copy As Boolean = False,
                             Optional ByRef SignedFileName As String = Nothing) As Boolean
         ' BNotK selects the notary card session; otherwise the smartcard session is used.
-        Dim URL As String = If(BNotK, "http://localhost:8080/bnotksession/bnotksession", "http://localhost:8080/smartcardsession/smartcardsession")
+        Dim URL As String = WSStart.WSSetting("URL", "SignLifeCC", "http://localhost:8080") & If(BNotK, "/bnotksession/bnotksession", "/smartcardsession/smartcardsession")
         Dim strServer As String
         Dim webRequest As HttpWebRequest = HttpWebRequest.Create(URL)
 
@@ -42,7 +42,7 @@ Public Class wsSigning
         CheckLocalhost()
         ' The directory needs write, delete and create rights for every output: the .tmp file, the
         ' -signed copy or the .p7s file.
-        If CheckFileAccess(PathName(Datei), AccessRights.Write Or AccessRights.Delete Or AccessRights.Create) = False Then
+        If CheckFileAccess(PathName(Datei), AccessRights.FILE_GENERIC_WRITE Or AccessRights.Delete Or AccessRights.FILE_ADD_FILE) = False Then
             WSMsgBox("Im Verzeichnis '" & PathName(Datei) & "' fehlen die nötigen Rechte, um Daten zu schreiben.", "Signieren")
             Return False
         End If
@@ -57,7 +57,7 @@ Public Class wsSigning
         Else
             ' Replacing in place also needs rights on the file itself, because the file is deleted
             ' and recreated.
-            If CheckFileAccess(Datei, AccessRights.Write Or AccessRights.Delete Or AccessRights.Create) = False Then
+            If CheckFileAccess(Datei, AccessRights.FILE_GENERIC_WRITE Or AccessRights.Delete Or AccessRights.FILE_ADD_FILE) = False Then
                 WSMsgBox("Die Datei '" & Datei & "' hat eingeschränkte Zugriffrechte." & vbCr &
                          "Daher kann Sie nicht mit der Signatur versehen werden." & "@Bitte ändern Sie die Eigenschaften der Datei so, dass kein Schreibschnutz oder sonstige Beschränkungen gelten.", "Signieren")
                 Return False
@@ -68,7 +68,7 @@ Public Class wsSigning
         End If
 
         '** Dokument einlesen
-        rd = DB_Open(Datei, FileModes.ReadOnly, True, 0, -2)
+        rd = DB_Open(Datei, FileModes.FILEMODE_RO, True, 0, -2)
         If Not rd Is Nothing Then
             base64Doc = New String(" "c, CInt(WS_Lof(rd)))
             WS_Get(rd, 1, base64Doc)
@@ -131,7 +131,7 @@ Public Class wsSigning
             webRequest = HttpWebRequest.Create(URL)
         Catch webEx As WebException
             If WSStart.IstIde = True Then
-                WSMsgBox("Webrequest konnte nicht aufgebaut werden.", "Fehler", , WSStart.STDInfo)
+                WSMsgBox("Webrequest konnte nicht aufgebaut werden.", "Fehler", , TDStandardIcon.Information)
             End If
         End Try
         If webRequest Is Nothing Then
@@ -177,7 +177,7 @@ Public Class wsSigning
                         'Nur bei PDF prüfen, was ausgegeben wurde. 
                         If System.Text.Encoding.[Default].GetString(Buffer, 0, Len(guard)) <> guard Then
                             WSMsgBox("Der Signier-Server hat eine unerwartete Information zurückgegeben." & vbCr &
-                                     "Bitte merken Sie sich, welche Datei Sie signieren wollten und setzen sich mit der Hotline in Verbindung, damit wir das Problem analysieren können.", "Signieren", , WSStart.STDFehler)
+                                     "Bitte merken Sie sich, welche Datei Sie signieren wollten und setzen sich mit der Hotline in Verbindung, damit wir das Problem analysieren können.", "Signieren", , TDStandardIcon.Error_Red)
                             ret = False
                         Else
                             ret = True
@@ -194,15 +194,15 @@ Public Class wsSigning
                     Case 2
                         WSMsgBox("Das Programm 'Sign Life! CC' ist vermutlich nicht gestartet." & vbCr &
                                  "Bitte starten Sie das Programm jetzt." & vbCr & vbCr &
-                                 "Wenn das Programm gestartet ist, versuchen Sie es bitte erneut.", "Signieren", , WSStart.STDWarnung)
+                                 "Wenn das Programm gestartet ist, versuchen Sie es bitte erneut.", "Signieren", , TDStandardIcon.Warning)
                     Case Else
                         ' An error text containing "already present" is read as meaning the
                         ' document already carries a signature.
                         If InStr(Msg, "already present") > 0 Then
-                            WSMsgBox("Die Datei """ & FileName(Datei) & """ ist bereits durch das GV-Programm signiert.", "Signieren", , WSStart.STDInfo)
+                            WSMsgBox("Die Datei """ & FileName(Datei) & """ ist bereits durch das GV-Programm signiert.", "Signieren", , TDStandardIcon.Information)
                         Else
                             WSMsgBox("Der Signier-Server hat einen Fehler zurückgemeldet: " & vbCr &
-                                     "Fehler " & Anzahl & " - " & Msg, "Signieren", , WSStart.STDFehler)
+                                     "Fehler " & Anzahl & " - " & Msg, "Signieren", , TDStandardIcon.Error_Red)
                         End If
                 End Select
                 ret = False
@@ -220,7 +220,7 @@ Public Class wsSigning
                 '** PruefenObGeloescht
                 If Exist(strServer) = True Then
                     WSMsgBox("Die Datei '" & FileName(strServer) & "' kann nicht gelöscht werden, um sie durch die neue Version zu ersetzen." & vbCr &
-                             "Bitte beheben Sie dieses Problem und starten danach den Signiervorgang erneut.", "Signieren", , WSStart.STDFehler)
+                             "Bitte beheben Sie dieses Problem und starten danach den Signiervorgang erneut.", "Signieren", , TDStandardIcon.Error_Red)
                     ret = False
                 End If
             End If
@@ -250,11 +250,11 @@ Public Class wsSigning
                     If Exist(Datei) = True Then
                         '** Die Temp-Datei kann nicht in die Originaldatei kopiert werden.
                         WSMsgBox("Die Datei '" & FileName(Datei) & "' kann nicht gelöscht werden, um sie durch die neue Version zu ersetzen." & vbCr &
-                                 "Die signierte Datei ist als '" & FileName(strServer) & "' erzeugt worden. Bitte beheben Sie das Problem.", "Signieren", , WSStart.STDWarnung)
+                                 "Die signierte Datei ist als '" & FileName(strServer) & "' erzeugt worden. Bitte beheben Sie das Problem.", "Signieren", , TDStandardIcon.Warning)
                     Else
                         Name(strServer, Datei)
                         If Exist(Datei) = False Then
-                            WSMsgBox("Die Datei '" & FileName(strServer) & "' kann nicht zu '" & FileName(Datei) & "' umbenannt werden, ist jedoch vorhanden.", "Signieren", , WSStart.STDWarnung)
+                            WSMsgBox("Die Datei '" & FileName(strServer) & "' kann nicht zu '" & FileName(Datei) & "' umbenannt werden, ist jedoch vorhanden.", "Signieren", , TDStandardIcon.Warning)
                         End If
                     End If
                 End If
@@ -363,7 +363,7 @@ Public Class wsSigning
                 FileCopy(source, target)
                 On Error GoTo 0
                 WSMsgBox("Die Konfiguration des Signatur-Instruments hat sich geändert." & vbCr &
-                         "Sie müssen Sign Life! CC neu starten, damit diese Änderung wirksam wird.", "Signieren", , WSStart.STDWarnung)
+                         "Sie müssen Sign Life! CC neu starten, damit diese Änderung wirksam wird.", "Signieren", , TDStandardIcon.Warning)
             End If
         End If
     End Function
@@ -373,9 +373,9 @@ Public Class wsSigning
         Dim ret As Boolean
         Dim Verzeichnis As String
         'Die Erzeugung kann scheitern
-        If clsRtm.CheckFileAccess(clsRtm.PathName(clsRtm.PathName(Path)), AccessRights.Create Or AccessRights.Write) = False Then
+        If clsRtm.CheckFileAccess(clsRtm.PathName(clsRtm.PathName(Path)), AccessRights.FILE_ADD_FILE Or AccessRights.FILE_GENERIC_WRITE) = False Then
             WSMsgBox("Die Infrastruktur zum Signieren kann nicht erzeugt werden." & vbCr &
-                     "Im Verzeichnis """ & clsRtm.PathName(clsRtm.PathName(Path)) & """ fehlen die notwendigen Rechte.", "Signieren", , WSStart.STDFehler)
+                     "Im Verzeichnis """ & clsRtm.PathName(clsRtm.PathName(Path)) & """ fehlen die notwendigen Rechte.", "Signieren", , TDStandardIcon.Error_Red)
             Return False
         End If
         '*** Hauptverzeichnis
