@@ -702,6 +702,9 @@ Namespace VALVINEX_PLZService
         <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=0)>  _
         Public user As GUser
         
+        <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=1)>  _
+        Public adr As WSPostanschrift
+        
         <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=2)>  _
         Public param As WSCheckParam
         
@@ -737,8 +740,14 @@ Namespace VALVINEX_PLZService
         <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=0)>  _
         Public ValidateAdressResult As Boolean
         
+        <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=1)>  _
+        Public adr As WSPostanschrift
+        
         <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=2)>  _
         Public result As WSCheckResult
+        
+        <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=3)>  _
+        Public adrChoiceFromList() As WSPostanschrift
         
         Public Sub New()
             MyBase.New
@@ -769,6 +778,9 @@ Namespace VALVINEX_PLZService
         <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=0)>  _
         Public usr As GUser
         
+        <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=1)>  _
+        Public adr As WSPostanschrift
+        
         Public Sub New()
             MyBase.New
         End Sub
@@ -794,6 +806,9 @@ Namespace VALVINEX_PLZService
         <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=0)>  _
         Public GetAGSFromFullAdressResult As String
         
+        <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=1)>  _
+        Public adr As WSPostanschrift
+        
         <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=2)>  _
         Public Msg As String
         
@@ -817,6 +832,9 @@ Namespace VALVINEX_PLZService
         <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=0)>  _
         Public usr As GUser
         
+        <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=1)>  _
+        Public adr As WSPostanschrift
+        
         Public Sub New()
             MyBase.New
         End Sub
@@ -839,6 +857,9 @@ Namespace VALVINEX_PLZService
         ''' </summary>
         <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=0)>  _
         Public GetAGSFromAdressResult As String
+        
+        <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=1)>  _
+        Public adr As WSPostanschrift
         
         <System.ServiceModel.MessageBodyMemberAttribute([Namespace]:="http://tempuri.org/", Order:=2)>  _
         Public Msg As String

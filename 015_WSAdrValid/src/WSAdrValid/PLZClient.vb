@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Security.Cryptography.X509Certificates
 Imports System.ServiceModel.Channels
-Imports Workshop.GVDaten.VALVINEX_PLZService
+Imports WSAdrValid.VALVINEX_PLZService
 Imports Workshop.WSRtmNet
 
 Namespace WSAdrValid
@@ -83,18 +83,25 @@ Namespace WSAdrValid
                 .Mode = ServiceModel.SecurityMode.Transport
                 .Transport.ClientCredentialType = ServiceModel.HttpClientCredentialType.Certificate
             End With
-            ' SERVICELINK is passed as the default for the "URL" setting in section "AdrValid"; an
-            ' empty result stops here with an exception.
+            ' SERVICELINK is passed as the default for key "AdrValid" in section [URL] of
+            ' wssettings.ini; an empty result stops here with an exception.
             vPLZUrl = WSStart.WSSetting("URL", "AdrValid", SERVICELINK)
             If Not String.IsNullOrEmpty(vPLZUrl) Then
                 Dim vEPA As New ServiceModel.EndpointAddress(vPLZUrl)
+                ' A plain http address (a service on this machine) goes without TLS and client certificate.
+                If vEPA.Uri.Scheme = Uri.UriSchemeHttp Then vBind.Security.Mode = ServiceModel.SecurityMode.None
                 vPLZSVC = New ServicePLZClient(vBind, vEPA)
                 mNoCertificate = True
             Else
                 Throw New Exception("Fehler - bitte die URL des PLZ-Dienstes als Argument angeben oder eine ConsolePLZSampleClient.exe.config erstellen.")
             End If
 
-            Call Reset(vPLZSVC)
+            If vBind.Security.Mode = ServiceModel.SecurityMode.None Then
+                mNoCertificate = False
+                Call SetUser()
+            Else
+                Call Reset(vPLZSVC)
+            End If
 
             If mNoCertificate Then
                 Call InstallCertificate(vPLZSVC)
