@@ -283,7 +283,7 @@ Public Class frmSchuldnerSuche
         MyBase.Go(GoParams)
         mAlleAusgewaehlt = True
 
-        mSplitterDistance = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "SplitterDistance"))
+        mSplitterDistance = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "SplitterDistance"))
 
         Return DialogResult.OK
 
@@ -376,7 +376,7 @@ Public Class frmSchuldnerSuche
         Dim DRYear As Integer = CInt(Strings.Right(clsCommon.DA8, 4))
 
 
-        mJahr = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "OptIndex"))
+        mJahr = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "OptIndex"))
         ' A stored year later than the current year, or not positive, falls back to the current
         ' year. A year older than the four buttons matches none of them.
         If mJahr > DRYear OrElse mJahr <= 0 Then mJahr = DRYear
@@ -404,18 +404,18 @@ Public Class frmSchuldnerSuche
             ReadReg()
 
         Else
-            mSuchTyp = CInt(clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "SuchTyp"))
+            mSuchTyp = CInt(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "SuchTyp"))
         End If
 
 
         ' DRYear is only a scratch integer from here on. The year it held is no longer needed.
-        DRYear = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "Schnellsuche"))
+        DRYear = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Schnellsuche"))
         optUebersicht0.Checked = DRYear = 0
 
-        DRYear = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "AlteZuerst"))
+        DRYear = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "AlteZuerst"))
         chkOpt1.Checked = DRYear <> 0
 
-        DRYear = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "NurNichtErledigte"))
+        DRYear = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "NurNichtErledigte"))
         tblOben.Checked = DRYear <> 0
 
     End Sub
@@ -564,7 +564,7 @@ Public Class frmSchuldnerSuche
                     mDuplex = 0
                 End If
                 mSplitterDistance = .SplitterDistance
-                clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "Splitterdistance", mSplitterDistance)
+                clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Splitterdistance", mSplitterDistance)
             End With
 
             If mAnzahl <= 0 Then mAnzahl = 1
@@ -659,11 +659,11 @@ Public Class frmSchuldnerSuche
     End Sub
     Private Sub ReadReg()
         With wsAdresse
-            .Name1 = clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "Adresse0")
-            .Name2 = clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "Adresse1")
-            .Strasse = clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "Adresse2")
-            .PLZOrt = clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "Adresse3")
-            .AZ = clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "Adresse4")
+            .Name1 = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Adresse0")
+            .Name2 = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Adresse1")
+            .Strasse = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Adresse2")
+            .PLZOrt = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Adresse3")
+            .AZ = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Adresse4")
         End With
 
     End Sub
@@ -1258,16 +1258,16 @@ Public Class frmSchuldnerSuche
             ' mRegKey. mPrinterAssi_Ready writes them back.
             mPrinterAssi = New clsPrinterAssi("Saldenliste",
                                           False, False, False,
-                                          clsRtm.RegLesen(clsRtm.HK_CURRENT_USER,
+                                          clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER,
                                                           clsCommon.PROG_ID &
                                                           "\SaldenDruck", "Drucker"),
-                                          clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HK_CURRENT_USER,
+                                          clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER,
                                                               clsCommon.PROG_ID &
                                                               "\SaldenDruck", "Schacht")),
-                                          clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HK_CURRENT_USER,
+                                          clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER,
                                                               clsCommon.PROG_ID &
                                                               "\SaldenDruck", "Anzahl")),
-                                          CBool(clsRtm.RegLesen(clsRtm.HK_CURRENT_USER,
+                                          CBool(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER,
                                                                clsCommon.PROG_ID &
                                                                "\SaldenDruck", "Duplex")),
                                           0, ,,
@@ -1612,7 +1612,7 @@ Public Class frmSchuldnerSuche
     Private Sub InitAssiVars()
 
         mTag = True
-        mAnzahl = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "Anzahl Drucke"))
+        mAnzahl = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Anzahl Drucke"))
         mArt = True
         mGLV = clsRtm.BoolOption(mRegKey, "GlV")
         mDritt = clsRtm.BoolOption(mRegKey, "Dritt")
@@ -1625,17 +1625,17 @@ Public Class frmSchuldnerSuche
 
         mAktFord = clsRtm.BoolOption(mRegKey, "AktFord")
         mEingFord = clsRtm.BoolOption(mRegKey, "EingFord")
-        mZahl = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "Zahlung"))
+        mZahl = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Zahlung"))
         mVermerk = clsRtm.BoolOption(mRegKey, "Vermerk")
         mErl = clsRtm.BoolOption(mRegKey, "Erl")
         mErlDat = clsRtm.BoolOption(mRegKey, "ErlDat")
-        mDruckerName = clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "Drucker")
-        mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "Schacht"))
-        mDuplex = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "Duplex"))
+        mDruckerName = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Drucker")
+        mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Schacht"))
+        mDuplex = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Duplex"))
         mSeparat = clsRtm.BoolOption(mRegKey, "Separat")
         mStatistik = True
         mFetteLinien = clsRtm.BoolOption(mRegKey, "FetteLinien")
-        mKuerzel = clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, mRegKey, "Kürzel")
+        mKuerzel = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Kürzel")
         mKeineUnterschrift = clsRtm.BoolOption(mRegKey, "UnterschriftDrucken")
 
     End Sub
@@ -1957,7 +1957,7 @@ Public Class frmSchuldnerSuche
                     ColWidthStr &= "|"
                 End If
             Next
-            clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, Path, SPALTENBREITE, ColWidthStr)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Path, SPALTENBREITE, ColWidthStr)
         End With
 
     End Sub
@@ -1966,7 +1966,7 @@ Public Class frmSchuldnerSuche
 
         If Len(mRegistryName) <= 0 Then Exit Sub
         Dim Path As String = clsCommon.PROG_ID & "\Forms\" & mRegistryName
-        Dim C As String = clsRtm.RegLesen(clsRtm.HK_CURRENT_USER, Path, SPALTENBREITE)
+        Dim C As String = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Path, SPALTENBREITE)
         mColWidth = Strings.Split(C, "|")
 
     End Sub
@@ -2139,7 +2139,7 @@ Public Class frmSchuldnerSuche
 
             clsRtm.BoolOption(mRegKey, "AktFord") = mAktFord
             clsRtm.BoolOption(mRegKey, "EingFord") = mEingFord
-            clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "Zahlung", CStr(mZahl))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Zahlung", CStr(mZahl))
             clsRtm.BoolOption(mRegKey, "Vermerk") = mVermerk
             clsRtm.BoolOption(mRegKey, "Erl") = mErl
             clsRtm.BoolOption(mRegKey, "ErlDat") = mErlDat
@@ -2147,11 +2147,11 @@ Public Class frmSchuldnerSuche
             clsRtm.BoolOption(mRegKey, "Separat") = mSeparat
             clsRtm.BoolOption(mRegKey, "FetteLinien") = mFetteLinien
         End If
-        clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "Drucker", mDruckerName)
-        clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "Schacht", CStr(mSchacht))
-        clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "Anzahl Drucke", CStr(mAnzahl))
-        clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "Duplex", CStr(mDuplex))
-        clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "Kürzel", mKuerzel)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Drucker", mDruckerName)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Schacht", CStr(mSchacht))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Anzahl Drucke", CStr(mAnzahl))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Duplex", CStr(mDuplex))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Kürzel", mKuerzel)
 
         clsRtm.BoolOption(mRegKey, "UnterschriftDrucken") = mKeineUnterschrift
 
@@ -2337,21 +2337,21 @@ Public Class frmSchuldnerSuche
 
         WriteColWidth()
 
-        clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "Schnellsuche", mSchnell)
-        clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "AlteZuerst", mAeltesteZuerst)
-        clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "NurNichtErledigte", mNurNichtErledigte)
-        clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "SuchTyp", CStr(mSuchTyp))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Schnellsuche", mSchnell)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "AlteZuerst", mAeltesteZuerst)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "NurNichtErledigte", mNurNichtErledigte)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "SuchTyp", CStr(mSuchTyp))
         If mAnfrageStaatsanwalt Then
             With wsAdresse
-                clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "Adresse0", .Name1)
-                clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "Adresse1", .Name2)
-                clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "Adresse2", .Strasse)
-                clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "Adresse3", .PLZOrt)
-                clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "Adresse4", .AZ)
+                clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Adresse0", .Name1)
+                clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Adresse1", .Name2)
+                clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Adresse2", .Strasse)
+                clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Adresse3", .PLZOrt)
+                clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Adresse4", .AZ)
             End With
         Else
 
-            clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, mRegKey, "OptIndex", CStr(mJahr))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "OptIndex", CStr(mJahr))
 
         End If
 
@@ -2497,10 +2497,10 @@ Public Class frmSchuldnerSuche
 
         ' True is mapped to vertical duplex, False to simplex.
         Drucker.Duplex = If(Duplex, Printing.Duplex.Vertical, Printing.Duplex.Simplex)
-        clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, clsCommon.PROG_ID & "\SaldenDruck", "Drucker", DevName)
-        clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, clsCommon.PROG_ID & "\SaldenDruck", "Schacht", CStr(Schacht))
-        clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, clsCommon.PROG_ID & "\SaldenDruck", "Duplex", Duplex)
-        clsRtm.RegSchreiben(clsRtm.HK_CURRENT_USER, clsCommon.PROG_ID & "\SaldenDruck", "Anzahl", AnzahlDrucke)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID & "\SaldenDruck", "Drucker", DevName)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID & "\SaldenDruck", "Schacht", CStr(Schacht))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID & "\SaldenDruck", "Duplex", Duplex)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID & "\SaldenDruck", "Anzahl", AnzahlDrucke)
 
         Zeile = Spalte1
         Size = 0

@@ -917,7 +917,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
             .RegistryName = "assListe der Suchergebnisse in der KB-II-Info-Datenbank"
             .FormCaption = LISTCAPTION
             .AnzahlSchritte = 1
-            .Go(New GoParams(New ProgItem(WSStart.Module_Nr)))
+            .Go(New GoParams(New ProgItem(GoParams.ProgID.ID)))
         End With
     End Sub
 

@@ -273,7 +273,7 @@ Public Class clsEineZahlung
             CompareTo = Math.Sign(DifDateC(.Datum, Datum))
         End With
     End Function
-    Public Property Datum As String
+    Public Overrides Property Datum As String
         Get
             Return mInhalt(CInt(eFelder.Datum))
         End Get
@@ -281,7 +281,7 @@ Public Class clsEineZahlung
             Me(CInt(eFelder.Datum)) = value
         End Set
     End Property
-    Public Property Betrag As Double
+    Public Overrides Property Betrag As Double
         Get
             ' ermittelt den gezahlten Betrag.
             Return WSVal(mInhalt(CInt(eFelder.Betrag)))

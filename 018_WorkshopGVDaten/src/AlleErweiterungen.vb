@@ -332,6 +332,109 @@ Public MustInherit Class BasisErwSatz
             Return mInhalt
         End Get
     End Property
+
+    ''' <summary>
+    ''' The field access under the name the records' setters use; same as Field.
+    ''' </summary>
+    Protected Property Item(ByVal Index As Integer) As String
+        Get
+            Return Field(Index)
+        End Get
+        Set(ByVal value As String)
+            Field(Index) = value
+        End Set
+    End Property
+
+#Region "Felder der abgeleiteten Sätze"
+    ' Read through the base type (Item of an extension); the record types that hold a field
+    ' override it. A record type without it throws NotSupportedException.
+    Private Function FeldFehlt(ByVal Name As String) As NotSupportedException
+        Return New NotSupportedException(Me.GetType.Name & " hat kein Feld " & Name & ".")
+    End Function
+    Public Overridable Property Datum As String
+        Get
+            Throw FeldFehlt("Datum")
+        End Get
+        Set(value As String)
+            Throw FeldFehlt("Datum")
+        End Set
+    End Property
+    Public Overridable Property Betrag As Double
+        Get
+            Throw FeldFehlt("Betrag")
+        End Get
+        Set(value As Double)
+            Throw FeldFehlt("Betrag")
+        End Set
+    End Property
+    Public Overridable Property Typ As Enums.eZinstypen
+        Get
+            Throw FeldFehlt("Typ")
+        End Get
+        Set(value As Enums.eZinstypen)
+            Throw FeldFehlt("Typ")
+        End Set
+    End Property
+    Public Overridable ReadOnly Property TypText As String
+        Get
+            Throw FeldFehlt("TypText")
+        End Get
+    End Property
+    Public Overridable Property VonDatum As String
+        Get
+            Throw FeldFehlt("VonDatum")
+        End Get
+        Set(value As String)
+            Throw FeldFehlt("VonDatum")
+        End Set
+    End Property
+    Public Overridable Property BisDatum As String
+        Get
+            Throw FeldFehlt("BisDatum")
+        End Get
+        Set(value As String)
+            Throw FeldFehlt("BisDatum")
+        End Set
+    End Property
+    Public Overridable Property ZinsSatz As Double
+        Get
+            Throw FeldFehlt("ZinsSatz")
+        End Get
+        Set(value As Double)
+            Throw FeldFehlt("ZinsSatz")
+        End Set
+    End Property
+    Public Overridable Property Name As String
+        Get
+            Throw FeldFehlt("Name")
+        End Get
+        Set(value As String)
+            Throw FeldFehlt("Name")
+        End Set
+    End Property
+    Public Overridable Property KZ As Enums.eStatistikNeu
+        Get
+            Throw FeldFehlt("KZ")
+        End Get
+        Set(value As Enums.eStatistikNeu)
+            Throw FeldFehlt("KZ")
+        End Set
+    End Property
+    Public Overridable ReadOnly Property TitelCode As Integer
+        Get
+            Throw FeldFehlt("TitelCode")
+        End Get
+    End Property
+    Public Overridable Property Zustelldatum As String
+        Get
+            Throw FeldFehlt("Zustelldatum")
+        End Get
+        Set(value As String)
+            Throw FeldFehlt("Zustelldatum")
+        End Set
+    End Property
+#End Region
+
     Public ReadOnly Property Felder() As Integer
         Get
             If mAkteErweiterung Is Nothing Then

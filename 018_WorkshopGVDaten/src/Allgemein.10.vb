@@ -111,8 +111,8 @@ Partial Public Module Allgemein
 
         If DBs.DBs.Adressen IsNot Nothing Then
             AdrTmp = New Adresse With {
-            .Name1 = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "AGName1"), .Name2 = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "AGName2"),
-            .Strasse = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "AGStrasse")
+            .Name1 = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AGName1"), .Name2 = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AGName2"),
+            .Strasse = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AGStrasse")
         }
             NewREC = FindAdrRecord(AdrTmp)
             ' With WithUI False, a missing record leaves all outputs unchanged.
@@ -270,7 +270,7 @@ Partial Public Module Allgemein
         ' The user is asked only while no card type is set. The answer is stored in
         ' Schalter.Signaturkarte, so later calls skip the question.
         If Schalter.Signaturkarte = clsSchalter.eKartentypen.ktKEINE Then
-            If clsRtm.WSMsgBox("Benutzen Sie zum Signieren eine aktuelle Karte der Bundesnotarkammer", "Festlegung Kartentyp", Declarations.WSMsgBoxButtons.JaNein, Declarations.TDStandardIcon.Fragebox, Nothing) = TaskDialogResult.Yes Then
+            If clsRtm.WSMsgBox("Benutzen Sie zum Signieren eine aktuelle Karte der Bundesnotarkammer", "Festlegung Kartentyp", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Question, Nothing) = TaskDialogResult.Yes Then
                 Schalter.Signaturkarte = clsSchalter.eKartentypen.ktBNOTK
             Else
                 Schalter.Signaturkarte = clsSchalter.eKartentypen.ktAndere
@@ -278,7 +278,7 @@ Partial Public Module Allgemein
         End If
 
         Select Case Sign
-            Case clsSchalter.eSigner.WS_RtmNet
+            Case clsSchalter.eSigner.SignLiveCC
                 If Schalter.SignHTTP Then
                     Using utmp As New Signing.wsSigning
                         ' SignLocalhost reports success as True. Not True converts to 0 and
@@ -298,13 +298,13 @@ Partial Public Module Allgemein
                     End Using
                     ' Only the first two characters of the registry value are parsed. 0 or an
                     ' unparsable value shows the success message, and "-1" suppresses it.
-                    If clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "NoShowSignOK"), 2)) = 0 Then
-                        showftype = clsRtm.WSMsgBox("Datei """ & FileName & """ erfolgreich signiert.", "Signieren", DEFSATZLANG, Declarations.TDStandardIcon.OK, Nothing)
-                        ' DEFSATZLANG serves as the button set and as a bit tested in the
-                        ' result. When it is set in the result, "-1" is stored and the message
+                    If clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "NoShowSignOK"), 2)) = 0 Then
+                        showftype = clsRtm.WSMsgBox("Datei """ & FileName & """ erfolgreich signiert.", "Signieren", Declarations.WSMsgBoxButtons.DontShowAgain, Declarations.TDStandardIcon.OK_Icon_Green, Nothing)
+                        ' DontShowAgain (2048, the value of DEFSATZLANG) adds the checkbox, whose
+                        ' tick comes back as that bit in the result. When it is set in the result, "-1" is stored and the message
                         ' stays hidden from then on.
                         If (CInt(showftype) And DEFSATZLANG) <> 0 Then
-                            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "NoShowSignOK", "-1")
+                            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "NoShowSignOK", "-1")
                         End If
                     End If
                     ' The HTTP path always ends here, so the script check and the external
@@ -313,7 +313,7 @@ Partial Public Module Allgemein
                 Else
                     If Not SignScriptGeprueft Then
                         Dim Instrument As String = "Signing"
-                        Dim Rhythmus As Integer = Enums.eCheckRhythm.Woechentlich
+                        Dim Rhythmus As Integer = Enums.eCheckRhythm.crWoechentlich
                         Dim SigningFileName As String = clsRtm.MakePath(clsCommon.RuntimeDataDir, clsCommon.PROG_ID, "ws_sign.js")
                         ' CheckRhythm decides, with the weekly rhythm, whether ws_sign.js is
                         ' due for a check. instrument.xml is fetched, and the check is marked
@@ -328,7 +328,7 @@ Partial Public Module Allgemein
                         SignScriptGeprueft = True
                     End If
 
-                    Optionen = If(clsRtm.WSOptions.SignSilent, clsRtm.SigningOptions.None, clsRtm.SigningOptions.ShowDialog)
+                    Optionen = If(clsRtm.WSOptions.SignSilent, clsRtm.SigningOptions.soNothing, clsRtm.SigningOptions.soDialog)
 
                     ' Errors from Signiere do not propagate. Only when an error occurred and
                     ' the result is 3 is a message shown and the result turned into -1.
@@ -339,7 +339,7 @@ Partial Public Module Allgemein
                     If Err.Number <> 0 Then
                         If SignThis = 3 Then
                             SignThis = -1
-                            clsRtm.WSMsgBox("Fehler " & Err.Number & " (" & Err.Description & ") beim Aufruf der Signierfunktion in WSRTMNet.DLL" & vbCr & "Bitte starten Sie das GV-Programm neu und prüfen, ob das Signieren danach funktioniert. Wenn nicht, melden Sie diesen Fehler bitte an die Hotline.", "Signieren (.NET)", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.Fehler, Nothing)
+                            clsRtm.WSMsgBox("Fehler " & Err.Number & " (" & Err.Description & ") beim Aufruf der Signierfunktion in WSRTMNet.DLL" & vbCr & "Bitte starten Sie das GV-Programm neu und prüfen, ob das Signieren danach funktioniert. Wenn nicht, melden Sie diesen Fehler bitte an die Hotline.", "Signieren (.NET)", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error, Nothing)
                         End If
                     End If
                     On Error GoTo 0
@@ -351,12 +351,12 @@ Partial Public Module Allgemein
                             ' Example: C:\Akten\brief.pdf gives C:\Akten\brief-signed.pdf. The
                             ' new name always ends in .pdf.
                             SignedFileName = clsRtm.MakePath(clsRtm.PathName(FileName), clsRtm.BaseName(FileName) & "-signed.pdf")
-                            If clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "NoShowSignOK"), 2)) = 0 Then
-                                showftype = clsRtm.WSMsgBox("Datei """ & FileName & """ erfolgreich signiert.", "Signieren (.NET)", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.OK, Nothing)
+                            If clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "NoShowSignOK"), 2)) = 0 Then
+                                showftype = clsRtm.WSMsgBox("Datei """ & FileName & """ erfolgreich signiert.", "Signieren (.NET)", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.OK_Icon_Green, Nothing)
                             End If
                         Case 1   'Datei war schon signiert
-                            If clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "NoShowSigned"), 2)) = 0 Then
-                                showftype = clsRtm.WSMsgBox("Datei """ & FileName & """ war schon signiert." & vbCr & "Um die Datei erneut zu signieren, nutzen Sie bitte Ihre Signatursoftware direkt.", "Signieren (.NET)", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.Message, Nothing)
+                            If clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "NoShowSigned"), 2)) = 0 Then
+                                showftype = clsRtm.WSMsgBox("Datei """ & FileName & """ war schon signiert." & vbCr & "Um die Datei erneut zu signieren, nutzen Sie bitte Ihre Signatursoftware direkt.", "Signieren (.NET)", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
                             End If
 
                     End Select
@@ -395,7 +395,7 @@ Partial Public Module Allgemein
                 ' A return of 0 counts as a failed start and makes the result 2.
                 FID = clsRtm.ShellExecuteAndWait(tmpProg, Nothing, If(EncloseCMDLineInAnfZ, Prefix, Nothing) & CMDLine & FileName & CMDLine & If(Len(Prefix) > 0 And Not EncloseCMDLineInAnfZ, " " & Prefix, Nothing))
                 If FID = 0 Then
-                    clsRtm.WSMsgBox("Der Aufruf des von Ihnen eingestellten Signierprogramms hat nicht funktioniert." & "@" & tmpProg & vbCr & FileName, "Hinweis", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.Fehler, Nothing)
+                    clsRtm.WSMsgBox("Der Aufruf des von Ihnen eingestellten Signierprogramms hat nicht funktioniert." & "@" & tmpProg & vbCr & FileName, "Hinweis", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error, Nothing)
                     SignThis = 2
                 Else
                     ' Send2Print is the suffix the chosen signer adds: a.pdf becomes
@@ -404,7 +404,7 @@ Partial Public Module Allgemein
                 End If
 
             Else
-                clsRtm.WSMsgBox("Die von Ihnen per Schalter eingestellte Signiersoftware wurde nicht gefunden.", "Signieren", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.Message, Nothing)
+                clsRtm.WSMsgBox("Die von Ihnen per Schalter eingestellte Signiersoftware wurde nicht gefunden.", "Signieren", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
             End If
         End If
 
@@ -554,8 +554,8 @@ Partial Public Module Allgemein
             With Assi
                 .RegistryName = "assStapel und Fristen"
                 .AutoTitleWidth = True
-                .SymbolSize = wsIcons.eIconSizes.isLarge
-                .Symbol = wsIcons.eIcons.wsApplicationListEdit
+                .SymbolSize = wsIcons.eIconSizes.LARGE
+                .Symbol = wsIcons.eIcons.STAPEL
                 .FormCaption = FRMCAPTION
                 .AnzahlSchritte = 1
                 .MinimumSize = New Size(600, 480)
@@ -571,22 +571,22 @@ Partial Public Module Allgemein
                         .Elemente = eassCtrls.ctDauer
                         Titel = "Hier können Sie den Stapel ändern"
                         With .Data(eassCtrls.ctTipp)
-                            .TypeOfControl = Declarations.assControlType.Textanzeige
-                            .IconID = wsIcons.eIcons.wsInfo
+                            .TypeOfControl = Declarations.assControlType.eLabel
+                            .IconID = wsIcons.eIcons.INFORMATION
                             .Caption = mTipp
                         End With
                         With .Data(eassCtrls.ctStapel)
-                            .TypeOfControl = Declarations.assControlType.Textanzeige
+                            .TypeOfControl = Declarations.assControlType.eLabel
                             .Caption = "Stapel: " & mStapel & " (" & mStapelNamen(mStapel) & ")"
                         End With
                         With .Data(eassCtrls.ctcmbStapel)
-                            .TypeOfControl = Declarations.assControlType.Combobox
+                            .TypeOfControl = Declarations.assControlType.eComboBox
                             .Data = mStapelData
                             .Result = CStr(mStapel)
                         End With
                         With .CreateEditfield(eassCtrls.ctDatum, "&Datum",
                                               mDatum, Nothing, Nothing, 8, -1)
-                            .Typ = Declarations.eEditfieldTypen.wsDatum
+                            .Typ = Declarations.eEditfieldTypen.typDATUM
                         End With
                         With .CreateEditfield(eassCtrls.ctUhrzeit, "&Uhrzeit",
                                               mUhrzeit, Nothing, Nothing, -1, -1)
@@ -595,7 +595,7 @@ Partial Public Module Allgemein
                         End With
                         With .CreateEditfield(eassCtrls.ctDauer, "Daue&r",
                                               If(mDauer > 0, clsRtm.WSStr(mDauer, 2, False, False), ""), Nothing, Nothing, 5, -1)
-                            .Typ = Declarations.eEditfieldTypen.wsDouble
+                            .Typ = Declarations.eEditfieldTypen.typWERT
                             .Decimals = 2
                         End With
                 End Select

@@ -508,10 +508,10 @@ Dim RS           As WSR.WSDatareader = Nothing
 Dim ProtokollID As Integer
 
 
-    ' eBundeslaender.bwue uses overlay protocol 427. All other states use 15, the value of
+    ' eBundeslaender.BADENW uses overlay protocol 427. All other states use 15, the value of
     ' BRIEFKOPFOBEN.
     Select Case Schalter.Bundesland
-        Case eBundeslaender.bwue : ProtokollID = 427
+        Case eBundeslaender.BADENW : ProtokollID = 427
         Case Else
             ProtokollID = BRIEFKOPFOBEN
     End Select

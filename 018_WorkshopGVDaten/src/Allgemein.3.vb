@@ -44,7 +44,7 @@ Partial Public Module Allgemein
             If DuplexWert <> 0 Then
                 ' A3Duplexwert from the registry overrides the caller's value, but only when
                 ' duplex was asked for; with DuplexWert = 0, S2Druck stays 0.
-                sTmp = RegLesen(clsRtm.HKeys.HKCU, UNTER_KEY, "A3Duplexwert")
+                sTmp = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, UNTER_KEY, "A3Duplexwert")
                 S2Druck = If(Len(sTmp) > 0, IntVal(sTmp), DuplexWert)
             End If
 
@@ -309,12 +309,12 @@ Partial Public Module Allgemein
                         ' sVAK_Abnahme, s stays erased and no dialog appears.
                         For i = 1 To .Count
                             Select Case IntVal(.Item(i).KZ)
-                                Case Enums.eStatistik.sVAK_Abnahme
+                                Case Enums.eStatistikNeu.sVAK_Abnahme
                                     ReDim s(0 To 1)
                                     s(0) = "&Keine Änderung der Statistik"
                                     s(1) = "V&AK abgenommen am:"
                                     hatE = True
-                                Case Enums.eStatistik.sVAK_abgenommen
+                                Case Enums.eStatistikNeu.sVAK_abgenommen
                                     Erase s
                                     hatA = True
                             End Select
@@ -344,7 +344,7 @@ Partial Public Module Allgemein
                 End If
                 ChangeMouse(False)
                 With DRStatistikForm
-                    .Go(New GoParams(New ProgItem(1), Nothing, Declarations.MDITypes.Modal, Nothing, wsIcons.eIcons.Statistik, Nothing))
+                    .Go(New GoParams(New ProgItem(1), Nothing, Declarations.MDITypes.Modal, Nothing, wsIcons.eIcons.DIENSTREGISTER_2, Nothing))
                     Result = .Result
                     AblageDatum = .Datum
                     ChangeArtAuftrag = .ArtAuftragAendern
@@ -467,7 +467,7 @@ Partial Public Module Allgemein
 
         Dim DRNrSt As String
         Dim KBNr As String
-        Dim CopyTyp As Druck.eCopyTypes = Druck.eCopyTypes.Druck
+        Dim CopyTyp As Druck.eCopyTypes = Druck.eCopyTypes.NoCopy
         Dim DocPath As String = String.Empty
         Dim Reg As Enums.AktenFehler
 
@@ -498,7 +498,7 @@ Partial Public Module Allgemein
                     End If
                     If MitDokumentation = True Then
                         If Akte Is Nothing = False Then
-                            CopyTyp = Druck.eCopyTypes.Dok
+                            CopyTyp = Druck.eCopyTypes.CopyToPDF
                             DocPath = Akte.DocPath
                         End If
                     End If
@@ -509,7 +509,7 @@ Partial Public Module Allgemein
                         .Copytype = CopyTyp
                         .DocPath = DocPath
                     End If
-                    .mm(Zeile, Spalte, "Überweisung" & DRNrSt, DR2AKTENJESEITE, Druck.eWSDruckKonstantenVB6.WSCENTER)
+                    .mm(Zeile, Spalte, "Überweisung" & DRNrSt, DR2AKTENJESEITE, Druck.eWSDruckKonstantenVB6.wsZentriert)
                     Zeile = Zeile + 5
                     With EmpfaengerAdresse
                         DRNrSt = "Empfänger: " & .Name1
@@ -520,7 +520,7 @@ Partial Public Module Allgemein
                             DRNrSt = DRNrSt & ", " & .PLZOrt
                         End If
                     End With
-                    .mm(Zeile, Spalte, DRNrSt, 8, Druck.eWSDruckKonstantenVB6.WSLEFT)
+                    .mm(Zeile, Spalte, DRNrSt, 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                     Zeile = Zeile + 3
                     .mm(Zeile, Spalte, "IBAN: " & PrintFriendlyIBAN(EmpfaengerAdresse.IBAN), 8)
                     Zeile = Zeile + 3

@@ -71,7 +71,7 @@ Partial Public Module Allgemein 'Code um Termine in Kalender und Terminextender 
 				If DBs.fAdrKetteTermine > 0 Then
 					If Adr IsNot Nothing Then
 						With DBs.Adressen
-							Dim Record = .Records(DBs.fAdrName1).FindRecord(Adr.Name1, Adr.Name2, Adr.Strasse, False)
+							Dim Record = .Records.Index(DBs.fAdrName1).FindRecord(Adr.Name1, Adr.Name2, Adr.Strasse, False)
 							If Record IsNot Nothing Then
 								If DBs.fAdrKetteTermine > 0 Then
 									Dim RecSet = Record.Kette(DBs.fAdrKetteTermine)
@@ -131,14 +131,14 @@ Partial Public Module Allgemein 'Code um Termine in Kalender und Terminextender 
 								If ErrorNumber <> 0 Then
 									Antwort = Antwort & vbCrLf & "Fehler " & ErrorNumber & ": " & ErrorText
 								End If
-								clsRtm.WSMsgBox(Antwort, "Termin speichern", , TDStandardIcon.StopIcon)
+								clsRtm.WSMsgBox(Antwort, "Termin speichern", , TDStandardIcon.Error)
 							End If
 						Else
 							Antwort = "Es kann keine Verbindung mit Microsoft Outlook hergestellt werden"
 							If ErrorNumber <> 0 Then
 								Antwort = Antwort & vbCrLf & "Fehler " & ErrorNumber & ": " & ErrorText
 							End If
-							clsRtm.WSMsgBox(Antwort, "Termin speichern", , TDStandardIcon.StopIcon)
+							clsRtm.WSMsgBox(Antwort, "Termin speichern", , TDStandardIcon.Error)
 						End If
 						On Error GoTo 0
 					Case clsOptAllgemein.eKalenderProvider.kalWorkshop
@@ -161,12 +161,12 @@ Partial Public Module Allgemein 'Code um Termine in Kalender und Terminextender 
 									End With
 								Else
 									clsRtm.WSMsgBox("Es konnte kein neuer Termin erzeugt werden." & vbCr & vbCr & "Bitte reorganisieren Sie die Datenbank ""Kalender.DBD""" & vbCr & "unter dem Menüpunkt ""Extras/Reorganisation"".",
-									"Termin speichern", , TDStandardIcon.StopIcon)
+									"Termin speichern", , TDStandardIcon.Error)
 								End If
 							Else
 								clsRtm.WSMsgBox("Das Terminbuch ist voll." & vbCr &
-								"Bitte benutzen Sie im Terminbuch die Funktion """ + clsRtm.OptText(clsRtm.StandardText(StringIDs.LoeschenSie)) & """, um Platz für neue Termine zu schaffen.",
-								"Termin speichern", , TDStandardIcon.StopIcon)
+								"Bitte benutzen Sie im Terminbuch die Funktion """ + clsRtm.OptText(clsRtm.StandardText(StringIDs.Delete)) & """, um Platz für neue Termine zu schaffen.",
+								"Termin speichern", , TDStandardIcon.Error)
 							End If
 						End If
 				End Select
@@ -248,8 +248,8 @@ Partial Public Module Allgemein 'Code um Termine in Kalender und Terminextender 
 					Catch ex As Exception
 					End Try
 				End If
-				Drucker.mm(Zeile24, Spalte, clsCommon.Copyright & Zusatztext, 6, Druck.eWSDruckKonstantenVB6.wsKeine, 90)
-				Drucker.mm(Zeile24, Spalte, "   ", 10, Druck.eWSDruckKonstantenVB6.wsKeine, 0)
+				Drucker.mm(Zeile24, Spalte, clsCommon.Copyright & Zusatztext, 6, Druck.eWSDruckKonstantenVB6.wsNormal, 90)
+				Drucker.mm(Zeile24, Spalte, "   ", 10, Druck.eWSDruckKonstantenVB6.wsNormal, 0)
 			Else
 				If Breite > 0 Then
 					Try
@@ -257,7 +257,7 @@ Partial Public Module Allgemein 'Code um Termine in Kalender und Terminextender 
 					Catch ex As Exception
 					End Try
 				End If
-				Drucker.mm(Zeile24, Spalte + 1 + Breite, clsCommon.Copyright & Zusatztext, 7, Druck.eWSDruckKonstantenVB6.wsUnten, 0)
+				Drucker.mm(Zeile24, Spalte + 1 + Breite, clsCommon.Copyright & Zusatztext, 7, Druck.eWSDruckKonstantenVB6.wsKursiv, 0)
 			End If
 		End If
 	End Sub
@@ -577,8 +577,8 @@ Partial Public Module Allgemein 'Code um Termine in Kalender und Terminextender 
 		With DieseForm
 			If .Create(DatenFeld, [ReadOnly]) Then
 				If Not NoPrintButtons Then
-					.AddButton(2, clsRtm.StandardText(StringIDs.Drucken), "Ausdrucken der Daten")
-					.AddButton(3, clsRtm.StandardText(StringIDs.Ansicht), "Bildschirmansicht")
+					.AddButton(2, clsRtm.StandardText(StringIDs.Print), "Ausdrucken der Daten")
+					.AddButton(3, clsRtm.StandardText(StringIDs.Preview), "Bildschirmansicht")
 				End If
 				Application.DoEvents()
 				.Caption = Titel

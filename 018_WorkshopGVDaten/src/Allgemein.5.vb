@@ -331,17 +331,17 @@ Partial Public Module Allgemein
          FirstName = vbNullChar & FirstName & vbNullChar
          ' Chr(1) after the closing NUL marks a male entry and Chr(2) a female one, the same code
          ' byte FindeVornamen reads.
-         Pos = InStr(1, mVornamen, FirstName & Chr$(1))
+         Pos = InStr(1, mVornamen, FirstName & Chr(1))
          If Pos > 0 Then
             IsMale = 1 : IsFrau = 0
-         ElseIf InStr(1, mVornamen, FirstName & Chr$(2)) > 0 Then
+         ElseIf InStr(1, mVornamen, FirstName & Chr(2)) > 0 Then
             IsFrau = 1 : IsMale = 0
          Else
             FirstName = vbNullChar & UCase$(Name2) & vbNullChar
-            Pos = InStr(1, mVornamen, FirstName & Chr$(1))
+            Pos = InStr(1, mVornamen, FirstName & Chr(1))
             If Pos > 0 Then
                IsMale = 1 : IsFrau = 0
-            ElseIf InStr(1, mVornamen, FirstName & Chr$(2)) > 0 Then
+            ElseIf InStr(1, mVornamen, FirstName & Chr(2)) > 0 Then
                IsFrau = 1 : IsMale = 0
             End If
          End If

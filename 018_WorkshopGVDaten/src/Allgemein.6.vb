@@ -260,16 +260,16 @@ FehlerBeimKopieren:
         If Err.Number = 53 Then Resume Next
         Select Case WSMsgBox("Beim Kopieren von """ & NeueDatei & """ nach """ & NachDir & """ ist in Zeile " & GetErrorLine(Err.GetException) & " folgender Fehler aufgetreten: " & vbCr & vbCr _
                           & ErrorMessage(Err, 0) & vbCr & vbCr _
-                          & "Möchten Sie den Vorgang abbrechen?", "Fehler beim Kopieren", WSMsgBoxButtons.YesNo, TDStandardIcon.TDIconExclamation, MessageBoxDefaultButton.Button2, Nothing)
-            Case TaskDialogResult.TDResultYes
+                          & "Möchten Sie den Vorgang abbrechen?", "Fehler beim Kopieren", WSMsgBoxButtons.YesNo, TDStandardIcon.Exclamation, MessageBoxDefaultButton.Button2, Nothing)
+            Case TaskDialogResult.Yes
                 WS_CopyFile = False
                 ' The depth must drop here too, or the next top-level call would not reset the
                 ' totals.
                 Recursing -= 1
                 Exit Function
-            Case TaskDialogResult.TDResultNo
+            Case TaskDialogResult.No
                 Resume Next
-            Case TaskDialogResult.TDResultCancel
+            Case TaskDialogResult.Cancel
                 Resume
         End Select
 
@@ -384,14 +384,14 @@ FehlerBeimKopieren:
         ' These prefixes must match the XJustiz IDs in ZenVG, because the result is looked up
         ' there. An unknown prefix leaves Bl at 0 and returns Nothing.
         Select Case UCase$(Left$(VerfNr, 6))
-            Case "B1404R" : Bl = Declarations.eBundeslaender.BadenWuerttemberg
+            Case "B1404R" : Bl = Declarations.eBundeslaender.BADENW
             Case "U1222R" : Bl = Declarations.eBundeslaender.Sachsen
-            Case "X1119R" : Bl = Declarations.eBundeslaender.SchleswigHolstein
+            Case "X1119R" : Bl = Declarations.eBundeslaender.SCHLESWIG
             Case "K1101V" : Bl = Declarations.eBundeslaender.Hamburg
-            Case "R2602R" : Bl = Declarations.eBundeslaender.Nordrhein_Westfalen
-            Case "N1105R" : Bl = Declarations.eBundeslaender.Mecklenburg_Vorpommern
+            Case "R2602R" : Bl = Declarations.eBundeslaender.NRW
+            Case "N1105R" : Bl = Declarations.eBundeslaender.MECKPOMM
             Case "Y1304R" : Bl = Declarations.eBundeslaender.Thueringen
-            Case "W1104R" : Bl = Declarations.eBundeslaender.Sachsen_Anhalt
+            Case "W1104R" : Bl = Declarations.eBundeslaender.SACHSENANHALT
             Case "M1307R" : Bl = Declarations.eBundeslaender.Hessen
             Case "D4501R" : Bl = Declarations.eBundeslaender.Bayern
             Case "V1109R" : Bl = Declarations.eBundeslaender.Saarland
@@ -405,16 +405,16 @@ FehlerBeimKopieren:
         Return Nothing
     End Function
 
-    Public Function ZenVG(Optional ByVal Land As Declarations.eBundeslaender = Declarations.eBundeslaender.bundeslandkeine, Optional ByVal ID As Enums.eZenVG = Enums.eZenVG.ZenVGBezeichnung, Optional OhneAG As Boolean = False, Optional OhneZenVGZusatz As Boolean = False) As String
+    Public Function ZenVG(Optional ByVal Land As Declarations.eBundeslaender = Declarations.eBundeslaender.KEIN, Optional ByVal ID As Enums.eZenVG = Enums.eZenVG.ZenVGBezeichnung, Optional OhneAG As Boolean = False, Optional OhneZenVGZusatz As Boolean = False) As String
         '++++++++++++++++++++++++++++++++++
         Dim Ort As String
         Dim XJustiz As String = Nothing
         Dim SafeID As String = Nothing
         Dim ZenVGName As String = Nothing
         '--
-        If Land = Declarations.eBundeslaender.bundeslandkeine Then Land = Schalter.Bundesland
+        If Land = Declarations.eBundeslaender.KEIN Then Land = Schalter.Bundesland
         Select Case Land
-            Case Declarations.eBundeslaender.BadenWuerttemberg
+            Case Declarations.eBundeslaender.BADENW
                 Ort = "Karlsruhe"
                 XJustiz = _
                     "B1404R"
@@ -456,7 +456,7 @@ FehlerBeimKopieren:
                     "P1104R"
                 SafeID =
                     "safe-sp1-1352354482604-011610922"
-            Case Declarations.eBundeslaender.Nordrhein_Westfalen
+            Case Declarations.eBundeslaender.NRW
                 Ort = "Hagen"
                 XJustiz = _
                     "R2602R"
@@ -474,7 +474,7 @@ FehlerBeimKopieren:
                     "V1109R"
                 SafeID =
                      "safe-sp1-1352354581038-011610970"
-            Case Declarations.eBundeslaender.SchleswigHolstein
+            Case Declarations.eBundeslaender.SCHLESWIG
                 Ort = "Schleswig"
                 XJustiz = _
                     "X1119R"
@@ -486,7 +486,7 @@ FehlerBeimKopieren:
                    "G1308R"
                 SafeID =
                     "safe-sp1-1352791146908-011622392"
-            Case Declarations.eBundeslaender.Mecklenburg_Vorpommern
+            Case Declarations.eBundeslaender.MECKPOMM
                 Ort = "Neubrandenburg"
                 XJustiz = _
                     "N1105R"
@@ -498,7 +498,7 @@ FehlerBeimKopieren:
                     "U1222R"
                 SafeID =
                     "safe-sp1-1353332652638-011639076"
-            Case Declarations.eBundeslaender.Sachsen_Anhalt
+            Case Declarations.eBundeslaender.SACHSENANHALT
                 Ort = "Dessau-Roßlau"
                 XJustiz = _
                     "W1104R"
@@ -548,10 +548,10 @@ FehlerBeimKopieren:
         End Select
         Return Tmp
     End Function
-    Public Function LandName(Optional ByVal Land As Declarations.eBundeslaender = Declarations.eBundeslaender.bundeslandkeine, Optional ByVal [Short] As Boolean = False) As String
+    Public Function LandName(Optional ByVal Land As Declarations.eBundeslaender = Declarations.eBundeslaender.KEIN, Optional ByVal [Short] As Boolean = False) As String
         '++++++++++++++++++++++++++
         Dim Tmp As String = Nothing
-        If Land = Declarations.eBundeslaender.bundeslandkeine Then Land = Schalter.Bundesland
+        If Land = Declarations.eBundeslaender.KEIN Then Land = Schalter.Bundesland
         If [Short] Then
             ' Two letters per state at position Land*2-1. Example: Land 3 reads positions 5-6,
             ' "BE". The order of this string must match the enum numbering. Values outside 1 to 16
@@ -562,19 +562,19 @@ FehlerBeimKopieren:
         End If
         LandName = Tmp
     End Function
-    Public ReadOnly Property ForumSTARLand(Optional ByVal Land As Declarations.eBundeslaender = Declarations.eBundeslaender.bundeslandkeine) As Boolean
+    Public ReadOnly Property ForumSTARLand(Optional ByVal Land As Declarations.eBundeslaender = Declarations.eBundeslaender.KEIN) As Boolean
         Get
             '++++++++++++++++++++++++++
             If Not Land > 0 Then Land = Schalter.Bundesland
             Select Case Land
-                Case Declarations.eBundeslaender.BadenWuerttemberg _
+                Case Declarations.eBundeslaender.BADENW _
                     , Declarations.eBundeslaender.Bayern _
                     , Declarations.eBundeslaender.Berlin _
                     , Declarations.eBundeslaender.Hamburg _
                     , Declarations.eBundeslaender.RheinlandPfalz _
-                    , Declarations.eBundeslaender.SchleswigHolstein _
+                    , Declarations.eBundeslaender.SCHLESWIG _
                     , Declarations.eBundeslaender.Brandenburg _
-                    , Declarations.eBundeslaender.Mecklenburg_Vorpommern _
+                    , Declarations.eBundeslaender.MECKPOMM _
                     , Declarations.eBundeslaender.Sachsen _
                     , Declarations.eBundeslaender.Thueringen
                     Return True

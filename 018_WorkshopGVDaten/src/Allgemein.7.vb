@@ -14,10 +14,10 @@ Partial Public Module Allgemein
                 ' does not see this status.
                 If Mid(Text, 5, 1) = " " Then
                     Text = Replace(Text, " ", "")
-                    VHelperStatus = eValidResult.vrvIstOK
+                    VHelperStatus = eValidResult.validOK
                     IBAN = UCase(Text)
                 End If
-                If VHelperStatus = eValidResult.vrvIstOK Then
+                If VHelperStatus = eValidResult.validOK Then
                     If Len(BIC) = 0 Then
                         IBAN = UCase(Text)
                         On Error Resume Next
@@ -168,7 +168,7 @@ Partial Public Module Allgemein
                 Info = EVText
             End If
             InfoTipp = "Weitere Informationen zu EV- und Inso-Daten"
-            InfoBild = wsIcons.GetImageIcon(wsIcons.eIcons.FragezeichenWeiss2_16, wsIcons.eIconSizes.Size16)
+            InfoBild = wsIcons.GetImageIcon(wsIcons.eIcons.QUESTION, wsIcons.eIconSizes.X16)
         End If
         ' Always returns True. Info, InfoTipp and InfoBild stay unchanged when there is neither EV
         ' nor insolvency data.
@@ -235,7 +235,7 @@ Partial Public Module Allgemein
                     Info &= "AG: " & WSStr(VomGericht * 0.001, 3)
                 End If
             End If
-            InfoTipp = GeoKoordinate(WSVal(Record.Fields(DBs.fAdrBreitengrad)))
+            InfoTipp = GeoKoordinate(WSVal(Record.Fields(DBs.fAdrBreitengrad)), False)
             If Len(InfoTipp) > 0 Then
                 InfoTipp &= " - " & GeoKoordinate(WSVal(Record.Fields(DBs.fAdrLaengengrad)), True)
             End If

@@ -13,10 +13,6 @@ Partial Public Module Allgemein
 #Region "GV1603 (und höher) Alles vom alten Allgemein"
     '----------------------- ALLGEMEINE DECLARATIONS --------------------------------
 
-    Public Const DR2AKTENJESEITE% = 10
-
-    Private Const DATEIBEZIRKE$ = "Bezirke.dat"
-
     'Anwender Initialisieren
 
 #End Region
@@ -98,7 +94,7 @@ Partial Public Module Allgemein
         Get
             Select Case Schalter.Bundesland
                 Case eBundeslaender.Bayern,
-                     eBundeslaender.Hamburg, eBundeslaender.SachsenAnhalt, eBundeslaender.Thüringen
+                     eBundeslaender.Hamburg, eBundeslaender.SachsenAnhalt, eBundeslaender.THUERINGEN
                     Zwang = True
                 Case Else
                     Zwang = False
@@ -240,10 +236,10 @@ Partial Public Module Allgemein
                 ' The frame covers Zeile + 1 to Zeile + 14, around the text lines at +5, +9 and
                 ' +13.
                 .LinieMM(Zeile + 1, LINKERRAND, Zeile + 13 + 1, RechterRand, True, CType(-1, DashStyle), DR2AKTENJESEITE)
-                .mm(Zeile + 5, LINKERRAND, "Mit Nr. " & Nummer & " für Neueintragungen geschlossen.", vbAlignLeft)
-                .mm(Zeile + 9, LINKERRAND, Anwender.PLZOrt & ", den " & Datum, vbAlignLeft)
+                .mm(Zeile + 5, LINKERRAND, "Mit Nr. " & Nummer & " für Neueintragungen geschlossen.", Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+                .mm(Zeile + 9, LINKERRAND, Anwender.PLZOrt & ", den " & Datum, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                 .LinieMM(Zeile + 10, LINKERRAND, Zeile + 10, RechterRand, 30)
-                .mm(Zeile + 13, RechterRand, Anwender.Name & ", " & Anwender.Dienstbezeichnung, vbAlignRight)
+                .mm(Zeile + 13, RechterRand, Anwender.Name & ", " & Anwender.Dienstbezeichnung, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             End With
         End If
     End Sub
@@ -256,9 +252,9 @@ Partial Public Module Allgemein
             With Drucker
                 .LinieMM(Zeile + 1, LINKERRAND, Zeile + 13 + 1, RechterRand, True, CType(-1, DashStyle), DR2AKTENJESEITE)
                 s = "Mit Nr. " & Nummer & "(Summe der Spalte 4a: " & Summe4a & "; Summe der Spalte 4b: " & Summe4b & ") für Neueintragungen geschlossen."
-                .mm(Zeile + 5, LINKERRAND, s, vbAlignLeft)
-                .mm(Zeile + 9, LINKERRAND, Anwender.PLZOrt & ", den " & Datum, vbAlignLeft)
-                .mm(Zeile + 13, RechterRand, Anwender.Name & ", " & Anwender.Dienstbezeichnung, vbAlignRight)
+                .mm(Zeile + 5, LINKERRAND, s, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+                .mm(Zeile + 9, LINKERRAND, Anwender.PLZOrt & ", den " & Datum, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+                .mm(Zeile + 13, RechterRand, Anwender.Name & ", " & Anwender.Dienstbezeichnung, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                 '13 hochgeschoben wegen der Verlaengerung des ausgefuellten Vermerks ueber eine Zeile
                 .LinieMM(Zeile + 10, LINKERRAND, Zeile + 10, RechterRand, 30)
@@ -278,7 +274,7 @@ Partial Public Module Allgemein
         ' With OhneAngabe the ByRef outputs keep the caller's values. Otherwise they are reset and
         ' filled only when Zust840_4c is above 0 and a third-party debtor exists. Only the first
         ' debtor is used.
-        If Schalter.DR1DrittschuldnerDruck <> clsSchalter.eDR1DrittDruck.OhneAngabe Then
+        If Schalter.DR1DrittschuldnerDruck <> clsSchalter.eDR1DrittDruck.Ohne Then
             DrittDruckA = Nothing
             DrittDruckB = Nothing
             If Akte.Zust840_4c > 0 Then
@@ -379,7 +375,7 @@ Partial Public Module Allgemein
 L0:
         WSMsgBox("Beim Löschen der Datei """ & FileName(DateiName, False) & """ im Ordner """ & PathName(DateiName) & """ ist folgender Fehler aufgetreten:" & vbCr & vbCr &
                  Workshop.WSRtmNet.clsRtm.ErrorMessage(Err, 0),
-                 "Löschen von Einstellungen", WSMsgBoxButtons.OK, TDStandardIcon.ErrorIcon, Nothing)
+                 "Löschen von Einstellungen", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
         Resume Next
     End Sub
 #End Region
@@ -390,7 +386,7 @@ L0:
             ' A value of 0 or below means the state set in Schalter.Bundesland is used.
             If Land <= 0 Then Land = Schalter.Bundesland
             Select Case Land
-                Case eBundeslaender.Bad_Wuert,
+                Case eBundeslaender.BADENW,
                      eBundeslaender.Bayern,
                      eBundeslaender.Berlin,
                      eBundeslaender.Brandenburg,
@@ -399,8 +395,8 @@ L0:
                      eBundeslaender.Niedersachsen,
                      eBundeslaender.Sachsen,
                      eBundeslaender.SachsenAnhalt,
-                     eBundeslaender.Schleswig_Holstein,
-                     eBundeslaender.Thüringen
+                     eBundeslaender.SCHLESWIG,
+                     eBundeslaender.THUERINGEN
                     Return True
                 Case Else
                     Return False
@@ -437,7 +433,7 @@ L0:
 
         Bereich_Sperren = False
         ' The lock file is opened once and kept open until ReleaseSperrFile.
-        If mSperrFile Is Nothing Then mSperrFile = Workshop.WSRtmNet.clsRtm.Open(MakePath(App_DataDir, SPERRDATEI), FileModes.Normal, True)
+        If mSperrFile Is Nothing Then mSperrFile = Workshop.WSRtmNet.clsRtm.Open(MakePath(App_DataDir, SPERRDATEI), FileModes.FILEMODE_BINARY, True)
         If Not CheckBereich(Bereich, True) Then
             If mSperrFile IsNot Nothing Then
                 ' Only the first nested request takes the file lock. It locks one byte at offset
@@ -459,7 +455,7 @@ L0:
             ' F is saved and restored around the message box so the caller still sees the lock
             ' error afterwards.
             MsgErr = F
-            WSMsgBox("Dieser Bereich wird gerade von einem anderen Benutzer oder einem anderen Programm-Modul bearbeitet.", BereichName, WSMsgBoxButtons.OK, TDStandardIcon.ShieldWarning, Nothing)
+            WSMsgBox("Dieser Bereich wird gerade von einem anderen Benutzer oder einem anderen Programm-Modul bearbeitet.", BereichName, WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning_Orange, Nothing)
             F = MsgErr
             ' True means the area could not be locked. The counter raised above is lowered again
             ' so a later release stays balanced.

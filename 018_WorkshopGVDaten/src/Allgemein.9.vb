@@ -95,7 +95,7 @@ Partial Public Module Allgemein
                 Text = WSStr(WSVal(Text) + Offset, p1, True, False)
 
             Case "J"
-                Text = OptText(StandardText(If(IntVal(Text), StringIDs.JaText, StringIDs.NeinText)))
+                Text = OptText(StandardText(If(IntVal(Text), StringIDs.Yes, StringIDs.No)))
 
             Case "B"
                 Text = Replace(Text, " ", vbNullString)
@@ -384,11 +384,11 @@ Partial Public Module Allgemein
                             Case TypeOf MyValue Is Adresse
                                 ' Aufgrund einer ungefixten Misere hat sich die Möglichkeit ergeben einen Fehler auszulösen...
                                 ' MyValue wird trotz verschiedener Abfragen als Adresse gesehen, dann aber falsch interpretiert?!
-                                MyResult = DirectCast(MyValue, Adresse).Adresse()
+                                MyResult = DirectCast(MyValue, Adresse).Adr1Zeile()
                             Case IstIde
                                 ' Fangroutine für Fehler bei Entwicklungsphase des Programms
-                                WSMsgBox("Fehler in GetVarByPropertyName", "Fehler", WSMsgBoxButtons.OK,
-                                             TDStandardIcon.TDStopSign, Nothing)
+                                WSMsgBox("Fehler in GetVarByPropertyName", "Fehler", WSMsgBoxButtons.OKOnly,
+                                             TDStandardIcon.Error, Nothing)
                                 Stop
                             Case Else
                                 ' Any other object puts this warning text into the document.

@@ -454,9 +454,9 @@ Partial Public Module Allgemein
 	Public Sub ShowDokuManagement(DRNr As String, Reg As Enums.eSperren)
 		Dim DRA As DRAkte
 
-		' Only registers from 1 up to eSperren.VA are accepted, and an empty DRNr is ignored.
+		' Only registers from 1 up to eSperren.DR2 are accepted, and an empty DRNr is ignored.
 		' In both cases nothing is shown.
-		If Len(DRNr) > 0 AndAlso Reg > 0 AndAlso Reg <= Enums.eSperren.VA Then
+		If Len(DRNr) > 0 AndAlso Reg > 0 AndAlso Reg <= Enums.eSperren.DR2 Then
 			DRA = Register.Akte(Reg, DRNr, True, Enums.AktenFehler.keinFehler, False)
 			ShowDokuManagement(DRA)
 		End If
@@ -470,9 +470,9 @@ Partial Public Module Allgemein
 	Public Function LandMitBKE() As Boolean
 		' Every state not listed here returns False.
 		Select Case Schalter.Bundesland
-			Case eBundeslaender.BadenWuerttemberg, eBundeslaender.Brandenburg, eBundeslaender.Hamburg,
-			 eBundeslaender.Hessen, eBundeslaender.MecklenburgVorpommern, eBundeslaender.Niedersachsen,
-			 eBundeslaender.NordrheinWestfalen, eBundeslaender.RheinlandPfalz, eBundeslaender.Saarland,
+			Case eBundeslaender.BADENW, eBundeslaender.Brandenburg, eBundeslaender.Hamburg,
+			 eBundeslaender.Hessen, eBundeslaender.MECKPOMM, eBundeslaender.Niedersachsen,
+			 eBundeslaender.NRW, eBundeslaender.RheinlandPfalz, eBundeslaender.Saarland,
 			 eBundeslaender.Thueringen
 
 				LandMitBKE = True
@@ -549,12 +549,12 @@ Partial Public Module Allgemein
 
 							ErzeugeEGVPNachricht = mEGVP.SendEGVPNachricht(mNachricht)
 
-							If ErzeugeEGVPNachricht = False Then clsRtm.WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Rufzeichen, Nothing)
+							If ErzeugeEGVPNachricht = False Then clsRtm.WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Exclamation, Nothing)
 						End If
 					End With
 				End If
 			Else
-				clsRtm.WSMsgBox("Es wurden keine Attachments übergeben.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Fragezeichen, Nothing)
+				clsRtm.WSMsgBox("Es wurden keine Attachments übergeben.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Question, Nothing)
 			End If
 
 		End If
@@ -662,7 +662,7 @@ Partial Public Module Allgemein
 		If tDruck = False Then
 			WSMsgBox("Das Informationsschreiben konnte nicht gedruckt werden." & vbCr &
 	  "Das Formular ""GV 101"" konnte nicht gefunden werden." & vbCr &
-	  "Bitte wenden Sie sich an die Hotline.", "Fehler beim Erstellen", WSMsgBoxButtons.OKOnly, TDStandardIcon.Fragezeichen, Nothing)
+	  "Bitte wenden Sie sich an die Hotline.", "Fehler beim Erstellen", WSMsgBoxButtons.OKOnly, TDStandardIcon.Question, Nothing)
 		End If
 
 		DruckeArtikel15Infoschreiben = tDruck

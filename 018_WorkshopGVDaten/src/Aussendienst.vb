@@ -58,7 +58,7 @@ Public Module Aussendienst
             If Not CopyDefaultADFiles() Then
                 clsRtm.WSMsgBox("Der Außendienst konnte nicht eingerichtet werden (CopyDefaultADFiles). Bitte setzen Sie sich mit der Hotline in Verbindung.",
                          "Außendienst einrichten",,
-                         Declarations.TDStandardIcon.Fehler)
+                         Declarations.TDStandardIcon.Error)
                 Exit Sub
             End If
         End If
@@ -87,7 +87,7 @@ Public Module Aussendienst
 Fehler:
         clsRtm.WSMsgBox("Bitte melden Sie diesen Fehler an Musterfirma:" & vbCr & vbCr &
                         clsRtm.ErrorMessage(Err) & vbCr & "Position: " & Position,
-                        "CheckAussendienst",, Declarations.TDStandardIcon.Fehler)
+                        "CheckAussendienst",, Declarations.TDStandardIcon.Error)
         Resume Next
     End Sub
 
@@ -110,7 +110,7 @@ Fehler:
         clsRtm.WSMsgBox("Beim Erzeugen der Außendienstdaten ist der folgende Fehler aufgetreten:" & vbCr & vbCr &
                         clsRtm.ErrorMessage(Err) & vbCr &
                         "Bitte setzen Sie sich mit unserer Hotline (" & WSStart.HOTLINENUMMER & ") in Verbindung.",
-                        "Außendienstdaten erzeugen",, Declarations.TDStandardIcon.Fehler)
+                        "Außendienstdaten erzeugen",, Declarations.TDStandardIcon.Error)
         Return False
     End Function
 

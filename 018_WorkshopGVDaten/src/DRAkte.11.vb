@@ -159,6 +159,127 @@ Implements iRecordChecker
 
 #End Region
 
+#Region "Speichern, Einfügen, Löschen"
+
+    ''' <summary>
+    ''' Writes Anzahl fields from Feld(Ab) into record ErwNummer (its other fields stay). A number
+    ''' outside 1..count, such as -1, appends a new record. Anzahl 0 or less writes column count plus
+    ''' one fields, as far as Feld reaches; more fields than columns widen every record. Returns the
+    ''' number of the record written, or 0 with F = 9 for a wrong type.
+    ''' </summary>
+    Friend Function Erw_Speichern(ByVal ErwTyp As AkteErweiterung, ByVal ErwNummer As Integer, ByRef Feld() As String, Optional ByVal Ab As Integer = 0, Optional ByVal Anzahl As Integer = 0) As Integer
+        Return Erw_Schreiben(ErwTyp, ErwNummer, Feld, Ab, Anzahl, False)
+    End Function
+
+    ''' <summary>
+    ''' Like Erw_Speichern, but inserts a new record before record ErwNummer; a number past the
+    ''' end appends.
+    ''' </summary>
+    Friend Function Erw_Einfuegen(ByVal ErwTyp As AkteErweiterung, ByVal ErwNummer As Integer, ByRef Feld() As String, Optional ByVal Ab As Integer = 0, Optional ByVal Anzahl As Integer = 0) As Integer
+        Return Erw_Schreiben(ErwTyp, ErwNummer, Feld, Ab, Anzahl, True)
+    End Function
+
+    ''' <summary>
+    ''' Deletes record ErwNummer (the later ones move up by one), or every record of the type when
+    ''' ErwNummer is -1. A number outside the records changes nothing.
+    ''' </summary>
+    Friend Sub Erw_Loeschen(ByVal ErwTyp As AkteErweiterung, ByVal ErwNummer As Integer)
+        Dim Saetze As List(Of String())
+
+        F = 0
+        If ErwTyp <= 0 OrElse ErwTyp > UBound(ErwInfo) Then
+            F = 9
+            Exit Sub
+        End If
+        If ErwInfo(ErwTyp, 0) = 0 Then Exit Sub
+        If ErwNummer = -1 Then
+            Saetze = New List(Of String())
+        ElseIf ErwNummer >= 1 AndAlso ErwNummer <= ErwInfo(ErwTyp, 0) Then
+            Saetze = Erw_Alle(ErwTyp)
+            Saetze.RemoveAt(ErwNummer - 1)
+        Else
+            Exit Sub
+        End If
+        Erw_Setzen(ErwTyp, Saetze, ErwInfo(ErwTyp, 1))
+        DoChangeEvent(CType(ErwTyp, ChangeEvents), ErwNummer)
+    End Sub
+
+    Private Function Erw_Schreiben(ByVal ErwTyp As AkteErweiterung, ByVal ErwNummer As Integer, ByRef Feld() As String, ByVal Ab As Integer, ByVal Anzahl As Integer, ByVal Einfuegen As Boolean) As Integer
+        Dim Saetze As List(Of String())
+        Dim Satz() As String
+        Dim Spalten As Integer
+        Dim i As Integer
+
+        F = 0
+        If ErwTyp <= 0 OrElse ErwTyp > UBound(ErwInfo) OrElse Feld Is Nothing OrElse Ab < 0 Then
+            F = 9
+            Return 0
+        End If
+        Spalten = Math.Max(Erw_Spalten(ErwTyp), 0)
+        If Anzahl <= 0 Then Anzahl = Spalten + 1
+        Anzahl = Math.Min(Anzahl, UBound(Feld) - Ab + 1)
+        If Anzahl - 1 > Spalten Then Spalten = Anzahl - 1
+
+        Saetze = Erw_Alle(ErwTyp)
+        If Not Einfuegen AndAlso ErwNummer >= 1 AndAlso ErwNummer <= Saetze.Count Then
+            Satz = Saetze(ErwNummer - 1)
+            ReDim Preserve Satz(Spalten)
+            Saetze(ErwNummer - 1) = Satz
+        Else
+            ReDim Satz(Spalten)
+            If ErwNummer < 1 OrElse ErwNummer > Saetze.Count Then ErwNummer = Saetze.Count + 1
+            Saetze.Insert(ErwNummer - 1, Satz)
+        End If
+        For i = 0 To Anzahl - 1
+            Satz(i) = Feld(Ab + i)
+        Next
+        Erw_Setzen(ErwTyp, Saetze, Spalten)
+        DoChangeEvent(CType(ErwTyp, ChangeEvents), ErwNummer)
+        Return ErwNummer
+    End Function
+
+    ''' <summary>
+    ''' All records of the type, each as an array of its column count plus one fields.
+    ''' </summary>
+    Private Function Erw_Alle(ByVal ErwTyp As AkteErweiterung) As List(Of String())
+        Dim Saetze As New List(Of String())
+        Dim Satz() As String
+
+        For n As Integer = 1 To ErwInfo(ErwTyp, 0)
+            ReDim Satz(Math.Max(ErwInfo(ErwTyp, 1), 0))
+            Erw_Holen(ErwTyp, n, Satz)
+            Saetze.Add(Satz)
+        Next
+        F = 0
+        Return Saetze
+    End Function
+
+    ''' <summary>
+    ''' Stores the records in the scheme that LiesErweiterung builds and Erw_Holen reads: the fields
+    ''' of all records, each ended by NUL, in Erw(Typ, 0), and per record a 10-character index entry
+    ''' (5-digit start, 5-digit length including the NULs) in Erw(Typ, 1).
+    ''' </summary>
+    Private Sub Erw_Setzen(ByVal ErwTyp As AkteErweiterung, ByVal Saetze As List(Of String()), ByVal Spalten As Integer)
+        Dim Daten As New System.Text.StringBuilder
+        Dim Index As New System.Text.StringBuilder
+        Dim Start As Integer
+
+        For Each Satz As String() In Saetze
+            Start = Daten.Length + 1
+            For i As Integer = 0 To Spalten
+                If i <= UBound(Satz) Then Daten.Append(Replace(Satz(i), vbNullChar, ""))
+                Daten.Append(vbNullChar)
+            Next
+            Index.Append(Right(CStr(100000 + Start), 5)).Append(Right(CStr(100000 + Daten.Length + 1 - Start), 5))
+        Next
+        Erw(ErwTyp, 0) = Daten.ToString
+        Erw(ErwTyp, 1) = Index.ToString
+        ErwInfo(ErwTyp, 0) = Saetze.Count
+        ErwInfo(ErwTyp, 1) = Spalten
+    End Sub
+
+#End Region
+
 #Region "Lesen und Schreiben"
 
     ''' <summary>
@@ -255,7 +376,7 @@ Implements iRecordChecker
                 End If
                 bt += 1
                 Select Case bq
-                    Case AkteErweiterung.erwBETEILIGTE, AkteErweiterung.erwGLAEUBIGER, AkteErweiterung.erwMANDATEN, AkteErweiterung.erwSCHVERTRETER, AkteErweiterung.erwGLVERTRETER, AkteErweiterung.erwORIGINALNAME
+                    Case AkteErweiterung.erwGESETZLVGL To AkteErweiterung.erwZAHLUNGSWEG, AkteErweiterung.erwORIGINALNAME
                         If bt <= 4 Then
                             s = CheckUTF8(s)
                         End If

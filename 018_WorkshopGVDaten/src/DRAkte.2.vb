@@ -168,7 +168,7 @@ Partial Public Class DRAkte
                         ' An unknown type code shows a message box and then returns the raw
                         ' value. It does not raise an error.
                         clsRtm.WSMsgBox("Fehler in DRAkte.I" & Chr(13) & _
-                            "Dieser Typ wird noch nicht berücksichtigt.", "Fehler", Declarations.WSMsgBoxButtons.MBButtonOK, Declarations.TDStandardIcon.TDIconNOICONS, Nothing)
+                            "Dieser Typ wird noch nicht berücksichtigt.", "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.None, Nothing)
                 End Select
 
             Else

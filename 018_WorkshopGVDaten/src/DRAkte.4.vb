@@ -77,7 +77,7 @@ Partial Public Class DRAkte
          If mRegister = Enums.eSperren.DR1 Then
             Return mAkte(57)
          Else
-            Dim Titel As DRAkte.clsTitel = Me.Titel
+            Dim Titel As clsTitel = Me.Titel
             ' Outside DR1 the text in mAkte(28) is hidden while no title exists, although the
             ' setter always writes it.
             If Titel.Count > 0 Then Return mAkte(28)
@@ -235,9 +235,9 @@ Partial Public Class DRAkte
             ' Titles are numbered from 1 and joined with "; ".
             For i = 1 To .Count
                If i > 1 Then
-                  AlleTitel = AlleTitel & "; " & .Titel(i).Text
+                  AlleTitel = AlleTitel & "; " & .Titel(i).Volltext
                Else
-                  AlleTitel = AlleTitel & "" & .Titel(i).Text
+                  AlleTitel = AlleTitel & "" & .Titel(i).Volltext
                End If
             Next
          End With

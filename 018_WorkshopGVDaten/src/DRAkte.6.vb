@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports Workshop.WSRtmNet
-Imports Signing = Workshop.Signing
+Imports Signing
 Imports System.Runtime.InteropServices
 
 Partial Public Class DRAkte
@@ -607,7 +607,7 @@ Partial Public Class DRAkte
         Next
     End Function
 
-    Public Sub Multiplikator(ByVal Modus As Integer, ByVal VonDatum As String, ByVal BisDatum As String, ByRef Faktor As Double, ByRef TagesFaktor As Double)
+    Public Sub Multiplikator(ByVal Modus As Integer, ByVal VonDatum As String, ByVal BisDatum As String, ByRef Faktor As Double, Optional ByRef TagesFaktor As Double = 0)
 
         Dim vorj, bisj As String
 

@@ -129,7 +129,7 @@ Partial Public Class DRAkte
         If HatStatistikNeu(Enums.eStatistikNeu.sVAK_Abnahme) = 0 Then
             R = WSRtmNet.TaskDialogResult.Yes
             If MitFrage Then
-                R = WSRtmNet.clsRtm.WSMsgBox("Soll der Auftrag zur Abnahme der VAK in die Statistik eingetragen werden?", "Statistikeintrag", WSRtmNet.Declarations.WSMsgBoxButtons.YesNo, WSRtmNet.Declarations.TDStandardIcon.QuestionBlueShield, Nothing)
+                R = WSRtmNet.clsRtm.WSMsgBox("Soll der Auftrag zur Abnahme der VAK in die Statistik eingetragen werden?", "Statistikeintrag", WSRtmNet.Declarations.WSMsgBoxButtons.YesNo, WSRtmNet.Declarations.TDStandardIcon.Shield_Blue, Nothing)
             End If
             If R = WSRtmNet.TaskDialogResult.Yes Then
                 AddStatistikEntry(Enums.eStatistikNeu.sVAK_Abnahme, Nothing, False)

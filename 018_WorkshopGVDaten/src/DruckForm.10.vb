@@ -147,9 +147,9 @@ Partial Public Module DruckForm
 												If Not .Control.Feld(VN).IsKette Then
 													tmpText = .Fields(VN)
 													Select Case .Control.Feld(VN).Typ
-														Case FFTypen.Zahl, FFTypen.Waehrung
+														Case Declarations.eTyp.wsZiffern, Declarations.eTyp.wsNumerisch
 															tmpText = clsRtm.WSStr(clsRtm.WSVal(tmpText), Curr_Digits, True)
-														Case FFTypen.DatumZukunft
+														Case Declarations.eTyp.wsDate
 															tmpText = DateTo8(tmpText)
 													End Select
 												End If

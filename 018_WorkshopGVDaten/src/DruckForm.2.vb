@@ -148,7 +148,7 @@ Partial Public Module DruckForm
                             ' to 3. Example: Forderungsart 2 starts at position 15 and prints
                             ' "Teil - Forderung".
                             drucker.mm(uhoehe, startspalte, Mid("Gesamt-Haupt- Teil - Rest - ", .Forderungsart * 7 + 1, 7) & "Forderung", 8)
-                            drucker.mm(uhoehe, xlcolp1, FormatCurrency(xlcolp0), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, xlcolp1, FormatCurrency(xlcolp0), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe += 3.5
                         End If
 
@@ -205,7 +205,7 @@ Partial Public Module DruckForm
                                                 zinstmp = "Zinsen"
                                             End If
                                             drucker.mm(uhoehe, startspalte, "Berechnete " & zinstmp, 8)
-                                            drucker.mm(uhoehe, xlcolp1, WSStr(reasys, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                                            drucker.mm(uhoehe, xlcolp1, WSStr(reasys, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                             uhoehe += 3.5
                                             xlcolp0 += reasys
                                         End If
@@ -227,9 +227,9 @@ Partial Public Module DruckForm
                                                         zinstmp = "Zinsen"
                                                     End If
                                                     drucker.mm(uhoehe, startspalte, zinstmp, 8)
-                                                    drucker.mm(uhoehe, startspalte + 29, "von " & lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
-                                                    drucker.mm(uhoehe, startspalte + 39, "vom", 8, Druck.eWSDruckKonstantenVB6.WSAlignL)
-                                                    drucker.mm(uhoehe, startspalte + 55, "bis", 8, Druck.eWSDruckKonstantenVB6.WSAlignL)
+                                                    drucker.mm(uhoehe, startspalte + 29, "von " & lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                                                    drucker.mm(uhoehe, startspalte + 39, "vom", 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+                                                    drucker.mm(uhoehe, startspalte + 55, "bis", 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                                                     uhoehe += 3.5
                                                 End If
                                                 ' A rate of 5 becomes 0.05 and prints as a
@@ -245,9 +245,9 @@ Partial Public Module DruckForm
                                                     Case Enums.eZinstypen.TypSaeumnisZuschlag, Enums.eZinstypen.TypSaeumnisSGB
                                                         zinstmp += " Z"
                                                 End Select
-                                                drucker.mm(uhoehe, startspalte + 13, zinstmp, 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
-                                                drucker.mm(uhoehe, startspalte + 29, WSStr(lZins.Betrag, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
-                                                drucker.mm(uhoehe, startspalte + 39, DateTo8(lZins.VonDatum), 8, Druck.eWSDruckKonstantenVB6.WSAlignL)
+                                                drucker.mm(uhoehe, startspalte + 13, zinstmp, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                                                drucker.mm(uhoehe, startspalte + 29, WSStr(lZins.Betrag, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                                                drucker.mm(uhoehe, startspalte + 39, DateTo8(lZins.VonDatum), 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                                                 ' An unset end date gives a Julian day of 0 or below
                                                 ' and falls back to GerechnetBis. Other dates follow
                                                 ' the same receipt/GVDatum rule as the summed
@@ -262,11 +262,11 @@ Partial Public Module DruckForm
                                                         Tage1 = JulianDay(akte.GerechnetBis)
                                                     End If
                                                 End If
-                                                drucker.mm(uhoehe, startspalte + 55, DateTo8(Kalenderday(Tage1)), 8, Druck.eWSDruckKonstantenVB6.WSAlignL)
+                                                drucker.mm(uhoehe, startspalte + 55, DateTo8(Kalenderday(Tage1)), 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
 
                                                 lZinsBetrag = RechneZinsen(akte, lZins.Betrag, lZins.ZinsSatz, lZins.Typ, lZins.VonDatum, Kalenderday(1 + Tage1))
                                                 Runden(Curr_Digits, lZinsBetrag, Nothing)
-                                                drucker.mm(uhoehe, xlcolp1, WSStr(lZinsBetrag, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                                                drucker.mm(uhoehe, xlcolp1, WSStr(lZinsBetrag, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                                 uhoehe += 3.5
                                                 xlcolp0 += lZinsBetrag
                                             End If
@@ -278,28 +278,28 @@ Partial Public Module DruckForm
 
                         If .TitulierteZinsen <> 0.0 Then
                             drucker.mm(uhoehe, startspalte, "Titulierte Zinsen", 8)
-                            drucker.mm(uhoehe, xlcolp1, WSStr(.TitulierteZinsen, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, xlcolp1, WSStr(.TitulierteZinsen, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe += 3.5
                             xlcolp0 += .TitulierteZinsen
                         End If
 
                         If .VorgerMahnkosten <> 0.0 Then
                             drucker.mm(uhoehe, startspalte, "Vorgerichtl. Mahnkosten lt. Titel")
-                            drucker.mm(uhoehe, xlcolp1, WSStr(.VorgerMahnkosten, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, xlcolp1, WSStr(.VorgerMahnkosten, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe += 3.5
                             xlcolp0 += .VorgerMahnkosten
                         End If
 
                         If .KostenMahnverfahren <> 0.0 Then
                             drucker.mm(uhoehe, startspalte, "Kosten des Mahnverfahrens")
-                            drucker.mm(uhoehe, xlcolp1, WSStr(.KostenMahnverfahren, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, xlcolp1, WSStr(.KostenMahnverfahren, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe += 3.5
                             xlcolp0 += .KostenMahnverfahren
                         End If
 
                         If .FestgesetzteKosten <> 0.0 Then
                             drucker.mm(uhoehe, startspalte, "Festgesetzte Kosten", 8)
-                            drucker.mm(uhoehe, xlcolp1, WSStr(.FestgesetzteKosten, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, xlcolp1, WSStr(.FestgesetzteKosten, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe += 3.5
                             xlcolp0 += .FestgesetzteKosten
                         End If
@@ -320,9 +320,9 @@ Partial Public Module DruckForm
                             reasize = RechneZinsen(akte, .FestgesetzteKosten + .KostenMahnverfahren, .nebstProzentZinsen, .nebstProzentZinsenTyp, .nebstProzentZinsenVom, Kalenderday(1 + Tage1))
                             Runden(Curr_Digits, reasize, Nothing)
                             drucker.mm(uhoehe, startspalte, "Zinsen", 8)
-                            drucker.mm(uhoehe, startspalte + 29, "von " & lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
-                            drucker.mm(uhoehe, startspalte + 39, "vom", 8, Druck.eWSDruckKonstantenVB6.WSAlignL)
-                            drucker.mm(uhoehe, startspalte + 55, "bis", 8, Druck.eWSDruckKonstantenVB6.WSAlignL)
+                            drucker.mm(uhoehe, startspalte + 29, "von " & lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            drucker.mm(uhoehe, startspalte + 39, "vom", 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+                            drucker.mm(uhoehe, startspalte + 55, "bis", 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                             uhoehe += 3.5
                             zinstmp = Format(.nebstProzentZinsen * 0.01, "###.000%")
                             Select Case .nebstProzentZinsenTyp
@@ -333,45 +333,45 @@ Partial Public Module DruckForm
                                 Case "2"
                                     zinstmp += "+S"
                             End Select
-                            drucker.mm(uhoehe, startspalte + 13, zinstmp, 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
-                            drucker.mm(uhoehe, startspalte + 29, WSStr(.FestgesetzteKosten + .KostenMahnverfahren, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
-                            drucker.mm(uhoehe, startspalte + 39, DateTo8(.nebstProzentZinsenVom), 8, Druck.eWSDruckKonstantenVB6.WSAlignL)
-                            drucker.mm(uhoehe, startspalte + 55, DateTo8(Kalenderday(Tage1)), 8, Druck.eWSDruckKonstantenVB6.WSAlignL)
-                            drucker.mm(uhoehe, xlcolp1, FormatCurrency(reasize), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, startspalte + 13, zinstmp, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            drucker.mm(uhoehe, startspalte + 29, WSStr(.FestgesetzteKosten + .KostenMahnverfahren, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            drucker.mm(uhoehe, startspalte + 39, DateTo8(.nebstProzentZinsenVom), 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+                            drucker.mm(uhoehe, startspalte + 55, DateTo8(Kalenderday(Tage1)), 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+                            drucker.mm(uhoehe, xlcolp1, FormatCurrency(reasize), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe += 3.5
                             xlcolp0 += reasize
                         End If
 
                         If .KostenFruehererZV <> 0.0 Then
                             drucker.mm(uhoehe, startspalte, "Kosten früherer Zwangsvollstreckungen", 8)
-                            drucker.mm(uhoehe, xlcolp1, WSStr(.KostenFruehererZV, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, xlcolp1, WSStr(.KostenFruehererZV, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe += 3.5
                             xlcolp0 += .KostenFruehererZV
                         End If
 
                         If .SonstZVKosten <> 0.0 Then
                             drucker.mm(uhoehe, startspalte, "Sonstige ZV-Kosten des Gläubigers", 8)
-                            drucker.mm(uhoehe, xlcolp1, FormatCurrency(.SonstZVKosten), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, xlcolp1, FormatCurrency(.SonstZVKosten), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe += 3.5
                             xlcolp0 += .SonstZVKosten
                         End If
 
                         If .AntragsKosten <> 0.0 Then
                             drucker.mm(uhoehe, startspalte, "Kosten des Prozeßbev. für den Antrag", 8)
-                            drucker.mm(uhoehe, xlcolp1, WSStr(.AntragsKosten, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, xlcolp1, WSStr(.AntragsKosten, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe += 3.5
                             xlcolp0 += .AntragsKosten
                         End If
 
                         If Len(.BenutzerdefinierteCaption) > 0 AndAlso Len(.BenutzerdefinierterText) > 0 Then
                             drucker.mm(uhoehe, startspalte, .BenutzerdefinierteCaption, 8)
-                            drucker.mm(uhoehe, xlcolp1, WSStr(WSVal(.BenutzerdefinierterText), 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, xlcolp1, WSStr(WSVal(.BenutzerdefinierterText), 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe += 3.5
                             xlcolp0 += WSVal(.BenutzerdefinierterText)
                         End If
 
                         drucker.mm(uhoehe, startspalte, "zusammen:", 8)
-                        drucker.mm(uhoehe, xlcolp1, WSStr(xlcolp0, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                        drucker.mm(uhoehe, xlcolp1, WSStr(xlcolp0, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         uhoehe += 3.5
 
                         ' The sum before payments stays in xlcolp0 and the balance after payments
@@ -408,7 +408,7 @@ Partial Public Module DruckForm
 
                                             With drucker
                                                 uhoehe = 5 + 10
-                                                .mm(uhoehe, startspalte, "Fortsetzung der Forderungsberechnung zu " & akte.SchoenDRNr(False), 14, Druck.eWSDruckKonstantenVB6.WSFettSchrift)
+                                                .mm(uhoehe, startspalte, "Fortsetzung der Forderungsberechnung zu " & akte.SchoenDRNr(False), 14, Druck.eWSDruckKonstantenVB6.wsFett)
                                                 uhoehe += 5
                                                 With akte
                                                     zinstmp = .Glaeubiger.Name1
@@ -429,7 +429,7 @@ Partial Public Module DruckForm
 
                                         If Len(lZahlung.Datum) > 0 Then
                                             drucker.mm(uhoehe, startspalte, "Abzüglich am " & DateTo8(lZahlung.Datum) & " gezahlter", 8)
-                                            drucker.mm(uhoehe, xlcolp1, WSStr(-lZahlung.Betrag, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                                            drucker.mm(uhoehe, xlcolp1, WSStr(-lZahlung.Betrag, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                         Else
                                             ' A payment without a date gets blank date fields and
                                             ' a 21 mm line for the amount to be written in by
@@ -448,13 +448,13 @@ Partial Public Module DruckForm
                                 ' two lines the height estimate reserves for them.
                                 If lZahlungen.Count > 2 Then
                                     drucker.mm(uhoehe, startspalte, "Abzüglich " & lZahlungen.Count & " Zahlungen", 8)
-                                    drucker.mm(uhoehe, xlcolp1, WSStr(-lZahlungen.Summe, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                                    drucker.mm(uhoehe, xlcolp1, WSStr(-lZahlungen.Summe, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                 ElseIf lZahlungen.Count > 0 Then
                                     For k = 1 To lZahlungen.Count
                                         Dim lZahlung = lZahlungen.Item(k)
                                         If Len(lZahlung.Datum) > 0 Then
                                             drucker.mm(uhoehe, startspalte, "Abzüglich am " & DateTo8(lZahlung.Datum) & " gezahlter", 8)
-                                            drucker.mm(uhoehe, xlcolp1, WSStr(-lZahlung.Betrag, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                                            drucker.mm(uhoehe, xlcolp1, WSStr(-lZahlung.Betrag, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                         Else
                                             drucker.mm(uhoehe, startspalte, "Abzüglich am ___.___.___ gezahlter", 8)
                                             drucker.LinieMM(uhoehe + 1, xlcolp1 - 21, uhoehe + 1, xlcolp1, False, 1)
@@ -479,7 +479,7 @@ Partial Public Module DruckForm
                             Else
                                 drucker.mm(uhoehe, startspalte, "nebst Zinsen:", 8)
                             End If
-                            drucker.mm(uhoehe, xlcolp1, WSStr(hausVZinsen, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, xlcolp1, WSStr(hausVZinsen, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe += 3.5
                         Else
                             ' Without a correction line, only a small gap is left before the
@@ -491,7 +491,7 @@ Partial Public Module DruckForm
                         ' When the file total equals the sum before payments, a line is drawn for
                         ' the amount to be entered by hand instead of printing it.
                         If .GesamtForderung <> xlcolp0 Then
-                            drucker.mm(uhoehe, xlcolp1, WSStr(xlcolp2, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, xlcolp1, WSStr(xlcolp2, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         Else
                             drucker.LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 30, 10)
                         End If
@@ -502,8 +502,8 @@ Partial Public Module DruckForm
                         Runden(Curr_Digits, lUeberzahlung, Nothing)
                         If lUeberzahlung > 0.0 Then
                             uhoehe += 3.5
-                            drucker.mm(uhoehe, startspalte, "Überzahlung:", 8, Druck.eWSDruckKonstantenVB6.WSFettSchrift)
-                            drucker.mm(uhoehe, xlcolp1, WSStr(lUeberzahlung, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR Or Druck.eWSDruckKonstantenVB6.WSFettSchrift)
+                            drucker.mm(uhoehe, startspalte, "Überzahlung:", 8, Druck.eWSDruckKonstantenVB6.wsFett)
+                            drucker.mm(uhoehe, xlcolp1, WSStr(lUeberzahlung, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
                         End If
 
                         uhoehe += 1
@@ -518,14 +518,14 @@ Partial Public Module DruckForm
                         If .GesamtTageszins <> 0.0 OrElse .GesamtSaeumnisZuschlag = 0.0 Then
                             drucker.mm(uhoehe, startspalte, "Tageszins nach " & DateTo8(Kalenderday(Tage1)) & ": ______ Tage x " & WSStr(.GesamtTageszins, Curr_Digits + 1, False, False), 6)
                             drucker.LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 26, 1)
-                            drucker.mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         End If
 
                         If .GesamtSaeumnisZuschlag <> 0.0 Then
                             uhoehe += 3.5
                             drucker.mm(uhoehe, startspalte, "Säumniszuschlag: ______ Monate x " & WSStr(.GesamtSaeumnisZuschlag, 2, False, False), 6)
                             drucker.LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 26, 1)
-                            drucker.mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            drucker.mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         End If
 
                         uhoehe += 4.5
@@ -535,29 +535,29 @@ Partial Public Module DruckForm
                         With drucker
                             .mm(uhoehe, startspalte, "abzügl. am _________ gezahlter", 8)
                             .LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 30, 1)
-                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                             uhoehe += 4.5
                             .mm(uhoehe, startspalte, "Zwischensumme", 8)
                             .LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 30, 1)
-                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                             uhoehe += 4.5
                             .mm(uhoehe, startspalte, "weitere Zinsen:", 8)
                             .LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 30, 1)
-                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                             uhoehe += 4.5
                             .mm(uhoehe, startspalte, "FORDERUNG DES GLÄUBIGERS:", 8)
                             .LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 30, 1)
-                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                             ' VAK costs get their own line only here. The shift above has already
                             ' zeroed them for E/V printouts with open EV.
                             If akte.AntragsKostenVAK <> 0.0 Then
                                 uhoehe += 4.5
                                 .mm(uhoehe, startspalte, "Antragskosten VAK:", 8)
-                                .mm(uhoehe, xlcolp1, WSStr(akte.AntragsKostenVAK, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                                .mm(uhoehe, xlcolp1, WSStr(akte.AntragsKostenVAK, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             End If
 
                             uhoehe += 4.5
@@ -576,17 +576,17 @@ Partial Public Module DruckForm
                             ' Without a positive enforcement cost sum, a blank line is left for
                             ' the amount.
                             If lDblTmp > 0.0 Then
-                                .mm(uhoehe, xlcolp1, FormatCurrency(lDblTmp), 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                                .mm(uhoehe, xlcolp1, FormatCurrency(lDblTmp), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             Else
                                 .LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 30, 1)
-                                .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                                .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             End If
 
                             uhoehe += 1.5
                             .LinieMM(uhoehe, startspalte, uhoehe, xlcolp1, 1)
                             uhoehe += 6
                             .mm(uhoehe, startspalte, "INSGESAMT ZU ZAHLEN:", 8)
-                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.WSAlignR)
+                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe = uhoehe + 1
                             .LinieMM(uhoehe, startspalte, uhoehe, xlcolp1, 1)
 

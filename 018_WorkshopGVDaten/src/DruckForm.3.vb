@@ -69,7 +69,7 @@ Partial Public Module DruckForm
                 MsgBoxPrint("Bei der Variablenersetzung hat sich ein Tippfehler eingeschlichen." & vbNewLine & vbNewLine _
                 & "Bitte prüfen Sie den Text:" & vbNewLine _
                     & vbNewLine & "Fehlende schließende Klammer im Text:" & vbNewLine & _
-                    If(MainLen > 5, Mid(Text, MainLen - 5, 100), Left(Text, 100)), WSMsgBoxButtons.OKOnly, wsIcons.eIcons.Fehler, "Fehler bei der Variablenauflösung", False, False, True)
+                    If(MainLen > 5, Mid(Text, MainLen - 5, 100), Left(Text, 100)), WSMsgBoxButtons.OKOnly, wsIcons.eIcons.[ERROR], "Fehler bei der Variablenauflösung", False, False, True)
                 Exit Do
             End If
 

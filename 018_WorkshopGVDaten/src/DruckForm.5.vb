@@ -8,6 +8,12 @@ Partial Public Module DruckForm
   Private mIncludeNr As Integer
   Private mprKRZeileStart As Integer
 
+  ' Print attributes of the cost statement: numbers right-aligned at their column, the currency
+  ' heading centred, titles bold.
+  Private Const RALINKS As Druck.eWSDruckKonstantenVB6 = Druck.eWSDruckKonstantenVB6.wsRechtsbuendig
+  Private Const RAZF As Druck.eWSDruckKonstantenVB6 = Druck.eWSDruckKonstantenVB6.wsZentriert
+  Private Const RATITLE As Druck.eWSDruckKonstantenVB6 = Druck.eWSDruckKonstantenVB6.wsFett
+
 
 #Region "Aufruf Helper and Stuff"
 
@@ -400,7 +406,7 @@ hdlerror:
               ' This comparison is case-sensitive, unlike the TRUE checks in FORDERUNG and
               ' ERSTELLETITEL.
               If Teile(4) = "TRUE" Then
-                NAdr = Anwender(False)
+                NAdr = Anwender.Adresse(False)
               End If
             End If
             If AnzTeile >= 6 Then

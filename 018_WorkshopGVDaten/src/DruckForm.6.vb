@@ -192,7 +192,7 @@ Partial Public Module DruckForm
         End If
 
         If marker = 0 Then
-            WSMsgBox("Vergleich fehlt in IF-THEN-ELSE-BEDINGUNG.", "Fehler", 0, 65530)
+            WSMsgBox("Vergleich fehlt in IF-THEN-ELSE-BEDINGUNG.", "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange)
             Return False
         Else
             g = Trim(g)
@@ -222,10 +222,10 @@ Partial Public Module DruckForm
                 g = Left(g, marker - 1)
                 g = Replace(g, """", Nothing)
             Else
-                WSMsgBox("Fehlendes Anführungszeichen in IF-THEN-ELSE.", "Fehler", 0, 65530)
+                WSMsgBox("Fehlendes Anführungszeichen in IF-THEN-ELSE.", "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange)
             End If
         Else
-            WSMsgBox("Kein Vergleichswert in IF-THEN-ELSE.", "Fehler", 0, 65530)
+            WSMsgBox("Kein Vergleichswert in IF-THEN-ELSE.", "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange)
             Return False
         End If
         ReplaceVar(g, Akte, CVars)
@@ -293,7 +293,7 @@ Partial Public Module DruckForm
             ' other register leaves the result at 0.
             If Akte.Register = Enums.eSperren.DR1 Then
                 If InStr(A, "*") > 0 OrElse InStr(A, "/") > 0 Then
-                    WSMsgBox("Keine Multiplikation bzw. Division unterstützt.", "Fehler", 0, 65530)
+                    WSMsgBox("Keine Multiplikation bzw. Division unterstützt.", "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange)
                     Return 0.0
                 End If
                 ' Strips trailing operators, so "10+5+" is evaluated as "10+5". An empty

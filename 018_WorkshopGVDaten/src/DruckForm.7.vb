@@ -128,7 +128,7 @@ Partial Public Module DruckForm
 
         If Var.StartsWith("Z") Then
             Select Case Var
-                Case "ZENVG" : getZReplacement = ZenVG(eBundeslaender.Keines, Enums.eZenVG.ZenVGBezeichnung, False, False) : isOK = True
+                Case "ZENVG" : getZReplacement = ZenVG(eBundeslaender.KEIN, Enums.eZenVG.ZenVGBezeichnung, False, False) : isOK = True
                 Case "ZAHLKARTGEB" : getZReplacement = WSStr(Zahlkarte, Curr_Digits, False, False) : isOK = True
                 Case "ZIB"
                     If cx AndAlso Abschluss Then
@@ -259,7 +259,7 @@ Partial Public Module DruckForm
         If Var.StartsWith("V") Then
             Select Case Var
                 ' Checked before the Akte test, so VERSION also works when no case is given.
-                Case "VERSION" : getVReplacement = ProgrammVersion(eProgVersion.Voll) : isOK = True : Exit Function
+                Case "VERSION" : getVReplacement = ProgrammVersion(eProgVersion.pvStandard) : isOK = True : Exit Function
             End Select
 
             If Akte IsNot Nothing Then

@@ -418,7 +418,7 @@ Partial Public Module DruckForm
                     isOK = True
                 Case "RK"
                     If Akte IsNot Nothing Then
-                        Replacement = Akte.Zahlungsempfaenger.Bankverbindung.Bankverbindung()
+                        Replacement = Akte.Zahlungsempfaenger.Bankverbindung.bu()
                     End If
                     isOK = True
             End Select

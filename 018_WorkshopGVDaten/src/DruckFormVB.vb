@@ -44,7 +44,7 @@ Partial Public Module DruckForm
     ' A negative include counter counts as a recursive call. The job is refused and reported as
     ' aborted.
     If mIncludeNr < 0 Then
-      clsRtm.WSMsgBox("Rekursiver Aufruf von ""FormDruck"". Bitte warten Sie einen Augenblick bis zum Start des nächsten Druckjobs.", "Drucken", 0, TDSI.Fehler, Nothing)
+      clsRtm.WSMsgBox("Rekursiver Aufruf von ""FormDruck"". Bitte warten Sie einen Augenblick bis zum Start des nächsten Druckjobs.", "Drucken", 0, Declarations.TDStandardIcon.Error, Nothing)
       Return True
     End If
 

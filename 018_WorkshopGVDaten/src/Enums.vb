@@ -2099,6 +2099,7 @@ Public Module Enums
         GC_Justiz_Edition
         TestGovCom_JE
         TestBackend
+        VIB
     End Enum
 
     ''' <summary>
@@ -2169,6 +2170,17 @@ Public Module Enums
         ntMRA_Anfrage
         ntMRA_Fehler
         ntZVSTR_GV6
+        ntDRV_Auskunft_Unfallversicherungstraeger
+        ntDRV_Versicherungsverhaeltnis
+        ntDRV_Pflicht_eines_Versicherungsverhaeltnisses
+        ntDRV_Sozialversicherungspflicht_eines_Beschaeftigungsverhaeltnisses
+        ntDRV_Eingangsbestaetigung
+        ntKBA_Auskunft
+        ntKBA_Auskunft_Brief
+        ntKBA_Eingangsbestaetigung
+        ntKBA_Pruefziffermitteilung
+        ntKBA_Gesamtbestand
+        ntKBA_Zulassungsbescheinigung
         ''' <summary>
         ''' Max is the literal 20, not an alias of a member, so adding a message type does not move
         ''' it. A loop from Min To Max visits exactly 1 to 20.

@@ -140,18 +140,18 @@ Public Module GebuehrenErmittlung
                     RetVal = True
                 Else
                     If Records.Count = 0 Then
-                        clsRtm.WSMsgBox("Die KV-Nr. " & KVNr & " wurde nicht gefunden.", "Kostenverzeichnis", , TDStandardIcon.flaStopp)
+                        clsRtm.WSMsgBox("Die KV-Nr. " & KVNr & " wurde nicht gefunden.", "Kostenverzeichnis", , TDStandardIcon.Error)
                     Else
                         SelBox = New List(Of SelectboxItem)
                         With Records
                             For i = 1 To .Count
                                 With .Record(i, False, False)
                                     tmpText = Nothing
-                                    If Len(.Fields(eKVFelder.fKV_NEU)) > 0 Then tmpText = " (zu KV " & .Fields(eKVFelder.fKV_NEU) & ")"
-                                    If Len(.Fields(eKVFelder.fKV_AH)) > 0 Then
-                                        tmpText &= "@" & .Fields(eKVFelder.fKV_AH)
+                                    If Len(.Fields(eKVFelder.fKV_ZUKV)) > 0 Then tmpText = " (zu KV " & .Fields(eKVFelder.fKV_ZUKV) & ")"
+                                    If Len(.Fields(eKVFelder.fKV_HINWEIS)) > 0 Then
+                                        tmpText &= "@" & .Fields(eKVFelder.fKV_HINWEIS)
                                     Else
-                                        tmpText &= "@KB-II Spalte " & .Fields(eKVFelder.fKvTabelle)
+                                        tmpText &= "@KB-II Spalte " & .Fields(eKVFelder.fKV_KB2)
                                     End If
                                     ' Entries get access keys A, B, C and so on in record order,
                                     ' and the chosen position indexes Records directly.
@@ -159,7 +159,7 @@ Public Module GebuehrenErmittlung
                                 End With
                             Next i
                         End With
-                        iSel = clsRtm.SelectBox(SelBox, "Wählen Sie einen Kostentatbestand zu KV-Nr. " & KVNr & " aus", iSel)
+                        iSel = clsRtm.SelectBox(SelBox, "Wählen Sie einen Kostentatbestand zu KV-Nr. " & KVNr & " aus", iSel, String.Empty)
                         ' A cancelled selection leaves mRec Nothing and returns False.
                         If iSel > 0 Then
                             mRec = Records.Record(iSel, False, False)
@@ -353,7 +353,7 @@ Abbruch:
                 ' message.
                 clsRtm.WSMsgBox("Fehlerhafter Eintrag in der Kette zur Kostenrechnung." & vbCr &
               "Der Gebührenwert zu " & GebName & " ist möglicherweise falsch.",
-                                 "Gebührenermittlung", , TDStandardIcon.flaStop)
+                                 "Gebührenermittlung", , TDStandardIcon.Error)
             End If
         End If
 
@@ -422,20 +422,20 @@ Abbruch:
                     Satznummer = mRec.Satznummer
                     ' Field layout: FeldNummer holds number and text, +1 the table column and +3
                     ' the amount.
-                    Feld(FeldNummer + 1) = .Fields(eKVFelder.fKvTabelle)
+                    Feld(FeldNummer + 1) = .Fields(eKVFelder.fKV_KB2)
                     If mRec.Fields(eKVFelder.fKV_NR) = "701" Then Wert = Options.Allgemein.TextKV701
                     If Len(Wert) = 0 Then Wert = mRec.Fields(eKVFelder.fKV_TEXT)
                     Feld(FeldNummer) = mRec.Fields(eKVFelder.fKV_NR) & " " & Wert
-                    Wert = mRec.Fields(eKVFelder.fKvBetrag)
+                    Wert = mRec.Fields(eKVFelder.fKV_WERT)
                     If mRec.Fields(eKVFelder.fKV_NR) = "701" Then
                         Wert = clsRtm.WSStr(FindeZustellentgelt(clsRtm.WSVal(Wert), Akte, 1), 2, False, False)
                     End If
                     Feld(FeldNummer + 3) = Wert
                     KVNr = mRec.Fields(eKVFelder.fKV_NR)
-                    If Len(.Fields(eKVFelder.fWertAbfrage)) > 0 Then
+                    If Len(.Fields(eKVFelder.fKV_TABTEXT)) > 0 Then
                         ' Set to True only when a query text exists without the word ANZAHL. An
                         ' empty query text leaves the caller's value unchanged.
-                        FrageNachAnzahl = (InStr(1, UCase(.Fields(eKVFelder.fWertAbfrage)), "ANZAHL") = 0)
+                        FrageNachAnzahl = (InStr(1, UCase(.Fields(eKVFelder.fKV_TABTEXT)), "ANZAHL") = 0)
                     End If
                 End With
             Else
@@ -465,7 +465,7 @@ Abbruch:
                         ' returned.
                         If mRec.Fields(eKVFelder.fKV_NR) = KVNr Then
                             Bezeichnung = mRec.Fields(eKVFelder.fKV_TEXT)
-                            KBSpalte = mRec.Fields(eKVFelder.fKvTabelle)
+                            KBSpalte = mRec.Fields(eKVFelder.fKV_KB2)
                         End If
                     End If
                 End If

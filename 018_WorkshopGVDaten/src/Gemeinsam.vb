@@ -246,7 +246,7 @@ Public Module Gemeinsam
     Dim A As Integer, Z As Integer, Monate As Integer
     ZinsSatz = CDbl(ZinsSatz)
     Select Case ZinsTyp
-      Case Enums.eZinstypen.TypVJahrverzug, Enums.eZinstypen.TypZuschlagSteuer
+      Case Enums.eZinstypen.TypBasiszins, Enums.eZinstypen.TypSRFSatz
         With DBs.DBs.GeldmarktSaetze
           A = .Count
           If A > 0 Then
@@ -258,11 +258,11 @@ Public Module Gemeinsam
             ' that date (index Z - 1). Example: Betrag 1000, ZinsSatz 5, market rate 2.5 and
             ' Tage 0.5 give 1000 * 7.5 * 0.01 * 0.5 = 37.50.
             For Z = 1 To A
-              If .iJD(Z) >= BisIjd Then Exit For
-              If .iJD(Z) > VonIJD Then
-                Akte.Multiplikator(2, Kalenderday(VonIJD), Kalenderday(.iJD(Z)), Tage)
+              If .Datum(Z) >= BisIjd Then Exit For
+              If .Datum(Z) > VonIJD Then
+                Akte.Multiplikator(2, Kalenderday(VonIJD), Kalenderday(.Datum(Z)), Tage)
                 Zinsen += Tage * Betrag * (ZinsSatz + .Zinsen(CInt(ZinsTyp), Z - 1)) * 0.01
-                VonIJD = .iJD(Z)
+                VonIJD = .Datum(Z)
               End If
             Next
             ' After the loop Z is either the first date at or after BisDatum or A + 1, so Z - 1
@@ -271,7 +271,7 @@ Public Module Gemeinsam
             RechneZinsen = Zinsen + Tage * Betrag * (ZinsSatz + .Zinsen(CInt(ZinsTyp), Z - 1)) * 0.01
           End If
         End With
-      Case Enums.eZinstypen.TypSaeumnis, Enums.eZinstypen.TypSaeumnisSGB
+      Case Enums.eZinstypen.TypSaeumnisZuschlag, Enums.eZinstypen.TypSaeumnisSGB
         'Integer-Division ! Abrunden auf 50er
         If ZinsTyp = Enums.eZinstypen.TypSaeumnisSGB Then
           ' Integer division rounds the amount down to a multiple of 50: 1234.56 becomes 1234,
@@ -591,7 +591,7 @@ Public Module Gemeinsam
     Dim Such As New frmSuchAdrInReg
     With Such
       .RegistryName = "frmAktenSuche"
-      .Go(New GoParams(New ProgItem(1)), RegTyp, Jahr, Nothing, "Suche einer Akte", Nothing, Enums.eAdresse.sGlaeubiger, False, True, False)
+      .Go(New GoParams(New ProgItem(1)), RegTyp, Jahr, Nothing, "Suche einer Akte", Nothing, Enums.eAdresse.Glbiger, False, True, False)
       ' DRNr stays Nothing when the search is cancelled.
       If .OK Then DRNr = .DRNr
     End With
@@ -695,7 +695,7 @@ Public Module Gemeinsam
       Else
         If Mitbezirk Then BezStr = Abrechnung(23) & " "
         If Schalter.DR1imDR2 Then
-          If Schalter.Bundesland = Declarations.eBundeslaender.BY Then
+          If Schalter.Bundesland = Declarations.eBundeslaender.BAYERN Then
             'BY hat keine DRII-Aktenzählung, aber trotzdem die römische II vorgedruckt.
             RegStr = "DR-II "
             If Register = Enums.eSperren.DR1 Then

@@ -264,7 +264,7 @@ Public Class KB1Buchung
          "Der zu verwendende Betrag von " & Format(Betrag, "##0.00") & " ist größer " &
          "als der Rest (" & Format(Me.Rest, "##0.00") & ")." & vbCr & vbCr &
          "Bitte melden Sie sich bei unserer Hotline (" & WSStart.HOTLINENUMMER & ").",
-         "Fehlentnahme", WSMsgBoxButtons.OKOnly, TDStandardIcon.ShieldError, Nothing)
+         "Fehlentnahme", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
       Else
         '------------------- normale Betragsentnahme
         i = (j * 4) - 4

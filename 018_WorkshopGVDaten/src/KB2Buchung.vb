@@ -729,7 +729,7 @@ Public Class KB2Summen : Inherits WSDispose
       Select Case Index
         ' Only indexes in these two ranges are read as amounts. Every other index is read as an
         ' integer.
-        Case Enums.eKB2Summen.Eingezahlt To Enums.eKB2Summen.PKHSchreibauslagen, Enums.eKB2Summen.Gebuehren90Prozent To Enums.eKB2Summen.DokuPauschaleAlt
+        Case Enums.eKB2Summen.kbsEingezahlt To Enums.eKB2Summen.kbsPKHSchreibauslagen, Enums.eKB2Summen.kbsGebuehren90Pro To Enums.eKB2Summen.kbsDokuPauschaleAlt
           Return mSummen.DblVal(Index)
         Case Else
           Return mSummen.IntVal(Index)
@@ -737,7 +737,7 @@ Public Class KB2Summen : Inherits WSDispose
     End Get
     Set(ByVal value As Double)
       Select Case Index
-        Case Enums.eKB2Summen.Eingezahlt To Enums.eKB2Summen.PKHSchreibauslagen, Enums.eKB2Summen.Gebuehren90Prozent To Enums.eKB2Summen.DokuPauschaleAlt
+        Case Enums.eKB2Summen.kbsEingezahlt To Enums.eKB2Summen.kbsPKHSchreibauslagen, Enums.eKB2Summen.kbsGebuehren90Pro To Enums.eKB2Summen.kbsDokuPauschaleAlt
           Store(value, Index)
         Case Else
           ' CInt rounds to the nearest integer, with halves going to the even number, before

@@ -7,7 +7,7 @@ Imports Workshop.WSRtmNet.Declarations
 ''' </summary>
 Public Module XHelper
 
-    Const RXERR As TDStandardIcon = TDStandardIcon.SecurityError
+    Const RXERR As TDStandardIcon = TDStandardIcon.Error_Red
 
     Private mXJustizAktuell As IXJustizNachrichten
     Private mXMeldAktuell As IXMeldNachrichten

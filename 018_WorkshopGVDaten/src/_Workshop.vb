@@ -47,7 +47,7 @@ Public Class clsVorgaenge
             ' Any failure in the lookup leaves Rec as Nothing, so the indexer returns Nothing
             ' instead of throwing.
             On Error Resume Next
-            Rec = Records(1).FindRecord(CStr(CInt(ID)), Nothing, Nothing, False)
+            Rec = Records.Index(1).FindRecord(CStr(CInt(ID)), Nothing, Nothing, False)
             If (Rec IsNot Nothing) Then
                 Vorgang = New clsVorgang(Rec)
             Else
@@ -73,7 +73,7 @@ Public Class clsVorgaenge
             ' clsVorgang is still returned. On OK, the dialog's VermerkFrist replaces TerminText.
             If MitNachfrage Then
                 With New ShowStapelDaten(Akte, Stapel, .Datum, AlsTermin, Zeitraum)
-                    If .Go() = DialogResult.OK Then
+                    If .Go(New WSRtmNet.GoParams(Nothing, Nothing, MDITypes.Modal)) = DialogResult.OK Then
                         CreateVorgang.MachVorgang(Akte, .VermerkFrist)
                     End If
                 End With
@@ -93,7 +93,7 @@ Public Class clsVorgaenge
 
         ' The update is marked done only when it succeeds, so a failed download is retried on the
         ' next check.
-        If CheckRhythm(VORGANGDB, eCheckRhythm.Tage, MakePath(RuntimeDataDir, PROG_ID, "Vorgang.DBD", "Control.wsd")) Then
+        If CheckRhythm(VORGANGDB, eCheckRhythm.crTaeglich, MakePath(RuntimeDataDir, PROG_ID, "Vorgang.DBD", "Control.wsd")) Then
             If Internet.Update(PROG_ID, "Vorgang.DBD", MakePath(RuntimeDataDir, PROG_ID), False) Then
                 CheckRhythmDone(VORGANGDB)
             End If
@@ -115,7 +115,7 @@ Public Class clsVorgaenge
                 ' Merge by field 1. A shipped record that is missing locally is copied with all
                 ' its fields. A record that already exists only gets field 2 (Text) refreshed, so
                 ' the local Stapel, AlsTermin and Zeitraum values are kept.
-                Index = Records(1)
+                Index = Records.Index(1)
                 With Man.Records
                     For i = 1 To .Count
                         Rec1 = .Record(i, False, False)

@@ -297,7 +297,7 @@ Public Class clsKVO
     End Set
   End Property
 
-  Public Property Datum As String
+  Public Overrides Property Datum As String
     Get
       Return mInhalt(eFelder.Datum)
     End Get
@@ -601,7 +601,7 @@ Public Class clsNichtAngetroffen
     Return Math.Sign(temp)
   End Function
 
-  Public Property Datum As String
+  Public Overrides Property Datum As String
     Get
       Return mInhalt(eFelder.Datum)
     End Get
@@ -690,7 +690,7 @@ Public Class clsZUStatEintrag
     Return Math.Sign(temp)
   End Function
 
-  Public Property Datum As String
+  Public Overrides Property Datum As String
     Get
       Return mInhalt(eFelder.Datum)
     End Get
@@ -728,7 +728,7 @@ Public Class clsZUStatEintrag
     End Set
   End Property
 
-  Public Property Typ As TypZUStatistik
+  Public Shadows Property Typ As TypZUStatistik
     Get
       Return Val(mInhalt(eFelder.Typ))
     End Get
@@ -887,7 +887,7 @@ Public Class clsVorkommnis
     End Set
   End Property
 
-  Public Property Datum As String
+  Public Overrides Property Datum As String
     Get
       Return mInhalt(eFelder.Datum)
     End Get
@@ -973,7 +973,7 @@ Public Class clsHistItem
     Return Math.Sign(temp)
   End Function
 
-  Public Property Datum As String
+  Public Overrides Property Datum As String
     Get
       Return mInhalt(eFelder.Datum)
     End Get
@@ -991,7 +991,7 @@ Public Class clsHistItem
     End Set
   End Property
 
-  Public Property Typ As String
+  Public Shadows Property Typ As String
     Get
       Return mInhalt(eFelder.Typ)
     End Get
@@ -1147,7 +1147,7 @@ Public Class clsStatAltEintrag
     Datum
   End Enum
 
-  Public Property Datum As String
+  Public Overrides Property Datum As String
     Get
       Return mInhalt(eFelder.Datum)
     End Get
@@ -1156,7 +1156,7 @@ Public Class clsStatAltEintrag
     End Set
   End Property
 
-  Public Property KZ As Int32
+  Public Shadows Property KZ As Int32
     Get
       Return IntVal(mInhalt(eFelder.KZ))
     End Get
@@ -1254,7 +1254,7 @@ Public Class clsStatistikNeu
               'in der Pro Auftrags Statistik als pfändung
               If Erl > 0 Then
                 If BejahtesEV = 0 Then
-                  Art(Erl, 1) = Enums.eStatistikNeu.PfändungEingegangen
+                  Art(Erl, 1) = Enums.eStatistikNeu.sTatsaechlichePfaendung
                   BejahtesEV = Erl
                   Erl = 0
                 End If
@@ -1268,7 +1268,7 @@ Public Class clsStatistikNeu
                   BejahtesEV = Anzahl
                   ' Column 1 receives the numeric enum value as text and column 2 a date string,
                   ' so the second dimension of Art needs an upper bound of at least 2.
-                  Art(Anzahl, 1) = Enums.eStatistikNeu.PfändungEingegangen
+                  Art(Anzahl, 1) = Enums.eStatistikNeu.sTatsaechlichePfaendung
                   Art(Anzahl, 2) = .AuftragsEingang
                 End If
               End If
@@ -1277,7 +1277,7 @@ Public Class clsStatistikNeu
             ' it to False.
             If Erl = 0 And BejahtesEV = 0 Then
               Anzahl = Anzahl + 1
-              Art(Anzahl, 1) = Enums.eStatistikNeu.AuftragAktiv
+              Art(Anzahl, 1) = Enums.eStatistikNeu.sZwangsvollstreckung_Ohne_Raeumung
               Art(Anzahl, 2) = .AuftragsEingang
               ZwV = True
             ElseIf InStr(Rest, "V") > 0 Then
@@ -1289,7 +1289,7 @@ Public Class clsStatistikNeu
                   'ab 02.05.2019 jedoch KZ V als Beantragung (z.B. zum Nachteil gem § 882f Abs. 1 Satz 1 Nr. 1 ZPO KZ J gelöscht)
                   If Len(.HBDatum) > 0 Then
                     Anzahl = Anzahl + 1
-                    Art(Anzahl, 1) = Enums.eStatistikNeu.AuftragAktiv
+                    Art(Anzahl, 1) = Enums.eStatistikNeu.sZwangsvollstreckung_Ohne_Raeumung
                     ' EV-Pfändungsantrag wird getrennst befasst
                     With New clsFeiertage
                       Art(Anzahl, 2) = .NextWorkday(Akte.HBDatum, 2)
@@ -1353,7 +1353,7 @@ Public Class clsStatNeuEintrag
     End Set
   End Property
 
-  Public Property KZ As Enums.eStatistikNeu
+  Public Overrides Property KZ As Enums.eStatistikNeu
     Get
       Return CType(IntVal(mInhalt(eFelder.KZ)), Enums.eStatistikNeu)
     End Get

@@ -197,19 +197,19 @@ Public Class clsAddFiles
 			.AddCommand(eAssi.btnLoeschen, "Löschen", "Komplette Liste löschen")
 
 			With .Data(eAssi.ctInfo)
-				.TypeOfControl = WSRtmNet.Declarations.assControlType.assInfo
+				.TypeOfControl = WSRtmNet.Declarations.assControlType.eLabel
 				.Caption = "Zur Zeit sind keine Dateien ausgewählt"
 				.UseWidth = True
 			End With
 
 			With .Data(eAssi.ctListbox)
-				.TypeOfControl = Declarations.assControlType.assListbox
+				.TypeOfControl = Declarations.assControlType.eListBox
 				.UseWidth = True
 				.UseHeight = 300
 			End With
 
 			With .Data(eAssi.ctKopie)
-				.TypeOfControl = WSRtmNet.Declarations.assControlType.assCheckbox
+				.TypeOfControl = WSRtmNet.Declarations.assControlType.eChkBox
 				.Caption = "&Kopie der Nachricht (ohne Anlagen) für die Akte"
 				' Set from mPrintCopy so that reloading the page keeps the earlier choice.
 				.Result = IIf(mPrintCopy = True, "1", "0")
@@ -241,7 +241,7 @@ Public Class clsAddFiles
 						Verbundene = Left(Verbundene, Len(Verbundene) - 1)
 					End If
 					Pfeileritem = clsRtm.SelectboxConvertTextToItemHelper(Verbundene)
-					Call clsRtm.SelectBox(Pfeileritem, Auswahl, -1, eStartPosition.NoPoint, 0, False, eSelectboxStyle.Standard)
+					Call clsRtm.SelectBox(Pfeileritem, Auswahl, -1, eStartPosition.keine, 0, False, eSelectboxStyle.Liste)
 
 					If Auswahl > 0 Then
 						' The prompt takes the first slot of the select box, so choice 1 maps
@@ -261,14 +261,14 @@ Public Class clsAddFiles
 					DRNr = mAkte.DRNr
 				End If
 				If Len(DRNr) > 0 Then
-					DRAkte = Allgemein.Register.Akte(Enums.eSperren.Bearbeitung, DRNr, True, Enums.AktenFehler.keinFehler, False)
+					DRAkte = Allgemein.Register.Akte(Enums.eSperren.DR2, DRNr, True, Enums.AktenFehler.keinFehler, False)
 					' If the lookup fails, mLastPath keeps the last folder used, so the open
 					' dialog starts there.
 					If DRAkte IsNot Nothing Then
 						mLastPath = DRAkte.DocPath
 					End If
 					' j is the number of picked files and is 0 when the dialog is cancelled.
-					j = clsStandarddialoge.ShowOpen(Dateiliste, FRMCAPTION, Nothing, Nothing, 0, Nothing, mLastPath, eFileDialogFlags.ofnFileMustExist Or eFileDialogFlags.ofnPathMustExist Or eFileDialogFlags.ofnExplorer Or eFileDialogFlags.ofnAllowMultiselect, Assi)
+					j = clsStandarddialoge.ShowOpen(Dateiliste, FRMCAPTION, Nothing, Nothing, 0, Nothing, mLastPath, eFileDialogFlags.CheckFileExists Or eFileDialogFlags.CheckPathExists Or eFileDialogFlags.NoFlags Or eFileDialogFlags.AllowMultiselect, Assi)
 					If j > 0 Then
 						If mDateien Is Nothing Then
 							mDateien = New List(Of String)

@@ -365,6 +365,16 @@ Public Class clsAnwender
     End Property
 
     ''' <summary>
+    ''' Safe-ID of the DRV test system. The user record keeps no field for it: it is set only
+    ''' through the setting SAFEID/DRV-T (as the KBA test ID), so the user's value is empty.
+    ''' </summary>
+    Public ReadOnly Property DRVTestSafeID As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
+    ''' <summary>
     ''' All three IDs must be non-empty. As a side effect, blanks are removed from the stored AG
     ''' and ZenVG IDs through their setters, which changes fields 53 and 54.
     ''' </summary>

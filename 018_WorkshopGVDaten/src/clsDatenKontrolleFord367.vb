@@ -35,7 +35,7 @@ Public Class clsDatenKontrolleFord367
 			EineAkteInProzent = 100 / mIndex.Count
 			With Fortschritt
 				GoParams.Owner = Me
-				.Go(GoParams, clsProgress.ProgressDialogTyp.AnimationDialog, "Daten werden kontrolliert!")
+				.Go(GoParams, clsProgress.ProgressDialogTyp.ProgressBarMarquee, "Daten werden kontrolliert!")
 			End With
 		End If
 		Return Windows.Forms.DialogResult.OK
@@ -141,7 +141,7 @@ CodeWertFehler:
 
 	Private Sub Fortschritt_Start(ByVal ProgressID As Integer) Handles Fortschritt.Start
 
-		mIndex.ActionLoop()
+		mIndex.ActionLoop(Nothing, Nothing, False, Nothing)
 
 	End Sub
 

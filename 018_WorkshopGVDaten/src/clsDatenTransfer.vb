@@ -108,7 +108,7 @@ Public Class clsDatenTransfer
 
                                     brest = IO.Directory.Exists(clsRtm.PathName(mNachrichtenOrdner))
                                 End If
-                                If Not brest Then clsRtm.WSMsgBox("Der Pfad zur Speicherung der Übergabe existiert nicht oder konnte nicht angelegt werden.", "Fehler", WSRtmNet.Declarations.WSMsgBoxButtons.wbbOkay, WSRtmNet.Declarations.TDStandardIcon.wiError)
+                                If Not brest Then clsRtm.WSMsgBox("Der Pfad zur Speicherung der Übergabe existiert nicht oder konnte nicht angelegt werden.", "Fehler", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Error)
                             End If
                         End If
 
@@ -156,7 +156,7 @@ Public Class clsDatenTransfer
                     UpdateWSSTatus("verarbeitet")
                     clsRtm.WSMsgBox("Daten aus der Übernahmebestätigung erfolgreich in den Akten gespeichert.", "Hinweis")
                 Else
-                    clsRtm.WSMsgBox("Daten aus der Übernahmebestätigung konnten nicht gespeichert werden.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.wbbOkay, WSRtmNet.Declarations.TDStandardIcon.wiError)
+                    clsRtm.WSMsgBox("Daten aus der Übernahmebestätigung konnten nicht gespeichert werden.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Error)
                 End If
         End Select
 
@@ -245,7 +245,7 @@ Public Class clsDatenTransfer
                 clsRtm.WSMsgBox("Das Erstellen der XJustiz-Nachricht 2500001 hat nicht funktioniert.", "Hinweis")
             End If
         Else
-            clsRtm.WSMsgBox("Es wurden keine Akten übergeben.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.wbbOkay, WSRtmNet.Declarations.TDStandardIcon.wiError)
+            clsRtm.WSMsgBox("Es wurden keine Akten übergeben.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Error)
         End If
     End Sub
 #End Region
@@ -385,7 +385,7 @@ Public Class clsDatenTransfer
                     If R Then
                         clsRtm.WSMsgBox("Die Nachricht wurde erfolgreich für EGVP bereitgestellt.", "Hinweis")
                     Else
-                        clsRtm.WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.wbbOkay, WSRtmNet.Declarations.TDStandardIcon.wiError)
+                        clsRtm.WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Error)
                     End If
                 End If
             End With
@@ -418,8 +418,8 @@ Public Class clsDatenTransfer
             With Assi
                 .RegistryName = "assDatenübernahme XJustiz"
                 .AutoTitleWidth = True
-                .SymbolSize = WSRtmNet.wsIcons.eIconSizes.icoSize32
-                .Symbol = WSRtmNet.wsIcons.eIcons.AssistentDatenübernehmen
+                .SymbolSize = WSRtmNet.wsIcons.eIconSizes.X32
+                .Symbol = WSRtmNet.wsIcons.eIcons.AKTE_UEBERNEHMEN
                 .FormCaption = FRMCAPTION
                 ' Must match the number of pages in eAssCtrls.
                 .AnzahlSchritte = 3
@@ -458,13 +458,13 @@ Public Class clsDatenTransfer
                     .Elemente = 2
 
                     With .Data(eAssCtrls.ctInfoAbsender)
-                        .TypeOfControl = WSRtmNet.Declarations.assControlType.assTextbox
+                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
                         .UseWidth = -1
                         .UseHeight = 50
                         .Result = WSRtmNet.clsRtm.ConvertTextToRTF(mAbsenderInfo, Assi.Font)
                     End With
                     With .Data(eAssCtrls.ctInfoAkten)
-                        .TypeOfControl = WSRtmNet.Declarations.assControlType.assTextbox
+                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
                         .UseWidth = -1
                         .Result = mAktenInfo
                     End With
@@ -474,7 +474,7 @@ Public Class clsDatenTransfer
                     .Elemente = 1
 
                     With .Data(eAssCtrls.ctListe)
-                        .TypeOfControl = WSRtmNet.Declarations.assControlType.assList
+                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eListBox
                         .UseWidth = -1
                         .UseHeight = -1
                         .Data = mAktenListe
@@ -509,8 +509,8 @@ Public Class clsDatenTransfer
                     assm = WSRtmNet.clsRtm.ConvertTextToRTF(assm, Assi.Font)
 
                     With .Data(eAssCtrls.ctHinweis)
-                        .IconID = WSRtmNet.wsIcons.eIcons.Hinweis
-                        .TypeOfControl = WSRtmNet.Declarations.assControlType.assTextbox
+                        .IconID = WSRtmNet.wsIcons.eIcons.INFORMATION
+                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
                         .UseWidth = -1
                         .UseHeight = -1
                         .Result = assm

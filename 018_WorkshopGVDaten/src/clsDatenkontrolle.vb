@@ -23,7 +23,7 @@ Public Class clsDatenkontrolle
             Case 99100
                 mReport = Nothing
                 mAnzeige = New clsProgress
-                mAnzeige.Go(Nothing, clsProgress.ProgressDialogTyp.Progress, "Datenkontrolle", mReport, 0, True, Nothing)
+                mAnzeige.Go(Nothing, clsProgress.ProgressDialogTyp.ProgressBar, "Datenkontrolle", mReport, 0, True, Nothing)
             Case 99099
                 If Startkontrolle() Then Go = DialogResult.OK
         End Select
@@ -42,7 +42,7 @@ Public Class clsDatenkontrolle
         ' Returns True only when findings exist, and the caller turns that into
         ' DialogResult.OK.
         If Len(mReport) > 0 Then
-            MsgBoxPrint("Programmversion: " & WSStart.ProgrammVersion(WSStart.eProgVersion.Lang) & vbCrLf & mReport, Declarations.WSMsgBoxButtons.OK, wsIcons.eIcons.eFehler, "Datenkontrolle", False, False, True)
+            MsgBoxPrint("Programmversion: " & WSStart.ProgrammVersion(WSStart.eProgVersion.pvBuild) & vbCrLf & mReport, Declarations.WSMsgBoxButtons.OKOnly, wsIcons.eIcons.[ERROR], "Datenkontrolle", False, False, True)
             Return True
         End If
     End Function
@@ -705,7 +705,7 @@ Public Class clsDatenkontrolle
                                                 ' decode.
                                                 WertKB2 = Zufall(1, 255)
                                                 Zeile = Schluessel(Zeile, WertKB2)
-                                                WS_Print(WriteELogDat, crypt.Base64(Chr(WertKB2) & Zeile, CryptStringFlags.CRYPT_STRING_BASE64 Or CryptStringFlags.CRYPT_STRING_NOCRLF Or CryptStringFlags.UTF8))
+                                                WS_Print(WriteELogDat, crypt.Base64(Chr(WertKB2) & Zeile, CryptStringFlags.CRYPT_STRING_BASE64 Or CryptStringFlags.CRYPT_STRING_NOCRLF))
                                             Next
                                         Else
                                             DateiFehler = False
@@ -779,7 +779,7 @@ Public Class clsDatenkontrolle
         Exit Sub
 DataError:
         ' Both streams are closed here, because an error can occur while either is open.
-        WSMsgBox("In ""PruefKBII"" ist folgender Fehler aufgetreten:" & vbCrLf & ErrorMessage(Err, 0) & " in Zeile " & GetErrorLine(Err.GetException) & " von " & Err.Source & vbCrLf & "bei Vorgang " & Schritt & vbCr & "Bitte melden Sie diesen Fehler an die Hotline.", "PruefKBII", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.SecurityError, Nothing)
+        WSMsgBox("In ""PruefKBII"" ist folgender Fehler aufgetreten:" & vbCrLf & ErrorMessage(Err, 0) & " in Zeile " & GetErrorLine(Err.GetException) & " von " & Err.Source & vbCrLf & "bei Vorgang " & Schritt & vbCr & "Bitte melden Sie diesen Fehler an die Hotline.", "PruefKBII", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, Nothing)
         WS_Close(ReadELogDat)
         WS_Close(WriteELogDat)
     End Sub

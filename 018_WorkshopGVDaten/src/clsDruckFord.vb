@@ -80,13 +80,13 @@ Public Class clsDruckFord
             If FordAkte Is Nothing Then
                 clsRtm.WSMsgBox("Es ist keine große Forderungsaufstellung zu dieser Akte vorhanden." & vbCrLf &
                                  "Bitte überprüfen Sie Ihre Eingaben in Bezug auf die Forderungsart auf der Seite 5 (Forderungsaufstellung) dieser Akte.",
-                                 "clsDruckFord", , TDStandardIcon.QuestionBox)
+                                 "clsDruckFord", , TDStandardIcon.Question)
             Else
                 WSStart.ChangeMouse(True)
                 ff = New clsFord367Code
                 ' On this path only the titles are added. The FordDrucken, MitKBII and
                 ' ZahlungenDrucken flags are not read here.
-                ff.SaldenformZeigen(mDrucker, WSStart.IstIde, , mAnzahlDrucke, , True, FordEnums.eRechnen.RechnenUndDrucken, FordAkte)
+                ff.SaldenformZeigen(mDrucker, WSStart.IstIde, False, mAnzahlDrucke, False, True, FordEnums.eRechnen.RechnenUndDrucken, FordAkte)
                 ff = Nothing
                 If mTitelDrucken Then
                     ' Without a passed-in printer, each Druckerwahl call creates a new Druck and
@@ -132,12 +132,12 @@ Public Class clsDruckFord
                         End If
                     End If
                 End With
-                .mm(Zeile, Y, "Forderungsberechnung für " & mAkte.SchoenDRNr, 14, Druck.eWSDruckKonstantenVB6.vbText_Style_Bold)
+                .mm(Zeile, Y, "Forderungsberechnung für " & mAkte.SchoenDRNr, 14, Druck.eWSDruckKonstantenVB6.wsFett)
                 ' A RechnenBis argument takes precedence over the date stored on the case file.
                 If Len(mRechnenBis) > 0 Then
-                    .mm(Zeile, 195, "(gerechnet bis " & clsCommon.DateTo8(mRechnenBis) & ")", 14, Druck.eWSDruckKonstantenVB6.rightright)
+                    .mm(Zeile, 195, "(gerechnet bis " & clsCommon.DateTo8(mRechnenBis) & ")", 14, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 Else
-                    .mm(Zeile, 195, "(gerechnet bis " & clsCommon.DateTo8(mAkte.GerechnetBis) & ")", 14, Druck.eWSDruckKonstantenVB6.rightright)
+                    .mm(Zeile, 195, "(gerechnet bis " & clsCommon.DateTo8(mAkte.GerechnetBis) & ")", 14, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 End If
                 Zeile += 5
                 With mAkte
@@ -146,7 +146,7 @@ Public Class clsDruckFord
                     Tmp &= " ./. " & .Schuldner(1).Name1
                     If Len(.Schuldner(1).Name2) > 0 Then Tmp &= " " & .Schuldner(1).Name2
                 End With
-                .mm(Zeile, Y, Tmp, 10, Druck.eWSDruckKonstantenVB6.vbText_Style_Plain)
+                .mm(Zeile, Y, Tmp, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
                 Zeile += 1
                 .LinieMM(Zeile, Y, Zeile, 195)
                 Zeile += 8
@@ -248,9 +248,9 @@ Public Class clsDruckFord
                 If clsCommon.JulianDay(mAkte.Zahlungen(i).Datum) < JulAnfangsDatum Then Continue For
 
                 Pos += 1
-                .mm(Zeile, X + 6, CStr(Pos), 10, Druck.eWSDruckKonstantenVB6.rightright)
-                .mm(Zeile, X + 10, clsCommon.DateTo8(mAkte.Zahlungen(i).Datum), 10, Druck.eWSDruckKonstantenVB6.rightright)
-                .mm(Zeile, X + 70, clsRtm.WSStr(mAkte.Zahlungen(i).Betrag, clsCommon.Curr_Digits, True), 10, Druck.eWSDruckKonstantenVB6.rightright)
+                .mm(Zeile, X + 6, CStr(Pos), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(Zeile, X + 10, clsCommon.DateTo8(mAkte.Zahlungen(i).Datum), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(Zeile, X + 70, clsRtm.WSStr(mAkte.Zahlungen(i).Betrag, clsCommon.Curr_Digits, True), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                 Zeile += 4
             Next
@@ -280,7 +280,7 @@ Public Class clsDruckFord
             If FuerKBBuchungen Then
                 ' Rows of mBuchungen start at 1, so the upper bound of dimension 2 equals the
                 ' number of bookings.
-                .mm(Zeile, 20, "KB-II-Buchungen (insgesamt " & CStr(UBound(mBuchungen, 2)) & ")", 14, Druck.eWSDruckKonstantenVB6.vbText_Style_Bold)
+                .mm(Zeile, 20, "KB-II-Buchungen (insgesamt " & CStr(UBound(mBuchungen, 2)) & ")", 14, Druck.eWSDruckKonstantenVB6.wsFett)
                 Zeile += 4
                 Dim sTmp() As String = Split("Nr.|Datum|Eingezahlt|Gebühren|Kleinbetr.|Doku-P.|KV711|KV712|Ausl.-P.|Sonst. Ausl.|Ausgezahlt", "|")
                 Dim j As Double
@@ -292,13 +292,13 @@ Public Class clsDruckFord
                         ' "Nr." sits at 20.
                         j = i * 16 + 16
                     End If
-                    .mm(Zeile, j, sTmp(i), 8, Druck.eWSDruckKonstantenVB6.vbText_Style_Plain)
+                    .mm(Zeile, j, sTmp(i), 8, Druck.eWSDruckKonstantenVB6.wsNormal)
                 Next
             Else
                 If mAkte Is Nothing = False Then
-                    .mm(Zeile, 20, "Titel zu " & mAkte.SchoenDRNr, 14, Druck.eWSDruckKonstantenVB6.vbText_Style_Bold)
+                    .mm(Zeile, 20, "Titel zu " & mAkte.SchoenDRNr, 14, Druck.eWSDruckKonstantenVB6.wsFett)
                     Zeile += 5
-                    .mm(Zeile, 20, mAkte.Glaeubiger.Name1 & " " & mAkte.Glaeubiger.Name2 & " ./. " & mAkte.Schuldner(1).Name1 & " " & mAkte.Schuldner(1).Name2, 10, Druck.eWSDruckKonstantenVB6.vbText_Style_Plain)
+                    .mm(Zeile, 20, mAkte.Glaeubiger.Name1 & " " & mAkte.Glaeubiger.Name2 & " ./. " & mAkte.Schuldner(1).Name1 & " " & mAkte.Schuldner(1).Name2, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
                 End If
             End If
             Zeile += 1
@@ -330,8 +330,8 @@ Public Class clsDruckFord
                 mErsteSeite = True
                 PrintHeader(Zeile)
                 For Pos = 1 To AnzTitel
-                    Tmp = Titel(Pos).StrNormal
-                    mDrucker.SetzTextMM(Tmp, Zeile, X, 160, 8, Druck.eWSDruckKonstantenVB6.vbText_Style_Plain)
+                    Tmp = Titel(Pos).Volltext
+                    mDrucker.SetzTextMM(Tmp, Zeile, X, 160, 8, Druck.eWSDruckKonstantenVB6.wsNormal)
                     CheckRange(Zeile)
                 Next
             End If
@@ -431,7 +431,7 @@ Public Class clsDruckFord
                     If j = 1 Then
                         X = 26
                         ' Style is set only here, so every column of the row is right-aligned.
-                        Style = Druck.eWSDruckKonstantenVB6.rightright
+                        Style = Druck.eWSDruckKonstantenVB6.wsRechtsbuendig
                         Tmp = mBuchungen(j, i)
                     Else
                         Select Case j
@@ -460,7 +460,7 @@ Public Class clsDruckFord
             ' Zeile is already 3 past the last row, so the lines end at that row.
             PrintSLines(Zeile - 3)
             Zeile += 3
-            .mm(Zeile, 20, "Reine PKH-Buchungen werden hier nicht gedruckt!", 10, Druck.eWSDruckKonstantenVB6.vbText_Style_Plain)
+            .mm(Zeile, 20, "Reine PKH-Buchungen werden hier nicht gedruckt!", 10, Druck.eWSDruckKonstantenVB6.wsNormal)
 
         End With
     End Sub
@@ -491,8 +491,8 @@ Public Class clsDruckFord
 
         If mDruckerVorhanden = False Then
             Druckerwahl = False
-            Drucker = clsRtm.RegLesen(clsRtm.HKeys.Local_Machine, REGKEY, "Drucker")
-            mDrucker = New Druck(, "Forderung drucken", mAnzahlDrucke, mPreview)
+            Drucker = clsRtm.RegLesen(clsRtm.HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Drucker")
+            mDrucker = New Druck(Nothing, "Forderung drucken", mAnzahlDrucke, mPreview)
         End If
 
         With mDrucker
@@ -504,7 +504,7 @@ Public Class clsDruckFord
             End If
             If Len(Drucker) > 0 Then
                 If mDruckerVorhanden = False Then
-                    clsRtm.RegSchreiben(clsRtm.HKeys.Local_Machine, REGKEY, "Drucker", Drucker)
+                    clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Drucker", Drucker)
                 End If
                 Druckerwahl = True
             End If

@@ -217,7 +217,7 @@ Public Class clsEGVP
                 ClientArray(0, 1) = CStr(CInt(eEGVPClient.VIB))
 
                 ClientArray(1, 0) = clsRtm.MakePath(ClientVerzeichnis, EGVPPRGBEZEICHNUNG)  ' muss der letzte Eintrag bleiben
-                ClientArray(1, 1) = CStr(CInt(eEGVPClient.GC))
+                ClientArray(1, 1) = CStr(CInt(eEGVPClient.GC_Justiz_Edition))
 
                 For AktuellerClient = 0 To UBound(ClientArray, 1)
 
@@ -511,7 +511,7 @@ Public Class clsEGVP
 
         If Len(Datei) > 0 Then
 
-            RamDisk = DB_Open(Datei, FileModes.ForInput, True, 0, -2)
+            RamDisk = DB_Open(Datei, FileModes.FILEMODE_INPUT, True, 0, -2)
             If RamDisk IsNot Nothing Then
 
                 Buffer = WS_CreateBuffer(RamDisk)
@@ -682,7 +682,7 @@ Public Class clsEGVP
         End Get
     End Property
 
-    Public WriteOnly Property Suchbegriff As Object
+    Public WriteOnly Property Suchbegriff As Object Implements iSortHelper.Suchbegriff
         Set(value As Object)
 
         End Set
@@ -732,7 +732,7 @@ Public Class clsEGVP
 
             If Not clsRtm.BoolOption(clsCommon.PROG_ID, "NoComVibiliaCheck64") Then
 
-                If WSMsgBox("Da Sie zukünftig COM Vibilia eBO einsetzen müssen, benötigen Sie eine 64bit-Version von Windows, da es nur noch damit läuft.", "EGVP starten", WSMsgBoxButtons.OKOnly, TDStandardIcon.TDIInformation, Nothing) = TaskDialogResult.tdrOK Then
+                If WSMsgBox("Da Sie zukünftig COM Vibilia eBO einsetzen müssen, benötigen Sie eine 64bit-Version von Windows, da es nur noch damit läuft.", "EGVP starten", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing) = TaskDialogResult.Ok Then
                     clsRtm.BoolOption(clsCommon.PROG_ID, "NoComVibiliaCheck64") = True
                 End If
 

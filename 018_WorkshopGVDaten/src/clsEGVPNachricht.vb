@@ -219,7 +219,7 @@ Public Class clsEGVPNachricht
         If Len(mEGVPFachdatenImportPfad) = 0 Then
             Call clsRtm.WSMsgBox("Der FachdatenImportPfad wurde nicht festgelegt." & vbCr & "Die Nachricht kann nicht gespeichert werden." &
                 vbCr & vbCr & "Pfad: " & mEGVPFachdatenImportPfad,
-                TypeName(Me) & ".Speichern", WSMsgBoxButtons.WSMsgBoxOK, TDStandardIcon.TDEnvironmentType, Nothing)
+                TypeName(Me) & ".Speichern", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
             ' Returns False here, before OrdnerNachricht is assigned.
             Exit Function
         End If
@@ -265,7 +265,7 @@ Public Class clsEGVPNachricht
         ' The existence of the folder is checked directly, rather than any result of CreatePath.
         If Not System.IO.Directory.Exists(strNachrichtOrdner) Then
             Call clsRtm.WSMsgBox("Der Ordner """ & strNachrichtOrdner & """ für die Nachricht kann nicht angelegt werden.",
-                "EGVP-Nachricht speichern", WSMsgBoxButtons.WSMsgBoxOK, TDStandardIcon.TDEnvironmentType, Nothing)
+                "EGVP-Nachricht speichern", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
             Exit Function
         End If
         ' Clears files left from an earlier run in the same folder; Kill raises an error when
@@ -347,7 +347,7 @@ Public Class clsEGVPNachricht
                     ' A failed copy only shows a message; processing then continues.
                     If Err.Number <> 0 Then
                         Call clsRtm.WSMsgBox("Die Datei """ & DateiName & """ konnte nicht in die EGVP-Nachricht kopiert werden" & vbCr & "Bitte überprüfen Sie, ob im Nachrichtordner """ & strNachrichtOrdner & """ der Unterordner ""attachments"" vorhanden ist bzw. erzeugt werden kann/darf. Überprüfen Sie auch, ob die Datei im Ordner """ & clsRtm.PathName(mAnhaenge(i)) & """ vorhanden ist und von dort kopiert werden kann." & vbCr & "Prüfen Sie auch, ob eventuell ein Antivirenprogramm das Kopieren verhindert.",
-                            "EGVP-Nachricht erstellen", WSMsgBoxButtons.WSMsgBoxOK, TDStandardIcon.TDEnvironmentType, Nothing)
+                            "EGVP-Nachricht erstellen", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
                     End If
                     On Error GoTo 0
                     ' Names that DateiOhneUmlaute changes are renamed inside the attachments
@@ -410,7 +410,7 @@ Public Class clsEGVPNachricht
                 .Betreff = mBetreff,
                 .XJustizVersion = XJustizVersion,
                 .Attachments = If(Anhaenge Is Nothing, New List(Of String), Anhaenge.ToList),
-                .Absender = Allgemein.Anwender(False),
+                .Absender = Allgemein.Anwender.Adresse(False),
                 .Empfaenger = New WSRtmNet.Adresse With {
                     .Name1 = mEmpfaenger,
                     .Az = mAZEmpfaenger

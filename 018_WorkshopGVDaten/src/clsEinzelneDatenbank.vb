@@ -57,6 +57,15 @@ Public Class clsEinzelneDatenbank
 	''' <summary>Characteristiken des Aktuellen Systems 
 	Private Felder() As WSIO
 
+	''' <summary>Status der Datenbank nach dem Öffnen (Fehler)</summary>
+	Public Enum DBFehler
+		DBKeinFehler = 0
+		DBNichtVorhanden
+		DBMussUpgedatetWerden
+		DBWurdeUpgedatet
+		DBWurdeNeuErzeugt
+	End Enum
+
 	Private mFehler As DBFehler
 
 	Public Sub New(ByVal DB As String)

@@ -268,7 +268,7 @@ Partial Public Class clsExpressAction
                                     .DruckerschachtNummer = cSchacht
                                     .PaperSize = IIf(cDINA3, Drawing.Printing.PaperKind.A3, Drawing.Printing.PaperKind.A4)
                                 End With
-                                bTest = DruckeSeiten(cData, WSStart.IstIde, mDrucker, "", mAkte, cDINA3, 0, Nothing, cDuplex, False, False, cBlister, 1, False, cSchacht, cProtName, Nothing, Nothing, Druck.eCopyTypes.ctAlles,
+                                bTest = DruckeSeiten(cData, WSStart.IstIde, mDrucker, "", mAkte, cDINA3, 0, Nothing, cDuplex, False, False, cBlister, 1, False, cSchacht, cProtName, Nothing, Nothing, Druck.eCopyTypes.CopyToPrinterAndPDF,
                                                      SPStapel, SPFachUseStapel, SPEinzug, cSPTray, Nothing)
                                 If Not (bTest) Then
                                     mDrucker.Print()
@@ -457,7 +457,7 @@ Partial Public Class clsExpressAction
                                     .AnzahlDrucke = IIf(iAnzahl < 1, 1, iAnzahl)
                                     .AufStapel = iStapel
                                     .BerechnungsDatum = GVDatum
-                                    .CopyType = IIf(WSStart.IstIde, Druck.eCopyTypes.ctAlles, Druck.eCopyTypes.ctCopy)
+                                    .CopyType = IIf(WSStart.IstIde, Druck.eCopyTypes.CopyToPrinterAndPDF, Druck.eCopyTypes.CopyToPrinter)
                                     .Datum = clsCommon.DateTo6(GVDatum)
                                     .DRNr = mAkte.DRNr
                                     .Drucker = mDrucker
@@ -527,7 +527,7 @@ Partial Public Class clsExpressAction
                                     ' A3 output is switched to colour copies unless it goes by
                                     ' fax.
                                     If cDINA3 AndAlso Not (cVersandArt = eNachrichtenVersand.nvFax) Then
-                                        .CopyType = Druck.eCopyTypes.ctColor
+                                        .CopyType = Druck.eCopyTypes.CopyToPrinter
                                     End If
                                     ' Without immediate print, each recipient's prepared notice is
                                     ' handed to the program separately, one call per recipient.
@@ -559,7 +559,7 @@ Partial Public Class clsExpressAction
                                                         .HinweisKopie = True
                                                         .PerFax = False
                                                         .FaxNummer = mFaxNr
-                                                        .CopyType = Druck.eCopyTypes.ctAlles
+                                                        .CopyType = Druck.eCopyTypes.CopyToPrinterAndPDF
                                                         DruckeNachricht(Nach, False, False, False)
                                                     End With
                                                 End If

@@ -150,7 +150,7 @@ Public Class clsExpressConfig
     mOwner = GoParams.Owner
 
     Assi = New frmWSAssistent
-    Assi.Go(New GoParams(New ProgItem(mMyID), Nothing, Nothing, mOwner, eIcons.imgNone, Nothing))
+    Assi.Go(New GoParams(New ProgItem(mMyID), Nothing, Nothing, mOwner, wsIcons.eIcons.NOICON, Nothing))
 
     Return DialogResult.OK
   End Function
@@ -179,7 +179,7 @@ Public Class clsExpressConfig
     Definition = New Dictionary(Of String, Object)
     With Definition
       Select Case ConfigItem.ConfigType
-        Case ProgItem.ConfigTypes.ctNoConfig '' Nichts
+        Case ProgItem.ConfigTypes.NoConfig '' Nichts
         Case Else
           If Not mNoConfig Then
             .Add("Data", mData)
@@ -231,14 +231,14 @@ Public Class clsExpressConfig
       Select Case Page
         Case eSpecialAssi.pgAngaben
           Select Case mProgID
-            Case ProgIDs.NachrichtenDrucken, ProgIDs.VerfuegungDrucken, ProgIDs.ZettelDrucken
+            Case ProgIDs.NachrStandard, ProgIDs.NachrVerfuegung, ProgIDs.NachrZettel
               Titel = "Auswahl des Nachrichtentextes"
               Hilfe = "Wählen Sie ein Textkürzel und nehmen Sie weitere Einstellungen vor"
               .Elemente = eSpecialAssi.cfAngaben
               .CreateCheckbox(eSpecialAssi.fAngabenNoConfig, _
                               "&Nur das Nachrichtenprogramm aufrufen", mNoConfig, Nothing, Nothing)
               With .Data(eSpecialAssi.fAngabenKuerzel)
-                .TypeOfControl = assControlType.assTextbox
+                .TypeOfControl = assControlType.eEditField
                 .Caption = "Te&xtkürzel:"
 
                 .Extensions = "@1" & DBs.DBs.Texte.DBName & ":" & _
@@ -250,10 +250,10 @@ Public Class clsExpressConfig
               End With
 
               With .Data(eSpecialAssi.fAngabenEmpfaenger)
-                If mProgID = ProgIDs.VerfuegungDrucken OrElse mProgID = ProgIDs.ZettelDrucken Then
-                  .TypeOfControl = assControlType.assLabel
+                If mProgID = ProgIDs.NachrVerfuegung OrElse mProgID = ProgIDs.NachrZettel Then
+                  .TypeOfControl = assControlType.eLabel
                 Else
-                  .TypeOfControl = assControlType.assList
+                  .TypeOfControl = assControlType.eListBox
                   .Caption = "E&mpfänger:"
                   .Hilfe = vbCr + "Wählen Sie hier einen Empfänger für das Schreiben aus"
 
@@ -271,16 +271,16 @@ Public Class clsExpressConfig
               End With
 
               With .Data(eSpecialAssi.fAngabenHinweis)
-                .TypeOfControl = assControlType.assLabel
-                If mProgID = ProgIDs.NachrichtenDrucken Then
+                .TypeOfControl = assControlType.eLabel
+                If mProgID = ProgIDs.NachrStandard Then
                   .Caption = "oder..."
                 Else
                   .Caption = Nothing
                 End If
               End With
               With .Data(eSpecialAssi.fAngabenAdressNr)
-                If mProgID = ProgIDs.NachrichtenDrucken Then
-                  .TypeOfControl = assControlType.assTextbox
+                If mProgID = ProgIDs.NachrStandard Then
+                  .TypeOfControl = assControlType.eEditField
                   .Extensions = "@1" & DBs.DBs.Adressen.DBName & ":" & _
                                 CStr(DBs.DBs.Adressen.Control.IndexNr(DBs.DBs.fAdrNummer)) & _
                                 ":Stammadressen:0=" & CStr(DBs.DBs.fAdrNummer)
@@ -291,17 +291,17 @@ Public Class clsExpressConfig
                            "Datenbank an (F3 = Datenbankzugriff)"
                   If Len(mNummer) > 0 Then .Result = mNummer
                 Else
-                  .TypeOfControl = assControlType.assLabel
+                  .TypeOfControl = assControlType.eLabel
                 End If
               End With
 
               Tmp = HELPNACHR
               Select Case mProgID
-                Case ProgIDs.NachrichtenDrucken
+                Case ProgIDs.NachrStandard
                   InsertMsg(Tmp, 1, "die Nachricht")
-                Case ProgIDs.VerfuegungDrucken
+                Case ProgIDs.NachrVerfuegung
                   InsertMsg(Tmp, 1, "die Verfügung")
-                Case ProgIDs.ZettelDrucken
+                Case ProgIDs.NachrZettel
                   InsertMsg(Tmp, 1, "der Zettel")
               End Select
 
@@ -314,9 +314,9 @@ Public Class clsExpressConfig
               .CreateCheckbox(eSpecialAssi.fAngabenKopie, _
                                 "Z&weites Exemplar (Kopie) drucken", mDINA3, Nothing, Nothing)
 
-              If mProgID = ProgIDs.NachrichtenDrucken Then
+              If mProgID = ProgIDs.NachrStandard Then
                 With .Data(eSpecialAssi.fAngabenVersandArt)
-                  .TypeOfControl = assControlType.assOptionButton
+                  .TypeOfControl = assControlType.eOptionButton
                   .Caption = "Versandart wählen~" + _
                              "&1. Versand per Post|" + _
                              "&2. Versand per Fax|" + _
@@ -336,7 +336,7 @@ Public Class clsExpressConfig
               LoadProtokolle(ProgIDs.FormularDruckZU)
 
               With .Data(eSpecialAssi.fZUDruckArt)
-                .TypeOfControl = assControlType.assColumnGrid
+                .TypeOfControl = assControlType.eDatengrid
                 .Hilfe = "Wählen Sie eine Zustellung"
 
                 .Data = mProtokolle
@@ -357,7 +357,7 @@ Public Class clsExpressConfig
               End With
 
               With .Data(eSpecialAssi.fZUDruckEmpfaenger)
-                .TypeOfControl = assControlType.assList
+                .TypeOfControl = assControlType.eListBox
                 .Data = Split(EMPFAENGERAUSWAHL, "|")
 
                 ' Uses the absolute value, so both a stored negative code and an empty or zero
@@ -378,7 +378,7 @@ Public Class clsExpressConfig
               LoadProtokolle(ProgIDs.FormularDruck)
 
               With .Data(eSpecialAssi.fProtokollTyp)
-                .TypeOfControl = assControlType.assColumnGrid
+                .TypeOfControl = assControlType.eDatengrid
                 .Hilfe = "Wählen Sie ein Protokoll aus"
                 .UseHeight = 2400
                 .UseWidth = -1
@@ -396,12 +396,12 @@ Public Class clsExpressConfig
                               vbCr + "Wählen Sie diese Option, wird das Protokoll sofort " + _
                               "gedruckt, das Fenster Protokolldruck wird nicht geöffnet")
 
-            Case ProgIDs.KombiBriefe
+            Case ProgIDs.NachrKombiBriefe
               Titel = "Wählen Sie einen Kombibrief aus"
 
               .Elemente = eSpecialAssi.cfKombiBrief
               With .Data(eSpecialAssi.fKombiBriefID)
-                .TypeOfControl = assControlType.assTextbox
+                .TypeOfControl = assControlType.eEditField
 
                 .Extensions = "@1" & DBs.DBs.Kombibriefe.DBName & ":" & _
                               CStr(DBs.DBs.Kombibriefe.IndexNr(1)) & ":Kombibriefe:0=" & CStr(1)
@@ -417,13 +417,13 @@ Public Class clsExpressConfig
           Hilfe = "Wählen Sie einen Drucker und treffen Sie weitere Einstellungen"
           .Elemente = eSpecialAssi.cfDrucker
           With .Data(eSpecialAssi.fDruckerName)
-            .TypeOfControl = assControlType.assPrinter
+            .TypeOfControl = assControlType.ePrinter
             Select Case mVersandArt
               Case eNachrichtenVersand.nvFax
                 If mDINA3 Then
                   .Hilfe = "Wählen Sie einen Drucker für die Kopie aus"
                 Else
-                  .TypeOfControl = assControlType.assNone
+                  .TypeOfControl = assControlType.eNothing
                 End If
               Case eNachrichtenVersand.nvDrucken
                 .Hilfe = "Wählen Sie einen Drucker und einen Druckerschacht aus"
@@ -439,10 +439,10 @@ Public Class clsExpressConfig
           ' the duplex checkbox.
           If mVersandArt = eNachrichtenVersand.nvFax AndAlso mDINA3 = False Then
             With .Data(eSpecialAssi.fDruckerDuplex)
-              .TypeOfControl = assControlType.assLabel
-              .IconID = eIcons.imgGo
+              .TypeOfControl = assControlType.eLabel
+              .IconID = wsIcons.eIcons.OK
               .Caption = "Keine Einstellungen auf dieser Seite erforderlich. " + _
-                        "Klicken Sie " + """" & OptText(StandardText(StringIDs.stButtonOK)) & """."
+                        "Klicken Sie " + """" & OptText(StandardText(StringIDs.OK)) & """."
             End With
           Else
             .CreateCheckbox(eSpecialAssi.fDruckerDuplex, _
@@ -472,7 +472,7 @@ Public Class clsExpressConfig
           If .ResultValue(eSpecialAssi.fAngabenNoConfig) = 0 Then
             With .Data(eSpecialAssi.fAngabenKuerzel)
               Select Case mProgID
-                Case ProgIDs.NachrichtenDrucken, ProgIDs.VerfuegungDrucken, ProgIDs.ZettelDrucken
+                Case ProgIDs.NachrStandard, ProgIDs.NachrVerfuegung, ProgIDs.NachrZettel
                   If Len(.Result) = 0 Then
                     text = "Textkürzel"
                     Cancel = True
@@ -487,7 +487,7 @@ Public Class clsExpressConfig
                     Cancel = True
                     text = "e Zustellung"
                   End If
-                Case ProgIDs.KombiBriefe
+                Case ProgIDs.NachrKombiBriefe
                   If Len(.Result) = 0 Then
                     Cancel = True
                     text = "en Kombibrief"
@@ -502,8 +502,8 @@ Public Class clsExpressConfig
               End If
             End With
 
-            If mProgID = ProgIDs.NachrichtenDrucken OrElse mProgID = ProgIDs.VerfuegungDrucken OrElse _
-                mProgID = ProgIDs.ZettelDrucken Then
+            If mProgID = ProgIDs.NachrStandard OrElse mProgID = ProgIDs.NachrVerfuegung OrElse _
+                mProgID = ProgIDs.NachrZettel Then
               text = .Result(eSpecialAssi.fAngabenKuerzel)
               If Len(text) > 0 Then
                 ' Looks up the code in index 1 of the text database. A found record supplies the
@@ -522,7 +522,7 @@ Public Class clsExpressConfig
               End If
 
               If Not Cancel Then
-                If mProgID = ProgIDs.NachrichtenDrucken Then
+                If mProgID = ProgIDs.NachrStandard Then
                   EmpTyp = .Result(eSpecialAssi.fAngabenEmpfaenger)
                   Nr = .Result(eSpecialAssi.fAngabenAdressNr)
 
@@ -587,8 +587,8 @@ Public Class clsExpressConfig
           ' Special_Validate checks the same field number for each.
           mData = .Result(eSpecialAssi.fAngabenKuerzel)
           Select Case mProgID
-            Case ProgIDs.NachrichtenDrucken, ProgIDs.VerfuegungDrucken, ProgIDs.ZettelDrucken
-              If mProgID = ProgIDs.NachrichtenDrucken Then
+            Case ProgIDs.NachrStandard, ProgIDs.NachrVerfuegung, ProgIDs.NachrZettel
+              If mProgID = ProgIDs.NachrStandard Then
                 EmpTyp = .Result(eSpecialAssi.fAngabenEmpfaenger)
                 Nr = .Result(eSpecialAssi.fAngabenAdressNr)
 
@@ -608,7 +608,7 @@ Public Class clsExpressConfig
               ' The dispatch field exists only for the message program. For the other text
               ' programs, the value read here is replaced further down.
               mVersandArt = CInt(.ResultValue(eSpecialAssi.fAngabenVersandArt) - 1)
-              If mProgID = ProgIDs.NachrichtenDrucken Then
+              If mProgID = ProgIDs.NachrStandard Then
                 Select Case mVersandArt
                   Case eNachrichtenVersand.nvFax
                     ' Fax sends through the configured fax driver, or through the default printer
@@ -657,7 +657,7 @@ Public Class clsExpressConfig
               mSofortDruck = .ResultBoolean(eSpecialAssi.fProtokollSofortDruck)
               mData = CStr(mPrtID(IntVal(mData) - 1))
 
-            Case ProgIDs.KombiBriefe
+            Case ProgIDs.NachrKombiBriefe
               mEmpfaenger = "0"
           End Select
 
@@ -724,11 +724,11 @@ Public Class clsExpressConfig
   End Sub
   Function Compare(Vergleich As Integer, Pivot As Integer, PivotNeu As eCompareMethod, ByRef Zusatz As Object) As eCompareResults Implements iSortHelper.Compare
     If mPrograms(Vergleich) < mPrograms(Pivot) Then
-      Return eCompareResults.cmpLess
+      Return eCompareResults.Kleiner
     ElseIf mPrograms(Vergleich) > mPrograms(Pivot) Then
-      Return eCompareResults.cmpGreater
+      Return eCompareResults.Groesser
     Else
-      Return eCompareResults.cmpEqual
+      Return eCompareResults.Gleich
     End If
   End Function
   ''' <summary>
@@ -744,7 +744,7 @@ Public Class clsExpressConfig
     mIDs(v1) = mIDs(v2)
     mIDs(v2) = id
   End Sub
-  WriteOnly Property Suchbegriff() As Object
+  WriteOnly Property Suchbegriff() As Object Implements iSortHelper.Suchbegriff
     Set(ByVal value As Object)
     End Set
   End Property
@@ -781,7 +781,7 @@ Public Class clsExpressConfig
           .FormCaption = "Suche im Menü"
           .FormHelpContextID = mMyID
           .ZeigSchritte = False
-          .Symbol = eIcons.imgSearch
+          .Symbol = wsIcons.eIcons.SUCHEN
         Else
           .RegistryName = "AssExpressConfig"
           .AnzahlSchritte = 2
@@ -789,7 +789,7 @@ Public Class clsExpressConfig
           .Schritt(2) = "Beschreibung"
           .FormCaption = mDialogCaption
           .FormHelpContextID = 91111
-          .Symbol = eIcons.imgNewWizard
+          .Symbol = wsIcons.eIcons.EXPRESSFUNKTIONEN
         End If
       End With
     End If
@@ -814,14 +814,14 @@ Public Class clsExpressConfig
 
           .Elemente = 2
           With .Data(1)
-            .TypeOfControl = assControlType.assTextbox
+            .TypeOfControl = assControlType.eEditField
             .Caption = "Suchbegri&ff(e)"
             .UseWidth = -1
             .RaiseEvents = True
           End With
 
           With .Data(2)
-            .TypeOfControl = assControlType.assColumnGrid
+            .TypeOfControl = assControlType.eDatengrid
             .UseWidth = -1
             .UseHeight = -1
             If mMyID <> 80 Then
@@ -844,7 +844,7 @@ Public Class clsExpressConfig
           .Elemente = eSpecialAssi.cfBeschreibung
 
           With .Data(eSpecialAssi.fBeschreibungCaption)
-            .TypeOfControl = assControlType.assTextbox
+            .TypeOfControl = assControlType.eEditField
             .Hilfe = vbCr + "Geben Sie hier eine Bezeichnung für den Expressbutton an"
             .MaxLength = mMaxTooltipLength
             .AutoSelect = True
@@ -863,7 +863,7 @@ Public Class clsExpressConfig
             End If
           End With
           With .Data(eSpecialAssi.fBeschreibungToolTip)
-            .TypeOfControl = assControlType.assTextbox
+            .TypeOfControl = assControlType.eEditField
             .Hilfe = vbCr + "Geben Sie hier weiterführende Informationen für die Aktion an"
             .MaxLength = mMaxTooltipLength
             .UseWidth = -1
@@ -886,7 +886,7 @@ Public Class clsExpressConfig
           If mHeight >= 0 Then
             With .Data(eSpecialAssi.fBeschreibungHeight)
 
-              .TypeOfControl = assControlType.assOptionButton
+              .TypeOfControl = assControlType.eOptionButton
               .Caption = "Wählen Sie die Größe des Buttons~" + _
                          "&1-zeilig|" + _
                          "&2-zeilig|" + _
@@ -898,7 +898,7 @@ Public Class clsExpressConfig
           End If
         Case Else
           Select Case ConfigItem.ConfigType
-            Case ProgItem.ConfigTypes.ctAssi
+            Case ProgItem.ConfigTypes.AppConfig
               Special_LoadPage(Page, Titel, Hilfe)
             Case Else
 
@@ -970,7 +970,7 @@ Public Class clsExpressConfig
 
         Case Else
           Select Case ConfigItem.ConfigType
-            Case ProgItem.ConfigTypes.ctAssi
+            Case ProgItem.ConfigTypes.AppConfig
               Special_Validate(Page, Cancel, Msg, ErrObjNr)
             Case Else
 
@@ -996,16 +996,16 @@ Public Class clsExpressConfig
 
             If mMyID <> 80 Then
               Select Case ConfigItem.ConfigType
-                Case ProgItem.ConfigTypes.ctNoConfig
+                Case ProgItem.ConfigTypes.NoConfig
                   ' Programs without settings shrink the wizard to two steps, so the description
                   ' becomes page 2. Pages are matched against AnzahlSchritte, so the description
                   ' page is always the last one.
                   .AnzahlSchritte = 2
                   .Schritt(2) = "Beschreibung"
 
-                Case ProgItem.ConfigTypes.ctAllData
+                Case ProgItem.ConfigTypes.StandardConfig
 
-                Case ProgItem.ConfigTypes.ctAssi
+                Case ProgItem.ConfigTypes.AppConfig
                   Special_SaveResults(Page)
 
               End Select
@@ -1022,7 +1022,7 @@ Public Class clsExpressConfig
             End If
           Case Else
             Select Case ConfigItem.ConfigType
-              Case ProgItem.ConfigTypes.ctAssi
+              Case ProgItem.ConfigTypes.AppConfig
                 Special_SaveResults(Page)
               Case Else
 

@@ -88,7 +88,7 @@ Public Class clsExtraButton
             If mHeight < 1 OrElse mHeight > MAX_HEIGHT Then mHeight = 1
 
             With TheButton
-                .Font = GetSystemFont(eSystemFonts.Standard)
+                .Font = GetSystemFont(eSystemFonts.SF_Message)
 
                 ' One line is the screen height of "A" in the standard font, so the button height
                 ' is mHeight times that value.
@@ -126,8 +126,8 @@ Public Class clsExtraButton
                     If Not WSStart.MainForm.ProgItems Is Nothing Then
                         If WSStart.MainForm.ProgItems.ContainsKey(.HelpContextID) Then
                             pi = WSStart.MainForm.ProgItems.Item(.HelpContextID)
-                            .Enabled = pi.Status And WSStart.GUIStates.Enabled
-                            .Visible = pi.Status And WSStart.GUIStates.Visible
+                            .Enabled = pi.Status And WSStart.GUIStates.GUIEnabled
+                            .Visible = pi.Status And WSStart.GUIStates.GUIVisible
                             pi = Nothing
                         Else
                             .Enabled = True
@@ -183,12 +183,12 @@ L0:
         End Set
     End Property
 
-    Private Sub Signals_ProgItemState(ByVal ProgID As Integer, ByVal State As WSStart.GUIStates)
+    Private Sub Signals_ProgItemState(ByVal ProgID As Integer, ByVal State As WSStart.GUIStates) Handles Signals.ProgItemState
         If Not TheButton Is Nothing Then
             ' Reacts only to state changes of its own program ID.
             If ProgID = TheButton.HelpContextID Then
-                TheButton.Enabled = State And WSStart.GUIStates.Enabled
-                TheButton.Visible = State And WSStart.GUIStates.Visible
+                TheButton.Enabled = State And WSStart.GUIStates.GUIEnabled
+                TheButton.Visible = State And WSStart.GUIStates.GUIVisible
             End If
         End If
     End Sub
@@ -217,11 +217,11 @@ L0:
             If e.Button = Windows.Forms.MouseButtons.Right Then
                 With TheButton
                     Dim ctxt As eContext = WSStart.ShowPopupMenue(TheButton, e.X, e.Y, 1, Hinweis, _
-                                                            New String() {StandardText(StringIDs.MenueSchließen), _
+                                                            New String() {StandardText(StringIDs.Close), _
                                                                           "&Konfigurieren", _
                                                                           "&Zurücksetzen", _
                                                                           "-", _
-                                                                          StandardText(StringIDs.LÖSCHEN), _
+                                                                          StandardText(StringIDs.Delete), _
                                                                           "Nach &oben", _
                                                                           "Nach &unten"})
                     Select Case ctxt
@@ -237,7 +237,7 @@ L0:
                             End If
                         Case eContext.ctDelete
                             If WSMsgBox("Express-Funktion """ & OptText(TheButton.Text) & """ jetzt löschen?", _
-                                        OptText(StandardText(StringIDs.LÖSCHEN)), WSMsgBoxButtons.JaNein) = TaskDialogResult.Yes Then
+                                        OptText(StandardText(StringIDs.Delete)), WSMsgBoxButtons.YesNo) = TaskDialogResult.Yes Then
                                 TheForm.Controls.RemoveByKey(MyName)
                                 MyCollection.Remove(Me)
                                 MyName = Nothing

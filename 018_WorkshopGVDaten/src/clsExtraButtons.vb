@@ -57,7 +57,7 @@ Public Class clsExtraButtons
     Friend Function DoAction(ByVal ProgID As Enums.ProgIDs, _
                              ByVal Args As Dictionary(Of String, Object)) As DialogResult
         Dim expressAction As New workshop.gvdaten.clsExpressAction
-        Return expressAction.Go(New GoParams(New ProgItem(ProgID), Args, MDITypes.None, Nothing, wsIcons.eIcons.None, Nothing))
+        Return expressAction.Go(New GoParams(New ProgItem(ProgID), Args, MDITypes.NoMDICHild, Nothing, wsIcons.eIcons.None, Nothing))
 
     End Function
 
@@ -163,7 +163,7 @@ Public Class clsExtraButtons
         End If
     End Function
 
-    Private Sub MyForm_KeyPress(ByVal KeyAscii As Integer)
+    Private Sub MyForm_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles MyForm.KeyPress
         SetLastCtrl()
     End Sub
 
@@ -171,7 +171,7 @@ Public Class clsExtraButtons
     ''' The distances count from the top or left edge, or from the bottom or right edge, depending
     ''' on mFromTop and mFromLeft. Errors while positioning are ignored.
     ''' </summary>
-    Private Sub MyForm_Resize()
+    Private Sub MyForm_Resize() Handles MyForm.Resize
         If mDoResize Then
             On Error Resume Next
             If mFromTop Then
@@ -182,7 +182,7 @@ Public Class clsExtraButtons
             If mFromLeft Then
                 TheContainer.Left = mDistanceH
             Else
-                TheContainer.Left = MyForm.ClientRectangle.Height - TheContainer.Width - mDistanceH
+                TheContainer.Left = MyForm.ClientRectangle.Width - TheContainer.Width - mDistanceH
             End If
         End If
     End Sub
@@ -193,7 +193,7 @@ Public Class clsExtraButtons
     ''' </summary>
     Friend Function Reset(ByVal ThisButton As clsExtraButton) As Boolean
         If WSMsgBox("Sollen die Standardbelegungen der Buttons wiederhergestellt werden?", _
-                    "Wiederherstellung", WSMsgBoxButtons.JaNein) = TaskDialogResult.Yes Then
+                    "Wiederherstellung", WSMsgBoxButtons.YesNo) = TaskDialogResult.Yes Then
             Reset = LoadButtons(True)
         End If
     End Function
@@ -217,7 +217,7 @@ Public Class clsExtraButtons
         End Set
     End Property
 
-    Private Sub ExpressConfig_AssiReady(Caption As String, Tooltip As String, Height As Integer, ProgID As Integer, ByRef Definition As Dictionary(Of String, Object))
+    Private Sub ExpressConfig_AssiReady(Caption As String, Tooltip As String, Height As Integer, ProgID As Integer, ByRef Definition As Dictionary(Of String, Object)) Handles ExpressConfig.AssiReady
 
         Dim Registrieren As Boolean
         Dim bT As Button = TheConfigButton.Button
@@ -230,7 +230,7 @@ Public Class clsExtraButtons
 
     End Sub
 
-    Private Sub ExpressConfig_AssiTerminate()
+    Private Sub ExpressConfig_AssiTerminate() Handles ExpressConfig.AssiTerminate
         TheConfigButton = Nothing
         ExpressConfig = Nothing
     End Sub
@@ -285,7 +285,7 @@ Public Class clsExtraButtons
                         End If
                     Case 2
                         If WSMsgBox("Sollen die Standardbelegungen der Buttons wiederhergestellt werden?", _
-                                    "Wiederherstellung", WSMsgBoxButtons.JaNein) = TaskDialogResult.Yes Then
+                                    "Wiederherstellung", WSMsgBoxButtons.YesNo) = TaskDialogResult.Yes Then
                             LoadButtons(True)
                         End If
                 End Select

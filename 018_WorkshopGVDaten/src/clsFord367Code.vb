@@ -109,7 +109,7 @@ Public Class clsFord367Code
                     Do
                         AlteDB = clsRtm.OpenWSDB(DBDFile, True, True)
                         If AlteDB Is Nothing Then
-                            If clsRtm.WSMsgBox("Um die Ford367DBD konvertiert zu können, müssen alle Benutzer das Programm verlassen." & vbCr & "Bitte beenden Sie nun alle Instanzen des Programms bis auf diese." & vbCr & "Nochmal versuchen?", "Datenbank prüfen", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.SecurityWarning, Nothing) = TaskDialogResult.No Then Abbruch = True
+                            If clsRtm.WSMsgBox("Um die Ford367DBD konvertiert zu können, müssen alle Benutzer das Programm verlassen." & vbCr & "Bitte beenden Sie nun alle Instanzen des Programms bis auf diese." & vbCr & "Nochmal versuchen?", "Datenbank prüfen", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Warning_Orange, Nothing) = TaskDialogResult.No Then Abbruch = True
                         Else
                             Geoeffnet = True
                         End If
@@ -156,7 +156,7 @@ Public Class clsFord367Code
                                             ' Go raises Start, whose handler runs ActionLoop over
                                             ' mIndex. That calls mIndex_Action once per record
                                             ' before Go returns.
-                                            .Go(Nothing, clsProgress.ProgressDialogTyp.FortschrittMitProzentanzeigeAbbrechbar, "Daten werden " & SICFile, Nothing, 0, False, Nothing)
+                                            .Go(Nothing, clsProgress.ProgressDialogTyp.ProgressBar, "Daten werden " & SICFile, Nothing, 0, False, Nothing)
                                         End With
                                         DirectCast(Fortschritt, WSDispose)?.Dispose()
                                         Fortschritt = Nothing
@@ -472,7 +472,7 @@ Fehler:
         .Berechnung = Berechnungsart
         .Drucker = Drucker
         .Akte = Akte
-        .Go(New GoParams(Nothing, Nothing, Declarations.MDITypes.Formular, Me, wsIcons.eIcons.einNICHTS, Nothing))
+        .Go(New GoParams(Nothing, Nothing, Declarations.MDITypes.MDIChild, Me, wsIcons.eIcons.NOICON, Nothing))
       End With
     End Using
 

@@ -1,4 +1,4 @@
-Imports Signing.clsSigning
+Imports Signing.wsSigning
 Imports WSHelper.clsXMLTools
 Imports System.ServiceModel
 Imports Workshop.WSRtmNet
@@ -479,7 +479,7 @@ Public Class clsFordAkte
             TagesZins = WSVal(mRecord.Fields(fFORD_TAGESZINS))
         End Get
         Set(ByVal dblTagesZins As Double)
-            mRecord.Fields(fFORD_TAGESZINS) = WSStr(dblTagesZins, clsRtm.eNullDarstellung.Nullwert, 3, False)
+            mRecord.Fields(fFORD_TAGESZINS) = WSStr(dblTagesZins, clsRtm.eNullDarstellung.Keine, 3, False)
         End Set
     End Property
 
@@ -539,7 +539,7 @@ Public Class clsFordAkte
             blnInputOK = objAZInput.ShowDialog("Akte speichern unter",
                                                "Geben Sie bitte ein neues Aktenzeichen ein:",
                                                strNewAZ,
-                                               Declarations.eEditfieldTypen.Text,
+                                               Declarations.eEditfieldTypen.typALLES,
                                                fFORD_ID,
                                                0,
                                                True,
@@ -722,7 +722,7 @@ Public Class clsFordAkte
             End If
             DoEvents()
             If blnDruck Then
-                clsFord.Ford_Rechnen(Drucker, FordEnums.eRechnen.Forderungsaufstellung, Nothing)
+                clsFord.Ford_Rechnen(Drucker, FordEnums.eRechnen.RechnenUndDrucken, Nothing)
                 ' The record is saved only when printing went ahead.
                 Schreiben()
             End If

@@ -89,7 +89,7 @@ Public Class clsFordOeffnen
         Return Temp
     End Function
 
-    Private Sub AkteBearbeiten_FordFertig(Akte As clsFordAkte)
+    Private Sub AkteBearbeiten_FordFertig(Akte As clsFordAkte) Handles AkteBearbeiten.FordFertig
 
         ' Passes the finished claim on, then releases the editor and closes the claim database.
         RaiseEvent FordFertig(Akte)

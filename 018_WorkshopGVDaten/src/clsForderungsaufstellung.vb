@@ -2916,16 +2916,16 @@ ueberschrieben:
             Case 1, 2
                 Compare = CType(Math.Sign(ZI.VonDatum - Suchbegriff.VonDatum), Workshop.WSRtmNet.Declarations.eCompareResults)
 
-                If Compare = Workshop.WSRtmNet.Declarations.eCompareResults.Identisch Then
+                If Compare = Workshop.WSRtmNet.Declarations.eCompareResults.Gleich Then
 
                     If ZI.Code = FordEnums.eCodetypen.OBERGRENZE Then
-                        Compare = Workshop.WSRtmNet.Declarations.eCompareResults.Größer
+                        Compare = Workshop.WSRtmNet.Declarations.eCompareResults.Groesser
                     ElseIf Suchbegriff.Code = FordEnums.eCodetypen.OBERGRENZE Then
                         Compare = Workshop.WSRtmNet.Declarations.eCompareResults.Kleiner
                     Else
                         If Suchindex = 1 Then
                             Compare = CType(Math.Sign(IntVal(clsVorgaenge.Wichtung(CInt(ZI.Code), FordEnums.eWichtung.WichtungSortierfolge)) - IntVal(clsVorgaenge.Wichtung(CInt(Suchbegriff.Code), FordEnums.eWichtung.WichtungSortierfolge))), Workshop.WSRtmNet.Declarations.eCompareResults)
-                            If Compare = Workshop.WSRtmNet.Declarations.eCompareResults.Identisch Then
+                            If Compare = Workshop.WSRtmNet.Declarations.eCompareResults.Gleich Then
                                 Compare = CType(Math.Sign(ZI.Index - Suchbegriff.Index), Workshop.WSRtmNet.Declarations.eCompareResults)
                             End If
                         End If
@@ -2935,13 +2935,13 @@ ueberschrieben:
                 ' Zero balances and HFZ claims always compare as greater, so they land after
                 ' every claim that can take a payment.
                 If HauptForderung(ZIndex) = 0 OrElse Me.Code(Vorgang(ZIndex)) = FordEnums.eCodetypen.HFZ Then
-                    Compare = Workshop.WSRtmNet.Declarations.eCompareResults.Größer
+                    Compare = Workshop.WSRtmNet.Declarations.eCompareResults.Groesser
 
                 ElseIf HauptForderung(Suchbegriff3) = 0 OrElse Me.Code(Vorgang(Suchbegriff3)) = FordEnums.eCodetypen.HFZ Then
                     Compare = Workshop.WSRtmNet.Declarations.eCompareResults.Kleiner
                 Else
                     Compare = CType(-Math.Sign(ZinsSatzHF(ZIndex) - ZinsSatzHF(Suchbegriff3)), Workshop.WSRtmNet.Declarations.eCompareResults)
-                    If Compare = Workshop.WSRtmNet.Declarations.eCompareResults.Identisch Then
+                    If Compare = Workshop.WSRtmNet.Declarations.eCompareResults.Gleich Then
                         Compare = CType(Math.Sign(VonDatum(Vorgang(ZIndex)) - VonDatum(Vorgang(Suchbegriff3))), Workshop.WSRtmNet.Declarations.eCompareResults)
                     End If
                 End If

@@ -141,7 +141,7 @@ Public Class clsGerAdressen
     For i = 1 To 4
       ' One database that is due is enough to refresh all four, so the files come from the same
       ' update.
-      If DBs.CheckRhythm("Gerichte", eCheckRhythm.rUserOrCurrentWorkdayGroup, MakePath(UpdateDir, "Gericht" & i & ".DBD", "Data.wsd")) Then
+      If DBs.CheckRhythm("Gerichte", eCheckRhythm.crMonatlich, MakePath(UpdateDir, "Gericht" & i & ".DBD", "Data.wsd")) Then
         NotHere = True
         Exit For
       End If

@@ -307,7 +307,7 @@ Public Class clsKB1
 			On Error Resume Next
 			' Opens lazily; on failure mFile stays Nothing and the error is re-raised with this
 			' class as source.
-			mFile = Open(MakePath(New String() {App_DataDir, KB1NAME}), FileModes.Beides_datei_erstellen, True)
+			mFile = Open(MakePath(New String() {App_DataDir, KB1NAME}), FileModes.FILEMODE_BINARY, True)
 			If Err.Number <> 0 Then
 				i = Err.Number
 				txt = Err.Description

@@ -304,10 +304,10 @@ Public Class clsKB2
             ' print file, then the info table of the current year.
             On Error Resume Next
             If mSpool.Count > 0 Then
-                LetztesDatum = mSpool(mSpool.Count, 2)
+                LetztesDatum = mSpool.Item(mSpool.Count, 2)
             Else
                 If mDruck.Count > 0 Then
-                    LetztesDatum = mDruck(mDruck.Count, 2)
+                    LetztesDatum = mDruck.Item(mDruck.Count, 2)
                 Else
                     If InfoDB(0) IsNot Nothing Then
                         With InfoDB(0)
@@ -757,9 +757,9 @@ Public Class clsKB2
         On Error Resume Next
         ' A failed delete only shows a message; the closing still counts.
         If Not clsRtm.SecureKill(MakePath(App_DataDir, KB2JAHRESWERTE)) Then
-            WSMsgBox("Die Jahrestabelle konnte nicht gelöscht werden." & CR & CR &
+            WSMsgBox("Die Jahrestabelle konnte nicht gelöscht werden." & vbCr & vbCr &
                      "Bitte löschen Sie diese manuell, in dem Sie den Menüpunkt ""Kassenbuch - Abschlüsse - Korrektur Jahrestabelle"" aufrufen.", "Löschen Jahrestabelle",
-                     Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.TDICON_ERROR)
+                     Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error)
         End If
         On Error GoTo 0
         SchreibeLogBuch("Jahresabschluss am " & DateTo8(GVDatum) & " durchgeführt")
@@ -825,13 +825,13 @@ Public Class clsKB2
                 ' already in the file, so the new booking must be 126. Otherwise nothing is
                 ' written and 0 is returned.
                 If Not Buchung.Nummer - LetzteGedruckteBuchung = Tabelle.Count + 1 Then
-                    WSMsgBox("Das Kassenbuch ist defekt. Bitte melden Sie sich umgehend bei der Hotline. Buchen Sie jetzt NICHT weiter." & CR & CR &
-                         "Details: " & CR &
-                          " Buchung.Nummer=" & Buchung.Nummer & CR &
-                          " Letzte gedruckte=" & LetzteGedruckteBuchung & CR &
-                          " Anzahl Buchungen=" & Tabelle.Count & CR &
+                    WSMsgBox("Das Kassenbuch ist defekt. Bitte melden Sie sich umgehend bei der Hotline. Buchen Sie jetzt NICHT weiter." & vbCr & vbCr &
+                         "Details: " & vbCr &
+                          " Buchung.Nummer=" & Buchung.Nummer & vbCr &
+                          " Letzte gedruckte=" & LetzteGedruckteBuchung & vbCr &
+                          " Anzahl Buchungen=" & Tabelle.Count & vbCr &
                          "Die anstehende Buchung wird nicht ausgeführt. Sie müssen sie später nachholen.",
-                         "Kassenbuch-Buchung", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.TDICON_ERROR)
+                         "Kassenbuch-Buchung", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error)
                     Return Nothing
                 End If
             End If
@@ -846,7 +846,7 @@ Public Class clsKB2
             ' and the counter still advances.
             If CInt(FileLen(Tabelle.Datei)) <= OldLen Then
                 WSMsgBox("KB-Buchung " & Buchung.Nummer & " ist nicht in der Datei " & Tabelle.Datei & " angekommen. Bitte melden Sie sich umgehend bei der Hotline. Buchen Sie jetzt NICHT weiter.",
-                         "Kassenbuch-Buchung", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.TDICON_ERROR)
+                         "Kassenbuch-Buchung", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error)
             End If
             Dim LastNr As Int32 = Buchung.Nummer
             If Not Repair Then
@@ -863,7 +863,7 @@ Public Class clsKB2
             Return LastNr
         Else
             WSMsgBox("KB-Buchung klappt nicht. Bitte melden Sie sich umgehend bei der Hotline. Buchen Sie jetzt NICHT weiter.",
-                         "Kassenbuch-Buchung", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.TDICON_ERROR)
+                         "Kassenbuch-Buchung", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error)
             Return Nothing
         End If
     End Function
@@ -879,7 +879,7 @@ Public Class clsKB2
                     If Len(Buch.DRNr) > 0 Then
                         If Not Buch.Gebuehren = 0.0# Then
                             If Not Buch.Gebuehr90Prozent Then
-                                DR = Register.Akte(eSperren.RA, Buch.DRNr)
+                                DR = Register.Akte(eSperren.DR2, Buch.DRNr)
                                 If DR IsNot Nothing Then
                                 End If
                             End If
@@ -890,7 +890,7 @@ Public Class clsKB2
                 ' returned and the spool is left as it is.
                 If mDruck.Add(Buch, False) = 0 Then
                     SchreibeLogBuch("Verbuchen Spooldatei", "Buchung kann nicht erstellt werden")
-                    WSMsgBox("KB-Buchung aus Spooldatei klappt nicht. Bitte melden Sie sich umgehend bei der Hotline. Buchen Sie jetzt NICHT weiter.", "Kassenbuch-Buchung", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.TDICON_ERROR)
+                    WSMsgBox("KB-Buchung aus Spooldatei klappt nicht. Bitte melden Sie sich umgehend bei der Hotline. Buchen Sie jetzt NICHT weiter.", "Kassenbuch-Buchung", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error)
                     Return -1
                 End If
                 BucheKBIIInfo(Buch)
@@ -922,7 +922,7 @@ Public Class clsKB2
         Dim DRNr As String = Buchung.DRNr
         Dim Akte As DRAkte = Nothing
         If Len(DRNr) > 0 Then
-            Akte = Register.Akte(eSperren.RA, DRNr)
+            Akte = Register.Akte(eSperren.DR2, DRNr)
             If Akte IsNot Nothing Then
                 With Akte
                     ' The reference is the booking number and the last four characters of the
@@ -940,11 +940,11 @@ Public Class clsKB2
 
 #End Region
 
-    Private Sub mKBNr_Change()
+    Private Sub mKBNr_Change() Handles mKBNr.Change
         RaiseEvent Change()
     End Sub
 
-    Private Sub mVorablieferungen_Change()
+    Private Sub mVorablieferungen_Change() Handles mVorablieferungen.Change
         RaiseEvent Change()
     End Sub
 

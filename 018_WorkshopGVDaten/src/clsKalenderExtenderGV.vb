@@ -38,7 +38,7 @@ Public Class clsKalenderExtenderGV
             If mRec IsNot Nothing Then mRec.Fields(fTerminKZ) = value
         End Set
     End Property
-    Public Property DRNr As String Implements iKalenderExtension.DRNr
+    Public Property DRNr As String
         Get
             Dim rueck As String = String.Empty
             ' A value of 0 or less means the calendar has no DRNr field. The getter then gives an
@@ -59,7 +59,7 @@ Public Class clsKalenderExtenderGV
             Dim dr As String = DRNr
             ' No file number gives Nothing without touching the register.
             If Len(dr) > 0 Then
-                Return Register.Akte(eSperren.GEsperrt, dr, False, AktenFehler.keinFehler, False)
+                Return Register.Akte(eSperren.DR2, dr, False, AktenFehler.keinFehler, False)
             End If
             Return Nothing
         End Get
@@ -76,7 +76,7 @@ Public Class clsKalenderExtenderGV
     End Property
 
 
-    WriteOnly Property Record As clsWSRecord Implements iKalenderExtender.Record
+    WriteOnly Property Record As clsWSRecord Implements iKalenderExtension.Record
         Set(ByVal value As clsWSRecord)
             mRec = value
         End Set
@@ -84,18 +84,18 @@ Public Class clsKalenderExtenderGV
     ''' <summary>
     ''' Liefert den Titel bzw. Text für die Anzeigen.
     ''' </summary>
-    ''' <returns>Bei Typ=eKalenderAnzeigen.Monat: der Titel, sonst der Text</returns>
-    ReadOnly Property Text(Typ As eKalenderAnzeigen, StdText As String) As String Implements iKalenderExtender.Text
+    ''' <returns>Bei Typ=eKalenderAnzeigen.MonatsAnsicht: der Titel, sonst der Text</returns>
+    ReadOnly Property Text(Typ As eKalenderAnzeigen, StdText As String) As String Implements iKalenderExtension.Text
         Get
             Dim s As String = String.Empty
             If mRec IsNot Nothing Then
                 Select Case Typ
-                    Case eKalenderAnzeigen.Monat
+                    Case eKalenderAnzeigen.MonatsAnsicht
                         'ggf. Kommentar
                         s = mRec.Fields(KalenderFeld(12))
                         'ggf. Aktenzeichen
                         If Len(s) = 0 Then s = mRec.Fields(KalenderFeld(7))
-                    Case eKalenderAnzeigen.TagesKalender
+                    Case eKalenderAnzeigen.TagesAnsicht
                         'Einleitung
                         If Len(mRec.Fields(KalenderFeld(5))) > 0 Then
                             s = mRec.Fields(KalenderFeld(5)) & ": "
@@ -124,13 +124,13 @@ Public Class clsKalenderExtenderGV
     ''' <summary>
     ''' Liefert den Titel bzw. Text für die Anzeigen.
     ''' </summary>
-    ''' <returns>Bei Typ=eKalenderAnzeigen.Monat: der Titel, sonst der Text</returns>
-    ReadOnly Property Title(Typ As eKalenderAnzeigen) As String Implements iKalenderExtender.Title
+    ''' <returns>Bei Typ=eKalenderAnzeigen.MonatsAnsicht: der Titel, sonst der Text</returns>
+    ReadOnly Property Title(Typ As eKalenderAnzeigen) As String Implements iKalenderExtension.Title
         Get
             Dim s As String = String.Empty
             If mRec IsNot Nothing Then
                 Select Case Typ
-                    Case eKalenderAnzeigen.Monat
+                    Case eKalenderAnzeigen.MonatsAnsicht
                         'eintragen? 
                         If Len(mRec.Fields(KalenderFeld(12))) > 0 Then
                             'Aktenzeichen
@@ -143,7 +143,7 @@ Public Class clsKalenderExtenderGV
         End Get
     End Property
 
-    ReadOnly Property DisplayColor(Element As eColorElement) As Drawing.Color Implements iKalenderExtender.DisplayColor
+    ReadOnly Property DisplayColor(Element As eColorElement) As Drawing.Color Implements iKalenderExtension.DisplayColor
         Get
             ' White is returned when there is no code or no matching row.
             Dim rueck As Drawing.Color = Color.White
@@ -157,7 +157,7 @@ Public Class clsKalenderExtenderGV
             Return rueck
         End Get
     End Property
-    ReadOnly Property Icons As eTerminIcons Implements iKalenderExtender.Icons
+    ReadOnly Property Icons As eTerminIcons Implements iKalenderExtension.Icons
         Get
             ' Nothing converts to 0, so an unknown or empty code gives no icons.
             Dim rueck As eTerminIcons = Nothing
@@ -168,7 +168,7 @@ Public Class clsKalenderExtenderGV
             Return rueck
         End Get
     End Property
-    ReadOnly Property [ReadOnly] As Boolean Implements iKalenderExtender.[ReadOnly]
+    ReadOnly Property [ReadOnly] As Boolean Implements iKalenderExtension.[ReadOnly]
         Get
             Return False
         End Get
@@ -179,7 +179,7 @@ Public Class clsKalenderExtenderGV
 
         End Set
     End Property
-    ReadOnly Property ContextMenu As String() Implements iKalenderExtender.ContextMenu
+    ReadOnly Property ContextMenu As String() Implements iKalenderExtension.ContextMenu
         Get
             Dim rueck() As String = Nothing
             If Len(DRNr) > 0 Then
@@ -239,21 +239,21 @@ Public Class clsKalenderExtenderGV
             ' UCase(Kennzeichen).
             .VarAdd("TP", "DarkGreen", "PaleGreen", "DarkGreen", -1, 0, "Tilgungsplan")
             .VarAdd("ZT", "DarkGreen", "PaleGreen", "DarkGreen", -1, 0, "Zahlungstermin")
-            .VarAdd("VA", "Blue", "&h80FFFF", "Blue", -1, eTerminIcons.Briefumschlag, "Vermögensauskunft")
-            .VarAdd("VH", "Brown", "LightSalmon", "FireBrick", -1, eTerminIcons.blaulicht, "Verhaftung")
-            .VarAdd("G", "MediumBlue", "Gold", "DeepPink", -1, eTerminIcons.Geburtstag, "Geburtstag")
+            .VarAdd("VA", "Blue", "&h80FFFF", "Blue", -1, eTerminIcons.tiBriefumschlag, "Vermögensauskunft")
+            .VarAdd("VH", "Brown", "LightSalmon", "FireBrick", -1, eTerminIcons.tiBlaulicht, "Verhaftung")
+            .VarAdd("G", "MediumBlue", "Gold", "DeepPink", -1, eTerminIcons.tiGeburtstag, "Geburtstag")
         End With
     End Sub
 
     'KZ;ColorKZ;BackColorKZ;BackColorZielerinnerung;Flag;Icons;Beschreibung
 
-    Public Sub Create(ByRef IO() As WSIO, ByRef MaxRecords As Integer, ByRef Indizes As String) Implements iKalenderExtension.Create
+    Public Sub Create(ByRef IO() As WSIO, ByRef MaxRecords As Integer, ByRef Indizes As String) Implements iKalenderExtender.Create
         ReadCTLFromDB("Kalender", IO, MaxRecords, Indizes)
     End Sub
     ''' <summary>
     ''' Default-Implementierung, die KalenderFeld-Definition NICHT benötigt.
     ''' </summary>
-    Public Function RecordChecker(R As clsWSRecord, Extent As String) As Boolean Implements iKalenderExtension.RecordChecker
+    Public Function RecordChecker(R As clsWSRecord, Extent As String) As Boolean Implements iKalenderExtender.RecordChecker
         Dim rueck As Boolean
         ' Without a bound KalenderFeld, every record is rejected. Otherwise a record counts if
         ' field 1 is not all fillers or field 7 or 5 holds text.
@@ -267,7 +267,7 @@ Public Class clsKalenderExtenderGV
     ''' <summary>
     ''' Default-Implementierung, die KalenderFeld-Definition NICHT benötigt.
     ''' </summary>
-    Public Function Edit(ByVal Termin As clsTermin) As Boolean Implements iKalenderExtension.Edit
+    Public Function Edit(ByVal Termin As clsTermin) As Boolean Implements iKalenderExtender.Edit
 
         Return False
     End Function
@@ -284,7 +284,7 @@ Public Class clsKalenderExtenderGV
         ' The type name is matched without regard to case. Other names return Nothing.
         Select Case UCase(ObjType)
             Case "AKTE"
-                Return Register.Akte(eSperren.GEsperrt, DRNr, False, AktenFehler.keinFehler, False)
+                Return Register.Akte(eSperren.DR2, DRNr, False, AktenFehler.keinFehler, False)
         End Select
     End Function
 End Class

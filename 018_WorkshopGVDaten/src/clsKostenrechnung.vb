@@ -737,7 +737,7 @@ Public Class clsKostenZeile
     ''' => 1
     ''' </summary>
     ''' <returns></returns>
-    Public Property Datum() As String
+    Public Overrides Property Datum() As String
         Get
             Return mInhalt(eFelder.Datum)
         End Get
@@ -802,7 +802,7 @@ Public Class clsKostenZeile
     ''' => 5
     ''' </summary>
     ''' <returns></returns>
-    Public Property Betrag() As Double
+    Public Overrides Property Betrag() As Double
         Get
             Return WSVal(mInhalt(eFelder.Wert))
         End Get

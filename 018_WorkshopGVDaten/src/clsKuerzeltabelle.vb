@@ -6,7 +6,7 @@ Partial Public Class clsKuerzeltabelle
     Implements iSortHelper
 
     ''' <summary>
-    ''' Holds the value set through Suchbegriff; it is not read in the code shown.
+    ''' Holds the value set through Suchbegriff; Compare reads it for a search.
     ''' </summary>
     Private mSuchbegriff As Object
     Private ReadOnly REGKUERZEL As String = WSRtmNet.clsCommon.PROG_ID & "\tblKuerzel"
@@ -32,7 +32,7 @@ Partial Public Class clsKuerzeltabelle
     ''' <summary>
     ''' Drops the reference once the assistant reports that it has ended.
     ''' </summary>
-    Private Sub DruckAuswahl_AssTerminate()
+    Private Sub DruckAuswahl_AssTerminate() Handles DruckAuswahl.AssTerminate
 
         DruckAuswahl = Nothing
     End Sub
@@ -42,11 +42,19 @@ Partial Public Class clsKuerzeltabelle
 
     End Sub
 
-    Public WriteOnly Property Suchbegriff() As Object
+    Public WriteOnly Property Suchbegriff() As Object Implements iSortHelper.Suchbegriff
         Set(value As Object)
             mSuchbegriff = value
         End Set
     End Property
+    ''' <summary>
+    ''' Orders by abbreviation (row 0 of Inhalt) without regard to case; a search compares with
+    ''' Suchbegriff.
+    ''' </summary>
+    Public Function Compare(Vergleich As Integer, Pivot As Integer, PivotNeu As Declarations.eCompareMethod, ByRef Zusatz As Object) As Declarations.eCompareResults Implements iSortHelper.Compare
+        Dim Gegen As String = If(PivotNeu = Declarations.eCompareMethod.Search, CStr(mSuchbegriff), Inhalt(0, Pivot))
+        Return CType(StrComp(Inhalt(0, Vergleich), Gegen, CompareMethod.Text), Declarations.eCompareResults)
+    End Function
     ''' <summary>
     ''' Swaps key and text together so each abbreviation stays paired with its text while sorting.
     ''' </summary>

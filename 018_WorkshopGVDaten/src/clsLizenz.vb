@@ -110,8 +110,6 @@ Public Class clsLizenz
     Public VersionMajor As Integer
     Public VersionMinor As Integer
 
-    Private Declare Function OemToChar Lib "user32" Alias "OemToCharA" (ByVal lpszSrc As String, ByVal lpszDst As String) As Boolean
-
     Public Sub New()
         MyBase.New()
         REGKEY = clsCommon.PROG_ID + "\Logon"
@@ -203,7 +201,7 @@ Public Class clsLizenz
                 Load = Load & "Wenn Sie einen anderen Benutzernamen verwendet haben, sollten Sie sich abmelden und mit dem korrekten Namen wieder anmelden, da sonst auch viele Benutzereinstellungen im GV-Programm neu vorgenommen werden müssen." & vbCr
                 Load = Load & "Wenn dieser Rechner ein zusätzlicher Arbeitsplatz ist, können Sie sich mit dem Datenbereich auf Ihrem Hauptrechner verbinden. Ist dieser Rechner Ihr Hauptrechner bzw. einziger Rechner, dann können Sie jetzt einen Datenbereich einrichten." & vbCr & vbCr
                 Load = Load & "Ist dieser Computer ein zusätzlicher Arbeitsplatz?"
-                Select Case WSMsgBox(Load, "Anmeldung", WSMsgBoxButtons.wsbYesNoCancel, TDStandardIcon.Warning)
+                Select Case WSMsgBox(Load, "Anmeldung", WSMsgBoxButtons.YesNoCancel, TDStandardIcon.Warning)
                     Case TaskDialogResult.No
                         DatenPfad = MakePath(DriveName(GetFolderPath(Environment.SpecialFolder.Windows)), "Workshop", "GVBas")
                         NoData = True
@@ -224,7 +222,7 @@ Public Class clsLizenz
                 Load = Load & "Sie haben beim letzten Programmstart in """ & Bereich & """ die Installation eines neuen Datenbereichs nicht abgeschlossen." & vbCr
                 Load = Load & "Wenn dieser Rechner ein zusätzlicher Arbeitsplatz ist, können Sie sich mit dem Datenbereich auf Ihrem Hauptrechner verbinden. Ist dieser Rechner Ihr Hauptrechner bzw. einziger Rechner, dann können Sie jetzt einen Datenbereich einrichten." & vbCr & vbCr
                 Load = Load & "Ist dieser Computer ein zusätzlicher Arbeitsplatz?"
-                Select Case WSMsgBox(Load, "Anmeldung", WSMsgBoxButtons.wsbYesNoCancel, TDStandardIcon.Warning)
+                Select Case WSMsgBox(Load, "Anmeldung", WSMsgBoxButtons.YesNoCancel, TDStandardIcon.Warning)
                     Case TaskDialogResult.No
                         NoData = True
                         AW(1) = "0000"  'Gruppe
@@ -246,7 +244,7 @@ Public Class clsLizenz
                 Load = Load & "3. Sie haben nicht die notwendigen Rechte, um auf den Datenbereich zuzugreifen." & vbCr
                 Load = Load & "4. Sie haben ein Netzwerk: Kabel nicht angeschlossen, Server nicht eingeschaltet, Laufwerksverknüpfung getrennt?" & vbCr & vbCr
                 Load = Load & "Bitte überprüfen Sie ihre EDV-Anlage. Jetzt trotzdem weiter zum Anmeldefenster?"
-                Select Case WSMsgBox(Load, "Anmeldung", WSMsgBoxButtons.wsbYesNo, TDStandardIcon.Warning)
+                Select Case WSMsgBox(Load, "Anmeldung", WSMsgBoxButtons.YesNo, TDStandardIcon.Warning)
                     Case TaskDialogResult.No
                         Return sTimeOut
                     Case Else
@@ -326,7 +324,7 @@ Public Class clsLizenz
                         ExtraBits = 0
                         SetLicenceInfo(False)
                         If UCase(UserNames(LW1)) <> "*NEU*" AndAlso Not IstIde Then
-                            WSMsgBox("Sie haben keine Benutzerlizenz installiert, also werden Sie als ""Walter Pfiffig"" an den Datenbereich """ + DatenDirs(LW1) + """ angemeldet.", "Anmeldung", WSMsgBoxButtons.wsbOK, TDStandardIcon.Information)
+                            WSMsgBox("Sie haben keine Benutzerlizenz installiert, also werden Sie als ""Walter Pfiffig"" an den Datenbereich """ + DatenDirs(LW1) + """ angemeldet.", "Anmeldung", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
                         End If
                         Exit Do
                     End If
@@ -730,8 +728,8 @@ Public Class clsLizenz
             If Len(Areas(i)) > 0 Then
                 LetzteNummer = LetzteNummer + 1
 
-                RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "WorkArea" & LetzteNummer, Areas(i))
-                RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "LastSeen" & LetzteNummer, DateTo8(Kalenderday(LastSeen(i))))
+                RegSchreiben(HKeys.HKEY_CURRENT_USER, Me.REGKEY, "WorkArea" & LetzteNummer, Areas(i))
+                RegSchreiben(HKeys.HKEY_CURRENT_USER, Me.REGKEY, "LastSeen" & LetzteNummer, DateTo8(Kalenderday(LastSeen(i))))
             End If
         Next
         On Error GoTo 0
@@ -760,9 +758,9 @@ Public Class clsLizenz
 
                 If Ask Then
                     Frage = vbCr & vbCr & "Wollen Sie jetzt den neuen Aktivierungscode eingeben?"
-                    Button = WSMsgBoxButtons.wsbYesNo
+                    Button = WSMsgBoxButtons.YesNo
                 Else
-                    Button = WSMsgBoxButtons.wsbOK
+                    Button = WSMsgBoxButtons.OKOnly
                 End If
 
                 If DifDateC(GVDatum, AW(7)) < 0 Then
@@ -863,8 +861,8 @@ Public Class clsLizenz
                                 AW(3) = UTF8ToAnsi(Mid(AW(3), 2))
                                 AW(4) = UTF8ToAnsi(Mid(AW(4), 2))
                             Else
-                                OemToChar(AW(3), AW(3))
-                                OemToChar(AW(4), AW(4))
+                                AW(3) = clsRtm.OemToChar(AW(3))
+                                AW(4) = clsRtm.OemToChar(AW(4))
                             End If
                             OK = j1
                     End Select
@@ -909,7 +907,7 @@ Public Class clsLizenz
                         ok = True
                         f = Nothing
                         If Exist(MakePath(Path, "AWTab.tab")) Then
-                            f = DB_Open(MakePath(Path, "AWTab.tab"), clsRtm.FileModes.fmOpenRead, True, 1, 1)
+                            f = DB_Open(MakePath(Path, "AWTab.tab"), clsRtm.FileModes.FILEMODE_RO, True, 1, 1)
                             If f IsNot Nothing Then
                                 If WS_Lof(f) < 256 Then
                                     ok = False
@@ -961,7 +959,7 @@ Public Class clsLizenz
         Dim QuickSearch As String = String.Empty
         On Error Resume Next
 
-        RegKey = RegKeyFromString(HKeys.HKEY_CURRENT_USER, "Software\Workshop\" & REGKEY)
+        RegKey = RegKeyFromString(HKeys.HKEY_CURRENT_USER, "Software\Workshop\" & Me.REGKEY)
         If RegKey IsNot Nothing Then
             For Each V As String In RegKey.GetValueNames
                 s = UCase(V)
@@ -1008,7 +1006,7 @@ Public Class clsLizenz
         GetInfo = True
         LIZENZ = String.Empty
         If Exist(MakePath(Pfad, "AWTab.tab")) Then
-            FS = DB_Open(MakePath(Pfad, "AWTab.tab"), clsRtm.FileModes.fmOpenRead, True, 1, 1)
+            FS = DB_Open(MakePath(Pfad, "AWTab.tab"), clsRtm.FileModes.FILEMODE_RO, True, 1, 1)
             If FS IsNot Nothing Then
                 LIZENZ = New String(Chr(0), 128)
                 WS_Get(FS, 129, LIZENZ)
@@ -1050,10 +1048,10 @@ Public Class clsLizenz
                 If GetInfo(UsePfad, UseUser, s) Then
                     MakeNewAreaEntry(UsePfad, UseUser, s)
                 Else
-                    WSMsgBox("Im Verzeichnis """ + UsePfad + """ kann die Lizenzinformation nicht gelesen werden", "Datenbereich suchen", WSMsgBoxButtons.wsbOK, TDStandardIcon.Exclamation)
+                    WSMsgBox("Im Verzeichnis """ + UsePfad + """ kann die Lizenzinformation nicht gelesen werden", "Datenbereich suchen", WSMsgBoxButtons.OKOnly, TDStandardIcon.Exclamation)
                 End If
             Else
-                WSMsgBox("Im angegebenen Verzeichnis sind keine GV-Daten", "Datenbereich suchen", WSMsgBoxButtons.wsbOK, TDStandardIcon.Exclamation)
+                WSMsgBox("Im angegebenen Verzeichnis sind keine GV-Daten", "Datenbereich suchen", WSMsgBoxButtons.OKOnly, TDStandardIcon.Exclamation)
             End If
         End If
     End Sub
@@ -1120,9 +1118,9 @@ Public Class clsLizenz
                 ok = False
             ElseIf Exist(MakePath(S, "*.*")) Then
                 ok = WSMsgBox("In dem Ordner """ + S + """ befinden sich bereits Dateien." + vbCr +
-                "Soll dieser Ordner trotzdem als neuer Datenbereich benutzt werden?", "Datenbereich einrichten", WSMsgBoxButtons.wsbYesNo, TDStandardIcon.Error) = TaskDialogResult.Yes
+                "Soll dieser Ordner trotzdem als neuer Datenbereich benutzt werden?", "Datenbereich einrichten", WSMsgBoxButtons.YesNo, TDStandardIcon.Error) = TaskDialogResult.Yes
             Else
-                ok = WSMsgBox("Soll jetzt der Ordner """ + S + """ als neuer Datenbereich eingerichtet werden?", "Datenbereich einrichten", WSMsgBoxButtons.wsbYesNo, TDStandardIcon.Warning) = TaskDialogResult.Yes
+                ok = WSMsgBox("Soll jetzt der Ordner """ + S + """ als neuer Datenbereich eingerichtet werden?", "Datenbereich einrichten", WSMsgBoxButtons.YesNo, TDStandardIcon.Warning) = TaskDialogResult.Yes
 
             End If
             If ok Then
@@ -1161,7 +1159,7 @@ Public Class clsLizenz
         Aktivierung.Dispose()
         Aktivierung = Nothing
         If mOK AndAlso Len(mCode) > 0 Then
-            WSMsgBox("Das Programm muss jetzt neu gestartet werden.", "Aktivierung", WSMsgBoxButtons.wsbOK, TDStandardIcon.Information)
+            WSMsgBox("Das Programm muss jetzt neu gestartet werden.", "Aktivierung", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
             If Not IstIde Then CallProgID(27)
         End If
     End Sub
@@ -1224,13 +1222,13 @@ Public Class clsLizenz
                                     Day = Mid(Result, 2, i - 2)
                                     Message = Mid(Result, i + 1)
                                 End If
-                                WSMsgBox("Es steht noch kein aktueller Aktivierungscode für Sie bereit, weil Ihr Kundenkonto per " & Day & " noch einen Saldo von -" & Message & CurrName & " aufweist." & vbCr & "Falls die Zahlung von Ihnen bereits vorgenommen wurde, versuchen Sie die Aktivierung morgen oder übermorgen nochmal.", .FormCaption, WSMsgBoxButtons.wsbOK, TDStandardIcon.Information)
+                                WSMsgBox("Es steht noch kein aktueller Aktivierungscode für Sie bereit, weil Ihr Kundenkonto per " & Day & " noch einen Saldo von -" & Message & CurrName & " aufweist." & vbCr & "Falls die Zahlung von Ihnen bereits vorgenommen wurde, versuchen Sie die Aktivierung morgen oder übermorgen nochmal.", .FormCaption, WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
                             ElseIf Len(Result) = 25 Then
                                 For i = 0 To 4
                                     .Data(eFelder.afCode + i).Result = Mid(Result, i * 5 + 1, 5)
                                 Next i
                             Else
-                                WSMsgBox("Die Onlineaktivierung ist fehlgeschlagen. Bitte tragen Sie den Aktivierungscode von Hand ein oder versuchen Sie es zu einem späteren Zeitpunkt erneut.", .FormCaption, WSMsgBoxButtons.wsbOK, TDStandardIcon.Exclamation)
+                                WSMsgBox("Die Onlineaktivierung ist fehlgeschlagen. Bitte tragen Sie den Aktivierungscode von Hand ein oder versuchen Sie es zu einem späteren Zeitpunkt erneut.", .FormCaption, WSMsgBoxButtons.OKOnly, TDStandardIcon.Exclamation)
                             End If
                     End Select
             End Select
@@ -1248,28 +1246,28 @@ Public Class clsLizenz
                     Titel = "Eingabe der Aktivierungsdaten"
                     .Elemente = ePages.nLizenz
                     .AutoTitleWidth = True
-                    .CreateData(eFelder.afLabelNameLang, assControlType.acLabel, Nothing, eEditfieldTypen.etText, "Geben Sie hier Ihren Namen in der Form ein, wie er im Stempel oder im Briefkopf erscheinen soll und wie Sie ihn bei der Bestellung der Lizenz angegeben haben.", Nothing, Nothing)
-                    With .CreateData(eFelder.afNameLang, assControlType.acEditfield, mNameLang, eEditfieldTypen.etDisplayString, "Name &lang", Nothing, "Die Langform ihres Namens für Briefbögen und Stempel")
+                    .CreateData(eFelder.afLabelNameLang, assControlType.eLabel, Nothing, eEditfieldTypen.typALLES, "Geben Sie hier Ihren Namen in der Form ein, wie er im Stempel oder im Briefkopf erscheinen soll und wie Sie ihn bei der Bestellung der Lizenz angegeben haben.", Nothing, Nothing)
+                    With .CreateData(eFelder.afNameLang, assControlType.eEditField, mNameLang, eEditfieldTypen.typDRUCKBAR, "Name &lang", Nothing, "Die Langform ihres Namens für Briefbögen und Stempel")
                         .MaxLength = 35
                         .Data = FBold
                     End With
-                    .CreateData(eFelder.afLabelNameKurz, assControlType.acLabel, Nothing, eEditfieldTypen.etText, "Diese Schreibweise des Namens wird immer dann verwendet, wenn eine Unterschrift geleistet werden muss. Auch hier müssen Sie die gleiche Schreibweise wie bei Ihrer Bestellung benutzen.", Nothing, Nothing)
-                    With .CreateData(eFelder.afNameKurz, assControlType.acEditfield, mNameKurz, eEditfieldTypen.etDisplayString, "Name &kurz", Nothing, "Die Kurzform ihres Namens für Unterschriften")
+                    .CreateData(eFelder.afLabelNameKurz, assControlType.eLabel, Nothing, eEditfieldTypen.typALLES, "Diese Schreibweise des Namens wird immer dann verwendet, wenn eine Unterschrift geleistet werden muss. Auch hier müssen Sie die gleiche Schreibweise wie bei Ihrer Bestellung benutzen.", Nothing, Nothing)
+                    With .CreateData(eFelder.afNameKurz, assControlType.eEditField, mNameKurz, eEditfieldTypen.typDRUCKBAR, "Name &kurz", Nothing, "Die Kurzform ihres Namens für Unterschriften")
                         .MaxLength = 35
                         .Data = FBold
                     End With
-                    .CreateData(eFelder.afLabelCode, assControlType.acLabel, Nothing, eEditfieldTypen.etText, "Geben Sie hier den Aktivierungscode ein, der Ihnen passend zu Ihren Namensinformationen übermittelt worden ist. Geben Sie in jedes Feld eine 5er-Codegruppe ein ohne die Bindestriche. Buchstaben können GROSS oder klein eingegeben werden, werden aber groß dargestellt. Bitte beachten Sie, dass hier die Ziffer 0 nicht vorkommt!", Nothing, Nothing)
+                    .CreateData(eFelder.afLabelCode, assControlType.eLabel, Nothing, eEditfieldTypen.typALLES, "Geben Sie hier den Aktivierungscode ein, der Ihnen passend zu Ihren Namensinformationen übermittelt worden ist. Geben Sie in jedes Feld eine 5er-Codegruppe ein ohne die Bindestriche. Buchstaben können GROSS oder klein eingegeben werden, werden aber groß dargestellt. Bitte beachten Sie, dass hier die Ziffer 0 nicht vorkommt!", Nothing, Nothing)
                     With .Data(eFelder.afOnlineCode)
                         If Len(AW(2)) > 0 Then
-                            .TypeOfControl = assControlType.acButton
+                            .TypeOfControl = assControlType.eCommandButton
                             .Caption = "Aktivierungscode vom Workshop-Server holen"
                             .TooltipText = "Hiermit kann der Aktivierungscode online abgerufen werden"
                             .UseWidth = -1
                         End If
                     End With
                     With .Data(eFelder.afCode)
-                        .TypeOfControl = assControlType.acEditfield
-                        .Typ = eEditfieldTypen.etDisplayString
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typDRUCKBAR
                         .Decimals = 1
                         .MaxLength = 5
                         .UseWidth = Aktivierung.EditTitleWidth + 216
@@ -1279,8 +1277,8 @@ Public Class clsLizenz
                     End With
                     For i = eFelder.afCode + 1 To eFelder.afCode + 4
                         With .Data(i)
-                            .TypeOfControl = assControlType.acEditfield
-                            .Typ = eEditfieldTypen.etDisplayString
+                            .TypeOfControl = assControlType.eEditField
+                            .Typ = eEditfieldTypen.typDRUCKBAR
                             .Decimals = 1
                             .MaxLength = 5
                             .AddProperty(True, "AutoTab")
@@ -1294,7 +1292,7 @@ Public Class clsLizenz
                     If mOK Then
                         .Elemente = ePages.nReport
                         With .Data(eFelder.afMessage)
-                            .TypeOfControl = assControlType.acLabel
+                            .TypeOfControl = assControlType.eLabel
                             .Caption = "Aktivierung erfolgreich durchgeführt. "
                             If Len(mCode) > 0 Then
                                 .Caption = .Caption & "Der Zugangscode für die Benutzung Ihres Datenbereichs hat sich nicht geändert!"
@@ -1303,7 +1301,7 @@ Public Class clsLizenz
                             End If
                         End With
                         If Len(mCode) = 0 Then
-                            With .CreateData(eFelder.afZugangsCode, assControlType.acEditfield, mZugangsCode, eEditfieldTypen.etText, "Ihr Zugangscode:", Nothing, Nothing)
+                            With .CreateData(eFelder.afZugangsCode, assControlType.eEditField, mZugangsCode, eEditfieldTypen.typALLES, "Ihr Zugangscode:", Nothing, Nothing)
                                 .Locked = True
                                 .MaxLength = 8
                                 .UseLeft = 1500
@@ -1311,10 +1309,10 @@ Public Class clsLizenz
                                 .Data = FBold
                             End With
                         End If
-                        .CreateData(eFelder.afSicherung, assControlType.acLabel, Nothing, eEditfieldTypen.etText, vbCr & "In Ihrem Datenverzeichnis """ & App_DataDir & """ wurde die Schlüsseldatei ""AWTab.tab"" erzeugt. Diese enthält in verschlüsselter Form die Namensinformationen und den Zugangscode." & vbCr & vbCr & "Damit diese Daten nicht verloren gehen, machen Sie jetzt eine Datensicherung.", Nothing, Nothing)
+                        .CreateData(eFelder.afSicherung, assControlType.eLabel, Nothing, eEditfieldTypen.typALLES, vbCr & "In Ihrem Datenverzeichnis """ & App_DataDir & """ wurde die Schlüsseldatei ""AWTab.tab"" erzeugt. Diese enthält in verschlüsselter Form die Namensinformationen und den Zugangscode." & vbCr & vbCr & "Damit diese Daten nicht verloren gehen, machen Sie jetzt eine Datensicherung.", Nothing, Nothing)
                     Else
                         .Elemente = 1
-                        .CreateData(eFelder.afMessage, assControlType.acLabel, Nothing, eEditfieldTypen.etText, "Das Erzeugen der Lizenzdatei ist fehlgeschlagen. Bitte setzen Sie sich mit der Hotline in Verbindung.", Nothing, Nothing)
+                        .CreateData(eFelder.afMessage, assControlType.eLabel, Nothing, eEditfieldTypen.typALLES, "Das Erzeugen der Lizenzdatei ist fehlgeschlagen. Bitte setzen Sie sich mit der Hotline in Verbindung.", Nothing, Nothing)
                     End If
             End Select
         End With

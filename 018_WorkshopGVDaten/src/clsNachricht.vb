@@ -17,7 +17,7 @@ Public Class clsNachricht
         Set(ByVal value As Druck.eDruckAttribute)
             ' Negative values are stored as ForceDoubleSided.
             If value < 0 Then
-                value = Druck.eDruckAttribute.ForceDoubleSided
+                value = Druck.eDruckAttribute.Duplex
             End If
             mDuplex = value
         End Set
@@ -215,7 +215,7 @@ Public Class clsNachricht
         Dim Rec As clsWSRecord
 
         If Not DBs.Texte Is Nothing Then
-            Rec = DBs.Texte.Records(1).FindRecord(Kuerzel)
+            Rec = DBs.Texte.Records.Index(1).FindRecord(Kuerzel)
             If Not Rec Is Nothing Then
                 With Rec
                     Kurzbezeichnung = vbNullString

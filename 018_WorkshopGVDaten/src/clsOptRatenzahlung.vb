@@ -38,43 +38,43 @@ Public Class clsOptRatenzahlung
 
     Public Property GlaeubigerKuerzel_TZ As String
         Get
-            Return RegLesen(HKeys.HKCU, REGKEY, "GLKuerzelTZ")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "GLKuerzelTZ")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "GLKuerzelTZ", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "GLKuerzelTZ", value)
         End Set
     End Property
 
     Public Property GlaeubigerKuerzel_RZ As String
         Get
-            Return RegLesen(HKeys.HKCU, REGKEY, "GLKuerzelRZ")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "GLKuerzelRZ")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "GLKuerzelRZ", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "GLKuerzelRZ", value)
         End Set
     End Property
 
     Public Property SchuldnerKuerzel_TZ As String
         Get
-            Return RegLesen(HKeys.HKCU, REGKEY, "SNKuerzelTZ")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "SNKuerzelTZ")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "SNKuerzelTZ", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "SNKuerzelTZ", value)
         End Set
     End Property
 
     Public Property SchuldnerKuerzel_RZ As String
         Get
-            Return RegLesen(HKeys.HKCU, REGKEY, "SNKuerzelRZ")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "SNKuerzelRZ")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "SNKuerzelRZ", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "SNKuerzelRZ", value)
         End Set
     End Property
 
     Public Property Drucker As String
         Get
-            Dim res As String = RegLesen(HKeys.HKCU, REGKEY, "Drucker")
+            Dim res As String = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
             ' Falls back to the system default printer when ExistPrinter rejects the stored
             ' name. The fallback is only returned and never written back, so the stored name
             ' is kept.
@@ -84,17 +84,17 @@ Public Class clsOptRatenzahlung
             Return res
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "Drucker", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", value)
         End Set
     End Property
 
     Public Property Schacht As Integer
         Get
             ' Only the first 4 characters are parsed, e.g. "12345" reads as 1234.
-            Return IntVal(Left(RegLesen(HKeys.HKCU, REGKEY, "Schacht"), 4))
+            Return IntVal(Left(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"), 4))
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKCU, REGKEY, "Schacht", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", value)
         End Set
     End Property
 
@@ -142,14 +142,14 @@ Public Class clsOptRatenzahlung
 
     Public Property MinSaldo As Double
         Get
-            Dim res As Double = WSVal(RegLesen(HKeys.HKCU, REGKEY, "MinSaldo"))
+            Dim res As Double = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "MinSaldo"))
             ' A stored 0, a missing value and text WSVal reads as 0 all give 2.5, so 0 cannot
             ' be kept as a minimum balance.
             If res = 0 Then res = 2.5
             Return res
         End Get
         Set(value As Double)
-            RegSchreiben(HKeys.HKCU, REGKEY, "MinSaldo", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "MinSaldo", value)
         End Set
     End Property
 
@@ -165,20 +165,20 @@ Public Class clsOptRatenzahlung
     Public Property DruckerQuotelung As String
         Get
             ' Reads the Quotelung key first, not REGKEY.
-            Dim res As String = RegLesen(HKeys.HKCU, REGKEYQUOTELUNG, "Drucker")
+            Dim res As String = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYQUOTELUNG, "Drucker")
             ' The printer once lived under the Ratenzahlung key as "DruckerQuotelung"; when
             ' the Quotelung key has no value it is copied over and then deleted. Writing comes
             ' before deleting so the old value is never lost; when both are empty this runs
             ' again on every read.
             If Len(res) = 0 Then
-                res = RegLesen(HKeys.HKCU, REGKEY, "DruckerQuotelung")
-                RegSchreiben(HKeys.HKCU, REGKEYQUOTELUNG, "Drucker", res)
-                RegLoeschen(HKeys.HKCU, REGKEY, "DruckerQuotelung")
+                res = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "DruckerQuotelung")
+                RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYQUOTELUNG, "Drucker", res)
+                RegLoeschen(HKeys.HKEY_CURRENT_USER, REGKEY, "DruckerQuotelung")
             End If
             Return res
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEYQUOTELUNG, "Drucker", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYQUOTELUNG, "Drucker", value)
         End Set
     End Property
 
@@ -186,15 +186,15 @@ Public Class clsOptRatenzahlung
         Get
             ' Shares the "Schacht" value under REGKEY with the Schacht property, so setting
             ' either changes both. Unlike Schacht, no Left cut is applied here.
-            Return IntVal(RegLesen(HKeys.HKCU, REGKEY, "Schacht"))
+            Return IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKCU, REGKEY, "Schacht", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", value)
         End Set
     End Property
     Public Property AnzahldruckeQuotelung As Integer
         Get
-            Dim res As Integer = IntVal(RegLesen(HKeys.HKCU, REGKEY, "Anzahldrucke"))
+            Dim res As Integer = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahldrucke"))
             ' A missing, zero or negative value reads as 1, so at least one copy is always
             ' returned.
             If res < 1 Then
@@ -208,7 +208,7 @@ Public Class clsOptRatenzahlung
             If value < 1 Then
                 value = 1
             End If
-            RegSchreiben(HKeys.HKCU, REGKEY, "Anzahldrucke", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahldrucke", value)
         End Set
     End Property
     Public Property DuplexQuotelung As Boolean
@@ -249,20 +249,20 @@ Public Class clsOptRatenzahlung
         Get
             ' Unlike Drucker, no check that the printer exists and no fallback to the default
             ' printer.
-            Return RegLesen(HKeys.HKCU, REGKEY, "DruckerNachrichten")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "DruckerNachrichten")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "DruckerNachrichten", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "DruckerNachrichten", value)
         End Set
     End Property
 
     Public Property SchachtNachrichten As Integer
         Get
             ' Only the first 4 characters are parsed, like Schacht.
-            Return IntVal(Left(RegLesen(HKeys.HKCU, REGKEY, "SchachtNachrichten"), 4))
+            Return IntVal(Left(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "SchachtNachrichten"), 4))
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKCU, REGKEY, "SchachtNachrichten", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "SchachtNachrichten", value)
         End Set
     End Property
     Public Property EndlosNachrichten As Boolean
@@ -278,63 +278,63 @@ Public Class clsOptRatenzahlung
 
     Public Property AuszugNr As String
         Get
-            Return RegLesen(HKeys.HKCU, REGKEY, "AuszugNr")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AuszugNr")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "AuszugNr", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AuszugNr", value)
         End Set
     End Property
 
     Public Property LetzteZahlungsweise As Integer
         Get
             ' Only the first 3 characters are parsed, e.g. "1234" reads as 123.
-            Return IntVal(Left(RegLesen(HKeys.HKCU, REGKEY, "Zahlweise"), 3))
+            Return IntVal(Left(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Zahlweise"), 3))
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKCU, REGKEY, "Zahlweise", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Zahlweise", value)
         End Set
     End Property
 
     Public Property ZahlungsOrt As String
         Get
-            Return RegLesen(HKeys.HKCU, REGKEY, "Zahlungsort")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Zahlungsort")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "Zahlungsort", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Zahlungsort", value)
         End Set
     End Property
     Public Property VersteigerungsTermin As String
         Get
             ' Kept as plain text; no date or time parsing happens here.
-            Return RegLesen(HKeys.HKCU, REGKEY, "Versteigerungstermin")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Versteigerungstermin")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "Versteigerungstermin", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Versteigerungstermin", value)
         End Set
     End Property
     Public Property UhrzeitVersteigerungstermin As String
         Get
-            Return RegLesen(HKeys.HKCU, REGKEY, "UhrzeitVersteigerungstermin")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "UhrzeitVersteigerungstermin")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "UhrzeitVersteigerungstermin", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "UhrzeitVersteigerungstermin", value)
         End Set
     End Property
 
     Public Property Zahlungstermin As String
         Get
-            Return RegLesen(HKeys.HKCU, REGKEY, "Zahlungstermin")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Zahlungstermin")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "Zahlungstermin", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Zahlungstermin", value)
         End Set
     End Property
     Public Property UhrzeitZahlungstermin As String
         Get
-            Return RegLesen(HKeys.HKCU, REGKEY, "UhrzeitZahlungstermin")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "UhrzeitZahlungstermin")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "UhrzeitZahlungstermin", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "UhrzeitZahlungstermin", value)
         End Set
     End Property
 
@@ -373,10 +373,10 @@ Public Class clsOptRatenzahlung
     End Property
     Public Property KuerzelGeldempfangsvollmacht As String
         Get
-            Return RegLesen(HKeys.HKCU, REGKEY, "Geldempfangsvollmacht")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Geldempfangsvollmacht")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "Geldempfangsvollmacht", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Geldempfangsvollmacht", value)
         End Set
     End Property
 
@@ -428,19 +428,19 @@ Public Class clsOptRatenzahlung
         Get
             ' Cutting to 9 characters keeps the parsed number at most 999,999,999, inside
             ' Integer's range of 2,147,483,647.
-            Return IntVal(Left(RegLesen(HKeys.HKCU, REGKEY, "IndexScheck"), 9))
+            Return IntVal(Left(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "IndexScheck"), 9))
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKCU, REGKEY, "IndexScheck", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "IndexScheck", value)
         End Set
     End Property
 
     Public Property Spaltenbreite As String
         Get
-            Return RegLesen(HKeys.HKCU, REGKEY, "Spaltenbreite")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Spaltenbreite")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "Spaltenbreite", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Spaltenbreite", value)
         End Set
     End Property
 
@@ -455,10 +455,10 @@ Public Class clsOptRatenzahlung
 
     Public Property VonJahr As String
         Get
-            Return RegLesen(HKeys.HKCU, REGKEY, "VonJahr")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "VonJahr")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEY, "VonJahr", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "VonJahr", value)
         End Set
     End Property
 
@@ -482,20 +482,20 @@ Public Class clsOptRatenzahlung
     Public Property DruckerErsatzbeleg As String
         Get
             ' Stored under the Ueberweisung key, apart from the other printers.
-            Return RegLesen(HKeys.HKCU, REGKEYUEBER, "Drucker")
+            Return RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYUEBER, "Drucker")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKCU, REGKEYUEBER, "Drucker", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYUEBER, "Drucker", value)
         End Set
     End Property
 
     Public Property SchachtErsatzBeleg As Integer
         Get
             ' Read without a Left cut, unlike the tray values under REGKEY.
-            Return IntVal(RegLesen(HKeys.HKCU, REGKEYUEBER, "Schacht"))
+            Return IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYUEBER, "Schacht"))
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKCU, REGKEYUEBER, "Schacht", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYUEBER, "Schacht", value)
         End Set
     End Property
 

@@ -279,58 +279,58 @@ Public Class clsOptSachaufklaerung
     ''' </summary>
     Public Property MitKopie As Boolean
         Get
-            Return get_BoolOption(REGKEY, "MitKopie")
+            Return BoolOption(REGKEY, "MitKopie")
         End Get
         Set(value As Boolean)
-            set_BoolOption(REGKEY, "MitKopie", value)
+            BoolOption(REGKEY, "MitKopie") = value
         End Set
     End Property
     Public Property SuchePortalAuto As Boolean
         Get
-            Return get_BoolOption(REGKEY, "SuchePortalAuto")
+            Return BoolOption(REGKEY, "SuchePortalAuto")
         End Get
         Set(value As Boolean)
-            set_BoolOption(REGKEY, "SuchePortalAuto", value)
+            BoolOption(REGKEY, "SuchePortalAuto") = value
         End Set
     End Property
     Public Property DRVperEGVP As Boolean
         Get
-            Return get_BoolOption(REGKEY, "DRVperEGVP")
+            Return BoolOption(REGKEY, "DRVperEGVP")
         End Get
         Set(value As Boolean)
-            set_BoolOption(REGKEY, "DRVperEGVP", value)
+            BoolOption(REGKEY, "DRVperEGVP") = value
         End Set
     End Property
     Public Property KBAperEGVP As Boolean
         Get
-            Return get_BoolOption(REGKEY, "KBAperEGVP")
+            Return BoolOption(REGKEY, "KBAperEGVP")
         End Get
         Set(value As Boolean)
-            set_BoolOption(REGKEY, "KBAperEGVP", value)
+            BoolOption(REGKEY, "KBAperEGVP") = value
         End Set
     End Property
     Public Property MRAperEGVP As Boolean
         Get
-            Return get_BoolOption(REGKEY, "MRAperEGVP")
+            Return BoolOption(REGKEY, "MRAperEGVP")
         End Get
         Set(value As Boolean)
-            set_BoolOption(REGKEY, "MRAperEGVP", value)
+            BoolOption(REGKEY, "MRAperEGVP") = value
         End Set
     End Property
     Public Property BZStPerInternet As Boolean
         Get
-            Return get_BoolOption(REGKEY, "BZStPerInternet")
+            Return BoolOption(REGKEY, "BZStPerInternet")
         End Get
         Set(value As Boolean)
-            set_BoolOption(REGKEY, "BZStPerInternet", value)
+            BoolOption(REGKEY, "BZStPerInternet") = value
         End Set
     End Property
     Public Property ZertifikatStattStick As Boolean
         Get
-            Return get_BoolOption(REGKEY, "ZertifikatStattStick")
+            Return BoolOption(REGKEY, "ZertifikatStattStick")
         End Get
         Set(value As Boolean)
-            set_BoolOption(REGKEY, "ZertifikatStattStick", value)
+            BoolOption(REGKEY, "ZertifikatStattStick") = value
         End Set
     End Property
 

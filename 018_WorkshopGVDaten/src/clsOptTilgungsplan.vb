@@ -14,18 +14,18 @@ Public Class clsOptTilgungsplan : Inherits WSDispose
     Private Const DEFTEXTSCHULDNER As String = "Bitte beachten Sie, dass Sie die Zahlungsfristen UNBEDINGT einhalten. Verzögerungen sind mir umgehend mitzuteilen und führen unter Umständen zur sofortigen Beendigung der Ratenzahlung und Fortführung der Zwangsvollstreckung. Hierbei entstehen weitere Kosten und Zinsen!" & vbCrLf & vbCrLf & "Die im Tilgungsplan angegebene Forderung und Kosten dienen nur zur vorläufigen Berechnung. Irrtum und Nachberechnung bleibt vorbehalten. Die endgültige Höhe der Kosten wird nach Eingang der jeweiligen Rate festgestellt, Rechtsgrundlage ist das Gerichtsvollzieherkostengesetz (GVKostG)."
     Public Property StatistikEintragen As Integer
         Get
-            Return IntVal(RegLesen(HKeys.HKLM, REGKEY, "StatistikEintragen"))
+            Return IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "StatistikEintragen"))
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKLM, REGKEY, "StatistikEintragen", CStr(value))
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "StatistikEintragen", CStr(value))
         End Set
     End Property
     Public Property SprechstdBindung As Integer
         Get
-            Return IntVal(RegLesen(HKeys.HKLM, REGKEY, "SprechstdBindung"))
+            Return IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "SprechstdBindung"))
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKLM, REGKEY, "SprechstdBindung", CStr(value))
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "SprechstdBindung", CStr(value))
         End Set
     End Property
     ''' <summary>
@@ -34,23 +34,23 @@ Public Class clsOptTilgungsplan : Inherits WSDispose
     ''' </summary>
     Default Public Property WochentagSprechstunde(Index As Integer) As Integer
         Get
-            Return IntVal(RegLesen(HKeys.HKLM, REGKEY, "WochentagSprechstunde" & Index))
+            Return IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "WochentagSprechstunde" & Index))
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKLM, REGKEY, "WochentagSprechstunde" & Index, CStr(value))
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "WochentagSprechstunde" & Index, CStr(value))
         End Set
     End Property
     Public Property Rhythmus As eRhythmus
         Get
-            Return CType(IntVal(RegLesen(HKeys.HKLM, REGKEY, "Rhythmus")), eRhythmus)
+            Return CType(IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Rhythmus")), eRhythmus)
         End Get
         Set(value As eRhythmus)
-            RegSchreiben(HKeys.HKLM, REGKEY, "Rhythmus", CStr(value))
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Rhythmus", CStr(value))
         End Set
     End Property
     Public Property Drucker As String
         Get
-            Dim tmpDrucker As String = RegLesen(HKeys.HKLM, REGKEY, "Drucker")
+            Dim tmpDrucker As String = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Drucker")
             ' If ExistPrinter rejects the stored name, the system default printer is returned.
             ' That fallback is not written back to the registry.
             If Not ExistPrinter(tmpDrucker) Then
@@ -59,25 +59,25 @@ Public Class clsOptTilgungsplan : Inherits WSDispose
             Return tmpDrucker
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKLM, REGKEY, "Drucker", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Drucker", value)
         End Set
     End Property
     Public Property Schacht As Integer
         Get
             ' Only the first four characters are passed to IntVal, e.g. a stored "12345" is read
             ' as "1234".
-            Return IntVal(Left(RegLesen(HKeys.HKLM, REGKEY, "Schacht"), 4))
+            Return IntVal(Left(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Schacht"), 4))
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKLM, REGKEY, "Schacht", CStr(value))
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Schacht", CStr(value))
         End Set
     End Property
     Public Property SpaltenBreite As String
         Get
-            Return RegLesen(HKeys.HKLM, REGKEY, "Spaltenbreite")
+            Return RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Spaltenbreite")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKLM, REGKEY, "Spaltenbreite", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Spaltenbreite", value)
         End Set
     End Property
     Public Property UseRundung As Boolean
@@ -122,7 +122,7 @@ Public Class clsOptTilgungsplan : Inherits WSDispose
     End Property
     Public Property AnzahlDrucke As Integer
         Get
-            Dim tmp As Integer = IntVal(RegLesen(HKeys.HKLM, REGKEY, "Anzahldrucke"))
+            Dim tmp As Integer = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Anzahldrucke"))
             ' At least one copy is always printed. The getter and the setter both raise zero or
             ' negative counts to 1.
             If tmp < 1 Then tmp = 1
@@ -130,12 +130,12 @@ Public Class clsOptTilgungsplan : Inherits WSDispose
         End Get
         Set(value As Integer)
             If value < 1 Then value = 1
-            RegSchreiben(HKeys.HKLM, REGKEY, "Anzahldrucke", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Anzahldrucke", value)
         End Set
     End Property
     Public Property RundungBis1000 As Integer
         Get
-            Dim tmp As Integer = IntVal(RegLesen(HKeys.HKLM, REGKEY, "Rundung1000"))
+            Dim tmp As Integer = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Rundung1000"))
             ' Missing or non-positive rounding steps fall back to 10, 50, 100 and 500 for the four
             ' amount ranges. The setters store any value unchecked, so writing 0 reads back as the
             ' default.
@@ -143,37 +143,37 @@ Public Class clsOptTilgungsplan : Inherits WSDispose
             Return tmp
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKLM, REGKEY, "Rundung1000", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Rundung1000", value)
         End Set
     End Property
     Public Property RundungBis5000 As Integer
         Get
-            Dim tmp As Integer = IntVal(RegLesen(HKeys.HKLM, REGKEY, "Rundung5000"))
+            Dim tmp As Integer = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Rundung5000"))
             If tmp <= 0 Then tmp = 50
             Return tmp
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKLM, REGKEY, "Rundung5000", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Rundung5000", value)
         End Set
     End Property
     Public Property RundungBis10000 As Integer
         Get
-            Dim tmp As Integer = IntVal(RegLesen(HKeys.HKLM, REGKEY, "Rundung10000"))
+            Dim tmp As Integer = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Rundung10000"))
             If tmp <= 0 Then tmp = 100
             Return tmp
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKLM, REGKEY, "Rundung10000", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Rundung10000", value)
         End Set
     End Property
     Public Property RundungUeber10000 As Integer
         Get
-            Dim tmp As Integer = IntVal(RegLesen(HKeys.HKLM, REGKEY, "RundungUeber10000"))
+            Dim tmp As Integer = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "RundungUeber10000"))
             If tmp <= 0 Then tmp = 500
             Return tmp
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKLM, REGKEY, "RundungUeber10000", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "RundungUeber10000", value)
         End Set
     End Property
     Public Property TermineEintragen As Boolean
@@ -194,42 +194,42 @@ Public Class clsOptTilgungsplan : Inherits WSDispose
     End Property
     Public Property KuerzelGL As String
         Get
-            Return RegLesen(HKeys.HKLM, REGKEY, "KuerzelGL")
+            Return RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "KuerzelGL")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKLM, REGKEY, "KuerzelGL", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "KuerzelGL", value)
         End Set
     End Property
     Public Property KurzbezeichnungGL As String
         Get
-            Return RegLesen(HKeys.HKLM, REGKEY, "KurzbezeichnungGL")
+            Return RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "KurzbezeichnungGL")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKLM, REGKEY, "KurzbezeichnungGL", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "KurzbezeichnungGL", value)
         End Set
     End Property
     Public Property KuerzelSch As String
         Get
-            Return RegLesen(HKeys.HKLM, REGKEY, "KuerzelSch")
+            Return RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "KuerzelSch")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKLM, REGKEY, "KuerzelSch", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "KuerzelSch", value)
         End Set
     End Property
     Public Property KurzbezeichnungSch As String
         Get
-            Return RegLesen(HKeys.HKLM, REGKEY, "KurzbezeichnungSch")
+            Return RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "KurzbezeichnungSch")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKLM, REGKEY, "KurzbezeichnungSch", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "KurzbezeichnungSch", value)
         End Set
     End Property
     Public Property Kombibrief1 As String
         Get
-            Return RegLesen(HKeys.HKLM, REGKEY, "Kombibrief1")
+            Return RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Kombibrief1")
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKLM, REGKEY, "Kombibrief1", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Kombibrief1", value)
         End Set
     End Property
     Public Property UseUserDefinedTextSchuldner As Boolean
@@ -245,7 +245,7 @@ Public Class clsOptTilgungsplan : Inherits WSDispose
             ' Line breaks are stored as "|", so a "|" inside the text also reads back as a line
             ' break.
             If UseUserDefinedTextSchuldner Then
-                Return Replace(RegLesen(HKeys.HKLM, REGKEY, "HinweisTextSchuldner"), "|", vbCrLf)
+                Return Replace(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "HinweisTextSchuldner"), "|", vbCrLf)
             Else
                 Return DEFTEXTSCHULDNER
             End If
@@ -259,7 +259,7 @@ Public Class clsOptTilgungsplan : Inherits WSDispose
                     If Not UseUserDefinedTextSchuldner Then UseUserDefinedTextSchuldner = True
                     ' CRLF is first reduced to CR, then every CR becomes "|", e.g. "A" & vbCrLf &
                     ' "B" is stored as "A|B". A lone LF is kept as it is.
-                    RegSchreiben(HKeys.HKLM, REGKEY, "HinweisTextSchuldner", Replace(Replace(value, vbCrLf, vbCr), vbCr, "|"))
+                    RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "HinweisTextSchuldner", Replace(Replace(value, vbCrLf, vbCr), vbCr, "|"))
                 Else
                     If UseUserDefinedTextSchuldner Then UseUserDefinedTextSchuldner = False
                 End If

@@ -45,87 +45,87 @@ Public Class clsOptZahlungsverkehr : Inherits WSDispose
     End Property
     Default Public Property Drucker(Ueberweisungen As Boolean) As String
         Get
-            Dim tmp As String = RegLesen(HKeys.HKLM, GibRegKey(Ueberweisungen), "Drucker")
+            Dim tmp As String = RegLesen(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Drucker")
             ' Moves the old value from the parent key into the subkey. It must be read before it
             ' is deleted, or it is lost. If both values are empty, an empty string is written, so
             ' this lookup repeats on every read.
             If Len(tmp) = 0 Then
                 If Ueberweisungen Then
-                    tmp = RegLesen(HKeys.HKLM, REGKEY, "DruckerUeberweisung")
-                    RegLoeschen(HKeys.HKLM, REGKEY, "DruckerUeberweisung")
+                    tmp = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DruckerUeberweisung")
+                    RegLoeschen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DruckerUeberweisung")
                 Else
-                    tmp = RegLesen(HKeys.HKLM, REGKEY, "DruckerLast")
-                    RegLoeschen(HKeys.HKLM, REGKEY, "DruckerLast")
+                    tmp = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DruckerLast")
+                    RegLoeschen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DruckerLast")
                 End If
-                RegSchreiben(HKeys.HKLM, GibRegKey(Ueberweisungen), "Drucker", tmp)
+                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Drucker", tmp)
             End If
             Return tmp
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKLM, GibRegKey(Ueberweisungen), "Drucker", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Drucker", value)
         End Set
     End Property
 
     Public Property Duplex(Ueberweisungen As Boolean) As Integer
         Get
-            Dim tmp As String = RegLesen(HKeys.HKLM, GibRegKey(Ueberweisungen), "Duplex")
+            Dim tmp As String = RegLesen(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Duplex")
             If Len(tmp) = 0 Then
                 If Ueberweisungen Then
-                    tmp = RegLesen(HKeys.HKLM, REGKEY, "DuplexUeberweisung")
-                    RegLoeschen(HKeys.HKLM, REGKEY, "DuplexUeberweisung")
+                    tmp = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DuplexUeberweisung")
+                    RegLoeschen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DuplexUeberweisung")
                 Else
-                    tmp = RegLesen(HKeys.HKLM, REGKEY, "DuplexLast")
-                    RegLoeschen(HKeys.HKLM, REGKEY, "DuplexLast")
+                    tmp = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DuplexLast")
+                    RegLoeschen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DuplexLast")
                 End If
                 ' CStr(IntVal(tmp)) is never empty, so after one migration the old value names are
                 ' not looked up again.
-                RegSchreiben(HKeys.HKLM, GibRegKey(Ueberweisungen), "Duplex", CStr(IntVal(tmp)))
+                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Duplex", CStr(IntVal(tmp)))
             End If
             Return IntVal(tmp)
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKLM, GibRegKey(Ueberweisungen), "Duplex", CStr(value))
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Duplex", CStr(value))
         End Set
     End Property
     Public Property Schacht(Ueberweisungen As Boolean) As Integer
         Get
-            Dim tmp As String = RegLesen(HKeys.HKLM, GibRegKey(Ueberweisungen), "Schacht")
+            Dim tmp As String = RegLesen(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Schacht")
             If Len(tmp) = 0 Then
                 If Ueberweisungen Then
-                    tmp = RegLesen(HKeys.HKLM, REGKEY, "SchachtUeberweisung")
-                    RegLoeschen(HKeys.HKLM, REGKEY, "SchachtUeberweisung")
+                    tmp = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "SchachtUeberweisung")
+                    RegLoeschen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "SchachtUeberweisung")
                 Else
-                    tmp = RegLesen(HKeys.HKLM, REGKEY, "SchachtLast")
-                    RegLoeschen(HKeys.HKLM, REGKEY, "SchachtLast")
+                    tmp = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "SchachtLast")
+                    RegLoeschen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "SchachtLast")
                 End If
-                RegSchreiben(HKeys.HKLM, GibRegKey(Ueberweisungen), "Schacht", CStr(IntVal(tmp)))
+                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Schacht", CStr(IntVal(tmp)))
             End If
 
             Return IntVal(tmp)
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKLM, GibRegKey(Ueberweisungen), "Schacht", CStr(value))
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Schacht", CStr(value))
         End Set
     End Property
     Public Property Speicherort(Ueberweisungen As Boolean) As String
         Get
             ' Returned in upper case and trimmed. Migration stores it in upper case without
             ' trimming, and the setter stores the value exactly as passed.
-            Dim tmp As String = UCase(RegLesen(HKeys.HKLM, GibRegKey(Ueberweisungen), "Speicherort"))
+            Dim tmp As String = UCase(RegLesen(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Speicherort"))
             If Len(tmp) = 0 Then
                 If Ueberweisungen Then
-                    tmp = UCase(RegLesen(HKeys.HKLM, REGKEY, "UESpeicherort"))
-                    RegLoeschen(HKeys.HKLM, REGKEY, "UESpeicherort")
+                    tmp = UCase(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "UESpeicherort"))
+                    RegLoeschen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "UESpeicherort")
                 Else
-                    tmp = UCase(RegLesen(HKeys.HKLM, REGKEY, "LASpeicherort"))
-                    RegLoeschen(HKeys.HKLM, REGKEY, "LASpeicherort")
+                    tmp = UCase(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "LASpeicherort"))
+                    RegLoeschen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "LASpeicherort")
                 End If
-                RegSchreiben(HKeys.HKLM, GibRegKey(Ueberweisungen), "Speicherort", UCase(tmp))
+                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Speicherort", UCase(tmp))
             End If
             Return UCase(Trim(tmp))
         End Get
         Set(value As String)
-            RegSchreiben(HKeys.HKLM, GibRegKey(Ueberweisungen), "Speicherort", value)
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Speicherort", value)
         End Set
     End Property
     ''' <summary>
@@ -133,10 +133,10 @@ Public Class clsOptZahlungsverkehr : Inherits WSDispose
     ''' </summary>
     Public Property OffSetTage As Integer
         Get
-            Return IntVal(RegLesen(HKeys.HKLM, REGKEYLASTSCHRIFTEN, "OffsetTage"))
+            Return IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYLASTSCHRIFTEN, "OffsetTage"))
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKLM, REGKEYLASTSCHRIFTEN, "OffsetTage", CStr(value))
+            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEYLASTSCHRIFTEN, "OffsetTage", CStr(value))
         End Set
     End Property
 

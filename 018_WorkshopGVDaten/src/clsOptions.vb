@@ -46,10 +46,10 @@ Public Class clsOptions : Inherits WSDispose
     Get
       ' This option lives directly under the program key, not under the message settings key
       ' used by the other groups.
-      Return clsRtm._BoolOption(clsCommon.PROG_ID, "Desktop")
+      Return clsRtm.BoolOption(clsCommon.PROG_ID, "Desktop")
     End Get
     Set(setting As Boolean)
-      clsRtm._BoolOption(clsCommon.PROG_ID, "Desktop") = setting
+      clsRtm.BoolOption(clsCommon.PROG_ID, "Desktop") = setting
     End Set
   End Property
 #End Region
@@ -220,10 +220,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
 #Region " OP - Liste - Es wird Endlospapier verwendet "
   Public Property EndlosPapierVerwenden() As Boolean
     Get
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Endlospapier")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Endlospapier")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Endlospapier") = Value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Endlospapier") = Value
     End Set
   End Property
 #End Region
@@ -251,10 +251,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
   Public Property ErledigungsDatumVorbelegen() As Boolean
     Get
       ' Read from the completion subkey, not from the message settings key.
-      Return clsRtm._BoolOption(REGERLEDIGUNG, "MitDatum")
+      Return clsRtm.BoolOption(REGERLEDIGUNG, "MitDatum")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(REGERLEDIGUNG, "MitDatum") = Value
+      clsRtm.BoolOption(REGERLEDIGUNG, "MitDatum") = Value
     End Set
   End Property
 #End Region
@@ -262,10 +262,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
 #Region " Einzugsdatum nicht drucken  "
   Public Property EinzugsdatumNichtDrucken() As Boolean
     Get
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "EinzugsdatumNichtDrucken")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "EinzugsdatumNichtDrucken")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "EinzugsdatumNichtDrucken") = Value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "EinzugsdatumNichtDrucken") = Value
     End Set
   End Property
 #End Region
@@ -274,10 +274,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
   'Beim Ausdruck soll nur auf Seite 1 die Kopfzeile verwendet werden
   Public Property KopfZeileNurSeite1() As Boolean
     Get
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "KopfZeile")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "KopfZeile")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "KopfZeile") = Value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "KopfZeile") = Value
     End Set
   End Property
 #End Region
@@ -286,10 +286,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
   'Beim Ausdruck soll nur auf Seite 1 das Wappen verwendet werden
   Public Property LandeswappenNurSeite1() As Boolean
     Get
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "WappenNurSeite1")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "WappenNurSeite1")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "WappenNurSeite1") = Value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "WappenNurSeite1") = Value
     End Set
   End Property
 #End Region
@@ -300,10 +300,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
     Get
       ' The registry value name must stay "Dienstkonto"; renaming it would make existing user
       ' settings read as unset.
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Dienstkonto")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Dienstkonto")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Dienstkonto") = Value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Dienstkonto") = Value
     End Set
   End Property
 #End Region
@@ -312,10 +312,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
    Public Property KRAutomatisch() As Boolean
     Get
       ' Stored under the value name "AutoKRDRI".
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "AutoKRDRI")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "AutoKRDRI")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "AutoKRDRI") = Value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "AutoKRDRI") = Value
     End Set
   End Property
 #End Region
@@ -323,10 +323,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
 #Region " Grosse Toolbar verwenden "
   Public Property UseBigToolbarButtons() As Boolean
     Get
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "UseBigToolbar")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "UseBigToolbar")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "UseBigToolbar") = Value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "UseBigToolbar") = Value
     End Set
   End Property
 #End Region
@@ -362,10 +362,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
 
   Public Property Duplex() As Boolean
     Get
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Duplex")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Duplex")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Duplex") = Value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Duplex") = Value
     End Set
   End Property
 #End Region
@@ -376,10 +376,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
     Get
       ' "UseOfficeAdress" is the stored value name and must keep this spelling, or users lose
       ' their saved choice.
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "UseOfficeAdress")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "UseOfficeAdress")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "UseOfficeAdress") = Value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "UseOfficeAdress") = Value
     End Set
   End Property
 #End Region
@@ -419,28 +419,28 @@ Public Class clsOptNachrEinst : Inherits WSDispose
 
   Public Property Vermerk1Verwenden As Boolean
     Get
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Vermerk1Verwenden")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Vermerk1Verwenden")
     End Get
     Set(value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Vermerk1Verwenden") = value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Vermerk1Verwenden") = value
     End Set
   End Property
 
   Public Property Vermerk2Verwenden As Boolean
     Get
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Vermerk2Verwenden")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Vermerk2Verwenden")
     End Get
     Set(value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Vermerk2Verwenden") = value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Vermerk2Verwenden") = value
     End Set
   End Property
 
   Public Property Vermerk3Verwenden As Boolean
     Get
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Vermerk3Verwenden")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Vermerk3Verwenden")
     End Get
     Set(value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Vermerk3Verwenden") = value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Vermerk3Verwenden") = value
     End Set
   End Property
 
@@ -464,10 +464,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
 
   Public Property EMailVersandBestaetigen As Boolean
     Get
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "eMailVersand")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "eMailVersand")
     End Get
     Set(Setting As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "eMailVersand") = Setting
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "eMailVersand") = Setting
     End Set
   End Property
 
@@ -476,10 +476,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
 #Region " EMails ohne Rubrum versenden "
   Public Property EMailOhneRubrum As Boolean
     Get
-      Return clsRtm.BoolVal(clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "eMailOhneRubrum"))
+      Return clsRtm.BoolVal(clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "eMailOhneRubrum"))
     End Get
     Set(bSetting As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "eMailOhneRubrum") = bSetting
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "eMailOhneRubrum") = bSetting
     End Set
   End Property
 #End Region
@@ -487,10 +487,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
 #Region " Anschreiben an den Schuldner bei Emailserienversand nicht ausdrucken "
   Public Property EMailAnschuldnerNichtDrucken As Boolean
     Get
-      Return clsRtm.BoolVal(clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "DruckeMailAnSchuldner"))
+      Return clsRtm.BoolVal(clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "DruckeMailAnSchuldner"))
     End Get
     Set(bSetting As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "DruckeMailAnSchuldner") = bSetting
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "DruckeMailAnSchuldner") = bSetting
     End Set
   End Property
 #End Region
@@ -499,10 +499,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
 
   Public Property Dokumentation() As Boolean
     Get
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Dokumentation")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Dokumentation")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "Dokumentation") = Value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "Dokumentation") = Value
     End Set
   End Property
 
@@ -527,10 +527,10 @@ Public Class clsOptNachrEinst : Inherits WSDispose
 
   Public Property EigeneSignatur() As Boolean
     Get
-      Return clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "EigeneSignatur")
+      Return clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "EigeneSignatur")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(Allgemein.REGKEY_NACHR, "EigeneSignatur") = Value
+      clsRtm.BoolOption(Allgemein.REGKEY_NACHR, "EigeneSignatur") = Value
     End Set
   End Property
 
@@ -726,10 +726,10 @@ Public Class clsOptDienstregister : Inherits WSDispose
   Public Property DRI_F10SpeichernUndDrucken() As Boolean
     Get
       ' The DR-I switches from here on share the DR1 subkey.
-      Return clsRtm._BoolOption(REGKEYDR1, "ToggleF10")
+      Return clsRtm.BoolOption(REGKEYDR1, "ToggleF10")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(REGKEYDR1, "ToggleF10") = Value
+      clsRtm.BoolOption(REGKEYDR1, "ToggleF10") = Value
     End Set
   End Property
 #End Region
@@ -737,10 +737,10 @@ Public Class clsOptDienstregister : Inherits WSDispose
 #Region " Beim Ausdrucken einer Zahlungserinnerung nur Überweisungen berücksichtigen "
   Public Property DRI_NurUeberweisungenBeiZahlungserinnerung() As Boolean
     Get
-      Return clsRtm._BoolOption(REGKEYDR1, "NurUeberweisungen")
+      Return clsRtm.BoolOption(REGKEYDR1, "NurUeberweisungen")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(REGKEYDR1, "NurUeberweisungen") = Value
+      clsRtm.BoolOption(REGKEYDR1, "NurUeberweisungen") = Value
     End Set
   End Property
 #End Region
@@ -748,10 +748,10 @@ Public Class clsOptDienstregister : Inherits WSDispose
 #Region " Nach einem Ausdruck die Anzahl der Seiten für Verwendung in Vermerk anzeigen "
   Public Property DRI_AnzahlSeitenInVermerkeDrucken() As Boolean
     Get
-      Return clsRtm._BoolOption(REGKEYDR1, "SeitenDrucken")
+      Return clsRtm.BoolOption(REGKEYDR1, "SeitenDrucken")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(REGKEYDR1, "SeitenDrucken") = Value
+      clsRtm.BoolOption(REGKEYDR1, "SeitenDrucken") = Value
     End Set
   End Property
 #End Region
@@ -760,10 +760,10 @@ Public Class clsOptDienstregister : Inherits WSDispose
   Public Property KeineAutomatikBeiJustizauftrag() As Boolean
     Get
       ' Unlike the other DR-I switches, this one is kept under the direct-completion subkey.
-      Return clsRtm._BoolOption(REGKEY, "KeineAutomatikBeiJustiz")
+      Return clsRtm.BoolOption(REGKEY, "KeineAutomatikBeiJustiz")
     End Get
     Set(ByVal Value As Boolean)
-      clsRtm._BoolOption(REGKEY, "KeineAutomatikBeiJustiz") = Value
+      clsRtm.BoolOption(REGKEY, "KeineAutomatikBeiJustiz") = Value
     End Set
   End Property
 #End Region

@@ -87,7 +87,7 @@ Public Class clsPrinterAssi
         Assi = New frmWSAssistent
 
         With Assi
-            .Symbol = eIcons.PrintSingle
+            .Symbol = eIcons.DRUCKER
             .MinimumSize = New Size(480, 280)
             .StartPosition = FormStartPosition.CenterParent
             .AutoTitleWidth = True
@@ -159,7 +159,7 @@ Public Class clsPrinterAssi
     Private Sub Assi_AssLoadPage(Page As Integer, ByRef Titel As String, ByRef Hilfe As String) Handles Assi.AssLoadPage
         Dim lText As String, lShow As Boolean
         With Assi
-            .Symbol = eIcons.PrintSingle
+            .Symbol = eIcons.DRUCKER
             Select Case Page
                 Case eAssiEnum.apgDruckerAuswahl
                     Titel = mHinweisText
@@ -193,7 +193,7 @@ Public Class clsPrinterAssi
                         ' controls stay unconfigured, and only the printer control is shown.
                         If lShow Then
                             .RaiseEvents = True
-                            .TypeOfControl = assControlType.Radiobutton
+                            .TypeOfControl = assControlType.eOptionButton
                             .Caption = lText
                             .Columns = 2
                             .Result = CInt(mVersandArt) + 1
@@ -202,8 +202,8 @@ Public Class clsPrinterAssi
 
                     With .Data(eAssiEnum.ctSendTo)
                         If lShow Then
-                            .Typ = eEditfieldTypen.efText
-                            .TypeOfControl = assControlType.Textfeld
+                            .Typ = eEditfieldTypen.typALLES
+                            .TypeOfControl = assControlType.eEditField
                             .Caption = "Fa&x-Nr, E-Mail oder SafeID"
                             .Result = mSendTo
                         End If

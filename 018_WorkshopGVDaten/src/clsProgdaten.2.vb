@@ -56,10 +56,10 @@ Public Class clsOptAllgemein : Inherits WSDispose
     End Property
     Public Property TextKV701 As String
         Get
-            Return clsRtm.RegLesen(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "TextKV701")
+            Return clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "TextKV701")
         End Get
         Set(value As String)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "TextKV701", value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "TextKV701", value)
             RaiseEvent Changed()
         End Set
     End Property
@@ -71,10 +71,10 @@ Public Class clsOptAllgemein : Inherits WSDispose
     ''' </summary>
     Public Property ZustellEntgelt As Double
         Get
-            Return clsRtm.WSVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "Zustellentgelt"), 7))
+            Return clsRtm.WSVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "Zustellentgelt"), 7))
         End Get
         Set(Value As Double)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "Zustellentgelt", CStr(Value))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "Zustellentgelt", CStr(Value))
             RaiseEvent Changed()
         End Set
     End Property
@@ -83,10 +83,10 @@ Public Class clsOptAllgemein : Inherits WSDispose
     ''' </summary>
     Public Property ZustellEntgeltReduziert As Double
         Get
-            Return clsRtm.WSVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "ZustellentgeltRed"), 7))
+            Return clsRtm.WSVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "ZustellentgeltRed"), 7))
         End Get
         Set(Value As Double)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "ZustellentgeltRed", CStr(Value))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "ZustellentgeltRed", CStr(Value))
             RaiseEvent Changed()
         End Set
     End Property
@@ -96,19 +96,19 @@ Public Class clsOptAllgemein : Inherits WSDispose
     ''' </summary>
     Public Property ZustellPLZVon As String
         Get
-            Return clsRtm.RegLesen(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "ZustellPLZVon")
+            Return clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "ZustellPLZVon")
         End Get
         Set(Value As String)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "ZustellPLZVon", Value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "ZustellPLZVon", Value)
             RaiseEvent Changed()
         End Set
     End Property
     Public Property ZustellPLZBis As String
         Get
-            Return clsRtm.RegLesen(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "ZustellPLZBis")
+            Return clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "ZustellPLZBis")
         End Get
         Set(Value As String)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "ZustellPLZBis", Value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "ZustellPLZBis", Value)
             RaiseEvent Changed()
         End Set
     End Property
@@ -137,10 +137,10 @@ Public Class clsOptAllgemein : Inherits WSDispose
     ''' </summary>
     Public Property FaxTreiber As String
         Get
-            Return clsRtm.RegLesen(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "Faxtreiber")
+            Return clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "Faxtreiber")
         End Get
         Set(value As String)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, clsCommon.PROG_ID, "Faxtreiber", value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "Faxtreiber", value)
         End Set
     End Property
     Public Property FaxIstFritz As Boolean
@@ -208,7 +208,7 @@ Public Class clsOptAllgemein : Inherits WSDispose
     ''' </summary>
     Public Property KalenderProvider As eKalenderProvider
         Get
-            Dim S As String = Left(clsRtm.RegLesen(clsRtm.HKeys.HKCU, Allgemein.REGKEY_KALENDER, "KalenderProvider"), 3)
+            Dim S As String = Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_KALENDER, "KalenderProvider"), 3)
             Dim RES As eKalenderProvider
 
             If (Len(S) = 0) Then
@@ -221,7 +221,7 @@ Public Class clsOptAllgemein : Inherits WSDispose
             Return RES
         End Get
         Set(Value As eKalenderProvider)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, Allgemein.REGKEY_KALENDER, "KalenderProvider", CStr(Value))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_KALENDER, "KalenderProvider", CStr(Value))
         End Set
     End Property
     ''' <summary>
@@ -230,10 +230,10 @@ Public Class clsOptAllgemein : Inherits WSDispose
     ''' </summary>
     Public Property KalenderTage As Integer
         Get
-            Return clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKCU, Allgemein.REGKEY_KALENDER, "KalenderTage"), 3))
+            Return clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_KALENDER, "KalenderTage"), 3))
         End Get
         Set(Value As Integer)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, Allgemein.REGKEY_KALENDER, "KalenderTage", CStr(Value))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_KALENDER, "KalenderTage", CStr(Value))
             RaiseEvent Changed()
         End Set
     End Property
@@ -272,14 +272,14 @@ Public Class clsOptAllgemein : Inherits WSDispose
     ''' </summary>
     Public Property PrimeTimeStart As Integer
         Get
-            Dim res As Integer = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKCU, Allgemein.REGKEY_KALENDER, "PrimeTimeStart"), 4))
+            Dim res As Integer = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_KALENDER, "PrimeTimeStart"), 4))
 
             If res < 0 OrElse res > 1380 Then res = 8 * 60
             Return res
         End Get
         Set(Value As Integer)
             If Value < 0 OrElse Value > 1380 Then Value = 8 * 60
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, Allgemein.REGKEY_KALENDER, "PrimeTimeStart", CStr(Value))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_KALENDER, "PrimeTimeStart", CStr(Value))
             RaiseEvent Changed()
         End Set
     End Property
@@ -289,14 +289,14 @@ Public Class clsOptAllgemein : Inherits WSDispose
     ''' </summary>
     Public Property PrimeTimeEnd As Integer
         Get
-            Dim res As Integer = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKCU, Allgemein.REGKEY_KALENDER, "PrimeTimeEnd"), 4))
+            Dim res As Integer = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_KALENDER, "PrimeTimeEnd"), 4))
 
             If res < 60 OrElse res > 1440 Then res = 17 * 60
             Return res
         End Get
         Set(Value As Integer)
             If Value < 60 OrElse Value > 1440 Then Value = 17 * 60
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, Allgemein.REGKEY_KALENDER, "PrimeTimeEnd", CStr(Value))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_KALENDER, "PrimeTimeEnd", CStr(Value))
             RaiseEvent Changed()
         End Set
     End Property
@@ -305,7 +305,7 @@ Public Class clsOptAllgemein : Inherits WSDispose
     ''' </summary>
     Public Property TimeLineStyle As Integer
         Get
-            Dim S As String = Left(clsRtm.RegLesen(clsRtm.HKeys.HKCU, Allgemein.REGKEY_KALENDER, "TimeLineStyle"), 4)
+            Dim S As String = Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_KALENDER, "TimeLineStyle"), 4)
             Dim res As Integer
 
             If Len(S) = 0 Then
@@ -320,7 +320,7 @@ Public Class clsOptAllgemein : Inherits WSDispose
             ' Values outside 0 to 3 are ignored without notice: the old setting stays and Changed
             ' is not raised.
             If Value >= 0 AndAlso Value <= 3 Then
-                clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, Allgemein.REGKEY_KALENDER, "TimeLineStyle", CStr(Value))
+                clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_KALENDER, "TimeLineStyle", CStr(Value))
                 RaiseEvent Changed()
             End If
         End Set
@@ -331,7 +331,7 @@ Public Class clsOptAllgemein : Inherits WSDispose
     ''' </summary>
     Public Property TimeLineColor As Color
         Get
-            Dim S As String = Left(clsRtm.RegLesen(clsRtm.HKeys.HKCU, Allgemein.REGKEY_KALENDER, "TimeLineColor"), 11)
+            Dim S As String = Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_KALENDER, "TimeLineColor"), 11)
             Dim res As Color
 
             If Len(S) = 0 Then
@@ -348,7 +348,7 @@ Public Class clsOptAllgemein : Inherits WSDispose
             Return res
         End Get
         Set(value As Color)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, Allgemein.REGKEY_KALENDER, "TimeLineColor", CStr(value.ToArgb()))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_KALENDER, "TimeLineColor", CStr(value.ToArgb()))
             RaiseEvent Changed()
         End Set
     End Property
@@ -381,13 +381,13 @@ Public Class clsOptBriefkopf : Inherits WSDispose
     ''' </summary>
     Public Property Seite1RandRechts As Double
         Get
-            Dim res As Double = clsRtm.WSVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "RandRechts1"))
+            Dim res As Double = clsRtm.WSVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "RandRechts1"))
 
             If (res <= 0) Then res = 14.42
             Return res
         End Get
         Set(Value As Double)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "RandRechts1", Value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "RandRechts1", Value)
         End Set
     End Property
     ''' <summary>
@@ -395,13 +395,13 @@ Public Class clsOptBriefkopf : Inherits WSDispose
     ''' </summary>
     Public Property Seite1RandUnten As Double
         Get
-            Dim res As Double = clsRtm.WSVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "RandUnten1"))
+            Dim res As Double = clsRtm.WSVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "RandUnten1"))
 
             If (res <= 0) Then res = 26.07
             Return res
         End Get
         Set(Value As Double)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "RandUnten1", Value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "RandUnten1", Value)
         End Set
     End Property
     ''' <summary>
@@ -410,7 +410,7 @@ Public Class clsOptBriefkopf : Inherits WSDispose
     ''' </summary>
     Public Property Seite2RandOben As Double
         Get
-            Dim res As Double = clsRtm.WSVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "RandOben2"))
+            Dim res As Double = clsRtm.WSVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "RandOben2"))
 
             If (res <= 0) Then
                 If (Allgemein.Options.EinstellungenNachrichten.KopfZeileNurSeite1) Then
@@ -422,7 +422,7 @@ Public Class clsOptBriefkopf : Inherits WSDispose
             Return res
         End Get
         Set(Value As Double)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "RandOben2", Value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "RandOben2", Value)
         End Set
     End Property
     ''' <summary>
@@ -431,13 +431,13 @@ Public Class clsOptBriefkopf : Inherits WSDispose
     ''' </summary>
     Public Property Seite2RandRechts As Double
         Get
-            Dim res As Double = clsRtm.WSVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "RandRechts2"))
+            Dim res As Double = clsRtm.WSVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "RandRechts2"))
 
             If (res <= 0) Then res = Seite1RandRechts
             Return res
         End Get
         Set(Value As Double)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "RandRechts2", Value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "RandRechts2", Value)
         End Set
     End Property
 
@@ -446,13 +446,13 @@ Public Class clsOptBriefkopf : Inherits WSDispose
     ''' </summary>
     Public Property Seite2RandUnten As Double
         Get
-            Dim res As Double = clsRtm.WSVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "RandUnten2"))
+            Dim res As Double = clsRtm.WSVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "RandUnten2"))
 
             If (res <= 0) Then res = Seite1RandUnten
             Return res
         End Get
         Set(Value As Double)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "RandUnten2", Value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "RandUnten2", Value)
         End Set
     End Property
 
@@ -467,10 +467,10 @@ Public Class clsOptBriefkopf : Inherits WSDispose
 
     Public Property Landeswappen As String
         Get
-            Return clsRtm.RegLesen(clsRtm.HKeys.HKCU, Allgemein.REGKEY_NACHR, "Landeswappen")
+            Return clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_NACHR, "Landeswappen")
         End Get
         Set(Value As String)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, Allgemein.REGKEY_NACHR, "Landeswappen", Value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_NACHR, "Landeswappen", Value)
         End Set
     End Property
 
@@ -521,13 +521,13 @@ Public Class clsOptBriefkopf : Inherits WSDispose
     ''' </summary>
     Public Property AbstandGVAdresseOben As Integer
         Get
-            Dim res As Integer = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, Allgemein.REGKEY_NACHR, "OffsetTop"))
+            Dim res As Integer = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_NACHR, "OffsetTop"))
 
             If (res < 15) Then res = 15
             Return res
         End Get
         Set(Value As Integer)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, Allgemein.REGKEY_NACHR, "OffsetTop", Value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_NACHR, "OffsetTop", Value)
         End Set
     End Property
     ''' <summary>
@@ -535,22 +535,22 @@ Public Class clsOptBriefkopf : Inherits WSDispose
     ''' </summary>
     Public Property AbstandGVAdresseLinks As Integer
         Get
-            Dim res As Integer = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, Allgemein.REGKEY_NACHR, "OffsetLeft"))
+            Dim res As Integer = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_NACHR, "OffsetLeft"))
 
             If (res < 155) Then res = 155
             Return res
         End Get
         Set(Value As Integer)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, Allgemein.REGKEY_NACHR, "OffsetLeft", Value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_NACHR, "OffsetLeft", Value)
         End Set
     End Property
 
     Public Property LastVar As Integer
         Get
-            Return clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "LastVar"))
+            Return clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "LastVar"))
         End Get
         Set(value As Integer)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "LastVar", value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "LastVar", value)
         End Set
     End Property
 
@@ -597,10 +597,10 @@ Public Class clsOptBriefkopf : Inherits WSDispose
     End Property
     Public Property HinweisHandicap As String
         Get
-            Return clsRtm.RegLesen(clsRtm.HKeys.HKCU, Allgemein.REGKEY_NACHR, "HinweisHandicap")
+            Return clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_NACHR, "HinweisHandicap")
         End Get
         Set(value As String)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, Allgemein.REGKEY_NACHR, "HinweisHandicap", value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_NACHR, "HinweisHandicap", value)
         End Set
     End Property
 
@@ -614,10 +614,10 @@ Public Class clsOptBriefkopf : Inherits WSDispose
     End Property
     Public Property HinweisKonto As String
         Get
-            Return clsRtm.RegLesen(clsRtm.HKeys.HKCU, Allgemein.REGKEY_NACHR, "KtoHinweis")
+            Return clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_NACHR, "KtoHinweis")
         End Get
         Set(value As String)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, Allgemein.REGKEY_NACHR, "KtoHinweis", value)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_NACHR, "KtoHinweis", value)
         End Set
     End Property
 

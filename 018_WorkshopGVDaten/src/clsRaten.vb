@@ -328,7 +328,7 @@ Public Class clsEineRate
         ' Reduced to -1, 0 or 1 by the date difference, so sorting follows the instalment dates.
         Return Math.Sign(WSRtmNet.clsCommon.DifDateC(myRate.Datum, Datum))
     End Function
-    Public Property Datum As String
+    Public Overrides Property Datum As String
         Get
             Return mInhalt(eFelder.Datum)
         End Get
@@ -336,7 +336,7 @@ Public Class clsEineRate
             Me(eFelder.Datum) = value
         End Set
     End Property
-    Public Property Betrag As Double
+    Public Overrides Property Betrag As Double
         Get
             Return WSRtmNet.clsRtm.WSVal(mInhalt(eFelder.Rate))
         End Get

@@ -484,7 +484,7 @@ Public Class clsRegister : Inherits WSRtmNet.WSDispose
 				OeffneDR(RegTyp, Jahr)
 			Else
 				mFehler = Enums.AktenFehler.HeaderDefekt
-				WSMsgBox("Header.Length ist nicht gesetzt", "Akte speichern", 0, 65529, Nothing)
+				WSMsgBox("Header.Length ist nicht gesetzt", "Akte speichern", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, Nothing)
 			End If
 			If mFehler = Enums.AktenFehler.keinFehler Then
 				Dim DRHD() As Byte = RegisterHelper.DRHeaderToBytes(value)
@@ -592,7 +592,7 @@ L0:
 				If GedrucktVermerkSetzen Then
 					Buffer &= "1"
 				Else
-					Buffer &= nix
+					Buffer &= String.Empty
 				End If
 				Buffer &= vbCr
 				DRHd.R = New Byte(7) {}
@@ -1330,7 +1330,7 @@ L0:
 											Next
 										Else
 											WSMsgBox("Keine Adresse des Typs " & CInt(Adressart) & " mit diesen Angaben im Register gefunden." & vbCr &
-													 "Bitte Eingabe überprüfen.", "Fehler in MODUL: " & NameOf(DRAkte) & " SUB: " & NameOf(Suchen), 0, 65530, Nothing)
+													 "Bitte Eingabe überprüfen.", "Fehler in MODUL: " & NameOf(DRAkte) & " SUB: " & NameOf(Suchen), Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange, Nothing)
 											Gefunden = False : Exit Function
 										End If
 									End If

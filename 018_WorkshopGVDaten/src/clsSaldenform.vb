@@ -94,15 +94,15 @@ Public Class clsSaldenform
             For i = 0 To eSaldenformFelder.Max
                 mDialogData(i) = New AssDataExt
                 mDialogData(i).Caption = TempArray(i)
-                ' Field 1 is the separator and gets a colour control. Every other field is a
+                ' Field 1 is the separator and gets a line. Every other field is a
                 ' numeric edit with 2 decimals.
                 If i = 1 Then
                     With mDialogData(i)
-                        .TypeOfControl = assControlType.ctFarbe
+                        .TypeOfControl = assControlType.eLine
                     End With
                 Else
                     With mDialogData(i)
-                        .TypeOfControl = assControlType.ctEdit
+                        .TypeOfControl = assControlType.eEditField
                         .Decimals = 2
                         If i = 0 Then
                             .FirstControl = True
@@ -118,7 +118,7 @@ Public Class clsSaldenform
                 .ZeigTitel = False
                 .AutoTitleWidth = True
                 .AddAssData = mDialogData
-                Call .Go(New GoParams(, , , Me))
+                Call .Go(New GoParams(Nothing, , , Me))
             End With
             ' Set only while the calculation runs.
             BerechnungGestartet = True

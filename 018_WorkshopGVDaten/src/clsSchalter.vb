@@ -174,7 +174,7 @@ Public Class clsSchalter
                 JetztTime = FileDateTime(Path)
                 If JetztTime <> mFileTime Then
                     On Error GoTo l2
-                    SchalterF = clsRtm.Open(Path, clsRtm.FileModes.md_Load, True)
+                    SchalterF = clsRtm.Open(Path, clsRtm.FileModes.FILEMODE_BINARY, True)
                     If Not SchalterF Is Nothing Then
                         ' Reads the full block of 512 bytes at once and replaces every switch in
                         ' memory.
@@ -238,9 +238,9 @@ l2:
                         ' position, not the array index SchalterNr - 1. mFileTime is not updated,
                         ' so the next CheckState after 5 seconds sees a new timestamp and reads
                         ' the whole file again.
-                        SchalterF = clsRtm.Open(Path, clsRtm.FileModes.md_Load, False)
+                        SchalterF = clsRtm.Open(Path, clsRtm.FileModes.FILEMODE_BINARY, False)
                         If Not SchalterF Is Nothing Then
-                            clsRtm.WS_Put(SchalterF, SchalterNr, mWerte(SchalterNr - 1))
+                            clsRtm.WS_Put(SchalterF, CInt(SchalterNr), mWerte(SchalterNr - 1))
                             clsRtm.WS_Close(SchalterF)
                         End If
                     End If

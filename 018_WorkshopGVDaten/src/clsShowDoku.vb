@@ -93,7 +93,7 @@ Public Class clsShowDoku : Inherits WSClass
                DokuForm.Schliessen()
                DokuForm = Nothing
 
-               clsRtm.WSMsgBox("Für diese Datenbank ist kein Autowert konfiguriert." & vbCr & vbCr & "Die Anbindung an das Dokumentenmanagement kann nicht vorgenommen werden." & vbCr & vbCr & "Bitte melden Sie sich bei unserer Hotline per E-Mail an: " & WSStart.EMAIL_ADRESSE & ".", "Dokumentenmanagement", Nothing, Declarations.TDStandardIcon.SecurityErrorRedBar, Nothing)
+               clsRtm.WSMsgBox("Für diese Datenbank ist kein Autowert konfiguriert." & vbCr & vbCr & "Die Anbindung an das Dokumentenmanagement kann nicht vorgenommen werden." & vbCr & vbCr & "Bitte melden Sie sich bei unserer Hotline per E-Mail an: " & WSStart.EMAIL_ADRESSE & ".", "Dokumentenmanagement", Nothing, Declarations.TDStandardIcon.Error_Red, Nothing)
                Return 0
             End If
          Else
@@ -297,7 +297,7 @@ Public Class clsShowDoku : Inherits WSClass
                .Elemente = 1
 
                With .Data(1)
-                  .TypeOfControl = Declarations.assControlType.ContDate
+                  .TypeOfControl = Declarations.assControlType.eKalender
                   .Hilfe = "Wählen Sie bitte das Löschdatum für die Datei """ & mFileName & """."
                   .UseWidth = LoeschAssi.Width
                   ' The proposed date comes from DokuForm_Command.
@@ -331,7 +331,7 @@ Public Class clsShowDoku : Inherits WSClass
             mLoeschDatum = clsDatum.AddMonth(GVDatum, 3)
 
             LoeschAssi = New frmWSAssistent
-            LoeschAssi.Go(New GoParams(Nothing, Nothing, Nothing, Me, wsIcons.eIcons.GV601, Nothing))
+            LoeschAssi.Go(New GoParams(Nothing, Nothing, Nothing, Me, wsIcons.eIcons.DOKUMENTENMANAGEMENT, Nothing))
       End Select
    End Sub
 End Class

@@ -146,7 +146,7 @@ Public Class clsEinTitel
             Item(eFelder.Gericht) = Value
         End Set
     End Property
-    Public Property Name() As String
+    Public Overrides Property Name() As String
         Get
             Return mInhalt(eFelder.Bezeichnung)
         End Get
@@ -154,7 +154,7 @@ Public Class clsEinTitel
             Item(eFelder.Bezeichnung) = Value
         End Set
     End Property
-    Public Property Datum() As String
+    Public Overrides Property Datum() As String
         Get
             Return mInhalt(eFelder.Datum)
         End Get
@@ -178,7 +178,7 @@ Public Class clsEinTitel
             Item(eFelder.Seiten) = CStr(Value)
         End Set
     End Property
-    Public Property Zustelldatum() As String
+    Public Overrides Property Zustelldatum() As String
         Get
             Return mInhalt(eFelder.ZustellDatum)
         End Get
@@ -206,7 +206,7 @@ Public Class clsEinTitel
     ''' Compares the whole text, ignoring case. For example, "URTEIL" gives 3. Returns 0 when
     ''' nothing matches.
     ''' </summary>
-    Public ReadOnly Property TitelCode() As Integer
+    Public Overrides ReadOnly Property TitelCode() As Integer
         Get
             Dim i As Integer
             Dim lngReturn As Integer = 0

@@ -68,11 +68,11 @@ Public Class clsTourenplan
 	Private Sub InitAssi()
 		' Without a data array nothing can be printed, so the user only hears a beep.
 		If clsRtm.IsBound(mData) Then
-			mDruckerName = clsRtm.RegLesen(clsRtm.HKeys.CURRENT_USER, REGKEY, "Drucker")
-			mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.CURRENT_USER, REGKEY, "Schacht"))
-			mDuplex = CBool(clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.CURRENT_USER, REGKEY, "Duplex")))
-			mAnzahlDrucke = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.CURRENT_USER, REGKEY, "Anzahl"))
-			mSplitterDistance = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.CURRENT_USER, REGKEY, "SplitterDistance"))
+			mDruckerName = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+			mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+			mDuplex = CBool(clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex")))
+			mAnzahlDrucke = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahl"))
+			mSplitterDistance = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
 
 			If Allgemein.Options.Allgemein.KalenderProvider = clsOptAllgemein.eKalenderProvider.kalWorkshop Then
 				mTermineDrucken = clsRtm.BoolOption(REGKEY, "TermineDrucken")
@@ -88,7 +88,7 @@ Public Class clsTourenplan
 			Assi = New WSRtmNet.frmWSAssistent
 			With Assi
 				.RegistryName = "assTourenplan"
-				.Symbol = wsIcons.eIcons.iMonitor
+				.Symbol = wsIcons.eIcons.ANSICHT
 				.FormCaption = FRMCAPTION
 				.AutoTitleWidth = True
 				.AnzahlSchritte = 1
@@ -141,9 +141,9 @@ Public Class clsTourenplan
 					Y = 15 : Seite += 1
 					' From the second page on, the footer goes onto the finished page before the
 					' new one is added; the first page needs neither.
-					If w > 1 Then Allgemein.CopyRightDruck(mDrucker) : .AddPage()
-					.mm(Y, SP, "Tourenplan" & If(Len(mDatum) > 0, " für den " & clsCommon.DateTo8(mDatum), Nothing), 16, WSRtmNet.Druck.eWSDruckKonstantenVB6.eFett)
-					.mm(Y, RR, "Seite " & Seite, 12, WSRtmNet.Druck.eWSDruckKonstantenVB6.eRechtsbündig)
+					If w > 1 Then Allgemein.CopyRightDruck(mDrucker, False) : .AddPage()
+					.mm(Y, SP, "Tourenplan" & If(Len(mDatum) > 0, " für den " & clsCommon.DateTo8(mDatum), Nothing), 16, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
+					.mm(Y, RR, "Seite " & Seite, 12, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 					Y += 1
 					.LinieMM(Y, SP, Y, RR, False, CType(-1, System.Drawing.Drawing2D.DashStyle), 30)
 					Y += 5
@@ -203,15 +203,15 @@ Public Class clsTourenplan
 					End With
 				End If
 				.mm(Y, SP, Zu, 8)
-				If Len(mData(4, w)) > 0 Then .mm(Y, RR, "HINWEIS: " & mData(4, w), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.eRechtsbündig, Color.Black)
+				If Len(mData(4, w)) > 0 Then .mm(Y, RR, "HINWEIS: " & mData(4, w), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig, Color.Black)
 				Y += 5
-				.mm(Y, SP, mData(2, w), 12, WSRtmNet.Druck.eWSDruckKonstantenVB6.eFett)
-				.mm(Y, RR, Wer, 12, CType(WSRtmNet.Druck.eWSDruckKonstantenVB6.eFett + WSRtmNet.Druck.eWSDruckKonstantenVB6.eRechtsbündig, WSRtmNet.Druck.eWSDruckKonstantenVB6), Color.Black)
+				.mm(Y, SP, mData(2, w), 12, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
+				.mm(Y, RR, Wer, 12, CType(WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett + WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig, WSRtmNet.Druck.eWSDruckKonstantenVB6), Color.Black)
 				Y += 5
 				.mm(Y, SP, mData(3, w), 8)
-				.mm(Y, RR, Zusatz, 12, WSRtmNet.Druck.eWSDruckKonstantenVB6.eRechtsbündig, Color.Black)
+				.mm(Y, RR, Zusatz, 12, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig, Color.Black)
 				Y += 5
-				.mmExt(Y, SP, Zeile, 8, , RR - SP)
+				.mmExt(Y, SP, Zeile, 8, Druck.eWSDruckKonstantenVB6.NotDefined, RR - SP)
 
 				'Forderung noch suchen
 				If mSaldoDrucken Then
@@ -229,7 +229,7 @@ Public Class clsTourenplan
 				Y += 5
 			Next
 			' Footer for the last tour page; PrintTermine adds its own.
-			Allgemein.CopyRightDruck(mDrucker)
+			Allgemein.CopyRightDruck(mDrucker, False)
 			If mTermineDrucken Then
 				Dim tc As WSRtmNet.clsTermine = DBs.TerminKalender.Termine(mDatum)
 				' The appointments get their own page only when the day has at least one.
@@ -256,7 +256,7 @@ Public Class clsTourenplan
 					' title and column headings.
 					If i = 0 Or Y > 270 Then
 						If i > 0 Then
-							Allgemein.CopyRightDruck(mDrucker) : .AddPage() : Y = SP
+							Allgemein.CopyRightDruck(mDrucker, False) : .AddPage() : Y = SP
 						End If
 						.mm(Y, SP, "Termine für den " & clsCommon.DateTo8(mDatum), 14)
 						Y += 1 : .LinieMM(Y, SP, Y, RR, False, CType(-1, System.Drawing.Drawing2D.DashStyle), 10)
@@ -283,7 +283,7 @@ Public Class clsTourenplan
 						ex = Nothing : tc = Nothing
 					End If
 				Next
-				Allgemein.CopyRightDruck(mDrucker)
+				Allgemein.CopyRightDruck(mDrucker, False)
 			End With
 		End If
 	End Sub
@@ -322,8 +322,8 @@ Public Class clsTourenplan
 					.Hilfe = Chr(13) & "Wenn Sie ein Datum angeben, werden die Salden der Akten auf das angegebene Datum berechnet"
 				End If
 				.Caption = "Datu&m der Tour"
-				.TypeOfControl = WSRtmNet.Declarations.assControlType.acEditfeld
-				.Typ = WSRtmNet.Declarations.eEditfieldTypen.wsDate
+				.TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
+				.Typ = WSRtmNet.Declarations.eEditfieldTypen.typDATUM
 				.MaxLength = 8
 				.Data = DBs.TerminKalender
 				.Result = mDatum
@@ -331,13 +331,13 @@ Public Class clsTourenplan
 			' Only with the Workshop calendar does this element become a checkbox.
 			With CType(.Data(eAssi.ctTermine), WSRtmNet.AssData)
 				If Termine Then
-					.TypeOfControl = WSRtmNet.Declarations.assControlType.acCheckBox
+					.TypeOfControl = WSRtmNet.Declarations.assControlType.eChkBox
 					.Caption = "&Termine ausdrucken"
 					.Result = If(mTermineDrucken, "1", "0")
 				End If
 			End With
 			With CType(.Data(eAssi.ctSaldo), WSRtmNet.AssData)
-				.TypeOfControl = WSRtmNet.Declarations.assControlType.acCheckBox
+				.TypeOfControl = WSRtmNet.Declarations.assControlType.eChkBox
 				.Caption = "Höhe der Forderung zum angegebenen Datum drucken"
 				.Result = If(mSaldoDrucken, "1", "0")
 			End With
@@ -351,11 +351,11 @@ Public Class clsTourenplan
 		'Hier muss gedruckt werden
 		'Zuvor noch die Einstellungen in die Registry schreibbn
 
-		clsRtm.RegSchreiben(clsRtm.HKeys.CURRENT_USER, REGKEY, "Drucker", mDruckerName)
-		clsRtm.RegSchreiben(clsRtm.HKeys.CURRENT_USER, REGKEY, "Schacht", mSchacht)
-		clsRtm.RegSchreiben(clsRtm.HKeys.CURRENT_USER, REGKEY, "Anzahl", mAnzahlDrucke)
-		clsRtm.RegSchreiben(clsRtm.HKeys.CURRENT_USER, REGKEY, "Duplex", mDuplex)
-		clsRtm.RegSchreiben(clsRtm.HKeys.CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
+		clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDruckerName)
+		clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+		clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahl", mAnzahlDrucke)
+		clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex", mDuplex)
+		clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
 		' Stored only with the Workshop calendar, matching the read in InitAssi.
 		If Allgemein.Options.Allgemein.KalenderProvider = clsOptAllgemein.eKalenderProvider.kalWorkshop Then clsRtm.BoolOption(REGKEY, "TermineDrucken") = mTermineDrucken
 		clsRtm.BoolOption(REGKEY, "SaldoDrucken") = mSaldoDrucken

@@ -21,7 +21,7 @@ Public Class clsUpdate
          SchreibeLogBuch("Datenupgrade", "zu alt, mindestens 3.00", 65536)
          WSMsgBox("Die Datenversion " + DatenVer + " kann nicht mehr konvertiert werden." + vbCr + "Es ist mindestens die Datenversion 3.00 erforderlich. Bitte setzen Sie sich mit der Hotline in Verbindung.", "Datenkonvertierung", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error)
          Return False
-      ElseIf WSMsgBox("Vor der Konvertierung der Daten MUSS die aktuelle Programmversion " + ProgrammVersion(WSStart.eProgVersion.Standard) + " auf allen Arbeitsplätzen installiert sein." + vbCr + "Bitte bestätigen Sie, dass Sie das gemacht haben, da wir für Datenverluste, die sonst auftreten können, nicht verantwortlich sind." + vbCr + "Wurde das Update überall installiert?", "Datenkonvertierung", WSMsgBoxButtons.YesNo, TDStandardIcon.Warning) = TaskDialogResult.No Then
+      ElseIf WSMsgBox("Vor der Konvertierung der Daten MUSS die aktuelle Programmversion " + ProgrammVersion(WSStart.eProgVersion.pvStandard) + " auf allen Arbeitsplätzen installiert sein." + vbCr + "Bitte bestätigen Sie, dass Sie das gemacht haben, da wir für Datenverluste, die sonst auftreten können, nicht verantwortlich sind." + vbCr + "Wurde das Update überall installiert?", "Datenkonvertierung", WSMsgBoxButtons.YesNo, TDStandardIcon.Warning) = TaskDialogResult.No Then
          SchreibeLogBuch("Datenupgrade", "Abbruch - unterschiedliche Programmversionen.", 65536)
          Return False
       ElseIf Exist(MakePath(App_DataDir, "Daten.Konvert")) Then
@@ -163,7 +163,7 @@ Public Class clsUpdate
 
                      ' For BL_NI this switch is set on every update run, before any entry is
                      ' processed.
-                     If Schalter.Bundesland = eBundeslaender.BL_NI Then Schalter.AbrechnungBKE = True
+                     If Schalter.Bundesland = eBundeslaender.NIEDERSACHSEN Then Schalter.AbrechnungBKE = True
 
                      ' Each entry is four fields: action, source or date, target, and an extra
                      ' value. The extra value is an index or field name for DB, and "R" for
@@ -510,30 +510,30 @@ Public Class clsUpdate
       End If
 
       Select Case Schalter.Bundesland
-         Case eBundeslaender.BL_NW
+         Case eBundeslaender.NRW
             'DR-I in DR-II
 
             If Val(Right(GVDatum, 4)) >= 2009 Then
                If Not Schalter.DR1imDR2 Then
-                  WSMsgBox("In " + LandName(eBundeslaender.BL_AUS, False) + " wird ab 2009 ein einheitliches Register für Zwangsvollstreckungen und Zustellungen geführt. Der Schalter ""DR-I im DR-II"" wird daher jetzt aktiviert.", App.Title, WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
+                  WSMsgBox("In " + LandName(eBundeslaender.NRW, False) + " wird ab 2009 ein einheitliches Register für Zwangsvollstreckungen und Zustellungen geführt. Der Schalter ""DR-I im DR-II"" wird daher jetzt aktiviert.", App.Title, WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
                   Schalter.DR1imDR2 = True
                End If
             Else
                If Schalter.DR1imDR2 Then
-                  WSMsgBox("In " + LandName(eBundeslaender.BL_AUS, False) + " werden bis 2008 die Zustellungen im separaten DR-I geführt. Der Schalter ""DR-I im DR-II"" wird daher jetzt deaktiviert.", App.Title, WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
+                  WSMsgBox("In " + LandName(eBundeslaender.NRW, False) + " werden bis 2008 die Zustellungen im separaten DR-I geführt. Der Schalter ""DR-I im DR-II"" wird daher jetzt deaktiviert.", App.Title, WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
                   Schalter.DR1imDR2 = False
                End If
             End If
 
 
          ' For BL_HB the billing switch is always turned on, without a message.
-         Case eBundeslaender.BL_HB
+         Case eBundeslaender.BREMEN
             If Not Schalter.AbrechnungBKE Then
                Schalter.AbrechnungBKE = True
             End If
          ' Nothing is changed for BL_MV.
-         Case eBundeslaender.BL_MV
-         Case eBundeslaender.BL_TH, eBundeslaender.BL_SA, eBundeslaender.BL_ST
+         Case eBundeslaender.MECKPOMM
+         Case eBundeslaender.THUERINGEN, eBundeslaender.SACHSEN, eBundeslaender.SACHSENANHALT
             ' Same year rule as above, applied to the billing switch for BL_TH, BL_SA and BL_ST.
             If Val(Right(GVDatum, 4)) >= 2009 Then
                If Not Schalter.AbrechnungBKE Then

@@ -88,14 +88,14 @@ Public Class clsUserEdit
   End Function
 
 
-  Public ReadOnly Property iValidChecker_ErrorMsg As String Implements WSRtmNet.iValidChecker.ErrorMsg
+  Public ReadOnly Property iValidChecker_ErrorMsg As String Implements WSRtmNet.iValidChecker.iValidChecker_ErrorMsg
     Get
       Return mCheckMsg
     End Get
   End Property
 
 
-  Public ReadOnly Property iValidChecker_Msg As String Implements WSRtmNet.iValidChecker.Msg
+  Public ReadOnly Property iValidChecker_Msg As String Implements WSRtmNet.iValidChecker.iValidChecker_Msg
     Get
       Return "Das neue Passwort muss gemäß  ADV-Bestimmungen mindestens " & MINLENGTH & " Zeichen lang sein, mindestens " _
            & MINVARIANZ & " verschiedene Zeichen enthalten und sollte aus den Gruppen Kleinbuchstaben, Großbuchstaben, Ziffern, Sonderzeichen und eventuell Umlauten mindestens 3 Gruppen einschließen."
@@ -107,24 +107,24 @@ Public Class clsUserEdit
   End Sub
 
 
-  Public Function iValidChecker_Check(Ctrl As Control, Wert As String) As WSRtmNet.Declarations.eValidResult Implements WSRtmNet.iValidChecker.Check
+  Public Function iValidChecker_Check(Ctrl As Control, Wert As String) As WSRtmNet.Declarations.eValidResult Implements WSRtmNet.iValidChecker.iValidChecker_Check
     Dim lRet As WSRtmNet.Declarations.eValidResult
 
     If (Ctrl.Parent Is Assi) Then
       If (Ctrl.Text = "") Then
         If (mEintrag <= Users.Count) And (Len(Wert) = 0) Then
-          lRet = WSRtmNet.Declarations.eValidResult.vrValid
+          lRet = WSRtmNet.Declarations.eValidResult.validOK
         ElseIf (Len(Wert) < MINLENGTH) Then
-          lRet = WSRtmNet.Declarations.eValidResult.vrInvalid
+          lRet = WSRtmNet.Declarations.eValidResult.validError
           mCheckMsg = "Das neue Passwort ist nicht mindestens " & MINLENGTH & " Zeichen lang."
         ElseIf (CharCount(Wert) < MINVARIANZ) Then
-          lRet = WSRtmNet.Declarations.eValidResult.vrInvalid
+          lRet = WSRtmNet.Declarations.eValidResult.validError
           mCheckMsg = "Das neue Passwort enthält weniger als " & MINVARIANZ & " verschiedene Zeichen."
         ElseIf (Complexity(Wert) < 3) Then
-          lRet = WSRtmNet.Declarations.eValidResult.vrInsecure
+          lRet = WSRtmNet.Declarations.eValidResult.validWarning
           mCheckMsg = "Das neue Passwort ist nicht ausreichend komplex."
         Else
-          iValidChecker_Check = WSRtmNet.Declarations.eValidResult.vrValid
+          iValidChecker_Check = WSRtmNet.Declarations.eValidResult.validOK
           mCheckMsg = Nothing
         End If
         mPWOkay = lRet
@@ -179,16 +179,16 @@ Public Class clsUserEdit
         If (Len(.Result(eAssi.fSettingsName)) = 0) Then
           Msg = "Sie haben keinen Namen für den Benutzer eingegeben."
           ErrObjNr = eAssi.fSettingsName
-        ElseIf (mPWOkay = WSRtmNet.Declarations.eValidResult.vrInvalid) Then
+        ElseIf (mPWOkay = WSRtmNet.Declarations.eValidResult.validError) Then
           Msg = "Das Passwort ist nicht in Ordnung: " & mCheckMsg
           ErrObjNr = eAssi.fSettingsPassword
-        ElseIf (mPWOkay = WSRtmNet.Declarations.eValidResult.vrInsecure) Then
+        ElseIf (mPWOkay = WSRtmNet.Declarations.eValidResult.validWarning) Then
           If (WSMsgBox("Das neue Passwort ist nicht sehr sicher." & vbCr _
                       & "Es sollte Ziffern, Kleinbuchstaben, Großbuchstaben und Sonderzeichen enthalten." & vbCr & vbCr _
                       & "Soll das von Ihnen eingegebene Passwort trotzdem verwendet werden?",
                        "Passwort ändern",
                        WSRtmNet.Declarations.WSMsgBoxButtons.[YESNO],
-                       WSRtmNet.Declarations.TDStandardIcon.shieldWarningYellowBar,
+                       WSRtmNet.Declarations.TDStandardIcon.Warning_Orange,
                        MessageBoxDefaultButton.Button2, Nothing) = TaskDialogResult.No) Then
 
             Msg = "Das Passwort ist nicht in Ordnung: " & mCheckMsg
@@ -225,7 +225,7 @@ Public Class clsUserEdit
 
         .Elemente = 1
         With .Data(eAssi.cfListe)
-          .TypeOfControl = WSRtmNet.Declarations.assControlType.assListBox
+          .TypeOfControl = WSRtmNet.Declarations.assControlType.eListBox
 
           .UseWidth = -1
           .UseHeight = -1
@@ -249,15 +249,15 @@ Public Class clsUserEdit
         End If
         .Elemente = eAssi.cfSettings
         With .CreateData(eAssi.fSettingsName,
-                         WSRtmNet.Declarations.assControlType.assEditbox, Nothing,
-                         WSRtmNet.Declarations.eEditfieldTypen.dsFreitext, "Name", Nothing, Nothing)
+                         WSRtmNet.Declarations.assControlType.eEditField, Nothing,
+                         WSRtmNet.Declarations.eEditfieldTypen.typALLES, "Name", Nothing, Nothing)
           .MaxLength = 16
           .Cuebanner = "Name des Benutzers"
         End With
 
         With .CreateData(eAssi.fSettingsPassword,
-                         WSRtmNet.Declarations.assControlType.assEditbox, Nothing,
-                         WSRtmNet.Declarations.eEditfieldTypen.dsFreitext, "Passwort", Nothing, Nothing)
+                         WSRtmNet.Declarations.assControlType.eEditField, Nothing,
+                         WSRtmNet.Declarations.eEditfieldTypen.typALLES, "Passwort", Nothing, Nothing)
           .MaxLength = 64
           If (mEintrag <= Users.Count) Then
             .Cuebanner = "neues Passwort, falls ein neues vergeben werden soll, sonst leer"
@@ -268,7 +268,7 @@ Public Class clsUserEdit
         End With
 
         With .Data(eAssi.fSettingsHint)
-          .TypeOfControl = WSRtmNet.Declarations.assControlType.assCheckbox
+          .TypeOfControl = WSRtmNet.Declarations.assControlType.eChkBox
           .Caption = "Setzen Sie einen Haken bei den Bereichen, die dieser Benutzer bearbeiten darf:"
         End With
         Dim sList() As String = Split(RIGHTSNAMES, "|")
@@ -429,7 +429,7 @@ Public Class clsUserEdit
   Private Sub Logon_CheckThisPW(PW As String, ByRef OK As Boolean) Handles Logon.CheckThisPW
     If (Exist(MakePath(App_DataDir, "AWTab.tab"))) Then
       Dim lRdr As IO.FileStream = DB_Open(MakePath(App_DataDir, "AWTab.tab"),
-                                          WSRtmNet.clsRtm.FileModes.Lesen, True, 1, 1)
+                                          WSRtmNet.clsRtm.FileModes.FILEMODE_RO, True, 1, 1)
       If (lRdr IsNot Nothing) Then
         Dim lKey As String = New String("0"c, 128)
         WS_Get(lRdr, 129, lKey)

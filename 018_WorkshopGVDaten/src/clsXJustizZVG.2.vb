@@ -11,10 +11,6 @@ Partial Public Class clsXJustizZVG
 
 #Region "Schemalocation von XJustiz v1.1 - Konstanten"
 
-    Private Const XMLNS_XIAN_XMELD As String = "http://www.osci.de/xinneres/allgemeinername/3"
-    Private Const XMLNS_XINK_XMELD As String = "http://www.osci.de/xinneres/basisnachricht/2"
-    Private Const XMLNS_XIPA_XMELD As String = "http://www.osci.de/xinneres/postanschrift/3"
-    Private Const XMLNS_XIDA_XMELD As String = "http://www.osci.de/xinneres/datum/1"
 
 #End Region
 
@@ -59,7 +55,7 @@ Partial Public Class clsXJustizZVG
             .Attributes.SetNamedItem(Helper.AttributExt("version", mXMeldVersion))
             .Attributes.SetNamedItem(Helper.AttributExt("produkt", WSStart.App.Title))
             .Attributes.SetNamedItem(Helper.AttributExt("produkthersteller", WSStart.App.CompanyName))
-            .Attributes.SetNamedItem(Helper.AttributExt("produktversion", WSStart.ProgrammVersion(WSStart.eProgVersion.eProgVersionStandard)))
+            .Attributes.SetNamedItem(Helper.AttributExt("produktversion", WSStart.ProgrammVersion(WSStart.eProgVersion.pvStandard)))
         End With
 
         ' The children are appended in the order header, requesting office, search profile,
@@ -78,7 +74,7 @@ Partial Public Class clsXJustizZVG
     ''' <summary>
     ''' Enum values that are not listed return an empty string.
     ''' </summary>
-    Default Private ReadOnly Property WSGetXmlNamespace(ByVal NS As eNSXML) As String
+    Default Friend ReadOnly Property WSGetXmlNamespace(ByVal NS As eNSXML) As String
         Get
             Dim tNS As String = String.Empty
 
@@ -135,7 +131,7 @@ Partial Public Class clsXJustizZVG
             End With
             ' The return value is not needed because Behoerde_Erreichbar already appends the
             ' new node to the node passed in.
-            Call Behoerde_Erreichbar(mXMeldNachrichtenkopf, "*autor", Allgemein.Anwender(False), "Gerichtsvollzieher", True)
+            Call Behoerde_Erreichbar(mXMeldNachrichtenkopf, "*autor", Allgemein.Anwender.Adresse(False), "Gerichtsvollzieher", True)
 
         End With
 
@@ -276,7 +272,7 @@ Partial Public Class clsXJustizZVG
 
             ' No behoerdenkennung is written here, and the child element names carry no "*"
             ' prefix.
-            Call Behoerde_Erreichbar(mXMeldAbrufendeStelle, "abrufberechtigteStelle", Allgemein.Anwender(False), Allgemein.Anwender.Dienstbezeichnung, False)
+            Call Behoerde_Erreichbar(mXMeldAbrufendeStelle, "abrufberechtigteStelle", Allgemein.Anwender.Adresse(False), Allgemein.Anwender.Dienstbezeichnung, False)
 
             ' aktenzeichen is written even without a file, with no value.
             If Me.mAkte IsNot Nothing Then
@@ -493,7 +489,7 @@ Partial Public Class clsXJustizZVG
 
             ' A single nonzero mAnforderungselement replaces the whole list with just that
             ' code.
-            If clsRtm.WSVal(mAnforderungselement) = 0 Then
+            If clsRtm.WSVal(Me.mAnforderungselement) = 0 Then
 
                 ' Each pipe-separated entry becomes one anforderungselement without
                 ' validation. An empty entry, as in "1||4", gives an empty code.
@@ -511,7 +507,7 @@ Partial Public Class clsXJustizZVG
                 mAnforderungsElement = .AppendChild(Helper.Element("anforderungselement", Nothing))
                 With mAnforderungsElement
 
-                    Helper.CreateChild(mAnforderungsElement, "code", CStr(mAnforderungselement), eBenoetigt.eBenoetigtNormal, False, Nothing)
+                    Helper.CreateChild(mAnforderungsElement, "code", CStr(Me.mAnforderungselement), eBenoetigt.eBenoetigtNormal, False, Nothing)
 
                 End With 'anforderungsElement
             End If
@@ -568,7 +564,7 @@ Partial Public Class clsXJustizZVG
         ' strings stay empty.
         Select Case mEreignisID_Intern
             Case eXMLNachrichttyp.ntEintragungsanordnung,
-                 eXMLNachrichttyp.ntVollstreckungsauftrag
+                 eXMLNachrichttyp.ntVermoegensverzeichnis
                 NamespacesFile = Me.GetXsdSchemalocation(eSchemalocation.eSchemaVollstreckung)
                 mNode = Me.GetXMLMotherNode(eSchemalocation.eSchemaVollstreckung)
 
@@ -598,7 +594,7 @@ Partial Public Class clsXJustizZVG
             Case eXMLNachrichttyp.ntEintragungsanordnung
                 Helper.XMLMotherNode.AppendChild(Me.XJustizFachdatenSVZ)
 
-            Case eXMLNachrichttyp.ntVollstreckungsauftrag
+            Case eXMLNachrichttyp.ntVermoegensverzeichnis
                 ' For an enforcement order an empty schriftgutobjekte element is placed before
                 ' the specialist data.
                 Helper.CreateChild(Helper.XMLMotherNode, "schriftgutobjekte", Nothing, eBenoetigt.eBenoetigtNormal, False, Nothing)
@@ -645,7 +641,7 @@ Partial Public Class clsXJustizZVG
 
             Select Case mEreignisID_Intern
                 Case eXMLNachrichttyp.ntEintragungsanordnung,
-                     eXMLNachrichttyp.ntVollstreckungsauftrag
+                     eXMLNachrichttyp.ntVermoegensverzeichnis
 
                     '<auswahl_absender>
                     mXmlNode = .AppendChild(Helper.Element("auswahl_absender", Nothing))
@@ -725,7 +721,7 @@ Partial Public Class clsXJustizZVG
         ' with the enforcement messages.
         Select Case Me.mEreignisID_Intern
             Case eXMLNachrichttyp.ntEintragungsanordnung,
-                 eXMLNachrichttyp.ntVollstreckungsauftrag,
+                 eXMLNachrichttyp.ntVermoegensverzeichnis,
                  eXMLNachrichttyp.ntAuskunftsersuchen,
                  eXMLNachrichttyp.ntMRA_Anfrage
                 mXJustizGDSGrunddaten = Helper.Element("grunddaten", Nothing)
@@ -733,7 +729,7 @@ Partial Public Class clsXJustizZVG
                 With mXJustizGDSGrunddaten
                     Select Case Me.mEreignisID_Intern
                         Case eXMLNachrichttyp.ntEintragungsanordnung,
-                             eXMLNachrichttyp.ntVollstreckungsauftrag,
+                             eXMLNachrichttyp.ntVermoegensverzeichnis,
                              eXMLNachrichttyp.ntMRA_Anfrage
                             .AppendChild(Me.XJustizGDSVerfahrensdaten_ZenVG)
 

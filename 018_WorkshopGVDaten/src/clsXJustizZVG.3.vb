@@ -409,7 +409,7 @@ Partial Public Class clsXJustizZVG
         With Ret
             .AppendChild(Helper.Element("nameDesProdukts")).InnerText = CStr(App.Title)
             .AppendChild(Helper.Element("herstellerDesProdukts")).InnerText = CStr(App.CompanyName)
-            .AppendChild(Helper.Element("version")).InnerText = CStr(WSRtmNet.WSStart.ProgrammVersion(eProgVersion.epvCurrentVersion))
+            .AppendChild(Helper.Element("version")).InnerText = CStr(WSRtmNet.WSStart.ProgrammVersion(eProgVersion.pvStandard))
         End With
 
         Return Ret

@@ -9,9 +9,6 @@ Partial Public Class clsXJustizZVG
 
 #Region "XML erzeugen"
 
-    Public Property Strasse As String
-    Public Property Ort As String
-
     Private Function XJustizGDSVerfahrensdaten_ZenVG() As XmlNode
         Dim Sachgebiet As String = String.Empty
         Dim XMLNode As XmlNode = Nothing
@@ -173,7 +170,7 @@ Partial Public Class clsXJustizZVG
                                 End With
 
                                 XMLMother2 = CType(.AppendChild(Helper.Element("angabenZurRechtsform")), Xml.XmlElement)
-                                Helper.CreateCode(XMLMother2, "rechtsform", , VersionHelper.CodeListe_Version(clsXMLVersion.eCodeliste.eCL_Rechtsform), mRechtsform)
+                                Helper.CreateCode(XMLMother2, "rechtsform", Nothing, VersionHelper.CodeListe_Version(clsXMLVersion.eCodeliste.eCL_Rechtsform), mRechtsform)
 
                                 XMLMother2 = CType(.AppendChild(Helper.Element("sitz")), Xml.XmlElement)
                                 With XMLMother2
@@ -193,10 +190,10 @@ Partial Public Class clsXJustizZVG
                                         With XMLMother3
                                             If mInlaendischesRegistergericht Then
                                                 XMLMother4 = CType(.AppendChild(Helper.Element("inlaendischesRegistergericht")), Xml.XmlElement)
-                                                Helper.CreateCode(XMLMother4, "gericht", , VersionHelper.CodeListe_Version(clsXMLVersion.eCodeliste.eCL_Gerichte), mRegistergerichtOrt)
+                                                Helper.CreateCode(XMLMother4, "gericht", Nothing, VersionHelper.CodeListe_Version(clsXMLVersion.eCodeliste.eCL_Gerichte), mRegistergerichtOrt)
                                                 ' The register type uses the fixed list version
                                                 ' "1.0" rather than a version from VersionHelper.
-                                                Helper.CreateCode(XMLMother4, "registerart", , "1.0", mRegisterart)
+                                                Helper.CreateCode(XMLMother4, "registerart", Nothing, "1.0", mRegisterart)
                                                 ' The register number is appended to
                                                 ' registereintragung, after
                                                 ' auswahl_registerbehoerde. This happens only in the
@@ -299,7 +296,7 @@ Partial Public Class clsXJustizZVG
                     XMLNode = .AppendChild(Helper.Element("anschrift"))
                     With XMLNode
                         If DrvLeer = False Then
-                            Helper.CreateCode(XMLNode, "anschriftstyp", , VersionHelper.CodeListe_Version(clsXMLVersion.eCodeliste.eCL_Anschriftstyp), VersionHelper.GetCode(clsXMLVersion.eCodeliste.eCL_Anschriftstyp, GibWerteText(VersionHelper.Anschriften, IDAnschriftstyp, True)))
+                            Helper.CreateCode(XMLNode, "anschriftstyp", Nothing, VersionHelper.CodeListe_Version(clsXMLVersion.eCodeliste.eCL_Anschriftstyp), VersionHelper.GetCode(clsXMLVersion.eCodeliste.eCL_Anschriftstyp, GibWerteText(VersionHelper.Anschriften, IDAnschriftstyp, True)))
                             Helper.CreateChild(XMLNode, "anschriftenzusatz", AnschriftenZusatz, Enums.eBenoetigt.eBenoetigtNein)
                             ' For DRV, street and house number are optional and a post office box
                             ' number is written. Otherwise street and house number are required.
@@ -342,9 +339,9 @@ Partial Public Class clsXJustizZVG
                 ' A non-numeric code is written to the state code list with list version "6". A
                 ' numeric code goes to staat.alternativ with list version "1.0".
                 If Not IsNumeric(Art) Then
-                    Helper.CreateCode(XMLNode1, "staat", , "6", Art)
+                    Helper.CreateCode(XMLNode1, "staat", Nothing, "6", Art)
                 Else
-                    Helper.CreateCode(XMLNode1, "staat.alternativ", , "1.0", Art)
+                    Helper.CreateCode(XMLNode1, "staat.alternativ", Nothing, "1.0", Art)
                 End If
             End With
         End If
@@ -580,7 +577,7 @@ Partial Public Class clsXJustizZVG
                                                           WSRtmNet.clsRtm.PathName(XMLDateiFullname) &
                                                           vbCr &
                                                           vbCr &
-                                                    "Bitte überprüfen Sie, ob Sie die aktuellste Programmversion einsetzen und machen ggfls. ein Update.", "Interner Fehler", 0, 65529)
+                                                    "Bitte überprüfen Sie, ob Sie die aktuellste Programmversion einsetzen und machen ggfls. ein Update.", "Interner Fehler", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Error_Red)
                     If WSRtmNet.WSStart.IstEXE = False Then Stop
 
             End Select

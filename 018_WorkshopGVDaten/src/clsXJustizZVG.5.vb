@@ -41,7 +41,7 @@ Partial Public Class clsXJustizZVG
 
         ' Message types not listed here leave every field untouched.
         Select Case mEreignisID
-            Case Enums.eXMLNachrichttyp.ntBeschlag
+            Case Enums.eXMLNachrichttyp.ntVermoegensverzeichnis To Enums.eXMLNachrichttyp.ntEAOAntwort
                 Struktur = Enums.eChilds.echildNachrichtenkopf
                 mDRNr = Me.Text(Struktur, "aktenzeichen.empfaenger", -1, Nothing)
                 ' If the recipient's file number is empty, the sender's is used. The result goes

@@ -65,7 +65,7 @@ Partial Public Class clsXJustizZVG
 
                 Select Case I
                     Case 1 : IstwasIn = "schuldnerverzeichnis" : GibXMLTyp = Enums.eXMLNachrichttyp.ntEintragungsanordnung
-                    Case 2 : IstwasIn = "vermoegensverzeichnis" : GibXMLTyp = Enums.eXMLNachrichttyp.ntUebermittlung
+                    Case 2 : IstwasIn = "vermoegensverzeichnis" : GibXMLTyp = Enums.eXMLNachrichttyp.ntVermoegensverzeichnis
                     Case 3 : IstwasIn = "zpo" : GibXMLTyp = Enums.eXMLNachrichttyp.ntAuskunftsersuchen
                 End Select
 
@@ -332,7 +332,7 @@ Partial Public Class clsXJustizZVG
             Case Enums.eChilds.echildsuchprofilzitiert : GibNodeText = "suchprofilZitiert"
             ' This is Nothing rather than "", but Len treats both as empty in the callers.
             Case Enums.eChilds.eChildNothing : GibNodeText = Nothing
-            Case Else : If WSStart.IstIde Then clsRtm.WSMsgBox("clsXJustizZenVG: In 'GibNodeText' noch keine Zuweisung für Node " & Node, "Hinweis", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.SecurityErrorBar, Nothing)
+            Case Else : If WSStart.IstIde Then clsRtm.WSMsgBox("clsXJustizZenVG: In 'GibNodeText' noch keine Zuweisung für Node " & Node, "Hinweis", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, Nothing)
 
         End Select
 
@@ -766,7 +766,7 @@ Partial Public Class clsXJustizZVG
 
                 Select Case mEreignisID
                     Case Enums.eXMLNachrichttyp.ntEintragungsanordnung : mEreignis = "Schuldnerverzeichnis Eintragung Korrektur"
-                    Case Enums.eXMLNachrichttyp.ntUebermittlung : mEreignis = "Vermögensverzeichnis Übermittlung Korrektur"
+                    Case Enums.eXMLNachrichttyp.ntVermoegensverzeichnis : mEreignis = "Vermögensverzeichnis Übermittlung Korrektur"
                 End Select
 
             End If

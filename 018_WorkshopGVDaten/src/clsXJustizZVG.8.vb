@@ -259,7 +259,7 @@ Partial Public Class clsXJustizZVG
 
       Me.Helper = New clsXMLHelper With {
          .XML = Me.XML,
-         .NamespaceURI = Me.XMLNS(eNSXML.eNSXML_ITNrw),
+         .NamespaceURI = Me.WSGetXmlNamespace(eNSXML.eNSXML_ITNrw),
          .XMLMotherNode = Me.XML.CreateElement(Mother)
       }
       ' Runs before the root element is appended to the document, so anything it adds comes before
@@ -340,13 +340,13 @@ Partial Public Class clsXJustizZVG
 
          ' These range cases depend on the order of eXMLNachrichttyp members. Any member added
          ' between the bounds gets this code as well.
-         Case Enums.eXMLNachrichttyp.ntZPO_Anschriftenauskunft_Anfrage To Enums.eXMLNachrichttyp.ntZPO_Arbeitgeberanschriftenauskunft_Antwort, Enums.eXMLNachrichttyp.ntDRV
+         Case Enums.eXMLNachrichttyp.ntDRV_Auskunftsersuchen To Enums.eXMLNachrichttyp.ntDRV_Rechnung, Enums.eXMLNachrichttyp.ntDRV
             S = KURZDEUTSCHERENTE
 
-         Case Enums.eXMLNachrichttyp.ntZPO_WohnungsgeberBestand_Anfrage To Enums.eXMLNachrichttyp.ntZPO_WohnungsgeberBestand_Antwort, Enums.eXMLNachrichttyp.ntKBA
+         Case Enums.eXMLNachrichttyp.ntKBA_Auskunftsersuchen To Enums.eXMLNachrichttyp.ntKBA_Fehler, Enums.eXMLNachrichttyp.ntKBA
             S = KURZKBA
 
-         Case Enums.eXMLNachrichttyp.ntMRA_Anfrage To Enums.eXMLNachrichttyp.ntMRA_Antwort
+         Case Enums.eXMLNachrichttyp.ntMRA_Anfrage, Enums.eXMLNachrichttyp.ntMRA_Antwort
             S = KURZMRA
 
       End Select
@@ -438,7 +438,7 @@ Partial Public Class clsXJustizZVG
       End If
    End Function
 
-   Private Sub clsXJustizZVG_DisposeWS(sender As Object, ByRef Cancel As Boolean)
+   Private Sub clsXJustizZVG_DisposeWS(sender As Object, ByRef Cancel As Boolean) Handles Me.DisposeWS
       Me.mFahrzeuge = Nothing
       Me.mPersonen = Nothing
       Me.mXMeldWohnungen = Nothing
@@ -585,7 +585,7 @@ Partial Public Class clsXJustizZVG
       End Get
    End Property
 
-   Private Enum eNSXML As Integer
+   Friend Enum eNSXML As Integer
       eNSXML_XMeld = 1
       eNSXML_Xian = 2
       eNSXML_Xink = 3

@@ -519,7 +519,7 @@ Partial Public Class clsXJustizZVG
 				Else
 					clsRtm.WSMsgBox(TypeName(Me) &
 							".Init: Der zu erstellende XML-Typ " & CStr(mXMLTyp) & " ist noch nicht bekannt.",
-							"Problem", , Declarations.TDStandardIcon.tdDoNotUse - 100, Nothing)	' 05.03.2020 - 100
+							"Problem", , Declarations.TDStandardIcon.Warning, Nothing)	' 05.03.2020 - 100
 				End If
 				If Init Then
 					If Not XMeld Then

@@ -424,7 +424,7 @@ Public Class clsXMLHelper
             Case Else
                 ' After the message the empty string is returned, and Attribut then tries to
                 ' create an attribute with that name.
-                WSRtmNet.clsRtm.WSMsgBox("Attribut-Nr.: " & Attribut & " ist nicht vorhanden!", "clsXMLHelper: AttributText", WSRtmNet.Declarations.WSMsgBoxButtons.eOK, WSRtmNet.Declarations.TDStandardIcon.eStandardIcon_21, Nothing)
+                WSRtmNet.clsRtm.WSMsgBox("Attribut-Nr.: " & Attribut & " ist nicht vorhanden!", "clsXMLHelper: AttributText", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Error, Nothing)
         End Select
 
         Return retval

@@ -160,7 +160,7 @@ Public Class clsZinsen
                         ' In a truncated row the values not read stay 0, and the row is still
                         ' counted.
                         If WS_Eof(ZinsStream) Then
-                            WSMsgBox(mDatei & " ist fehlerhaft, bitte kontrollieren.", "Fehler", 0, TDStandardIcon.TDSIError, Nothing)
+                            WSMsgBox(mDatei & " ist fehlerhaft, bitte kontrollieren.", "Fehler", 0, TDStandardIcon.Error, Nothing)
                             Exit For
                         End If
                         Eintrag = ZinsStream.Input
@@ -342,7 +342,7 @@ Problem:
         Dim cr As WSRtmNet.Declarations.eCompareResults = 0
         VgNr = mZinsDatum(Vergleich)
         Select Case PivotNeu
-            Case eCompareMethod.LoadPivot
+            Case eCompareMethod.NewPivot
                 mSuchbegriff = mZinsDatum(Pivot)
         End Select
 

@@ -84,7 +84,7 @@ Public Class clsZinslauf
         Return Math.Sign(CType(other, clsZinslauf).ZinsSatz - ZinsSatz)
     End Function
 
-    Public Property ZinsSatz() As Double
+    Public Overrides Property ZinsSatz() As Double
         Get
             Return clsRtm.WSVal(mInhalt(eFelder.ZinsSatz))
         End Get
@@ -92,7 +92,7 @@ Public Class clsZinslauf
             Item(eFelder.ZinsSatz) = CStr(Value)
         End Set
     End Property
-    Public Property Typ() As Enums.eZinstypen
+    Public Overrides Property Typ() As Enums.eZinstypen
         Get
             Return CType(Val(mInhalt(eFelder.Typ)), Enums.eZinstypen)
         End Get
@@ -103,12 +103,12 @@ Public Class clsZinslauf
             End If
         End Set
     End Property
-    Public ReadOnly Property TypText() As String
+    Public Overrides ReadOnly Property TypText() As String
         Get
             Return ZinsText(Typ)
         End Get
     End Property
-    Public Property Betrag() As Double
+    Public Overrides Property Betrag() As Double
         Get
             Return clsRtm.WSVal(mInhalt(eFelder.Betrag))
         End Get
@@ -116,7 +116,7 @@ Public Class clsZinslauf
             Item(eFelder.Betrag) = CStr(Value)
         End Set
     End Property
-    Public Property VonDatum() As String
+    Public Overrides Property VonDatum() As String
         Get
             Return mInhalt(eFelder.VonDatum)
         End Get
@@ -124,7 +124,7 @@ Public Class clsZinslauf
             Item(eFelder.VonDatum) = Value
         End Set
     End Property
-    Public Property BisDatum() As String
+    Public Overrides Property BisDatum() As String
         Get
             Return mInhalt(eFelder.BisDatum)
         End Get

@@ -61,7 +61,7 @@ Partial Class frmEingabeWert
         Me.wsBetrag.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.wsBetrag.TitleWidth = 80
         Me.wsBetrag.TooltipText = Nothing
-        Me.wsBetrag.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Betrag
+        Me.wsBetrag.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'lblHaupt
         '

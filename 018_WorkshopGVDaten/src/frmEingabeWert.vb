@@ -29,7 +29,7 @@ Public Class frmEingabeWert
         mDecimals = Decimals
         mMaxLength = MaxLength
 
-        MyBase.Go(New GoParams(Nothing, Nothing, MDITypes.Dialog, Nothing, wsIcons.eIcons.None, Nothing))
+        MyBase.Go(New GoParams(Nothing, Nothing, MDITypes.Modal, Nothing, wsIcons.eIcons.None, Nothing))
 
         ' Holds whatever CommandClick last stored, so it is also returned on cancel. It is 0 if no
         ' button was used.
@@ -82,7 +82,7 @@ Public Class frmEingabeWert
             ' IDs close the dialog without checking.
             Case 0
                 If WSVal(Me.wsBetrag.Text) < 0 Then
-                    WSMsgBox("Der eingegebene Wert muss im PLUS sein.", "Fehleingabe", WSMsgBoxButtons.OK, TDStandardIcon.WarningYellowBar, Nothing)
+                    WSMsgBox("Der eingegebene Wert muss im PLUS sein.", "Fehleingabe", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning_Orange, Nothing)
                     WSSetFocus(Me.wsBetrag)
                     Exit Sub
                 End If

@@ -125,7 +125,7 @@ Partial Class frmErledigung
         Me.wsText5.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.wsText5.TitleWidth = 100
         Me.wsText5.TooltipText = Nothing
-        Me.wsText5.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.cwWSEditTypeDate
+        Me.wsText5.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typDATUM
         '
         'wsText4
         '
@@ -166,7 +166,7 @@ Partial Class frmErledigung
         Me.wsText4.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.wsText4.TitleWidth = 100
         Me.wsText4.TooltipText = Nothing
-        Me.wsText4.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.cwWSEditTypeText
+        Me.wsText4.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'wsText3
         '
@@ -207,7 +207,7 @@ Partial Class frmErledigung
         Me.wsText3.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.wsText3.TitleWidth = 100
         Me.wsText3.TooltipText = Nothing
-        Me.wsText3.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.cwWSEditTypeText
+        Me.wsText3.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'wsText2
         '
@@ -248,7 +248,7 @@ Partial Class frmErledigung
         Me.wsText2.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.wsText2.TitleWidth = 100
         Me.wsText2.TooltipText = Nothing
-        Me.wsText2.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.cwWSEditTypeText
+        Me.wsText2.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'wsText1
         '
@@ -289,7 +289,7 @@ Partial Class frmErledigung
         Me.wsText1.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.wsText1.TitleWidth = 100
         Me.wsText1.TooltipText = Nothing
-        Me.wsText1.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.cwWSEditTypeText
+        Me.wsText1.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'wsText0
         '
@@ -330,7 +330,7 @@ Partial Class frmErledigung
         Me.wsText0.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.wsText0.TitleWidth = 100
         Me.wsText0.TooltipText = Nothing
-        Me.wsText0.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.cwWSEditTypeText
+        Me.wsText0.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'cmdText0
         '

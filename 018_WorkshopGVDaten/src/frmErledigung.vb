@@ -283,7 +283,7 @@ Public Class frmErledigung
                                 ' Example: 10 new characters before 60 old ones gives 70, which
                                 ' keeps the first 54 old characters.
                                 If Len(wsText(i).Text) > 64 Then
-                                    wsText(i).Text = Left(wsText(i).Text, 64)
+                                    wsText(i).Text = Strings.Left(wsText(i).Text, 64)
                                     Exit For
                                 End If
                             End If

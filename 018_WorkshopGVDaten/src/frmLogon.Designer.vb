@@ -131,7 +131,7 @@ Partial Class frmLogon
         Me.txtCode.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtCode.TitleWidth = 80
         Me.txtCode.TooltipText = Nothing
-        Me.txtCode.Typ = WSRtmNet.Declarations.eEditfieldTypen.[String]
+        Me.txtCode.Typ = WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'lblDaten
         '
@@ -263,7 +263,7 @@ Partial Class frmLogon
         Me.txtPW2.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtPW2.TitleWidth = 150
         Me.txtPW2.TooltipText = Nothing
-        Me.txtPW2.Typ = WSRtmNet.Declarations.eEditfieldTypen.[String]
+        Me.txtPW2.Typ = WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'txtPW1
         '
@@ -306,7 +306,7 @@ Partial Class frmLogon
         Me.txtPW1.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtPW1.TitleWidth = 150
         Me.txtPW1.TooltipText = Nothing
-        Me.txtPW1.Typ = WSRtmNet.Declarations.eEditfieldTypen.[String]
+        Me.txtPW1.Typ = WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'txtPW0
         '
@@ -349,7 +349,7 @@ Partial Class frmLogon
         Me.txtPW0.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtPW0.TitleWidth = 150
         Me.txtPW0.TooltipText = Nothing
-        Me.txtPW0.Typ = WSRtmNet.Declarations.eEditfieldTypen.[String]
+        Me.txtPW0.Typ = WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'WSLogo
         '

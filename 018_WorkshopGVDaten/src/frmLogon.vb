@@ -95,7 +95,7 @@ Public Class frmLogon
 
     Private Sub frmLogon_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        AcceptButton = CommandButton(ButtonOK)
+        AcceptButton = CommandButton(eButtons.btnOK)
         Me.txtCode.Clear()
 
         ' Aktuelle Version ins interne Label übertragen
@@ -107,9 +107,9 @@ Public Class frmLogon
         InsertMsgNr(Msg, 3, App.Version.Build)
         ToolTipText(lblProgrammname) = Msg
 
-        wsIcons.SetImageIcon(cmdCode0, wsIcons.eIcons.Auge, cmdCode0.Width - 2)
-        wsIcons.SetImageIcon(cmdCode1, wsIcons.eIcons.Auge, cmdCode1.Width - 2)
-        wsIcons.SetImageIcon(cmdAendern, wsIcons.eIcons.Rede, cmdAendern.Width - 6)
+        wsIcons.SetImageIcon(cmdCode0, wsIcons.eIcons.PASSWORT_KLARTEXT, cmdCode0.Width - 2)
+        wsIcons.SetImageIcon(cmdCode1, wsIcons.eIcons.PASSWORT_KLARTEXT, cmdCode1.Width - 2)
+        wsIcons.SetImageIcon(cmdAendern, wsIcons.eIcons.PASSWORT_AENDERN, cmdAendern.Width - 6)
 
 
         If HelpContextID = 90502 Then
@@ -142,7 +142,7 @@ Public Class frmLogon
             txtPW0.TitleWidth = MaxWidth
             txtPW1.TitleWidth = MaxWidth
 
-            Dim tmp As Integer = 6 * CommandButton(ButtonOK).Width + 7 * clsCommon.ABSTAND
+            Dim tmp As Integer = 6 * CommandButton(eButtons.btnOK).Width + 7 * clsCommon.ABSTAND
             ClientSize = New Size(tmp, tmp * 9 \ 16)
 
             WSLogo.BackColor = CType(WSLogo.Image, Bitmap).GetPixel(0, 0)
@@ -194,7 +194,7 @@ Public Class frmLogon
     Private Sub CheckState()
         If mChangePW Then
 
-            ButtonEnabled(ButtonOK) = True
+            ButtonEnabled(eButtons.btnOK) = True
 
         Else    ' Login
 
@@ -270,13 +270,13 @@ Public Class frmLogon
                 cmdAendern.Visible = False     '! Property Set
             End If
 
-            ButtonEnabled(ButtonOK) = (Len(txtCode.Text) > 0 Or Not txtCode.Visible) And cmbDaten.SelectedIndex >= 0      '! Property Set - Property Get
+            ButtonEnabled(eButtons.btnOK) = (Len(txtCode.Text) > 0 Or Not txtCode.Visible) And cmbDaten.SelectedIndex >= 0      '! Property Set - Property Get
 
             If Visible Then
                 If txtCode.Visible Then
                     clsRtm.WSSetFocus(txtCode)
                 Else
-                    If ButtonVisible(ButtonOK) Then clsRtm.WSSetFocus(CommandButton(ButtonOK))        '! Property Get - Property Set
+                    If ButtonVisible(eButtons.btnOK) Then clsRtm.WSSetFocus(CommandButton(eButtons.btnOK))        '! Property Get - Property Set
                 End If
             End If
         End If
@@ -287,7 +287,7 @@ Public Class frmLogon
         IstPruefGruppenLand = False
         If Exist(MakePath(DatenDir, "Schalter.dat")) Then
             If CheckFileAccess(MakePath(DatenDir, "Schalter.dat")) Then     ' Daten-Schalter für das gewählte Bundesland
-                f = clsRtm.Open(MakePath(DatenDir, "Schalter.dat"), FileModes.Binary, True)
+                f = clsRtm.Open(MakePath(DatenDir, "Schalter.dat"), FileModes.FILEMODE_BINARY, True)
                 WS_Get(f, 1, b)
                 WS_Close(f)
                 If IntVal(b(0)) > 0 Then IstPruefGruppenLand = PruefGruppenLand(b(0))     '! Property Set
@@ -314,14 +314,14 @@ Public Class frmLogon
     Private Sub cmdAendern_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdAendern.Click
 
         VHelper = New clsValidationHelper
-        VHelper.Add(Me, txtPW1, eValidatorType.txtSimpelCharCheck, 0, , , , Me)
-        VHelper.Add(Me, txtPW2, eValidatorType.txtSimpelCharCheck, 0, , , , Me)
+        VHelper.Add(Me, txtPW1, eValidatorType.IsLike, 0, , , , Me)
+        VHelper.Add(Me, txtPW2, eValidatorType.IsLike, 0, , , , Me)
 
         fraChangePW.Visible = True      '! Property Set
         WSSetFocus(txtPW0)
         fraLogin.Visible = False        '! Property Set
         mChangePW = True
-        ChangeButton(1, StandardText(StringIDs.Aendern))
+        ChangeButton(1, StandardText(StringIDs.Change))
         CheckState()
 
     End Sub
@@ -360,7 +360,7 @@ Public Class frmLogon
                                   "Es sollte Ziffern, Kleinbuchstaben, Großbuchstaben und Sonderzeichen enthalten." & vbCr &
                                   vbCr &
                                   "Soll das von Ihnen eingegebene Passwort trotzdem verwendet werden?",
-                                  "Passwort ändern", WSMsgBoxButtons.YesNo, TDStandardIcon.SecurityWarning, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes
+                                  "Passwort ändern", WSMsgBoxButtons.YesNo, TDStandardIcon.Warning_Orange, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes
                 End If
                 If OK Then
                     OK = SavePW(n, txtPW0.Text, PW)         '! Property Set - Property Get
@@ -385,7 +385,7 @@ Public Class frmLogon
     Private Function SavePW(ByVal Entry As Integer, ByRef OldPW As String, ByRef PW As String) As Boolean
         Dim fs As FileStream, i As Integer, s As String, Ok As Boolean
 
-        fs = DB_Open(MakePath(mPath, PWFILE), FileModes.Random, True)
+        fs = clsRtm.Open(MakePath(mPath, PWFILE), FileModes.FILEMODE_RANDOM, True)
         If fs Is Nothing Then
         Else
 
@@ -425,7 +425,7 @@ Public Class frmLogon
 
         If Exist(MakePath(mPath, PWFILE)) Then
 
-            fs = DB_Open(MakePath(mPath, PWFILE), FileModes.Random, True)
+            fs = clsRtm.Open(MakePath(mPath, PWFILE), FileModes.FILEMODE_RANDOM, True)
             If fs Is Nothing Then
             Else
 
@@ -470,7 +470,7 @@ Public Class frmLogon
         If Nutzer < 1 Then
             If Exist(MakePath(mPath, USERSFILE)) Then
 
-                fs = DB_Open(MakePath(mPath, USERSFILE), FileModes.Random, True)
+                fs = clsRtm.Open(MakePath(mPath, USERSFILE), FileModes.FILEMODE_RANDOM, True)
                 If fs Is Nothing Then
                 Else
 
@@ -578,14 +578,14 @@ Public Class frmLogon
 
         Select Case e.ID
 
-            Case ButtonOK       ' Passwort checken
+            Case eButtons.btnOK       ' Passwort checken
 
                 If mChangePW Then
                     If ChangePW() Then
                         mChangePW = False
                         fraLogin.Visible = True     '! Property Set
                         fraChangePW.Visible = False     '! Property Set
-                        ChangeButton(1, StandardText(StringIDs.Anmelden))
+                        ChangeButton(1, StandardText(StringIDs.OK))
                         CType(VHelper, WSDispose).Dispose() : VHelper = Nothing
                         WSSetFocus(txtCode)
                         CheckState()
@@ -607,7 +607,7 @@ Public Class frmLogon
                         WSSetFocus(txtCode)
                     End If
                 End If
-            Case ButtonCANCEL
+            Case eButtons.btnSchliessen
                 If mChangePW Then
                     mChangePW = False
                     fraLogin.Visible = True     '! Property Set
@@ -615,7 +615,7 @@ Public Class frmLogon
                     fraChangePW.Visible = False     '! Property Set
                     WSSetFocus(txtCode)
                     CheckState()
-                    ChangeButton(1, StandardText(StringIDs.Anmelden))
+                    ChangeButton(1, StandardText(StringIDs.OK))
                     e.Cancel = True
                 Else
                     LoginSucceeded = False
@@ -638,14 +638,14 @@ Public Class frmLogon
 FehlerBehandlung:
 
         WSMsgBox("Fehler " & Err.Number & ": " & Err.Description,
-                 "Logon", 0, TDStandardIcon.SecurityError)
+                 "Logon", 0, TDStandardIcon.Error_Red)
         Exit Sub
 
     End Sub
 
 #Region "iValidChecker"
 
-    Public ReadOnly Property iValidChecker_ErrorMsg() As String Implements iValidChecker.ErrorMsg
+    Public ReadOnly Property iValidChecker_ErrorMsg() As String Implements iValidChecker.iValidChecker_ErrorMsg
         Get
             Return mCheckMsg
         End Get
@@ -655,30 +655,30 @@ FehlerBehandlung:
 
     End Sub
 
-    Public ReadOnly Property iValidChecker_Msg() As String Implements iValidChecker.Msg
+    Public ReadOnly Property iValidChecker_Msg() As String Implements iValidChecker.iValidChecker_Msg
         Get
             Return "Das neue Passwort muss gemäß  ADV-Bestimmungen mindestens " & MINLENGTH & " Zeichen lang sein, mindestens " & MINVARIANZ & " verschiedene Zeichen enthalten und sollte aus den Gruppen Kleinbuchstaben, Großbuchstaben, Ziffern, Sonderzeichen und eventuell Umlauten mindestens 3 Gruppen einschließen." & vbCr & vbCr & "Zur Sicherheit müssen Sie das neue Passwort zweimal eingeben."
         End Get
     End Property
 
-    Public Function iValidChecker_Check(Ctrl As System.Windows.Forms.Control, Wert As String) As eValidResult Implements iValidChecker.Check
+    Public Function iValidChecker_Check(Ctrl As System.Windows.Forms.Control, Wert As String) As eValidResult Implements iValidChecker.iValidChecker_Check
         If Ctrl IsNot txtPW2 Then
             If Len(Wert) < MINLENGTH Then
-                iValidChecker_Check = eValidResult.Fehler
+                iValidChecker_Check = eValidResult.validError
                 mCheckMsg = "Das neue Passwort ist nicht mindestens " & MINLENGTH & " Zeichen lang."
             ElseIf CharCount(Wert) < MINVARIANZ Then
-                iValidChecker_Check = eValidResult.Fehler
+                iValidChecker_Check = eValidResult.validError
                 mCheckMsg = "Das neue Passwort enthält weniger als " & MINVARIANZ & " verschiedene Zeichen."
             ElseIf Complexity(Wert) < 3 Then
-                iValidChecker_Check = eValidResult.Warnung
+                iValidChecker_Check = eValidResult.validWarning
                 mCheckMsg = "Das neue Passwort ist nicht ausreichend komplex."
             Else
-                iValidChecker_Check = eValidResult.OK
+                iValidChecker_Check = eValidResult.validOK
                 mCheckMsg = Nothing
             End If
         Else
             If Wert <> txtPW1.Text Then
-                iValidChecker_Check = eValidResult.Fehler
+                iValidChecker_Check = eValidResult.validError
                 mCheckMsg = "Das wiederholte Kennwort stimmt nicht überein."
             End If
         End If
@@ -747,7 +747,7 @@ FehlerBehandlung:
     Private Sub TM_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles TM.Elapsed
         Static Zyklus As Boolean
 
-        wsIcons.SetImageIcon(cmdAendern, If(Zyklus, wsIcons.eIcons.Rede, wsIcons.eIcons.RedeAufgezogen), cmdAendern.Width - 8)
+        wsIcons.SetImageIcon(cmdAendern, If(Zyklus, wsIcons.eIcons.PASSWORT_AENDERN, wsIcons.eIcons.PASSWORT), cmdAendern.Width - 8)
 
         Zyklus = Not Zyklus
 
@@ -760,7 +760,7 @@ FehlerBehandlung:
     Private Sub frmLogon_AfterButtonClick(sender As Object, e As WSCommandClickEventArgs) Handles Me.AfterButtonClick
         Select Case e.ID
             Case eButtonsOptionen.btnNewData
-                If NewArea Then OnCommandClick(New WSCommandClickEventArgs(ButtonOK)) : NewArea = False
+                If NewArea Then OnCommandClick(New WSCommandClickEventArgs(eButtons.btnOK)) : NewArea = False
         End Select
     End Sub
 

@@ -132,7 +132,7 @@ Partial Class frmStatistik
         Me.txtDatum0.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtDatum0.TitleWidth = 0
         Me.txtDatum0.TooltipText = Nothing
-        Me.txtDatum0.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.WST_DATE
+        Me.txtDatum0.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typDATUM
         Me.txtDatum0.Visible = False
         '
         'txtDatum1
@@ -172,7 +172,7 @@ Partial Class frmStatistik
         Me.txtDatum1.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtDatum1.TitleWidth = 0
         Me.txtDatum1.TooltipText = Nothing
-        Me.txtDatum1.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.WST_DATE
+        Me.txtDatum1.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typDATUM
         Me.txtDatum1.Visible = False
         '
         'frmStatistik

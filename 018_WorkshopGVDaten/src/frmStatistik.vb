@@ -58,7 +58,7 @@ Public Class frmStatistik
 
         ' Button 1 is relabelled as the cancel button.
         ButtonsRight = False
-        ChangeButton(1, clsRtm.StandardText(StringIDs.StandardText_Abbrechen), "Vorgang abbrechen")
+        ChangeButton(1, clsRtm.StandardText(StringIDs.Cancel), "Vorgang abbrechen")
 
     End Sub
 
@@ -187,10 +187,10 @@ Public Class frmStatistik
                     End If
                 Else
                     If mResult = 1 Then
-                        clsRtm.WSMsgBox(txtDatum0.Text & " ist ein ungültiges Datum.", "Fehleingabe", WSMsgBoxButtons.OKOnly, TDStandardIcon.SecurityWarning, Nothing)
+                        clsRtm.WSMsgBox(txtDatum0.Text & " ist ein ungültiges Datum.", "Fehleingabe", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning_Orange, Nothing)
                         clsRtm.WSSetFocus(txtDatum0)
                     ElseIf mResult = 2 Then
-                        clsRtm.WSMsgBox(txtDatum1.Text & " ist ein ungültiges Datum.", "Fehleingabe", WSMsgBoxButtons.OKOnly, TDStandardIcon.SecurityWarning, Nothing)
+                        clsRtm.WSMsgBox(txtDatum1.Text & " ist ein ungültiges Datum.", "Fehleingabe", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning_Orange, Nothing)
                         clsRtm.WSSetFocus(txtDatum1)
                     End If
                     ' Must be reset before leaving early, otherwise every later click would be

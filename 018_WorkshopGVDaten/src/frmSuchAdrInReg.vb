@@ -267,7 +267,7 @@ Public Class frmSuchAdrInReg
 
     Private Sub DatenMaskeLeeren()
 
-        Me.frAdresse.Text = Left(mAdressenueberschrift, InStr(mAdressenueberschrift, " "))
+        Me.frAdresse.Text = Strings.Left(mAdressenueberschrift, InStr(mAdressenueberschrift, " "))
         Me.frVertreter.Visible = False
         Me.lblGlaeubiger.Visible = False
         Me.lblKostenSchuldner.Visible = False
@@ -568,7 +568,7 @@ NeuesSuchen:
                         mDRNR = mDRNrArray(Me.lstView.SelectedItems(0).Index)
                         ' A trailing "|" is removed from the stored file number before it is used.
                         If mDRNR.EndsWith("|") Then
-                            mDRNR = Left(mDRNR, Len(mDRNR) - 1)
+                            mDRNR = Strings.Left(mDRNR, Len(mDRNR) - 1)
                         End If
                     End If
                 End If
@@ -630,16 +630,16 @@ NeuesSuchen:
                 ' replaces mAkte with a new record.
                 Case CInt(eMyButtons.btnErweitert)
                     If (Not Me.mErweiterteSuche) Then
-                        Call MyBase.ChangeButton(CInt(eMyButtons.btnErweitert), StandardText(Declarations.StringIDs.ZURUECK), Nothing)
+                        Call MyBase.ChangeButton(CInt(eMyButtons.btnErweitert), StandardText(Declarations.StringIDs.Back), Nothing)
                         mErweiterteSuche = True
                         mSuchTextTresor = Me.mSuchText
                         mSuchText = Nothing
                         Me.mSuchText = UndInLabel(Me.lblGlaeubiger.Text, eRichtung.rAusLabel)
                         If Me.mSuchText.EndsWith(" ") Then
-                            Me.mSuchText = Left(mSuchText, Len(mSuchText) - 1)
+                            Me.mSuchText = Strings.Left(mSuchText, Len(mSuchText) - 1)
                         End If
                     Else
-                        Call MyBase.ChangeButton(CInt(eMyButtons.btnErweitert), StandardText(Declarations.StringIDs.ERWEITERT))
+                        Call MyBase.ChangeButton(CInt(eMyButtons.btnErweitert), StandardText(Declarations.StringIDs.Extended))
                         mErweiterteSuche = False
                         Me.mSuchText = mSuchTextTresor
                         mAkte = New DRAkte
@@ -1035,9 +1035,9 @@ NurAntragsteller:
                     Wert &= .Columns(Index).Width.ToString & "|"
                 Next
                 If Wert.EndsWith("|") Then
-                    Wert = Left(Wert, Len(Wert) - 1)
+                    Wert = Strings.Left(Wert, Len(Wert) - 1)
                 End If
-                Call RegSchreiben(HKeys.hkCU, Me.mFensterUeberschrift, "Spaltenbreite", Wert)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, Me.mFensterUeberschrift, "Spaltenbreite", Wert)
             End With
         End If
     End Sub
@@ -1048,7 +1048,7 @@ NurAntragsteller:
         Wert = String.Empty
 
         If Me.mAktenSuche Then
-            Wert = RegLesen(HKeys.hkCU, Me.mFensterUeberschrift, "Spaltenbreite")
+            Wert = RegLesen(HKeys.HKEY_CURRENT_USER, Me.mFensterUeberschrift, "Spaltenbreite")
             If Len(Wert) > 0 Then
                 Teile = Split(Wert, "|")
                 If IsBound(Teile) Then
@@ -1115,12 +1115,12 @@ NurAntragsteller:
         Me.Text = mFensterUeberschrift
 
         If mAktenSuche Then
-            Me.ChangeButton(eMyButtons.btnGlaeubiger, StandardText(Declarations.StringIDs.AKTE_OEFFNEN), "Akte öffnen")
+            Me.ChangeButton(eMyButtons.btnGlaeubiger, StandardText(Declarations.StringIDs.Open), "Akte öffnen")
         ElseIf mStrassenSuche Then
             Me.ChangeButton(eMyButtons.btnGlaeubiger, "&Übernehmen", "Adresse übernehmen")
         End If
         If (Not mStrassenSuche AndAlso Not mAktenSuche) Then
-            Me.AddCommand(eMyButtons.btnErweitert, StandardText(Declarations.StringIDs.ERWEITERT), "Adresse übernehmen", False, True, Nothing, Nothing, 0, False)
+            Me.AddCommand(eMyButtons.btnErweitert, StandardText(Declarations.StringIDs.Extended), "Adresse übernehmen", False, True, Nothing, Nothing, 0, False)
             Me.ButtonVisible(eMyButtons.btnErweitert) = True
         End If
 
@@ -1185,7 +1185,7 @@ NurAntragsteller:
 
         ' The result is OK only when the first four characters of that start number read as a
         ' number greater than zero. Otherwise it is Cancel.
-        If IntVal(Left(mDRNR, 4)) > 0 Then
+        If IntVal(Strings.Left(mDRNR, 4)) > 0 Then
             Ergebnis = DialogResult.OK
         Else
             Ergebnis = DialogResult.Cancel

@@ -99,7 +99,7 @@ Partial Class frmUeberweisung
         Me.txtDRNr.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtDRNr.TitleWidth = 80
         Me.txtDRNr.TooltipText = Nothing
-        Me.txtDRNr.Typ = Global.Workshop.WSRtmNet.eEditfieldTypen.TEXT20
+        Me.txtDRNr.Typ = Global.Workshop.WSRtmNet.eEditfieldTypen.typALLES
         '
         'lblHinweis
         '
@@ -159,7 +159,7 @@ Partial Class frmUeberweisung
         Me.txtVermerk.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtVermerk.TitleWidth = 80
         Me.txtVermerk.TooltipText = Nothing
-        Me.txtVermerk.Typ = Global.Workshop.WSRtmNet.eEditfieldTypen.TEXT20
+        Me.txtVermerk.Typ = Global.Workshop.WSRtmNet.eEditfieldTypen.typALLES
         '
         'frKBII
         '
@@ -209,7 +209,7 @@ Partial Class frmUeberweisung
         Me.txtBetrag.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtBetrag.TitleWidth = 80
         Me.txtBetrag.TooltipText = Nothing
-        Me.txtBetrag.Typ = Global.Workshop.WSRtmNet.eEditfieldTypen.WSCURR
+        Me.txtBetrag.Typ = Global.Workshop.WSRtmNet.eEditfieldTypen.typWERT
         '
         'txtKBNr
         '
@@ -249,7 +249,7 @@ Partial Class frmUeberweisung
         Me.txtKBNr.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtKBNr.TitleWidth = 80
         Me.txtKBNr.TooltipText = Nothing
-        Me.txtKBNr.Typ = Global.Workshop.WSRtmNet.eEditfieldTypen.LONG1
+        Me.txtKBNr.Typ = Global.Workshop.WSRtmNet.eEditfieldTypen.typZIFFERN
         '
         'wsBank
         '
@@ -327,7 +327,7 @@ Partial Class frmUeberweisung
         Me.wsAdr.Record = Nothing
         Me.wsAdr.RecordSet = Nothing
         Me.wsAdr.RecTresor = Nothing
-        Me.wsAdr.SaveType = WSRtmNet.wsAdr.eSaveType.Automatic
+        Me.wsAdr.SaveType = WSRtmNet.wsAdr.eSaveType.sMitSpeichern
         Me.wsAdr.ShowInfoImages = False
         Me.wsAdr.Size = New System.Drawing.Size(404, 123)
         Me.wsAdr.SpecialCR = True

@@ -217,8 +217,8 @@ Public Class frmUeberweisung
             If mNurEdit Then
                 chkErsatzbeleg.Visible = False
                 HideButton(CInt(myButtons.btnVerwerfen))
-                ChangeButton(CInt(myButtons.btnUeberweisen), WSRtmNet.clsRtm.StandardText(WSRtmNet.StringIDs.STR_OK))
-                ChangeButton(CInt(myButtons.btnNichtUeberweisen), WSRtmNet.clsRtm.StandardText(WSRtmNet.StringIDs.STR_CANCEL))
+                ChangeButton(CInt(myButtons.btnUeberweisen), WSRtmNet.clsRtm.StandardText(WSRtmNet.StringIDs.OK))
+                ChangeButton(CInt(myButtons.btnNichtUeberweisen), WSRtmNet.clsRtm.StandardText(WSRtmNet.StringIDs.Cancel))
             End If
         End If
 
@@ -364,7 +364,7 @@ Public Class frmUeberweisung
                 ' Only the length of the IBAN is checked here, from 15 to 35 characters.
                 If Len(wsBank.IBAN) < 15 OrElse Len(wsBank.IBAN) > 35 Then
                     WSMsgBox("Dies scheint keine gültige IBAN zu sein.", "Fehlerhafte Eingabe")
-                    wsBank.SetFocusTo(WSRtmNet.wsBank.bvIndex.IBAN)
+                    wsBank.SetFocusTo(WSRtmNet.wsBank.bvIndex.fldIBAN)
                     e.Cancel = True
                     Exit Sub
                 End If
@@ -372,7 +372,7 @@ Public Class frmUeberweisung
                 ' A BIC made only of digits or shorter than 8 characters is rejected.
                 If IsNumeric(wsBank.BIC) OrElse Len(wsBank.BIC) < 8 Then
                     WSMsgBox("Dies scheint keine gültige BIC zu sein.", "Fehlerhafte Eingabe")
-                    wsBank.SetFocusTo(WSRtmNet.wsBank.bvIndex.BIC)
+                    wsBank.SetFocusTo(WSRtmNet.wsBank.bvIndex.fldBIC)
                     e.Cancel = True
                     Exit Sub
                 End If
@@ -394,8 +394,8 @@ Public Class frmUeberweisung
 
                 If mAuslagenUeberweisen AndAlso pBetrage < 0 Then
                     pAntwort = clsRtm.WSMsgBox("Es sind nur " & FormatCurrency(mMaxbetrag, -1, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault) & " an Auslagen ins KB-II gebucht." & vbCr &
-                                           "Möchten Sie diese Überweisung trotzdem ausführen?", "Fehleingabe", WSRtmNet.WSMsgBoxButtons.wsMsgCancelButton, WSRtmNet.TaskDialogIcons.ExclamationWarningIcon, MessageBoxDefaultButton.Button2)
-                    If pAntwort = WSRtmNet.TaskDialogResult.WSCancel Then
+                                           "Möchten Sie diese Überweisung trotzdem ausführen?", "Fehleingabe", WSRtmNet.WSMsgBoxButtons.OKCancel, WSRtmNet.TDStandardIcon.Exclamation, MessageBoxDefaultButton.Button2)
+                    If pAntwort = WSRtmNet.TaskDialogResult.Cancel Then
                         clsRtm.WSSetFocus(txtBetrag)
                         e.Cancel = True
                         Exit Sub
@@ -418,7 +418,7 @@ Public Class frmUeberweisung
 
                 ' Queueing is blocked while the field-service state is active. The dialog stays
                 ' open with its data, so the user can close that program and click again.
-                If Aussendienst.Bultmann = Aussendienst.eAD.adAKTIV Then
+                If Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
                     e.Cancel = True
                     clsRtm.WSMsgBox("Der Außendienst läuft noch oder wurde nicht korrekt beendet." & vbCr &
                                      "Sollte das Außendienstprogramm noch laufen, beenden Sie es. Sollte das Außendienst nicht laufen, wurde es nicht korrekt beendet. Starten Sie es und beenden Sie es durch mehrfaches Drücken der ESC-Taste." & vbCr & vbCr &
@@ -525,7 +525,7 @@ Public Class frmUeberweisung
             If Len(pName) = 0 Then
                 pName = clsRtm.GetDefaultPrinter(pSchacht)
             End If
-            pErsatzbeleg = New WSRtmNet.Druck(Me, "Ersatzbeleg zu " & CreateDRNummer(mRegister, pUeberweisung(0), False), WSRtmNet.Druck.DruckAusrichtung.Hoch) With {
+            pErsatzbeleg = New WSRtmNet.Druck(Me, "Ersatzbeleg zu " & CreateDRNummer(mRegister, pUeberweisung(0), False, False), 1, False) With {
                                                                                         .DruckerName = pName,
                                                                                         .DruckerschachtNummer = pSchacht
                                                                                  }
@@ -534,7 +534,7 @@ Public Class frmUeberweisung
             DruckeUeberweisung(pErsatzbeleg, EmpfaengerAdresse, mRegister, pUeberweisung(0), 30, 20, WSVal(pUeberweisung(10)), clsRtm.IntVal(pUeberweisung(9)), LeseUeberWeisung(), pRubrum)
 
             With pErsatzbeleg
-                .mm(20, 20, Anwender.Name & ", " & Anwender.Dienstbezeichnung, 12, WSRtmNet.Druck.eWSDruckKonstantenVB6.Grauton)
+                .mm(20, 20, Anwender.Name & ", " & Anwender.Dienstbezeichnung, 12, Color.Gray)
                 .Print()
             End With
             pErsatzbeleg.Dispose()

@@ -383,7 +383,7 @@ Namespace DBs
                                                                                   "können keine Zinsen berechnet werden. Versuchen Sie einen Neustart des Programms mit funktionierender " +
                                                                                   "Internet-Verbindung, damit die Tabelle mit dem Internet-Server abgeglichen werden kann. Falls diese " +
                                                                                   "Meldung trotzdem erneut auftritt, melden Sie sich bitte bei der Hotline.", "Geldmarktsätze",
-                                                                                  Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.ShieldErrorRedBar, Nothing)
+                                                                                  Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, Nothing)
                 End If
                 Return mGeldmarktSaetze
             End Get
@@ -781,7 +781,7 @@ Namespace DBs
                 ' The registry value under PROG_ID\UpdateCheck named ID holds the day of the last
                 ' completed refresh. Only its first seven characters are read and compared with
                 ' JulianDay(DA8).
-                intDone = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.hkFullCULocalMachine, clsCommon.PROG_ID & "\UpdateCheck", ID), 7))
+                intDone = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID & "\UpdateCheck", ID), 7))
                 ' A missing or unreadable entry reads as 0. That returns True and also sets the
                 ' flag that forces a full internet data sync.
                 If intDone = 0 Then   'Datenbestand war lange nicht auf eine neuere Version gehoben worden
@@ -892,7 +892,7 @@ Namespace DBs
             End If
             If Len(strText) > 0 Then
                 clsRtm.WSMsgBox(strText & vbCr & "Bitte setzen Sie sich mit der Hotline in Verbindung.", "Datenbankproblem",
-                                Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.ShieldErrorRedBar, Nothing)
+                                Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, Nothing)
             End If
         End Function
 
