@@ -12,4 +12,4 @@ mkdir -p out/runner
 cp -r "$packages/xunit.runner.console/2.9.3/tools/net48/." out/runner/
 export MONO_IOMAP=all
 xvfb-run -a mono out/runner/xunit.console.exe \
-  tests/*/bin/*.Tests.dll -noshadow -xml out/tests.xml
+  tests/*/bin/*.Tests.dll -noshadow -parallel none -xml out/tests.xml

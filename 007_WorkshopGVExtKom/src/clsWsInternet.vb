@@ -13,15 +13,16 @@ Public Class clsWsInternet : Inherits Workshop.WSRtmNet.WSClass
     End Function
 
     ''' <summary>
-    ''' Returns True as soon as the probe URL can be opened; its content is never read. Any
-    ''' exception, such as a DNS failure or a timeout, yields False.
+    ''' Returns True as soon as the probe URL ([URL] InternetCheck in wssettings.ini) can be
+    ''' opened; its content is never read. Any exception, such as a DNS failure or a timeout,
+    ''' yields False.
     ''' </summary>
     Public Shared Function CheckForInternetConnection() As Boolean
         Try
 
             Using client = New WebClient()
 
-                Using Stream = client.OpenRead("http://clients3.google.com/generate_204")
+                Using Stream = client.OpenRead(Workshop.WSRtmNet.WSStart.WSSetting("URL", "InternetCheck", "http://clients3.google.com/generate_204"))
 
                     Return True
                 End Using

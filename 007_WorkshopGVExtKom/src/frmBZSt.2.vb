@@ -35,7 +35,7 @@ Partial Public Class frmBZSt
                 If mArgs.ContainsKey("Testmodus") Then mTestmodus = True
                 If mTestmodus Then
                     With mArgs
-                        dummyakte = GVDaten.Allgemein.GibAkte(GVDaten.Enums.eSperren.eSperren_Steuern)
+                        dummyakte = GVDaten.Allgemein.GibAkte(GVDaten.Enums.eSperren.DR2)
                         If Not dummyakte Is Nothing Then .Add("DRNR", dummyakte.DRNr & "-1")
                     End With
                 End If
@@ -46,7 +46,7 @@ Partial Public Class frmBZSt
 
         If Not (GoParams Is Nothing) Then
             Select Case GoParams.ProgID.ID
-                Case GVDaten.Enums.eProgIdentifier.BZStStatusdateiAbrufen
+                Case GVDaten.Enums.ProgIDs.DR2BZStErgebnis
                     ' This switches to Alle only while the mode is still the default Anfrage set
                     ' above. A mode set by ExtractArgs stays as it is.
                     If (mErgebnisAbrufen = eErgebnisAbrufen.eErgebnisAbrufen_Anfrage) Then mErgebnisAbrufen = eErgebnisAbrufen.eErgebnisAbrufen_Alle
@@ -73,7 +73,7 @@ Partial Public Class frmBZSt
                     If clsRtm.WSMsgBox(
                         "Sie haben in Ihrem Anwenderstamm eine Zertifikatsdatei hinterlegt. Soll der Login jetzt von Stick auf Zertifikat geändert werden?",
                         "Login per Zertifikat?",
-                        WSMsgBoxButtons.eYesNo, TDStandardIcon.eNone, Nothing) = TaskDialogResult.Yes Then
+                        WSMsgBoxButtons.YesNo, TDStandardIcon.None, Nothing) = TaskDialogResult.Yes Then
                         GVDaten.Allgemein.Options.Sachaufklaerung.ZertifikatStattStick = True
                     End If
                 End If
@@ -98,7 +98,7 @@ Partial Public Class frmBZSt
 
             ' Spaces are removed before the check and written back to the user record, so "G
             ' 01234" becomes "G01234".
-            If InStr(GVDaten.Allgemein.Anwender.BedarfsTraegerKennung, clsRtm.cSpace) > 0 Then GVDaten.Allgemein.Anwender.BedarfsTraegerKennung = Replace(GVDaten.Allgemein.Anwender.BedarfsTraegerKennung, clsRtm.cSpace, clsRtm.cEmpty)
+            If InStr(GVDaten.Allgemein.Anwender.BedarfsTraegerKennung, " ") > 0 Then GVDaten.Allgemein.Anwender.BedarfsTraegerKennung = Replace(GVDaten.Allgemein.Anwender.BedarfsTraegerKennung, " ", String.Empty)
 
             mBedarfstraegerKennung = GVDaten.Allgemein.Anwender.BedarfsTraegerKennung
 
@@ -152,7 +152,7 @@ Partial Public Class frmBZSt
             ' Without the column order from WSSettings nothing starts, and the result is No.
             clsRtm.WSMsgBox("Die zugeordnete Reihenfolge der Spalten im Portal konnte nicht aus der Datei ""WSSettings"" gelesen werden.@" &
                      "Bitte beenden Sie das Programm und starten neu, um das Problem zu beheben." &
-                     " Sollte das Problem dann weiterhin bestehen, wenden Sie sich bitte mit dieser Information an die Hotline.", "WSSettings", WSMsgBoxButtons.eOK, TDStandardIcon.eWarnung, "Die Variablenzuweisung hat leider nicht funktioniert.")
+                     " Sollte das Problem dann weiterhin bestehen, wenden Sie sich bitte mit dieser Information an die Hotline.", "WSSettings", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning, "Die Variablenzuweisung hat leider nicht funktioniert.")
             ergebnis = DialogResult.No
 
         End If
@@ -179,13 +179,13 @@ Partial Public Class frmBZSt
             ' its first entry picks the file and the debtor.
             If mAnfrageDRNR.Count > 0 Then
                 TrenneAkteSchuldnerNr(mAnfrageDRNR(0), AkteText, mSchuldnerNr)
-                mAkte = GVDaten.Allgemein.Register.Akte(GVDaten.Enums.eSperren.eSperren_Steuern, AkteText, False, , False)
+                mAkte = GVDaten.Allgemein.Register.Akte(GVDaten.Enums.eSperren.DR2, AkteText, False, , False)
             Else
                 If (mArgs.ContainsKey("Akte") OrElse (mArgs.ContainsKey("AkteDRNr"))) Then
                     If mArgs.ContainsKey("Akte") Then
                         mAkte = CType(mArgs("Akte"), GVDaten.DRAkte)
                     ElseIf mArgs.ContainsKey("AkteDRNr") Then
-                        mAkte = GVDaten.Allgemein.Register.Akte(GVDaten.Enums.eSperren.eSperren_Steuern, CStr(mArgs("AkteDRNr")), False, , False)
+                        mAkte = GVDaten.Allgemein.Register.Akte(GVDaten.Enums.eSperren.DR2, CStr(mArgs("AkteDRNr")), False, , False)
                     End If
                     If Not mAkte Is Nothing Then
                         ' SchuldnerNr is read only when the file was found.
@@ -202,12 +202,12 @@ Partial Public Class frmBZSt
                             ' one debtor. Answering No stops with an empty msg, so no further box
                             ' appears.
                             If mAkte.AnzahlSchuldner = 1 Then
-                                If (mAkte.HatStatistikNeu(GVDaten.Enums.eStatistikNeu.eSTNBZStAnfrage) <> 0) Then
+                                If (mAkte.HatStatistikNeu(GVDaten.Enums.eStatistikNeu.sAuskunft_BZAfSteuern) <> 0) Then
                                     If clsRtm.WSMsgBox(
                         "Für diese Akte wurde bereits eine Anfrage beim BZSt gestellt." & vbCrLf &
                                  "Wollen Sie trotzdem fortfahren?",
                         "BZSt - Anfrage bereits gestellt",
-                                WSMsgBoxButtons.eYesNo, TDStandardIcon.eWarnung, Nothing) = TaskDialogResult.No Then
+                                WSMsgBoxButtons.YesNo, TDStandardIcon.Warning, Nothing) = TaskDialogResult.No Then
                                         abbrechen = False
                                     End If
                                 End If
@@ -220,16 +220,16 @@ Partial Public Class frmBZSt
                                 mSchRec = mSchuldner.AdressSatz
                                 If Not mSchRec Is Nothing Then
                                     If Len(mSchRec.Fields(GVDaten.DBs.DBs.fAdrGebDatum)) = 0 Then ' Geburtsdatum unbekannt
-                                        AkteText = mSchRec.Fields(GVDaten.DBs.DBs.fAdrVorname) & clsRtm.cSpace & mSchRec.Fields(GVDaten.DBs.DBs.fAdrNachname)
-                                        If Len(Trim(AkteText)) = 0 Then AkteText = mSchRec.Fields(GVDaten.DBs.DBs.fAdrName1) & clsRtm.cSpace & mSchRec.Fields(GVDaten.DBs.DBs.fAdrName2)
+                                        AkteText = mSchRec.Fields(GVDaten.DBs.DBs.fAdrVorname) & " " & mSchRec.Fields(GVDaten.DBs.DBs.fAdrNachname)
+                                        If Len(Trim(AkteText)) = 0 Then AkteText = mSchRec.Fields(GVDaten.DBs.DBs.fAdrName1) & " " & mSchRec.Fields(GVDaten.DBs.DBs.fAdrName2)
                                         hasMDB = (Val(mSchRec.Fields(GVDaten.DBs.DBs.fAdrIstJuristisch)) <> 0)
-                                        GVDaten.Allgemein.FindeVornamen(AkteText)
-                                        If Not hasMDB AndAlso (mBeteiligter = GVDaten.Enums.eBeteiligter.eBetNatPerson) Then
+                                        GVDaten.Allgemein.FindeVornamen(AkteText, Nothing, Nothing, Nothing, Nothing, Nothing, GVDaten.Enums.eGeschlecht.gsUnbekannt)
+                                        If Not hasMDB AndAlso (mBeteiligter = GVDaten.Enums.eBeteiligter.NatuerlichePerson) Then
                                             hasMDB = True
                                         ElseIf hasMDB Then
-                                            mBeteiligter = GVDaten.Enums.eBeteiligter.eBetNatPerson
+                                            mBeteiligter = GVDaten.Enums.eBeteiligter.NatuerlichePerson
                                         Else
-                                            mBeteiligter = GVDaten.Enums.eBeteiligter.eBetJurPerson
+                                            mBeteiligter = GVDaten.Enums.eBeteiligter.JuristischePerson
                                         End If
                                         If Not hasMDB Then
                                             msg = "Zu dem ausgewählten Schuldner ist kein Geburtsdatum in der Stammadresse eingetragen. Ohne Geburtsdatum kann keine Anfrage beim BZSt durchgeführt werden."
@@ -239,11 +239,11 @@ Partial Public Class frmBZSt
                                     ' With no address record, the debtor is classed from hasMDB
                                     ' after FindeVornamen. A missing birth date blocks only new
                                     ' requests.
-                                    GVDaten.Allgemein.FindeVornamen(mSchuldner.Name2 & clsRtm.cSpace & mSchuldner.Name1, , , , , , , hasMDB)
+                                    GVDaten.Allgemein.FindeVornamen(mSchuldner.Name2 & " " & mSchuldner.Name1, Nothing, Nothing, Nothing, Nothing, Nothing, GVDaten.Enums.eGeschlecht.gsUnbekannt, hasMDB)
                                     If hasMDB Then
-                                        mBeteiligter = GVDaten.Enums.eBeteiligter.eBetNatPerson
+                                        mBeteiligter = GVDaten.Enums.eBeteiligter.NatuerlichePerson
                                     Else
-                                        mBeteiligter = GVDaten.Enums.eBeteiligter.eBetJurPerson
+                                        mBeteiligter = GVDaten.Enums.eBeteiligter.JuristischePerson
                                     End If
                                     If mErgebnisAbrufen = eErgebnisAbrufen.eErgebnisAbrufen_Anfrage Then
                                         If Not hasMDB Then
@@ -296,7 +296,7 @@ Partial Public Class frmBZSt
                 GetDownloadDrive()
                 If Len(DownloadVerzeichnis) = 0 Then
                     clsRtm.WSMsgBox("Es wurde kein Downloadverzeichnis von Ihnen festgelegt." & vbCr & vbCr &
-                       "Ohne ein Downloadverzeichnis kann kein Abruf gemacht werden.", "Fehler", WSMsgBoxButtons.eOK, TDStandardIcon.eFehler, Nothing)
+                       "Ohne ein Downloadverzeichnis kann kein Abruf gemacht werden.", "Fehler", WSMsgBoxButtons.OKOnly, TDStandardIcon.[Error], Nothing)
                     abbrechen = False
                 Else
                     ' Certificate logins empty the download folder first. Files that cannot be
@@ -332,7 +332,7 @@ Partial Public Class frmBZSt
                     titel = Microsoft.VisualBasic.Left(msg, pp - 1)
                     msg = Mid(msg, pp + 1)
                 End If
-                clsRtm.WSMsgBox(msg, titel, WSMsgBoxButtons.eOK, TDStandardIcon.eFehler, Nothing)
+                clsRtm.WSMsgBox(msg, titel, WSMsgBoxButtons.OKOnly, TDStandardIcon.[Error], Nothing)
             End If
             ' Timers are stopped before the form closes.
             StopAllTimer()
@@ -434,7 +434,7 @@ Partial Public Class frmBZSt
 
     Private Property Hinweis As String
         Get
-            Hinweis = clsRtm.cEmpty
+            Hinweis = String.Empty
             ' Before the form is loaded, reading gives an empty string and writing is ignored.
             If MyBase.FormLoaded Then Hinweis = lblHinweis.Text
         End Get
@@ -481,21 +481,21 @@ Partial Public Class frmBZSt
             ' Each call replaces all earlier wait texts. An empty Text leaves them as they are.
             WaitTexte.Clear()
 
-            If InStr(Text, clsRtm.cPipe) > 0 Then
+            If InStr(Text, "|") > 0 Then
 
                 ' A trailing pipe makes the last segment end like all the others. "A@4|B@3"
                 ' becomes "A@4|B@3|" and gives the keys "0" and "1".
-                If Microsoft.VisualBasic.Right(Text, 1) <> clsRtm.cPipe Then Text = Text & clsRtm.cPipe
-                anz = clsRtm.Tally(Text, clsRtm.cPipe) - 1
+                If Microsoft.VisualBasic.Right(Text, 1) <> "|" Then Text = Text & "|"
+                anz = clsRtm.Tally(Text, "|") - 1
 
                 For i = 0 To anz
-                    l = InStr(Text, clsRtm.cPipe)
+                    l = InStr(Text, "|")
                     WaitTexte.Add(CStr(i), Microsoft.VisualBasic.Left(Text, l - 1))
                     Text = Microsoft.VisualBasic.Mid(Text, l + 1)
                 Next
 
             Else
-                If InStr(Text, clsRtm.cAt) > 0 Then
+                If InStr(Text, "@") > 0 Then
                     WaitTexte.Add("0", Text)
                 Else
                     WaitTexte.Add("0", Text)
@@ -506,7 +506,7 @@ Partial Public Class frmBZSt
 
     Private Function GibAktuelleProzessID() As String
         Dim obj As wsHTMLElement
-        Dim ProzessID As String = clsRtm.cEmpty
+        Dim ProzessID As String = String.Empty
 
         obj = Browser.GetElementById("prozessId")
         If Not obj Is Nothing Then
@@ -538,7 +538,7 @@ Partial Public Class frmBZSt
                     ' Each entry has the form "text@kind", where kind is an eFindObject value. An
                     ' entry without a kind or with empty text never matches, and inside the IDE it
                     ' shows a message.
-                    pp = InStr(suchText, clsRtm.cAt)
+                    pp = InStr(suchText, "@")
                     If pp > 0 Then
                         FindObj = CType(clsRtm.IntVal(Mid(suchText, pp + 1)), eFindObject)
                         suchText = Microsoft.VisualBasic.Left(suchText, pp - 1)
@@ -566,7 +566,7 @@ Partial Public Class frmBZSt
                                 fehler = suchText
                             End If
                             If (FindObj = eFindObject.eFONone) Then fehler &= "| FindObject ist leer"
-                            clsRtm.WSMsgBox("In CheckPage besteht folgendes Problem: " & vbCr & vbCr & fehler, "CheckPage", WSMsgBoxButtons.eOK, TDStandardIcon.eFehler, Nothing)
+                            clsRtm.WSMsgBox("In CheckPage besteht folgendes Problem: " & vbCr & vbCr & fehler, "CheckPage", WSMsgBoxButtons.OKOnly, TDStandardIcon.[Error], Nothing)
                         End If
                     End If
                     ' Any one matching entry is enough.
@@ -596,7 +596,7 @@ Partial Public Class frmBZSt
         If Len(c) = 0 Then
             c = GibAktuelleProzessID()
             If Len(c) > 0 Then
-                Me.Text &= " (" & c & ")" & If(WSDebug, " ->DebugMode<-", clsRtm.cEmpty)
+                Me.Text &= " (" & c & ")" & If(WSDebug, " ->DebugMode<-", String.Empty)
                 If WSDebug Then
                     WriteInDebugfile("Prozess-ID = " & c)
                 End If
@@ -620,9 +620,13 @@ Partial Public Class frmBZSt
         Return komplett
     End Function
 
-    <Obsolete("Wait wartet noch nicht, da muss passender Code gemacht werden")>
+    ''' <summary>Waits MSec milliseconds; the browser goes on loading and rendering meanwhile.</summary>
     Private Sub Wait(MSec As Integer)
-
+        Dim Ende As Date = Now.AddMilliseconds(MSec)
+        Do While Now < Ende
+            clsRtm.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
     End Sub
 
 End Class

@@ -109,7 +109,7 @@ Partial Public Class frmBZSt
                             End If
                         Case SeitenIndex(eSeitenSchluesselIndizes.SeitenSchluesselAuthenticatorKonfigError), SeitenIndex(eSeitenSchluesselIndizes.SeitenSchluesselAuthenticatorKonfigError2)
                             WSMsgBox("Der Login mit Hilfe des ElsterAuthenticator konnte nicht durchgeführt werden. (" & AktSeitenIndex & ")" & vbCr &
-                                     "Bitte lesen Sie den Text im Internet Browser.", SECTION, , vbWSCritical)
+                                     "Bitte lesen Sie den Text im Internet Browser.", SECTION, , TDStandardIcon.Critical)
                             BrowserEnabled = True
                         ' An empty key means the page-key element was not found on the page.
                         Case ""
@@ -122,7 +122,7 @@ Partial Public Class frmBZSt
                                          CreateHyperlink(BZStDownload, "Bitte überprüfen Sie die Version beim BZSt.") &
                                          vbCr & "Sollte das Problem weiterhin bestehen, wenden Sie sich bitte an das BZSt." & vbCr & vbCr &
                                          "Wir empfehlen Ihnen einen Umstieg auf eine Zertifkatsdatei. Damit ist der ElsterAuthenticator nicht mehr nötig und derartige Probleme entstehen nicht mehr.",
-                                         "Fehler aufgetreten", , vbWSError, CreateHyperlink(BZStDownload, "ElsterAuthenticator-Version prüfen"))
+                                         "Fehler aufgetreten", , TDStandardIcon.[Error], CreateHyperlink(BZStDownload, "ElsterAuthenticator-Version prüfen"))
                                 DoLogout()
                             End If
                         Case Else

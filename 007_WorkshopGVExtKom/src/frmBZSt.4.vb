@@ -15,7 +15,7 @@ Partial Public Class frmBZSt
 #Region "Funktionen"
     Private Function DoLogin() As Boolean
 
-        Dim AdminObj As WSRtmNet.wsHTMLElement
+        Dim AdminObj As wsHTMLElement
         Dim Portal As String
         Dim dateiliste As List(Of String) = Nothing
         Dim dialogitems As List(Of WSRtmNet.SelectboxItem) = Nothing
@@ -191,7 +191,7 @@ Partial Public Class frmBZSt
                                                                     dialogitems.Add(New WSRtmNet.SelectboxItem(clsRtm.BaseName(dateiliste.Item(i))))
                                                                 Next
 
-                                                                clsRtm.SelectBox(dialogitems, "Bitte Auswahl treffen", auswahl)
+                                                                clsRtm.SelectBox(dialogitems, "Bitte Auswahl treffen", auswahl, Nothing)
                                                             Else
                                                                 auswahl = 1
                                                             End If
@@ -301,7 +301,7 @@ Partial Public Class frmBZSt
                 End If
 
             Else
-                WSMsgBox("Sie haben keine bzw. unvollständige Anmeldeinformationen für das Portal im Anwenderstamm eingegeben.", SECTION, False, 106)
+                WSMsgBox("Sie haben keine bzw. unvollständige Anmeldeinformationen für das Portal im Anwenderstamm eingegeben.", SECTION, WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
             End If
         Catch ex As Exception
             ' Every exception ends in the error report, and the function returns False unless it
@@ -339,7 +339,7 @@ Partial Public Class frmBZSt
 
         Dim AnwendungsName As String
 
-        AnwendungsName = WSStart.App.Exename & "  " & "V" & WSStart.ProgrammVersion(WSStart.eProgVersion.eProg_IVEG)
+        AnwendungsName = WSStart.App.Exename & "  " & "V" & WSStart.ProgrammVersion(WSStart.eProgVersion.pvStandard)
         If Len(AnwendungsName) = 0 Then AnwendungsName = "Application not available"
         GVVersion = AnwendungsName
 
@@ -385,7 +385,7 @@ Partial Public Class frmBZSt
                                              "Möchten Sie jetzt diese Meldung per E-Mail verschicken?~f" & vbNewLine & vbNewLine &
                                              FehlerprotokollText)
 
-        Select Case MsgBoxPrint(FehleranzeigeText, eYesNo,, "Fehler beim Abruf im BZSt")
+        Select Case MsgBoxPrint(FehleranzeigeText, WSMsgBoxButtons.YesNo,, "Fehler beim Abruf im BZSt")
 
             Case TaskDialogResult.Yes
 
@@ -430,9 +430,9 @@ Partial Public Class frmBZSt
                 If Not TestIntern Then
                     clsRtm.SendMail(WSStart.EMAIL_ADRESSE,
                                     FehlerprotokollText & vbNewLine & Anwender.Adresse(False).Adr1Zeile,
-                                    RecipDisplayName:=Workshop.GVDaten.Allgemein.MacheRecipDisplayName(WSStart.EMAIL_ADRESSE, "Hotline Beispielsoftware"),
-                                    Subject:="Fehler beim Abruf im BZSt " & WSStart.ProgrammVersion(WSStart.eProgVersion.eProg_IVEG) & ", KundenID:" & WSStart.KUNDENIDENTIFIKATION,
-                                    Dateianlagen:=AttachmentText)
+                                    RecipDisplayName:=Workshop.GVDaten.Allgemein.MacheRecipDisplayName(WSStart.EMAIL_ADRESSE, "Hotline Beispielsoftware", String.Empty),
+                                    Subject:="Fehler beim Abruf im BZSt " & WSStart.ProgrammVersion(WSStart.eProgVersion.pvStandard) & ", KundenID:" & WSStart.KUNDENIDENTIFIKATION,
+                                    Attachment:=AttachmentText)
                 Else
                     clsRtm.ShellExecute(AttachmentText)
                 End If
@@ -501,7 +501,7 @@ Partial Public Class frmBZSt
 
                 If SetDownloadPath = 0 Then
                     If WSMsgBox("In dem von Ihnen angegebenen Ordner konnten keine BZSt-Ergebnisse gefunden werden." & vbCr &
-                                "Wollen Sie einen anderen Ordner auswählen?", "Keine Dateien gefunden", eYesNo, 100) = TaskDialogResult.No Then SetDownloadPath = -1
+                                "Wollen Sie einen anderen Ordner auswählen?", "Keine Dateien gefunden", WSMsgBoxButtons.YesNo, TDStandardIcon.Question) = TaskDialogResult.No Then SetDownloadPath = -1
                 Else
                     ' The folder is only remembered once result files were actually found in it.
                     PathToDownloadPathes(Verzeichnis)

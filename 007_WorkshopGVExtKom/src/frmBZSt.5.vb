@@ -86,7 +86,7 @@ Partial Public Class frmBZSt
                                     oDRAbfrage.DeleteFile(ZIPPfad, True)
                                 End If
                             Else
-                                WSMsgBox("Die Datei """ & ZIPPfad & """ wurde nicht gefunden.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.SecurityError, Nothing)
+                                WSMsgBox("Die Datei """ & ZIPPfad & """ wurde nicht gefunden.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
                             End If
                         Next ' verarbeitet alle Zip-Dateien
                         ' ZIP archives are deleted only after a successful extraction, so a
@@ -199,7 +199,7 @@ Partial Public Class frmBZSt
                                                     .Add(MakeArrayStr(InsertMacros(filesel(ptnr)), Vormerkung), True)
                                                 End With
                                                 LoeschVormerkungen = LoeschVormerkungen & filesel(ptnr) & " - " & DateTo8(Vormerkung) & vbCr
-                                                akt = Register.Akte(eSperren.eSperrenNein, drnr, False, AktenFehler.KeinFehler, False)
+                                                akt = Register.Akte(eSperren.DR2, drnr, False, AktenFehler.KeinFehler, False)
                                                 ' Without a case object the file is still stored and
                                                 ' marked, but it gets no history entry and no
                                                 ' process.
@@ -209,7 +209,7 @@ Partial Public Class frmBZSt
                                                              " für BZSt-Datei """ & clsRtm.FileName(filesel(ptnr), False) & """", Nothing, Nothing, Nothing)
                                                         .Schreiben(False)
                                                     End With
-                                                    Vorgaenge.MachVorgang(eVorgaenge.eVorg_BZStErgebnisEingegangen, akt, "BZSt-Ergebnis eingegangen")
+                                                    Vorgaenge.MachVorgang(eVorgaenge.BZStErgebnis, akt, "BZSt-Ergebnis eingegangen")
                                                 End If
                                             Catch ex As Exception
                                                 ErrNumber = GetErrorNumber(ex, ErrDescription, Nothing)
@@ -272,17 +272,17 @@ Partial Public Class frmBZSt
                                                     .Add(MakeArrayStr(InsertMacros(filesel(0)), Vormerkung), True)
                                                 End With
                                                 LoeschVormerkungen = filesel(0) & " - " & DateTo8(Vormerkung) & vbCr
-                                                akt = Register.Akte(eSperren.eSperrenNein, drnr, False, AktenFehler.KeinFehler, False)
+                                                akt = Register.Akte(eSperren.DR2, drnr, False, AktenFehler.KeinFehler, False)
                                                 If Not akt Is Nothing Then
                                                     With akt
                                                         .History.Add("LV", "Löschvormerkung zum " & DateTo8(Vormerkung) &
                                                              " für BZSt-Datei """ & filesel(0) & """", Nothing, Nothing, Nothing)
                                                         .Schreiben(False)
                                                     End With
-                                                    Vorgaenge.MachVorgang(eVorgaenge.eVorg_BZStErgebnisEingegangen, akt, "BZSt-Ergebnis eingegangen")
+                                                    Vorgaenge.MachVorgang(eVorgaenge.BZStErgebnis, akt, "BZSt-Ergebnis eingegangen")
                                                 End If
                                             Else
-                                                WSMsgBox("PDF-Datei konnte nicht gefunden werden, bitte melden Sie sich in der Hotline.", "BZSt-Abruf", WSMsgBoxButtons.OKOnly, TDStandardIcon.SecurityError, Nothing)
+                                                WSMsgBox("PDF-Datei konnte nicht gefunden werden, bitte melden Sie sich in der Hotline.", "BZSt-Abruf", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
                                             End If
                                         Catch ex As Exception
                                             ErrNumber = GetErrorNumber(ex, ErrDescription, Nothing)
@@ -328,18 +328,18 @@ Partial Public Class frmBZSt
                             TableDRNr = TableDRNr & vbCr & vbCr & "Folgende Datei(en) wurde(n) zur automatischen Löschung vorgemerkt:" & vbCr & LoeschVormerkungen
                         End If
 
-                        MsgBoxPrint(TableDRNr, WSMsgBoxButtons.OKOnly, wsIcons.eIcons.eIcons_Keins, "Ergebnisse", False, False, True)
+                        MsgBoxPrint(TableDRNr, WSMsgBoxButtons.OKOnly, wsIcons.eIcons.NOICON, "Ergebnisse", False, False, True)
 
                         ' A stored AutoPrint value other than 0 skips the question. Any value
                         ' but Yes means no printing.
-                        PNr = IntVal(RegLesen(HKeys.HKCU, REGKEY, "AutoPrint"))
+                        PNr = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AutoPrint"))
                         If PNr = 0 Then
-                            PNr = CInt(WSMsgBox("Sollen die Ergebnisse (PDF-Dateien) nun direkt gedruckt werden?", "Drucken?", WSMsgBoxButtons.YesNo Or WSMsgBoxButtons.DontAskAgain, TDStandardIcon.Question, Nothing))
+                            PNr = CInt(WSMsgBox("Sollen die Ergebnisse (PDF-Dateien) nun direkt gedruckt werden?", "Drucken?", WSMsgBoxButtons.YesNo Or WSMsgBoxButtons.DontShowAgain, TDStandardIcon.Question, Nothing))
                             ' The dialog returns the DontAskAgain choice as bit 2048 on top of
                             ' the button. That bit must be masked off before the compare with
                             ' Yes. The stored value has it removed.
                             If (PNr And 2048) <> 0 Then
-                                clsRtm.RegSchreiben(HKeys.HKCU, REGKEY, "NoAutoPrintNet", CStr(PNr And Not 2048))
+                                clsRtm.RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "NoAutoPrintNet", CStr(PNr And Not 2048))
                             End If
                             PNr = PNr And Not 2048
                         End If
@@ -380,7 +380,7 @@ Partial Public Class frmBZSt
 
                     If Len(FilesNotDeleted) > 0 Then
                         FileName = "Beim Abruf sind leider folgende Probleme aufgetreten. Bitte melden Sie diese auf jeden Fall der Hotline:"
-                        MsgBoxPrint(FileName & vbCrLf & vbCrLf & FilesNotDeleted, WSMsgBoxButtons.OKOnly, wsIcons.eIcons.eIcons_Dokument, "Probleme beim Abruf", False, False, True)
+                        MsgBoxPrint(FileName & vbCrLf & vbCrLf & FilesNotDeleted, WSMsgBoxButtons.OKOnly, wsIcons.eIcons.DOKUMENTENMANAGEMENT, "Probleme beim Abruf", False, False, True)
                         DoLogout()
                     Else
                         ' Deleting portal messages is offered only for Neu and Einzeln, and
@@ -421,7 +421,7 @@ Partial Public Class frmBZSt
                     ' Reached when no file from any path was stored.
                     FileName = "Es wurden keine Ergebnisse mit dem Prefix: '" & mPDFPrefix & "' gefunden. Bitte melden Sie sich mit diesem Problem in der GV-Hotline."
                     If Len(FilesNotDeleted) > 0 Then
-                        MsgBoxPrint(FileName & vbCrLf & vbCrLf & FilesNotDeleted, WSMsgBoxButtons.OKOnly, wsIcons.eIcons.eIcons_Dokument, "Keine Ergebnisse gefunden", False, False, True)
+                        MsgBoxPrint(FileName & vbCrLf & vbCrLf & FilesNotDeleted, WSMsgBoxButtons.OKOnly, wsIcons.eIcons.DOKUMENTENMANAGEMENT, "Keine Ergebnisse gefunden", False, False, True)
                     Else
                         WSMsgBox(FileName, "Keine Ergebnisse gefunden", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
                     End If

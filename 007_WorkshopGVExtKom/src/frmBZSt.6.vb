@@ -76,7 +76,7 @@ Partial Class frmBZSt
         pfad = DownloadVerzeichnis
 
         If Len(pfad) = 0 Then
-            WSMsgBox("Bitte legen Sie jetzt zuerst das Verzeichnis fest, in dem Sie die BZSt-Dateien ablegen möchten.", "Downloadverzeichnis", vbOKOnly, Declarations.TDStandardIcon.Information, Nothing)
+            WSMsgBox("Bitte legen Sie jetzt zuerst das Verzeichnis fest, in dem Sie die BZSt-Dateien ablegen möchten.", "Downloadverzeichnis", WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
             pfad = clsStandarddialoge.DirBox(Me.Handle, "Downloadverzeichnis", Nothing, GetFolderPath(Environment.SpecialFolder.Personal), 0, 0, Nothing)
             DownloadVerzeichnis = pfad
         End If
@@ -101,11 +101,11 @@ Partial Class frmBZSt
             Dim pfad As String = String.Empty
 
             If mLoginWith = eLoginWith.eLoginElsterStick Then
-                pfad = RegLesen(HKeys.HKCU, REGKEY, "DownloadVerzeichnis")
+                pfad = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "DownloadVerzeichnis")
             Else
                 If Len(mZertifikatDownloadVerzeichnis) = 0 Then
                     If WSDebug Then
-                        pfad = RegLesen(HKeys.HKCU, REGKEY, "TestPfad")
+                        pfad = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "TestPfad")
                     Else
                     End If
 
@@ -129,7 +129,7 @@ Partial Class frmBZSt
             ' Only the stick login persists the folder. For other logins the assigned value is
             ' discarded.
             If mLoginWith = eLoginWith.eLoginElsterStick Then
-                RegSchreiben(HKeys.HKCU, REGKEY, "DownloadVerzeichnis", value)
+                RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "DownloadVerzeichnis", value)
             End If
         End Set
     End Property
@@ -160,7 +160,7 @@ Partial Class frmBZSt
         DoTheSearch()
     End Sub
 
-    Private Sub frmBZSt_DisposeWS()
+    Private Sub frmBZSt_DisposeWS() Handles Me.DisposeWS
         StopAllTimer()
         RefreshTimer.Stop()
         RefreshTimer.Dispose()
@@ -268,7 +268,7 @@ Partial Class frmBZSt
                 mAnfrageDRNR.RemoveAt(0)
 
                 If mAnfrageDRNR.Count = 0 Then
-                    WSMsgBox("Es wurde alles an das BZSt versendet. Sie können dieses Fenster nun schließen, dabei werden Sie automatisch abgemeldet." & vbCrLf & "Bitte beachten Sie die Meldungen im Browser.", "Versandbestätigung BZSt", vbOKOnly, Declarations.TDStandardIcon.Information, Nothing)
+                    WSMsgBox("Es wurde alles an das BZSt versendet. Sie können dieses Fenster nun schließen, dabei werden Sie automatisch abgemeldet." & vbCrLf & "Bitte beachten Sie die Meldungen im Browser.", "Versandbestätigung BZSt", WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
                     DoLogout()
                 Else
                     'wiederholen
@@ -390,13 +390,13 @@ Partial Class frmBZSt
                     If CheckBrowser() Then GewaehlteMenue = FindObject(WSStart.WSSetting(SECTION, "LinkAbrufersuchen", LINKKONTENABRUFERSUCHEN))
                     If GewaehlteMenue IsNot Nothing Then
 
-                        Link = WSStart.WSSetting(SECTION, "Datenschutzhinweis", "Weiter ins Formular@" & eHauptMenueSubmenue.Menue_Kontenabrufersuchen)
+                        Link = WSStart.WSSetting(SECTION, "Datenschutzhinweis", "Weiter ins Formular@" & eFindObject.eFOButton)
                         ClickandWaitForComplete(GewaehlteMenue, Link)
 
-                        GewaehlteMenue = FindObject(WSStart.WSSetting(SECTION, "DatenschutzhinweisWeiter", "Weiter ins Formular@" & eHauptMenueSubmenue.Menue_Kontenabrufersuchen))
+                        GewaehlteMenue = FindObject(WSStart.WSSetting(SECTION, "DatenschutzhinweisWeiter", "Weiter ins Formular@" & eFindObject.eFOButton))
                         If GewaehlteMenue IsNot Nothing Then
 
-                            Link = WSStart.WSSetting(SECTION, "OeffneFormular", "Weiter ins Formular@" & eHauptMenueSubmenue.Menue_Kontenabrufersuchen)
+                            Link = WSStart.WSSetting(SECTION, "OeffneFormular", "Weiter ins Formular@" & eFindObject.eFOButton)
                             If TestIntern Then
                                 BrowseandWaitForComplete(MakePath(TESTURL, "04 Privater Bereich.mht"), Link)
                             Else
@@ -408,7 +408,7 @@ Partial Class frmBZSt
                                 ' The intermediate page has one more "Weiter ins Formular" step
                                 ' before the start page.
                                 Case SeitenIndex(eSeitenSchluesselIndizes.SeitenSchluesselKontenabrufersuchenNochNie)
-                                    Link = WSStart.WSSetting(SECTION, "StartseiteFormular", "Aktenzeichen und Bedarfsträgerkennung der ersuchenden Stelle@" & eSeitenArten.eSeiteStart)
+                                    Link = WSStart.WSSetting(SECTION, "StartseiteFormular", "Aktenzeichen und Bedarfsträgerkennung der ersuchenden Stelle@" & eFindObject.eFOText)
                                     If TestIntern Then
                                         BrowseandWaitForComplete(MakePath(TESTURL, "04 Privater Bereich.mht"), Link)
                                     Else
@@ -432,7 +432,7 @@ Partial Class frmBZSt
 
                         Else
                             OK = False
-                            WSMsgBox("Das Formular zum Kontenabrufersuchen konnte nicht gefunden werden. Evtl. sind Sie beim BZSt falsch registriert worden. Melden Sie sich bitte dort in der Hotline. Bitte schauen Sie sich auch die momentan angezeigte Seite in Ihrem Browser genau an.", "Nicht erwartete Seite im BZSt", vbOKOnly, Declarations.TDStandardIcon.Information, Nothing)
+                            WSMsgBox("Das Formular zum Kontenabrufersuchen konnte nicht gefunden werden. Evtl. sind Sie beim BZSt falsch registriert worden. Melden Sie sich bitte dort in der Hotline. Bitte schauen Sie sich auch die momentan angezeigte Seite in Ihrem Browser genau an.", "Nicht erwartete Seite im BZSt", WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
                         End If
 
                     End If

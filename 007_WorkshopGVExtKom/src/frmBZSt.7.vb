@@ -111,13 +111,13 @@ Partial Public Class frmBZSt
                                         PLZOrt = mSchuldner.PLZOrt
                                     End If
                                     HS = MachStrasseHsNr(Strasse)
-                                    strPLZ = MachPLZOrt(PLZOrt)
+                                    strPLZ = MachPLZOrt(PLZOrt, Nothing, 0)
                                     ' If the record gave neither first nor last name, the complete
                                     ' name is split. The surname is then taken from Name1, limited
                                     ' to 4 parts.
                                     If Len(VorVorname) + Len(VorNachname) = 0 Then
                                         Vorname = mSchuldner.NameKomplett
-                                        Call FindeVornamen(Vorname, VorVorname, VorNachname, , , , Geschlecht)
+                                        Call FindeVornamen(Vorname, VorVorname, VorNachname, Nothing, Nothing, Nothing, Geschlecht)
                                         VorNachname = NamensbestandteileAnpassen(mSchuldner.Name1, 4)
                                     End If
                                     Buchstaben1 = Tally(VorVorname, " ")
@@ -157,14 +157,14 @@ Partial Public Class frmBZSt
                                     mElementSeitenFieldPraefix = WSSetting(SECTION, "AnhaltsdatenPraefix", "Anhaltsdaten")
 
                                     ' The query type and the fields filled below must agree.
-                                    ' eBeteiligter.Person selects the juristic setting and fills
+                                    ' eBeteiligter.JuristischePerson selects the juristic setting and fills
                                     ' only the company name. Every other value selects the
                                     ' natural-person setting and fills the name and birth-date
                                     ' fields.
-                                    Element(WSSetting(SECTION, "ArtAbfrage", "artAbfrage")).Value = WSSetting(SECTION, If(mBeteiligter <> eBeteiligter.Person, "AbfrageNatuerlichePerson", "AbfrageJuristisch"), If(mBeteiligter <> eBeteiligter.Person, AUSWAHLNATUERLICHEPESRON, AUSWAHLJURISTISCHEPESRON))
+                                    Element(WSSetting(SECTION, "ArtAbfrage", "artAbfrage")).Value = WSSetting(SECTION, If(mBeteiligter <> eBeteiligter.JuristischePerson, "AbfrageNatuerlichePerson", "AbfrageJuristisch"), If(mBeteiligter <> eBeteiligter.JuristischePerson, AUSWAHLNATUERLICHEPESRON, AUSWAHLJURISTISCHEPESRON))
 
 
-                                    If mBeteiligter = eBeteiligter.Person Then
+                                    If mBeteiligter = eBeteiligter.JuristischePerson Then
                                         ' Name1 and Name2 are joined with a space and limited to 8
                                         ' parts.
                                         Element(WSSetting(SECTION, "Firmenname", "firmenname")).Value = NamensbestandteileAnpassen(mSchuldner.Name1 & " " & mSchuldner.Name2, 8)
@@ -196,10 +196,9 @@ Partial Public Class frmBZSt
                                     ' the address check.
                                     For Ret = 1 To 2
                                         Pruefobjekt = Nothing
-                                        Try
-                                            Pruefobjekt = Element(WSSetting(SECTION, "AdresseVorhanden", "EditMzbItem/Startseite[0]/Beschreibung[0]/ANSCHRIFT[0]"))
-                                        Catch ex As Exception
-                                        End Try
+                                        On Error Resume Next
+                                        Pruefobjekt = Element(WSSetting(SECTION, "AdresseVorhanden", "EditMzbItem/Startseite[0]/Beschreibung[0]/ANSCHRIFT[0]"))
+                                        On Error GoTo Err_
                                         If Pruefobjekt Is Nothing Then
                                             If Ret = 1 Then
                                                 Call Wait(2000)
@@ -363,7 +362,7 @@ Err_:
                                 ' An empty page index means the page could not be identified. The
                                 ' user is told and the result is False.
                                 Case ""
-                                    Call clsRtm.WSMsgBox("Die Seite konnte nicht identifiziert werden." & vbCr & "Es besteht ein Problem beim Prüfen und Senden im BZSt-Portal. Bitte versuchen Sie den Vorgang erneut.", SECTION, Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.BZStStandard)
+                                    Call clsRtm.WSMsgBox("Die Seite konnte nicht identifiziert werden." & vbCr & "Es besteht ein Problem beim Prüfen und Senden im BZSt-Portal. Bitte versuchen Sie den Vorgang erneut.", SECTION, Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning)
 
                                 Case SeitenIndex(eSeitenSchluesselIndizes.SeitenSchluesselPruefenAbsenden), SeitenIndex(eSeitenSchluesselIndizes.SeitenSchluesselPruefenAbsenden_2)
                                     ' Both texts must be present to submit. If "Prüfungsmodus" is
@@ -381,7 +380,7 @@ Err_:
                                     End If
 
                                 Case Else
-                                    Call clsRtm.WSMsgBox("Nicht erwartete Seite wurde geladen (ID = " & AktuellerSeitenIndex & ")" & vbCr & "Bitte schließen Sie dieses BZSt-Fenster und versuchen Sie den Login erneut.", SECTION, Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.BZStStandard)
+                                    Call clsRtm.WSMsgBox("Nicht erwartete Seite wurde geladen (ID = " & AktuellerSeitenIndex & ")" & vbCr & "Bitte schließen Sie dieses BZSt-Fenster und versuchen Sie den Login erneut.", SECTION, Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning)
 
                             End Select
                         End If
@@ -454,15 +453,15 @@ Err_:
                     ' The HatStatistikNeu check keeps a repeated submission from adding a second
                     ' history line and statistics entry. MachVorgang below still runs on every
                     ' call, also when mAkte is Nothing.
-                    If .HatStatistikNeu(eStatistikNeu.BZSt) = 0 Then
+                    If .HatStatistikNeu(eStatistikNeu.sAuskunft_BZAfSteuern) = 0 Then
                         .History.Add("AB", "Anfrage an das Bundeszentralamt für Steuern", USERNAME)
-                        Call .AddStatistikEntry(eStatistikNeu.BZSt)
+                        Call .AddStatistikEntry(eStatistikNeu.sAuskunft_BZAfSteuern)
                         .Schreiben()
                     End If
                 End With
             End If
 
-            DBs.Vorgaenge.MachVorgang(eVorgaenge.KontenAbruf, mAkte, "BZSt-Anfrage erstellt")
+            DBs.Vorgaenge.MachVorgang(eVorgaenge.BZStAnfrage, mAkte, "BZSt-Anfrage erstellt")
         Catch ex As Exception
             ' Errors here are reported but not rethrown, so the form submission still goes ahead.
             ErrPtnr_OnError(NameOf(ErzeugeStatistikeintrag), Err.GetException)

@@ -141,7 +141,7 @@ Partial Public Class frmBZSt
                                 End If
                                 DoErgebnisAbrufen = True
                             Else
-                                clsRtm.WSMsgBox("Nachrichten konnten nicht heruntergeladen werden." & vbCr & "Sie werden jetzt automatisch abgemeldet.", "Nachrichten", , eStandardIcon.eIconCriticalEvent)
+                                clsRtm.WSMsgBox("Nachrichten konnten nicht heruntergeladen werden." & vbCr & "Sie werden jetzt automatisch abgemeldet.", "Nachrichten", , TDStandardIcon.Critical)
                                 DoLogout()
                             End If
                         End If
@@ -149,11 +149,11 @@ Partial Public Class frmBZSt
                         ' The "nothing found" message appears only if no number was collected on
                         ' an earlier call either.
                         If CountTables = 0 AndAlso Not clsRtm.IsBound(mGefundeneDRNrn) Then
-                            clsRtm.WSMsgBox("Es konnten keine Ergebnisse zum automatischen Verarbeiten gefunden werden." & vbCr & "Sie werden jetzt automatisch abgemeldet.", "Nachrichten", , eStandardIcon.eIconCriticalEvent)
+                            clsRtm.WSMsgBox("Es konnten keine Ergebnisse zum automatischen Verarbeiten gefunden werden." & vbCr & "Sie werden jetzt automatisch abgemeldet.", "Nachrichten", , TDStandardIcon.Critical)
                             DoLogout()
                         ElseIf CountTables = -1 Then
                             clsRtm.WSMsgBox("Es wurden Ergebnisse gefunden, die nicht mit dem GV Büro System, sondern manuell im BZStOnline-Portal (BOP) angefragt wurden. Eine automatische Verarbeitung ist daher nicht möglich." & vbCr & "Bitte loggen Sie sich im BZSt-Portal ein, führen dort die manuelle Verarbeitung durch und löschen das Ergebnis, sofern alles erfolgreich war." & vbCr & "Weitere Infos finden Sie in unserer Onlinehilfe im Bereich EV / BZSt." & vbCr & vbCr &
-                            "Sie werden jetzt automatisch abgemeldet.", "Nachrichten", , eStandardIcon.eIconCriticalEvent)
+                            "Sie werden jetzt automatisch abgemeldet.", "Nachrichten", , TDStandardIcon.Critical)
                             DoLogout()
                         End If
                     End If
@@ -509,7 +509,7 @@ Partial Public Class frmBZSt
             ' The last two characters are split off with "_". For a hypothetical "012324" from
             ' MachDRNr6st, the result is "DR-II 0123_24". The "DR-II " prefix guarantees at least
             ' two characters for Left and Right.
-            GibAktenzeichen = Left(GibAktenzeichen, Len(GibAktenzeichen) - 2) & "_" & Right(GibAktenzeichen, 2)
+            GibAktenzeichen = Strings.Left(GibAktenzeichen, Len(GibAktenzeichen) - 2) & "_" & Strings.Right(GibAktenzeichen, 2)
         End If
     End Function
 
@@ -598,7 +598,7 @@ Partial Public Class frmBZSt
                 Case eBZStDocument.eBZSTDocDownload
 
                     ' Nur Dateien mit der erwarteten Endung verwenden
-                    If UCase(Right(filename, Len(mDownloadEndung))) = UCase(mDownloadEndung) Then
+                    If UCase(Strings.Right(filename, Len(mDownloadEndung))) = UCase(mDownloadEndung) Then
                         ' With the Elster stick, files inside the authenticator directory are
                         ' skipped. The file name must also start with mPDFPrefix. A certificate
                         ' file login accepts any file with the expected extension.
@@ -607,7 +607,7 @@ Partial Public Class frmBZSt
                                 If InStr(UCase(clsRtm.MakePath(WarteAufVerzeichnis.Path, filename)), UCase(AUTHENTICATORDIR)) = 0 Then
                                     ' mPDFPrefix is compared with an upper-cased file name, so it
                                     ' matches only if it is itself upper case.
-                                    If UCase(Left(clsRtm.FileName(filename, False), Len(mPDFPrefix))) = mPDFPrefix Then
+                                    If UCase(Strings.Left(clsRtm.FileName(filename, False), Len(mPDFPrefix))) = mPDFPrefix Then
                                         vRename = True
                                     End If
                                 End If

@@ -41,6 +41,7 @@ Partial Class frmBZSt : Inherits WSRtmNet.WSForm
         eErgebnisAbrufen_Einzeln = 1
         eErgebnisAbrufen_Alle = 2
         eErgebnisAbrufen_Zuordnen = 3
+        eErgebnisAbrufen_Neu = 4
     End Enum
 
     Private Enum eLoginWith
@@ -168,7 +169,7 @@ Partial Class frmBZSt : Inherits WSRtmNet.WSForm
         Dim FC As FileStream
 
         On Error Resume Next
-        FC = WSRtmNet.clsRtm.Open(File, WSRtmNet.clsRtm.FileModes.Input, False)
+        FC = WSRtmNet.clsRtm.Open(File, WSRtmNet.clsRtm.FileModes.FILEMODE_INPUT, False)
 
         If Err.Number = 0 Then
             FileDownloadCompleted = True
@@ -224,7 +225,7 @@ Partial Class frmBZSt : Inherits WSRtmNet.WSForm
 
                         If mSeitenaufbau Then
                             If WSRtmNet.clsRtm.WSMsgBox("Die Seite wird noch geladen..." + vbCr + vbCr + "Wollen Sie den Zugriff auf das Portal wirklich beenden?",
-                                                           "Portal schließen", WSRtmNet.Declarations.WSMsgBoxButtons.wsOkCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.Cancel Then
+                                                           "Portal schließen", WSRtmNet.Declarations.WSMsgBoxButtons.OKCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.Cancel Then
                                 Quit = False
                             Else
                                 Abbruch = True
@@ -234,7 +235,7 @@ Partial Class frmBZSt : Inherits WSRtmNet.WSForm
 
                                 Case eBZStDocument.eBZSTDocDateienLoeschen, eBZStDocument.eBZSTDocEndeLoeschen
                                     If WSRtmNet.clsRtm.WSMsgBox("Das Löschen der Ergebnisse ist noch nicht abgeschlossen." + vbCr + vbCr + "Wollen Sie den Zugriff auf das Portal wirklich beenden?",
-                                                   "Portal schließen", WSRtmNet.Declarations.WSMsgBoxButtons.wsOkCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.Cancel Then
+                                                   "Portal schließen", WSRtmNet.Declarations.WSMsgBoxButtons.OKCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.Cancel Then
                                         Quit = False
                                     Else
                                         Abbruch = True
@@ -247,7 +248,7 @@ Partial Class frmBZSt : Inherits WSRtmNet.WSForm
                                         If mLoginWith = eLoginWith.eLoginElsterStick Then
                                             Dim Msg As String = "Das Herunterladen der PDF-Dateien ist noch nicht abgeschlossen." + vbCr + vbCr +
                                                      "Möchten Sie jetzt das Downloadverzeichnis angeben, falls nicht, werden Sie automatisch abgemeldet. "
-                                            If WSRtmNet.clsRtm.WSMsgBox(Msg, "Download noch nicht abgeschlossen", WSRtmNet.Declarations.WSMsgBoxButtons.wsOkCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.OK Then
+                                            If WSRtmNet.clsRtm.WSMsgBox(Msg, "Download noch nicht abgeschlossen", WSRtmNet.Declarations.WSMsgBoxButtons.OKCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.OK Then
 
                                                 WarteAufVerzeichnis?.StopWatch()
 
@@ -269,7 +270,7 @@ Partial Class frmBZSt : Inherits WSRtmNet.WSForm
                                         Else
                                             Dim Msg As String = "Das Herunterladen der PDF-Dateien ist noch nicht abgeschlossen." + vbCr + vbCr +
                                                      "Möchten Sie jetzt den Download abbrechen (Sie werden dann automatisch abgemeldet)?"
-                                            If WSRtmNet.clsRtm.WSMsgBox(Msg, "Download noch nicht abgeschlossen", WSRtmNet.Declarations.WSMsgBoxButtons.wsOkCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.OK Then
+                                            If WSRtmNet.clsRtm.WSMsgBox(Msg, "Download noch nicht abgeschlossen", WSRtmNet.Declarations.WSMsgBoxButtons.OKCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.OK Then
                                                 Abbruch = True
                                             Else
                                                 Quit = False
@@ -280,7 +281,7 @@ Partial Class frmBZSt : Inherits WSRtmNet.WSForm
 
                                 Case eBZStDocument.eBZStDocLogin
                                     If WSRtmNet.clsRtm.WSMsgBox("Sie müssen Ihre Login-Daten angeben..." + vbCr + vbCr + "Wollen Sie den Zugriff auf das Portal wirklich beenden?",
-                                                       "Portal schließen", WSRtmNet.Declarations.WSMsgBoxButtons.wsOkCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.Cancel Then
+                                                       "Portal schließen", WSRtmNet.Declarations.WSMsgBoxButtons.OKCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.Cancel Then
                                         Quit = False
                                     Else
                                         Abbruch = True
@@ -292,7 +293,7 @@ Partial Class frmBZSt : Inherits WSRtmNet.WSForm
                                     ' "Versandbestätigung@4", where 4 is the Posteingang index.
                                     If Not CheckWaittextInPage(WSStart.WSSetting(SECTION, "Versandbestaetigung", "Versandbestätigung@" + CStr(eSeitenSchluesselIndizes.SeitenSchluesselPosteingang))) Then
                                         If WSRtmNet.clsRtm.WSMsgBox("Bitte prüfen Sie Ihre Daten und bestätigen Sie mit Ihrer PIN..." + vbCr + vbCr + "Wollen Sie den Zugriff auf das Portal wirklich beenden?",
-                                                       "Portal schließen", WSRtmNet.Declarations.WSMsgBoxButtons.wsOkCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.Cancel Then
+                                                       "Portal schließen", WSRtmNet.Declarations.WSMsgBoxButtons.OKCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.Cancel Then
                                             Quit = False
                                         Else
                                             Abbruch = True
@@ -304,7 +305,7 @@ Partial Class frmBZSt : Inherits WSRtmNet.WSForm
                                 Case eBZStDocument.eBZSTPruefFehlerAufgetreten
 
                                     If WSRtmNet.clsRtm.WSMsgBox("Es sind noch Fehler im Formular vorhanden. Bitte überprüfen Sie diese..." + vbCr + vbCr + "Wollen Sie den Zugriff auf das Portal wirklich beenden?",
-                                                   "Portal schließen", WSRtmNet.Declarations.WSMsgBoxButtons.wsOkCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.Cancel Then
+                                                   "Portal schließen", WSRtmNet.Declarations.WSMsgBoxButtons.OKCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.Cancel Then
                                         Quit = False
                                     Else
                                         Abbruch = True
@@ -319,7 +320,7 @@ Partial Class frmBZSt : Inherits WSRtmNet.WSForm
                         Quit = False
 
                         If WSRtmNet.clsRtm.WSMsgBox("Die Anfrage ist noch nicht abgeschlossen..." + vbCr + vbCr + "Wollen Sie den Zugriff auf das Portal wirklich beenden?",
-                         "Abfrage noch aktiv", WSRtmNet.Declarations.WSMsgBoxButtons.wsOkCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.OK Then
+                         "Abfrage noch aktiv", WSRtmNet.Declarations.WSMsgBoxButtons.OKCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.OK Then
                             SucheAktiv = False
                             Abbruch = True
                             Quit = True

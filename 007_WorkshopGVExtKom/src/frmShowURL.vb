@@ -13,16 +13,18 @@ Partial Public Class frmShowURL : Inherits WSRtmNet.WSFormUC
     End Enum
 
     ''' <summary>
-    ''' Returns True only when the user pressed Signieren. A missing file returns False without
+    ''' Shows the PDF modally. Returns True only when the user pressed Signieren (without
+    ''' Signiermodus: a preview, which returns False). A missing file returns False without
     ''' showing the form.
     ''' </summary>
-    Public Shared Function ShowPDFFile(PDFFileName As String, Signiermodus As Boolean) As Boolean
+    Public Shared Function ShowPDFFile(PDFFileName As String, Optional Signiermodus As Boolean = False) As Boolean
 
         If clsRtm.Exist(PDFFileName) Then
             Dim frm As New frmShowURL(PDFFileName)
             Dim args As New Dictionary(Of String, Object)
             args.Add("Signiermodus", Signiermodus)
-            Return frm.Go(New WSRtmNet.GoParams(New WSRtmNet.ProgItem(Declarations.ProgIDs.ExtKom), args)) = DialogResult.OK
+            ' 93116 is the menu entry "Elektronische Zustellung" (002), from which the PDF is shown.
+            Return frm.Go(New WSRtmNet.GoParams(New WSRtmNet.ProgItem(93116), args, Declarations.MDITypes.Modal)) = DialogResult.OK
         End If
 
     End Function
@@ -53,19 +55,19 @@ Partial Public Class frmShowURL : Inherits WSRtmNet.WSFormUC
                     End If
                 End If
                 If SignierModus Then
-                    Me.ChangeButton(myButtons.btnAbbrechen, clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.PDFSignierVorgangAbbrechen), "Signieren abbrechen")
+                    Me.ChangeButton(myButtons.btnAbbrechen, clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Cancel), "Signieren abbrechen")
                     Me.AddCommand(myButtons.btnSignieren, "Signieren", "F10 = weiter um diese Datei zu signieren", False, True, Nothing, Nothing, 0, False)
                     Me.DefaultButton = myButtons.btnSignieren
                 End If
                 Browser.Navigate(Me.mURL)
                 WSStart.ChangeMouse(False)
-                ' PDF mode passes new GoParams that carry only the ProgID, so the Signiermodus
-                ' argument does not reach the base form.
-                Return MyBase.Go(New WSRtmNet.GoParams(GoParams.ProgID))
+                ' PDF mode passes new GoParams that carry only the ProgID and the window mode, so the
+                ' Signiermodus argument does not reach the base form.
+                Return MyBase.Go(New WSRtmNet.GoParams(GoParams.ProgID, Nothing, GoParams.MDIChild))
             Else
                 Me.AddCommand(myButtons.btnStartseite, "&Startseite", "Zurück zur Startseite", True, False, Nothing, Nothing, 0, False)
                 With Me.CommandButton(myButtons.btnStartseite)
-                    .Image = wsIcons.GetImageIcon(wsIcons.eIcons.back, 16)
+                    .Image = wsIcons.GetImageIcon(wsIcons.eIcons.BROWSER_BACK, 16)
                     .ImageAlign = ContentAlignment.MiddleCenter
                     .TextAlign = ContentAlignment.MiddleCenter
                     .FlatStyle = FlatStyle.Flat
@@ -75,7 +77,7 @@ Partial Public Class frmShowURL : Inherits WSRtmNet.WSFormUC
                 Return MyBase.Go(GoParams)
             End If
         Else
-            WSRtmNet.clsRtm.WSMsgBox("Es wurde keine Internetseite zum Anzeigen übergeben.", "frmShowURL", WSRtmNet.Declarations.WSMsgBoxButtons.wsOk)
+            WSRtmNet.clsRtm.WSMsgBox("Es wurde keine Internetseite zum Anzeigen übergeben.", "frmShowURL", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly)
             Return DialogResult.Cancel
         End If
 

@@ -197,7 +197,7 @@ Public Class wsWebBrowser
         Catch ex As Exception
             clsRtm.WSMsgBox("Die Initialisierung des Web-Browsers hat nicht funktioniert" & vbCr &
                      "Eventuell hat die Komponente CEFSHARP nicht die korrekte Version oder ist nicht bzw. nicht richtig installiert. ",
-                     "WebBrowser", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.StdIconExclamationRed, ex.Message)
+                     "WebBrowser", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, ex.Message)
             ' Returns False after the message. Browser may already hold a partly set up instance.
             InitCEFBrowser = False
         End Try
@@ -449,7 +449,7 @@ Public Class wsWebBrowser
                 PosATZ = InStr(Text, "@")
                 If PosATZ > 0 Then
                     Target = Mid(Text, PosATZ + 1)
-                    Text = Left(Text, PosATZ - 1)
+                    Text = Strings.Left(Text, PosATZ - 1)
                 End If
             End If
             If Len(Text) > 0 Or Len(LinkTitle) > 0 Then

@@ -36,6 +36,9 @@ Public Enum eTerminIcons
     tiSchluessel = 2
     tiFragezeichen = 4
     tiHaus = 8
+    tiBriefumschlag = 16
+    tiBlaulicht = 32
+    tiGeburtstag = 64
 End Enum
 <ComVisible(False)>
 Public Enum eColorElement

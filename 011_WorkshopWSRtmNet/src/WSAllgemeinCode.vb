@@ -257,30 +257,30 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
 
     Private mUsepath As String
     Private mUsepathUser As String
-    Private mConnection As OleDbConnection
-    Private mConnectionUser As OleDbConnection
+    Private mConnection As SqliteConnection
+    Private mConnectionUser As SqliteConnection
 
     ''' <summary>
     ''' Disposes the command passed by reference before replacing it. Every command made here is
     ''' bound to mConnection.
     ''' </summary>
-    Private Sub CreateSQL(ByVal SQLStatement As String, ByRef Command As OleDbCommand)
+    Private Sub CreateSQL(ByVal SQLStatement As String, ByRef Command As SqliteCommand)
         If Command IsNot Nothing Then
             Command.Dispose()
         End If
-        Command = New OleDbCommand(SQLStatement, mConnection)
+        Command = New SqliteCommand(SQLStatement, mConnection)
     End Sub
 
-    Private Sub CreateSQLUser(ByVal SQLStatement As String, ByRef Command As OleDbCommand)
+    Private Sub CreateSQLUser(ByVal SQLStatement As String, ByRef Command As SqliteCommand)
         If Command IsNot Nothing Then
             Command.Dispose()
         End If
-        Command = New OleDbCommand(SQLStatement, mConnectionUser)
+        Command = New SqliteCommand(SQLStatement, mConnectionUser)
     End Sub
 
     Public Function OpenUserDB(ByVal SQLStatement As String, Optional ByVal Owner As Object = Nothing, Optional ByVal AufrufVon As String = Nothing, Optional ByRef Pfad As String = Nothing, Optional ByVal IgnoreEmpty As Boolean = False, Optional ByRef RecordCount As Integer = 0) As WSDatareader
         Dim Datareader As WSDatareader = Nothing
-        Dim Command As OleDbCommand
+        Dim Command As SqliteCommand
 
         Static strDBLocation As String
 
@@ -293,7 +293,7 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
             Return Nothing
         Else
             If mConnectionUser Is Nothing Then
-                Dim oConn As New OleDbConnection()
+                Dim oConn As New SqliteConnection()
 
                 oConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
                 "Data Source=" & strDBLocation & ";"
@@ -316,7 +316,7 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
 
             If LoopFlag Then
 
-                Command = New OleDbCommand
+                Command = New SqliteCommand
                 ' Ein Datensatz nur zu Statistikzwecken
                 '--------------------------------------
                 Dim Start As Integer = InStr(UCase$(SQLStatement), "FROM")
@@ -364,7 +364,7 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
     Public Function OpenWorkshopMDB(ByVal SQLStatement As String, Optional ByVal Owner As Object = Nothing, Optional ByVal AufrufVon As String = Nothing, Optional ByRef Pfad As String = Nothing, Optional ByVal IgnoreEmpty As Boolean = False, Optional ByRef RecordCount As Integer = 0) As WSDatareader
 
         Dim Datareader As WSDatareader = Nothing
-        Dim Command As OleDbCommand
+        Dim Command As SqliteCommand
         Dim TryAgain As Boolean
         Static mPassword As String
 
@@ -387,11 +387,11 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
             End If
 
             If mConnection Is Nothing Then
-                Dim oConn As New OleDbConnection()
+                Dim oConn As New SqliteConnection()
 
                 oConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
                                          "Data Source=" & clsRtm.MakePath(mUsepath, WSStart.WORKSHOPMDB) & ";" & _
-                                         "Jet OLEDB:Database Password=" & mPassword
+                                         "Jet OLEDB:Database Password=""" & mPassword & """"
 
                 mConnection = oConn
             End If
@@ -423,7 +423,7 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
 
             If LoopFlag Then
 
-                Command = New OleDbCommand
+                Command = New SqliteCommand
                 ' Ein Datensatz nur zu Statistikzwecken
                 '--------------------------------------
                 Dim Start As Integer = InStr(UCase$(SQLStatement), "FROM")
@@ -550,7 +550,7 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
     ''' </summary>
     ''' <returns>Boolscher Rückgabewert. True bei erfolgreich durchgeführter Prüfung und ggf. Installation.</returns>
     Public Function CheckAccessEngine() As Boolean
-        Dim Conn As OleDbConnection
+        Dim Conn As SqliteConnection
         Dim TestConn As Boolean
         Dim iLoop As Integer
         Dim ryKey As String
@@ -570,7 +570,7 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
                 ryKey = clsRtm.MakePath(WSStart.App.Path, "Prg-Arbeitsplatz\AccessDatabaseEngine")
             End If
 
-            Conn = New OleDbConnection
+            Conn = New SqliteConnection
             Conn.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;" & _
                                     "Data Source=" & WSStart.WORKSHOPDB & "; " & _
                                     "Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER;"
@@ -712,6 +712,22 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
 
         Return sPath
 
+    End Function
+
+    ''' <summary>
+    ''' Legt eine fehlende Datenbank (workshop.mdb, user.mdb, wssql.db3 sind SQLite-Dateien) aus dem
+    ''' Skript "Data\&lt;Basisname&gt;.sql" an, das neben dem Programm liegt.
+    ''' </summary>
+    ''' <returns>True, wenn die Datenbank hier angelegt wurde.</returns>
+    Public Function CreateDBFromScript(ByVal Datei As String) As Boolean
+        Dim Skript As String = clsRtm.MakePath(Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location), "Data", clsRtm.BaseName(Datei) & ".sql")
+        If clsRtm.Exist(Datei) OrElse Not clsRtm.Exist(Skript) Then Return False
+        clsRtm.CreatePath(clsRtm.PathName(Datei))
+        Using Conn As New SqliteConnection("Data Source=" & Datei), Command As New SqliteCommand(File.ReadAllText(Skript), Conn)
+            Conn.Open()
+            Command.ExecuteNonQuery()
+        End Using
+        Return True
     End Function
 
 End Module

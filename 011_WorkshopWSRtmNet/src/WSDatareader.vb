@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 Public Class WSDatareader
     Inherits WSDispose
 
-    Public Sub New(Command As OleDbCommand)
+    Public Sub New(Command As Common.DbCommand)
         mCommand = Nothing
         mCommand = Command
     End Sub
@@ -13,7 +13,7 @@ Public Class WSDatareader
     ''' <summary>
     ''' Count is only stored and handed back through the Count property.
     ''' </summary>
-    Public Sub New(Command As OleDbCommand, Count As Integer)
+    Public Sub New(Command As Common.DbCommand, Count As Integer)
         mCommand = Nothing
         mCommand = Command
         mCount = Count
@@ -47,7 +47,7 @@ Public Class WSDatareader
         End If
     End Sub
 
-    Public ReadOnly Property RS As OleDbDataReader
+    Public ReadOnly Property RS As Common.DbDataReader
         Get
             Return mRS
         End Get
@@ -202,8 +202,8 @@ Public Class WSDatareader
         Return Nothing
     End Function
 
-    Private mCommand As OleDbCommand
+    Private mCommand As Common.DbCommand
     Private mEOF As Boolean
-    Private mRS As OleDbDataReader
+    Private mRS As Common.DbDataReader
     Private ReadOnly mCount As Integer
 End Class

@@ -1004,7 +1004,7 @@ Public Module clsCommon
     End Function
 
 
-    Public Sub CToD(ByRef Datum As String, ByRef Tag As Integer, ByRef Monat As Integer, ByRef Jahr As Integer)
+    Public Sub CToD(ByRef Datum As String, Optional ByRef Tag As Integer = 0, Optional ByRef Monat As Integer = 0, Optional ByRef Jahr As Integer = 0)
         ' Datum nach Tag, Monat, Jahr aufteilen
         ' Alles als Integer
         Dim Datum0 As String

@@ -1227,6 +1227,8 @@ Public Class clsInternet
                 z = True
             End If
         End If
+        ' Nicht geholte Datenbanken (workshop.mdb, wssql.db3) aus dem mitgelieferten Skript anlegen.
+        If Not z Then z = WSAllgemeinCode.CreateDBFromScript(MakePath(Pfad, Datei))
 
         Return z
 

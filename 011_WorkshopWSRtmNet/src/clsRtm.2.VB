@@ -154,7 +154,7 @@ Partial Public Module clsRtm
 		Return DB_Open(FileName, Mode, AccessType, 0, -1)
 	End Function
 
-	Public Function DB_Open(ByRef FileName As String, ByVal Mode As FileModes, ByVal AccessType As Boolean, ByVal Laenge As Integer, ByVal Warten As Integer) As FileStream
+	Public Function DB_Open(ByRef FileName As String, ByVal Mode As FileModes, ByVal AccessType As Boolean, Optional ByVal Laenge As Integer = 0, Optional ByVal Warten As Integer = -1) As FileStream
 		Dim Zeit As Date
 		Dim File As FileStream = Nothing
 

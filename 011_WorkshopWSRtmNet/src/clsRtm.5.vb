@@ -273,9 +273,9 @@ Partial Public Module clsRtm
     ''' Überprüft die Rechte für den Zugriff
     ''' </summary>
     ''' <param name="FileName">Der zu prüfende Pfad (muss existieren)</param>
-    ''' <param name="DesiredAccess">Die Zugriffsrechte</param>
+    ''' <param name="DesiredAccess">Die Zugriffsrechte (ohne Angabe: lesen und schreiben)</param>
     ''' <returns>True, falls die Rechte für den Zugriff bestehen - andernfalls false</returns>
-    Public Function CheckFileAccess(FileName As String, DesiredAccess As AccessRights) As Boolean
+    Public Function CheckFileAccess(FileName As String, Optional DesiredAccess As AccessRights = AccessRights.FILE_GENERIC_READ Or AccessRights.FILE_GENERIC_WRITE) As Boolean
         ' Any nonzero result from rtmMain.CheckAccess counts as granted.
         CheckFileAccess = (rtmMain.CheckAccess(FileName, SE_OBJECT_TYPE.SE_FILE_OBJECT, DesiredAccess) <> 0)
     End Function
@@ -416,6 +416,19 @@ Partial Public Module clsRtm
     End Function
 
     ''' <summary>
+    ''' Konvertiert ein Objekt in einen Wahrheitswert
+    ''' </summary>
+    ''' <param name="Obj">Boolean, Zahl oder Text ("True"/"Wahr" oder eine Zahl)</param>
+    ''' <returns>True bei True, "True"/"Wahr" oder einem Wert ungleich 0 - andernfalls False</returns>
+    Public Function BoolVal(Obj As Object) As Boolean
+        If Obj Is Nothing OrElse IsDBNull(Obj) Then Return False
+        If TypeOf Obj Is Boolean Then Return CBool(Obj)
+        Dim Text As String = Trim(CStr(Obj))
+        If String.Equals(Text, "True", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(Text, "Wahr", StringComparison.OrdinalIgnoreCase) Then Return True
+        Return Val(Text) <> 0
+    End Function
+
+    ''' <summary>
     ''' Reads two characters as a little-endian 16-bit value, with SHGSI_ICON (&amp;H100, 256) as
     ''' the byte multiplier. Codes 52 and 18 give 52 + 18 * 256 = 4660. Returns 0 unless both
     ''' characters lie inside S, i.e. Posi runs from 1 to Len(S) - 1.
@@ -460,7 +473,7 @@ Partial Public Module clsRtm
     ''' Runden(2, Zahl, SText)                      ' = 0.12   und SText = "0.12"
     ''' </example>
     ''' </remarks>    
-    Public Function Runden(NachKomma As Integer, ByRef Wert As Double, ByRef SWert As String) As Double
+    Public Function Runden(NachKomma As Integer, ByRef Wert As Double, Optional ByRef SWert As String = Nothing) As Double
 
         ' Places are clamped to 0 to 7, so 9 is treated as 7.
         If NachKomma < 0 Then

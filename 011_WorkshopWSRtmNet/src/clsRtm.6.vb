@@ -369,7 +369,7 @@ Partial Public Module clsRtm
         End If
     End Function
 
-    Public Sub InsertMsg(ByRef Message As String, ByVal Position As Integer, ByRef Text As String)
+    Public Sub InsertMsg(ByRef Message As String, ByVal Position As Integer, Optional ByRef Text As String = Nothing)
         Dim P2 As Integer
         Do
             ' The placeholder is replaced by removing exactly two characters, so Position must be

@@ -4,7 +4,7 @@ Imports Workshop.WSRtmNet
 Public Module FordGemeinsam
     Private mFordDB As clsWSDB
     Public Property FordDBStr As String
-    Private mConnection As System.Data.OleDb.OleDbConnection
+    Private mConnection As Mono.Data.Sqlite.SqliteConnection
     Private cs As String
     Private DBFehler As Boolean
 
@@ -81,7 +81,7 @@ Public Module FordGemeinsam
 
     Public Function OpenFordDB(ByVal SQLStatement As String, Optional ByRef RecordCount As Integer = 0) As WSDatareader
         Dim tStr As String
-        Dim Command As System.Data.OleDb.OleDbCommand
+        Dim Command As Mono.Data.Sqlite.SqliteCommand
         Dim Pos As Integer
         Dim Ready As Boolean
 
@@ -90,7 +90,7 @@ Public Module FordGemeinsam
         ' The connection is created once. Later changes to FordDBStr or the database path do not
         ' reach it.
         If mConnection Is Nothing Then
-            mConnection = New System.Data.OleDb.OleDbConnection With {
+            mConnection = New Mono.Data.Sqlite.SqliteConnection With {
                 .ConnectionString = "Data Source=" & clsRtm.MakePath(cs, FordDBStr) & "; Password=" & "<DB_PASSWORD>" & ";"
             }
         End If
@@ -128,7 +128,7 @@ Public Module FordGemeinsam
         Loop
 
         If Ready Then
-            Command = New System.Data.OleDb.OleDbCommand
+            Command = New Mono.Data.Sqlite.SqliteCommand
             ' The count query keeps everything from the first "FROM". Example: "SELECT a FROM t
             ' WHERE x" is counted as "SELECT COUNT(*) FROM t WHERE x COLLATE NOCASE".
             Pos = InStr(UCase(SQLStatement), "FROM")
@@ -151,11 +151,11 @@ Public Module FordGemeinsam
     ''' <summary>
     ''' Any command passed in is disposed and replaced through ByRef.
     ''' </summary>
-    Private Sub CreateSQL(ByVal SQLStatement As String, ByRef Command As System.Data.OleDb.OleDbCommand)
+    Private Sub CreateSQL(ByVal SQLStatement As String, ByRef Command As Mono.Data.Sqlite.SqliteCommand)
         If Command IsNot Nothing Then
             Command.Dispose()
         End If
-        Command = New System.Data.OleDb.OleDbCommand(SQLStatement, mConnection)
+        Command = New Mono.Data.Sqlite.SqliteCommand(SQLStatement, mConnection)
     End Sub
 
 

@@ -754,7 +754,7 @@ Public Module Gemeinsam
 #End Region
 
 #Region "DB-Verbindungen"
-  Private ReadOnly mConnection As OleDb.OleDbConnection
+  Private ReadOnly mConnection As Mono.Data.Sqlite.SqliteConnection
 #End Region
 
 End Module
