@@ -108,10 +108,10 @@ Public Module Main
             clsRtm.SelectBox(clsRtm.SelectboxConvertTextToItemHelper("Bitte auswählen|CommonFiles - Workshop|Anderer Ordner"),
                              fi,
                              -1,
-                             Declarations.eStartPosition.UseDefault,
+                             Declarations.eStartPosition.keine,
                              0,
                              False,
-                             Declarations.eSelectboxStyle.Standard)
+                             Declarations.eSelectboxStyle.Liste)
             ' Choice 1 is CommonFiles (x86)\Workshop, and choice 2 lets the user pick a folder.
             ' Any other value leaves Pfad Nothing. DirectoryExists then returns False, and the run
             ' ends with "Keine Registrierungen vorgenommen" and 0.
@@ -154,7 +154,7 @@ Public Module Main
                     Progress = New clsProgress
                     ' A progress dialog that cannot be created is tolerated; every later use
                     ' checks for Nothing.
-                    Progress.Go(Nothing, clsProgress.ProgressDialogTyp.Balken, "Registriere Dlls...", Nothing, d.Count, False, Nothing)
+                    Progress.Go(Nothing, clsProgress.ProgressDialogTyp.ProgressBar, "Registriere Dlls...", Nothing, d.Count, False, Nothing)
                 Catch
                     Progress = Nothing
                 End Try
