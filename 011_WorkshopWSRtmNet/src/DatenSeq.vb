@@ -140,7 +140,7 @@ Public Class DatenSeq
 
     Public Overloads Overrides ReadOnly Property Count As Integer
         Get
-            If mMaxItems = 0 Then
+            If mMaxItems <= 0 Then
                 CheckState()
                 Return MyBase.Count
             Else

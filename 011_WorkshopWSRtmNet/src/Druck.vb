@@ -178,10 +178,36 @@ Public Class Druck
         End If
         ' Text is measured against the default printer's settings, made before any printer
         ' name is chosen.
-        mGfx = tmpprtdoc.PrinterSettings.CreateMeasurementGraphics(True)
+        mGfx = MessGrafik(tmpprtdoc.PrinterSettings)
         mGfx.PageUnit = GraphicsUnit.Millimeter
         tmpprtdoc.Dispose()
     End Sub
+
+    ' Mono: libgdiplus lays out and measures text in pixels of 96 dpi whatever the PageUnit.
+    Private Shared ReadOnly TextInPixeln As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
+
+    ''' <summary>
+    ''' Measures a text on mGfx in mm. libgdiplus (Mono) measures in pixels of 96 dpi whatever the
+    ''' PageUnit, so there the box goes in and the size comes out converted.
+    ''' </summary>
+    Private Function MessText(text As String, f As Drawing.Font, Optional Rahmen As SizeF = Nothing, Optional Format As StringFormat = Nothing,
+                              Optional ByRef Zeichen As Integer = 0, Optional ByRef Zeilen As Integer = 0) As SizeF
+        Dim k As Single = If(TextInPixeln, 96 / 25.4F, 1)
+        If Rahmen.IsEmpty Then Rahmen = New SizeF(100000, 100000)
+        Dim S As SizeF = mGfx.MeasureString(text, f, New SizeF(Rahmen.Width * k, Rahmen.Height * k), If(Format, New StringFormat), Zeichen, Zeilen)
+        Return New SizeF(S.Width / k, S.Height / k)
+    End Function
+
+    ''' <summary>
+    ''' The printer's measurement graphics; Mono has none (NotImplementedException), there a bitmap's.
+    ''' </summary>
+    Private Shared Function MessGrafik(Einstellungen As Drawing.Printing.PrinterSettings) As Graphics
+        Try
+            Return Einstellungen.CreateMeasurementGraphics(True)
+        Catch ex As NotImplementedException
+            Return Graphics.FromImage(New Bitmap(1, 1))
+        End Try
+    End Function
 
     ''' <summary>
     ''' Anpassung an den VB6-Code
@@ -1237,6 +1263,20 @@ Public Class Druck
                     End If
                     g.Restore(Save)
                     Save = Nothing
+                ElseIf TextInPixeln Then
+                    ' libgdiplus takes the origin and the rectangle of a text in pixels of 96 dpi,
+                    ' whatever the PageUnit: the origin goes into the transform, which honours it,
+                    ' the rectangle is scaled as MessText measures.
+                    Save = g.Save
+                    g.TranslateTransform(x, y - clsPrintFunctions.GetCellAscent(.Font))
+                    If .PrintArea.Width > 0 Then
+                        g.DrawString(.Text, GetBestFont(command), .FontBrush,
+                                     New RectangleF(0, 0, .PrintArea.Width * 96 / 25.4F, .PrintArea.Height * 96 / 25.4F), .Format)
+                    Else
+                        g.DrawString(.Text, GetBestFont(command), .FontBrush, 0, 0, .Format)
+                    End If
+                    g.Restore(Save)
+                    Save = Nothing
                 Else
                     y -= clsPrintFunctions.GetCellAscent(.Font)       'Ausrichtung an der Grundlinie wie in der alten Ausgabeart
                     If .PrintArea.Width > 0 Then
@@ -1610,7 +1650,7 @@ Public Class Druck
                                fontcolor As Color) As Double
         ' Measurement uses the same font that is drawn, within the width breit and at most
         ' 1000 mm tall. Height and wrap points then agree with the output.
-        Dim S As SizeF = mGfx.MeasureString(text, GetNewFont(schriftgroesse, attr), New SizeF(CSng(breit), 1000))
+        Dim S As SizeF = MessText(text, GetNewFont(schriftgroesse, attr), New SizeF(CSng(breit), 1000))
 
         ' probedruck True only measures and moves druckzeile, and adds nothing.
         If Not probedruck Then
@@ -2568,7 +2608,8 @@ Public Class Druck
     Public Function TextHeight(text As String) As Double
         ' Measured on mGfx, which was made from the default printer's settings. If mGfx is
         ' Nothing, the result is 0.
-        Return mGfx?.MeasureString(text, Font).Height
+        If mGfx Is Nothing Then Return 0
+        Return MessText(text, Font).Height
     End Function
 
     ''' <summary>
@@ -2578,7 +2619,8 @@ Public Class Druck
     ''' <returns>Gibt die Breite des Strings in mm zurück</returns>
     ''' <remarks></remarks>
     Public Function TextWidth(text As String) As Double
-        Return mGfx?.MeasureString(text, Font).Width
+        If mGfx Is Nothing Then Return 0
+        Return MessText(text, Font).Width
     End Function
 #End Region
 
@@ -2688,7 +2730,7 @@ Public Class Druck
         If PrintCom.CommandType = clsPrintCommand.ePrintCommandTypes.RTF Then
             ' The measurement graphics are made once and kept for every later RTF measurement.
             If mGfx2 Is Nothing Then
-                mGfx2 = tmpprtdoc.PrinterSettings.CreateMeasurementGraphics
+                mGfx2 = MessGrafik(tmpprtdoc.PrinterSettings)
                 mGfx2.PageUnit = GraphicsUnit.Millimeter
                 tmpprtdoc.Dispose()
                 tmpprtdoc = Nothing
@@ -2856,7 +2898,7 @@ Public Class Druck
         Dim l As Integer
 
         If text.Length > 0 Then
-            mGfx.MeasureString(text, Font, PrintAreaSize, New StringFormat, c, l)
+            MessText(text, Font, PrintAreaSize, New StringFormat, c, l)
             Return c
         End If
 
@@ -2868,7 +2910,7 @@ Public Class Druck
         Dim l As Integer
 
         If text.Length > 0 Then
-            mGfx.MeasureString(text, Font, PrintAreaSize, Format, c, l)
+            MessText(text, Font, PrintAreaSize, Format, c, l)
             Return c
 
         End If
@@ -2880,7 +2922,7 @@ Public Class Druck
         Dim l As Integer
 
         If text.Length > 0 Then
-            mGfx.MeasureString(text, Font, PrintAreaSize, New StringFormat, c, l)
+            MessText(text, Font, PrintAreaSize, New StringFormat, c, l)
             Return l
 
         End If
@@ -3761,7 +3803,7 @@ Public Class Druck
         ' The returned X is the start plus the measured width, in mm, in the font that mm has
         ' just set.
         mm(StartY, StartX, text)
-        StartX += mGfx.MeasureString(text, Font).Width
+        StartX += MessText(text, Font).Width
         Return StartX
 
     End Function
@@ -3770,7 +3812,7 @@ Public Class Druck
 
         ' The colour overload keeps the current font size.
         mm(StartY, StartX, text, CInt(Font.Size), c)
-        StartX += mGfx.MeasureString(text, Font).Width
+        StartX += MessText(text, Font).Width
         Return StartX
 
     End Function
@@ -3778,7 +3820,7 @@ Public Class Druck
     Private Function DruckInZeile(StartX As Single, StartY As Single, text As String, s As Integer, Optional DruckKonstante As eWSDruckKonstantenVB6 = eWSDruckKonstantenVB6.wsNormal) As Single
 
         mm(StartY, StartX, text, s, DruckKonstante)
-        StartX += mGfx.MeasureString(text, Font).Width
+        StartX += MessText(text, Font).Width
         Return StartX
 
     End Function
@@ -3786,7 +3828,7 @@ Public Class Druck
     Private Function DruckInZeile(StartX As Single, StartY As Single, text As String, f As Drawing.Font, Optional DruckKonstante As eWSDruckKonstantenVB6 = eWSDruckKonstantenVB6.wsNormal) As Single
 
         mm(StartY, StartX, text, CInt(f.Size), DruckKonstante)
-        StartX += mGfx.MeasureString(text, f).Width
+        StartX += MessText(text, f).Width
         Return StartX
 
     End Function
@@ -3794,7 +3836,7 @@ Public Class Druck
     Private Function DruckInZeile(StartX As Single, StartY As Single, text As String, c As Color, f As Drawing.Font, Optional DruckKonstante As eWSDruckKonstantenVB6 = eWSDruckKonstantenVB6.wsNormal) As Single
 
         mm(StartY, StartX, text, CInt(f.Size), DruckKonstante, c)
-        StartX += mGfx.MeasureString(text, f).Width
+        StartX += MessText(text, f).Width
         Return StartX
 
     End Function

@@ -32,7 +32,7 @@ Public Class Editfield
     Private mNoCursorTab As Boolean
     Private mNoEvent As Boolean
     Private mStatus As Control
-    Private mText As String
+    Private mText As String = String.Empty
     Private mTitelWidth As Integer
     Private mTitleAlign As ContentAlignment
     Private mTooltipText As String

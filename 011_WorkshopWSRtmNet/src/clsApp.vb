@@ -63,6 +63,9 @@ Public Class clsApp
             If UBound(Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)) > 0 Then
                 PrevInstance = True
             End If
+            ' Mono names the other instances after the runtime (mono-sgen): they count when their command line runs this program.
+            If Not PrevInstance AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then PrevInstance = Process.GetProcesses.Any(Function(P) P.Id <> Process.GetCurrentProcess.Id AndAlso
+                IO.File.Exists("/proc/" & P.Id & "/cmdline") AndAlso IO.File.ReadAllText("/proc/" & P.Id & "/cmdline").Split(ChrW(0)).Any(Function(A) IO.Path.GetFileName(A) = IO.Path.GetFileName(Reflection.Assembly.GetEntryAssembly.Location)))
         End Get
     End Property
     Public ReadOnly Property Title() As String

@@ -905,7 +905,7 @@ Public Class clsInternet
     Public Function CheckInternetState() As ConnectedState
         Dim URL As String
 
-        URL = If(Len(mHome) > 0, mHome, "https://www.nordwerk-updates.example")
+        URL = If(Len(mHome) > 0, mHome, UpdateServer)
 
         If NativeMethods.InternetCheckConnection(URL, FLAG_ICC_FORCE_CONNECTION, 0) = 1 Then
             mInternetActive = True
@@ -932,6 +932,16 @@ Public Class clsInternet
         Get
             CheckInternetState()
             Return mInternetActive
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Der Update-Server: [URL] Update in wssettings.ini, direkt gelesen (WSSetting holt die Datei selbst von hier), sonst der Vorgabewert.
+    ''' </summary>
+    Private ReadOnly Property UpdateServer As String
+        Get
+            UpdateServer = INIGetValue(MakePath(RuntimeDataDir, PROG_ID, "wssettings.ini"), "URL", "Update")
+            If Len(UpdateServer) = 0 Then UpdateServer = "https://www.nordwerk-updates.example"
         End Get
     End Property
 
@@ -996,7 +1006,7 @@ Public Class clsInternet
         If Erfolg <= 0 And Not mTimedOut Then
 
             RegLoeschen(HKeys.HKEY_CURRENT_USER, Nothing, REGKEY_HOMEPAGE)
-            URL = "https://www.nordwerk-updates.example"
+            URL = UpdateServer
 
             Do
                 Found = True

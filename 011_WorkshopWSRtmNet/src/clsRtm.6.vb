@@ -700,7 +700,13 @@ Partial Public Module clsRtm
         If Not WSKill Then
             If Exist(Pfad) Then
                 Try
-                    My.Computer.FileSystem.DeleteFile(Pfad, FileIO.UIOption.OnlyErrorDialogs, If(InPapierkorb, FileIO.RecycleOption.SendToRecycleBin, FileIO.RecycleOption.DeletePermanently))
+                    ' Mono's DeleteFile with a UIOption takes the file for a folder and fails, so
+                    ' a permanent delete goes through System.IO.
+                    If InPapierkorb Then
+                        My.Computer.FileSystem.DeleteFile(Pfad, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                    Else
+                        IO.File.Delete(Pfad)
+                    End If
                     WSKill = True
                 Catch ex As Exception
                     WSKill = False

@@ -221,6 +221,9 @@ Partial Public Module clsRtm
                 Else
                     Return 0
                 End If
+            Catch ex As System.ComponentModel.Win32Exception When IO.Path.DirectorySeparatorChar = "/"c AndAlso Parameters Is Nothing
+                ' Mono (from 6.6) no longer hands an address or a document to the desktop's opener itself: xdg-open takes it.
+                Return ShellExecuteIntern("xdg-open", Nothing, """" & File & """", Wait)
             Catch ex As Exception
                 Return -1
 

@@ -46,6 +46,11 @@ Public Class frmAbout
         Me.Close()
     End Sub
 
+    Private Sub cmdLicence_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdLicence.Click
+        'Lizenzinformation der Anwendung (sichtbar mit CANSHOWLICENCE)
+        CallProgID(StdProgIDs.HelpLicence)
+    End Sub
+
     Private Sub cmdSysteminfo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSysinfo.Click
         'Eventhandler für das Ereigniss ClickCommand
         StartSysInfo()

@@ -90,12 +90,17 @@ Public Class frmBeenden
    End Sub
 
    Private Sub frmBeenden_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+      ' Under Mono (no window manager) the frame in ClientSize shifts between calls: only the outer call adjusts, and only the width.
+      Static Busy As Boolean
+      If Busy Then Exit Sub
+      Busy = True
       Dim breit As Integer = WSLogo.Image.Width
       If Label1.Width > breit Then breit = Label1.Width
       ' Client width follows the wider of logo and Label1, plus ABSTAND per side; height is kept.
-      Me.ClientSize = New Size(breit + 2 * clsCommon.ABSTAND, Me.ClientSize.Height)
+      Me.Width += breit + 2 * clsCommon.ABSTAND - Me.ClientSize.Width
       Label1.Left = (Label1.Parent.Width - Label1.Width) \ 2
       GroupBox1.Height = WsLabel1.Bottom + Label1.Height
+      Busy = False
    End Sub
 
 End Class

@@ -631,7 +631,7 @@ Public Class frmMain
                         e.Handled = True
                     End If
 
-                Case 10 To 99, 99900 To 99920
+                Case 10 To 99, 99900 To 99920, StdProgIDs.idDesktop
                     'Hier werden Funktionen aufgerufen, die grundsätzlich vor dem Urlauf des zum Menüpunkt gehörenden Ereignisses
                     'ausgeführt werden
                     On Error GoTo ErrHandlerEvent
@@ -1256,7 +1256,7 @@ ErrHandlerEvent:
 
             Case StdProgIDs.ServicePrinters
                 S = Nothing
-                S = e.Args("Printer").ToString
+                If e.Args?.ContainsKey("Printer") Then S = e.Args("Printer").ToString
                 If Len(S) > 0 Then
                     ' Quotes are stripped from the printer name so it cannot break the quoted /n
                     ' argument.
@@ -2036,7 +2036,7 @@ NoControlsOnForm:
         End If
     End Sub
 
-    Private Sub mnuFenster_Desktop_Click(sender As Object, e As EventArgs) Handles mnuFenster_Desktop.Click
+    Private Sub mnuFenster_Desktop_Click(sender As Object, e As EventArgs)
         With Me.mnuFenster_Desktop
             If .Checked Then
                 .Checked = False
@@ -2089,6 +2089,7 @@ NoControlsOnForm:
     End Sub
 
     Private Sub frmMain_MdiChildActivate(sender As Object, e As EventArgs) Handles Me.MdiChildActivate
-        'Abfangen der Aktivierung eines Child-Fensters
+        'Abfangen der Aktivierung eines Child-Fensters (Mono sendet den Kindern kein WM_MDIACTIVATE, das Subclass.WMHandler weiterleitet)
+        If TypeOf ActiveMdiChild Is WSFormBase Then ChildActivate(DirectCast(ActiveMdiChild, WSFormBase)) Else ChildDeactivate(Nothing)
     End Sub
 End Class

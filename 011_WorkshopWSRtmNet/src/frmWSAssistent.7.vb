@@ -556,6 +556,13 @@ Partial Public Class frmWSAssistent
 
         Select Case e.ID
             Case 0     'Default-OK "Fertigstellen"
+                ' With a report as the last page, Fertigstellen on the page before it goes on to
+                ' the report as Weiter does (AssReady, then the report page); the form stays open.
+                If LastPageIsReport AndAlso mAktuelleSeite = mAnzahlSchritte - 1 Then
+                    frmWSAssistent_CommandClick(sender, New WSCommandClickEventArgs(WSButtons.WegKnopf))
+                    e.Cancel = True
+                    Exit Sub
+                End If
                 'Schritt ist größer als Schritt mit ReportEngine --> RaiseEvent AssInit aufrufen
                 mNaechsteSeite = mAnzahlSchritte + 1
                 'Schritt fertigstellen

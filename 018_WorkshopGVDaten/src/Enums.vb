@@ -1465,6 +1465,12 @@ Public Module Enums
         DokumentKlasse = 30
         DokumentTyp = 31
         Bestandteil = 32
+        ' the lists that 020's CodeListe_Version knows with a default version
+        Instanzbehoerde = 33
+        Telekommunikationsart = 34
+        Personenstatus = 35
+        GerichtszweigTyp_1 = 36
+        Bundesland = 37
     End Enum
 
 #End Region

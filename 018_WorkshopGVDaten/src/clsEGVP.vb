@@ -676,6 +676,16 @@ Public Class clsEGVP
 
     End Sub
 
+    ''' <summary>
+    ''' True when the user's federal state has not (yet) joined the procedure of the message type.
+    ''' The settings name those states per type: [EGVP] LandGesperrt&lt;Typ&gt;=&lt;Land&gt;,&lt;Land&gt;
+    ''' (numbers as in [SAFEID] LAND&lt;n&gt;; dated as CurrentSetting reads them).
+    ''' </summary>
+    Public Function CheckEGVPLandGesperrt(ByVal Typ As eEGVPNachrichtenTyp) As Boolean
+        Dim Laender() As String = Split(Replace(Allgemein.CurrentSetting("EGVP", "LandGesperrt" & CStr(CInt(Typ)), String.Empty), " ", ""), ",")
+        Return Array.IndexOf(Laender, CStr(CInt(Allgemein.Schalter.Bundesland))) >= 0
+    End Function
+
     ReadOnly Property ErrorDescription As String
         Get
             ErrorDescription = mErrorDescription

@@ -172,14 +172,14 @@ Public Class clsLizenz
             First = 67
         End If
 
-        If IstIde AndAlso Not IstWS Then
+        If (IstIde AndAlso Not IstWS) OrElse Sep_Drive = SEP_PATH Then
             Last = First
         Else
             Last = 90
         End If
 
         For i = First To Last
-            LW = ChrW(i) + Sep_Drive
+            LW = If(Sep_Drive = SEP_PATH, WinDrive, ChrW(i) + Sep_Drive)
             If Exist(MakePath(LW, "Workshop", "GVBas", "*.*")) OrElse System.IO.Directory.Exists(MakePath(LW, "Workshop", "GVBas", "GVDat")) Then
                 Laufwerk += 1
                 ReDim Preserve RootPfad(Laufwerk)
@@ -203,7 +203,7 @@ Public Class clsLizenz
                 Load = Load & "Ist dieser Computer ein zusätzlicher Arbeitsplatz?"
                 Select Case WSMsgBox(Load, "Anmeldung", WSMsgBoxButtons.YesNoCancel, TDStandardIcon.Warning)
                     Case TaskDialogResult.No
-                        DatenPfad = MakePath(DriveName(GetFolderPath(Environment.SpecialFolder.Windows)), "Workshop", "GVBas")
+                        DatenPfad = MakePath(WinDrive, "Workshop", "GVBas")
                         NoData = True
                         AW(1) = "0000"  'Gruppe
                         AW(4) = "PFIFFIG"  'Zweitname
@@ -377,6 +377,13 @@ Public Class clsLizenz
         sTimeOut = UsePfad
         Return sTimeOut
     End Function
+
+    ''' <summary>Das Laufwerk von Windows; wo es keine Laufwerksbuchstaben gibt (Linux), das Benutzerverzeichnis.</summary>
+    Private ReadOnly Property WinDrive As String
+        Get
+            Return If(Sep_Drive = SEP_PATH, GetFolderPath(Environment.SpecialFolder.UserProfile), DriveName(GetFolderPath(Environment.SpecialFolder.Windows)))
+        End Get
+    End Property
 
     Private Sub UpdateLicence(ByRef Datenbereich As String)
         Dim T As String
@@ -1087,7 +1094,7 @@ Public Class clsLizenz
         Dim D As String = String.Empty
         Dim d1 As String
 
-        d1 = MakePath(DriveName(GetFolderPath(Environment.SpecialFolder.Windows)), "Workshop", "GVBas")
+        d1 = MakePath(WinDrive, "Workshop", "GVBas")
         CreatePath(d1)
 
         If System.IO.Directory.Exists(MakePath(d1, "GVDat")) Then

@@ -843,9 +843,9 @@ End Class
 Public Class clsAssiDatas
     Inherits clsMDBDaten
 
-    Friend Sub New(SeiteID As Integer)
+    Public Sub New(SeiteID As Integer)
         ' Rows come in Index column order, which is the load order of the fields.
-        MyBase.New(GetType(clsAssiData), "SELECT * FROM AssiData WHERE SeiteID=" & SeiteID & " ORDER BY Index")
+        MyBase.New(GetType(clsAssiData), "SELECT * FROM AssiData WHERE SeiteID=" & SeiteID & " ORDER BY [Index]")
     End Sub ' New
 
     ''' <summary>

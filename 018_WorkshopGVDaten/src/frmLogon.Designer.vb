@@ -355,7 +355,7 @@ Partial Class frmLogon
         '
         Me.WSLogo.BackColor = System.Drawing.Color.Transparent
         Me.WSLogo.Dock = System.Windows.Forms.DockStyle.Top
-        Me.WSLogo.Image = CType(resources.GetObject("WSLogo.Image"), System.Drawing.Image)
+        Me.WSLogo.Image = New System.Drawing.Bitmap(GetType(WSRtmNet.WSForm).Assembly.GetManifestResourceStream("Workshop.WSRtmNet.WSLogo.png"))
         Me.WSLogo.InitialImage = Nothing
         Me.WSLogo.Location = New System.Drawing.Point(0, 0)
         Me.WSLogo.Name = "WSLogo"

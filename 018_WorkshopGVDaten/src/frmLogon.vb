@@ -80,6 +80,8 @@ Public Class frmLogon
         ToolTipText(cmdCode1) = ToolTipText(cmdCode0)
         ToolTipText(cmdAendern) = "Hier können Sie das aktuelle Passwort ändern"
 
+        ' Die Aufrufer (Anmeldung, Benutzerverwaltung) lesen das Ergebnis nach Go: der Dialog ist modal.
+        GoParams.MDIChild = MDITypes.Modal
         MyBase.Go(GoParams)
 
         Return DialogResult.OK
@@ -741,7 +743,7 @@ FehlerBehandlung:
     End Sub
 
     Private Sub txtPWs_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPW0.TextChanged, txtPW1.TextChanged, txtPW2.TextChanged
-        VHelper.Check(sender)
+        VHelper?.Check(sender)
     End Sub
 
     Private Sub TM_Elapsed(sender As Object, e As Timers.ElapsedEventArgs) Handles TM.Elapsed

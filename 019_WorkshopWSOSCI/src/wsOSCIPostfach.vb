@@ -86,6 +86,7 @@ Public Class wsOSCIPostfach
         ' The watcher is created after the initial scan, so folders found by the scan are not
         ' reported as new.
         Watcher = New FileSystemWatcher(mPath.FullName)
+        Watcher.EnableRaisingEvents = True
 
         mInitialized = True
     End Sub

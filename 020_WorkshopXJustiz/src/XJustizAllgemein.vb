@@ -28,15 +28,15 @@ Public Const XMLNAME_XMELD_ANTWORT As String = "xmeld_antwort.xml"
                      & "Ihr Bundesland " & Allgemein.LandName(Nothing, False) _
                      & " ist dem gewünschten Verfahren (noch) nicht beigetreten. Sie können diese Funktion daher leider (noch) nicht nutzen.",
                       "EGVP",
-                      WSMsgBoxButtons.OK,
-                      TDStandardIcon.WSExclamation,
+                      WSMsgBoxButtons.OKOnly,
+                      TDStandardIcon.Exclamation,
                       Nothing)
     End If
   End Function
 
   Private Function CodeToString(ByVal CL As GVDaten.Enums.eCodeliste, Optional ByVal TypZenVG As Boolean = False) As String
     CodeToString = CStr(CL)
-    If CL = GVDaten.Enums.eCodeliste.Gericht_zenVG Then
+    If CL = GVDaten.Enums.eCodeliste.Gerichte Then
       If TypZenVG Then
         If Workshop.GVDaten.Allgemein.ForumSTARLand(Workshop.GVDaten.Allgemein.Schalter.Bundesland) Then
           CodeToString = "6F"
@@ -53,7 +53,7 @@ Public Const XMLNAME_XMELD_ANTWORT As String = "xmeld_antwort.xml"
         Select Case CL
           Case Enums.eCodeliste.Instanzbehoerde
             CodeListe_Version = "3.0"
-          Case Enums.eCodeliste.Sachgebietstyp3
+          Case Enums.eCodeliste.Sachgebiet
             CodeListe_Version = "2.1"
           Case Enums.eCodeliste.Telekommunikationsart
             CodeListe_Version = "2.1"
@@ -73,23 +73,23 @@ Public Const XMLNAME_XMELD_ANTWORT As String = "xmeld_antwort.xml"
   Public Function GibSafeID(Verfahren As GVDaten.Enums.eTabs) As String
     GibSafeID = String.Empty
     Select Case Verfahren
-      Case Enums.eTabs.eeZenVG
+      Case Enums.eTabs.eTabZenvg
         If Testumgebung Then
           Select Case TestLandZenVG
-            Case Declarations.eBundeslaender.eBB, Declarations.eBundeslaender.eBR, Declarations.eBundeslaender.eHH
-            Case Declarations.eBundeslaender.eHB
+            Case Declarations.eBundeslaender.BRANDENBURG, Declarations.eBundeslaender.BERLIN, Declarations.eBundeslaender.HAMBURG
+            Case Declarations.eBundeslaender.BREMEN
               GibSafeID = "safe-st1-1386241053128-011378392"
-            Case Declarations.eBundeslaender.eHE
+            Case Declarations.eBundeslaender.HESSEN
               GibSafeID = "safe-st1-1352296870680-011123285"
-            Case Declarations.eBundeslaender.eMV
+            Case Declarations.eBundeslaender.MECKPOMM
               GibSafeID = "safe-st1-1352296926590-011123354"
-            Case Declarations.eBundeslaender.eNI
+            Case Declarations.eBundeslaender.NIEDERSACHSEN
               GibSafeID = "safe-st1-1352296990399-011123425"
-            Case Declarations.eBundeslaender.eNW
+            Case Declarations.eBundeslaender.NRW
               GibSafeID = "safe-st1-1352297081879-011123516"
-            Case Declarations.eBundeslaender.eSH
+            Case Declarations.eBundeslaender.SCHLESWIG
               GibSafeID = "safe-st1-1352297139298-011123564"
-            Case Declarations.eBundeslaender.eTH
+            Case Declarations.eBundeslaender.THUERINGEN
               GibSafeID = "safe-st1-1352297174376-011123598"
           End Select
         Else
@@ -98,7 +98,7 @@ Public Const XMLNAME_XMELD_ANTWORT As String = "xmeld_antwort.xml"
             GibSafeID = Allgemein.Anwender.ZenVGSafeID
           End If
         End If
-      Case Enums.eTabs.eeDRV
+      Case Enums.eTabs.eTabDRV
         If Testumgebung Then
           GibSafeID = DRV_SAFEID_TEST
         Else
@@ -107,13 +107,13 @@ Public Const XMLNAME_XMELD_ANTWORT As String = "xmeld_antwort.xml"
             GibSafeID = Allgemein.Anwender.DRVSafeID
           End If
         End If
-      Case Enums.eTabs.eeKBA
+      Case Enums.eTabs.eTabKBA
         If Testumgebung Then
           GibSafeID = KBA_SAFEID_TEST
         Else
           GibSafeID = WSStart.WSSetting("SAFEID", "KBA")
         End If
-      Case Enums.eTabs.eeMRA
+      Case Enums.eTabs.eTabMRA
         If Testumgebung Then
           GibSafeID = MRA_SAFEID_TEST
         Else

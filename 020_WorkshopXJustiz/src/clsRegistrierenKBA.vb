@@ -37,7 +37,7 @@ Public Class clsRegistrierenKBA : Inherits WSClass
 
     With mEGVP
       If .IsInstalled Then
-        mSafeID = .Safe_ID
+        mSafeID = .SafeID
       End If
     End With
 
@@ -48,10 +48,10 @@ Public Class clsRegistrierenKBA : Inherits WSClass
 
   Private Sub RegistrierungKBA()
 
-    If mEGVP.CheckEGVPLandGesperrt(Enums.eEGVPNachrichtenTyp.eKBAAnfrage) Then Exit Sub
+    If mEGVP.CheckEGVPLandGesperrt(Enums.eEGVPNachrichtenTyp.eEGVPNachrichtKBA) Then Exit Sub
     Dim HaftungAbgestimmt As Boolean = clsRtm.BoolOption(REGKEY_KBA, "HaftungKBA")
     If HaftungAbgestimmt = False Then
-      If clsRtm.MsgBoxPrint(DBs.ProgrammDaten.StandardText("HaftungKBA"), buttons:=WSMsgBoxButtons.YesNo, iIcon:=wsIcons.eIcons.imgQuestion, ID:="Haftungsausschluss KBA") = TaskDialogResult.Yes Then
+      If clsRtm.MsgBoxPrint(DBs.ProgrammDaten.StandardText("HaftungKBA"), Buttons:=WSMsgBoxButtons.YesNo, Icon:=wsIcons.eIcons.QUESTION, Title:="Haftungsausschluss KBA") = TaskDialogResult.Yes Then
         clsRtm.BoolOption(REGKEY_KBA, "HaftungKBA") = True
         WSStart.SchreibeLogBuch("EGVP - KBA", "Haftungsausschluss für KBA wurde akzeptiert.")
         HaftungAbgestimmt = True
@@ -119,33 +119,33 @@ Public Class clsRegistrierenKBA : Inherits WSClass
   Private Sub Assi_AssLoadPage(ByVal Page As Integer, ByRef Titel As String, ByRef Hilfe As String) Handles Assi.AssLoadPage
     With Assi
       'Titel = Welche Seite, Hilfe = gibt einen Hilfetext an.
-      .Symbol = wsIcons.eIcons.imgStammdaten
+      .Symbol = wsIcons.eIcons.ANWENDERSTAMM
       Select Case Page
         Case 1
           Titel = "Geben Sie die erforderlichen Daten ein"
           .Elemente = 4
           With .Data(CInt(eCtrls.apgRegKBADaten))
-            .TypeOfControl = Declarations.assControlType.assInfo
+            .TypeOfControl = Declarations.assControlType.eLabel
             .Caption = "Um die erforderliche Registrierung beim KBA durchführen zu können, geben Sie hier bitte" & vbNewLine _
            & "die Ihnen vom KBA per Post mitgeteilten Registrierungsdaten ein." & vbNewLine _
            & "Beim Klick auf ""OK"", wird eine EGVP-Nachricht erzeugt, die Sie wie gewohnt per EGVP" & vbNewLine _
            & "importieren und verschicken müssen." & vbCr
           End With
           With .Data(CInt(eCtrls.ctRegKBAKdNr))
-            .TypeOfControl = Declarations.assControlType.assInputBox
+            .TypeOfControl = Declarations.assControlType.eEditField
             .FirstControl = True
             .Caption = "KBA-Kundennummer"
             .UseWidth = 60
             .Result = mRegKBAKdNr
           End With
           With .Data(CInt(eCtrls.ctRegKBANutzer))
-            .TypeOfControl = Declarations.assControlType.assInputBox
+            .TypeOfControl = Declarations.assControlType.eEditField
             .Caption = "KBA-Benutzerkennung (UserID)"
             .UseWidth = 60
             .Result = mRegKBANutzer
           End With
           With .Data(CInt(eCtrls.ctRegKBAPasswort))
-            .TypeOfControl = Declarations.assControlType.assInputBox
+            .TypeOfControl = Declarations.assControlType.eEditField
             .Caption = "KBA-Passwort"
             .UseWidth = 60
             .Result = mRegKBAPasswort
@@ -164,26 +164,26 @@ Public Class clsRegistrierenKBA : Inherits WSClass
 
   Private Function CreateXJustiznachricht() As Boolean
     'Namespace nach Xjustiz xjustiz_nachricht
-    Dim xmlXJustiz As New Workshop.XJustiz.XJustiz.nachrichtgdsuebermittlungSchriftgutobjekte0005005
+    Dim xmlXJustiz As New XJustiz351.nachrichtgdsuebermittlungSchriftgutobjekte0005005
     'Kopf anlegen
     Dim DateiListe As List(Of String) = Nothing
     Dim XJustizFile As String
 
     XJustizFile = clsRtm.MakePath({WSStart.App_DataDir, XJustizAllgemein.XMLNAME_XJUSTIZ})
     Try
-      xmlXJustiz.nachrichtenkopf = New XJustiz.TypeGDSNachrichtenkopf
+      xmlXJustiz.nachrichtenkopf = New XJustiz351.TypeGDSNachrichtenkopf
       With xmlXJustiz
         With .nachrichtenkopf
           .erstellungszeitpunkt = clsCommon.DateTimeIso8601
-          .auswahl_absender = New XJustiz.TypeGDSNachrichtenkopfAuswahl_absender
+          .auswahl_absender = New XJustiz351.TypeGDSNachrichtenkopfAuswahl_absender
           .auswahl_absender.Item = Allgemein.Anwender.DienstKurz & " " & Allgemein.Anwender.Name
-          .auswahl_empfaenger = New XJustiz.TypeGDSNachrichtenkopfAuswahl_empfaenger
+          .auswahl_empfaenger = New XJustiz351.TypeGDSNachrichtenkopfAuswahl_empfaenger
           .auswahl_empfaenger.Item = "KBA-ZFZR"
           .eigeneNachrichtenID = clsRtm.GUIDToString.ToUpper
           .herstellerinformation = XJustizCreate.HerstellerInfo
         End With
-        .grunddaten = New XJustiz.TypeGDSGrunddaten
-        .grunddaten.verfahrensdaten = New XJustiz.TypeGDSGrunddatenVerfahrensdaten
+        .grunddaten = New XJustiz351.TypeGDSGrunddaten
+        .grunddaten.verfahrensdaten = New XJustiz351.TypeGDSGrunddatenVerfahrensdaten
         .grunddaten.verfahrensdaten.instanzdaten = XJustizCreate.CreateInstanzdaten _
       (Abteilung:=Nothing, Az:=If(Len(Allgemein.Abrechnung(25)) > 0, Allgemein.Abrechnung(25), "unbekannt"), AuswInstBehoerde:=Allgemein.Anwender.DienstKurz & " " & Allgemein.Anwender.Name, InstanzNr:=Nothing, KurzRubrum:=Nothing, Sachgebiet:="034", SachgebietZusatz:=Nothing, Telekommunikation:=Nothing, VerfahrensGegenstand:=BETREFFEGVPNACHRICHT, VerfahrenInstanzNr:=Nothing)
         .schriftgutobjekte = XJustizCreate.CreateSchriftgutObj(Dateien:=DateiListe)
@@ -193,9 +193,9 @@ Public Class clsRegistrierenKBA : Inherits WSClass
     Catch ex As Exception
       CreateXJustiznachricht = False
       If Not ex.InnerException Is Nothing Then
-        clsRtm.WSMsgBox("Es ist folgender Fehler aufgetreten:" & vbNewLine & ex.InnerException.Message, "Fehler beim Serialisieren", WSMsgBoxButtons.OK, TDStandardIcon.WSError, Nothing)
+        clsRtm.WSMsgBox("Es ist folgender Fehler aufgetreten:" & vbNewLine & ex.InnerException.Message, "Fehler beim Serialisieren", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
       Else
-        clsRtm.WSMsgBox("Es ist folgender Fehler aufgetreten:" & vbNewLine & ex.Message, "Fehler beim Serialisieren", WSMsgBoxButtons.OK, TDStandardIcon.WSError, Nothing)
+        clsRtm.WSMsgBox("Es ist folgender Fehler aufgetreten:" & vbNewLine & ex.Message, "Fehler beim Serialisieren", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
       End If
     End Try
   End Function

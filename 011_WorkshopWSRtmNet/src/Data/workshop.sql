@@ -562,6 +562,15 @@ INSERT INTO Masken (ID, Name, IO) VALUES (24, 'Lagerbuch', 'Lagerbuch,9
 
 -- Print layouts of the jobs; text block 1 prints the layout name where its overlay stands.
 INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (1, 'Formularname', '+000+000012001«PRTNAME»');
+-- 009 clsGV20: the cover sheet of a register with the counts that it sets as variables.
+INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2, 'Deckblatt DR', '+000+000016001«PRTNAME» «JAHR»
++012+000010000Neueintragungen im Zeitraum: «NEUEINTRAGUNGEN» (letzte DR-Nr.: «LETZTEDRNR»)
++018+000010000abzuziehen: «ANZAHLABZIEHEN» (Übertrag: «UEBERTRAG», innerhalb abgegeben: «ABGABEINNERHALB», Mehrfacherfassungen: «MEHRFACHERFASSUNGEN»)
++024+000010001Ergebnis: «ERGEBNIS»
++030+000010000Isolierte Zustellungen: «ANZAHLZUSTELLUNGEN»
++036+000010000Protestaufträge: «PROTESTAUFTRAEGE»
++042+000010000Unerledigte Aufträge: «UNERLEDIGTE»
++054+000010000Gedruckt am «DRUCKDATUM»');
 INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (15, 'Briefkopf oben', 'Briefkopf oben', 0, 0);
 INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (37, 'Antrag auf Erlass eines Haftbefehls', 'Antrag auf Erlass eines Haftbefehls', 0, 0);
 INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (39, 'Zustellungsurkunde', 'Zustellungsurkunde', 0, 1);
@@ -597,6 +606,10 @@ INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALU
 INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (408, 'EGVP-Vertrag', 'EGVP-Vertrag', 0, 0);
 INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (411, 'Seriendruck E-ZU', 'Seriendruck E-ZU', 0, 1);
 INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (413, 'GV 5 Baden-Württemberg', 'GV 5 Baden-Württemberg', 0, 0);
+INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (25, 'Deckblatt DR I', 'Deckblatt DR I', 0, 0);
+INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (26, 'Deckblatt DR II', 'Deckblatt DR II', 0, 0);
+INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (379, 'GV 20', 'GV 20', 0, 0);
+INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (429, 'Deckblatt DR II Hessen', 'Deckblatt DR II Hessen', 0, 0);
 INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (414, 'GV 5 Brandenburg', 'GV 5 Brandenburg', 0, 0);
 INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (415, 'GV 5 Bremen', 'GV 5 Bremen', 0, 0);
 INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (416, 'GV 5 Hessen', 'GV 5 Hessen', 0, 0);
@@ -663,6 +676,10 @@ INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (51, 500, 1, 1, 20, 20);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (52, 501, 1, 1, 20, 20);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (53, 502, 1, 1, 20, 20);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (54, 25, 2, 1, 20, 20);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (55, 26, 2, 1, 20, 20);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (56, 379, 2, 1, 20, 20);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (57, 429, 2, 1, 20, 20);
 
 -- 002 Seriendruck E-ZU (menu 96726): its wizard.
 INSERT INTO Assistenten (ID, Kennung, RegKey, FrmCaption, RegistryName, ZeigTitel, ZeigSchritte, SofortFertig, UseTabstrip, AutoTitleWidth, MinHeight, MinWidth, KeepColorSettings, Icon, Modal, TabsRightSized, IDTabstripPopupMenu) VALUES (1, 'Seriendruck E-ZU', 'SeriendruckEZU', 'Seriendruck für E-Zustellungsurkunden', 'clsSeriendruckEZU', 1, 0, 1, 0, 1, NULL, NULL, 0, NULL, 0, 0, 0);
@@ -677,6 +694,7 @@ INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFr
 
 -- Header forms looked up by Kennung (014 Kassenbuch, frmListen; 009 clsDRII): one comment line each,
 -- which the code takes as "no header form lines" (it prints headers only from two lines on).
+-- KopfDR2 is the DR page of 009 clsDRII: columns (mm), first row, sum row, then header text and lines.
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (1, 'KopfKB1A', ''' Kopf Kassenbuch I');
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (2, 'KopfKB2A', ''' Kopf Kassenbuch II');
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (3, 'KopfKB2NRW', ''' Kopf Kassenbuch II Nordrhein-Westfalen');
@@ -684,7 +702,28 @@ INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (4, 'KopfKB2HS', ''' Kopf Kass
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (5, 'KopfLa', ''' Kopf Lastschriftenliste');
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (6, 'KopfBo', ''' Kopf Botenliste');
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (7, 'KopfSc', ''' Kopf Scheckliste');
-INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (8, 'KopfDR2', ''' Kopf DR II');
+INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (8, 'KopfDR2', 'Spalten:10|25|43|88|133|155
+Startzeile:40
+Summenzeile:255
+'' Zeile, Spalte, Größe, Attribut (1 fett, 128 rechtsbündig), Text ab Stelle 13; L: von Zeile/Spalte bis Zeile/Spalte, Stärke
+018010014001Dienstregister «REGISTER» - Jahrgang «JAHR»
+018200010128Seite «SEITE»«ZWEITSCHRIFT»
+034011009001Nr.
+034026009001Eingang
+034044009001Gläubiger
+034089009001Schuldner
+034134009001Auftrag
+034156009001Vermerke
+L030010030200010
+L038010038200005
+L030010250010005
+L030025250025005
+L030043250043005
+L030088250088005
+L030133250133005
+L030155250155005
+L030200250200005
+L250010250200005');
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (9, 'KopfDR2Sachsen', ''' Kopf DR II Sachsen');
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (10, 'KopfDR2Bayern', ''' Kopf DR II Bayern');
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (11, 'KopfDR2Hessen', ''' Kopf DR II Hessen');
