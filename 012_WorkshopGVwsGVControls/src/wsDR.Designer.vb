@@ -152,7 +152,7 @@ Partial Class wsDR
         Me.txtVonDR.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtVonDR.TitleWidth = 60
         Me.txtVonDR.TooltipText = Nothing
-        Me.txtVonDR.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Ganzzahl
+        Me.txtVonDR.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
         '
         'txtVonJahr
         '
@@ -194,7 +194,7 @@ Partial Class wsDR
         Me.txtVonJahr.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtVonJahr.TitleWidth = 0
         Me.txtVonJahr.TooltipText = Nothing
-        Me.txtVonJahr.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Ganzzahl
+        Me.txtVonJahr.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
         '
         'txtBisDR
         '
@@ -235,7 +235,7 @@ Partial Class wsDR
         Me.txtBisDR.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtBisDR.TitleWidth = 60
         Me.txtBisDR.TooltipText = Nothing
-        Me.txtBisDR.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Ganzzahl
+        Me.txtBisDR.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
         Me.txtBisDR.Visible = False
         '
         'txtBisJahr
@@ -278,7 +278,7 @@ Partial Class wsDR
         Me.txtBisJahr.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtBisJahr.TitleWidth = 0
         Me.txtBisJahr.TooltipText = Nothing
-        Me.txtBisJahr.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Ganzzahl
+        Me.txtBisJahr.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
         Me.txtBisJahr.Visible = False
         '
         'wsDR

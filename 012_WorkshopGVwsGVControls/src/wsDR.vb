@@ -248,11 +248,11 @@ Public Class wsDR
                 ' While DR1imDR2 is set, the register cannot be changed from outside. Only
                 ' Register1 and Register2 are accepted.
                 If GVDaten.Allgemein.Schalter.DR1imDR2 Then
-                ElseIf value = GVDaten.Enums.eSperren.Register2 Or value = GVDaten.Enums.eSperren.Register1 Then
+                ElseIf value = GVDaten.Enums.eSperren.DR2 Or value = GVDaten.Enums.eSperren.DR1 Then
                     ' Setting a radio button fires the CheckedChanged handler, which also clears
                     ' the number field and runs the F10 check.
                     mRegister = value
-                    If mRegister = GVDaten.Enums.eSperren.Register2 Then
+                    If mRegister = GVDaten.Enums.eSperren.DR2 Then
                         optDR2.Checked = True
                     Else
                         optDR1.Checked = True
@@ -471,7 +471,7 @@ Public Class wsDR
                 ' matching visibility property was set or read while True. While the field is
                 ' False the key counts as done and reports Ready.
                 If mBtnRegisterVisible Then
-                    sDrNr = GVDaten.Gemeinsam.AuswahlDRNr(mRegister, txtVonDR.Text, IntVal(txtVonJahr.Text), Nothing, GVDaten.Enums.eSearchIn.Alle)
+                    sDrNr = GVDaten.Gemeinsam.AuswahlDRNr(mRegister, txtVonDR.Text, IntVal(txtVonJahr.Text), Nothing, GVDaten.Enums.eSearchIn.sAlleSchuldner)
 
                     If Len(sDrNr) > 0 Then
                         FTasten = True
@@ -505,11 +505,11 @@ Public Class wsDR
             Case 9
                 If mDRVisible Then
                     If Not GVDaten.Allgemein.Schalter.DR1imDR2 Then
-                        If (mRegister = GVDaten.Enums.eSperren.Register2) Then
-                            mRegister = GVDaten.Enums.eSperren.Register1
+                        If (mRegister = GVDaten.Enums.eSperren.DR2) Then
+                            mRegister = GVDaten.Enums.eSperren.DR1
                             optDR1.Checked = True
                         Else
-                            mRegister = GVDaten.Enums.eSperren.Register2
+                            mRegister = GVDaten.Enums.eSperren.DR2
                             optDR2.Checked = True
                         End If
                     End If
@@ -543,11 +543,11 @@ Public Class wsDR
                 If IntVal(mBisDRNr) > mLetzte Then
                     WSMsgBox("Bis-DR-Nummer existiert nicht." & vbCr & vbCr &
                              "Es sind nur " & mLetzte & " Akten gespeichert.",
-                    "Fehleingabe", WSMsgBoxButtons.OKOnly, TDStandardIcon.StopSign, Nothing)
+                    "Fehleingabe", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
                     WSSetFocus(txtBisDR)
                 ElseIf IntVal(mBisDRNr) < IntVal(mDRNr) Then
                     WSMsgBox("Bis-DR-Nummer ist kleiner als die Von-DR-Nummer.",
-                    "Fehleingabe", WSMsgBoxButtons.OKOnly, TDStandardIcon.StopSign, Nothing)
+                    "Fehleingabe", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
                     txtVonDR.SelAll()
                     WSSetFocus(txtVonDR)
                 Else
@@ -566,7 +566,7 @@ Public Class wsDR
     Private Sub FillData()
         If mAkte Is Nothing Then
             mJahr = Strings.Right(clsCommon.DA8, 2)
-            mRegister = GVDaten.Enums.eSperren.Register2
+            mRegister = GVDaten.Enums.eSperren.DR2
         Else
             ' The last two characters of the file's DRNr are its year.
             mJahr = Strings.Right(mAkte.DRNr, 2)
@@ -585,12 +585,12 @@ Public Class wsDR
         End If
 
         ' Any register other than 1 or 2 is normalised to Register2.
-        If mRegister <> GVDaten.Enums.eSperren.Register1 AndAlso
-           mRegister <> GVDaten.Enums.eSperren.Register2 Then
-            mRegister = GVDaten.Enums.eSperren.Register2
+        If mRegister <> GVDaten.Enums.eSperren.DR1 AndAlso
+           mRegister <> GVDaten.Enums.eSperren.DR2 Then
+            mRegister = GVDaten.Enums.eSperren.DR2
         End If
 
-        If mRegister = GVDaten.Enums.eSperren.Register2 Then
+        If mRegister = GVDaten.Enums.eSperren.DR2 Then
             optDR2.Checked = True
         Else
             optDR1.Checked = True
@@ -663,16 +663,16 @@ Public Class wsDR
 
                     ' mRegister stays switched to the other register whether or not the file is
                     ' found there, and the loop ends after this single try.
-                    If .Fehler = 5 Then
+                    If mViewError = 5 Then
                         'Akte in anderem Register checken!
-                        If mRegister = GVDaten.Enums.eSperren.Register2 Then
-                            mRegister = GVDaten.Enums.eSperren.Register1
+                        If mRegister = GVDaten.Enums.eSperren.DR2 Then
+                            mRegister = GVDaten.Enums.eSperren.DR1
                         Else
-                            mRegister = GVDaten.Enums.eSperren.Register2
+                            mRegister = GVDaten.Enums.eSperren.DR2
                         End If
                         .Lesen(mRegister, mDRNr, False, False)
 
-                        If .Fehler = GVDaten.Enums.AktenFehler.AkteOK Then
+                        If .Fehler = GVDaten.Enums.AktenFehler.keinFehler Then
                             mAkteVorhanden = True
                         Else
                             If FocusChange Then WSSetFocus(txtVonDR)
@@ -688,7 +688,7 @@ Public Class wsDR
                     ' A missing file is retried in the previous year with the same number, for
                     ' example "12324" becomes "12323" for the second pass. Year "00" steps back to
                     ' "99", because Right(100 + 0 - 1, 2) is "99".
-                    ElseIf .Fehler = GVDaten.Enums.AktenFehler.AkteNEX Then
+                    ElseIf mViewError = GVDaten.Enums.AktenFehler.AkteNichtVorhanden Then
 
                         If Len(mDRNr) > 2 Then
 
@@ -705,17 +705,17 @@ Public Class wsDR
 
                             txtVonJahr.Text = sJahr
                             mAkteVorhanden = False
-                            RaiseEvent Fehler(.Fehler)
+                            RaiseEvent Fehler(mViewError)
                             Exit Function
 
                         End If
                     Else
-                        If .Fehler = GVDaten.Enums.AktenFehler.AkteOK Then
+                        If mViewError = GVDaten.Enums.AktenFehler.keinFehler Then
                             mAkteVorhanden = True
                         Else
                             If FocusChange Then WSSetFocus(txtVonDR)
                             mAkteVorhanden = False
-                            RaiseEvent Fehler(.Fehler)
+                            RaiseEvent Fehler(mViewError)
                             If Len(mDRNr) < 6 Then mDRNr = GVDaten.Allgemein.MachDRNr6st(mDRNr, False)
                             mDRNr = Strings.Left(mDRNr, Len(mDRNr) - 2) & sJahr
                             txtVonJahr.Text = sJahr
@@ -733,7 +733,7 @@ Public Class wsDR
             ' entered.
             txtVonJahr.Text = sJahr
             mAkteVorhanden = False
-            RaiseEvent Fehler(mAkte.Fehler)
+            RaiseEvent Fehler(mViewError)
 
         Else
             ' A zero or non-numeric number does no lookup and clears mAkte, but mAkteVorhanden
@@ -752,7 +752,7 @@ ErrMsg:
                          vbCr &
                          "Bitte schließen Sie alle geöffneten Programmfenster " &
                          "und führen Sie eine Reorganisation der Datenbank durch.",
-                         "Fehlerhafter Index", WSMsgBoxButtons.OKOnly, TDStandardIcon.StopSign, Nothing)
+                         "Fehlerhafter Index", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
         End Select
     End Function
 
@@ -797,7 +797,8 @@ ErrMsg:
 
     Public Overrides Property Text As String
         Get
-            ' Returns Nothing while the number field is empty.
+            ' Empty while the number field is empty (not Nothing: it is also the window's caption).
+            Text = String.Empty
             If Len(txtVonDR.Text) > 0 Then
                 Text = txtVonDR.Text & txtVonJahr.Text
             End If
@@ -822,7 +823,7 @@ ErrMsg:
 
     Private Sub wsDR_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not WSDesignMode(Me) Then
-            btnOK.Image = wsIcons.GetImageIcon(wsIcons.eIcons.EingabeOK, wsIcons.eIconSizes.Icon16px)
+            btnOK.Image = wsIcons.GetImageIcon(wsIcons.eIcons.OK, wsIcons.eIconSizes.X16)
         End If
 
         With txtVonDR
@@ -880,9 +881,9 @@ ErrMsg:
 
         dumm = 1
         If dumm = IIf(sender Is optDR1, 1, 0) Then
-            mRegister = GVDaten.Enums.eSperren.Register1
+            mRegister = GVDaten.Enums.eSperren.DR1
         ElseIf dumm = IIf(sender Is optDR2, 1, 0) Then
-            mRegister = GVDaten.Enums.eSperren.Register2
+            mRegister = GVDaten.Enums.eSperren.DR2
         End If
 
         GetLastDRNr()
@@ -899,9 +900,9 @@ ErrMsg:
     Private Sub txtVonDR_TextChanged(sender As Object, e As EventArgs) Handles txtVonDR.TextChanged
 
         If optDR1.Checked Then
-            mRegister = GVDaten.Enums.eSperren.Register1
+            mRegister = GVDaten.Enums.eSperren.DR1
         Else
-            mRegister = GVDaten.Enums.eSperren.Register2
+            mRegister = GVDaten.Enums.eSperren.DR2
         End If
 
         mDRNr = txtVonDR.Text

@@ -4,9 +4,9 @@ Imports Workshop.GVDaten
 
 Public Module AssiCreating
 
-  Private ReadOnly mThisAssi As clsAssiDefinition
+  Friend mThisAssi As clsAssiDefinition
 
-  Private WithEvents Assi As frmWSAssistent
+  Friend WithEvents Assi As frmWSAssistent
 
   Private mKeepColorSettings As Boolean
   Private mMainTitleBackColor As System.Drawing.Color
@@ -32,9 +32,9 @@ Public Module AssiCreating
       ' The name is rewritten only when it ends in a digit and the two characters before that
       ' digit read "EB" in any case. For example, "AssiEB5" becomes "frmEB5", keeping the original
       ' casing of the last three characters; any other value is returned unchanged.
-      If Len(function_result) > 0 AndAlso IsNumeric(Right(function_result, 1)) Then
+      If Len(function_result) > 0 AndAlso IsNumeric(Strings.Right(function_result, 1)) Then
         If "EB" = Mid(UCase(function_result), Len(function_result) - 2, 2) Then
-          function_result = "frm" & Right(function_result, 3)
+          function_result = "frm" & Strings.Right(function_result, 3)
         End If
       End If
 
@@ -51,12 +51,12 @@ Public Module AssiCreating
     ' Suggestions apply to input comboboxes of any Typ, and to edit fields only of string, integer
     ' or floating point type; IndexAlt must be positive.
     If D IsNot Nothing AndAlso
-        (D.TypeOfControl = Declarations.assControlType.assEditfeld OrElse
-         D.TypeOfControl = Declarations.assControlType.assEingabekombo) AndAlso
-        (D.TypeOfControl <> Declarations.assControlType.assEditfeld OrElse
-         D.Typ = Declarations.eEditfieldTypen.ett_string OrElse
-         D.Typ = Declarations.eEditfieldTypen.ett_ganzzahl OrElse
-         D.Typ = Declarations.eEditfieldTypen.ett_gleitpunktzahl) AndAlso
+        (D.TypeOfControl = Declarations.assControlType.eEditField OrElse
+         D.TypeOfControl = Declarations.assControlType.eComboEdit) AndAlso
+        (D.TypeOfControl <> Declarations.assControlType.eEditField OrElse
+         D.Typ = Declarations.eEditfieldTypen.typALLES OrElse
+         D.Typ = Declarations.eEditfieldTypen.typZIFFERN OrElse
+         D.Typ = Declarations.eEditfieldTypen.typWERT) AndAlso
         D.IndexAlt > 0 Then
 
       ' Daten aus der Tabelle 'Texte' holen
@@ -73,8 +73,8 @@ Public Module AssiCreating
           ' The collection is created only once a row exists, so callers get Nothing, not an empty
           ' collection, when there are no texts.
           If function_result Is Nothing Then function_result = New System.Windows.Forms.AutoCompleteStringCollection
-          If Not IsDBNull(RS("Text")) Then
-            function_result.Add(RS("Text"))
+          If Not IsDBNull(RS.Item("Text")) Then
+            function_result.Add(RS.Item("Text"))
           End If
         Loop While RS.Read
       End If
@@ -110,7 +110,7 @@ Public Module AssiCreating
 
       Do
 
-        If Not IsDBNull(RS1("EntryID")) Then Eid = IntVal(CStr(RS1("EntryID")))
+        If Not IsDBNull(RS1.Item("EntryID")) Then Eid = IntVal(CStr(RS1.Item("EntryID")))
 
         If Eid > 0 Then
 
@@ -123,16 +123,16 @@ Public Module AssiCreating
 
               Menu = New frmWSAssistent.tContextMenu
 
-              If Not IsDBNull(RS2("Caption")) Then Menu.Caption = RS2("Caption")
-              If Not IsDBNull(RS2("Tooltip")) Then Menu.Tooltip = RS2("Tooltip")
+              If Not IsDBNull(RS2.Item("Caption")) Then Menu.Caption = RS2.Item("Caption")
+              If Not IsDBNull(RS2.Item("Tooltip")) Then Menu.Tooltip = RS2.Item("Tooltip")
 
-              If Not IsDBNull(RS2("Typ")) Then Menu.Typ = RS2("Typ")
+              If Not IsDBNull(RS2.Item("Typ")) Then Menu.Typ = RS2.Item("Typ")
               ' Separator entries take no icon.
-              If Menu.Typ <> frmWSAssistent.eContextMenuType.cmt_Trennstrich Then
-                If Not IsDBNull(RS2("IconID")) Then Menu.IconID = RS2("IconID")
+              If Menu.Typ <> frmWSAssistent.eContextMenuType.cmSeparator Then
+                If Not IsDBNull(RS2.Item("IconID")) Then Menu.IconID = RS2.Item("IconID")
               End If
 
-              If Not IsDBNull(RS2("Action")) Then Menu.Action = RS2("Action")
+              If Not IsDBNull(RS2.Item("Action")) Then Menu.Action = RS2.Item("Action")
 
               function_result.Add(Menu)
 
@@ -189,10 +189,10 @@ Public Module AssiCreating
 
         ThisD = New AssDataExt
 
-        If Not IsDBNull(RS("IDCtrlPopupMenu")) Then
+        If Not IsDBNull(RS.Item("IDCtrlPopupMenu")) Then
           Dim lId As Integer
 
-          lId = IntVal(RS("IDCtrlPopupMenu"))
+          lId = IntVal(RS.Item("IDCtrlPopupMenu"))
           If lId > 0 Then
             ' The module-level menu fields are overwritten by each row that has a menu, so after
             ' the loop they hold the last such menu.
@@ -205,33 +205,33 @@ Public Module AssiCreating
           End If
 
         End If
-        If Not IsDBNull(RS("SeparatePrinting")) Then ThisD.SeparatePrinting = RS("SeparatePrinting")
-        If Not IsDBNull(RS("IndexAlt")) Then ThisD.IndexAlt = IntVal(RS("IndexAlt"))
-        If Not IsDBNull(RS("ZusatzAlt")) Then ThisD.ZusatzAlt = RS("ZusatzAlt")
-        If Not IsDBNull(RS("EmbeddedAssi")) Then
-          S = RS("EmbeddedAssi")
+        If Not IsDBNull(RS.Item("SeparatePrinting")) Then ThisD.SeparatePrinting = RS.Item("SeparatePrinting")
+        If Not IsDBNull(RS.Item("IndexAlt")) Then ThisD.IndexAlt = IntVal(RS.Item("IndexAlt"))
+        If Not IsDBNull(RS.Item("ZusatzAlt")) Then ThisD.ZusatzAlt = RS.Item("ZusatzAlt")
+        If Not IsDBNull(RS.Item("EmbeddedAssi")) Then
+          S = RS.Item("EmbeddedAssi")
           If Len(S) > 0 Then ThisD.EmbeddedAssi = S
         End If
-        If Not IsDBNull(RS("LineBelow")) Then ThisD.LineBelow = RS("LineBelow")
-        If Not IsDBNull(RS("NextIsRight")) Then ThisD.NextIsRight = RS("NextIsRight")
-        If Not IsDBNull(RS("Printtext")) Then
-          S = RS("Printtext")
+        If Not IsDBNull(RS.Item("LineBelow")) Then ThisD.LineBelow = RS.Item("LineBelow")
+        If Not IsDBNull(RS.Item("NextIsRight")) Then ThisD.NextIsRight = RS.Item("NextIsRight")
+        If Not IsDBNull(RS.Item("Printtext")) Then
+          S = RS.Item("Printtext")
           If Len(S) > 0 Then ThisD.Printtext = S
         End If
-        If Not IsDBNull(RS("Index")) Then
-          S = RS("Index")
+        If Not IsDBNull(RS.Item("Index")) Then
+          S = RS.Item("Index")
           If Len(S) > 0 Then ThisD.Index = IntVal(S)
         End If
-        If Not IsDBNull(RS("Caption")) Then
-          S = RS("Caption")
+        If Not IsDBNull(RS.Item("Caption")) Then
+          S = RS.Item("Caption")
           If Len(S) > 0 Then
             ' Variables in the caption are replaced before it is stored.
             DruckForm.ReplaceVar(S, Nothing, Nothing, 0, False, Nothing, Nothing, Nothing)
             ThisD.Caption = S
           End If
         End If
-        If Not IsDBNull(RS("AnkreuzFrage")) Then
-          S = RS("AnkreuzFrage")
+        If Not IsDBNull(RS.Item("AnkreuzFrage")) Then
+          S = RS.Item("AnkreuzFrage")
           ' The text is split on "|" and its last two parts are the No and Yes texts. For example,
           ' "Frage|Nein|Ja" gives VvzNeinText "Nein" and VvzJaText "Ja". Purely numeric values are
           ' ignored.
@@ -247,127 +247,127 @@ Public Module AssiCreating
             End If
           End If
         End If
-        If Not IsDBNull(RS("Columns")) Then
-          S = RS("Columns")
+        If Not IsDBNull(RS.Item("Columns")) Then
+          S = RS.Item("Columns")
           If IntVal(S) > 0 Then ThisD.Columns = IntVal(S)
         End If
-        If Not IsDBNull(RS("CueBanner")) Then
-          S = RS("CueBanner")
+        If Not IsDBNull(RS.Item("CueBanner")) Then
+          S = RS.Item("CueBanner")
           If Len(S) > 0 Then ThisD.Cuebanner = S
         End If
-        If Not IsDBNull(RS("Decimals")) Then
-          S = RS("Decimals")
+        If Not IsDBNull(RS.Item("Decimals")) Then
+          S = RS.Item("Decimals")
           If Len(S) > 0 Then ThisD.Decimals = IntVal(S)
         End If
-        If Not IsDBNull(RS("Enabled")) Then ThisD.Enabled = RS("Enabled")
-        If Not IsDBNull(RS("Extensions")) Then
-          S = RS("Extensions")
+        If Not IsDBNull(RS.Item("Enabled")) Then ThisD.Enabled = RS.Item("Enabled")
+        If Not IsDBNull(RS.Item("Extensions")) Then
+          S = RS.Item("Extensions")
           If Len(S) > 0 Then ThisD.Extensions = S
         End If
-        If Not IsDBNull(RS("FirstControl")) Then ThisD.FirstControl = RS("FirstControl")
-        If Not IsDBNull(RS("Infotext")) Then
-          S = RS("Infotext")
+        If Not IsDBNull(RS.Item("FirstControl")) Then ThisD.FirstControl = RS.Item("FirstControl")
+        If Not IsDBNull(RS.Item("Infotext")) Then
+          S = RS.Item("Infotext")
           If Len(S) > 0 Then ThisD.Infotext = S
         End If
-        If Not IsDBNull(RS("Hilfe")) Then
-          S = RS("Hilfe")
+        If Not IsDBNull(RS.Item("Hilfe")) Then
+          S = RS.Item("Hilfe")
           If Len(S) > 0 Then ThisD.Hilfe = S
         End If
-        If Not IsDBNull(RS("LeftDistance")) Then
-          S = RS("LeftDistance")
+        If Not IsDBNull(RS.Item("LeftDistance")) Then
+          S = RS.Item("LeftDistance")
           If Len(S) > 0 Then ThisD.LeftDistance = IntVal(S)
         End If
-        If Not IsDBNull(RS("Max")) Then
-          S = RS("Max")
+        If Not IsDBNull(RS.Item("Max")) Then
+          S = RS.Item("Max")
           If Len(S) > 0 Then ThisD.Max = IntVal(S)
         End If
-        If Not IsDBNull(RS("MaxLength")) Then
-          S = RS("MaxLength")
+        If Not IsDBNull(RS.Item("MaxLength")) Then
+          S = RS.Item("MaxLength")
           If Len(S) > 0 Then ThisD.MaxLength = IntVal(S)
         End If
-        If Not IsDBNull(RS("Min")) Then
-          S = RS("Min")
+        If Not IsDBNull(RS.Item("Min")) Then
+          S = RS.Item("Min")
           If Len(S) > 0 Then ThisD.Min = IntVal(S)
         End If
-        If Not IsDBNull(RS("XMLProperty")) Then
-          S = RS("XMLProperty")
+        If Not IsDBNull(RS.Item("XMLProperty")) Then
+          S = RS.Item("XMLProperty")
           If Len(S) > 0 Then ThisD.XMLPropertyName = S
         End If
-        If Not IsDBNull(RS("Target")) Then
-          S = RS("Target")
+        If Not IsDBNull(RS.Item("Target")) Then
+          S = RS.Item("Target")
           If IntVal(S) > 0 Then
             ThisD.Target = IntVal(S)
           End If
         End If
-        If Not IsDBNull(RS("RaiseEvents")) Then ThisD.RaiseEvents = RS("RaiseEvents")
-        If Not IsDBNull(RS("SameLine")) Then ThisD.SameLine = RS("SameLine")
-        If Not IsDBNull(RS("ShowUpDown")) Then ThisD.ShowUpDown = RS("ShowUpDown")
-        If Not IsDBNull(RS("ToolTipText")) Then
-          S = RS("ToolTipText")
+        If Not IsDBNull(RS.Item("RaiseEvents")) Then ThisD.RaiseEvents = RS.Item("RaiseEvents")
+        If Not IsDBNull(RS.Item("SameLine")) Then ThisD.SameLine = RS.Item("SameLine")
+        If Not IsDBNull(RS.Item("ShowUpDown")) Then ThisD.ShowUpDown = RS.Item("ShowUpDown")
+        If Not IsDBNull(RS.Item("ToolTipText")) Then
+          S = RS.Item("ToolTipText")
           If Len(S) > 0 Then ThisD.TooltipText = S
         End If
-        If Not IsDBNull(RS("Typ")) Then
-          S = RS("Typ")
+        If Not IsDBNull(RS.Item("Typ")) Then
+          S = RS.Item("Typ")
           If Len(S) > 0 Then ThisD.Typ = CInt(S)
         End If
-        If Not IsDBNull(RS("Action")) Then
-          S = RS("Action")
+        If Not IsDBNull(RS.Item("Action")) Then
+          S = RS.Item("Action")
           ' Only action codes from -1 to 3 are taken; other values leave BtnAction at its default.
           If IntVal(S) >= -1 AndAlso IntVal(S) <= 3 Then ThisD.BtnAction = CType(CInt(S), AssDataExt.eBtnAction)
         End If
-        If Not IsDBNull(RS("TypeOfControl")) Then ThisD.TypeOfControl = RS("TypeOfControl")
-        If Not IsDBNull(RS("UseHeight")) Then
-          S = RS("UseHeight")
+        If Not IsDBNull(RS.Item("TypeOfControl")) Then ThisD.TypeOfControl = RS.Item("TypeOfControl")
+        If Not IsDBNull(RS.Item("UseHeight")) Then
+          S = RS.Item("UseHeight")
           If Len(S) > 0 Then ThisD.UseHeight = IntVal(S)
         End If
-        If Not IsDBNull(RS("UseLeft")) Then
-          S = RS("UseLeft")
+        If Not IsDBNull(RS.Item("UseLeft")) Then
+          S = RS.Item("UseLeft")
           If Len(S) > 0 Then ThisD.UseLeft = IntVal(S)
         End If
-        If Not IsDBNull(RS("UseTop")) Then
-          S = RS("UseTop")
+        If Not IsDBNull(RS.Item("UseTop")) Then
+          S = RS.Item("UseTop")
           If Len(S) > 0 Then ThisD.UseTop = IntVal(S)
         End If
-        If Not IsDBNull(RS("UseWidth")) Then
-          S = RS("UseWidth")
+        If Not IsDBNull(RS.Item("UseWidth")) Then
+          S = RS.Item("UseWidth")
           If Len(S) > 0 Then ThisD.UseWidth = IntVal(S)
         End If
-        If Not IsDBNull(RS("UseAsHelpControl")) Then ThisD.UseAsHelpControl = RS("UseAsHelpControl")
-        If Not IsDBNull(RS("ValidationRule")) Then
-          ThisD.ValidationRule = RS("ValidationRule")
-          If Not MustValidate AndAlso ThisD.ValidationRule <> AssData.eValidationRule.ovr_NONE Then MustValidate = True
+        If Not IsDBNull(RS.Item("UseAsHelpControl")) Then ThisD.UseAsHelpControl = RS.Item("UseAsHelpControl")
+        If Not IsDBNull(RS.Item("ValidationRule")) Then
+          ThisD.ValidationRule = RS.Item("ValidationRule")
+          If Not MustValidate AndAlso ThisD.ValidationRule <> AssData.eValidationRule.NoRule Then MustValidate = True
         End If
-        If Not IsDBNull(RS("ValidationMsg")) Then
-          S = RS("ValidationMsg")
+        If Not IsDBNull(RS.Item("ValidationMsg")) Then
+          S = RS.Item("ValidationMsg")
           If Len(S) > 0 Then ThisD.ValidationMsg = S
         End If
-        If Not IsDBNull(RS("InputFrom")) Then
-          S = RS("InputFrom")
+        If Not IsDBNull(RS.Item("InputFrom")) Then
+          S = RS.Item("InputFrom")
           If Len(S) > 0 Then ThisD.InputFrom = S
         End If
-        If Not IsDBNull(RS("ItemData")) Then
-          S = RS("ItemData")
+        If Not IsDBNull(RS.Item("ItemData")) Then
+          S = RS.Item("ItemData")
           If Len(S) > 0 Then
             ' Only ENTRY: and MULTIPLY: values are kept, with the prefix removed; other ItemData
             ' is ignored.
-            If Left(S, 6) = "ENTRY:" Then
+            If Strings.Left(S, 6) = "ENTRY:" Then
               ThisD.ItemData = Mid(S, 7)
-            ElseIf Left(S, 9) = "MULTIPLY:" Then
+            ElseIf Strings.Left(S, 9) = "MULTIPLY:" Then
               ThisD.ItemData = Mid(S, 10)
             End If
           End If
         End If
-        If Not IsDBNull(RS("ClassName")) Then
-          S = RS("ClassName")
+        If Not IsDBNull(RS.Item("ClassName")) Then
+          S = RS.Item("ClassName")
           If Len(S) > 0 Then ThisD.ClassName = S
         End If
 
-        If Not IsDBNull(RS("Data")) Then
-          S = RS("Data")
+        If Not IsDBNull(RS.Item("Data")) Then
+          S = RS.Item("Data")
 
           For Each Item In ArrList
             ' The prefix match ignores case. For example, "sql:SELECT ..." is treated as SQL.
-            Select Case Left(UCase(S), Len(Item))
+            Select Case Strings.Left(UCase(S), Len(Item))
               Case "SQL:"
                 SQL = Mid(S, Len(Item) + 1)
                 If Len(SQL) > 0 Then
@@ -377,8 +377,8 @@ Public Module AssiCreating
                     ' first-seen order is kept.
                     A = New List(Of String)
                     Do
-                      If Not IsDBNull(RS1(0)) Then
-                        If Not A.Contains(RS1(0)) Then A.Add(RS1(0))
+                      If Not IsDBNull(RS1.Item(0)) Then
+                        If Not A.Contains(RS1.Item(0)) Then A.Add(RS1.Item(0))
                       End If
                     Loop While RS1.Read
                     If A.Count > 0 Then
@@ -430,7 +430,7 @@ Public Module AssiCreating
 
     If Len(S) > 0 Then
 
-      para(0) = New GoParams(New Workshop.WSRtmNet.ProgItem(1), Nothing, Workshop.WSRtmNet.Declarations.MDITypes.mditypLocal, Nothing, CType(-1, Workshop.WSRtmNet.wsIcons.eIcons), Nothing)
+      para(0) = New GoParams(New Workshop.WSRtmNet.ProgItem(1), Nothing, Workshop.WSRtmNet.Declarations.MDITypes.NoMDICHild, Nothing, CType(-1, Workshop.WSRtmNet.wsIcons.eIcons), Nothing)
 
       altObj = New AutoSubs
       altObj.GetType.InvokeMember(S, System.Reflection.BindingFlags.InvokeMethod, Nothing, altObj, para)
