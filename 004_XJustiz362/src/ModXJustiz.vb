@@ -122,7 +122,7 @@ Public Module ModXJustiz
         With CreateInstanzdaten
             With .sachgebiet
                 ' The list version is read from the settings per code list, see CodeListe_Version.
-                .listVersionID = CodeListe_Version(GVDaten.Enums.eCodeliste.Sachgebiete)
+                .listVersionID = CodeListe_Version(GVDaten.Enums.eCodeliste.Sachgebiet)
                 .code = ModXJustiz.SONSTIGESACHEN
             End With
             .auswahl_instanzbehoerde = CreateBehoerde(mDienstKurz & " " & mAnwenderName)
@@ -137,7 +137,7 @@ Public Module ModXJustiz
             '           Anpassung ohne weiteres möglich
             '----------------------------------------------------------------------------------------------------
             .aktenzeichen = CreateAktenzeichen(If(Len(mPersonalNummer) > 0, mPersonalNummer, "unbekannt"))
-            .verfahrensgegenstand = New TypeGDSVerfahrensgegenstand With {.gegenstand = Betreff}
+            .verfahrensgegenstand = {New TypeGDSVerfahrensgegenstand With {.gegenstand = Betreff}}
         End With
     End Function
 
@@ -170,7 +170,7 @@ Public Module ModXJustiz
                 .sachgebiet = New CodeGDSSachgebietTyp3
                 With .sachgebiet
                     .code = Sachgebiet
-                    .listVersionID = CodeListe_Version(GVDaten.Enums.eCodeliste.Sachgebiete)
+                    .listVersionID = CodeListe_Version(GVDaten.Enums.eCodeliste.Sachgebiet)
                 End With
             End If
             If Len(SachgebietZusatz) > 0 Then .sachgebietszusatz = SachgebietZusatz
@@ -182,7 +182,7 @@ Public Module ModXJustiz
             If Len(VerfahrensGegenstand) > 0 Then
                 Dim VG As TypeGDSVerfahrensgegenstand
                 VG = CreateVerfahrensGegenstand(VerfahrensGegenstand)
-                .verfahrensgegenstand = VG
+                .verfahrensgegenstand = {VG}
             End If
             If Len(VerfahrenInstanzNr) > 0 Then .verfahrensinstanznummer = VerfahrenInstanzNr
         End With
@@ -279,7 +279,7 @@ Public Module ModXJustiz
                 Datei.dateiname = WSRtmNet.clsRtm.FileName(DateiName, False)
                 Datei.bestandteil = New CodeGDSBestandteiltyp
                 With Datei.bestandteil
-                    .listVersionID = CodeListe_Version(GVDaten.Enums.eCodeliste.Bestandteiltyp)
+                    .listVersionID = CodeListe_Version(GVDaten.Enums.eCodeliste.Bestandteil)
                     .code = "001"
                 End With
                 DateiList.Add(Datei)

@@ -143,9 +143,9 @@ Public Class XJustizNachrichten
           Name &= " " & .Name2
         End If
       End With
-      ' Unlike the other messages, this passes no version string and puts the recipient name in
-      ' the second argument.
-      Kopf = CreateKopf(Nothing, Name, Nothing, Nothing, Nothing)
+      ' As ModXJustiz.MachBasisNachricht: the version from the setting, and the recipient name as
+      ' the sender Aktenzeichen and as the recipient.
+      Kopf = CreateKopf(Nachrichten.Version(), Name, Name, Nothing, Nothing)
       Ret = Kopf.absender.eigeneNachrichtenID
       Instanzen.Add(CreateInstanzdaten(Parameter.Betreff))
       Grund = New TypeGDSGrunddaten With {.verfahrensdaten = New TypeGDSGrunddatenVerfahrensdaten With {.instanzdaten = Instanzen.ToArray}}
@@ -277,8 +277,9 @@ Public Class XJustizNachrichten
   End Function
 
   ''' <summary>
-  ''' One confirmation entry per item in Parameter.Bestaetigungen. Each entry pairs the split DRNr
-  ''' with the split NeueDRNr. An empty list writes a message with no entries.
+  ''' One confirmation entry per taken-over case: entry i of Bestaetigungen.UebernehmenderGV (new
+  ''' number) pairs with entry i of AbgebenderGV (old number), each split by Split. An empty list
+  ''' writes a message with no entries.
   ''' </summary>
   Public Function CreateNachricht2500002(Parameter As XJustizParameterGVZ, Optional ByVal Args As Dictionary(Of String, Object) = Nothing) As XJustizResult Implements IXJustizNachrichten.CreateNachricht2500002
 
@@ -299,15 +300,21 @@ Public Class XJustizNachrichten
         Kopf = CreateKopf("3.5.1", Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
         Ret.KennungIntern = Kopf.absender.eigeneNachrichtenID
         Instanzen.Add(CreateInstanzdaten(Parameter.Betreff))
-        For Each Bestaetigung As Bestaetigung In Parameter.Bestaetigungen
-          UEB = New nachrichtgvzuebernahmebestaetigung2500002Uebernahmebestaetigung
+        For i As Integer = 0 To Parameter.Bestaetigungen.UebernehmenderGV.Count - 1
+          UEB = New nachrichtgvzuebernahmebestaetigung2500002Uebernahmebestaetigung With {
+            .azabgebenderGV = New nachrichtgvzuebernahmebestaetigung2500002UebernahmebestaetigungAzabgebenderGV,
+            .azuebernehmenderGV = New nachrichtgvzuebernahmebestaetigung2500002UebernahmebestaetigungAzuebernehmenderGV}
 
-          AZ = Split(Bestaetigung.DRNr)
+          With Parameter.Bestaetigungen.AbgebenderGV(i)
+            AZ = Split(.DRNummer & Right(.DRJahr, 2))
+          End With
           UEB.azabgebenderGV.drregister = AZ.Register
           UEB.azabgebenderGV.drjahrgang = AZ.Jahrgang
           UEB.azabgebenderGV.drnummer = AZ.Nummer
 
-          AZ = Split(Bestaetigung.NeueDRNr)
+          With Parameter.Bestaetigungen.UebernehmenderGV(i)
+            AZ = Split(.DRNummer & Right(.DRJahr, 2))
+          End With
           UEB.azuebernehmenderGV.drregister = AZ.Register
           UEB.azuebernehmenderGV.drjahrgang = AZ.Jahrgang
           UEB.azuebernehmenderGV.drnummer = AZ.Nummer
@@ -326,6 +333,30 @@ Public Class XJustizNachrichten
 
     Return Ret
 
+  End Function
+
+  ''' <summary>
+  ''' Message 2600003 (enforcement order), built as 0900003: header, one instance record from
+  ''' Betreff, then save and check the file N2600003.xml.
+  ''' </summary>
+  Public Function CreateNachricht2600003(Parameter As XJustizParameterGVZ, Optional ByVal Args As Dictionary(Of String, Object) = Nothing) As XJustizResult Implements IXJustizNachrichten.CreateNachricht2600003
+
+    Dim Kopf As TypeGDSNachrichtenkopf
+    Dim Instanzen As List(Of TypeGDSInstanzdaten) = New List(Of TypeGDSInstanzdaten)
+    Dim Nachr As nachrichtzvstrvollstreckungsauftrag2600003
+    Dim Ret As XJustizResult = New XJustizResult
+    Ret.Okay = False
+    If CheckParams(Parameter, Ret, "N2600003") Then
+      Nachr = New nachrichtzvstrvollstreckungsauftrag2600003
+      Kopf = CreateKopf("3.5.1", Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
+      Ret.KennungIntern = Kopf.absender.eigeneNachrichtenID
+      Instanzen.Add(CreateInstanzdaten(Parameter.Betreff))
+      Nachr.nachrichtenkopf = Kopf
+      Nachr.grunddaten = New TypeGDSGrunddaten With {.verfahrensdaten = New TypeGDSGrunddatenVerfahrensdaten With {.instanzdaten = Instanzen.ToArray}}
+      Nachr.SaveToFile(Ret.XMLDateiName)
+      Ret.Okay = clsRtm.Exist(Ret.XMLDateiName)
+    End If
+    Return Ret
   End Function
 
   ''' <summary>
@@ -358,7 +389,7 @@ Public Class XJustizNachrichten
     As XJustizResult _
     Implements IXJustizNachrichten.ReadNachricht1500001
 
-    Throw New NotImplementedException()
+    Return New XJustiz351.XJustizNachrichten().ReadNachricht1500001(Parameter, Args)
   End Function
 
   Public Function ReadNachricht1500002(Parameter As XJustizParameter,
@@ -366,7 +397,7 @@ Public Class XJustizNachrichten
     As XJustizResult _
     Implements IXJustizNachrichten.ReadNachricht1500002
 
-    Throw New NotImplementedException()
+    Return New XJustiz351.XJustizNachrichten().ReadNachricht1500002(Parameter, Args)
   End Function
 
   Public Function ReadNachricht1500003(Parameter As XJustizParameter,
@@ -374,7 +405,7 @@ Public Class XJustizNachrichten
     As XJustizResult _
     Implements IXJustizNachrichten.ReadNachricht1500003
 
-    Throw New NotImplementedException()
+    Return New XJustiz351.XJustizNachrichten().ReadNachricht1500003(Parameter, Args)
   End Function
 
   Public Function ReadNachricht1500005(Parameter As XJustizParameter,
@@ -382,7 +413,7 @@ Public Class XJustizNachrichten
     As XJustizResult _
     Implements IXJustizNachrichten.ReadNachricht1500005
 
-    Throw New NotImplementedException()
+    Return New XJustiz351.XJustizNachrichten().ReadNachricht1500005(Parameter, Args)
   End Function
 
   Public Function ReadNachricht1500006(Parameter As XJustizParameter,
@@ -390,7 +421,7 @@ Public Class XJustizNachrichten
     As XJustizResult _
     Implements IXJustizNachrichten.ReadNachricht1500006
 
-    Throw New NotImplementedException()
+    Return New XJustiz351.XJustizNachrichten().ReadNachricht1500006(Parameter, Args)
   End Function
 
   Public Function ReadNachricht1500007(Parameter As XJustizParameter,
@@ -398,30 +429,30 @@ Public Class XJustizNachrichten
     As XJustizResult _
     Implements IXJustizNachrichten.ReadNachricht1500007
 
-    Throw New NotImplementedException()
+    Return New XJustiz351.XJustizNachrichten().ReadNachricht1500007(Parameter, Args)
   End Function
 
   Public Function ReadNachricht2500001(Parameter As XJustizParameterGVZ,
                                        Optional Args As Dictionary(Of String, Object) = Nothing) _
-    As XJustizResult _
+    As XJustizResultGVZ _
     Implements IXJustizNachrichten.ReadNachricht2500001
 
-    Throw New NotImplementedException()
+    Return New XJustiz351.XJustizNachrichten().ReadNachricht2500001(Parameter, Args)
   End Function
 
   Public Function ReadNachricht2500002(Parameter As XJustizParameterGVZ,
                                        Optional Args As Dictionary(Of String, Object) = Nothing) _
-    As XJustizResult _
+    As XJustizResultGVZ _
     Implements IXJustizNachrichten.ReadNachricht2500002
 
-    Throw New NotImplementedException()
+    Return New XJustiz351.XJustizNachrichten().ReadNachricht2500002(Parameter, Args)
   End Function
 
-  Public Function ReadNachricht2600003(Parameter As XJustizParameter,
+  Public Function ReadNachricht2600003(Parameter As XJustizParameterGVZ,
                                        Optional Args As Dictionary(Of String, Object) = Nothing) _
-    As XJustizResult _
+    As XJustizResultGVZ _
     Implements IXJustizNachrichten.ReadNachricht2600003
 
-    Throw New NotImplementedException()
+    Return New XJustiz351.XJustizNachrichten().ReadNachricht2600003(Parameter, Args)
   End Function
 End Class

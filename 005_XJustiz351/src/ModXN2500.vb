@@ -38,7 +38,7 @@ Public Module ModXN2500
         If WSRtmNet.clsRtm.IsBound(.fachdaten) Then
           Dim LastIndex As Integer = .fachdaten.Count - 1
 
-          Result.Okay = LastIndex > 0
+          Result.Okay = LastIndex >= 0
           For i As Integer = 0 To LastIndex
             With .fachdaten(i)
               ' The register lookup key is the DR number followed by the last two digits of the
@@ -49,7 +49,7 @@ Public Module ModXN2500
                 ' Note slot 4 records the handover under the receiving bailiff's number. The
                 ' sender name comes from the message header and stays empty when the header names
                 ' no sender.
-                Akt.set_Vermerk(4, "Überg. an " & Abs & " unter " & GVDaten.Allgemein.MachDRNr6st(.azuebernehmenderGV.drnummer & Right(.azuebernehmenderGV.drjahrgang, 2), True))
+                Akt.Vermerk(4) = "Überg. an " & Abs & " unter " & GVDaten.Allgemein.MachDRNr6st(.azuebernehmenderGV.drnummer & Right(.azuebernehmenderGV.drjahrgang, 2), True)
                 ' Only cases found in the local register get the note written. Unknown file
                 ' numbers in the confirmation are passed over without a message.
                 Akt.Schreiben()
@@ -201,7 +201,7 @@ Public Module ModXN2500
         Else
           WSRtmNet.clsRtm.WSMsgBox("Diese XJustiz-Nachricht ist nicht im Format der Version 3.5.1 erstellt worden." & vbNewLine &
                                            "Das Einlesen von Übergaben funktioniert nur im Format der Version.", "Hinweis",
-                                           WSRtmNet.Declarations.WSMsgBoxButtons.OK, WSRtmNet.Declarations.TDStandardIcon.ShieldWarningYellowBar)
+                                           WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Warning_Orange)
         End If
       End With
 
@@ -359,8 +359,8 @@ Public Module ModXN2500
 
         If mAltDR IsNot Nothing AndAlso mAltDR.Count >= i Then
           If mAltDR(i).DRJahr IsNot Nothing Then
-            .set_Vermerk(1, "Übern. v. " & mEmpfName & ", " &
-                            GVDaten.Allgemein.MachDRNr6st(mAltDR(i).DRNummer & Right(mAltDR(i).DRJahr, 2), True))
+            .Vermerk(1) = "Übern. v. " & mEmpfName & ", " &
+                            GVDaten.Allgemein.MachDRNr6st(mAltDR(i).DRNummer & Right(mAltDR(i).DRJahr, 2), True)
           End If
         End If
       End With
@@ -369,7 +369,7 @@ Public Module ModXN2500
     With Result.AktenInfo
       .AltDR = mAltDR
       .NeuDR = mNeuDR
-      .AktenInfo = mAktenInfo
+      .j = mAktenInfo
       .Aktenliste = mAktenListe
     End With
 
@@ -437,27 +437,27 @@ Public Module ModXN2500
           ' Every principal booking (codes 13 to 17 and Sonstige) adds to one total. The claim
           ' type ends up as that of the last principal booking read.
           Akte.Forderung_Betrag += Betrag
-          Akte.Forderungsart = GVDaten.Enums.eForderungsArt.Geldforderung
+          Akte.Forderungsart = GVDaten.Enums.eForderungsArt.GesForderung
           MachZinsen(Akte, Buchung)
         Case GVDaten.XJustiz.EnumsXJustiz.Code_GVZ_Buchungsart._14___Pfändung
           Akte.Forderung_Betrag += Betrag
-          Akte.Forderungsart = GVDaten.Enums.eForderungsArt.Räumung
+          Akte.Forderungsart = GVDaten.Enums.eForderungsArt.GesForderung
           MachZinsen(Akte, Buchung)
         Case GVDaten.XJustiz.EnumsXJustiz.Code_GVZ_Buchungsart._15___Pfändung
           Akte.Forderung_Betrag += Betrag
-          Akte.Forderungsart = GVDaten.Enums.eForderungsArt.Herausgabe
+          Akte.Forderungsart = GVDaten.Enums.eForderungsArt.GesForderung
           MachZinsen(Akte, Buchung)
         Case GVDaten.XJustiz.EnumsXJustiz.Code_GVZ_Buchungsart._16___Pfändung
           Akte.Forderung_Betrag += Betrag
-          Akte.Forderungsart = GVDaten.Enums.eForderungsArt.Unterlassung
+          Akte.Forderungsart = GVDaten.Enums.eForderungsArt.GesForderung
           MachZinsen(Akte, Buchung)
         Case GVDaten.XJustiz.EnumsXJustiz.Code_GVZ_Buchungsart._17___Pfändung
           Akte.Forderung_Betrag += Betrag
-          If Akte.Forderungsart <> GVDaten.Enums.eForderungsArt.Geldforderung Then Akte.Forderungsart = GVDaten.Enums.eForderungsArt.Geldforderung
+          If Akte.Forderungsart <> GVDaten.Enums.eForderungsArt.GesForderung Then Akte.Forderungsart = GVDaten.Enums.eForderungsArt.GesForderung
           MachZinsen(Akte, Buchung)
         Case GVDaten.XJustiz.EnumsXJustiz.Code_GVZ_Buchungsart.Sonstige
           Akte.Forderung_Betrag += Betrag
-          Akte.Forderungsart = GVDaten.Enums.eForderungsArt.Geldforderung
+          Akte.Forderungsart = GVDaten.Enums.eForderungsArt.GesForderung
           MachZinsen(Akte, Buchung)
       End Select
     End If
@@ -565,7 +565,7 @@ Public Module ModXN2500
       If mBeteiligungen Is Nothing Then mBeteiligungen = N2500001.grunddaten.verfahrensdaten.beteiligung.ToList
       If Rolle IsNot Nothing Then
         LastIndex = Rolle.Count - 1
-        If LastIndex > 0 Then
+        If LastIndex >= 0 Then
           For i As Integer = 0 To LastIndex
             Beteiligter = FindeBeteiligter(clsRtm.IntVal(Rolle(i).refrollennummer), Code)
             If Beteiligter IsNot Nothing Then TmpValue = Beteiligter.auswahl_beteiligter.Item

@@ -495,8 +495,8 @@ Public Class XJustizNachrichten
                             mBeteiligte = New List(Of TypeGDSRefRollennummer)
                             iK = 0
                             mSonderakte = New TypeGVZSonderakte With {
-                                .drregister = .Register,
-                                .drnummer = .Nummer
+                                .drregister = DRAkte.Register,
+                                .drnummer = DRAkte.Nummer
                             }
 
                             ' Two-digit years are widened: below 80 to 20xx, 80 to 99 to 19xx.
@@ -643,7 +643,7 @@ Public Class XJustizNachrichten
             Else
                 ' With no files, only a message box is shown. fachdaten stays unset,
                 ' mBeteiligungen is not replaced, and the caller still saves the message.
-                clsRtm.WSMsgBox("Es wurden keine DR-II-Akten zur Übergabe ausgewählt", "Datenübergabe", WSMsgBoxButtons.OK, CType(65530, TDStandardIcon), Nothing)
+                clsRtm.WSMsgBox("Es wurden keine DR-II-Akten zur Übergabe ausgewählt", "Datenübergabe", WSMsgBoxButtons.OKOnly, CType(65530, TDStandardIcon), Nothing)
             End If
         End If
     End Sub
@@ -1052,5 +1052,83 @@ Public Class XJustizNachrichten
 
     Public Function ReadNachricht2500001(ByVal Parameter As XJustizParameterGVZ, Optional Args As Dictionary(Of String, Object) = Nothing) As XJustizResultGVZ Implements IXJustizNachrichten.ReadNachricht2500001
         Return LiesN2500001(Parameter, Args)
+    End Function
+
+    ''' <summary>
+    ''' Message 2600003 (enforcement order): header and base data as the other basis messages,
+    ''' written as N2600003.xml in Speicherort.
+    ''' </summary>
+    Public Function CreateNachricht2600003(ByVal Parameter As XJustizParameterGVZ, Optional Args As Dictionary(Of String, Object) = Nothing) As XJustizResult Implements IXJustizNachrichten.CreateNachricht2600003
+        Dim mNachricht As nachrichtzvstrvollstreckungsauftrag2600003
+        Dim mBasis As New TypeGDSBasisnachricht
+        Dim Result As New XJustizResult
+
+        With Result
+            If CheckParams(Parameter, Result, "N2600003") Then
+                mNachricht = New nachrichtzvstrvollstreckungsauftrag2600003
+                .KennungIntern = MachBasisNachricht(mBasis, Parameter)
+                mNachricht.nachrichtenkopf = mBasis.nachrichtenkopf
+                mNachricht.grunddaten = mBasis.grunddaten
+                mNachricht.SaveToFile(.XMLDateiName)
+                .Okay = clsRtm.Exist(.XMLDateiName)
+            End If
+        End With
+        Return Result
+    End Function
+
+    ''' <summary>
+    ''' The reads take the message file from Parameter.Speicherort (XJustiz362 hands its reads on to
+    ''' these). Okay tells whether it loaded; KennungIntern is the ID of the own message that it
+    ''' answers (fremdeNachrichtenID), else its own ID, and Absender names the sender of the header.
+    ''' </summary>
+    Private Function LiesKopf(ByVal Geladen As Boolean, ByVal Kopf As TypeGDSNachrichtenkopf, ByVal Parameter As XJustizParameter, ByVal Result As XJustizResult) As XJustizResult
+        Result.XMLDateiName = Parameter.Speicherort
+        Result.Okay = Geladen AndAlso Kopf IsNot Nothing
+        If Result.Okay Then
+            Result.KennungIntern = If(Len(Kopf.fremdeNachrichtenID) > 0, Kopf.fremdeNachrichtenID, Kopf.eigeneNachrichtenID)
+            If Kopf.auswahl_absender IsNot Nothing AndAlso Kopf.auswahl_absender.Item IsNot Nothing Then
+                Result.Absender = New Adresse With {.Name1 = Kopf.auswahl_absender.Item.ToString}
+            ElseIf Kopf.absender IsNot Nothing Then
+                ' The 3.6.2 header (XJustiz362) holds the sender and its message ID in absender.
+                If Len(Result.KennungIntern) = 0 Then Result.KennungIntern = Kopf.absender.eigeneNachrichtenID
+                Result.Absender = New Adresse With {.Name1 = Kopf.absender.informationen?.auswahl_kommunikationspartner?.Item?.ToString}
+            End If
+        End If
+        Return Result
+    End Function
+
+    Public Function ReadNachricht1500001(ByVal Parameter As XJustizParameter, Optional Args As Dictionary(Of String, Object) = Nothing) As XJustizResult Implements IXJustizNachrichten.ReadNachricht1500001
+        Dim N As nachrichtzpoauskunftanschrift1500001 = Nothing
+        Return LiesKopf(nachrichtzpoauskunftanschrift1500001.LoadFromFile(Parameter.Speicherort, N), N?.nachrichtenkopf, Parameter, New XJustizResult)
+    End Function
+
+    Public Function ReadNachricht1500002(ByVal Parameter As XJustizParameter, Optional Args As Dictionary(Of String, Object) = Nothing) As XJustizResult Implements IXJustizNachrichten.ReadNachricht1500002
+        Dim N As nachrichtzpoauskunftarbeitgeber1500002 = Nothing
+        Return LiesKopf(nachrichtzpoauskunftarbeitgeber1500002.LoadFromFile(Parameter.Speicherort, N), N?.nachrichtenkopf, Parameter, New XJustizResult)
+    End Function
+
+    Public Function ReadNachricht1500003(ByVal Parameter As XJustizParameter, Optional Args As Dictionary(Of String, Object) = Nothing) As XJustizResult Implements IXJustizNachrichten.ReadNachricht1500003
+        Dim N As nachrichtzpoauskunftfahrzeug1500003 = Nothing
+        Return LiesKopf(nachrichtzpoauskunftfahrzeug1500003.LoadFromFile(Parameter.Speicherort, N), N?.nachrichtenkopf, Parameter, New XJustizResult)
+    End Function
+
+    Public Function ReadNachricht1500005(ByVal Parameter As XJustizParameter, Optional Args As Dictionary(Of String, Object) = Nothing) As XJustizResult Implements IXJustizNachrichten.ReadNachricht1500005
+        Dim N As nachrichtzpofehlermeldung1500005 = Nothing
+        Return LiesKopf(nachrichtzpofehlermeldung1500005.LoadFromFile(Parameter.Speicherort, N), N?.nachrichtenkopf, Parameter, New XJustizResult)
+    End Function
+
+    Public Function ReadNachricht1500006(ByVal Parameter As XJustizParameter, Optional Args As Dictionary(Of String, Object) = Nothing) As XJustizResult Implements IXJustizNachrichten.ReadNachricht1500006
+        Dim N As nachrichtzpoprueffallmeldung1500006 = Nothing
+        Return LiesKopf(nachrichtzpoprueffallmeldung1500006.LoadFromFile(Parameter.Speicherort, N), N?.nachrichtenkopf, Parameter, New XJustizResult)
+    End Function
+
+    Public Function ReadNachricht1500007(ByVal Parameter As XJustizParameter, Optional Args As Dictionary(Of String, Object) = Nothing) As XJustizResult Implements IXJustizNachrichten.ReadNachricht1500007
+        Dim N As nachrichtzporechnung1500007 = Nothing
+        Return LiesKopf(nachrichtzporechnung1500007.LoadFromFile(Parameter.Speicherort, N), N?.nachrichtenkopf, Parameter, New XJustizResult)
+    End Function
+
+    Public Function ReadNachricht2600003(ByVal Parameter As XJustizParameterGVZ, Optional Args As Dictionary(Of String, Object) = Nothing) As XJustizResultGVZ Implements IXJustizNachrichten.ReadNachricht2600003
+        Dim N As nachrichtzvstrvollstreckungsauftrag2600003 = Nothing
+        Return LiesKopf(nachrichtzvstrvollstreckungsauftrag2600003.LoadFromFile(Parameter.Speicherort, N), N?.nachrichtenkopf, Parameter, New XJustizResultGVZ)
     End Function
 End Class

@@ -7,7 +7,7 @@ Imports System.ComponentModel.Design
 Imports System.ComponentModel
 
 
-Module XJustizAllgemein
+Public Module XJustizAllgemein
     ''' <summary>
     ''' Fixed file names for registry, message and query files, matched by exact name, so changing
     ''' one changes the file name produced and expected.

@@ -196,14 +196,14 @@ Public Class XMeldNachrichten
 
             ' Serialisierung in einen StringWriter zum Testen
             Using writer As StringWriter = New StringWriter()
-                Using xmlWriter = XmlWriter.Create(writer, mSettings)
+                Using xmlWriter As XmlWriter = XmlWriter.Create(writer, mSettings)
                     s.Serialize(xmlWriter, mNachr, mNachr.Namespaces)
                 End Using
             End Using
 
             ' FileMode.Create creates the file or truncates an existing one.
             Using myPath = New FileStream(mRes.XMLDateiName, FileMode.Create)
-                Using xmlWriter = XmlWriter.Create(myPath, mSettings)
+                Using xmlWriter As XmlWriter = XmlWriter.Create(myPath, mSettings)
                     ' Serialisieren der Nachricht in XML und Schreiben in den Stream
                     s.Serialize(xmlWriter, mNachr, mNachr.Namespaces)
                 End Using
@@ -237,7 +237,7 @@ Public Class XMeldNachrichten
                     If Len(.Absender.OSCI) > 0 Then
                         Return True
                     Else
-                        clsRtm.WSMsgBox("Der Absender der EGVP-Nachricht hat keine SafeID hinterlegt.", "Hinweis", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.Information, Nothing)
+                        clsRtm.WSMsgBox("Der Absender der EGVP-Nachricht hat keine SafeID hinterlegt.", "Hinweis", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
                     End If
                 End If
             End With
@@ -309,15 +309,15 @@ Public Class XMeldNachrichten
             End If
 
             ' Geschlecht
-            If Parameter.GeschlechtID <> eGeschlecht.Egal Then
+            If Parameter.GeschlechtID <> eGeschlecht.gsNichtBekannt Then
                 .Geschlecht = New CodeElementMitVersion With {.ListVersionID = "1"}
                 With .Geschlecht
                     Select Case Parameter.GeschlechtID
-                        Case eGeschlecht.Mann 'Mann
+                        Case eGeschlecht.gsMaennlich 'Mann
                             .Code = "m"
-                        Case eGeschlecht.Frau 'Frau
+                        Case eGeschlecht.gsWeiblich 'Frau
                             .Code = "w"
-                        Case eGeschlecht.Egal
+                        Case eGeschlecht.gsNichtBekannt
                             .Code = "d"
                         Case Else 'unbekannt
                             .Code = "x"

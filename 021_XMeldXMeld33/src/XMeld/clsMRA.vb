@@ -171,12 +171,12 @@ Public Class clsMRA
     ''' callers only need to stop.
     ''' </summary>
     Private Function LandGesperrt() As Boolean
-        Dim rc As Boolean = mEGVP.CheckEGVPLandGesperrt(GVDaten.Enums.eEGVPNachrichtenTyp.MeldeRegisterAnfrage)
+        Dim rc As Boolean = mEGVP.CheckEGVPLandGesperrt(GVDaten.Enums.eEGVPNachrichtenTyp.eEGVPNachrichtMRA)
 
         If rc Then
             clsRtm.WSMsgBox("Funktion gesperrt" & vbCr &
                             "Ihr Bundesland " &
-                            GVDaten.Allgemein.LandName(Declarations.eBundeslaender.Bund, False) &
+                            GVDaten.Allgemein.LandName(Declarations.eBundeslaender.KEIN, False) &
                             " ist dem gewünschten Verfahren (noch) nicht beigetreten. Sie können diese Funktion daher leider (noch) nicht nutzen.", "Hinweis")
         End If
 
@@ -191,9 +191,9 @@ Public Class clsMRA
         If mAkte IsNot Nothing Then
             Akte = mAkte
 
-            ' Juristic creditors count as Inkasso, all others as Gericht; InitAssi applies the
-            ' same rule when mBeteiligter is still below Gericht.
-            mBeteiligter = If(Akte.Juristisch, eBeteiligter.Inkasso, eBeteiligter.Gericht)
+            ' Juristic creditors count as JuristischePerson, all others as NatuerlichePerson;
+            ' InitAssi applies the same rule while mBeteiligter is still unset.
+            mBeteiligter = If(Akte.Juristisch, eBeteiligter.JuristischePerson, eBeteiligter.NatuerlichePerson)
 
             ' %1 to %4 are placeholders filled by InsertMsg and InsertMsgNr below.
             mInfoText = "DR-Nr. %1, Art d. Auftrags: %2" & vbCrLf &
@@ -221,18 +221,18 @@ Public Class clsMRA
         Dim Form As Form = Nothing
         Dim com As String, AnzSchuldner As Integer
 
-        If mBeteiligter < eBeteiligter.Gericht Then
-            mBeteiligter = If(mAkte.Juristisch, eBeteiligter.Inkasso, eBeteiligter.Gericht)
+        If mBeteiligter < eBeteiligter.NatuerlichePerson Then
+            mBeteiligter = If(mAkte.Juristisch, eBeteiligter.JuristischePerson, eBeteiligter.NatuerlichePerson)
         End If
 
         mSpeicherOrtXML = WSStart.App_DataDir
         mSignieren = False
 
-        meMailKopie = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.AktuellerBenutzer, REGKEY_ZVG, "eMailKopie"))
+        meMailKopie = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY_ZVG, "eMailKopie"))
 
-        mGVNachname = clsRtm.RegLesen(clsRtm.HKeys.AktuellerBenutzer, REGKEY_ALLGEMEIN, "GVNachname")
-        mGVVorname = clsRtm.RegLesen(clsRtm.HKeys.AktuellerBenutzer, REGKEY_ALLGEMEIN, "GVVorname")
-        mDienstBezeichnung = clsRtm.RegLesen(clsRtm.HKeys.AktuellerBenutzer, REGKEY_ALLGEMEIN, "Dienstbezeichnung")
+        mGVNachname = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY_ALLGEMEIN, "GVNachname")
+        mGVVorname = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY_ALLGEMEIN, "GVVorname")
+        mDienstBezeichnung = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY_ALLGEMEIN, "Dienstbezeichnung")
 
         mWLGeschlechter = "&1. unbekannt|&2. weiblich|&3. sächlich|&4. männlich|&5. divers"
 
@@ -266,10 +266,10 @@ Public Class clsMRA
         With mEGVP
             If .IsInstalled Then
                 rc = True
-                mSafeID = mEGVP.Safe_ID
+                mSafeID = mEGVP.SafeID
                 ' mSafeID is read here and is not refreshed later in this class.
                 mInfoText = mInfoText & vbCrLf & vbCrLf & "EGVP mit folgenden Daten eingerichtet:" & vbCrLf &
-                            "Benutzer: " & mEGVP.Benutzer_Name & vbCrLf &
+                            "Benutzer: " & mEGVP.BenutzerName & vbCrLf &
                             "ID: " & mSafeID
             Else
                 clsRtm.WSMsgBox("Probleme mit EGVP" & vbCr & .ErrorDescription, "EGVP-Nachrichten")
@@ -290,8 +290,8 @@ Public Class clsMRA
                     .RegistryName = "assAnfrage Melderegister"
                     .AutoTitleWidth = True
 
-                    .SymbolSize = wsIcons.eIconSizes.ic32x32
-                    .Symbol = wsIcons.eIcons.delete_page
+                    .SymbolSize = wsIcons.eIconSizes.X32
+                    .Symbol = wsIcons.eIcons.LOESCHEN
 
                     .FormCaption = FRMCAPTION
 
@@ -625,7 +625,7 @@ Public Class clsMRA
         mSignieren = clsRtm.BoolOption(REGKEY_MRA, "Signieren")
 
         Assi.MainTitle = "MRA " & mAkte.SchoenDRNr(False)
-        mNachrichttyp = eXMLNachrichttyp.XML1302
+        mNachrichttyp = eXMLNachrichttyp.ntMRA
 
         ' An unset enum field is 0, which maps to no member, so § 755 ZPO becomes the default
         ' reason.
@@ -759,21 +759,21 @@ Public Class clsMRA
                     ' control added after ctSignieren needs this value raised.
                     .Elemente = eCtrls.ctSignieren
                     With .Data(eCtrls.ctInfo)
-                        .TypeOfControl = Declarations.assControlType.Info
-                        .IconID = wsIcons.eIcons.gvb_pre_ZVG_Antrag_groesser
+                        .TypeOfControl = Declarations.assControlType.eLabel
+                        .IconID = wsIcons.eIcons.INFORMATION
                         .Caption = mInfoText
                     End With
 
                     With .Data(eCtrls.ctSchuldnerwahl)
                         .Hilfe = vbCrLf & "Wählen Sie den Schuldner aus"
-                        .TypeOfControl = Declarations.assControlType.optControls
+                        .TypeOfControl = Declarations.assControlType.eOptionButton
                         .Caption = "S&chuldner"
                         .Data = mSchuldner
                         .Result = mSchuldnerNr.ToString
                     End With
 
                     With .Data(eCtrls.ctGVNachname)
-                        .TypeOfControl = Declarations.assControlType.Text
+                        .TypeOfControl = Declarations.assControlType.eEditField
                         .FirstControl = mVor_NachnameKorrigieren
                         .Hilfe = "Angabe Ihres vollständigen GV-Namens"
                         .Caption = "&Nachname"
@@ -782,7 +782,7 @@ Public Class clsMRA
                     End With
 
                     With .Data(eCtrls.ctGVVorname)
-                        .TypeOfControl = Declarations.assControlType.Text
+                        .TypeOfControl = Declarations.assControlType.eEditField
                         .UseWidth = True
                         .Caption = "&Vorname"
                         .Result = mGVVorname
@@ -815,7 +815,7 @@ Public Class clsMRA
                     ' placed after ctGeschlecht must become the new value here.
                     .Elemente = eCtrls.ctGeschlecht
                     With .Data(eCtrls.ctPar38BMG)
-                        .TypeOfControl = Declarations.assControlType.Info
+                        .TypeOfControl = Declarations.assControlType.eLabel
                         .RaiseEvents = True
                         .Data = WSStart.WSSetting("URL", "Par38BMG", "https://www.gesetze-im-internet.de/bmg/__38.html")
                         .Caption = "§ 38 Bundesmeldegesetz@Auswahldaten für automatisierte Abrufe und für Datenübermittlungen über Personengruppen"
@@ -825,21 +825,21 @@ Public Class clsMRA
                     End With
 
                     With .Data(eCtrls.ctSchNachname)
-                        .TypeOfControl = Declarations.assControlType.Text
+                        .TypeOfControl = Declarations.assControlType.eEditField
                         .Caption = "&Nachname"
                         .UseWidth = True
                         .Result = mSucheNachname
                     End With
 
                     With .Data(eCtrls.ctSchVorname)
-                        .TypeOfControl = Declarations.assControlType.Text
+                        .TypeOfControl = Declarations.assControlType.eEditField
                         .Caption = "&Vorname"
                         .UseWidth = True
                         .Result = mSucheVorname
                     End With
 
                     With .Data(eCtrls.ctOrdensname)
-                        .TypeOfControl = Declarations.assControlType.Text
+                        .TypeOfControl = Declarations.assControlType.eEditField
                         .Caption = "&Ordens-/Künstlername"
                         .UseWidth = True
                         .Result = mSucheOrdensOderKuenstlerName
@@ -850,13 +850,13 @@ Public Class clsMRA
                     With .Data(eCtrls.ctStrasse)
                         .Hilfe = vbCrLf & "dazu zusätzlich mindestens eine der folgenden Angaben:"
                         .UseWidth = True
-                        .TypeOfControl = Declarations.assControlType.Text
+                        .TypeOfControl = Declarations.assControlType.eEditField
                         .Caption = "&Straße"
                         .Result = mSucheStrasse
                     End With
                     With .Data(eCtrls.ctPLZOrt)
                         .UseWidth = True
-                        .TypeOfControl = Declarations.assControlType.Text
+                        .TypeOfControl = Declarations.assControlType.eEditField
                         .Caption = "&PLZ/Ort"
                         .Result = mSuchePLZOrt
                     End With
@@ -870,8 +870,8 @@ Public Class clsMRA
 
         ' The GV names go back under the EGVP-Liste key, where InitAssi reads them on the next
         ' run.
-        clsRtm.RegSchreiben(clsRtm.HKeys.AktuellerBenutzer, REGKEY_ALLGEMEIN, "GVNachname", mGVNachname)
-        clsRtm.RegSchreiben(clsRtm.HKeys.AktuellerBenutzer, REGKEY_ALLGEMEIN, "GVVorname", mGVVorname)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY_ALLGEMEIN, "GVNachname", mGVNachname)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY_ALLGEMEIN, "GVVorname", mGVVorname)
 
         clsRtm.BoolOption(REGKEY_MRA, "Signieren") = mSignieren
 
@@ -884,14 +884,14 @@ Public Class clsMRA
             ' none is written.
             Select Case mMRAGrundErmittlung
                 Case eMRAGrundErmittlung.mraGrundErm755ZPO
-                    MRAStatistik = GVDaten.Enums.eStatistikNeu.Melderegisteranfrage_ZPO755
+                    MRAStatistik = GVDaten.Enums.eStatistikNeu.sErmittlung_Einwohnermeldeamt
                 Case eMRAGrundErmittlung.mraGrundErm882cZPO
                     MRAStatistik = -1
             End Select
 
             If MRAStatistik <> -1 Then GVDaten.Gemeinsam.ErstelleStatistik(mAkte, MRAStatistik, Nothing, False, False)
 
-            GVDaten.DBs.DBs.Vorgaenge.MachVorgang(GVDaten.eVorgaenge.xMeldAnfrageMRA, mAkte, "Anfrage Melderegisterauskunft per EGVP an Melderegister geschickt")
+            GVDaten.DBs.DBs.Vorgaenge.MachVorgang(GVDaten.eVorgaenge.AnfrageAufenthalt, mAkte, "Anfrage Melderegisterauskunft per EGVP an Melderegister geschickt")
 
         End If
 
