@@ -5,11 +5,20 @@ cd "$(dirname "$0")"
 if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || ! command -v xauth >/dev/null; then
   apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete xvfb xauth >/dev/null
 fi
+# The print jobs print to a printer: the virtual PDF printer "CUPS-PDF" of cups-pdf (its files land in ~/PDF;
+# not named "PDF", which the program takes for "save as PDF file").
+if ! command -v lpadmin >/dev/null; then
+  apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq cups printer-driver-cups-pdf >/dev/null
+fi
+pgrep -x cupsd >/dev/null || { /usr/sbin/cupsd; for i in 1 2 3 4 5; do lpstat -r >/dev/null 2>&1 && break; sleep 1; done; }
+lpstat -p CUPS-PDF >/dev/null 2>&1 || { lpadmin -p CUPS-PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null && lpadmin -d CUPS-PDF; }
 bash stubs/Win32Native/build.sh
 dotnet build Workshop.sln -nologo -v q
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 mkdir -p out/runner
 cp -r "$packages/xunit.runner.console/2.9.3/tools/net48/." out/runner/
 export MONO_IOMAP=all
-xvfb-run -a mono out/runner/xunit.console.exe \
+# The tests get a home of their own: the program keeps its settings in ~/.mono/registry.
+rm -rf out/testhome && mkdir -p out/testhome
+HOME="$PWD/out/testhome" xvfb-run -a mono out/runner/xunit.console.exe \
   tests/*/bin/*.Tests.dll -noshadow -parallel none -xml out/tests.xml

@@ -12,8 +12,8 @@ Public Class Start_Protokolle
         ' Menu 95000 is the parent item for every entry below, so all of them appear under "EV".
         ' The "&" marks the following letter as the Windows Forms access key.
         menuEV = WSRtmNet.WSStart.SetMenuItem(95000, "&EV", Nothing, -1, Nothing)
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 95111, "&Vermögensverzeichnis Privatpersonen", "Erstellt ein Vermögensverzeichnis für Privatpersonen", WSRtmNet.wsIcons.eIcons.bulb, "", -1, "", Keys.None, False, Nothing, True, Nothing))
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 95300, "Vermögensverzeichnis für juristisc&he Personen", "", WSRtmNet.wsIcons.eIcons.bulb, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 95111, "&Vermögensverzeichnis Privatpersonen", "Erstellt ein Vermögensverzeichnis für Privatpersonen", WSRtmNet.wsIcons.eIcons.VERMÖGENSVERZEICHNIS_ERFASSEN, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 95300, "Vermögensverzeichnis für juristisc&he Personen", "", WSRtmNet.wsIcons.eIcons.VERMÖGENSVERZEICHNIS_ERFASSEN, "", -1, "", Keys.None, False, Nothing, True, Nothing))
 
         ' A caption of "-" with no icon adds a separator line. ID 11111 lies outside the 9xxxx
         ' range the tool entries use.
@@ -24,26 +24,26 @@ Public Class Start_Protokolle
         WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93010, "&Protokolle erstellen", "", , "", 11111, "", Keys.None, False, Nothing, False, Nothing))
         WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93040, "Seriendruck &840", "", , "", -1, "", Keys.None, False, Nothing, False, Nothing))
 
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93090, "Post-ZU", "", WSRtmNet.wsIcons.eIcons.send, "", -1, "", Keys.None, False, Nothing, False, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93090, "Post-ZU", "", WSRtmNet.wsIcons.eIcons.GELBER_UMSCHLAG, "", -1, "", Keys.None, False, Nothing, False, Nothing))
         WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93089, "Persönliche Zustellung", "", , "", -1, "", Keys.None, False, Nothing, False, Nothing))
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93022, "Seriendruck Kosten-/Zustelldokumentation", "Druckt ein Blatt mit allen Daten der Zustellung für die Aktenführung", WSRtmNet.wsIcons.eIcons.doc_txt, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93022, "Seriendruck Kosten-/Zustelldokumentation", "Druckt ein Blatt mit allen Daten der Zustellung für die Aktenführung", WSRtmNet.wsIcons.eIcons.KOSTENVERZEICHNIS, "", -1, "", Keys.None, False, Nothing, True, Nothing))
 
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 91151, "Kosten-/Zustelldokumentation", "Druckt ein Blatt mit allen Daten der Zustellung für die Aktenführung", WSRtmNet.wsIcons.eIcons.doc_txt, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 91151, "Kosten-/Zustelldokumentation", "Druckt ein Blatt mit allen Daten der Zustellung für die Aktenführung", WSRtmNet.wsIcons.eIcons.KOSTENVERZEICHNIS, "", -1, "", Keys.None, False, Nothing, True, Nothing))
 
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93115, "&Öffentliche Zustellung", "Druckt alle Dokumente für die öffentliche Zustellung", WSRtmNet.wsIcons.eIcons.doc_txt, "", -1, "", Keys.None, False, Nothing, True, Nothing))
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93116, "Elektronische Zustellung §193a ZPO", "Erzeugt die notwendigen Dokumente für die elektronische Zustellung nach §193a ZPO", WSRtmNet.wsIcons.eIcons.fax, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93115, "&Öffentliche Zustellung", "Druckt alle Dokumente für die öffentliche Zustellung", WSRtmNet.wsIcons.eIcons.KOSTENVERZEICHNIS, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93116, "Elektronische Zustellung §193a ZPO", "Erzeugt die notwendigen Dokumente für die elektronische Zustellung nach §193a ZPO", WSRtmNet.wsIcons.eIcons.EGVP, "", -1, "", Keys.None, False, Nothing, True, Nothing))
 
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 96724, "Statistik zur elektronischen Zustellung", "Erzeugt eine Statistik der eleketronischen Zustellung", WSRtmNet.wsIcons.eIcons.chart, "", -1, "", Keys.None, False, Nothing, True, Nothing))
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93045, "Seriendruck pers. ZU vorläufiges Zahlungsverbot", "Startet den Seriendruck-Assistenten", WSRtmNet.wsIcons.eIcons.attachment, "", -1, "", Keys.None, False, Nothing, True, Nothing))
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93117, "EGVP-&Vertrag", "Vertrag zur Nutzung von Governikus-Software", WSRtmNet.wsIcons.eIcons.send, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 96724, "Statistik zur elektronischen Zustellung", "Erzeugt eine Statistik der eleketronischen Zustellung", WSRtmNet.wsIcons.eIcons.DIENSTREGISTER_2, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93045, "Seriendruck pers. ZU vorläufiges Zahlungsverbot", "Startet den Seriendruck-Assistenten", WSRtmNet.wsIcons.eIcons.ZAHLUNGSVERBOT, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93117, "EGVP-&Vertrag", "Vertrag zur Nutzung von Governikus-Software", WSRtmNet.wsIcons.eIcons.GELBER_UMSCHLAG, "", -1, "", Keys.None, False, Nothing, True, Nothing))
 
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93101, "GV 1&0 drucken", "Druckt ein Formular GV 10", WSRtmNet.wsIcons.eIcons.pdf, "", -1, "", Keys.None, False, Nothing, True, Nothing))
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93110, "GV &9 drucken", "Druckt ein Formular GV 9", WSRtmNet.wsIcons.eIcons.pdf, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93101, "GV 1&0 drucken", "Druckt ein Formular GV 10", WSRtmNet.wsIcons.eIcons.KOSTENRECHNUNG, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93110, "GV &9 drucken", "Druckt ein Formular GV 9", WSRtmNet.wsIcons.eIcons.KOSTENRECHNUNG, "", -1, "", Keys.None, False, Nothing, True, Nothing))
 
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93080, "Ha&ftbefehl beantragen", "Druckt den Antrag für den Haftbefehl für Schuldner aus", WSRtmNet.wsIcons.eIcons.lock, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 93080, "Ha&ftbefehl beantragen", "Druckt den Antrag für den Haftbefehl für Schuldner aus", WSRtmNet.wsIcons.eIcons.HAFTBEFEHL_STAPEL, "", -1, "", Keys.None, False, Nothing, True, Nothing))
 
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 96725, "Statisti&k elektronischer Eingänge", "Zählt die Anzahl der elektronisch eingegangen Aufträge", WSRtmNet.wsIcons.eIcons.attachment, "", -1, "", Keys.None, False, Nothing, True, Nothing))
-        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 96726, "Seriendruck E-ZU's", "Erstellt einen Seriendruck einer Zustellungsurkunde für elektronisch zugestellte Dokumente", WSRtmNet.wsIcons.eIcons.pdf_write, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 96725, "Statisti&k elektronischer Eingänge", "Zählt die Anzahl der elektronisch eingegangen Aufträge", WSRtmNet.wsIcons.eIcons.ZAHLUNGSVERBOT, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+        WSRtmNet.WSStart.AddMenuEntry(New WSRtmNet.MenuEntryParams(menuEV, 96726, "Seriendruck E-ZU's", "Erstellt einen Seriendruck einer Zustellungsurkunde für elektronisch zugestellte Dokumente", WSRtmNet.wsIcons.eIcons.GELBER_UMSCHLAG, "", -1, "", Keys.None, False, Nothing, True, Nothing))
     End Sub
 
     ''' <summary>

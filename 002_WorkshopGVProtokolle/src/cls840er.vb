@@ -189,7 +189,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
         MyBase.Go(GoParams)
 
         If GoParams.Args Is Nothing Then
-            WSMsgBox("Es wurde kein Parameter-Dictionary übergeben.", "840er-Zustellung", WSMsgBoxButtons.vbOKOnly, TDStandardIcon.TDiWarning, Nothing)
+            WSMsgBox("Es wurde kein Parameter-Dictionary übergeben.", "840er-Zustellung", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning, Nothing)
             Return System.Windows.Forms.DialogResult.OK
         End If
 
@@ -203,7 +203,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
             Call AnalyseAdress()
             InitAssi()
         Else
-            WSMsgBox("Es wurde keine Drittschuldner-Adresse oder keine Akte übergeben.", "840er-Zustellung", WSMsgBoxButtons.vbOKOnly, TDStandardIcon.TDiWarning, Nothing)
+            WSMsgBox("Es wurde keine Drittschuldner-Adresse oder keine Akte übergeben.", "840er-Zustellung", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning, Nothing)
         End If
 
         Return System.Windows.Forms.DialogResult.OK
@@ -391,7 +391,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
                     End If
                 End With
             Else
-                WSMsgBox("Die Adressdatenbank kann nicht angesprochen werden.", FRMCAPTION, WSMsgBoxButtons.vbOKOnly, TDStandardIcon.TStop, Nothing)
+                WSMsgBox("Die Adressdatenbank kann nicht angesprochen werden.", FRMCAPTION, WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
             End If
         End If
 
@@ -515,7 +515,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
                 Call Assi_AssReady()
                 .Schliessen()
             Else
-                .Go(New GoParams(New ProgItem(MyBase.GoParams.ProgID.ID), Nothing, MDITypes.MDI_Close))
+                .Go(New GoParams(New ProgItem(MyBase.GoParams.ProgID.ID), Nothing, MDITypes.MDIChild))
             End If
 
         End With
@@ -566,14 +566,14 @@ Public Class cls840er 'Class 840er-ZU erstellen
                         If Left(arr(Pos), 1) = "~" Then
                             .UseLeft = 240
                             If Mid(arr(Pos), 2, 1) = "@" Then
-                                .TypeOfControl = assControlType.ctCheckBox
+                                .TypeOfControl = assControlType.eChkBox
                             Else
-                                .TypeOfControl = assControlType.ctText
+                                .TypeOfControl = assControlType.eEditField
                                 .MaxLength = 200
                                 .UseWidth = -1
                             End If
                         Else
-                            .TypeOfControl = assControlType.ctCheckBox
+                            .TypeOfControl = assControlType.eChkBox
                         End If
 
                         ' Removes every "@" and "~", also inside the caption; the "&" accelerator
@@ -599,7 +599,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
             If UBound(mResult) >= .Elemente Then
                 For i = 1 To .Elemente
                     If Len(.Data(i).Name) > 0 Then
-                        If .Data(i).TypeOfControl = assControlType.ctCheckBox Then
+                        If .Data(i).TypeOfControl = assControlType.eChkBox Then
                             Wert = .ResultBoolean(i)
                         Else
                             Wert = Len(.Result(i)) > 0
@@ -758,7 +758,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
                 'Memo 840 hat nicht Typ 22!
                 WSMsgBox("Die Drittschuldner-Daten können nicht gespeichert werden, " &
                          "da das erforderliche Datenbankfeld nicht integriert ist." & vbCr & vbCr & "Bitte melden Sie sich bei unserer Hotline." & "@" & WSStart.EMAIL_ADRESSE,
-                         "Drittschuldner-Daten", WSMsgBoxButtons.vbOKOnly, TDStandardIcon.TStop, Nothing)
+                         "Drittschuldner-Daten", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
             End If
         End With
     End Function
@@ -807,21 +807,21 @@ Public Class cls840er 'Class 840er-ZU erstellen
                 ' MITZAHLUNGSHINWEIS nor NORMALKR is added.
                 If mMitZahlungsHinweis Then
                     'Bedingungen erfüllt?
-                    If mAkte.Register = eSperren.eSper Then
+                    If mAkte.Register = eSperren.DR2 Then
                         .Add("1", "MITZAHLUNGSHINWEIS")
 
                         KostenTyp = mAkte.KostenTyp
-                        If KostenTyp = eKostenTyp.eNormal Then
+                        If KostenTyp = eKostenTyp.afNormal Then
                             .Add("1", "NORMALKR")
                         Else
                             .Add("0", "NORMALKR")
 
                             Select Case KostenTyp
-                                Case eKostenTyp.eAlle, eKostenTyp.eFuenftel
+                                Case eKostenTyp.afGebFreiheit, eKostenTyp.afKF
                                     ' eAlle and eFuenftel use the total of the five PKH stamp
                                     ' amounts; eFuehfPlus uses only the fee.
                                     .Add(WSStr(mAkte.PKHStempelPostentgelt + mAkte.PKHStempelGebuehr + mAkte.PKHStempelSchreibAuslagen + mAkte.PKHStempelSonstigeAuslagen + mAkte.PKHStempelWegegeld, 2), "SUMMEKR")
-                                Case eKostenTyp.eFuehfPlus
+                                Case eKostenTyp.afKF
                                     .Add(WSStr(mAkte.PKHStempelGebuehr, 2), "SUMMEKR")
                             End Select
                         End If
@@ -858,12 +858,12 @@ Public Class cls840er 'Class 840er-ZU erstellen
                 If mSchuldnerNr < 1 Then
                     mSchuldnerNr = 1
                 ElseIf mSchuldnerNr > mAkte.AnzahlSchuldner Then
-                    WSMsgBox("Die hier verwendetet Schuldner-Nummer " & CStr(mSchuldnerNr) & " ist in der Akte " & mAkte.SchoenDRNr & " nicht vorhanden." & vbCr & vbCr & "Es wird der letzte gespeicherte Schuldner mit Nummer " & CStr(mAkte.AnzahlSchuldner) & " verwendet.", "840er drucken", WSMsgBoxButtons.vbOKOnly, TDStandardIcon.TDiWarning, Nothing)
+                    WSMsgBox("Die hier verwendetet Schuldner-Nummer " & CStr(mSchuldnerNr) & " ist in der Akte " & mAkte.SchoenDRNr & " nicht vorhanden." & vbCr & vbCr & "Es wird der letzte gespeicherte Schuldner mit Nummer " & CStr(mAkte.AnzahlSchuldner) & " verwendet.", "840er drucken", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning, Nothing)
                     mSchuldnerNr = mAkte.AnzahlSchuldner
                 End If
 
                 If mSchuldnerNr > mAkte.AnzahlSchuldner Then
-                    WSMsgBox("Der hier gewünschte " & CStr(mSchuldnerNr) & ". Schuldner existiert nicht." & vbCr & "Es wird der letzte gespeicherte Schuldner verwendet.", "Falsche Schuldner-Nummer", WSMsgBoxButtons.vbOKOnly, TDStandardIcon.TDiWarning, Nothing)
+                    WSMsgBox("Der hier gewünschte " & CStr(mSchuldnerNr) & ". Schuldner existiert nicht." & vbCr & "Es wird der letzte gespeicherte Schuldner verwendet.", "Falsche Schuldner-Nummer", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning, Nothing)
                     mSchuldnerNr = mAkte.AnzahlSchuldner
                 End If
 
@@ -1452,7 +1452,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
                         Gefunden = (IntVal(.Data(R).Result) <> 0) Or (IntVal(.Data(R + 1).Result) <> 0)
                         If Not Gefunden Then
                             For R = 1 To EndCount
-                                If .Data(R).TypeOfControl = assControlType.ctCheckBox Then
+                                If .Data(R).TypeOfControl = assControlType.eChkBox Then
                                     Gefunden = IntVal(.Data(R).Result) <> 0
                                     If Gefunden Then
                                         Exit For
@@ -1513,7 +1513,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
 
                     If Not mNoPrinter Then
                         With .Data(assCtrls.ctlPrinter)
-                            .TypeOfControl = assControlType.ctPrinter
+                            .TypeOfControl = assControlType.ePrinter
                             .UseWidth = -1
                             .Hilfe = "Druckerauswah&l: Stellen Sie hier den zu verwendenden Drucker " & If(Schalter.Z840VerschiedeneDrucker, "für die Urschrift ", Nothing) & "ein. Ein Ausdruck erfolgt jedoch erst später, wenn Sie im DR-I auf den Button ""Speichern + Druck"" geklickt haben!"
                             .Result = mDevName(0)
@@ -1524,7 +1524,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
                             ' Controls 3 and 4 are the slots left free in assCtrls; AssSaveResults
                             ' reads them back as ctlPrinter + 1 and + 2.
                             With .Data(3)
-                                .TypeOfControl = assControlType.ctPrinter
+                                .TypeOfControl = assControlType.ePrinter
                                 .UseWidth = -1
                                 .Hilfe = "Drucker und Schacht für die 1. Abschrift"
                                 .Result = mDevName(1)
@@ -1532,7 +1532,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
                             End With
 
                             With .Data(4)
-                                .TypeOfControl = assControlType.ctPrinter
+                                .TypeOfControl = assControlType.ePrinter
                                 .UseWidth = -1
                                 .Hilfe = "Drucker und Schacht für die 2. Abschrift"
                                 .Result = mDevName(2)
@@ -1543,8 +1543,8 @@ Public Class cls840er 'Class 840er-ZU erstellen
 
                     With .Data(assCtrls.ctlUhrzeit)
                         .FirstControl = True
-                        .TypeOfControl = assControlType.ctText
-                        .Typ = eEditfieldTypen.wsTime
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typDRUCKBAR
                         .Decimals = 2
                         .MaxLength = 5
                         .Caption = "&Uhrzeit d. Zust."
@@ -1621,7 +1621,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
 
                         With .Data(EndCount + 1)
                             .Caption = "Angaben zur Zustellung"
-                            .TypeOfControl = assControlType.ctTextarea
+                            .TypeOfControl = assControlType.eMehrzeiligesTextfeld
                             .UseHeight = 5
                             .Name = "Zusatz"
                             ' Zusatz keeps its value in mResult at its own element index.
@@ -1638,7 +1638,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
                         mTrennPosition = .Elemente
 
                         With .Data(.Elemente)
-                            .TypeOfControl = assControlType.ctBottom
+                            .TypeOfControl = assControlType.eLine
                         End With
                     End If
 
@@ -1712,7 +1712,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
 
                     With .Data(assCtrls.ctlText1)
                         .RaiseEvents = True
-                        .TypeOfControl = assControlType.ctTextarea
+                        .TypeOfControl = assControlType.eMehrzeiligesTextfeld
                         .Hilfe = "Text Teil&1"
                         If mEditMode Then
                             .Hilfe &= " (Änderungen werden gedruckt, NICHT gespeichert!)"
@@ -1725,7 +1725,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
 
                     With .Data(assCtrls.ctlText2)
                         .RaiseEvents = True
-                        .TypeOfControl = assControlType.ctTextarea
+                        .TypeOfControl = assControlType.eMehrzeiligesTextfeld
                         .Hilfe = "Text Teil &2"
                         If mEditMode Then
                             .Hilfe &= " (Änderungen werden gedruckt, NICHT gespeichert!)"

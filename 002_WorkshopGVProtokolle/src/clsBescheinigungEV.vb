@@ -1,4 +1,4 @@
-Imports Workshop.Funktionen
+Imports Workshop.GV.Funktionen
 Imports Workshop.WSRtmNet
 
 Public Class clsBescheinigungEV
@@ -28,7 +28,7 @@ Public Class clsBescheinigungEV
             ByVal GebDatum As String, ByVal GebOrt As String,
             Optional ByVal JobName As String = Nothing,
             Optional ByVal DocPath As String = Nothing,
-            Optional ByVal CopyType As Druck.eCopyTypes = Druck.eCopyTypes.Nichts,
+            Optional ByVal CopyType As Druck.eCopyTypes = Druck.eCopyTypes.NoCopy,
             Optional Vorschau As Boolean = False,
             Optional ByVal AbnahmeDatum As String = Nothing, Optional IstEV As Boolean = False)
 
@@ -59,12 +59,12 @@ Public Class clsBescheinigungEV
 
 
     Public Overrides Function Go(GoParams As GoParams) As DialogResult
-        Dim ct As Druck.eCopyTypes = Druck.eCopyTypes.Nichts
+        Dim ct As Druck.eCopyTypes = Druck.eCopyTypes.NoCopy
         MyBase.Go(GoParams)
 
         ' Any non-empty JobName switches the copy type to Job; otherwise it stays Nichts.
         If Len(mJobName) > 0 Then
-            ct = Druck.eCopyTypes.Job
+            ct = Druck.eCopyTypes.NoCopy
         End If
 
         'die Bescheinigung-über-EV drucken
@@ -122,9 +122,9 @@ Public Class clsBescheinigungEV
 
             x = 12
             y = 20
-            .mm(x, y, GVDaten.Allgemein.Anwender.Name, 12, Druck.eWSDruckKonstantenVB6.FE_Arial)
+            .mm(x, y, GVDaten.Allgemein.Anwender.Name, 12, Druck.eWSDruckKonstantenVB6.wsNormal)
             Txt = "Geschäfts-Nr. (bei allen Schreiben angeben)"
-            .mm(x, y + 120, Txt, 7, Druck.eWSDruckKonstantenVB6.NF_Times_New_Roman)
+            .mm(x, y + 120, Txt, 7, Druck.eWSDruckKonstantenVB6.wsNormal)
             x = x + 5
             .mm(x, y, GVDaten.Allgemein.Anwender.Dienstbezeichnung, 12)
             ' Only a number whose last two characters are numeric gets the "DR-II " prefix and
@@ -135,16 +135,16 @@ Public Class clsBescheinigungEV
             Else
                 Txt = mDRNr
             End If
-            .mm(x, y + 120, Txt, 10, Druck.eWSDruckKonstantenVB6.FE_Arial)
+            .mm(x, y + 120, Txt, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
             x = x + 4
             .mm(x, y, GVDaten.Allgemein.Anwender.Strasse, 12)
             x = x + 4
-            .mm(x, y, GVDaten.Allgemein.Anwender.PLZOrt, 12, Druck.eWSDruckKonstantenVB6.NF_Times_New_Roman)
+            .mm(x, y, GVDaten.Allgemein.Anwender.PLZOrt, 12, Druck.eWSDruckKonstantenVB6.wsNormal)
             ' Phone and fax lines advance x only when present. The place/date line below is
             ' therefore printed on the last letterhead row that was actually used.
             If Len(GVDaten.Allgemein.Anwender.Telefon) > 0 Then
                 x = x + 4
-                .mm(x, y, "Tel. " & GVDaten.Allgemein.Anwender.Telefon, 8, Druck.eWSDruckKonstantenVB6.NF_Times_New_Roman)
+                .mm(x, y, "Tel. " & GVDaten.Allgemein.Anwender.Telefon, 8, Druck.eWSDruckKonstantenVB6.wsNormal)
             End If
             If Len(GVDaten.Allgemein.Anwender.Fax) > 0 Then
                 x = x + 4
@@ -153,11 +153,11 @@ Public Class clsBescheinigungEV
             Txt = mOrtAbnahme & ", den " & mAbnahmeDatum
             ' The date is right-aligned at y + 175, the same column where the rule below ends,
             ' so both share one right edge.
-            .mm(x, y + 175, Txt, 10, Druck.eWSDruckKonstantenVB6.FE_Arial Or Druck.eWSDruckKonstantenVB6.SR_Rechtsbündig)
+            .mm(x, y + 175, Txt, 10, Druck.eWSDruckKonstantenVB6.wsNormal Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             x = x + 1
-            .LinieMM(x, y, x, y + 175, Vollständig:=False, Breite:=10)
+            .LinieMM(x, y, x, y + 175, 10)
             x = x + 6
-            .mm(x, y, "Bescheinigung über die Abgabe der " & Anrede, 14, Druck.eWSDruckKonstantenVB6.FE_Arial)
+            .mm(x, y, "Bescheinigung über die Abgabe der " & Anrede, 14, Druck.eWSDruckKonstantenVB6.wsNormal)
             x = x + 10
 
             'Anschrift
@@ -194,13 +194,13 @@ Public Class clsBescheinigungEV
             Else
                 Txt = Txt & Titel
             End If
-            .SetzTextMM(Txt, x, y, 170, 10)
+            .SetzTextMM(Txt, x, y, 170, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
             x = x + 8
-            .LinieMM(x, y, x, y + 60, Vollständig:=False, Breite:=10)
+            .LinieMM(x, y, x, y + 60, 10)
             x = x + 5
             .mm(x, y, GVDaten.Allgemein.Anwender.Dienstbezeichnung & " " & GVDaten.Allgemein.Anwender.Name, 10)
             x = x + 8
-            .mm(x, y + 85, "Hinweise für d. Schuldn.:", 14, Druck.eWSDruckKonstantenVB6.SR_Linksbündig Or Druck.eWSDruckKonstantenVB6.FE_Arial)
+            .mm(x, y + 85, "Hinweise für d. Schuldn.:", 14, Druck.eWSDruckKonstantenVB6.wsLinksbuendig Or Druck.eWSDruckKonstantenVB6.wsNormal)
 
             x = x + 5
             ' The sworn-statement notes (3-year period, § 903/§ 915 ZPO) list two deletion
@@ -214,7 +214,7 @@ Public Class clsBescheinigungEV
                 Txt = Txt & "erfolgte Abgabe der " & AnredeOhne & " Bezug zu nehmen." & vbCr & vbCr
                 Txt = Txt & "Unabhängig davon kann jedoch jede(r) Gläubig. von Ihnen eine Vervollständigung des abgegebenen Vermögensverzeichnisses verlangen, falls die von Ihnen gemachten Angaben nicht ausreichend waren." & vbCr & vbCr
                 Txt = Txt & "Sie können einen Antrag auf Löschung aus dem Schuldnerverzeichnis stellen unter folgenden Voraussetzungen:" & vbCr
-                .SetzTextMM(Txt, x, y, 170, 10)
+                .SetzTextMM(Txt, x, y, 170, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
                 x = x + 4
                 ' No step of x lies between the numbered items, so their vertical spacing
                 ' comes from SetzTextMM alone. Each label must be printed before its text, at
@@ -224,17 +224,17 @@ Public Class clsBescheinigungEV
                 ' Indent and width are paired so every block ends at the same right edge.
                 ' Widths are 170 at y, 165 at y + 5 and 160 at y + 10, giving y + 170 in each
                 ' case.
-                .SetzTextMM(Txt, x, y + 5, 165, 10)
+                .SetzTextMM(Txt, x, y + 5, 165, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
                 .mm(x, y, "2.", 10)
                 Txt = "jederzeit, wenn nachgewiesen wird, dass die Schuld in vollem Umfang beglichen ist." & vbCr &
                      "Der Nachweis ist möglich durch Vorlage:"
-                .SetzTextMM(Txt, x, y + 5, 165, 10)
+                .SetzTextMM(Txt, x, y + 5, 165, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
                 .mm(x, y + 5, "a)", 10)
                 Txt = "entweder eines Originalschreibens d. Gläub. bzw. d. Vertreters, in dem bestätigt wird, dass die zugrundeliegende Forderung nebst Kosten und Zinsen bezahlt worden ist."
-                .SetzTextMM(Txt, x, y + 10, 160, 10)
+                .SetzTextMM(Txt, x, y + 10, 160, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
                 .mm(x, y + 5, "b)", 10)
                 Txt = "oder der vollstreckbaren Ausfertigung des Titels (z.B. Urteil, Vollstreckungsbescheid, Kostenfestsetzungsbeschluss)."
-                .SetzTextMM(Txt, x, y + 10, 160, 10)
+                .SetzTextMM(Txt, x, y + 10, 160, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
             Else
                 Txt = "Wenn innerhalb der nächsten 2 Jahre nach Abgabe der Vermögensauskunft glaubhafte Tatsachen vorliegen, die auf eine wesentliche Veränderung Ihrer Vermögensverhältnisse schließen lassen, "
                 Txt = Txt & "sind Sie auf Antrag des Gläubigers zur erneuten Abgabe der Vermögensauskunft verpflichtet (§ 802d ZPO)." & vbCr & vbCr
@@ -244,33 +244,33 @@ Public Class clsBescheinigungEV
                 Txt = Txt & "Unabhängig davon kann jedoch jede(r) Gläubig. von Ihnen eine Vervollständigung des abgegebenen Vermögensverzeichnisses verlangen, falls die von Ihnen gemachten Angaben nicht ausreichend waren." & vbCr & vbCr
                 Txt = Txt & "Der Gläubiger darf die erlangten Daten nur zu Vollstreckungszwecken nutzen und hat die Daten nach Zweckerreichnung zu löschen; hierauf wird er vom Gerichtsvollzieher hingewiesen (§ 802d Abs. 1 ZPO)." & vbCr & vbCr
                 Txt = Txt & "Sie können gemäß § 882e ZPO beim zentralen Vollstreckungsgericht nach § 882h Abs. 1 einen Antrag auf Löschung aus dem Schuldnerverzeichnis stellen unter folgenden Voraussetzungen:" & vbCr
-                .SetzTextMM(Txt, x, y, 170, 10)
+                .SetzTextMM(Txt, x, y, 170, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
                 x = x + 4
                 .mm(x, y, "1.", 10)
                 Txt = "nach Ablauf von drei Jahren seit dem Tag der Eintragungsanordnung." & vbCr
-                .SetzTextMM(Txt, x, y + 5, 165, 10)
+                .SetzTextMM(Txt, x, y + 5, 165, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
                 .mm(x, y, "2.", 10)
                 Txt = "jederzeit, wenn nachgewiesen wird, dass die Schuld in vollem Umfang beglichen ist." & vbCr &
                      "Der Nachweis ist möglich durch Vorlage:"
-                .SetzTextMM(Txt, x, y + 5, 165, 10)
+                .SetzTextMM(Txt, x, y + 5, 165, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
                 .mm(x, y + 5, "a)", 10)
                 Txt = "entweder eines Originalschreibens des Gläubigers bzw. des Vertreters, in dem bestätigt wird, dass die zugrundeliegende Forderung nebst Kosten und Zinsen bezahlt worden ist."
-                .SetzTextMM(Txt, x, y + 10, 160, 10)
+                .SetzTextMM(Txt, x, y + 10, 160, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
                 .mm(x, y + 5, "b)", 10)
                 Txt = "oder der vollstreckbaren Ausfertigung des Titels (z.B. Urteil, Vollstreckungsbescheid, Kostenfestsetzungsbeschluss)."
-                .SetzTextMM(Txt, x, y + 10, 160, 10)
+                .SetzTextMM(Txt, x, y + 10, 160, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
                 .mm(x, y, "3.", 10)
                 Txt = "wenn das Fehlen oder der Wegfall des Eintragungsgrundes bekannt geworden ist."
-                .SetzTextMM(Txt, x, y + 5, 165, 10)
+                .SetzTextMM(Txt, x, y + 5, 165, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
                 .mm(x, y, "4.", 10)
                 Txt = "wenn die Ausfertigung einer vollstreckbaren Entscheidung vorgelegt wird, aus der sich ergibt, dass die Eintragungsanordnung aufgehoben oder einstweilen ausgesetzt ist."
-                .SetzTextMM(Txt, x, y + 5, 165, 10)
+                .SetzTextMM(Txt, x, y + 5, 165, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
             End If
             ' This closing note is printed in both branches, after whichever list was chosen.
             x = x + 4
             Txt = "Quittungen sind als Beleg für eine Löschung NICHT ausreichend. Bitte fügen Sie dem Antrag diese Bescheinigung bei." & vbCr & vbCr &
                   "Löschungen von Eintragungen bei der Schufa müssen DORT per Fax unter 01805-910010 beantragt werden."
-            .SetzTextMM(Txt, x, y, 170, 10)
+            .SetzTextMM(Txt, x, y, 170, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
             .Print(mVorschau)
         End With
 

@@ -87,11 +87,11 @@ Public Class clsDoKostDoku
     If Args.WSContainsKey("Akte") Then
       mAkte = DirectCast(Args.Item("Akte"), DRAkte)
       If mAkte IsNot Nothing Then
-        If mAkte.Register <> eSperren.eZustellung Then
+        If mAkte.Register <> eSperren.DR1 Then
           WSMsgBox("Dies ist keine Zustellungs-Sache.",
                    "Zustell-Dokumentation")
         End If
-        Return mAkte.Register = eSperren.eZustellung
+        Return mAkte.Register = eSperren.DR1
       End If
     Else
       Return False
@@ -100,11 +100,11 @@ Public Class clsDoKostDoku
 
   Private Sub InitAssiVars()
     mJahr = GVJahr()
-    mDruckerName = RegLesen(HKeys.HKCU, REGKEY, "Drucker")
-    mSchacht = IntVal(RegLesen(HKeys.HKCU, REGKEY, "Schacht"))
-    mDuplex = IntVal(RegLesen(HKeys.HKCU, REGKEY, "Duplex")) <> 0
+    mDruckerName = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+    mSchacht = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+    mDuplex = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex")) <> 0
     mDokumentation = BoolOption(REGKEY, "Dokumentation")
-    mSplitterDistance = IntVal(RegLesen(HKeys.HKCU, REGKEY, "SplitterDistance"))
+    mSplitterDistance = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
     mNurPDF = BoolOption(REGKEY, "NurPDF")
     mUnterschriftDrucken = BoolOption(REGKEY, "UnterschriftDrucken")
     mRueckseite = BoolOption(REGKEY, "Rückseite")
@@ -116,9 +116,9 @@ Public Class clsDoKostDoku
     ' With this switch set, case numbers are looked up in the eStreit register. PrintDoku still
     ' skips every case whose Register is not eZustellung.
     If Allgemein.Schalter.DR1imDR2 Then
-      mRegister = eSperren.eStreit
+      mRegister = eSperren.DR2
     Else
-      mRegister = eSperren.eZustellung
+      mRegister = eSperren.DR1
     End If
     Assi = New frmWSAssistent
     With Assi
@@ -126,7 +126,7 @@ Public Class clsDoKostDoku
       .RegistryName = "AssKostenZustellDoku"
       .FormCaption = FRMCAPTION
 
-      .AddCommand(eAssi.btnVorschau, StandardText(StringIDs.STR_PREVIEW),
+      .AddCommand(eAssi.btnVorschau, StandardText(StringIDs.Preview),
                   "Erzeugt die Vorschau mit der 1. verfügbaren Akte")
 
       .Go(GoParams)
@@ -160,7 +160,7 @@ Public Class clsDoKostDoku
       akte = Nothing
       akte = Allgemein.Register.Akte(mRegister, i & Right$(mJahr, 2), False, Nothing, False)
       If akte Is Nothing Then Continue For
-      If akte.Register <> eSperren.eZustellung Then Continue For
+      If akte.Register <> eSperren.DR1 Then Continue For
       ' The same dictionary is reused for every case. Add throws on an existing key, so the
       ' per-case entries are removed before being added again.
       On Error Resume Next
@@ -193,7 +193,7 @@ Public Class clsDoKostDoku
                " bis " & CStr(mBis) & "/" & Right$(mJahr, 2) &
                " wurden keine Zustellungen gefunden."
       End If
-      WSMsgBox(meld, "Hinweis", , TDStandardIcon.tdiInformation)
+      WSMsgBox(meld, "Hinweis", , TDStandardIcon.Information)
     End If
 
     druckerargs = Nothing
@@ -201,7 +201,7 @@ Public Class clsDoKostDoku
 
   Private Sub Assi_AssInitialize() Handles Assi.AssInitialize
     With Assi
-      .SymbolSize = eIconSizes.e32x32
+      .SymbolSize = eIconSizes.X32
       .Symbol = GoParams.Icon
       .MainTitle = "Kosten-ZU." & vbNewLine & "Dokumentation"
 
@@ -273,9 +273,9 @@ Public Class clsDoKostDoku
           With .Data(eAssi.ctJahrgang)
             .ShowUpDown = True
             .Hilfe = "Wählen Sie den gewünschten Jahrgang"
-            .TypeOfControl = assControlType.ctEdit
+            .TypeOfControl = assControlType.eEditField
             .Caption = "&Jahrgang"
-            .Typ = eEditfieldTypen.eNum
+            .Typ = eEditfieldTypen.typZIFFERN
             .MaxLength = 4
             .AutoSelect = True
             .Result = mJahr
@@ -299,10 +299,10 @@ Public Class clsDoKostDoku
           .Elemente = 2
 
           With .Data(eAssi.ctVonDR)
-            .TypeOfControl = assControlType.ctEdit
+            .TypeOfControl = assControlType.eEditField
             .AutoSelect = True
             .Caption = "&Von DRNr."
-            .Typ = eEditfieldTypen.eNum
+            .Typ = eEditfieldTypen.typZIFFERN
             .MaxLength = Allgemein.DrNummerLength
             .ShowUpDown = False
 
@@ -314,10 +314,10 @@ Public Class clsDoKostDoku
           End With
 
           With .Data(eAssi.ctBisDR)
-            .TypeOfControl = assControlType.ctEdit
+            .TypeOfControl = assControlType.eEditField
             .AutoSelect = True
             .Caption = "&Bis DRNr."
-            .Typ = eEditfieldTypen.eNum
+            .Typ = eEditfieldTypen.typZIFFERN
             .ShowUpDown = False
             .MaxLength = Allgemein.DrNummerLength
             ' Bis defaults to the last case number of the year found during validation.
@@ -332,9 +332,9 @@ Public Class clsDoKostDoku
   ''' are saved in AssSaveResults.
   ''' </summary>
   Private Sub Assi_AssReady() Handles Assi.AssReady
-    RegSchreiben(HKeys.HKCU, REGKEY, "Drucker", mDruckerName)
-    RegSchreiben(HKeys.HKCU, REGKEY, "Schacht", mSchacht)
-    RegSchreiben(HKeys.HKCU, REGKEY, "Duplex", mDuplex)
+    RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDruckerName)
+    RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+    RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex", mDuplex)
     BoolOption(REGKEY, "Dokumentation") = mDokumentation
     BoolOption(REGKEY, "NurPDF") = mNurPDF
     BoolOption(REGKEY, "UnterschriftDrucken") = mUnterschriftDrucken
@@ -354,7 +354,7 @@ Public Class clsDoKostDoku
             mDuplex = .Duplex
             mDokumentation = .Dokumentation
             mSplitterDistance = .SplitterDistance
-            RegSchreiben(HKeys.HKCU, REGKEY, "SplitterDistance", mSplitterDistance)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
           End With
           mNurPDF = .ResultBoolean(eAssi.ctNurPDF)
           mUnterschriftDrucken = .ResultBoolean(eAssi.ctUnterschrift)

@@ -61,7 +61,7 @@ Public Class clsEB2
     ''' </summary>
     Public Sub New(ByVal AbschnittA As clsEB2AbschnittA, ByVal Spiegel As clsSpiegel)
         mSpiegel = Spiegel
-        mTyp = EBTyp.EBTypAb1
+        mTyp = EBTyp.eEB2A
         mDatenA = AbschnittA
         If mDatenA Is Nothing Then mDatenA = New clsEB2AbschnittA
     End Sub
@@ -72,7 +72,7 @@ Public Class clsEB2
     ''' </summary>
     Public Sub New(ByVal AbschnittB As clsEB2AbschnittB, ByVal Spiegel As clsSpiegel)
         mSpiegel = Spiegel
-        mTyp = EBTyp.EBTypAb2
+        mTyp = EBTyp.eEB2B
         mDatenB = AbschnittB
         If mDatenB Is Nothing Then mDatenB = New clsEB2AbschnittB
     End Sub
@@ -120,9 +120,9 @@ Public Class clsEB2
         ' "Ergänzungsblatt 2, Abschnitt B".
         Caption = FRMCAPTION
         Select Case mTyp
-            Case EBTyp.EBTypAb1
+            Case EBTyp.eEB2A
                 clsRtm.InsertMsg(Caption, 1, "A")
-            Case EBTyp.EBTypAb2
+            Case EBTyp.eEB2B
                 clsRtm.InsertMsg(Caption, 1, "B")
         End Select
 
@@ -148,22 +148,22 @@ Public Class clsEB2
         With Assi
             Select Case Page
                 Case eCtrls.apgSchritt1
-                    If mTyp = EBTyp.EBTypAb1 Then
+                    If mTyp = EBTyp.eEB2A Then
                         Titel = "Abschnitt A. Machen Sie hier Ihre Angaben für 1 Grundstück"
                         ' Must cover the highest index used below, ctBelastung = 17.
                         .Elemente = 17
-                        .CreateData(eCtrls.ctGrundstueck, assControlType.assOhne, mDatenA.GrundStueck, eEditfieldTypen.ftString, Nothing, _
+                        .CreateData(eCtrls.ctGrundstueck, assControlType.eEditField, mDatenA.GrundStueck, eEditfieldTypen.typALLES, Nothing, _
                                     "&1. Handelt es sich um Grundstücke (bebaut oder unbebaut), Wohnungs-oder Teileigentum im Sinne des Wohnungseigentumsgesetzes oder grundstücksgleiche Rechte (z.B. Erbbaurecht, Bergwerkseigentum)?", Nothing)
                         With .Data(eCtrls.ctFlur)
-                            .TypeOfControl = assControlType.assOhne
-                            .Typ = eEditfieldTypen.ftString
+                            .TypeOfControl = assControlType.eEditField
+                            .Typ = eEditfieldTypen.typALLES
                             .UseWidth = 50
                             .Caption = "&2. Flur- und Flurstücksnr."
                             .Result = mDatenA.Flur
                         End With
                         With .Data(eCtrls.ctGemarkung)
-                            .TypeOfControl = assControlType.assOhne
-                            .Typ = eEditfieldTypen.ftString
+                            .TypeOfControl = assControlType.eEditField
+                            .Typ = eEditfieldTypen.typALLES
                             ' SameLine places this field beside the previous one, so the
                             ' 50-wide fields pair up two per row.
                             .SameLine = True
@@ -172,52 +172,52 @@ Public Class clsEB2
                             .Result = mDatenA.Gemarkung
                         End With
                         With .Data(eCtrls.ctNutzungsart)
-                            .TypeOfControl = assControlType.assOhne
-                            .Typ = eEditfieldTypen.ftString
+                            .TypeOfControl = assControlType.eEditField
+                            .Typ = eEditfieldTypen.typALLES
                             .UseWidth = 50
                             .Caption = "&4. Wirtschafts- /Nutzungsart"
                             .Result = mDatenA.NutzungsArt
                         End With
                         With .Data(eCtrls.ctLage)
                             .SameLine = True
-                            .TypeOfControl = assControlType.assOhne
-                            .Typ = eEditfieldTypen.ftString
+                            .TypeOfControl = assControlType.eEditField
+                            .Typ = eEditfieldTypen.typALLES
                             .UseWidth = 50
                             .Caption = "&5. Lage"
                             .Result = mDatenA.Lage
                         End With
                         With .Data(eCtrls.ctGroesse)
-                            .TypeOfControl = assControlType.assOhne
-                            .Typ = eEditfieldTypen.ftString
+                            .TypeOfControl = assControlType.eEditField
+                            .Typ = eEditfieldTypen.typALLES
                             .UseWidth = 50
                             .Caption = "&6. Größe"
                             .Result = mDatenA.Groesse
                         End With
                         With .Data(eCtrls.ctGrundbuchAG)
                             .SameLine = True
-                            .TypeOfControl = assControlType.assOhne
-                            .Typ = eEditfieldTypen.ftString
+                            .TypeOfControl = assControlType.eEditField
+                            .Typ = eEditfieldTypen.typALLES
                             .UseWidth = 50
                             .Caption = "&7. Grundbuchführendes AG"
                             .Result = mDatenA.GrundbuchAG
                         End With
                         With .Data(eCtrls.ctGrundbuchBezirk)
-                            .TypeOfControl = assControlType.assOhne
-                            .Typ = eEditfieldTypen.ftString
+                            .TypeOfControl = assControlType.eEditField
+                            .Typ = eEditfieldTypen.typALLES
                             .UseWidth = 50
                             .Caption = "&8. Grundbuchbezirk"
                             .Result = mDatenA.GrundbuchBezirk
                         End With
                         With .Data(eCtrls.ctBlattnummer)
                             .SameLine = True
-                            .TypeOfControl = assControlType.assOhne
-                            .Typ = eEditfieldTypen.ftString
+                            .TypeOfControl = assControlType.eEditField
+                            .Typ = eEditfieldTypen.typALLES
                             .UseWidth = 50
                             .Caption = "&9. Band- /Blattnummer"
                             .Result = mDatenA.BlattNummer
                         End With
                         With .Data(eCtrls.ctAlleinEigentum)
-                            .TypeOfControl = assControlType.assVerteiltVertikal
+                            .TypeOfControl = assControlType.eOptionButton
                             .Columns = 2
                             ' Option order here is "ja" then "nein", while items 11 and 12
                             ' list "nein" first. Result is stored unchanged, so reordering
@@ -226,42 +226,42 @@ Public Class clsEB2
                             .Result = mDatenA.AlleinEigentum
                         End With
                         With .Data(eCtrls.ctMitEigentum)
-                            .TypeOfControl = assControlType.assOhne
+                            .TypeOfControl = assControlType.eEditField
                             .Hilfe = "10 &b. Miteigentum (Bruchteil angeben)"
                             .Result = mDatenA.MitEigentum
                         End With
                         With .Data(eCtrls.ctGemeinschaftsVerhaeltnis)
-                            .TypeOfControl = assControlType.assOhne
+                            .TypeOfControl = assControlType.eEditField
                             .Hilfe = "10 &c. Gemeinschaftsverhältnis (z.B. Erben, Gütergemeinschaft, Gesellschaft d. bürgerlichen Rechts)"
                             .Result = mDatenA.GemeinschaftsVerhaeltnis
                         End With
                         With .Data(eCtrls.ctZwangsVersteigerung)
-                            .TypeOfControl = assControlType.assVerteiltVertikal
+                            .TypeOfControl = assControlType.eOptionButton
                             .Columns = 2
                             .Caption = "11. Ist Zwangsversteigerung und/oder Zwangsverwaltung angeordnet~nein|ja, und zwar"
                             .Result = mDatenA.ZwangsVersteigerung
                         End With
                         With .Data(eCtrls.ctAGZwangsversteigerung)
-                            .TypeOfControl = assControlType.assOhne
+                            .TypeOfControl = assControlType.eEditField
                             .Caption = "&Von dem Amtsgericht"
                             .UseWidth = 600
                             .Result = mDatenA.AGZwangsversteigerung
                         End With
                         With .Data(eCtrls.ctAz)
-                            .TypeOfControl = assControlType.assOhne
+                            .TypeOfControl = assControlType.eEditField
                             .SameLine = True
                             .Caption = "&Das Aktenzeichen lautet"
                             .Result = mDatenA.Az
                         End With
                         With .Data(eCtrls.ctGrundbesitzBelastet)
-                            .TypeOfControl = assControlType.assVerteiltVertikal
+                            .TypeOfControl = assControlType.eOptionButton
                             .Columns = 2
                             .Caption = "12. Ist der Grundbesitz belastet?~nein|ja, und zwar"
                             .Result = mDatenA.YesNoBelastung
                         End With
                         With .Data(eCtrls.ctBelastung)
                             .Hilfe = "Art der Belastung und berechtigte/n angeben. Bei Grundpfandrechten ist auch anzugeben, in welcher Höhe das Recht noch valutiert ist. Bei Eigentümerrechten ist anzugeben, ob diese außerhalb des Grundbuchs abgetreten wurden, wann und an wen!)"
-                            .TypeOfControl = assControlType.assMultilineEdit
+                            .TypeOfControl = assControlType.eMehrzeiligesTextfeld
                             .UseHeight = -1
                             .UseWidth = -1
                             .Result = mDatenA.Belastung
@@ -302,11 +302,11 @@ Public Class clsEB2
     Private Function SetYesNo(ByVal Answer As String) As wsVvzYesNo.eVvzOption
         Select Case Answer
             Case "1"
-                Return wsVvzYesNo.eVvzOption.wsVvzYes
+                Return wsVvzYesNo.eVvzOption.optJa
             Case "2"
-                Return wsVvzYesNo.eVvzOption.wsVvzNo
+                Return wsVvzYesNo.eVvzOption.optNein
         End Select
-        Return wsVvzYesNo.eVvzOption.wsVvzNone
+        Return wsVvzYesNo.eVvzOption.optKein
     End Function
 
     Private Sub Assi_AssSaveResults(ByVal Page As Integer) Handles Assi.AssSaveResults
@@ -315,7 +315,7 @@ Public Class clsEB2
                 Case eCtrls.apgSchritt1
                     ' Every field loaded for Part A is written back here, so a field added on
                     ' load must also be added here or its edits are lost.
-                    If mTyp = EBTyp.EBTypAb1 Then
+                    If mTyp = EBTyp.eEB2A Then
                         mDatenA.GrundStueck = .Data(eCtrls.ctGrundstueck).Result
                         mDatenA.Flur = .Data(eCtrls.ctFlur).Result
                         mDatenA.Gemarkung = .Data(eCtrls.ctGemarkung).Result
@@ -376,7 +376,7 @@ Public Class clsEB2
         With Assi
             Select Case Page
                 Case eCtrls.apgSchritt1
-                    If mTyp = EBTyp.EBTypAb1 Then
+                    If mTyp = EBTyp.eEB2A Then
                         ' Len returns 0 for both an empty string and Nothing, so an unset
                         ' field also blocks the page.
                         If Len(.Data(eCtrls.ctGrundstueck).Result) = 0 Then

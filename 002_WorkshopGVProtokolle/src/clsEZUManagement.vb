@@ -157,10 +157,10 @@ Public Class clsEZUManagement
         .HinweisText = EZUDaten.Datei
         .Info = "Die Spalte ""Countdown"" zeigt an, wann eine ZU aus der Liste entfernt und die automatisierte Weiterverarbeitung nicht mehr möglich sein wird."
         .MinimumSize = New Size(950, 700)
-        .AddCommand(CInt(myButtons.btnNeu), StandardText(StringIDs.strNeu), "Neue elektron. ZU erzeugen (Einf.)", False, True, Nothing, Nothing, 0, False)
-        .AddCommand(CInt(myButtons.btnLoeschen), StandardText(StringIDs.strLoeschen), "Diesen Datensatz löschen (Entf.)", False, True, Nothing, Nothing, 0, False)
+        .AddCommand(CInt(myButtons.btnNeu), StandardText(StringIDs.[New]), "Neue elektron. ZU erzeugen (Einf.)", False, True, Nothing, Nothing, 0, False)
+        .AddCommand(CInt(myButtons.btnLoeschen), StandardText(StringIDs.[Delete]), "Diesen Datensatz löschen (Entf.)", False, True, Nothing, Nothing, 0, False)
         .AddCommand(CInt(myButtons.btnAlleLoeschen), "A&lle löschen", "Löscht alle Datensätze", False, True, Nothing, Nothing, 0, False)
-        .AddCommand(CInt(myButtons.btnAktualisieren), StandardText(StringIDs.strAktualisieren), "Status aktualisieren (F5)", False, True, Nothing, Nothing, 0, False)
+        .AddCommand(CInt(myButtons.btnAktualisieren), StandardText(StringIDs.Refresh), "Status aktualisieren (F5)", False, True, Nothing, Nothing, 0, False)
         .AddCommand(CInt(myButtons.btnDokumente), "&Dokumente...", "Zeigt das Doku-Management dieser Akte an", False, True, Nothing, Nothing, 0, False)
         .AddCommand(CInt(myButtons.btnComVibilia), "C&OM Vibilia", "COM Vibilia starten", Len(mEingangsOrdner) > 0, True, Nothing, Nothing, 0, False)
         .AddCommand(CInt(myButtons.btnEingang), "E&ingangs-bestätigung", "Erzeugt die Eingangsbestätigungen automatisiert nach § 193a ZPO", False, True, Nothing, Nothing, 2, False)
@@ -327,7 +327,7 @@ Public Class clsEZUManagement
     Else
       r = Row
     End If
-    If WSMsgBox("Möchten Sie diesen Datensatz wirklich löschen?", "Löschen", WSMsgBoxButtons.YesNo, TDStandardIcon.Loeschen, MessageBoxDefaultButton.Button2, Nothing) = TaskDialogResult.Yes Then
+    If WSMsgBox("Möchten Sie diesen Datensatz wirklich löschen?", "Löschen", WSMsgBoxButtons.YesNo, TDStandardIcon.Question, MessageBoxDefaultButton.Button2, Nothing) = TaskDialogResult.Yes Then
       With EZUDaten
         .Remove(r)
         .Save()
@@ -343,7 +343,7 @@ Public Class clsEZUManagement
     If Len(ThisDRNr) > 0 Then
       strDRNr = ThisDRNr
     Else
-      frm = New frmDRNr(True, True, eSperren.stSperren, False)
+      frm = New frmDRNr(True, True, eSperren.DR1, False)
       With frm
         .Go(New GoParams(GoParams.ProgID, Nothing, MDITypes.Modal, Nothing, GoParams.Icon, Nothing))
         If .OK Then
@@ -355,16 +355,16 @@ Public Class clsEZUManagement
       frm = Nothing
     End If
     With Register
-      r = .Akte(eSperren.stSperren, strDRNr, False, AktenFehler.KeinFehler, False)
+      r = .Akte(eSperren.DR1, strDRNr, False, AktenFehler.KeinFehler, False)
     End With
     ' A new service is started only for a case in the stSperren register, unless the DR1imDR2
     ' switch is set.
-    If r IsNot Nothing AndAlso (r.Register = eSperren.stSperren OrElse Schalter.DR1imDR2) Then
+    If r IsNot Nothing AndAlso (r.Register = eSperren.DR1 OrElse Schalter.DR1imDR2) Then
       args = New Dictionary(Of String, Object)
       args.Add("DRNR", strDRNr)
       NeueZustellung = New clsEZustellung
       With NeueZustellung
-        .Go(New GoParams(New ProgItem(93116), args, MDITypes.Standard, Nothing, eIcons.None, Nothing))
+        .Go(New GoParams(New ProgItem(93116), args, MDITypes.MDIChild, Nothing, eIcons.None, Nothing))
       End With
     End If
   End Sub
@@ -412,7 +412,7 @@ Public Class clsEZUManagement
   End Sub
   Private Sub DeleteAll()
     If Liste.ItemsCount <= 0 Then Return
-    If WSMsgBox("Möchten Sie wirklich alle Datensätze löschen?", "Sind Sie sicher?", WSMsgBoxButtons.YesNo, TDStandardIcon.Loeschen, MessageBoxDefaultButton.Button2, Nothing) = TaskDialogResult.Yes Then
+    If WSMsgBox("Möchten Sie wirklich alle Datensätze löschen?", "Sind Sie sicher?", WSMsgBoxButtons.YesNo, TDStandardIcon.Question, MessageBoxDefaultButton.Button2, Nothing) = TaskDialogResult.Yes Then
       EZUDaten.Clear()
       ReadData()
     End If
@@ -431,7 +431,7 @@ Public Class clsEZUManagement
   Private Function GibAkte(Row As Integer, ByRef Akte As DRAkte) As Boolean
     Dim pos As Integer
     Dim strDRNr As String = String.Empty
-    Dim AktenRegister As eSperren = eSperren.stSperren
+    Dim AktenRegister As eSperren = eSperren.DR1
     If Row >= 0 Then
       ' Slashes and "DR" are removed. The number of "I" characters selects the register, and the
       ' text after "I " is normalised by MachDRNr6st.
@@ -457,9 +457,9 @@ Public Class clsEZUManagement
     pos = Tally(strDRNr, "I", False)
     ' Exactly one "I" opens the case in DRA, anything else in GV.
     If pos = 1 Then
-      progid = ProgIDs.DRA
+      progid = ProgIDs.DR1BearbeitenAkte
     Else
-      progid = ProgIDs.GV
+      progid = ProgIDs.DR2BearbeitenAkte
     End If
     pos = InStr(strDRNr, "I ")
     If pos > 0 Then
@@ -519,7 +519,7 @@ Public Class clsEZUManagement
       End If
       akt = Nothing
     Catch ex As Exception
-      WSMsgBox("Beim Starten eines externen Programms ist ein Fehler aufgetreten:" & vbNewLine & ex.Message, "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.ShieldErrorRedBar, Nothing)
+      WSMsgBox("Beim Starten eines externen Programms ist ein Fehler aufgetreten:" & vbNewLine & ex.Message, "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
     End Try
   End Sub
   'Wenn es Ärger macht, müssen von hier die Funktionen und u.U. auch clsEZustellung in die Funktionen
@@ -578,19 +578,19 @@ Public Class clsEZUManagement
     With mDrucker
       ' Every page starts the header at 20 mm. Zeile returns the position of the first data row.
       Zeile = 20
-      .mm(Zeile, LR, FRMCAPTION, 14, Druck.eWSDruckKonstantenVB6.wsLinksbündig)
-      .mm(Zeile, RR, "Datum: " & DateTo8(DA8), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbündig)
+      .mm(Zeile, LR, FRMCAPTION, 14, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+      .mm(Zeile, RR, "Datum: " & DateTo8(DA8), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
       Zeile += 1
       .LinieMM(Zeile, LR, Zeile, RR, 10)
       mStartZeile = Zeile
       Zeile += 6
-      .mm(Zeile, LR, mColumnHeaders(myColumns.cDRNR), 12, Druck.eWSDruckKonstantenVB6.wsLinksbündig)
-      .mm(Zeile, SP2, mColumnHeaders(myColumns.cDatum), 12, Druck.eWSDruckKonstantenVB6.wsLinksbündig)
-      .mm(Zeile, SP3, mColumnHeaders(myColumns.cUhrzeit), 12, Druck.eWSDruckKonstantenVB6.wsLinksbündig)
-      .mm(Zeile, SP4, mColumnHeaders(myColumns.cDrittschuldner), 12, Druck.eWSDruckKonstantenVB6.wsLinksbündig)
-      .mm(Zeile, SP5, mColumnHeaders(myColumns.cSchuldner), 12, Druck.eWSDruckKonstantenVB6.wsLinksbündig)
-      .mm(Zeile, SP6, mColumnHeaders(myColumns.cEmpfaengerID), 12, Druck.eWSDruckKonstantenVB6.wsLinksbündig)
-      .mm(Zeile, RR, mColumnHeaders(mMaxColumns), 12, Druck.eWSDruckKonstantenVB6.wsRechtsbündig)
+      .mm(Zeile, LR, mColumnHeaders(myColumns.cDRNR), 12, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+      .mm(Zeile, SP2, mColumnHeaders(myColumns.cDatum), 12, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+      .mm(Zeile, SP3, mColumnHeaders(myColumns.cUhrzeit), 12, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+      .mm(Zeile, SP4, mColumnHeaders(myColumns.cDrittschuldner), 12, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+      .mm(Zeile, SP5, mColumnHeaders(myColumns.cSchuldner), 12, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+      .mm(Zeile, SP6, mColumnHeaders(myColumns.cEmpfaengerID), 12, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+      .mm(Zeile, RR, mColumnHeaders(mMaxColumns), 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
       Zeile += 1
       .LinieMM(Zeile, LR, Zeile, RR, 10)
       Zeile += 4
@@ -625,13 +625,13 @@ Public Class clsEZUManagement
             PrintHeader(Zeile)
           End If
           z = Liste.GibDatensatz(i)
-          .mm(Zeile, LR, z(myColumns.cDRNR), FontSize, Druck.eWSDruckKonstantenVB6.wsLinksbündig)
-          .mm(Zeile, SP2, z(myColumns.cDatum), FontSize, Druck.eWSDruckKonstantenVB6.wsLinksbündig)
-          .mm(Zeile, SP3, z(myColumns.cUhrzeit), FontSize, Druck.eWSDruckKonstantenVB6.wsLinksbündig)
-          .mm(Zeile, SP4, z(myColumns.cDrittschuldner), FontSize, Druck.eWSDruckKonstantenVB6.wsLinksbündig)
-          .mm(Zeile, SP5, z(myColumns.cSchuldner), FontSize, Druck.eWSDruckKonstantenVB6.wsLinksbündig)
-          .mm(Zeile, SP6, z(myColumns.cEmpfaengerID), FontSize, Druck.eWSDruckKonstantenVB6.wsLinksbündig)
-          .mm(Zeile, RR, z(myColumns.cSchriftstueck), FontSize, Druck.eWSDruckKonstantenVB6.wsRechtsbündig)
+          .mm(Zeile, LR, z(myColumns.cDRNR), FontSize, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+          .mm(Zeile, SP2, z(myColumns.cDatum), FontSize, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+          .mm(Zeile, SP3, z(myColumns.cUhrzeit), FontSize, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+          .mm(Zeile, SP4, z(myColumns.cDrittschuldner), FontSize, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+          .mm(Zeile, SP5, z(myColumns.cSchuldner), FontSize, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+          .mm(Zeile, SP6, z(myColumns.cEmpfaengerID), FontSize, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+          .mm(Zeile, RR, z(myColumns.cSchriftstueck), FontSize, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
           Zeile += 4
         Next
         CopyRightDruck(mDrucker, False, 280, Nothing, False, 13)

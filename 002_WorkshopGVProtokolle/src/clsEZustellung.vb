@@ -1,5 +1,5 @@
-Imports Workshop.Extras
-Imports Workshop.Funktionen
+Imports Workshop.GV.Extras
+Imports Workshop.GV.Funktionen
 Imports Workshop.GV.ExtKom
 Imports Workshop.GVDaten
 Imports Workshop.GVDaten.Allgemein
@@ -156,7 +156,7 @@ Public Class clsEZustellung
                     On Error GoTo 0
                 ElseIf .WSContainsKey("DRNR") Then
                     s = .Item("DRNR").ToString
-                    mAkte = Register.Akte(eSperren.Live, s)
+                    mAkte = Register.Akte(eSperren.DR1, s)
                     ' InStr is 1-based. For a DRNR whose text after the first hyphen is "2",
                     ' debtor 2 is preselected. The full string, suffix included, is passed to
                     ' Register.Akte.
@@ -167,7 +167,7 @@ Public Class clsEZustellung
                 End If
 
                 If mAkte IsNot Nothing Then
-                    If mAkte.Register = eSperren.Live Then mIstElektronisch = mAkte.EingangElektronisch
+                    If mAkte.Register = eSperren.DR1 Then mIstElektronisch = mAkte.EingangElektronisch
 
                     lngVal = mAkte.AnzahlSchuldner
                     ReDim mSchuldner(lngVal)
@@ -235,16 +235,16 @@ Public Class clsEZustellung
         ' Several signature extensions can be configured, separated by "|", with ".p7s" as the
         ' default. The first one found next to the document is used.
         mSignaturEXT = Split(WSSetting("EGVP", "SignaturEXT", ".p7s"), "|")
-        mKuerzel = RegLesen(KeyLOCAL_MACHINE, REGKEY, "Textkürzel")
-        mKurzbezeichnung = RegLesen(KeyLOCAL_MACHINE, REGKEY, "Kurzbezeichnung")
+        mKuerzel = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Textkürzel")
+        mKurzbezeichnung = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Kurzbezeichnung")
 
         mAnzahlDrucke = 1
         ' The registry stores these switches as numbers; any nonzero value turns the option on.
-        mNachrichtDrucken = CBool(IntVal(RegLesen(KeyLOCAL_MACHINE, REGKEY, "NachrichtDrucken")))
-        mKopie = CBool(IntVal(RegLesen(KeyLOCAL_MACHINE, REGKEY, "KopieDrucken")))
-        mOhneRubrum = CBool(IntVal(RegLesen(KeyLOCAL_MACHINE, REGKEY, "OhneRubrum")))
-        mOhneAnrede = CBool(IntVal(RegLesen(KeyLOCAL_MACHINE, REGKEY, "OhneAnrede")))
-        mMitKR = CBool(IntVal(RegLesen(KeyLOCAL_MACHINE, REGKEY, "MitKR")))
+        mNachrichtDrucken = CBool(IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "NachrichtDrucken")))
+        mKopie = CBool(IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "KopieDrucken")))
+        mOhneRubrum = CBool(IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "OhneRubrum")))
+        mOhneAnrede = CBool(IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "OhneAnrede")))
+        mMitKR = CBool(IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "MitKR")))
 
         mTransfervermerk = False
 
@@ -271,14 +271,14 @@ Public Class clsEZustellung
             .FormCaption = FRMCAPTION
             .RegistryName = "assEZustellung"
             .AutoTitleWidth = True
-            .SymbolSize = eIconSizes.Icon32
-            .Symbol = eIcons.FaxTransponder
+            .SymbolSize = eIconSizes.X32
+            .Symbol = eIcons.EGVP
             .AnzahlSchritte = 2
             .Schritt(1) = "Allg. Angaben"
             .Schritt(2) = "Einstellungen"
             .MinimumSize = New Size(950, 700)
             .AddCommand(eAssi.btnPreview, "Schriftstück...", "Zeigt eine Vorschau des zuzustellenden Schriftstücks an")
-            .Go(New GoParams(MyBase.GoParams.ProgID, Nothing, MDITypes.SmallWindow, Nothing, MyBase.GoParams.Icon))
+            .Go(New GoParams(MyBase.GoParams.ProgID, Nothing, MDITypes.MDIChild, Nothing, MyBase.GoParams.Icon))
         End With
 
     End Sub
@@ -305,7 +305,7 @@ Public Class clsEZustellung
                     s &= ", " & mAkte.Glaeubiger?.PLZOrt
 
                     With .Data(eAssi.ctInfo)
-                        .TypeOfControl = assControlType.Text
+                        .TypeOfControl = assControlType.eEditField
                         .Result = s
                         .UseWidth = -1
                     End With
@@ -317,12 +317,12 @@ Public Class clsEZustellung
 
                     With .Data(eAssi.ctSchuldner)
                         If mAkte.AnzahlSchuldner = 1 Then
-                            .TypeOfControl = assControlType.Text
+                            .TypeOfControl = assControlType.eEditField
                             .UseWidth = -1
                             .Result = s
                         Else
                             .Hilfe = vbNewLine & "Wählen Sie einen Schuldner:"
-                            .TypeOfControl = assControlType.Combobox
+                            .TypeOfControl = assControlType.eComboBox
                             .Data = mSchuldner
                             .Result = CStr(mWelcherSchuldner)
                         End If
@@ -331,7 +331,7 @@ Public Class clsEZustellung
                     With .Data(eAssi.ctDrittschuldner)
                         .Hilfe = vbNewLine & "Wählen Sie einen &Drittschuldner (" &
                                  If(IsBound(mDrittschuldner), CStr(mDrittschuldner.Count), "1") & " gespeichert)"
-                        .TypeOfControl = assControlType.Combobox
+                        .TypeOfControl = assControlType.eComboBox
                         .Data = mDrittschuldner
                         .RaiseEvents = True
                         .Result = CStr(mWelcherDrittschuldner)
@@ -344,13 +344,13 @@ Public Class clsEZustellung
 
                     With .Data(eAssi.ctStrich1)
                         .Hilfe = vbNewLine
-                        .TypeOfControl = assControlType.LineBox
+                        .TypeOfControl = assControlType.eLine
                     End With
 
                     With .Data(eAssi.ctBtnSchriftstueck)
                         .Hilfe = "zuzustellendes Schriftstück wählen"
-                        .TypeOfControl = assControlType.SymbolButton
-                        .Caption = StandardText(StringIDs.Diverse)
+                        .TypeOfControl = assControlType.eCommandButton
+                        .Caption = StandardText(StringIDs.Extra)
                         .TooltipText = "zuzustellendes Schriftstück hinzufügen"
                     End With
 
@@ -360,7 +360,7 @@ Public Class clsEZustellung
                         .SameLine = True
                         .UseWidth = -1
                         .Caption = ""
-                        .TypeOfControl = assControlType.Normal
+                        .TypeOfControl = assControlType.eEditField
                         .Result = mZuZustSchriftstueck
                     End With
 
@@ -369,17 +369,17 @@ Public Class clsEZustellung
                     With .Data(eAssi.ctTextkuerzel)
                         .RaiseEvents = True
                         .Hilfe = vbNewLine & "Geben Sie hier ein Textkürzel ein"
-                        .TypeOfControl = assControlType.Normal
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "Te&xtkürzel"
-                        .Extensions = "@1" & DBs.Texte.DBName & ":" & DBs.Texte.Control.IndexNr(eNachrichtentexte.Steuerdaten) &
-                                      ":Nachrichtentexte:0=" & eNachrichtentexte.Steuerdaten
+                        .Extensions = "@1" & DBs.Texte.DBName & ":" & DBs.Texte.Control.IndexNr(1) &
+                                      ":Nachrichtentexte:0=" & 1
                         .MaxLength = KuerzelLength
                         .TooltipText = "Welcher Text soll zur Zustellung erzeugt werden?"
                         .Result = mKuerzel
                     End With
 
                     With .Data(eAssi.ctKurzbezeichnung)
-                        .TypeOfControl = assControlType.Label
+                        .TypeOfControl = assControlType.eLabel
                         .Caption = mKurzbezeichnung
                     End With
 
@@ -410,13 +410,13 @@ Public Class clsEZustellung
                     .Elemente = 9
 
                     With .Data(eAssi.ctInfo)
-                        .TypeOfControl = assControlType.Label
+                        .TypeOfControl = assControlType.eLabel
                         .Caption = "Weitere zuzustellende(n) Schriftstück(e) durch Klick" & vbNewLine &
-                                   "auf """ & StandardText(StringIDs.Diverse) & """ zur Liste hinzufügen."
+                                   "auf """ & StandardText(StringIDs.Extra) & """ zur Liste hinzufügen."
                     End With
 
                     With .Data(eAssi.ctSchriftstuecke)
-                        .TypeOfControl = assControlType.FilelistBox
+                        .TypeOfControl = assControlType.eListBox
                         .Data = mDateien
                         .Result = mChecked
                         .UseHeight = 200
@@ -424,13 +424,13 @@ Public Class clsEZustellung
                     End With
 
                     With .Data(eAssi.ctBtnSuchen)
-                        .TypeOfControl = assControlType.SymbolButton
-                        .Caption = StandardText(StringIDs.Diverse)
+                        .TypeOfControl = assControlType.eCommandButton
+                        .Caption = StandardText(StringIDs.Extra)
                         .TooltipText = "Weitere Dokumente hinzufügen"
                     End With
 
                     With .Data(eAssi.ctVerbinden)
-                        .TypeOfControl = assControlType.Hidden
+                        .TypeOfControl = assControlType.eNothing
                     End With
 
                     If Not mIstElektronisch Then
@@ -440,17 +440,17 @@ Public Class clsEZustellung
                         End With
                     Else
                         With .Data(eAssi.ctParagraf298a)
-                            .TypeOfControl = assControlType.Label
+                            .TypeOfControl = assControlType.eLabel
                             .Caption = "Die Akte ist elektron. eingegangen, Transfervermerk nicht möglich."
                         End With
                     End If
 
                     With .Data(eAssi.ctStrich2)
-                        .TypeOfControl = assControlType.LineBox
+                        .TypeOfControl = assControlType.eLine
                     End With
 
                     With .Data(eAssi.ctBetreff)
-                        .TypeOfControl = assControlType.Normal
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "&Betreff"
                         .UseWidth = -1
                         .Result = mBetreff
@@ -458,16 +458,16 @@ Public Class clsEZustellung
 
                     If mAkte IsNot Nothing Then
                         With .Data(eAssi.ctStatistik)
-                            .TypeOfControl = assControlType.Hidden
+                            .TypeOfControl = assControlType.eNothing
                         End With
                     Else
                         With .Data(eAssi.ctStatistik)
-                            .TypeOfControl = assControlType.Hidden
+                            .TypeOfControl = assControlType.eNothing
                         End With
                     End If
 
                     With .Data(eAssi.ctDateiname)
-                        .TypeOfControl = assControlType.Label
+                        .TypeOfControl = assControlType.eLabel
                         .Caption = vbNewLine & "Die ausgewählten Schriftstücke werden für den" & vbNewLine &
                                    "elektronischen Versand bereitgestellt."
                     End With
@@ -503,7 +503,7 @@ Public Class clsEZustellung
                         Msg = "Sie müssen ein Textkürzel angeben"
                         ErrObjNr = eAssi.ctTextkuerzel
 
-                    ElseIf Not GibText(.Data(eAssi.ctTextkuerzel).Result, mNachrichtenText, mKurzbezeichnung) Then
+                    ElseIf Not GibText(.Data(eAssi.ctTextkuerzel).Result, mNachrichtenText, mKurzbezeichnung, 0, False, False, Nothing, 0, False) Then
                         Cancel = True
                         Msg = "Das Textkürzel """ & .Data(eAssi.ctTextkuerzel).Result & """ konnte nicht gefunden werden."
                         ErrObjNr = eAssi.ctTextkuerzel
@@ -553,13 +553,13 @@ Public Class clsEZustellung
 
                     ' Settings go to LOCAL_MACHINE, shared by all users of the machine. They are
                     ' written as soon as page one is left, even if the wizard is cancelled later.
-                    RegSchreiben(KeyLOCAL_MACHINE, REGKEY, "Textkürzel", mKuerzel)
-                    RegSchreiben(KeyLOCAL_MACHINE, REGKEY, "Kurzbezeichnung", mKurzbezeichnung)
-                    RegSchreiben(KeyLOCAL_MACHINE, REGKEY, "NachrichtDrucken", mNachrichtDrucken)
-                    RegSchreiben(KeyLOCAL_MACHINE, REGKEY, "KopieDrucken", mKopie)
-                    RegSchreiben(KeyLOCAL_MACHINE, REGKEY, "OhneRubrum", mOhneRubrum)
-                    RegSchreiben(KeyLOCAL_MACHINE, REGKEY, "OhneAnrede", mOhneAnrede)
-                    RegSchreiben(KeyLOCAL_MACHINE, REGKEY, "MitKR", mMitKR)
+                    RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Textkürzel", mKuerzel)
+                    RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Kurzbezeichnung", mKurzbezeichnung)
+                    RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "NachrichtDrucken", mNachrichtDrucken)
+                    RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "KopieDrucken", mKopie)
+                    RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "OhneRubrum", mOhneRubrum)
+                    RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "OhneAnrede", mOhneAnrede)
+                    RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "MitKR", mMitKR)
                 Case eAssi.pgEinstellungen
                     With .Data(eAssi.ctSchriftstuecke)
                         mDateien = CType(.Data, List(Of String))
@@ -599,7 +599,7 @@ Public Class clsEZustellung
                             .Text(eAssi.ctSafeID) = mSafeIDs(CInt(mWelcherDrittschuldner) - 1)
 
                         Case eAssi.ctTextkuerzel
-                            If GibText(.Text(eAssi.ctTextkuerzel), mNachrichtenText, mKurzbezeichnung) Then
+                            If GibText(.Text(eAssi.ctTextkuerzel), mNachrichtenText, mKurzbezeichnung, 0, False, False, Nothing, 0, False) Then
                                 .Text(eAssi.ctKurzbezeichnung) = mKurzbezeichnung
                             End If
 
@@ -622,7 +622,7 @@ Public Class clsEZustellung
                 Case eAssi.pgAngaben
                     Select Case Index
                         Case eAssi.ctBtnSchriftstueck
-                            nr = ShowOpen(pdf, "Wählen Sie ein zuzustellendes Schriftstück aus", Nothing, "*.pdf", 0, "pdf", mAkte.DocPath, eFileDialogFlags.FileMustExist Or eFileDialogFlags.PathMustExist, Assi)
+                            nr = ShowOpen(pdf, "Wählen Sie ein zuzustellendes Schriftstück aus", Nothing, "*.pdf", 0, "pdf", mAkte.DocPath, eFileDialogFlags.CheckFileExists Or eFileDialogFlags.CheckPathExists, Assi)
                             If nr > 0 Then
                                 ' The extension is compared case-insensitively, so ".PDF" is
                                 ' accepted.
@@ -651,7 +651,7 @@ Public Class clsEZustellung
 
                 Case eAssi.pgEinstellungen
                     If Index = eAssi.ctBtnSuchen Then
-                        nr = ShowOpen(pdf, "Wählen Sie die Dokumente aus", Nothing, "*.*", 0, "*", mAkte.DocPath, eFileDialogFlags.FileMustExist Or eFileDialogFlags.PathMustExist Or eFileDialogFlags.AllowMultiSelect, Assi)
+                        nr = ShowOpen(pdf, "Wählen Sie die Dokumente aus", Nothing, "*.*", 0, "*", mAkte.DocPath, eFileDialogFlags.CheckFileExists Or eFileDialogFlags.CheckPathExists Or eFileDialogFlags.AllowMultiSelect, Assi)
                         If nr > 0 Then
                             For i = 0 To nr - 1
                                 If Not mDateien.Contains(FileName(pdf(i))) Then
@@ -744,13 +744,13 @@ Public Class clsEZustellung
 
                 ' The statistics entry is written for live files whenever signing passed,
                 ' independent of the result of ErzeugeNachricht or CreateEGVP.
-                If mAkte.Register = eSperren.Live Then
+                If mAkte.Register = eSperren.DR1 Then
                     With mAkte
                         ' For Bundesland HH the date and time arguments are Nothing. The two
                         ' Boolean arguments state whether the order type is one of the three Schaf
                         ' types and whether it is Zweit.
-                        .ZUStatistik.Add(If(Schalter.Bundesland <> eBundeslaender.HH, GVDatum, Nothing), If(Schalter.Bundesland <> eBundeslaender.HH, TI_, Nothing), eAdresse.DrittSchuldner, mWelcherDrittschuldner, TypZUStatistik.ElektrFreiwillig, False, FileName(mZuZustSchriftstueck),
-                            .AuftragsTyp = eAuftragTyp.Idx_Schaf Or .AuftragsTyp = eAuftragTyp.Neu_Schaf Or .AuftragsTyp = eAuftragTyp.Erg_Schaf, .AuftragsTyp = eAuftragTyp.Zweit)
+                        .ZUStatistik.Add(If(Schalter.Bundesland <> eBundeslaender.HAMBURG, GVDatum, Nothing), If(Schalter.Bundesland <> eBundeslaender.HAMBURG, TI_, Nothing), eAdresse.DrittSchldner, mWelcherDrittschuldner, TypZUStatistik.Elektronisch, False, FileName(mZuZustSchriftstueck),
+                            .AuftragsTyp = eAuftragTyp.atypEV Or .AuftragsTyp = eAuftragTyp.atypEV Or .AuftragsTyp = eAuftragTyp.atypEV, .AuftragsTyp = eAuftragTyp.atypEV)
                         .Schreiben()
                     End With
                 End If
@@ -798,7 +798,7 @@ Public Class clsEZustellung
                     ' Success is judged by the record count growing after Save.
                     With EZUDaten
                         anzahl = .Count
-                        .Add(mCreationDate, mCreationTime, mAkte.SchoenDRNr, drittschuldner, schuldner, mSafe, FileName(mNewFileName), mNachrichtOrdner, mKennungIntern, "nein", eZUStatus.Versendet, FileName(mZuZustSchriftstueck))
+                        .Add(mCreationDate, mCreationTime, mAkte.SchoenDRNr, drittschuldner, schuldner, mSafe, FileName(mNewFileName), mNachrichtOrdner, mKennungIntern, "nein", eZUStatus.stVersendet, FileName(mZuZustSchriftstueck))
                         .Save()
                         rv = .Count > anzahl
                     End With
@@ -888,7 +888,7 @@ Public Class clsEZustellung
                 Dim xv As clsXMLVersion
 
                 xv = New clsXMLVersion
-                If xv.Init(eXMLTyp.Nachricht) Then xjustiz = xv.XJustizVersion
+                If xv.Init(eXMLTyp.eXMLTyp_GV6) Then xjustiz = xv.XJustizVersion
                 xv = Nothing
             End If
 
@@ -918,7 +918,7 @@ Public Class clsEZustellung
                 .Betreff = mBetreff
                 .AZAbsender = mAkte.DRNrXJustiz
                 .Text = "Hiermit übersende ich Ihnen eine Zustellung in elektronischer Form." & vbNewLine & vbNewLine &
-                        StandardGruss & vbNewLine & vbNewLine &
+                        GVDaten.Allgemein.Anreden.StandardGruss & vbNewLine & vbNewLine &
                         Anwender.Dienstbezeichnung & " " & Anwender.Name
                 .Anhaenge = mDateien.ToArray
             End With
@@ -994,7 +994,7 @@ Public Class clsEZustellung
                 If mNachrichtDrucken Then
                     ' When printing is off, the notice goes to the "PDF" printer and only the file
                     ' is produced.
-                    mDrucker = New Druck(Assi, mJobname, mAnzahlDrucke, False, mAkte.DocPath, Application.ProductName, Anwender.NameKurz, EinstellungenNachrichten.Drucker, EinstellungenNachrichten.Schacht, System.Drawing.Printing.PaperKind.A4, Druck.ePageOrientation.Portrait, If(EinstellungenNachrichten.Duplex, System.Drawing.Printing.Duplex.Vertical, System.Drawing.Printing.Duplex.Simplex), False)
+                    mDrucker = New Druck(Assi, mJobname, mAnzahlDrucke, False, mAkte.DocPath, Application.ProductName, Anwender.NameKurz, GVDaten.Allgemein.Options.EinstellungenNachrichten.Drucker, GVDaten.Allgemein.Options.EinstellungenNachrichten.Schacht, System.Drawing.Printing.PaperKind.A4, Druck.ePageOrientation.Portrait, If(GVDaten.Allgemein.Options.EinstellungenNachrichten.Duplex, System.Drawing.Printing.Duplex.Vertical, System.Drawing.Printing.Duplex.Simplex), False)
                 Else
                     mDrucker = New Druck(Assi, mJobname, mAnzahlDrucke, IstIde, mAkte.DocPath, Application.ProductName, Anwender.NameKurz, "PDF", 0, System.Drawing.Printing.PaperKind.A4, Druck.ePageOrientation.Portrait, System.Drawing.Printing.Duplex.Simplex, False)
                 End If
@@ -1007,8 +1007,8 @@ Public Class clsEZustellung
                         .AnDenGlaeubiger = False
                         .AnzahlDrucke = mAnzahlDrucke
 
-                        If Not mOhneAnrede Then .Anrede = StandardAnrede
-                        .CopyType = Druck.eCopyTypes.KeinExemplar
+                        If Not mOhneAnrede Then .Anrede = GVDaten.Allgemein.Anreden.StandardAnrede
+                        .CopyType = Druck.eCopyTypes.NoCopy
                         .Datum = GVDatum
                         .DRNr = mAkte.DRNr
                         .Drucker = mDrucker
@@ -1025,12 +1025,12 @@ Public Class clsEZustellung
                         DruckForm.ReplaceVar(mNachrichtenText, mAkte, CVars, 0, False, Nothing, Nothing, Nothing)
                         .DruckeKostenrechnung = mMitKR
                         .DruckeZahlungsHinweis = False
-                        If EinstellungenNachrichten.Duplex Then
+                        If GVDaten.Allgemein.Options.EinstellungenNachrichten.Duplex Then
                             .Duplex = Druck.eDruckAttribute.Duplex
                         Else
-                            .Duplex = Druck.eDruckAttribute.Simplex
+                            .Duplex = Druck.eDruckAttribute.None
                         End If
-                        .Gruss = StandardGruss
+                        .Gruss = GVDaten.Allgemein.Anreden.StandardGruss
                         .InsertHistory = True
                         .KostenVerbuchen = False
                         .Kuerzel = mKuerzel
@@ -1041,7 +1041,7 @@ Public Class clsEZustellung
                         If Not mNachrichtDrucken Then
                             .Vorschau = IstIde
                         End If
-                        .ZustellArt = eNachrZU.Einschreiben
+                        .ZustellArt = eNachrZU.emitPostZU
                     End With
 
                     Nachrichten.DruckeNachricht(n, Not mNachrichtDrucken)
@@ -1086,13 +1086,13 @@ Public Class clsEZustellung
             Select Case Page
                 Case eAssi.pgAngaben
                     If Index = eAssi.ctTextkuerzel Then
-                        If FKeyNumber = eFKeys.F3_Auswahl Then
+                        If FKeyNumber = 3 Then
                             s = .Text(Index)
-                            Texte.SetIndex(eNachrichtentexte.Steuerdaten)
+                            Texte.SetIndex(1)
                             ' F3 opens a selection from the message texts for the typed
                             ' abbreviation and takes field 1 of the chosen record.
                             rec = DBSelectAt(Texte, "Nachrichtentexte", s)
-                            If rec IsNot Nothing Then .Text(Index) = rec.Fields(eFieldPos.Field1)
+                            If rec IsNot Nothing Then .Text(Index) = rec.Fields(1)
                         End If
                     End If
                 Case eAssi.pgEinstellungen

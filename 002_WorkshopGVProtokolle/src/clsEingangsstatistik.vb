@@ -146,7 +146,7 @@ Public Class clsEingangsstatistik
             .Schritt(1) = "Einstellungen"
             .Schritt(2) = "Fertigstellen"
 
-            .AddCommand(eAssCtrls.btnVorschau, clsRtm.StandardText(Declarations.StringIDs.STI_TXT_VORSCHAU), "Zeigt eine Vorschau an", True)
+            .AddCommand(eAssCtrls.btnVorschau, clsRtm.StandardText(Declarations.StringIDs.Preview), "Zeigt eine Vorschau an", True)
 
             .Go(MyBase.GoParams)
         End With
@@ -172,24 +172,24 @@ Public Class clsEingangsstatistik
                                             vbNewLine &
                                             "ausgewertet werden."
                     With .Data(eAssCtrls.ctInfo)
-                        .TypeOfControl = Declarations.assControlType.isInformation
+                        .TypeOfControl = Declarations.assControlType.eLabel
                         .Caption = strTemp
                     End With
                     With .CreateEditfield(eAssCtrls.ctVonJahr, "&Jahr", mJahr.ToString, "Auswertungsjahr",,,)
-                        .Typ = Declarations.eEditfieldTypen.Numerisch
+                        .Typ = Declarations.eEditfieldTypen.typZIFFERN
                         .MaxLength = 4
                         .ShowUpDown = True
                     End With
 
                     'von Nr.
                     With .CreateEditfield(eAssCtrls.ctVonNr, "&Von Nr.", If(mVonNr > 0, mVonNr.ToString, Nothing), , , Allgemein.DrNummerLength, )
-                        .Typ = Declarations.eEditfieldTypen.Numerisch
+                        .Typ = Declarations.eEditfieldTypen.typZIFFERN
                         ' Focus starts in Von Nr., the one field without a default.
                         .FirstControl = True
                     End With
                     'bis Nr.
                     With .CreateEditfield(eAssCtrls.ctBisNr, "&Bis Nr.", If(mBisNr > 0, mBisNr.ToString, Nothing), , , Allgemein.DrNummerLength, )
-                        .Typ = Declarations.eEditfieldTypen.Numerisch
+                        .Typ = Declarations.eEditfieldTypen.typZIFFERN
                     End With
                     'Welches Register
                     'Auswertungsgrundlage
@@ -204,7 +204,7 @@ Public Class clsEingangsstatistik
                         clsRtm.InsertMsg(strTemp, eOptDR.eNurDR2, "Dienstregister II auswerten")
                     End If
                     .CreateOptions(eAssCtrls.ctOptDR, "Welches Register",
-                                       strTemp, , CInt(mOptDR))
+                                       strTemp, 1, CInt(mOptDR))
                 Case eAssCtrls.pgFertigstellen
                     Titel = "Ergebnis"
                     .Elemente = 3
@@ -234,7 +234,7 @@ Public Class clsEingangsstatistik
                                  strTemp2 & "." & vbNewLine
 
                     With .Data(eAssCtrls.ctErgebnis)
-                        .TypeOfControl = Declarations.assControlType.isInformation
+                        .TypeOfControl = Declarations.assControlType.eLabel
                         .Caption = mErgebnis
                     End With
 
@@ -335,13 +335,13 @@ Public Class clsEingangsstatistik
     Private Sub DoTheLoop()
         Dim Akt As DRAkte = Nothing
 
-        Dim Nr As Integer, AktNr As String, Lock As eSperren = eSperren.LetzteLock, jj As String
+        Dim Nr As Integer, AktNr As String, Lock As eSperren = eSperren.DR2, jj As String
 
         mAnzahlElektronischDR1 = 0
         mAnzahlElektronischDR2 = 0
 
         If Not Allgemein.Schalter.DR1imDR2 Then
-            If mOptDR = eOptDR.eNurDR1 Then Lock = eSperren.ReadRegI      'legt fest, welche Sperre genommen wird
+            If mOptDR = eOptDR.eNurDR1 Then Lock = eSperren.DR1      'legt fest, welche Sperre genommen wird
         End If
 
         ' A file number is the running number followed by the two-digit year: Nr 123 in 2025
@@ -362,9 +362,9 @@ Public Class clsEingangsstatistik
                     ' A file of the other register is never counted, even if it arrived
                     ' electronically.
                     If mOptDR = eOptDR.eNurDR1 Then
-                        Elektronisch = (.Register = eRegister.DrI)
+                        Elektronisch = (.Register = eSperren.DR1)
                     Else
-                        Elektronisch = (.Register = eRegister.DrII)
+                        Elektronisch = (.Register = eSperren.DR2)
                     End If
 
                     If Elektronisch Then
@@ -410,28 +410,26 @@ Public Class clsEingangsstatistik
 
             'Überschrift
             With mDrucker
-                .mm(lngZeile, LR, "Statistik elektronisch eingegangener Aufträge", 14, Druck.mwUnterstrichen Or Druck.mwFettSchrift)
+                .mm(lngZeile, LR, "Statistik elektronisch eingegangener Aufträge", 14, Druck.eWSDruckKonstantenVB6.wsUnterstrichen Or Druck.eWSDruckKonstantenVB6.wsFett)
                 lngZeile += 1
-                .LinieMM(lngZeile, LR, lngZeile, RR, Druck.LT2pt)
+                .LinieMM(lngZeile, LR, lngZeile, RR, 2)
                 lngZeile += 6
                 'Name
-                .mm(lngZeile, LR, Allgemein.Anwender.Name & " " & Allgemein.Anwender.Nachname, 12, Druck.mwStandard)      'Name
+                .mm(lngZeile, LR, Allgemein.Anwender.Name & " " & Allgemein.Anwender.Nachname, 12, Druck.eWSDruckKonstantenVB6.wsNormal)      'Name
                 lngZeile += 5
                 'Dienstbezeichnung und Amtsgericht
                 .mm(lngZeile, LR, Allgemein.Anwender.Dienstbezeichnung & "  beim " & Allgemein.Anwender.AG.Name1)
                 lngZeile += 1
-                .LinieMM(lngZeile, LR, lngZeile, RR, Druck.LT2pt)
+                .LinieMM(lngZeile, LR, lngZeile, RR, 2)
                 lngZeile += 8
                 'Ort und Datum
                 .mm(lngZeile, LR, Allgemein.Anwender.PLZOrt & ", den " & clsCommon.DateTo8(Allgemein.GVDatum))
                 lngZeile += 8
                 'Körpertext
-                .mmExt(lngZeile, LR, mErgebnis, 12, Druck.mwStandard, RR)
+                .mmExt(lngZeile, LR, mErgebnis, 12, Druck.eWSDruckKonstantenVB6.wsNormal, RR)
             End With
 
-            With Allgemein
-                .CopyRightDruck(mDrucker, False, 0, Nothing, False, 13)
-            End With
+                GVDaten.Allgemein.CopyRightDruck(mDrucker, False, 0, Nothing, False, 13)
 
             mDrucker.Print(mPreview)
             ' Each call builds its own Druck and disposes it, so preview and final print never
@@ -439,7 +437,7 @@ Public Class clsEingangsstatistik
             mDrucker.Dispose()
             mDrucker = Nothing
         Else
-            clsRtm.WSMsgBox("Im gewählten Nummernbereich wurden keine elektronisch eingegangen Akten gefunden.", "Hinweis", Declarations.WSMsgBoxButtons.Information)
+            clsRtm.WSMsgBox("Im gewählten Nummernbereich wurden keine elektronisch eingegangen Akten gefunden.", "Hinweis", Declarations.WSMsgBoxButtons.OKOnly)
         End If
     End Sub
 

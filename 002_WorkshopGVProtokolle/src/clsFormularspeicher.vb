@@ -142,7 +142,7 @@ Public Class clsFormularspeicher
 					.AddCommand(eMyButtons.btnBearbeiten, clsRtm.StandardText(116), "Diese Datensatz bearbeiten")
 					.AddCommand(eMyButtons.btnRegister, "&Register", "Dienstregister mit dieser DR-Nr. öffnen")
 					' The EAO button exists only in Bavaria and only for postal deliveries.
-					If Allgemein.Schalter.Bundesland = eBundeslaender.BAY Then
+					If Allgemein.Schalter.Bundesland = eBundeslaender.BAYERN Then
 						If CBool(mTyp = Enums.ProgIDs.ProgIDZU_O3O70_Post) Then
 							.AddCommand(eMyButtons.btnEAO, "Drucken EA&O", "Druckt nur die Post-ZU's für Eintragungsanordnungen (Bezeichnung in Feld 2)")
 						End If
@@ -155,7 +155,7 @@ Public Class clsFormularspeicher
 				End With
 				LiesDaten()
 			Else
-				clsRtm.WSMsgBox("Es wurden keine Daten gefunden.", "Hinweis", , TDStandardIcon.tdIconInformation)
+				clsRtm.WSMsgBox("Es wurden keine Daten gefunden.", "Hinweis", , TDStandardIcon.Information)
 			End If
 		End If
 		mFirstStart = False
@@ -320,13 +320,13 @@ Public Class clsFormularspeicher
 					End If
 				Else
 					' A first field without "DR" is looked up in eSperren.Register.
-					WSRegister = eSperren.Register
+					WSRegister = eSperren.DR1
 				End If
 
 				Akte = Allgemein.Register.Akte(WSRegister, Allgemein.MachDRNr6st(dsArray(0)), False)
 				If Akte IsNot Nothing Then
 					' Forms are printed only for DR-I files; other entries are passed over.
-					If Akte.Register = eSperren.DRI Then
+					If Akte.Register = eSperren.DR1 Then
 						With Akte
 							For FalleIndex = 1 To .AnzahlDrittschuldner
 								Zustellung = .DrittSchuldner(FalleIndex)
@@ -410,7 +410,7 @@ Public Class clsFormularspeicher
 							dsArray(0) = Right$(dsArray(0), Len(dsArray(0)) - lngPos)
 						End If
 					Else
-						WSRegister = eSperren.Register
+						WSRegister = eSperren.DR1
 					End If
 
 					Akte = Allgemein.Register.Akte(WSRegister, Allgemein.MachDRNr6st(dsArray(0)), False)
@@ -453,7 +453,7 @@ Public Class clsFormularspeicher
 
 							' Any result other than OK leaves herBogen False, so the remaining
 							' rows are skipped.
-							herBogen = dlgPerszu.Go(New GoParams(New ProgItem(Enums.ProgIDs.ProgIDZU_O3O70_Pers), dctArgs, MDITypes.ModalForm)) = DialogResult.OK
+							herBogen = dlgPerszu.Go(New GoParams(New ProgItem(Enums.ProgIDs.ProgIDZU_O3O70_Pers), dctArgs, MDITypes.Modal)) = DialogResult.OK
 						End If
 					End If
 				End If
@@ -517,7 +517,7 @@ Public Class clsFormularspeicher
 							dsArray(0) = Right$(dsArray(0), Len(dsArray(0)) - Pos)
 						End If
 					Else
-						WSRegister = eSperren.Register
+						WSRegister = eSperren.DR1
 					End If
 
 					If mUseAVR15 Then
@@ -555,7 +555,7 @@ Public Class clsFormularspeicher
 								If Len(dsArray(10)) > 0 And IsNumeric(dsArray(10)) Then
 									.Add("Seiten", dsArray(10))
 								Else
-									.Add("Uebergabe", CBool(InStr(1, clsRtm.RegLesen(clsRtm.HKeys.CURR_USER, Allgemein.REGKEY_POSTZU, "Seiten"), "3") <> 0))
+									.Add("Uebergabe", CBool(InStr(1, clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Allgemein.REGKEY_POSTZU, "Seiten"), "3") <> 0))
 								End If
 
 								If Len(dsArray(19)) > 0 Then
@@ -591,7 +591,7 @@ Public Class clsFormularspeicher
 
 								' Only Yes continues with the next row; any other answer stops
 								' the run.
-								herBogen = (MyDialog.Go(New GoParams(New ProgItem(97300), dctArgs, MDITypes.ModalForm)) = Windows.Forms.DialogResult.Yes)
+								herBogen = (MyDialog.Go(New GoParams(New ProgItem(97300), dctArgs, MDITypes.Modal)) = Windows.Forms.DialogResult.Yes)
 							End If
 						End If
 					Else
@@ -633,7 +633,7 @@ Public Class clsFormularspeicher
 		If Row > 0 Then
 			FlagI = WSRtmNet.clsRtm.StandardText(108)
 			' The default button is No, so Enter alone does not delete.
-			If clsRtm.WSMsgBox("Möchten Sie den Datensatz Nr. " & Row & " wirklich löschen?", clsRtm.OptText(FlagI), WSRtmNet.Declarations.WSMsgBoxButtons.tdYesNo, WSRtmNet.Declarations.TDStandardIcon.tdIconQuestion, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
+			If clsRtm.WSMsgBox("Möchten Sie den Datensatz Nr. " & Row & " wirklich löschen?", clsRtm.OptText(FlagI), WSRtmNet.Declarations.WSMsgBoxButtons.YesNo, WSRtmNet.Declarations.TDStandardIcon.Question, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
 				If Not (mSpeicher Is Nothing) Then
 
 					With mSpeicher
@@ -648,7 +648,7 @@ Public Class clsFormularspeicher
 			'Alle Datensätze löschen
 
 			FlagI = WSRtmNet.clsRtm.StandardText(108)
-			If WSRtmNet.clsRtm.WSMsgBox("Sollen die gedruckten Datensätze nun gelöscht werden?", clsRtm.OptText(FlagI), WSRtmNet.Declarations.WSMsgBoxButtons.tdYesNo, WSRtmNet.Declarations.TDStandardIcon.tdIconQuestion, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
+			If WSRtmNet.clsRtm.WSMsgBox("Sollen die gedruckten Datensätze nun gelöscht werden?", clsRtm.OptText(FlagI), WSRtmNet.Declarations.WSMsgBoxButtons.YesNo, WSRtmNet.Declarations.TDStandardIcon.Question, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
 				If Not (mSpeicher Is Nothing) Then
 
 					' With mFirstStart set, the Add calls below do not trigger
@@ -762,7 +762,7 @@ Public Class clsFormularspeicher
 									.RegistryName = "assKorrektur"
 									.FormCaption = "Korrektur Formularspeicher"
 									.AnzahlSchritte = 1
-									.Go(New GoParams(New ProgItem(GoParams.ProgID.ID), AssParams, MDITypes.ModalForm))
+									.Go(New GoParams(New ProgItem(GoParams.ProgID.ID), AssParams, MDITypes.Modal))
 								End With
 							Else
 								Beep()

@@ -139,7 +139,7 @@ Public Class clsGV10
                 If .WSContainsKey("Akte") Then mAkte = GoParams.Args("Akte")
                 If .WSContainsKey("Register") Then StartRegister = CInt(.Item("Register"))
                 ' Registers outside Register1..Register2 fall back to Register1.
-                If StartRegister < eSperren.Register1 OrElse StartRegister > eSperren.Register2 Then StartRegister = eSperren.Register1
+                If StartRegister < eSperren.DR1 OrElse StartRegister > eSperren.DR2 Then StartRegister = eSperren.DR1
                 If mAkte Is Nothing AndAlso .WSContainsKey("DRNR") Then
                     KeyDR = .Item("DRNR")
                     ' Only the part before the first hyphen is the file number, so "1234-5"
@@ -169,7 +169,7 @@ Public Class clsGV10
                 ' and checkbox.
                 mNextKBNr = KB2.Nummer
                 If mUseThisOP < 1 Then
-                    If Schalter.DR1imDR2 OrElse mAkte.Register = eSperren.Register2 Then
+                    If Schalter.DR1imDR2 OrElse mAkte.Register = eSperren.DR2 Then
                         mDaten = OffenePosten.GetOPs(mAkte.DRNr)
                         If mDaten IsNot Nothing Then mAnzahlOP = mDaten.Count
                         If mAnzahlOP > 0 Then
@@ -219,7 +219,7 @@ Public Class clsGV10
     ''' </summary>
     Private Sub DimGebuehren(ByRef Ueberschriften() As String)
         Select Case mAkte.Register
-            Case eSperren.Register1
+            Case eSperren.DR1
                 ' Register1 uses the five-column layout unless a specific item is given. The
                 ' item layout always has six columns, which VerbucheOP relies on.
                 If mUseThisOP > 0 Then
@@ -274,7 +274,7 @@ Public Class clsGV10
                 For i = 1 To MaxGebuehren
                     Gb = 0#
                     Select Case mAkte.Register
-                        Case eSperren.Register1
+                        Case eSperren.DR1
                             ' For Register1, a missing GEBUEHRn argument is filled from the
                             ' file's PKH stamp values as "heading|amount". This also adds the
                             ' key to the caller's dictionary.
@@ -380,11 +380,11 @@ Public Class clsGV10
 
         ' AssReady stores "1" for print and "2" for EGVP. Any value not above ePrint,
         ' including an unset one, selects printing.
-        mPerEGVP = IntVal(RegLesen(HKeys.HKCU, REGKEY, "DruckTyp")) > eDruckTyp.ePrint
-        mDevName = RegLesen(HKeys.HKCU, REGKEY, "Drucker")
-        mSchacht = IntVal(RegLesen(HKeys.HKCU, REGKEY, "Schacht"))
-        mAnzahlDrucke = IntVal(RegLesen(HKeys.HKCU, REGKEY, "AnzahlDrucke"))
-        mSplitterDistance = IntVal(RegLesen(HKeys.HKCU, REGKEY, "SplitterDistance"))
+        mPerEGVP = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "DruckTyp")) > eDruckTyp.ePrint
+        mDevName = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+        mSchacht = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+        mAnzahlDrucke = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke"))
+        mSplitterDistance = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
         mMitUnterschrift = Workshop.WSRtmNet.clsRtm.BoolOption(REGKEY, "MitUnterschrift")
         mMitSiegel = Workshop.WSRtmNet.clsRtm.BoolOption(REGKEY, "MitSiegel")
         mSignieren = Workshop.WSRtmNet.clsRtm.BoolOption(REGKEY, "Signieren")
@@ -403,7 +403,7 @@ Public Class clsGV10
             .RegistryName = "AssGV10"
             .Owner = Me
             .AnzahlSchritte = 2
-            .AddCommand(eCtrls.btnVorschau, StandardText(StringIDs.ErzeugeVorschau), "Seitenansicht des GV 10", True, True, Nothing, Nothing, 0, False)
+            .AddCommand(eCtrls.btnVorschau, StandardText(StringIDs.Preview), "Seitenansicht des GV 10", True, True, Nothing, Nothing, 0, False)
             .Go(GoParams)
         End With
     End Sub
@@ -428,7 +428,7 @@ Public Class clsGV10
 
             n = "GV 10"
             ' "-1" is the numeric value of True. The history entry name gets " (PKH)".
-            If mTyp = eKostenTyp.PKH Then
+            If mTyp = eKostenTyp.afPKH Then
                 .Add("-1", "PKH")
                 n = n & " (PKH)"
             Else
@@ -450,11 +450,11 @@ Public Class clsGV10
         With R
             .JobName = JobName
             .ApplicationName = WSStart.App.Title
-            .Copytype = Druck.eCopyTypes.Dokumentation
+            .Copytype = Druck.eCopyTypes.CopyToPDF
             .DocPath = mAkte.DocPath
         End With
         ' The pages are built into R here, before it is output below.
-        DruckeSeiten(PRTID, mPreview, R, Nothing, mAkte, False, 0, Nothing, 0, False, False, Nothing, mAnzahlDrucke, False, mSchacht, Nothing, mAkte.DocPath, Nothing, Druck.eCopyTypes.Dokumentation, -1, False, False, Nothing, JobName)
+        DruckeSeiten(PRTID, mPreview, R, Nothing, mAkte, False, 0, Nothing, 0, False, False, Nothing, mAnzahlDrucke, False, mSchacht, Nothing, mAkte.DocPath, Nothing, Druck.eCopyTypes.CopyToPDF, -1, False, False, Nothing, JobName)
         ' A preview always goes through Print, even in EGVP mode; only a real run renders a
         ' PDF for sending.
         If mPerEGVP And Not mPreview Then
@@ -465,7 +465,7 @@ Public Class clsGV10
                 ' Datei is passed as both source and target, so the attachment is the signed
                 ' file.
                 If mSignieren Then SignThis(Datei, Nothing, False, Datei)
-                If CreateEGVPNachricht(Datei) Then WSMsgBox("Das GV 10 wurde für EGVP bereitgestellt.", "Hinweis", WSMsgBoxButtons.wsOKOnly, TDStandardIcon.eInformation, Nothing)
+                If CreateEGVPNachricht(Datei) Then WSMsgBox("Das GV 10 wurde für EGVP bereitgestellt.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
             End If
         Else
             R.Print(mPreview, -1)
@@ -509,12 +509,12 @@ Public Class clsGV10
                     End With
                     CreateEGVPNachricht = .SendEGVPNachricht(Msg)
                     If CreateEGVPNachricht Then
-                        WSMsgBox("EGVP-Nachricht wurde erfolgreich bereitgestellt.", "Hinweis", WSMsgBoxButtons.wsOKOnly, TDStandardIcon.eInformation, Nothing)
+                        WSMsgBox("EGVP-Nachricht wurde erfolgreich bereitgestellt.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
                     Else
-                        WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", WSMsgBoxButtons.wsOKOnly, TDStandardIcon.eErrExclamation, Nothing)
+                        WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Exclamation, Nothing)
                     End If
                 Else
-                    WSMsgBox("EGVP scheint nicht sauber installiert zu sein.", "Hinweis", WSMsgBoxButtons.wsOKOnly, TDStandardIcon.eErrExclamation, Nothing)
+                    WSMsgBox("EGVP scheint nicht sauber installiert zu sein.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Exclamation, Nothing)
                 End If
             End With
         End Using
@@ -545,7 +545,7 @@ Public Class clsGV10
             For i = 1 To MaxGebuehren
                 insum += Gebuehren(i)
             Next
-            If mTyp <> eKostenTyp.Sonder Then
+            If mTyp <> eKostenTyp.afAuftragGericht Then
                 ' Wegegeld for the booking is half of KV711 plus all of KV712; 6.50 and 4.00
                 ' give 7.25. The Sonder type books no Wegegeld.
                 Weg = Gebuehren(3) * 0.5 + Gebuehren(4)
@@ -607,7 +607,7 @@ Public Class clsGV10
                         ' For claim type Verguetung1 the total becomes a new row in chain 5 of
                         ' the file's claims record. For all other types it is added to
                         ' SonstZVKosten.
-                        If .Forderungsart = eForderungsArt.Verguetung1 Then
+                        If .Forderungsart = eForderungsArt.Forderung367 Then
                             Rec = FindFord367Record(.DRNr)
                             If Rec IsNot Nothing Then
                                 With Rec
@@ -642,7 +642,7 @@ Public Class clsGV10
 
     Private Sub Assi_AssInitialize() Handles Assi.AssInitialize
         With Assi
-            .Symbol = eIcons.eInfo
+            .Symbol = wsIcons.eIcons.INFORMATION
             .AnzahlSchritte = 3
             .FormCaption = "GV 10 für " & mAkte.SchoenDRNr(False) & ": " & mAkte.Rubrum(False)
             .Schritt(eCtrls.apKostenTyp) = "Typ"
@@ -713,15 +713,15 @@ Public Class clsGV10
     End Sub
 
     Private Sub Assi_AssReady() Handles Assi.AssReady
-        RegSchreiben(HKeys.HKCU, REGKEY, "DruckTyp", If(mPerEGVP, "2", "1"))
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "DruckTyp", If(mPerEGVP, "2", "1"))
         ' Printer settings are saved only for printing, because in EGVP mode mDevName is "PDF"
         ' and would replace the stored printer.
         If Not mPerEGVP Then
-            RegSchreiben(HKeys.HKCU, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
-            RegSchreiben(HKeys.HKCU, REGKEY, "Drucker", mDevName)
-            RegSchreiben(HKeys.HKCU, REGKEY, "Schacht", mSchacht)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
             Workshop.WSRtmNet.clsRtm.BoolOption(REGKEY, "Dokumentation") = mDokumentation
-            RegSchreiben(HKeys.HKCU, REGKEY, "SplitterDistance", mSplitterDistance)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
         End If
         Workshop.WSRtmNet.clsRtm.BoolOption(REGKEY, "MitUnterschrift") = mMitUnterschrift
         Workshop.WSRtmNet.clsRtm.BoolOption(REGKEY, "MitSiegel") = mMitSiegel
@@ -762,14 +762,14 @@ Public Class clsGV10
                         ' Gives "1 offener Posten" but "2 offene Posten".
                         If mAnzahlOP = 1 Then s = s & "r"
                         s = s & " Posten vorhanden."
-                        With .CreateData(eCtrls.ctOPAuswahl, assControlType.wsRadiobuttons, Nothing, eEditfieldTypen.wsEditfield_Text, Nothing, s, Nothing)
+                        With .CreateData(eCtrls.ctOPAuswahl, assControlType.eOptionButton, Nothing, eEditfieldTypen.typALLES, Nothing, s, Nothing)
                             .Data = mListeOP
                             .Result = CStr(mIndexOP)
                             .UseHeight = -1
                             .UseWidth = -1
                         End With
                     Else
-                        .Data(eCtrls.ctOPAuswahl).TypeOfControl = assControlType.wsDontInit
+                        .Data(eCtrls.ctOPAuswahl).TypeOfControl = assControlType.eNothing
                     End If
                     .CreateOptions(eCtrls.ctDruckTyp, "Drucken oder per EGVP versenden?", "GV 1&0 drucken|GV &10 per EGVP versenden", 2, If(mPerEGVP, 2, 1), vbCrLf)
                 Case eCtrls.apAngaben
@@ -779,12 +779,12 @@ Public Class clsGV10
                         .TitelAutoSize = True
                         .Extensions = "@625@1" & DBs.Adressen.DBName & ":" & DBs.Adressen.Control.IndexNr(DBs.fAdrName1) & ":Stammadressen:0=" &
                         DBs.fAdrName1 & ",1=" & DBs.fAdrStrasse & ",2=" & DBs.fAdrPLZOrt & ",4=" & DBs.fAdrOSCI
-                        .TypeOfControl = assControlType.wsEditfield
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "&Empfänger"
                         .UseWidth = 75
                         ' These defaults are recomputed on every load of this page and replace
                         ' earlier entries.
-                        If mTyp = eKostenTyp.PKH Then
+                        If mTyp = eKostenTyp.afPKH Then
                             mEmpfaenger = "das AG/LG"
                         ElseIf Len(Abrechnung(39)) > 0 Then
                             mEmpfaenger = Abrechnung(39)
@@ -795,10 +795,10 @@ Public Class clsGV10
                     End With
                     With .Data(eCtrls.ctStrasse)
                         .TitelAutoSize = True
-                        .TypeOfControl = assControlType.wsEditfield
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "&Straße"
                         .UseWidth = -1
-                        If mTyp = eKostenTyp.PKH Then
+                        If mTyp = eKostenTyp.afPKH Then
                             mStrasse = vbNullString
                         ElseIf Len(Abrechnung(41)) > 0 Then
                             mStrasse = Abrechnung(41)
@@ -809,11 +809,11 @@ Public Class clsGV10
                     End With
                     With .Data(eCtrls.ctPLZOrt)
                         .TitelAutoSize = True
-                        .TypeOfControl = assControlType.wsEditfield
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "&PLZ/Ort"
                         .UseWidth = -1
                         .Extensions = "@625"
-                        If mTyp = eKostenTyp.PKH Then
+                        If mTyp = eKostenTyp.afPKH Then
                             If mAkte.Titel.Count > 0 Then
                                 mPLZOrt = mAkte.Titel.Titel(1).Gericht
                             Else
@@ -828,13 +828,13 @@ Public Class clsGV10
                     End With
                     With .Data(eCtrls.ctAZ)
                         .TitelAutoSize = True
-                        .TypeOfControl = assControlType.wsEditfield
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "&Aktenzeichen"
                         .UseWidth = -1
                         .Extensions = "@625"
                         ' For Register2 the creditor representative's reference is preferred.
                         ' An empty result falls back to the first title's reference.
-                        If mAkte.Register = eSperren.Register2 Then
+                        If mAkte.Register = eSperren.DR2 Then
                             If mAkte.HatGlVertreter Then
                                 mAZ = mAkte.GlaeubigerVertreter.Az
                             Else
@@ -851,7 +851,7 @@ Public Class clsGV10
                     .CreateEditfield(eCtrls.ctEGVP, "EGVP-Adresse", mEGVPAdresse, "Fü den Versand per EGVP notwendig", Nothing, -1, -1)
                     If mPerEGVP Then
                         With .Data(eCtrls.ctDrucker)
-                            .TypeOfControl = assControlType.wsLabelAktenzeichen
+                            .TypeOfControl = assControlType.eLabel
                             .Caption = "Keine Druckerauswahl erforderlich, der per EGVP versendet wird."
                         End With
                     Else
@@ -861,7 +861,7 @@ Public Class clsGV10
                     .CreateCheckbox(eCtrls.ctDienstSiegel, "Dienstsiegel drucken", mMitSiegel, "Druckt das Dienstsiegel, falls es unter Extras - Optionen - Nachrichten - Einstellungen Nachrichten definiert wurde", Nothing).SameLine = True
                     .CreateCheckbox(eCtrls.ctSignieren, "S&ignieren", mSignieren, "Signiert das zu versendende Dokument", Nothing).SameLine = True
                     With .Data(eCtrls.ctVermerke)
-                        .TypeOfControl = assControlType.wsRichEdit
+                        .TypeOfControl = assControlType.eRTF
                         .Hilfe = "Vermerke"
                         .TooltipText = "auch Angabe, was dem Gerichtsvollzieher über die Einkommens- und Vermögensverhältnisse, Anschrift und Beschäftigung des Schuldners bekannt ist."
                         .UseHeight = -1
@@ -884,8 +884,8 @@ Public Class clsGV10
                             ' Not applies to the whole comparison, so the Gnadengang type
                             ' shows only the first amount field and all other types show every
                             ' field.
-                            If i = 1 Or Not mTyp = eKostenTyp.Gnadengang Then
-                                .TypeOfControl = assControlType.wsEditfield
+                            If i = 1 Or Not mTyp = eKostenTyp.afGebFreiheit Then
+                                .TypeOfControl = assControlType.eEditField
                                 .Caption = GebTexte(i) & ": "
                                 If Not Gebuehren(i) = 0 Then
                                     .Result = clsRtm.WSStr(Gebuehren(i), 2, False, False)
@@ -893,7 +893,7 @@ Public Class clsGV10
                                 ' Amounts of a selected item are locked, and AssSaveResults
                                 ' skips locked fields, so the item values are kept.
                                 .Locked = mIndexOP > 1
-                                .Typ = eEditfieldTypen.wsEditfield_Curr
+                                .Typ = eEditfieldTypen.typWERT
                                 .Decimals = Curr_Digits
                                 .MaxLength = 7
                                 .ShowUpDown = False
@@ -903,9 +903,9 @@ Public Class clsGV10
                     Next
                     With .Data(MaxGebuehren + 1)
                         .Hilfe = vbCr
-                        .TypeOfControl = assControlType.wsEditfield
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "Summe:"
-                        .Typ = eEditfieldTypen.wsEditfield_Curr
+                        .Typ = eEditfieldTypen.typWERT
                         .Decimals = Curr_Digits
                         .MaxLength = 7
                         ' The preset total is the item sum or the stamp defaults, shown only
@@ -986,7 +986,7 @@ Public Class clsGV10
                         ' "PDF".
                         mDevName = "PDF"
                     Else
-                        mDevName = RegLesen(HKeys.HKCU, REGKEY, "Drucker")
+                        mDevName = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
                     End If
                 Case eCtrls.apAngaben
                     mEmpfaenger = .Result(eCtrls.ctEmpfaenger)

@@ -113,7 +113,7 @@ Public Class clsGV9 : Inherits WSClass
                     mAkte = Allgemein.Register.Akte(mRegister, mDRNr, False)
                 Else
                     ExtractArgs = False
-                    clsRtm.WSMsgBox("Es wurde kein Registertyp (DR-I oder DR-II) übergeben.", "Hinweis",, WSMsgBoxIcons.Hinweis)
+                    clsRtm.WSMsgBox("Es wurde kein Registertyp (DR-I oder DR-II) übergeben.", "Hinweis",, TDStandardIcon.Information)
                 End If
             ElseIf .WSContainsKey("AKTE") Then
                 mAkte = CType(.Item("AKTE"), DRAkte)
@@ -131,9 +131,9 @@ Public Class clsGV9 : Inherits WSClass
                     mSumme = WSVal(CStr(.Item("SUMME")))
                 Else
                     Select Case mRegister
-                        Case Enums.eSperren.AkteEins
+                        Case Enums.eSperren.DR1
                             mSumme = mAkte.SummeKosten - mAkte.GeldeingangIst
-                        Case Enums.eSperren.AkteEinsGebucht
+                        Case Enums.eSperren.DR2
                     End Select
                 End If
             End If
@@ -150,19 +150,19 @@ Public Class clsGV9 : Inherits WSClass
             With mAkte
                 ' The wizard opens only for a file without errors. Otherwise the user is told
                 ' why, and mAkte is cleared.
-                If .Fehler = Enums.AktenFehler.Kein Then
+                If .Fehler = Enums.AktenFehler.keinFehler Then
                     InitAssi()
                 Else
                     Dim msg = "Die Akte mit der DR-Nr.: " & Allgemein.MachDRNr6st(mDRNr, True)
                     Select Case .Fehler
-                        Case Enums.AktenFehler.Fehlt
+                        Case Enums.AktenFehler.AkteNichtVorhanden
                             msg &= " ist nicht vorhanden."
-                        Case Enums.AktenFehler.Defekt
+                        Case Enums.AktenFehler.AkteDefekt
                             msg &= " ist defekt."
-                        Case Enums.AktenFehler.NichtGV
+                        Case Enums.AktenFehler.AnderesDR
                             msg &= " ist kein Zwangsvollstreckungsauftrag."
                     End Select
-                    clsRtm.WSMsgBox(msg, "GV 9 drucken", , WSMsgBoxIcons.Hinweis)
+                    clsRtm.WSMsgBox(msg, "GV 9 drucken", , TDStandardIcon.Information)
                     mAkte = Nothing
                 End If
             End With
@@ -301,7 +301,7 @@ Public Class clsGV9 : Inherits WSClass
     Private Sub Assi_AssLoadPage(Page As Integer, ByRef Titel As String, ByRef Hilfe As String) Handles Assi.AssLoadPage
         Dim sTitel As String
         With Assi
-            .Symbol = wsIcons.eIcons.WSVCMenu
+            .Symbol = wsIcons.eIcons.KOSTENRECHNUNG
             With mAkte
                 sTitel = .Glaeubiger.Name1
                 If Len(.Glaeubiger.Name2) > 0 Then sTitel &= ", " & .Glaeubiger.Name2
@@ -317,7 +317,7 @@ Public Class clsGV9 : Inherits WSClass
                     .CreateWSPrinter(eAssCtrls.ctDrucker, mDevName, mSchacht, mAnzahl, False, False, False, False, "Wählen Sie einen Drucker aus",, mSplitterDistance)
                     With .Data(eAssCtrls.ctEmpfName1)
                         .Hilfe = "Empfänger, z.B. Gerichtskasse"
-                        .TypeOfControl = assControlType.assEinzeilig
+                        .TypeOfControl = assControlType.eEditField
                         .Extensions = "@625@1" & DBs.Adressen.DBName & ":" & DBs.Adressen.Control.IndexNr(DBs.fAdrName1) & ":Stammadressen:" & "0=" & DBs.fAdrName1 & "," & "1=" & DBs.fAdrName2 & "," & "2=" & DBs.fAdrStrasse & "," & "3=" & DBs.fAdrPLZOrt & "," & "4=" & DBs.fAdrOSCI
                         .Caption = "&Empfänger"
                         .UseWidth = 90
@@ -326,7 +326,7 @@ Public Class clsGV9 : Inherits WSClass
                         .FirstControl = Len(mEmpfaenger) = 0
                     End With
                     With .Data(eAssCtrls.ctEmpfName2)
-                        .TypeOfControl = assControlType.assEinzeilig
+                        .TypeOfControl = assControlType.eEditField
                         .Extensions = "@630"
                         .Caption = "Name d. &Gerichts (F6)"
                         .UseWidth = -1
@@ -334,21 +334,21 @@ Public Class clsGV9 : Inherits WSClass
                         .FirstControl = Len(mName) = 0
                     End With
                     With .Data(eAssCtrls.ctEmpfStrasse)
-                        .TypeOfControl = assControlType.assEinzeilig
+                        .TypeOfControl = assControlType.eEditField
                         .UseWidth = -1
                         .Extensions = "@630"
                         .Caption = "&Straße d. Gerichts (F6)"
                         .Result = mStrasse
                     End With
                     With .Data(eAssCtrls.ctEmpfPLZOrt)
-                        .TypeOfControl = assControlType.assEinzeilig
+                        .TypeOfControl = assControlType.eEditField
                         .UseWidth = -1
                         .Extensions = "@630"
                         .Caption = "&Ort d. Gerichts (F6)"
                         .Result = mOrt
                     End With
                     With .Data(eAssCtrls.ctEmpfSafeID)
-                        .TypeOfControl = assControlType.assEinzeilig
+                        .TypeOfControl = assControlType.eEditField
                         .UseWidth = -1
                         .Extensions = "@630"
                         .Caption = "Safe&ID"
@@ -357,8 +357,8 @@ Public Class clsGV9 : Inherits WSClass
                     With .Data(eAssCtrls.ctPostEntgelt)
                         .Hilfe = "Postentgelte für das Einziehungsverfahren"
                         .Caption = "&Post-Entgelt"
-                        .TypeOfControl = assControlType.assEinzeilig
-                        .Typ = eEditfieldTypen.Zahl
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .Decimals = 2
                         ' Six characters with 2 decimals allow at most 999.99.
                         .MaxLength = 6
@@ -367,14 +367,14 @@ Public Class clsGV9 : Inherits WSClass
                     End With
                     With .Data(eAssCtrls.ctKommentar1)
                         .Hilfe = "Hier können Sie einen Kommentar eingeben"
-                        .TypeOfControl = assControlType.assEinzeilig
+                        .TypeOfControl = assControlType.eEditField
                         .UseWidth = -1
                         .Caption = "Kommentarzeile&1"
                         .Extensions = "@630"
                         .Result = mKommentar1
                     End With
                     With .Data(eAssCtrls.ctKommentar2)
-                        .TypeOfControl = assControlType.assEinzeilig
+                        .TypeOfControl = assControlType.eEditField
                         .UseWidth = -1
                         .Caption = "Kommentarzeile&2"
                         .Extensions = "@630"
@@ -478,15 +478,15 @@ Public Class clsGV9 : Inherits WSClass
         With mDrucker
             ChangeMouse(True)
             .JobName = DocName
-            .Copytype = Druck.eCopyTypes.Kopie
+            .Copytype = Druck.eCopyTypes.CopyToPrinter
             .DocPath = mAkte.DocPath
             .ApplicationName = App.Title
-            Allgemein.DruckeSeiten(IDGV9, mPreview, mDrucker,,
+            Allgemein.DruckeSeiten(IDGV9, mPreview, mDrucker, Nothing,
                                    mAkte, False, 0,,
                                    0, False, False, Nothing,
                                    mAnzahl, False,
                                    mSchacht,, mAkte.DocPath,,
-                                   Druck.eCopyTypes.Kopie, -1, False, False, Nothing,
+                                   Druck.eCopyTypes.CopyToPrinter, -1, False, False, Nothing,
                                    DocName)
             ' A preview always goes to the screen, even when EGVP is selected. The message is
             ' created only if the PDF file actually exists afterwards.
@@ -583,12 +583,12 @@ Public Class clsGV9 : Inherits WSClass
                     End With
                     lOk = .SendEGVPNachricht(nachricht)
                     If lOk Then
-                        clsRtm.WSMsgBox("EGVP-Nachricht wurde erfolgreich bereitgestellt.", "Hinweis", Nothing, WSMsgBoxIcons.Hinweis)
+                        clsRtm.WSMsgBox("EGVP-Nachricht wurde erfolgreich bereitgestellt.", "Hinweis", Nothing, TDStandardIcon.Information)
                     Else
-                        clsRtm.WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", Nothing, WSMsgBoxIcons.Fehler)
+                        clsRtm.WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", Nothing, TDStandardIcon.Error)
                     End If
                 Else
-                    clsRtm.WSMsgBox("EGVP scheint nicht sauber installiert zu sein.", "Hinweis", Nothing, WSMsgBoxIcons.Fehler)
+                    clsRtm.WSMsgBox("EGVP scheint nicht sauber installiert zu sein.", "Hinweis", Nothing, TDStandardIcon.Error)
                 End If
             End With
         End Using

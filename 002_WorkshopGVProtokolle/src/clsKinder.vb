@@ -5,7 +5,7 @@ Option Explicit On
 ''' Holds one child entry; no property validates or normalises its value, unset strings stay Nothing
 ''' and unset flags False.
 ''' </summary>
-Public Class clsKinder
+Public Class clsKind
     Private mEigenesEinkommen As Boolean
     Public Property EigenesEinkommen() As Boolean
         Get

@@ -5,7 +5,7 @@ Option Explicit On
 ''' Holds one account entry; values are kept exactly as assigned, with no IBAN or BIC check and
 ''' Nothing for any field never set.
 ''' </summary>
-Public Class clsKonten
+Public Class clsKonto
     Private mBIC As String
     Public Property BIC() As String
         Get

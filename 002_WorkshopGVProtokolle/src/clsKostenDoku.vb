@@ -55,7 +55,7 @@ Public Class clsKostenDoku
                 If .WSContainsKey("Akte") Then
                     mAkte = CType(.Item("Akte"), DRAkte)
                 ElseIf .WSContainsKey("DRNR") Then
-                    mAkte = Allgemein.Register.Akte(eSperren.KeinePruefung, CStr(.Item("DRNR")))
+                    mAkte = Allgemein.Register.Akte(eSperren.DR1, CStr(.Item("DRNR")))
                 End If
                 If .WSContainsKey("Druckername") Then
                     mDevName = Trim(CStr(.Item("Druckername")))
@@ -68,14 +68,14 @@ Public Class clsKostenDoku
                     End If
                     mAutomatisch = True
                 Else ' Standard Drucker festlegen
-                    mDevName = RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Drucker")
-                    mSchacht = IntVal(RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Schacht"))
+                    mDevName = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+                    mSchacht = IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
                     If Allgemein.ExistPrinter(mDevName) Then mAutomatisch = True
                 End If
                 ' An explicit date argument wins over the file's completion date. Without either,
                 ' a blank line is printed to be filled in by hand.
-                If .WSContainsKey("mZustDatum") Then
-                    mZustDatum = CStr(.Item("mZustDatum"))
+                If .WSContainsKey("ZUSTDatum") Then
+                    mZustDatum = CStr(.Item("ZUSTDatum"))
                 ElseIf mAkte IsNot Nothing Then
                     If Len(mAkte.ErlDatum_4a) = 0 Then
                         mZustDatum = "____________"
@@ -176,7 +176,7 @@ Public Class clsKostenDoku
             If mNurPDF Then mDokumentation = True
             If mDokumentation Then
                 If mAkte IsNot Nothing Then
-                    .Copytype = Druck.eCopyTypes.Dokumentation
+                    .Copytype = Druck.eCopyTypes.CopyToPDF
                     .DocPath = mAkte.DocPath
                 End If
             End If
@@ -186,15 +186,15 @@ Public Class clsKostenDoku
             Zeilenabstand = 5
             mLetzte = 10
             .mm(mZeile, mSpalte, mAkte.SchoenDRNr(True), 14)
-            .mm(mZeile, RR, clsCommon.DateTo8(Allgemein.GVDatum), mLetzte, Druck.eWSDruckKonstantenVB6.rechtsbündig)
+            .mm(mZeile, RR, clsCommon.DateTo8(Allgemein.GVDatum), mLetzte, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             mZeile = 17
-            .mm(mZeile, 105, Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.Name, 12, Druck.eWSDruckKonstantenVB6.zentriert)
+            .mm(mZeile, 105, Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.Name, 12, Druck.eWSDruckKonstantenVB6.wsZentriert)
             mZeile += 4
-            .mm(mZeile, 105, Allgemein.Anwender.Strasse & ", " & Allgemein.Anwender.PLZOrt, 12, Druck.eWSDruckKonstantenVB6.zentriert)
+            .mm(mZeile, 105, Allgemein.Anwender.Strasse & ", " & Allgemein.Anwender.PLZOrt, 12, Druck.eWSDruckKonstantenVB6.wsZentriert)
             mZeile += 2
             .LinieMM(mZeile, mSpalte, mZeile, RR)
             mZeile += 7
-            .mm(mZeile, 105, MYCAPTION, 14, Druck.eWSDruckKonstantenVB6.zentriert Or Druck.eWSDruckKonstantenVB6.fett)
+            .mm(mZeile, 105, MYCAPTION, 14, Druck.eWSDruckKonstantenVB6.wsZentriert Or Druck.eWSDruckKonstantenVB6.wsFett)
             mZeile += 7
             .mm(mZeile, mSpalte, "Tag d. Eingangs: " & clsCommon.DateTo8(mAkte.AuftragsEingang), mLetzte)
             mZeile += Zeilenabstand
@@ -214,15 +214,15 @@ Public Class clsKostenDoku
             mZeile += 2
             .LinieMM(mZeile, mSpalte, mZeile, RR)
             mZeile += 5
-            .mm(mZeile, mSpalte, "Gläubiger:", mLetzte, Druck.eWSDruckKonstantenVB6.fett)
-            .SetzTextMM(mAkte.Glaeubiger.Adr1Zeile, mZeile, Spalte2, RR - Spalte2, mLetzte, Druck.eWSDruckKonstantenVB6.linksbündig, Zeilenabstand)
+            .mm(mZeile, mSpalte, "Gläubiger:", mLetzte, Druck.eWSDruckKonstantenVB6.wsFett)
+            .SetzTextMM(mAkte.Glaeubiger.Adr1Zeile, mZeile, Spalte2, RR - Spalte2, mLetzte, Druck.eWSDruckKonstantenVB6.wsLinksbuendig, Zeilenabstand)
             If mAkte.HatGlVertreter Then
-                .mm(mZeile, mSpalte, "vertr. durch:", mLetzte, Druck.eWSDruckKonstantenVB6.fett)
-                .SetzTextMM(mAkte.GlaeubigerVertreter.Adr1Zeile, mZeile, Spalte2, RR - Spalte2, mLetzte, Druck.eWSDruckKonstantenVB6.linksbündig, Zeilenabstand)
+                .mm(mZeile, mSpalte, "vertr. durch:", mLetzte, Druck.eWSDruckKonstantenVB6.wsFett)
+                .SetzTextMM(mAkte.GlaeubigerVertreter.Adr1Zeile, mZeile, Spalte2, RR - Spalte2, mLetzte, Druck.eWSDruckKonstantenVB6.wsLinksbuendig, Zeilenabstand)
                 PrintShortLine(mSpalte, mZeile)
             End If
             i = mAkte.AnzahlSchuldner
-            .mm(mZeile, mSpalte, "Schuldner:", mLetzte, Druck.eWSDruckKonstantenVB6.fett)
+            .mm(mZeile, mSpalte, "Schuldner:", mLetzte, Druck.eWSDruckKonstantenVB6.wsFett)
             ' With up to 15 debtors all are printed. With more, only 14 are listed and the rest
             ' are summed up. For example, 20 debtors give 14 entries plus "und 6 andere".
             If i > 15 Then
@@ -231,7 +231,7 @@ Public Class clsKostenDoku
                 j = i
             End If
             For k = 1 To j
-                .SetzTextMM(CType(mAkte.Schuldner(k), Adresse).Adr1Zeile, mZeile, Spalte2, RR - Spalte2, mLetzte, Druck.eWSDruckKonstantenVB6.linksbündig, Zeilenabstand)
+                .SetzTextMM(CType(mAkte.Schuldner(k), Adresse).Adr1Zeile, mZeile, Spalte2, RR - Spalte2, mLetzte, Druck.eWSDruckKonstantenVB6.wsLinksbuendig, Zeilenabstand)
                 If k < j Then PrintShortLine(Spalte2, mZeile)
                 mZeile += 1
             Next
@@ -241,10 +241,10 @@ Public Class clsKostenDoku
             End If
             PrintShortLine(mSpalte, mZeile)
             If mAkte.AnzahlDrittschuldner > 0 Then
-                .mm(mZeile, mSpalte, "Drittschuldner:", mLetzte, Druck.eWSDruckKonstantenVB6.fett)
+                .mm(mZeile, mSpalte, "Drittschuldner:", mLetzte, Druck.eWSDruckKonstantenVB6.wsFett)
                 i = mAkte.AnzahlDrittschuldner
                 For k = 1 To i
-                    .SetzTextMM(mAkte.DrittSchuldner(k).Adr1Zeile, mZeile, Spalte2, RR - Spalte2, mLetzte, Druck.eWSDruckKonstantenVB6.linksbündig, Zeilenabstand)
+                    .SetzTextMM(mAkte.DrittSchuldner(k).Adr1Zeile, mZeile, Spalte2, RR - Spalte2, mLetzte, Druck.eWSDruckKonstantenVB6.wsLinksbuendig, Zeilenabstand)
                     If k < i Then PrintShortLine(Spalte2, mZeile)
                     mZeile += 1
                     ' Third-party debtors stop once the row passes 130 mm. The remaining count is
@@ -261,16 +261,16 @@ Public Class clsKostenDoku
             ' The text column begins right after the bold label, at its measured width plus 1.5
             ' mm. The same offset is used for the second document line, so both lines align.
             j = IntVal(.TextWidth(mS) + 1.5)
-            .mm(mZeile, mSpalte, mS, mLetzte, Druck.eWSDruckKonstantenVB6.fett)
+            .mm(mZeile, mSpalte, mS, mLetzte, Druck.eWSDruckKonstantenVB6.wsFett)
             mS = mAkte.SchriftStueck(1)
             Titel = mAkte.Titel.Titel(1)
             If Len(Titel.Gericht) > 0 Then
                 mS &= " des AG/LG " & Titel.Gericht & " - Az.: " & Titel.AZ
             End If
             Titel = Nothing
-            .SetzTextMM(mS, mZeile, mSpalte + j, RR - j, mLetzte, Druck.eWSDruckKonstantenVB6.linksbündig, Zeilenabstand)
+            .SetzTextMM(mS, mZeile, mSpalte + j, RR - j, mLetzte, Druck.eWSDruckKonstantenVB6.wsLinksbuendig, Zeilenabstand)
             If Len(mAkte.SchriftStueck(2)) > 0 Then
-                .SetzTextMM(mAkte.SchriftStueck(2), mZeile, mSpalte + j, RR - j, mLetzte, Druck.eWSDruckKonstantenVB6.linksbündig, Zeilenabstand)
+                .SetzTextMM(mAkte.SchriftStueck(2), mZeile, mSpalte + j, RR - j, mLetzte, Druck.eWSDruckKonstantenVB6.wsLinksbuendig, Zeilenabstand)
             End If
             PrintShortLine(mSpalte, mZeile)
             mZeile += Zeilenabstand
@@ -289,7 +289,7 @@ Public Class clsKostenDoku
             If mAkte.AdrAGWeiterleitung IsNot Nothing Then
                 With mAkte.AdrAGWeiterleitung
                     If Len(.Name1) > 0 Then
-                        Drucker.mm(mZeile, mSpalte, "Adresse zur Weiterleitung:", mLetzte, Druck.eWSDruckKonstantenVB6.fett)
+                        Drucker.mm(mZeile, mSpalte, "Adresse zur Weiterleitung:", mLetzte, Druck.eWSDruckKonstantenVB6.wsFett)
                         mZeile += Zeilenabstand
                         Drucker.SetzTextMM(.Adr1Zeile, mZeile, mSpalte, 120 - mSpalte, mLetzte, 0, Zeilenabstand)
                     End If
@@ -303,12 +303,12 @@ Public Class clsKostenDoku
             If mAkte.KostenTyp Then
                 mZeile += 3
                 Select Case mAkte.KostenTyp
-                    Case eKostenTyp.PflichtVerteidiger, eKostenTyp.Prozesskostenhilfe
-                        If mAkte.KostenTyp = eKostenTyp.PflichtVerteidiger Then
-                            .mm(mZeile, mSpalte, "Diese Akte ist ein Auftrag des Gerichts.", mLetzte, Druck.eWSDruckKonstantenVB6.fett)
+                    Case eKostenTyp.afAuftragGericht, eKostenTyp.afPKH
+                        If mAkte.KostenTyp = eKostenTyp.afAuftragGericht Then
+                            .mm(mZeile, mSpalte, "Diese Akte ist ein Auftrag des Gerichts.", mLetzte, Druck.eWSDruckKonstantenVB6.wsFett)
                             mZeile += Zeilenabstand
                         Else
-                            .mm(mZeile, mSpalte, "Für die Akte wurde " & mAkte.KostenTypText & " eingetragen.", mLetzte, Druck.eWSDruckKonstantenVB6.fett)
+                            .mm(mZeile, mSpalte, "Für die Akte wurde " & mAkte.KostenTypText & " eingetragen.", mLetzte, Druck.eWSDruckKonstantenVB6.wsFett)
                             mZeile += Zeilenabstand
                         End If
                         If mAkte.PKHWegegeld_7a > 0 Then
@@ -319,8 +319,8 @@ Public Class clsKostenDoku
                             .mm(mZeile, mSpalte, "KB-II Sp. 13: " & WSStr(mAkte.PKHSonstigeAuslagen_7b, 2, False) & " " & clsCommon.CurrName, mLetzte)
                             mZeile += Zeilenabstand
                         End If
-                    Case eKostenTyp.Beratungshilfe, eKostenTyp.Notanwalt
-                        .mm(mZeile, mSpalte, "Für die Akte wurde " & mAkte.KostenTypText & " eingetragen. ", mLetzte, Druck.eWSDruckKonstantenVB6.fett)
+                    Case eKostenTyp.afKF, eKostenTyp.afKF
+                        .mm(mZeile, mSpalte, "Für die Akte wurde " & mAkte.KostenTypText & " eingetragen. ", mLetzte, Druck.eWSDruckKonstantenVB6.wsFett)
                         mZeile += Zeilenabstand
                         If mAkte.PKHSonstigeAuslagen_7b > 0 Then
                             .mm(mZeile, mSpalte, "KB-II Sp. 13:  " & WSStr(mAkte.PKHSonstigeAuslagen_7b, 2, False) & " " & clsCommon.CurrName, mLetzte)
@@ -335,14 +335,14 @@ Public Class clsKostenDoku
             End If
             If Len(mAkte.Vermerke_8(0)) > 0 Then
                 mZeile += 3
-                .mm(mZeile, mSpalte, "Vermerke: ", mLetzte, Druck.eWSDruckKonstantenVB6.fett)
+                .mm(mZeile, mSpalte, "Vermerke: ", mLetzte, Druck.eWSDruckKonstantenVB6.wsFett)
                 mZeile += Zeilenabstand
                 .mm(mZeile, mSpalte, mAkte.Vermerke_8(0), mLetzte)
                 mZeile += Zeilenabstand
             End If
             If Len(mAkte.Vermerk(1)) > 0 Then
                 mZeile += 3
-                .mm(mZeile, mSpalte, "weitere Vermerke: ", mLetzte, Druck.eWSDruckKonstantenVB6.fett)
+                .mm(mZeile, mSpalte, "weitere Vermerke: ", mLetzte, Druck.eWSDruckKonstantenVB6.wsFett)
                 mZeile += Zeilenabstand
                 .mm(mZeile, mSpalte, mAkte.Vermerk(1), mLetzte)
                 mZeile += Zeilenabstand
@@ -365,7 +365,7 @@ Public Class clsKostenDoku
             mZeile = 265
             ' Right-aligned to end at 124 mm, just left of the signature column that starts at 125
             ' mm.
-            .mm(mZeile, 124, Allgemein.Anwender.PLZOrt & ", den " & clsCommon.DateTo8(Allgemein.GVDatum), mLetzte, Druck.eWSDruckKonstantenVB6.rechtsbündig)
+            .mm(mZeile, 124, Allgemein.Anwender.PLZOrt & ", den " & clsCommon.DateTo8(Allgemein.GVDatum), mLetzte, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             mZeile += Zeilenabstand
             .mm(mZeile, 125, Allgemein.Anwender.NameKurz & ", " & Allgemein.Anwender.DienstKurz, mLetzte)
             ' The signature line is drawn 5 mm above the name row, across the right column.
@@ -503,7 +503,7 @@ Public Class clsKostenDoku
     Private Sub InitAssi()
         Dim mS As String = String.Empty
 
-        mSplitterDistance = IntVal(RegLesen(clsRtm.HKeys.HKCU, REGKEY, "SplitterDistance"))
+        mSplitterDistance = IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
         If mAkte IsNot Nothing Then mS &= " - " & mAkte.SchoenDRNr(False)
         Assi = New frmWSAssistent
         With Assi
@@ -511,7 +511,7 @@ Public Class clsKostenDoku
             .RegistryName = "assKosten- und Zustellungsdokumentation"
             .FormCaption = MYCAPTION & mS
             .AnzahlSchritte = 1
-            .AddCommand(eAssCtrls.btnVorschau, StandardText(Declarations.StringIDs.Vorschau), "Vorschau erstellen", True, True)
+            .AddCommand(eAssCtrls.btnVorschau, StandardText(Declarations.StringIDs.Preview), "Vorschau erstellen", True, True)
             .Go(GoParams)
         End With
     End Sub
@@ -537,7 +537,7 @@ Public Class clsKostenDoku
         With Assi
             Dim mS As String = String.Empty
 
-            .SymbolSize = wsIcons.eIconSizes.Size32
+            .SymbolSize = wsIcons.eIconSizes.X32
             .Symbol = GoParams.Icon
             mS = MYCAPTION
             If mAkte IsNot Nothing Then mS &= " zu " & mAkte.SchoenDRNr(False)
@@ -556,10 +556,10 @@ Public Class clsKostenDoku
     End Sub
 
     Private Sub Assi_AssReady() Handles Assi.AssReady
-        RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Drucker", mDevName)
-        RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "SplitterDistance", mSplitterDistance)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
 
-        BoolOption(clsRtm.HKeys.HKCU, REGKEY, "NurPDF") = mNurPDF
+        BoolOption(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "NurPDF") = mNurPDF
         BoolOption(REGKEY, "Rückseite") = mRueckseite
         BoolOption(REGKEY, "History") = mHistory
         BoolOption(REGKEY, "Dokumentation") = mDokumentation

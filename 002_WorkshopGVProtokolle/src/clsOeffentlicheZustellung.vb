@@ -87,7 +87,7 @@ Public Class clsOeffentlicheZustellung
             ' The message appears only when a number was entered. A cancelled dialog leaves mDRNr
             ' empty and ends silently.
             If Len(mDRNr) > 0 Then
-                clsRtm.WSMsgBox("Es sind keine Schuldner in der Akte " & mAkte?.SchoenDRNr & " gespeichert.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.TDSI_Information)
+                clsRtm.WSMsgBox("Es sind keine Schuldner in der Akte " & mAkte?.SchoenDRNr & " gespeichert.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
             End If
         End If
         Return DialogResult.OK
@@ -96,7 +96,7 @@ Public Class clsOeffentlicheZustellung
         Dim LiesAkte As Boolean
         Dim DRNr As New Funktionen.frmDRNr(True, True, mDRRegister)
         With DRNr
-            .Go(New GoParams(MyBase.GoParams.ProgID, Nothing, MDITypes.NotSet, Nothing, MyBase.GoParams.Icon))
+            .Go(New GoParams(MyBase.GoParams.ProgID, Nothing, MDITypes.MDIChild, Nothing, MyBase.GoParams.Icon))
             LiesAkte = .OK
             If LiesAkte Then
                 ' The last two characters of the entered number are the year. For example, "12324"
@@ -106,7 +106,7 @@ Public Class clsOeffentlicheZustellung
                 mDRRegister = .DRRegister
                 ' A file is loaded only for registers below pgBuchGv, and only when more than the
                 ' year digits were entered.
-                If Len(mDRNr & mJahr) > 2 AndAlso mDRRegister < Enums.eSperren.pgBuchGv Then
+                If Len(mDRNr & mJahr) > 2 AndAlso mDRRegister < Enums.eSperren.KASSENBUCH1 Then
                     mAkte = Register.Akte(mDRRegister, mDRNr & mJahr, False, mAktenFehler, False)
                 End If
                 If Not mAkte Is Nothing Then
@@ -132,7 +132,7 @@ Public Class clsOeffentlicheZustellung
                 If .ContainsKey("Akte") Then
                     mAkte = .Item("Akte")
                     If Not mAkte Is Nothing Then
-                        If mAkte.Register = Enums.eSperren.pgProtokoll Then
+                        If mAkte.Register = Enums.eSperren.DR2 Then
                             DRNr = mAkte.DRNr
                             mDRNr = Left(DRNr, Len(DRNr) - 2)
                             mJahr = Right(DRNr, 2)
@@ -152,7 +152,7 @@ Public Class clsOeffentlicheZustellung
                         mDRNr = Left(DRNr, Len(DRNr) - 2)
                     End If
                     If Len(mDRNr) > 0 AndAlso Len(mJahr) > 0 Then
-                        mAkte = Register.Akte(Enums.eSperren.pgProtokoll, mDRNr & mJahr, False, Enums.AktenFehler.Kein, False)
+                        mAkte = Register.Akte(Enums.eSperren.DR2, mDRNr & mJahr, False, Enums.AktenFehler.keinFehler, False)
                     End If
                 End If
                 ' A missing or non-positive debtor index falls back to the first debtor.
@@ -198,7 +198,7 @@ Public Class clsOeffentlicheZustellung
             .Schritt(1) = "Einstellungen"
             .Schritt(2) = "Weitere Daten"
             .FormCaption = "Öffentliche Zustellung zu " & mAkte?.SchoenDRNr
-            .AddCommand(assCtrls.btnVorschau, StandardText(Declarations.StringIDs.Vorschau), "Zeigt eine Vorschau an", True)
+            .AddCommand(assCtrls.btnVorschau, StandardText(Declarations.StringIDs.Preview), "Zeigt eine Vorschau an", True)
             .Go(New GoParams(New ProgItem(93115), GoParams.Args))
         End With
     End Sub
@@ -229,12 +229,12 @@ Public Class clsOeffentlicheZustellung
                     ' controls. Adding a control after ctOptTyp needs this value raised.
                     .Elemente = assCtrls.ctOptTyp
                     With .Data(assCtrls.ctGlaeubiger)
-                        .TypeOfControl = Declarations.assControlType.ctText
+                        .TypeOfControl = Declarations.assControlType.eEditField
                         .Caption = mGlaeubiger
                     End With
-                    .Data(assCtrls.ctStrich1).TypeOfControl = Declarations.assControlType.ctSepLine
+                    .Data(assCtrls.ctStrich1).TypeOfControl = Declarations.assControlType.eLine
                     With .Data(assCtrls.ctSchuldner)
-                        .TypeOfControl = Declarations.assControlType.ctListbox
+                        .TypeOfControl = Declarations.assControlType.eListBox
                         .Caption = "Schuldner?"
                         .Data = mSchuldner
                         .Result = mSchuldnerNr.ToString
@@ -251,28 +251,28 @@ Public Class clsOeffentlicheZustellung
                     ' eight.
                     .Elemente = assCtrls.ctFreierText
                     ' The cursor starts in the date field only when a file is loaded.
-                    With .CreateEditfield(assCtrls.ctDatum, "&Datum VAK/EAO", mDatum, Declarations.eEditfieldTypen.IsDate, False, "Bitte ein Datum wählen", Nothing, 8, -1)
+                    With .CreateEditfield(assCtrls.ctDatum, "&Datum VAK/EAO", mDatum, Declarations.eEditfieldTypen.typDATUM, False, "Bitte ein Datum wählen", Nothing, 8, -1)
                         If Not mAkte Is Nothing Then .FirstControl = True
                     End With
-                    With .CreateEditfield(assCtrls.ctEndeDatum, "&Ende-Datum Aushang", mEndeDatum, Declarations.eEditfieldTypen.IsDate, False, "Bitte ein Datum wählen, an dem die ÖZU abgehängt werden soll (ggfls. als Erinnerung im Terminkalender)", Nothing, 8, -1)
+                    With .CreateEditfield(assCtrls.ctEndeDatum, "&Ende-Datum Aushang", mEndeDatum, Declarations.eEditfieldTypen.typDATUM, False, "Bitte ein Datum wählen, an dem die ÖZU abgehängt werden soll (ggfls. als Erinnerung im Terminkalender)", Nothing, 8, -1)
                         .LeftDistance = 50
                         .SameLine = True
                     End With
                     .CreateCheckbox(assCtrls.ctTerminendeSpeichern, "Dieses Ende-Datum als Erinnerung im Terminkalender eintragen",
                                 mTerminEintragen, "Erzeugt einen Eintrag im Kalender zum Ende-Datum")
-                    With .CreateEditfield(assCtrls.ctZimmer, "Zimme&r / Raum", mZimmer, Declarations.eEditfieldTypen.IsText, False, Nothing, Nothing, 30, 10)
+                    With .CreateEditfield(assCtrls.ctZimmer, "Zimme&r / Raum", mZimmer, Declarations.eEditfieldTypen.typALLES, False, Nothing, Nothing, 30, 10)
                         .UseWidth = True
                     End With
                     .CreateCheckbox(assCtrls.ctchkRechtsnachteile, """Hinweis auf Rechtsnachteile"" im Dokument ankreuzen",
                         mRechtsnachteile, "Wenn angehakt, wird das Ankreuzfeld auf dem Protokoll angekreuzt.")
                     .CreateEditfield(assCtrls.ctNachrGl, "Textkürzel &GL/GLV", mKuerzelGL,
-                                        Declarations.eEditfieldTypen.IsText, False, "Text, welcher an den GL/GLV gesendet werden soll",
+                                        Declarations.eEditfieldTypen.typALLES, False, "Text, welcher an den GL/GLV gesendet werden soll",
                                         "F3 = Textdatenbank", 10, 10).Extensions = "@1" & Workshop.GVDaten.DBs.DBs.Texte.DBName & ":" & Workshop.GVDaten.DBs.DBs.Texte.Control.IndexNr(1) & ":Nachrichtentexte:0=" & 1
                     .CreateEditfield(assCtrls.ctNachrAG, "Textkürzel &AG", mKuerzelAG,
-                                        Declarations.eEditfieldTypen.IsText, False, "Text, welcher an das AG gesendet werden soll",
+                                        Declarations.eEditfieldTypen.typALLES, False, "Text, welcher an das AG gesendet werden soll",
                                         "F3 = Textdatenbank", 10, 10).Extensions = "@1" & Workshop.GVDaten.DBs.DBs.Texte.DBName & ":" & Workshop.GVDaten.DBs.DBs.Texte.Control.IndexNr(1) & ":Nachrichtentexte:0=" & 1
                     With .Data(assCtrls.ctFreierText)
-                        .TypeOfControl = Declarations.assControlType.ctFormattedEditfield
+                        .TypeOfControl = Declarations.assControlType.eEditField
                         .Hilfe = "Ergänzende Verfügung / Bewilligungsbeschluss"
                         .UseHeight = True
                         .UseWidth = True
@@ -389,7 +389,7 @@ Public Class clsOeffentlicheZustellung
         ' The protocol printer gets one copy, and the copy count goes to DruckeSeiten instead.
         mDrucker = New Druck(Assi, Allgemein.DokumentName(mAkte?.PrintJobName(FRMCAPTION, True)), 1, mPreView, mDevName, mSchacht)
         If Not mDrucker Is Nothing Then
-            Allgemein.DruckeSeiten(IDOEFFZU, mPreView, mDrucker, "ZU", mAkte, False, 0, Nothing, 0, False, False, Nothing, mAnzahlDrucke, False, mSchacht, Nothing, mAkte?.DocPath, Nothing, Druck.eCopyTypes.ctProtokoll, -1, False, False, Nothing, mDrucker.JobName)
+            Allgemein.DruckeSeiten(IDOEFFZU, mPreView, mDrucker, "ZU", mAkte, False, 0, Nothing, 0, False, False, Nothing, mAnzahlDrucke, False, mSchacht, Nothing, mAkte?.DocPath, Nothing, Druck.eCopyTypes.CopyToPDF, -1, False, False, Nothing, mDrucker.JobName)
             mDrucker.Print(mPreView)
         End If
         ' Each print job gets its own Druck object, disposed here so the next job opens a fresh
@@ -424,21 +424,23 @@ Public Class clsOeffentlicheZustellung
                             .AnDenGlaeubiger = True
                             .AnzahlDrucke = 1
                             .Anrede = Anreden.StandardAnrede
-                            .CopyType = Druck.eCopyTypes.ctProtokoll
+                            .CopyType = Druck.eCopyTypes.CopyToPDF
                             .Datum = GVDatum
                             .DRNr = mAkte.DRNr
                             .Drucker = mDrucker
                             .DruckeKostenrechnung = False
                             .DruckeZahlungsHinweis = False
-                            .Duplex = Druck.eDruckAttribute.undefiniert
+                            .Duplex = Druck.eDruckAttribute.None
                             .Gruss = Anreden.StandardGruss
                             .KostenVerbuchen = False
                             .Kuerzel = mKuerzelGL
                             .Text = Text
                             .Kurzbezeichnung = KurzBezeichnung
-                            .Rubrum = mAkte.RubrumLang
+                            .Rubrum = mAkte.RubrumLang(False)
                             .Vorschau = mPreView
-                            .ZustellArt = Enums.eNachrZU.Undefiniert
+                            .ZustellArt = Enums.eNachrZU.eKeineZU
+                            ' the history entry "N" is written below, not by DruckeNachricht as well
+                            .InsertHistory = False
                         End With
                         DruckeNachricht(Nachricht)
                         ' Only real prints are logged in the file history.
@@ -474,21 +476,23 @@ Public Class clsOeffentlicheZustellung
                             .AnDenGlaeubiger = False
                             .AnzahlDrucke = 1
                             .Anrede = Anreden.StandardAnrede
-                            .CopyType = Druck.eCopyTypes.ctProtokoll
+                            .CopyType = Druck.eCopyTypes.CopyToPDF
                             .Datum = GVDatum
                             .DRNr = mAkte.DRNr
                             .Drucker = mDrucker
                             .DruckeKostenrechnung = False
                             .DruckeZahlungsHinweis = False
-                            .Duplex = Druck.eDruckAttribute.undefiniert
+                            .Duplex = Druck.eDruckAttribute.None
                             .Gruss = Anreden.StandardGruss
                             .KostenVerbuchen = False
                             .Kuerzel = mKuerzelAG
                             .Text = Text
                             .Kurzbezeichnung = KurzBezeichnung
-                            .Rubrum = mAkte.RubrumLang
+                            .Rubrum = mAkte.RubrumLang(False)
                             .Vorschau = mPreView
-                            .ZustellArt = Enums.eNachrZU.Undefiniert
+                            .ZustellArt = Enums.eNachrZU.eKeineZU
+                            ' the history entry "N" is written below, not by DruckeNachricht as well
+                            .InsertHistory = False
                         End With
                         DruckeNachricht(Nachricht)
                         If Not mPreView Then
@@ -567,13 +571,13 @@ Public Class clsOeffentlicheZustellung
         Dim NameSch As String = String.Empty
         If Not mAkte Is Nothing Then
             ' A file with this error is dropped after the message, so no debtor list is built.
-            If mAktenFehler = Enums.AktenFehler.KeinZV Then
-                clsRtm.WSMsgBox("Diese Akte ist kein Zwangsvollstreckungsauftrag", "Fehler", WSMsgBoxButtons.OKOnly, TDStandardIcon.TDSI_Critical)
+            If mAktenFehler = Enums.AktenFehler.AnderesDR Then
+                clsRtm.WSMsgBox("Diese Akte ist kein Zwangsvollstreckungsauftrag", "Fehler", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error)
                 mAkte = Nothing
             End If
             If Not mAkte Is Nothing Then
                 ' Creditor and debtor data are filled only when no file error was reported.
-                If mAktenFehler = Enums.AktenFehler.Kein Then
+                If mAktenFehler = Enums.AktenFehler.keinFehler Then
                     With mAkte
                         mGlaeubiger = "Gläubiger: " & .Glaeubiger.Name1
                         If Len(.Glaeubiger.Name2) > 0 Then

@@ -91,8 +91,8 @@ Public Class clsPrintEGVPVertrag
       mDuplex = False
       mVersand = eVersand.vEMailMitSignatur
       mBundesLand = WSRtmNet.clsPlzOrt.BundeslandName(Allgemein.Schalter.Bundesland)
-      mDevName = RegLesen(HKeys.HKCU, REGKEY, "Drucker")
-      mSchacht = IntVal(RegLesen(HKeys.HKCU, REGKEY, "Schacht"))
+      mDevName = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+      mSchacht = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
       ' GVDatum is read as dd.mm.yyyy: characters 4 and 5 give the month, the last four the
       ' year.
       mAbMonat = IntVal(Mid(GVDatum, 4, 2))
@@ -153,8 +153,8 @@ Public Class clsPrintEGVPVertrag
                ' Two elements: ctInfo and ctVersand.
                .Elemente = 2
                With .Data(eAssCtrls.ctInfo)
-                  .TypeOfControl = assControlType.assCTUserControl
-                  .IconID = wsIcons.eIcons.wsiInfos
+                  .TypeOfControl = assControlType.eUserDefined
+                  .IconID = wsIcons.eIcons.INFORMATION
                   .Caption = "Wenn der Vertrag qualifiziert signiert und per E-Mail an uns versendet" & vbNewLine &
                      "wird, ist KEINE Unterschrift notwendig." & vbNewLine & vbNewLine &
                      "Wenn der Vertrag NICHT qualifiziert signiert wird ist, eine handschriftliche" & vbNewLine &
@@ -186,12 +186,12 @@ Public Class clsPrintEGVPVertrag
                End Select
 
                With .Data(eAssCtrls.ctInfo)
-                  .TypeOfControl = assControlType.assCTUserControl
-                  .IconID = wsIcons.eIcons.wsiInfos
+                  .TypeOfControl = assControlType.eUserDefined
+                  .IconID = wsIcons.eIcons.INFORMATION
                   .Caption = A
                End With
                With .Data(eAssCtrls.ctBundesland)
-                  .TypeOfControl = assControlType.assCTNone
+                  .TypeOfControl = assControlType.eNothing
                End With
                .CreateEditfield(eAssCtrls.ctAnwenderEMail, "&E-Mail:", mAnwenderEMail, "Ist das Ihre E-Mail-Adresse?", Nothing, -1, -1)
                A = "%1&1. Quartal@%5|%2&2. Quartal@%6|%3&3. Quartal@%7|%4&4. Quartal@%8"
@@ -208,9 +208,9 @@ Public Class clsPrintEGVPVertrag
                   InsertMsg(A, I, mJahr)
                Next
                With .Data(eAssCtrls.ctNettopreis)
-                  .TypeOfControl = assControlType.assCTUserControl
+                  .TypeOfControl = assControlType.eUserDefined
                   .Hilfe = vbNewLine
-                  .IconID = wsIcons.eIcons.wsiInfos
+                  .IconID = wsIcons.eIcons.INFORMATION
                   .Caption = "Die monatliche Nutzungsgebühr beträgt " & mNettoPreis & " " & CurrName & " zzgl. der gesetzl. Mehrwertsteuer."
                End With
                ' The option preselected is mQuartal.
@@ -219,8 +219,8 @@ Public Class clsPrintEGVPVertrag
                .CreateEditfield(eAssCtrls.ctBIC, "&BIC", mBIC, "Geben Sie eine gültige BIC an", Nothing, 11, -1)
                .CreateEditfield(eAssCtrls.ctInstitut, "I&nstitut", mInstitut, "Name des Geldinstituts", Nothing, -1, -1)
                With .Data(eAssCtrls.ctHinweis)
-                  .TypeOfControl = assControlType.assCTUserControl
-                  .IconID = wsIcons.eIcons.wsiHinweis
+                  .TypeOfControl = assControlType.eUserDefined
+                  .IconID = wsIcons.eIcons.INFORMATION
                   .Caption = "Wenn der Vertrag erst in einem späteren als dem aktuellen Quartal beginnen soll," & vbNewLine &
                              "wird die gesicherte Kommunikation per Governikus-Software bis zu dem gewählten" & vbNewLine &
                              "Quartal NICHT funktionieren."
@@ -239,22 +239,22 @@ Public Class clsPrintEGVPVertrag
                ' On this page the pg values serve as element indexes 1 to 3. They share numbers
                ' with ctInfo, ctZusammenfassung and ctDrucker.
                With .Data(eAssCtrls.pgEinstellungen)
-                  .IconID = wsIcons.eIcons.wsiInfos
-                  .TypeOfControl = assControlType.assCTUserControl
+                  .IconID = wsIcons.eIcons.INFORMATION
+                  .TypeOfControl = assControlType.eUserDefined
                   .Caption = A
                End With
                A = "Vertragsnehmer: " & Allgemein.Anwender.Name & vbNewLine &
                    "Vertragsbeginn: " & mQuartal & ". Quartal " & mJahr
                A &= vbNewLine & "Bundesland: " & mBundesLand & vbNewLine & "E-Mail-Adresse: " & mAnwenderEMail
                With .Data(eAssCtrls.pgAngaben)
-                  .TypeOfControl = assControlType.assCTUserControl
+                  .TypeOfControl = assControlType.eUserDefined
                   .Caption = A
                End With
                ' Signed e-mail prints nothing, so the printer slot stays empty.
                ' Assi_AssSaveResults reads printer values only for the other methods.
                If mVersand = eVersand.vEMailMitSignatur Then
                   With .Data(eAssCtrls.pgFertigStellen)
-                     .TypeOfControl = assControlType.assCTNone
+                     .TypeOfControl = assControlType.eNothing
                   End With
                Else
                   .CreateWSPrinter(eAssCtrls.pgFertigStellen, mDevName, mSchacht, mAnzahlDrucke, True, mDuplex,
@@ -305,7 +305,7 @@ Public Class clsPrintEGVPVertrag
                   ErrObjNr = eAssCtrls.ctIBAN
                ElseIf IntVal(.Data(eAssCtrls.ctQuartal).Result) > mQuartal Then
                   Cancel = WSMsgBox("Sind Sie sicher, dass der Vertrag erst im " & .Data(eAssCtrls.ctQuartal).Result & ". Quartal beginnen soll", "Frage",
-                                    WSMsgBoxButtons.JaNein, TDStandardIcon.Question, MessageBoxDefaultButton.Button2, Nothing) = TaskDialogResult.No
+                                    WSMsgBoxButtons.YesNo, TDStandardIcon.Question, MessageBoxDefaultButton.Button2, Nothing) = TaskDialogResult.No
                   If Cancel Then Msg = "Wählen Sie ein Quartal aus"
                End If
          End Select
@@ -356,8 +356,8 @@ Public Class clsPrintEGVPVertrag
       ' The logo is drawn only when the file exists; otherwise the contract prints without it.
       If Exist(Datei) Then mDrucker.PlayGrafik(Datei, 0, 0, 297, 210, 300, 0)
       Allgemein.DruckeSeiten(PrtID, Preview, mDrucker, "", Nothing, False, 0, Nothing,
-                        CInt(If(mDuplex, eWSDruckKonstantenVB6.wsDUPLEX, eWSDruckKonstantenVB6.wsDefault)),
-                        False, False, Nothing, 1, False, mSchacht, Nothing, App_DataDir, Nothing, eCopyTypes.ctNone, -1,
+                        CInt(If(mDuplex, eWSDruckKonstantenVB6.wsDUPLEX, eWSDruckKonstantenVB6.wsNormal)),
+                        False, False, Nothing, 1, False, mSchacht, Nothing, App_DataDir, Nothing, eCopyTypes.NoCopy, -1,
                         False, False, Nothing, Nothing)
       If Preview Then
          mDrucker.Print(True, -1)
@@ -368,12 +368,12 @@ Public Class clsPrintEGVPVertrag
             mDrucker.PrintToPDF(App_DataDir, True)
 
             Dim N As String
-            Dim D As String = mDrucker.DocFile
+            Dim D As String = mDrucker.DocFile, Signiert As String = Nothing
             ' Only a zero result from SignThis continues. Any other result ends here without a
             ' mail or a message.
-            If Allgemein.SignThis(D, Nothing, False, Nothing) = 0 Then
-               ' With a signer configured, D becomes the path of the signed file.
-               If Allgemein.Schalter.Signer <> SECSigner.eNicht Then D = FindSecSignedFile(mDrucker.DocFile, Allgemein.Schalter.Signer)
+            If Allgemein.SignThis(D, Nothing, False, Signiert) = 0 Then
+               ' When the signer hands back a signed file, D becomes its path.
+               If Len(Signiert) > 0 Then D = Signiert
                ' Mails only when the file at D exists.
                If Exist(D) Then
                   N = "Sehr geehrtes Musterfirma-Team," & vbNewLine & vbNewLine &
@@ -395,22 +395,22 @@ Public Class clsPrintEGVPVertrag
                ' The info sheet is always one copy, whatever mAnzahlDrucke is.
                mDrucker = New Druck(Assi, FRMCAPTION, 1, False, mDevName, mSchacht, eWSDruckKonstantenVB6.wsDUPLEX)
                With mDrucker
-                  .mm(30, 20, "Hinweise zur weiteren Vorgehensweise", 16, eWSDruckKonstantenVB6.wsZmTC)
-                  .mm(40, 23, "1.", 10, eWSDruckKonstantenVB6.wsZmTZ)
-                  .mm(40, 25, "Der Vertrag zur Nutzung der Governikus-Software wurde soeben ausgedruckt.", 10, eWSDruckKonstantenVB6.wsDefault)
-                  .mm(45, 23, "2.", 10, eWSDruckKonstantenVB6.wsZmTZ)
-                  .mm(45, 25, "Unterzeichnen Sie den gedruckten Vertrag auf der Seite 8 im Feld ""Unterschrift des Lizenznehmers"".", 10, eWSDruckKonstantenVB6.wsDefault)
-                  .mm(50, 30, "2a.", 10, eWSDruckKonstantenVB6.wsZmTZ)
+                  .mm(30, 20, "Hinweise zur weiteren Vorgehensweise", 16, eWSDruckKonstantenVB6.wsZentriert)
+                  .mm(40, 23, "1.", 10, eWSDruckKonstantenVB6.wsNormal)
+                  .mm(40, 25, "Der Vertrag zur Nutzung der Governikus-Software wurde soeben ausgedruckt.", 10, eWSDruckKonstantenVB6.wsNormal)
+                  .mm(45, 23, "2.", 10, eWSDruckKonstantenVB6.wsNormal)
+                  .mm(45, 25, "Unterzeichnen Sie den gedruckten Vertrag auf der Seite 8 im Feld ""Unterschrift des Lizenznehmers"".", 10, eWSDruckKonstantenVB6.wsNormal)
+                  .mm(50, 30, "2a.", 10, eWSDruckKonstantenVB6.wsNormal)
                   .mm(50, 32, "Sollten Sie bisher noch nicht am Lastschriftverfahren teilgenommen haben, unterzeichnen Sie bitte auch")
-                  .mm(55, 32, "das SEPA-Lastschriftmandat auf der Seite 9.", 10, eWSDruckKonstantenVB6.wsDefault)
-                  .mm(60, 30, "2b.", 10, eWSDruckKonstantenVB6.wsZmTZ)
-                  .mm(60, 32, "Stellen Sie in diesem Fall sicher, dass die korrekte Bankverbindung verwendet wird.", 10, eWSDruckKonstantenVB6.wsDefault)
-                  .mm(65, 23, "3.", 10, eWSDruckKonstantenVB6.wsZmTZ)
-                  .mm(65, 25, "Scannen Sie den unterzeichneten Vertrag ein und speichern Sie ihn als PDF-Datei an einem beliebigen Ort.", 10, eWSDruckKonstantenVB6.wsDefault)
-                  .mm(70, 23, "4.", 10, eWSDruckKonstantenVB6.wsZmTZ)
-                  .mm(70, 25, "Senden Sie diese gespeicherte PDF-Datei bitte per E-Mail an folgende E-Mail-Adresse:", 10, eWSDruckKonstantenVB6.wsDefault)
-                  .mm(80, 105, "buchhaltung@musterfirma.example", 10, eWSDruckKonstantenVB6.wsZmTL Or eWSDruckKonstantenVB6.wsZmFU)
-                  .mm(100, 20, "Mit freundlichen Grüßen, Ihr Musterfirma-Team", 10, eWSDruckKonstantenVB6.wsDefault)
+                  .mm(55, 32, "das SEPA-Lastschriftmandat auf der Seite 9.", 10, eWSDruckKonstantenVB6.wsNormal)
+                  .mm(60, 30, "2b.", 10, eWSDruckKonstantenVB6.wsNormal)
+                  .mm(60, 32, "Stellen Sie in diesem Fall sicher, dass die korrekte Bankverbindung verwendet wird.", 10, eWSDruckKonstantenVB6.wsNormal)
+                  .mm(65, 23, "3.", 10, eWSDruckKonstantenVB6.wsNormal)
+                  .mm(65, 25, "Scannen Sie den unterzeichneten Vertrag ein und speichern Sie ihn als PDF-Datei an einem beliebigen Ort.", 10, eWSDruckKonstantenVB6.wsNormal)
+                  .mm(70, 23, "4.", 10, eWSDruckKonstantenVB6.wsNormal)
+                  .mm(70, 25, "Senden Sie diese gespeicherte PDF-Datei bitte per E-Mail an folgende E-Mail-Adresse:", 10, eWSDruckKonstantenVB6.wsNormal)
+                  .mm(80, 105, "buchhaltung@musterfirma.example", 10, eWSDruckKonstantenVB6.wsLinksbuendig Or eWSDruckKonstantenVB6.wsUnterstrichen)
+                  .mm(100, 20, "Mit freundlichen Grüßen, Ihr Musterfirma-Team", 10, eWSDruckKonstantenVB6.wsNormal)
                   .Print(-1)
                End With
             End If
@@ -420,9 +420,9 @@ Public Class clsPrintEGVPVertrag
 
    Private Sub Assi_AssReady() Handles Assi.AssReady
       ' Printer and tray are stored before printing, so they persist even if printing fails.
-      RegSchreiben(HKeys.HKCU, REGKEY, "Drucker", mDevName)
-      RegSchreiben(HKeys.HKCU, REGKEY, "Schacht", mSchacht)
+      RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+      RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
       PrintContract(False)
-      RegSchreiben(HKeys.HKCU, Nothing, "Vibilia", "- 1")
+      RegSchreiben(HKeys.HKEY_CURRENT_USER, Nothing, "Vibilia", "- 1")
    End Sub
 End Class

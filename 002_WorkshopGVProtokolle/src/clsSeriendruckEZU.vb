@@ -51,12 +51,12 @@ Partial Public Class clsSeriendruckEZU
     If mThisAssi IsNot Nothing Then
       With mThisAssi
         REGKEY &= "\" & .RegKey
-        mDevName = WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, "Drucker")
-        mSchacht = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, "Schacht"))
-        mSplitterdistance = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, "SplitterDistance"))
-        mAnzahlDrucke = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, "Anzahl"))
+        mDevName = WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+        mSchacht = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+        mSplitterdistance = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
+        mAnzahlDrucke = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahl"))
         mDuplex = False
-        mDokumentation = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, "Dokumentation")) <> 0
+        mDokumentation = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Dokumentation")) <> 0
         mData = New clsDataSerienZU
         With mData
           ' The year comes from the last four characters of the GV date. The default upper bound
@@ -67,8 +67,8 @@ Partial Public Class clsSeriendruckEZU
           Else
             .BisDRNr = GVDaten.Allgemein.Register.LetzteAkte(1, .Jahr)
           End If
-          .Aufforderung = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, "Aufforderung")) <> 0
-          .Postvermerk = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, "Postvermerk")) <> 0
+          .Aufforderung = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Aufforderung")) <> 0
+          .Postvermerk = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Postvermerk")) <> 0
         End With
 
         ' With no stored printer name, the default printer is used.
@@ -90,7 +90,7 @@ Partial Public Class clsSeriendruckEZU
               Next WsCmd
             End If
           End If
-          Assi.Go(New WSRtmNet.GoParams(New WSRtmNet.ProgItem(1), Nothing, If(.Modal, WSRtmNet.Declarations.MDITypes.WS_SingleFormModal, WSRtmNet.Declarations.MDITypes.WS_SingleForm)))
+          Assi.Go(New WSRtmNet.GoParams(New WSRtmNet.ProgItem(1), Nothing, If(.Modal, WSRtmNet.Declarations.MDITypes.Modal, WSRtmNet.Declarations.MDITypes.MDIChild)))
         End If
 
       End With
@@ -205,7 +205,7 @@ Partial Public Class clsSeriendruckEZU
             For Each d In .AssiData
               With d
                 Select Case .TypeOfControl
-                  Case WSRtmNet.Declarations.assControlType.wsPrinter
+                  Case WSRtmNet.Declarations.assControlType.ePrinter
                     .AllowDuplex = InStr(UCase(.ItemData), "NODUPLEX") > 0
                     .Druckername = mDevName
                     .Schacht = mSchacht
@@ -218,7 +218,7 @@ Partial Public Class clsSeriendruckEZU
                       s = CallByName(mData, lCmdPath, CallType.Get)
                       ' Number fields with a value of zero or less are shown empty instead of as
                       ' 0.
-                      If .Typ = WSRtmNet.Declarations.eEditfieldTypen.wsZahl Then If WSRtmNet.clsRtm.IntVal(s) <= 0 Then s = Nothing
+                      If .Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN Then If WSRtmNet.clsRtm.IntVal(s) <= 0 Then s = Nothing
                       .Result = s
                     End If
                 End Select
@@ -246,37 +246,37 @@ Partial Public Class clsSeriendruckEZU
               If WSRtmNet.clsRtm.IsBound(lCmd) Then
                 For T = 0 To UBound(lCmd)
                   Select Case .TypeOfControl
-                    Case WSRtmNet.Declarations.assControlType.wsPrinter
+                    Case WSRtmNet.Declarations.assControlType.ePrinter
                       Select Case UCase(lCmd(T))
                         Case "DRUCKER"
-                          WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, lCmd(T), .Druckername)
+                          WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, lCmd(T), .Druckername)
                         Case "SCHACHT"
-                          WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, lCmd(T), .Schacht)
+                          WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, lCmd(T), .Schacht)
                         Case "ANZAHL"
-                          WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, lCmd(T), .AnzahlDrucke)
+                          WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, lCmd(T), .AnzahlDrucke)
                         Case "PDF"
-                          WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, lCmd(T), .Dokumentation)
+                          WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, lCmd(T), .Dokumentation)
                       End Select
                       ' The splitter position and the documentation flag are written once per
                       ' printer control, whatever keys it lists.
                       If T = 0 Then
-                        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, "Splitterdistance", .SplitterDistance)
-                        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, "Dokumentation", .Dokumentation)
+                        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Splitterdistance", .SplitterDistance)
+                        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Dokumentation", .Dokumentation)
                         mDokumentation = .Dokumentation
                       End If
                       ' Printer controls skip the edit-field handling below.
                       Continue For
-                    Case WSRtmNet.Declarations.assControlType.wsCheckbox
+                    Case WSRtmNet.Declarations.assControlType.eChkBox
                       Select Case UCase(lCmd(T))
                         Case "AUFFORDERUNG"
                           mData.Aufforderung = WSRtmNet.clsRtm.IntVal(.Result) <> 0
                         Case "POSTVERMERK"
                           mData.Postvermerk = WSRtmNet.clsRtm.IntVal(.Result) <> 0
                       End Select
-                      WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.wsHKCU, REGKEY, lCmd(T), .Result)
+                      WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, lCmd(T), .Result)
                   End Select
                   Select Case .TypeOfControl
-                    Case WSRtmNet.Declarations.assControlType.wsEditfield
+                    Case WSRtmNet.Declarations.assControlType.eEditField
                       Select Case UCase(lCmd(T))
                         ' The year and the file range are kept only for this run. Unlike the
                         ' options, they are not stored in the registry.
@@ -325,12 +325,12 @@ Partial Public Class clsSeriendruckEZU
                     End If
                   Case iRule = 1
                     Select Case .TypeOfControl
-                      Case WSRtmNet.Declarations.assControlType.wsPrinter
+                      Case WSRtmNet.Declarations.assControlType.ePrinter
                         ' Printer fields need a printer name. Amount and number fields must be
                         ' non-zero, and every other edit field must be non-empty.
                         If Len(s.Druckername) = 0 Then Cancel = True : ErrObjNr = .Index : Msg = .ValidationMsg : Exit Sub
-                      Case WSRtmNet.Declarations.assControlType.wsEditfield
-                        If (.Typ = WSRtmNet.Declarations.eEditfieldTypen.wsbetrag) OrElse (.Typ = WSRtmNet.Declarations.eEditfieldTypen.wsZahl) Then
+                      Case WSRtmNet.Declarations.assControlType.eEditField
+                        If (.Typ = WSRtmNet.Declarations.eEditfieldTypen.typWERT) OrElse (.Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN) Then
                           If WSRtmNet.clsRtm.IntVal(.Result) = 0 Then Cancel = True
                         Else
                           If Len(.Result) = 0 Then Cancel = True
@@ -362,14 +362,14 @@ Partial Public Class clsSeriendruckEZU
     With mInfo
       .Caption = "Seriendruck E-ZU"
       .InfoText = "Starte den Seriendruck"
-      .Go(GoParams)
+      .Go(GoParams, WSRtmNet.clsProgress.ProgressDialogTyp.ProgressBar)
     End With
     GVDaten.Allgemein.CVars = Nothing
 
 
     ' The DR1imDR2 switch picks both the register (2 or 1, as in LetzteAkte) and the lock mode:
     ' individual locks for register 2, a blanket lock for register 1.
-    lSperre = If(GVDaten.Allgemein.Schalter.DR1imDR2, GVDaten.Enums.eSperren.Akte2SperreIndividuell, GVDaten.Enums.eSperren.Akte1SperrePauschal)
+    lSperre = If(GVDaten.Allgemein.Schalter.DR1imDR2, GVDaten.Enums.eSperren.DR2, GVDaten.Enums.eSperren.DR1)
     For n = mData.VonDRNr To mData.BisDRNr
 
       ' The file key is the number followed by the last two digits of the year, e.g. file 125 in
@@ -420,7 +420,7 @@ Partial Public Class clsSeriendruckEZU
               End If
               ' With result documentation on, an archive copy is produced along with the print.
               ' Otherwise no copy is made.
-              GVDaten.Allgemein.DruckeSeiten(PRTID, mPreview, mDrucker, "Z", lAkte, False, 0, Nothing, 0, False, False, Nothing, mAnzahlDrucke, False, mSchacht, Nothing, .DocPath, Nothing, If(mDokumentation, WSRtmNet.Druck.eCopyTypes.wsGutachterKopieO_UKosten, WSRtmNet.Druck.eCopyTypes.NoCopy), -1, False, False, Nothing, Nothing)
+              GVDaten.Allgemein.DruckeSeiten(PRTID, mPreview, mDrucker, "Z", lAkte, False, 0, Nothing, 0, False, False, Nothing, mAnzahlDrucke, False, mSchacht, Nothing, .DocPath, Nothing, If(mDokumentation, WSRtmNet.Druck.eCopyTypes.NoCopy, WSRtmNet.Druck.eCopyTypes.NoCopy), -1, False, False, Nothing, Nothing)
               mDrucker.Print(mPreview)
               mDrucker.Dispose()
               mDrucker = Nothing
@@ -499,7 +499,7 @@ Partial Public Class clsSeriendruckEZU
                 End If
               End With
             Else
-              WSRtmNet.clsRtm.WSMsgBox("Der gewählte Jahrgang " & CStr(val) & " liegt in der Zukunft.", "Hinweis", 0, WSRtmNet.Declarations.TDStandardIcon.wsAchtung)
+              WSRtmNet.clsRtm.WSMsgBox("Der gewählte Jahrgang " & CStr(val) & " liegt in der Zukunft.", "Hinweis", 0, WSRtmNet.Declarations.TDStandardIcon.Warning)
             End If
           End If
 

@@ -88,11 +88,11 @@ Public Class clsStatistikEZU
             .RegistryName = "assStatistik der EZu's"
             .AutoTitleWidth = True
             .SymbolSize = 32
-            .Symbol = wsIcons.eIcons.SymbolDrucker
+            .Symbol = wsIcons.eIcons.DRUCKER
             .AnzahlSchritte = 1
             .Schritt(1) = "Einstellungen"
             .MinimumSize = New Size(700, 650)
-            .AddCommand(eAssi.btnPreview, StandardText(Declarations.StringIDs.wsBtnPreview), "Zeigt eine Vorschau der Statistik an", True, True, Nothing, Nothing, 0, False)
+            .AddCommand(eAssi.btnPreview, StandardText(Declarations.StringIDs.Preview), "Zeigt eine Vorschau der Statistik an", True, True, Nothing, Nothing, 0, False)
             .Go(New GoParams(GoParams.ProgID, Nothing, 0, Nothing, GoParams.Icon, Nothing))
         End With
 
@@ -117,12 +117,12 @@ Public Class clsStatistikEZU
                     .Elemente = 3
 
                     With .Data(1)
-                        .TypeOfControl = Declarations.assControlType.assAnzeige
+                        .TypeOfControl = Declarations.assControlType.eLabel
                         .Caption = Info
                     End With
 
                     .CreateWSPrinter(eAssi.ctPrinter, mDevName, mSchacht, mAnzahlDrucke, True, mDuplex, False, False, "Wählen Sie einen Drucker aus", Nothing, mSplitterDistance)
-                    .CreateEditfield(eAssi.ctJahr, "&Jahr", mJahr, Declarations.eEditfieldTypen.eNumText, True,
+                    .CreateEditfield(eAssi.ctJahr, "&Jahr", mJahr, Declarations.eEditfieldTypen.typZIFFERN, True,
                                      "Auszuwertender Jahrgang", Nothing, 4, -1)
 
             End Select
@@ -207,9 +207,9 @@ Public Class clsStatistikEZU
 
         Dim Fehler As AktenFehler
 
-        Register = eSperren.Register1
+        Register = eSperren.DR1
         mInfo = New clsProgress
-        mInfo.Go(GoParams, clsProgress.ProgressDialogTyp.Anzeige, "Analyse", "Ich bearbeite Akte ", 0, True, Nothing)
+        mInfo.Go(GoParams, clsProgress.ProgressDialogTyp.InfoMitProgressbar, "Analyse", "Ich bearbeite Akte ", 0, True, Nothing)
         ' Row 0 collects counts not assigned to a month, rows 1 to 12 hold the months.
         ReDim mDaten(12, 0)
 
@@ -226,10 +226,10 @@ Public Class clsStatistikEZU
             End If
             DR = Allgemein.Register.Akte(Register, Akte & Monat, True, Fehler, True)
             ' SchonEZu is counted the same as AktOK.
-            If Fehler = AktenFehler.AktOK OrElse Fehler = AktenFehler.SchonEZu Then
+            If Fehler = AktenFehler.keinFehler OrElse Fehler = AktenFehler.keinFehler Then
                 If DR IsNot Nothing Then
                     With DR
-                        If .Register = eSperren.Register1 Then
+                        If .Register = eSperren.DR1 Then
                             If .ZustElektronisch > 0 Then
                                 If Len(.ErlDatum_4a) > 0 Then
                                     ' A completion date whose last two characters are below the
@@ -256,14 +256,14 @@ Public Class clsStatistikEZU
         Next
 
         ' This shared switch is set for these three states after every scan, whatever was found.
-        If Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.BayMitBA Or Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Hamb Or Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Saarland Then
+        If Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.BAYERN Or Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.HAMBURG Or Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Saarland Then
             Allgemein.Schalter.DR1imDR2 = True
         End If
 
         If HatEZU Then
             PrintData()
         Else
-            WSMsgBox("Es wurden keine elektronischen Zustellungen gefunden.", "Hinweis", Declarations.WSMsgBoxButtons.wsOK, Declarations.TDStandardIcon.tdiIcon, Nothing)
+            WSMsgBox("Es wurden keine elektronischen Zustellungen gefunden.", "Hinweis", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
         End If
 
         ' The progress dialog stays open until printing or the message is finished.
@@ -305,7 +305,7 @@ Public Class clsStatistikEZU
                     ' Each row moves 4 mm: months occupy 56 to 100, leaving RandX at 104.
                     For Monat = 1 To 12
                         .mm(RandX, RandY, clsCommon.MonthName(Monat, False), 10, 0)
-                        .mm(RandX, RandY + 33, mDaten(Monat, 0), 10, Druck.eWSDruckKonstantenVB6.wsPrnRight)
+                        .mm(RandX, RandY + 33, CStr(mDaten(Monat, 0)), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         Summe += mDaten(Monat, 0)
                         RandX += 4
                     Next
@@ -314,7 +314,7 @@ Public Class clsStatistikEZU
                     If mDaten(0, 0) > 0 Then
                         RandX += 2
                         .mm(RandX, RandY, "n. zugeordnet", 10, 0)
-                        .mm(RandX, RandY + 33, mDaten(0, 0), 10, Druck.eWSDruckKonstantenVB6.wsPrnRight)
+                        .mm(RandX, RandY + 33, CStr(mDaten(0, 0)), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         Summe += mDaten(0, 0)
                         RandX += 4
                     End If
@@ -324,8 +324,8 @@ Public Class clsStatistikEZU
                     .LinieMM(RandX - 3, 20, RandX - 3, 60, False, DashStyle.Solid, 10)
                     ' The sum row follows at 105, or at 111 with the unassigned row.
                     RandX += 1
-                    .mm(RandX, RandY, "Summe", 10, Druck.eWSDruckKonstantenVB6.wsPrnBold)
-                    .mm(RandX, RandY + 33, Summe, 10, Druck.eWSDruckKonstantenVB6.wsPrnRight Or Druck.eWSDruckKonstantenVB6.wsPrnBold)
+                    .mm(RandX, RandY, "Summe", 10, Druck.eWSDruckKonstantenVB6.wsFett)
+                    .mm(RandX, RandY + 33, CStr(Summe), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
 
                     Allgemein.CopyRightDruck(mDrucker, False, 0, Nothing, False, 13)
 
@@ -356,7 +356,7 @@ Public Class clsStatistikEZU
 
         With mDrucker
 
-            .mm(Zeile, 20, Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.Name, 14, Druck.eWSDruckKonstantenVB6.wsPrnBold)
+            .mm(Zeile, 20, Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.Name, 14, Druck.eWSDruckKonstantenVB6.wsFett)
             Zeile += 4
             ' The prefix is added only when the name lacks "AMTSGERICHT" in any letter case.
             .mm(Zeile, 20, "Beim " & If(InStr(UCase(Allgemein.Anwender.AG(Nothing).Name1), "AMTSGERICHT") > 0, Allgemein.Anwender.AG(Nothing).Name1,
@@ -367,7 +367,7 @@ Public Class clsStatistikEZU
             .mm(Zeile, 20, Allgemein.Anwender.PLZOrt, 10, 0)
 
             Zeile += 8
-            .mm(Zeile, 20, "Statistik der elektronischen Zustellungen", 14, Druck.eWSDruckKonstantenVB6.wsPrnBold)
+            .mm(Zeile, 20, "Statistik der elektronischen Zustellungen", 14, Druck.eWSDruckKonstantenVB6.wsFett)
 
             Titel = "Auswertungszeitraum 01.01." & mJahr & " - " & DateTo8(Allgemein.GVDatum)
             Zeile += 4
@@ -378,8 +378,8 @@ Public Class clsStatistikEZU
 
             'Headline1
             Zeile += 8
-            .mm(Zeile, 20, "Monat", 10, Druck.eWSDruckKonstantenVB6.wsPrnBold)
-            .mm(Zeile, 45, "Anzahl", 10, Druck.eWSDruckKonstantenVB6.wsPrnBold)
+            .mm(Zeile, 20, "Monat", 10, Druck.eWSDruckKonstantenVB6.wsFett)
+            .mm(Zeile, 45, "Anzahl", 10, Druck.eWSDruckKonstantenVB6.wsFett)
 
             Zeile += 1
             .LinieMM(Zeile, 20, Zeile, 60, False, DashStyle.Solid, 10)

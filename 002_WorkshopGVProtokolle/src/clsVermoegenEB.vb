@@ -90,13 +90,13 @@ Public Class clsVermoegenEB
             Return
         End If
         With mDrucker
-            .mm(Zeile, RAND_NUMMER, Nr, SCHRIFTGROESSE, WSDruck.WS_RECHTS)
+            .mm(Zeile, RAND_NUMMER, Nr, SCHRIFTGROESSE, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
             ' Question and answer start at the same Zeile: the question is left-aligned and the
             ' answer justified within the same width.
-            .SetzTextMM(Frage, Zeile, RAND_TEXT, 168, SCHRIFTGROESSE, WSDruck.WS_LINKS)
+            .SetzTextMM(Frage, Zeile, RAND_TEXT, 168, SCHRIFTGROESSE, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
 
-            .SetzTextMM(Antwort, Zeile, RAND_TEXT, 168, SCHRIFTGROESSE, WSDruck.WS_BLOCK)
+            .SetzTextMM(Antwort, Zeile, RAND_TEXT, 168, SCHRIFTGROESSE, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
 
             If Liniedrucken Then
                 .LinieMM(Zeile, LR, Zeile, RR, LINIENDICKE)
@@ -116,11 +116,11 @@ Public Class clsVermoegenEB
         Dim Res As String = String.Empty
 
         Select Case Antwort
-            Case Workshop.WSRtmNet.wsVvzYesNo.eVvzOption.Undefined
+            Case Workshop.WSRtmNet.wsVvzYesNo.eVvzOption.optKein
                 Res = Nothing
-            Case Workshop.WSRtmNet.wsVvzYesNo.eVvzOption.Yes
+            Case Workshop.WSRtmNet.wsVvzYesNo.eVvzOption.optJa
                 Res = "Ja, und zwar"
-            Case Workshop.WSRtmNet.wsVvzYesNo.eVvzOption.No
+            Case Workshop.WSRtmNet.wsVvzYesNo.eVvzOption.optNein
                 Res = "Nein"
         End Select
 
@@ -159,7 +159,7 @@ Public Class clsVermoegenEB
         End If
 
         If Drucker Is Nothing Then
-            clsRtm.WSMsgBox("Es wurde kein Drucker-Objekt übergeben!", "Fehler", 0, 106)
+            clsRtm.WSMsgBox("Es wurde kein Drucker-Objekt übergeben!", "Fehler", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
             Exit Sub
         End If
         ' Kept in a field so PrintQuestion and the header helpers print on the same printer
@@ -186,7 +186,7 @@ Public Class clsVermoegenEB
                 DruckZeile = SeitenkopfEB2()
                 ' Numbering is 1-based for the reader, e.g. the second of three entries prints "(2
                 ' von 3)".
-                .mm(DruckZeile, LR, "Abschnitt A (" & I + 1 & " von " & X + 1 & "): Grundstücke und grundstücksgleiche Rechte (auch Mitberechtigungen)", CInt(10), WSDruck.WS_BLOCK)
+                .mm(DruckZeile, LR, "Abschnitt A (" & I + 1 & " von " & X + 1 & "): Grundstücke und grundstücksgleiche Rechte (auch Mitberechtigungen)", CInt(10), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                 DruckZeile += 4
 
                 Call PrintQuestion(DruckZeile, _
@@ -300,7 +300,7 @@ Public Class clsVermoegenEB
                 TextStr = DruckText("EB2B")
                 If Len(TextStr) > 0 Then
                     DruckZeile += 3
-                    .SetzTextMM(TextStr, DruckZeile, LR, DRLINKS, CInt(7))
+                    .SetzTextMM(TextStr, DruckZeile, LR, DRLINKS, CInt(7), Druck.eWSDruckKonstantenVB6.wsNormal)
                 End If
                 DruckZeile += 4
 
@@ -383,21 +383,21 @@ Public Class clsVermoegenEB
 
             If Len(DruckDRNr) = 0 Then
                 ' Wenn in Protokollliste kein DRNr eingetragen, dann auf dem Aktendeckel drucken
-                .mm(DruckZeile, DRLINKS, "DR II - Nr.", CInt(SCHRIFTGROESSE), WS_LINKS)
+                .mm(DruckZeile, DRLINKS, "DR II - Nr.", CInt(SCHRIFTGROESSE), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
             End If
             ' Vertical divider from 12 to 19 mm left of the DR number field, drawn whether or not
             ' a number is set.
             .LinieMM(DruckZeile - 3, 172, DruckZeile + 4, 172, LINIENDICKE)
             DruckZeile += 3
-            .mm(DruckZeile, DRLINKS, DruckDRNr, CInt(SCHRIFTGROESSE), WS_LINKS)
+            .mm(DruckZeile, DRLINKS, DruckDRNr, CInt(SCHRIFTGROESSE), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
             .LinieMM(DruckZeile + 1, 172, DruckZeile + 1, RR, LINIENDICKE)
             DruckZeile = LR
-            .SetzTextMM(Ueberschrift, DruckZeile, LR, 151, CInt(12), WS_BLOCK)
-            .mm(DruckZeile, LR, EBText, CInt(12), WS_LINKS)
+            .SetzTextMM(Ueberschrift, DruckZeile, LR, 151, CInt(12), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+            .mm(DruckZeile, LR, EBText, CInt(12), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
             DruckZeile += 4
-            .mm(DruckZeile, LR, "Name d. Schuldnerin/Schuldners:", CInt(SCHRIFTGROESSE), WS_LINKS)
+            .mm(DruckZeile, LR, "Name d. Schuldnerin/Schuldners:", CInt(SCHRIFTGROESSE), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
             SchuldnerNam = SchuldnerName()
-            .SetzTextMM(SchuldnerNam, DruckZeile, 73, 120, 10, WS_LINKS)
+            .SetzTextMM(SchuldnerNam, DruckZeile, 73, 120, 10, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
             DruckZeile += 1
 
             ' Linie zum eintragen

@@ -254,14 +254,14 @@ Public Class clsVvzBearbeiten
 
 	Public ReadOnly Property FileCaps As WSStart.FileCapabilities	' Versionierung nicht unterstützt
 		Get
-			Return WSStart.FileCapabilities.verReqClose Or WSStart.FileCapabilities.verAllowPrint
+			Return WSStart.FileCapabilities.CanClose Or WSStart.FileCapabilities.CanPrint
 		End Get
 	End Property
 
 
 	Public Sub FileOperation(Op As WSStart.FileOp)
 		Select Case Op
-			Case WSStart.FileOp.fileClose
+			Case WSStart.FileOp.opClose
 				If Not AssiJuristisch Is Nothing Then
 					If mLastPage > 0 Then
 						If AssiJuristisch.PageNr = mLastPage Then
@@ -309,7 +309,7 @@ Public Class clsVvzBearbeiten
 			If mInfo Is Nothing Then
 				mInfo = New clsProgress()
 				With mInfo
-					.Go(GoParams, clsProgress.ProgressDialogTyp.Laufbalken, "Suche nach Dateien", "Ich suche...")
+					.Go(GoParams, clsProgress.ProgressDialogTyp.ProgressBar, "Suche nach Dateien", "Ich suche...")
 				End With
 			End If
 
@@ -391,7 +391,7 @@ Public Class clsVvzBearbeiten
 								' "12324-2.VVZ" gives "12324".
 								data = Replace(UCase(data), ".VVZ", Nothing)
 								p = InStr(1, data, "-")
-								If p > 0 Then data = Left(data, p - 1)
+								If p > 0 Then data = Strings.Left(data, p - 1)
 								lighter = (Len(mDaten(1)) > 0)				'Sonst bleibt alles stehen
 							End If
 						End If
@@ -447,9 +447,9 @@ Public Class clsVvzBearbeiten
 		nr = InStr(jahr, "-")
 		If nr > 0 Then
 			schuldnernr = Mid(jahr, nr)
-			jahr = Left(jahr, nr - 1)
+			jahr = Strings.Left(jahr, nr - 1)
 		End If
-		jahr = Mid(jahr, 3) & Left(jahr, 2) & schuldnernr
+		jahr = Mid(jahr, 3) & Strings.Left(jahr, 2) & schuldnernr
 
 		Return jahr
 	End Function
@@ -486,12 +486,12 @@ Public Class clsVvzBearbeiten
 			.HinweisText = "Gespeicherte Vermögensverzeichnisse"
 			.HideButton(myButtons.btnOK)
 			If mVvzTyp = VVZTyp.Privat Then
-				.AddCommand(myButtons.btnDrucken, StandardText(StringIDs.Btn_Drucken), "Drucken des Vermögensverzeichnisses")
-				.AddCommand(myButtons.btnVorschau, StandardText(StringIDs.Btn_Vorschau), "Vorschau eines Vermögensverzeichnisses")
+				.AddCommand(myButtons.btnDrucken, StandardText(StringIDs.[Print]), "Drucken des Vermögensverzeichnisses")
+				.AddCommand(myButtons.btnVorschau, StandardText(StringIDs.Preview), "Vorschau eines Vermögensverzeichnisses")
 			End If
-			.AddCommand(myButtons.btnBearbeiten, StandardText(StringIDs.Btn_Bearbeiten), "Das gewählte Vvz bearbeiten")
-			.AddCommand(myButtons.btnNeu, StandardText(StringIDs.Btn_Neu), "Ein neues Vvz erstellen")
-			.AddCommand(myButtons.btnLoeschen, StandardText(StringIDs.Btn_Loeschen), "Das gewählte Vvz löschen")
+			.AddCommand(myButtons.btnBearbeiten, StandardText(StringIDs.Edit), "Das gewählte Vvz bearbeiten")
+			.AddCommand(myButtons.btnNeu, StandardText(StringIDs.[New]), "Ein neues Vvz erstellen")
+			.AddCommand(myButtons.btnLoeschen, StandardText(StringIDs.[Delete]), "Das gewählte Vvz löschen")
 			.AddCommand(myButtons.btnDokumente, "D&okumente", "Zeigt das Dokumentenmanagement dieser Akte an")
 
 			.Go(GoParams)
@@ -564,7 +564,7 @@ Public Class clsVvzBearbeiten
 		Dim Seitenzahl As Integer, Anzahl As Integer
 		Dim PDFDatei As String = String.Empty, Txt As String = String.Empty
 		Dim Antwort As String = String.Empty, Frage As String = String.Empty
-		Dim Kreuzchen As eVvzOption = eVvzOption.VvzUnbekannt
+		Dim Kreuzchen As eVvzOption = eVvzOption.optKein
 
 		ChangeMouse(True)
 		Seitenzahl = 0
@@ -599,10 +599,10 @@ Public Class clsVvzBearbeiten
 				' A PDF is produced as one Prüfexemplar. Paper output uses Auftragsexemplar
 				' and the stored copy count.
 				If AlsPDF Then
-					.Copytype = Druck.eCopyTypes.Prüfexemplar
+					.Copytype = Druck.eCopyTypes.CopyToPrinter
 					Anzahl = 1
 				Else
-					.Copytype = Druck.eCopyTypes.Auftragsexemplar
+					.Copytype = Druck.eCopyTypes.NoCopy
 					Anzahl = mAnzahlDrucke
 				End If
 
@@ -636,32 +636,32 @@ Public Class clsVvzBearbeiten
 				' Questions start 98 mm down page 1, below the overlay. Each call returns the
 				' Y position where the next block begins, and that value is passed on to the
 				' next call.
-				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "~fZahlungspflichtige Gesellschafter~f", mVvzDataJuristisch.ZahlungspflichtigeGesellschafter, Nothing, eVvzOption.VvzUnbekannt,
+				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "~fZahlungspflichtige Gesellschafter~f", mVvzDataJuristisch.ZahlungspflichtigeGesellschafter, Nothing, eVvzOption.optKein,
 										  19, 183, 19, 183, 86, False, True, True, 0, False, False, 0)
 
-				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "~fGesellschafter, deren Geschäftsanteile. Wurden Einlagen erbracht? Wurde etwas verpfändet, gepfändet oder abgetreten~f", mVvzDataJuristisch.Gesellschafter_Anteile, Nothing, eVvzOption.VvzUnbekannt,
+				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "~fGesellschafter, deren Geschäftsanteile. Wurden Einlagen erbracht? Wurde etwas verpfändet, gepfändet oder abgetreten~f", mVvzDataJuristisch.Gesellschafter_Anteile, Nothing, eVvzOption.optKein,
 										  19, 183, 19, 183, 86, False, True, True, 0, False, False, 0)
 
-				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "~fDerzeitige Geschäftsführer/Vorstandsmitglieder~f", mVvzDataJuristisch.DerzeitigeGeschaeftsfuehrer, Nothing, eVvzOption.VvzUnbekannt,
+				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "~fDerzeitige Geschäftsführer/Vorstandsmitglieder~f", mVvzDataJuristisch.DerzeitigeGeschaeftsfuehrer, Nothing, eVvzOption.optKein,
 										  19, 183, 19, 183, 86, False, True, True, 0, False, False, 0)
 
-				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "~fVertretungsberechtigt (wie im Handelsregister angegeben)~f", mVvzDataJuristisch.VertretungsBerechtigt, Nothing, eVvzOption.VvzUnbekannt,
+				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "~fVertretungsberechtigt (wie im Handelsregister angegeben)~f", mVvzDataJuristisch.VertretungsBerechtigt, Nothing, eVvzOption.optKein,
 										  19, 183, 19, 183, 86, False, True, True, 0, False, False, 0)
 
 				' PrintNein_Ja_und_zwar crosses the first box for VvzYes and the second box
 				' for VvzNo. A True flag is therefore passed as VvzNo, which puts the cross on
 				' "ja", the second label of "nein|ja". The two yes/no rows below use the same
 				' mapping.
-				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "Geschäftsbetrieb eingestellt", Nothing, "nein|ja", If(mVvzDataJuristisch.GeschaeftsbetriebEingestellt, eVvzOption.VvzNo, eVvzOption.VvzYes),
+				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "Geschäftsbetrieb eingestellt", Nothing, "nein|ja", If(mVvzDataJuristisch.GeschaeftsbetriebEingestellt, eVvzOption.optNein, eVvzOption.optJa),
 										  19, 50, 75, 130, SP_YESNO, False, False, False, 0, False, False, 0)
 
-				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "Insolvenzantrag gestellt", Nothing, "nein|ja", If(mVvzDataJuristisch.InsoAntragGestellt, eVvzOption.VvzNo, eVvzOption.VvzYes),
+				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "Insolvenzantrag gestellt", Nothing, "nein|ja", If(mVvzDataJuristisch.InsoAntragGestellt, eVvzOption.optNein, eVvzOption.optJa),
 										  19, 50, 75, 130, SP_YESNO, False, False, False, 0, False, False, 0)
 
-				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "Amtsgericht, Aktenzeichen, Verfahrensstand", mVvzDataJuristisch.InsoAGAzStand, Nothing, eVvzOption.VvzUnbekannt,
+				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "Amtsgericht, Aktenzeichen, Verfahrensstand", mVvzDataJuristisch.InsoAGAzStand, Nothing, eVvzOption.optKein,
 										  19, 183, 19, 183, 86, False, True, True, 0, False, False, 0)
 
-				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "Läuft gegen die Gesellschaft ein Amtslöschungsverfahren wegen Vermögenslosigkeit?", Nothing, "nein|ja", If(mVvzDataJuristisch.Amtsloeschungsverfahren, eVvzOption.VvzNo, eVvzOption.VvzYes),
+				Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "Läuft gegen die Gesellschaft ein Amtslöschungsverfahren wegen Vermögenslosigkeit?", Nothing, "nein|ja", If(mVvzDataJuristisch.Amtsloeschungsverfahren, eVvzOption.optNein, eVvzOption.optJa),
 										  19, 140, 75, 130, 160, False, True, False, 0, False, False, 0)
 
 				'1.     Büroeinrichtung       2. Ladeneinrichtung
@@ -673,7 +673,7 @@ Public Class clsVvzBearbeiten
 
 						zeile = 0
 						Do
-							Kreuzchen = eVvzOption.VvzUnbekannt
+							Kreuzchen = eVvzOption.optKein
 							zeile += 1
 							p = Nothing
 							txt1 = p
@@ -782,7 +782,7 @@ Public Class clsVvzBearbeiten
 									Zeilenpos = PrintQuestion(Zeilenpos, p, Frage, Antwort, txt1, Kreuzchen, SP1, 183, SP1, 176, SP1, False, True, True, 0, False, False, 0)
 							End Select
 						Loop While .Read
-						Kreuzchen = eVvzOption.VvzUnbekannt
+						Kreuzchen = eVvzOption.optKein
 
 						'30.   Weitere Anmerkungen
 						Zeilenpos = PrintQuestion(Zeilenpos, Nothing, "~fWeitere Anmerkungen~f", mVvzDataJuristisch.WeitereAnmerkungen, Nothing, Kreuzchen,
@@ -801,7 +801,7 @@ Public Class clsVvzBearbeiten
 				Else
 					p = mAkte.SchoenDRNr(False)
 				End If
-				.mm(14.5, RR, p & " - Seite " & CStr(mSeite), mSize - 3, Druck.eWSDruckKonstantenVB6.Rechtsbuendig)
+				.mm(14.5, RR, p & " - Seite " & CStr(mSeite), mSize - 3, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 				' If less than SP1 (25 mm) is left above MAXZEILE (283 mm), the place and date
 				' block moves to a new page. Example: a last block ending at 262 mm gives 287
 				' mm, which forces the break.
@@ -810,7 +810,7 @@ Public Class clsVvzBearbeiten
 					mSeite += 1
 					CopyRightDruck(mDrucker, False)
 					.AddPage(.CurrentPage.PaperSize, Druck.ePageOrientation.Portrait)
-					.mm(14.5, RR, "Seite " & CStr(mSeite), mSize - 3, Druck.eWSDruckKonstantenVB6.Rechtsbuendig)
+					.mm(14.5, RR, "Seite " & CStr(mSeite), mSize - 3, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 				End If
 				'eine Leerzeile
 				Zeilenpos = Zeilenpos + 8
@@ -818,7 +818,7 @@ Public Class clsVvzBearbeiten
 				If Len(p) > 0 Then
 					If Len(mVvzDataJuristisch.DatumAbnahme) > 0 Then p = p & ", den " & DateTo8(mVvzDataJuristisch.DatumAbnahme)
 					MerkPos = Zeilenpos
-					.SetzTextMM(p, Zeilenpos, LR, 82)
+					.SetzTextMM(p, Zeilenpos, LR, 82, mSize, Druck.eWSDruckKonstantenVB6.wsNormal)
 				Else
 					MerkPos = Zeilenpos
 				End If
@@ -826,7 +826,7 @@ Public Class clsVvzBearbeiten
 					Zeilenpos = MerkPos
 					MerkPos = 0
 				End If
-				.SetzTextMM("Die Vermögensauskunft wird seit 2013 elektronisch erfasst. Das Dokument ist dann generell nicht unterschrieben!", Zeilenpos, 100, 103)
+				.SetzTextMM("Die Vermögensauskunft wird seit 2013 elektronisch erfasst. Das Dokument ist dann generell nicht unterschrieben!", Zeilenpos, 100, 103, mSize, Druck.eWSDruckKonstantenVB6.wsNormal)
 				Zeilenpos = Zeilenpos + 4
 				.LinieMM(Zeilenpos, LR, Zeilenpos, 80, False, Drawing.Drawing2D.DashStyle.Solid, 10)
 				Zeilenpos = Zeilenpos + 4
@@ -838,7 +838,7 @@ Public Class clsVvzBearbeiten
 
 					If Len(p) > 0 Then
 						p = Replace(p, "beigefügte", "vorstehende")
-						Zeilenpos = PrintQuestion(Zeilenpos, Nothing, Nothing, p, Nothing, eVvzOption.VvzUnbekannt, SP1, 59, 19, 183, 86, False, False, False, 0, False, True, 0)
+						Zeilenpos = PrintQuestion(Zeilenpos, Nothing, Nothing, p, Nothing, eVvzOption.optKein, SP1, 59, 19, 183, 86, False, False, False, 0, False, True, 0)
 					End If
 				End If
 				If Not mVvzDataJuristisch.EB2Data Is Nothing Then
@@ -867,7 +867,7 @@ Public Class clsVvzBearbeiten
 							' A slash goes before the last two characters of the master DR
 							' number, so "12324" becomes "123/24". Numbers shorter than two
 							' characters leave DRNR out.
-							.Add(Left(mAkte.MasterDRNr, Len(mAkte.MasterDRNr) - 2) & "/" & Right(mAkte.MasterDRNr, 2), "DRNR")
+							.Add(Strings.Left(mAkte.MasterDRNr, Len(mAkte.MasterDRNr) - 2) & "/" & Strings.Right(mAkte.MasterDRNr, 2), "DRNR")
 						End If
 						.Add(mVvzDataJuristisch.OrtAbnahme & ", den " & DateTo8(mVvzDataJuristisch.DatumAbnahme), "ORTDATUM")
 						.Add("1", "MITADV")
@@ -890,7 +890,7 @@ Public Class clsVvzBearbeiten
 				' contains just the declaration and what was added to the same document.
 				If Not AlsPDF Then
 					If mVvzDataJuristisch.BescheinigungDrucken Then
-						mDrucker = New Druck(AssiJuristisch, "Bescheinigung", mAnzahlDrucke, mPreview, mDevName, mSchacht) With {.Copytype = Druck.eCopyTypes.Auftragsexemplar}
+						mDrucker = New Druck(AssiJuristisch, "Bescheinigung", mAnzahlDrucke, mPreview, mDevName, mSchacht) With {.Copytype = Druck.eCopyTypes.NoCopy}
 
 						If Not mAkte Is Nothing Then
 							p = mAkte.SchoenDRNr(False)
@@ -913,7 +913,7 @@ Public Class clsVvzBearbeiten
 							With New clsBescheinigungEV(txt1, mSchacht, mVvzDataJuristisch.OrtAbnahme, p,
 														mSchRec.Fields(fAdrName1), mSchRec.Fields(fAdrName2),
 														mSchRec.Fields(fAdrStrasse), mVvzDataJuristisch.Sitz, "", "", "Bescheinigung Vvz", mDocPath,
-														Druck.eCopyTypes.Prüfexemplar, mPreview, DateTo8(mVvzDataJuristisch.DatumAbnahme), False)
+														Druck.eCopyTypes.CopyToPrinter, mPreview, DateTo8(mVvzDataJuristisch.DatumAbnahme), False)
 								.Go(GoParams)
 							End With
 
@@ -931,7 +931,7 @@ Public Class clsVvzBearbeiten
 					End If
 
 					If mVvzDataJuristisch.Hinweis802 Then
-						DruckeArtikel15Infoschreiben(AssiJuristisch, mDevName, mSchacht, mDocPath, mPreview, Druck.eCopyTypes.Auftragsexemplar)
+						DruckeArtikel15Infoschreiben(AssiJuristisch, mDevName, mSchacht, mDocPath, mPreview, Druck.eCopyTypes.NoCopy)
 					End If
 				End If
 				ChangeMouse(False)
@@ -1144,9 +1144,9 @@ Public Class clsVvzBearbeiten
 				' Page 1 carries its number at the bottom (286 mm); later pages carry it at
 				' the top (14.5 mm). mSeite is then advanced for the new page.
 				If mSeite = 1 Then
-					.mm(286, RR, DR & " - Seite " & CStr(mSeite), mSize - 3, Druck.eWSDruckKonstantenVB6.Rechtsbuendig)
+					.mm(286, RR, DR & " - Seite " & CStr(mSeite), mSize - 3, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 				Else
-					.mm(14.5, RR, DR & " - Seite " & CStr(mSeite), mSize - 3, Druck.eWSDruckKonstantenVB6.Rechtsbuendig)
+					.mm(14.5, RR, DR & " - Seite " & CStr(mSeite), mSize - 3, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 				End If
 
 				mSeite += 1
@@ -1173,11 +1173,11 @@ Public Class clsVvzBearbeiten
 				.mm(Zeile, Links + 29, JaText, mSize)
 				' VvzNo marks the second box, SP1 (25 mm) to the right of Links. VvzYes marks
 				' the first box at Links. VvzUnbekannt leaves both boxes empty.
-				If Kreuzchen = eVvzOption.VvzNo Then
+				If Kreuzchen = eVvzOption.optNein Then
 					.LinieMM(Zeile, Links + SP1, Zeile - 3, Links + 28, False, Drawing.Drawing2D.DashStyle.Solid, 30)
 					.LinieMM(Zeile - 3, Links + SP1, Zeile, Links + 28, False, Drawing.Drawing2D.DashStyle.Solid, 30)
 
-				ElseIf Kreuzchen = eVvzOption.VvzYes Then
+				ElseIf Kreuzchen = eVvzOption.optJa Then
 					.LinieMM(Zeile, Links, Zeile - 3, Links + 3, False, Drawing.Drawing2D.DashStyle.Solid, 30)
 					.LinieMM(Zeile - 3, Links, Zeile, Links + 3, False, Drawing.Drawing2D.DashStyle.Solid, 30)
 				End If
@@ -1192,17 +1192,17 @@ Public Class clsVvzBearbeiten
 	''' value means VvzNo. Example: "x=*Tische" returns "Tische" with VvzYes. Input without "="
 	''' returns "" with VvzNo. Empty input returns "" and leaves YesNo unchanged.
 	''' </summary>
-	Private Function GibVar(Var As String, Optional ByRef YesNo As eVvzOption = eVvzOption.VvzUnbekannt) As String
+	Private Function GibVar(Var As String, Optional ByRef YesNo As eVvzOption = eVvzOption.optKein) As String
 		Dim arrText As String = String.Empty, p As Integer
 
 		If Len(Var) > 0 Then
 			p = InStr(Var, "=")
 			If p > 0 Then arrText = Mid(Var, p + 1)
-			If Left(arrText, 1) = "*" Then
-				YesNo = eVvzOption.VvzYes
+			If Strings.Left(arrText, 1) = "*" Then
+				YesNo = eVvzOption.optJa
 				arrText = Mid(arrText, 2)
 			Else
-				YesNo = eVvzOption.VvzNo
+				YesNo = eVvzOption.optNein
 			End If
 		End If
 		Return arrText
@@ -1233,9 +1233,9 @@ Public Class clsVvzBearbeiten
 					iPunkt = InStr(LastDRNr, "-")
 					If iPunkt > 0 Then
 						mSchuldnerNr = IntVal(Mid(LastDRNr, iPunkt + 1))
-						LastDRNr = Left(LastDRNr, iPunkt - 1)
+						LastDRNr = Strings.Left(LastDRNr, iPunkt - 1)
 					End If
-					mJahr = Right(LastDRNr, 2)
+					mJahr = Strings.Right(LastDRNr, 2)
 					mDRNr = LastDRNr
 				End If
 
@@ -1251,7 +1251,7 @@ Public Class clsVvzBearbeiten
 
 							'Akte, alle Daten
 							mWithSavedData = True
-							mAkte = Register.Akte(eSperren.ohneRegster, mDRNr & mJahr)
+							mAkte = Register.Akte(eSperren.DR2, mDRNr & mJahr)
 							mVvzDataJuristisch = NeuerText
 						End If
 
@@ -1265,7 +1265,7 @@ Public Class clsVvzBearbeiten
 							Obj = NeuerTextPrivat.Schuldner
 						Else
 							mWithSavedData = True
-							mAkte = Register.Akte(eSperren.ohneRegster, mDRNr & mJahr)
+							mAkte = Register.Akte(eSperren.DR2, mDRNr & mJahr)
 						End If
 					End If
 				End If
@@ -1310,9 +1310,9 @@ Public Class clsVvzBearbeiten
 
 		If mVvzDataJuristisch Is Nothing Then mVvzDataJuristisch = New clsDataVvzJuristisch
 
-		mDevName = RegLesen(HKCU, RegKey, "Drucker")
-		mSchacht = IntVal(RegLesen(HKCU, RegKey, "Schacht"))
-		mSplitterDistance = IntVal(RegLesen(HKCU, RegKey, "SplitterDistance"))
+		mDevName = RegLesen(HKEY_CURRENT_USER, RegKey, "Drucker")
+		mSchacht = IntVal(RegLesen(HKEY_CURRENT_USER, RegKey, "Schacht"))
+		mSplitterDistance = IntVal(RegLesen(HKEY_CURRENT_USER, RegKey, "SplitterDistance"))
 
 		mVvzDataJuristisch.BescheinigungDrucken = BoolOption(RegKey, "Bescheinigung")
 		mVvzDataJuristisch.Hinweis802 = BoolOption(RegKey, "Hinweis802")
@@ -1321,12 +1321,12 @@ Public Class clsVvzBearbeiten
 		' Saved declarations keep their own place and date. Only new ones receive the stored
 		' place and GVDatum.
 		If Not mWithSavedData Then
-			mVvzDataJuristisch.OrtAbnahme = RegLesen(HKCU, RegKey, "OrtAbnahme")
+			mVvzDataJuristisch.OrtAbnahme = RegLesen(HKEY_CURRENT_USER, RegKey, "OrtAbnahme")
 
 			mVvzDataJuristisch.DatumAbnahme = DateTo6(GVDatum)
 		End If
 
-		mAnzahlDrucke = IntVal(RegLesen(HKCU, RegKey, "AnzahlDrucke"))
+		mAnzahlDrucke = IntVal(RegLesen(HKEY_CURRENT_USER, RegKey, "AnzahlDrucke"))
 		mDuplex = BoolOption(RegKey, "Duplex")
 
 		If Len(mDevName) = 0 Then mDevName = GetDefaultPrinter(mSchacht)
@@ -1429,7 +1429,7 @@ Public Class clsVvzBearbeiten
 		' Only a successful write clears mDirty and removes NOTSAVED from the wizard title.
 		If Ok Then
 			mDirty = False
-			If Not AssiJuristisch Is Nothing Then AssiJuristisch.Text = Replace(AssiJuristisch.Text, NOTSAVED, "")
+			If Not AssiJuristisch Is Nothing Then AssiJuristisch.FormCaption = Replace(AssiJuristisch.FormCaption, NOTSAVED, "")
 
 		End If
 
@@ -1491,7 +1491,7 @@ Public Class clsVvzBearbeiten
 				.AddCommand(myButtons.idEB2, "EB II", "Ergänzungsblatt II (Grundverm., Land- u. Forstwitsch.)")
 			End If
 
-			.AddCommand(myButtons.idVorschau, StandardText(StringIDs.Btn_Vorschau), "Vorschau des Vermögensverzeichnisses", True)
+			.AddCommand(myButtons.idVorschau, StandardText(StringIDs.Preview), "Vorschau des Vermögensverzeichnisses", True)
 
 			.AddCommand(myButtons.idDokumente, "D&okumente", "Zeigt das Dokumentenmanagement dieser Akte an", True)
 
@@ -1528,7 +1528,7 @@ Public Class clsVvzBearbeiten
 				End If
 			Case CInt(myButtons.idEB2)
 				mOverviewEB2 = New frmEB2Overview(mAkte.DRNr, mVvzDataJuristisch.EB2Data, mSpiegel)
-				mOverviewEB2.Go(New GoParams(GoParams.ProgID, , MDITypes.mditKind, , GoParams.Icon))
+				mOverviewEB2.Go(New GoParams(GoParams.ProgID, , MDITypes.MDIChild, , GoParams.Icon))
 
 			Case CInt(myButtons.idDokumente)
 				If Not mAkte Is Nothing Then Allgemein.ShowDokuManagement(mAkte)
@@ -1567,7 +1567,7 @@ Public Class clsVvzBearbeiten
 							' Controls 2 and 3 are the page's two questions. Example: page 5,
 							' index 3 maps to question (5 - 4) * 2 + 3 - 1 = 4.
 							.Text(eJur.ctRTFInfo) = ConvertTextToRTF(mDetails((Page - 4) * 2 + Index - 1))
-							.ChangeTitel(mCaptions((Page - 4) * 2 + Index - 1))
+							.ChangeTitel(mCaptions((Page - 4) * 2 + Index - 1), Nothing)
 						End If
 					End If
 			End Select
@@ -1586,9 +1586,9 @@ Public Class clsVvzBearbeiten
 		mNew = False
 		mEdit = False
 
-		RegSchreiben(HKCU, RegKey, "OrtAbnahme", mVvzDataJuristisch.OrtAbnahme)
-		RegSchreiben(HKCU, RegKey, "Drucker", mDevName)
-		RegSchreiben(HKCU, RegKey, "Schacht", mSchacht)
+		RegSchreiben(HKEY_CURRENT_USER, RegKey, "OrtAbnahme", mVvzDataJuristisch.OrtAbnahme)
+		RegSchreiben(HKEY_CURRENT_USER, RegKey, "Drucker", mDevName)
+		RegSchreiben(HKEY_CURRENT_USER, RegKey, "Schacht", mSchacht)
 		BoolOption(RegKey, "Duplex") = mDuplex
 		BoolOption(RegKey, "Bescheinigung") = mVvzDataJuristisch.BescheinigungDrucken
 		BoolOption(RegKey, "Hinweis802") = mVvzDataJuristisch.Hinweis802
@@ -1663,14 +1663,14 @@ Public Class clsVvzBearbeiten
 						.CreateWSPrinter(1, mDevName, mSchacht, mAnzahlDrucke, True, mDuplex, False, False, Nothing, Nothing, mSplitterDistance)
 
 						With .Data(eJur.ctBescheinigung)
-							.TypeOfControl = assControlType.assCheckbox
+							.TypeOfControl = assControlType.eChkBox
 							.Caption = "&Bescheinigung drucken"
 							.TooltipText = "Bescheinigung über die Abgabe der Vermögensauskunft"
 							.Result = If(mVvzDataJuristisch.BescheinigungDrucken, "1", "0")
 						End With
 
 						With .Data(eJur.ctHinweis802)
-							.TypeOfControl = assControlType.assCheckbox
+							.TypeOfControl = assControlType.eChkBox
 							.Caption = "Hinweis gemäß §&802 d ZPO drucken"
 							.TooltipText = "Hinweise zum Auskunftsrecht nach Artikel 15 Datenschutz-Grundverordnung"
 							.Result = If(mVvzDataJuristisch.Hinweis802, "1", "0")
@@ -1678,7 +1678,7 @@ Public Class clsVvzBearbeiten
 
 						'Textbausteine
 						With .Data(eJur.ctBelehrung)
-							.TypeOfControl = assControlType.assCheckbox
+							.TypeOfControl = assControlType.eChkBox
 							.Caption = "Be&lehrung drucken"
 							.TooltipText = "Soll die Belehrung für den Schuldner gedruckt werden?"
 							.Result = If(mVvzDataJuristisch.BelehrungDrucken, "1", "0")
@@ -1693,8 +1693,8 @@ Public Class clsVvzBearbeiten
 						Titel = "Allgemeine Angaben"
 
 						With .Data(eJur.ctSchuldner)
-							.Typ = eEditfieldTypen.vbString
-							.TypeOfControl = assControlType.assTextbox
+							.Typ = eEditfieldTypen.typALLES
+							.TypeOfControl = assControlType.eEditField
 							.Caption = "&Schuldner:"
 							If Len(mWeitereDR) > 0 Then .Hilfe = "weitere DR-Nummern: " & mWeitereDR & vbCr
 							.MaxLength = 120
@@ -1704,8 +1704,8 @@ Public Class clsVvzBearbeiten
 						End With
 
 						With .Data(eJur.ctSitz)
-							.TypeOfControl = assControlType.assTextbox
-							.Typ = eEditfieldTypen.vbString
+							.TypeOfControl = assControlType.eEditField
+							.Typ = eEditfieldTypen.typALLES
 							.MaxLength = 120
 							.Caption = "S&itz:"
 							.UseWidth = True
@@ -1713,8 +1713,8 @@ Public Class clsVvzBearbeiten
 						End With
 
 						With .Data(eJur.ctAGEintragung)
-							.TypeOfControl = assControlType.assTextbox
-							.Typ = eEditfieldTypen.vbString
+							.TypeOfControl = assControlType.eEditField
+							.Typ = eEditfieldTypen.typALLES
 							.Caption = "A&mtsgericht:"
 							.Hilfe = "Eintragung beim"
 							.MaxLength = 120
@@ -1723,19 +1723,19 @@ Public Class clsVvzBearbeiten
 						End With
 
 						With .Data(eJur.ctHRNr)
-							.TypeOfControl = assControlType.assTextbox
+							.TypeOfControl = assControlType.eEditField
 							.MaxLength = 30
 							.Caption = "&HR/PR:"
-							.Typ = eEditfieldTypen.vbString
+							.Typ = eEditfieldTypen.typALLES
 							.Result = mVvzDataJuristisch.HRPR
 						End With
 
 						With .Data(eJur.ctLage)
 							.Hilfe = vbCr & "Lage der Räumlichkeiten (vollst. Anschrift)"
-							.TypeOfControl = assControlType.assTextbox
+							.TypeOfControl = assControlType.eEditField
 							.MaxLength = 120
 							.Caption = "A&dresse:"
-							.Typ = eEditfieldTypen.vbString
+							.Typ = eEditfieldTypen.typALLES
 							.TooltipText = "Lage der Geschäfts- und Lagerräume (vollständige Anschrift)"
 							.UseWidth = True
 
@@ -1743,19 +1743,19 @@ Public Class clsVvzBearbeiten
 						End With
 
 						With .Data(eJur.ctStammEinlage)
-							.TypeOfControl = assControlType.assCheckbox
+							.TypeOfControl = assControlType.eChkBox
 							.Caption = "Sta&mmeinlage wurde vollständig erbracht"
 							.Result = If(mVvzDataJuristisch.StammeinlageErbracht, "1", "0")
 						End With
 
 						With .Data(eJur.ctNachschusspflicht)
-							.TypeOfControl = assControlType.assCheckbox
+							.TypeOfControl = assControlType.eChkBox
 							.Caption = "&Nachschusspflicht beschlossen"
 							.Result = If(mVvzDataJuristisch.NachschlussPflicht, "1", "0")
 						End With
 
 						With .Data(eJur.ctZhpflGesellschafter)
-							.TypeOfControl = assControlType.assMultiline
+							.TypeOfControl = assControlType.eMehrzeiligesTextfeld
 							.Hilfe = "Za&hlungspflichtige Gesellschafter"
 							.UseWidth = True
 							.UseHeight = True
@@ -1770,7 +1770,7 @@ Public Class clsVvzBearbeiten
 
 					.Elemente = 2
 					With .Data(eJur.ctRTFInfo) 'vbHelp
-						.TypeOfControl = assControlType.assRTFPanel
+						.TypeOfControl = assControlType.eRTFLabel
 						.Caption = Nothing
 						.Result = ConvertTextToRTF("Geben Sie hier die Gesellschafter und deren Geschäftsanteile ein. Bitte geben Sie auch an, " _
 												   & "ober die Einlagen erbracht wurden und ob Dinge verpfändet, gepfändet oder abgetreten worden sind." _
@@ -1780,8 +1780,8 @@ Public Class clsVvzBearbeiten
 
 					With .Data(eJur.ctGesellschafter)
 						.FirstControl = True
-						.TypeOfControl = assControlType.assMultiline
-						.Typ = eEditfieldTypen.vbString
+						.TypeOfControl = assControlType.eMehrzeiligesTextfeld
+						.Typ = eEditfieldTypen.typALLES
 						.Hilfe = "&Gesellschafter, Geschäftsanteile etc."
 						.UseHeight = True
 
@@ -1795,7 +1795,7 @@ Public Class clsVvzBearbeiten
 					Titel = "Angaben zum Geschäftsbetrieb"
 
 					With .Data(eJur.ctGeschaeftsfuehrer)
-						.TypeOfControl = assControlType.assMultiline
+						.TypeOfControl = assControlType.eMehrzeiligesTextfeld
 						.UseHeight = 6
 						.Caption = "Derz. Geschäfts-" & vbCrLf _
 						& "führer und" & vbCrLf _
@@ -1807,7 +1807,7 @@ Public Class clsVvzBearbeiten
 					End With
 
 					With .Data(eJur.ctVertretungsberechtigt)
-						.TypeOfControl = assControlType.assMultiline
+						.TypeOfControl = assControlType.eMehrzeiligesTextfeld
 						.UseHeight = 6
 
 						.Caption = "Vertretungs-" & vbCrLf _
@@ -1822,7 +1822,7 @@ Public Class clsVvzBearbeiten
 					End With
 
 					With .Data(eJur.ctBetriebEingestellt)
-						.TypeOfControl = assControlType.assOption
+						.TypeOfControl = assControlType.eOptionButton
 						.UseWidth = 50
 						.Caption = "Geschäftsbetrieb eingestellt~&Nein|&Ja"
 						.Hilfe = "Wurde der Geschäftsbetrieb eingestellt?"
@@ -1834,7 +1834,7 @@ Public Class clsVvzBearbeiten
 					End With
 
 					With .Data(eJur.ctInsoAntrag)
-						.TypeOfControl = assControlType.assOption
+						.TypeOfControl = assControlType.eOptionButton
 						.SameLine = True
 						.UseLeft = 51
 						.UseWidth = 50
@@ -1844,8 +1844,8 @@ Public Class clsVvzBearbeiten
 					End With
 
 					With .Data(eJur.ctAGInso)
-						.TypeOfControl = assControlType.assTextbox
-						.Typ = eEditfieldTypen.vbString
+						.TypeOfControl = assControlType.eEditField
+						.Typ = eEditfieldTypen.typALLES
 						.MaxLength = 120
 						.Caption = "AG, AZ, Stan&d:"
 						.Hilfe = "Amtsgericht, Aktenzeichen, Verfahrensstand"
@@ -1855,7 +1855,7 @@ Public Class clsVvzBearbeiten
 					End With
 
 					With .Data(eJur.ctAmtsloeschung)
-						.TypeOfControl = assControlType.assOption
+						.TypeOfControl = assControlType.eOptionButton
 						.Caption = "Amtslöschungsverfahren~&Nein|&Ja"
 						.Columns = 2
 
@@ -1879,11 +1879,11 @@ Public Class clsVvzBearbeiten
 				Case eJur.apg5_6a   '5.+6a
 
 					CreateQPage(Page, mVvzDataJuristisch.YesNoRohstoffVorraete, mVvzDataJuristisch.RohstoffVorraete,
-								eVvzOption.VvzUnbekannt, mVvzDataJuristisch.Kraftfahrzeuge)
+								eVvzOption.optKein, mVvzDataJuristisch.Kraftfahrzeuge)
 
 				Case eJur.apg6b_7       '6b+7
 
-					CreateQPage(Page, eVvzOption.VvzUnbekannt, mVvzDataJuristisch.SonstigeFahrzeuge,
+					CreateQPage(Page, eVvzOption.optKein, mVvzDataJuristisch.SonstigeFahrzeuge,
 								mVvzDataJuristisch.YesNoSachenvonWert, mVvzDataJuristisch.SachenVonWert)
 				Case eJur.apg8a_8b       '8a+8b
 
@@ -1893,12 +1893,12 @@ Public Class clsVvzBearbeiten
 				Case eJur.apg8c_9        '8c+9
 
 					CreateQPage(Page, mVvzDataJuristisch.YesNoSachenBereitsGepfaendet, mVvzDataJuristisch.SachenBereitsGepfaendet,
-								eVvzOption.VvzUnbekannt, mVvzDataJuristisch.Kassenbestand)
+								eVvzOption.optKein, mVvzDataJuristisch.Kassenbestand)
 
 
 				Case eJur.apg10_11        '10,11
 
-					CreateQPage(Page, eVvzOption.VvzUnbekannt, mVvzDataJuristisch.GiroKonten,
+					CreateQPage(Page, eVvzOption.optKein, mVvzDataJuristisch.GiroKonten,
 								mVvzDataJuristisch.YesNoWertpapiere, mVvzDataJuristisch.Wertpapiere)
 
 
@@ -1930,12 +1930,12 @@ Public Class clsVvzBearbeiten
 
 				Case eJur.apg23bb_23cc
 
-					CreateQPage(Page, eVvzOption.VvzUnbekannt, mVvzDataJuristisch.BB_23,
-								eVvzOption.VvzUnbekannt, mVvzDataJuristisch.CC_23)
+					CreateQPage(Page, eVvzOption.optKein, mVvzDataJuristisch.BB_23,
+								eVvzOption.optKein, mVvzDataJuristisch.CC_23)
 				Case eJur.apg23b_Anmerkungen
 
 					CreateQPage(Page, mVvzDataJuristisch.YesNoB_23, mVvzDataJuristisch.B_23,
-								eVvzOption.VvzUnbekannt, mVvzDataJuristisch.WeitereAnmerkungen)
+								eVvzOption.optKein, mVvzDataJuristisch.WeitereAnmerkungen)
 
 				' Select Case tests cases in order, so this branch is reached only when
 				' mLastPage matches none of the page numbers above.
@@ -1947,57 +1947,57 @@ Public Class clsVvzBearbeiten
 					.CreateWSPrinter(1, mDevName, mSchacht, mAnzahlDrucke, True, mDuplex, False, False, Nothing, Nothing, -1)
 
 					With .Data(eJur.ctSpeichern)
-						.TypeOfControl = assControlType.assButton
+						.TypeOfControl = assControlType.eCommandButton
 						.Caption = "Entwurf s&peichern"
 						.UseWidth = 2
 						.TooltipText = "Speichert dieses Vermögensverzeichnis"
 					End With
 
 					With .Data(eJur.ctPDF)
-						.TypeOfControl = assControlType.assButton
+						.TypeOfControl = assControlType.eCommandButton
 						.Caption = "PD&F-Datei erzeugen"
 						.UseWidth = 2
 						.TooltipText = "Erzeugt eine PDF-Datei dieses Vermögensverzeichnisses"
 					End With
 
 					With .Data(eJur.ctOrtAbnahme)
-						.TypeOfControl = assControlType.assTextbox
+						.TypeOfControl = assControlType.eEditField
 						.Caption = "&Ort der Abnahme"
 						.UseWidth = True
 						.Result = mVvzDataJuristisch.OrtAbnahme
 					End With
 
 					With .Data(eJur.ctDatumAbnahme)
-						.TypeOfControl = assControlType.assTextbox
-						.Typ = eEditfieldTypen.vbDatum
+						.TypeOfControl = assControlType.eEditField
+						.Typ = eEditfieldTypen.typDATUM
 						.MaxLength = 8
 						.Caption = "Datu&m der Abnahme"
 						.Result = mVvzDataJuristisch.DatumAbnahme
 					End With
 
 					With .Data(eJur.ctBescheinigung)
-						.TypeOfControl = assControlType.assCheckbox
+						.TypeOfControl = assControlType.eChkBox
 						.Caption = "&Bescheinigung drucken"
 						.TooltipText = "Bescheinigung über die Abgabe der Vermögensauskunft"
 						.Result = If(mVvzDataJuristisch.BescheinigungDrucken, "1", "0")
 					End With
 
 					With .Data(eJur.ctHinweis802)
-						.TypeOfControl = assControlType.assCheckbox
+						.TypeOfControl = assControlType.eChkBox
 						.Caption = "Hinweis gemäß § &802d ZPO drucken"
 						.TooltipText = "Hinweise zum Auskunftsrecht nach Artikel 15 Datenschutz-Grundverordnung"
 						.Result = If(mVvzDataJuristisch.Hinweis802, "1", "0")
 					End With
 
 					With .Data(eJur.ctHinweisVermVV)
-						.TypeOfControl = assControlType.assCheckbox
+						.TypeOfControl = assControlType.eChkBox
 						.Caption = "Hinweise für den Gläubiger gemäß § &5 Abs. 4 VermVV drucken"
 						.TooltipText = "Hinweise für den Gläubiger gemäß § &5 Abs. 4 VermVV und § 802d Abs. 1 Satz 3 ZPO"
 						.Result = If(mVvzDataJuristisch.HinweiseGlaeubiger, "1", "0")
 					End With
 
 					With .Data(eJur.ctBelehrung)
-						.TypeOfControl = assControlType.assCheckbox
+						.TypeOfControl = assControlType.eChkBox
 						.Caption = "Be&lehrung drucken"
 						.TooltipText = "Soll die Belehrung für den Schuldner gedruckt werden?"
 						.Result = If(mVvzDataJuristisch.BelehrungDrucken, "1", "0")
@@ -2025,7 +2025,7 @@ Public Class clsVvzBearbeiten
 			.Elemente = txtAnzahl
 
 			With .Data(1)   'vbHelp
-				.TypeOfControl = assControlType.assRTFPanel
+				.TypeOfControl = assControlType.eRTFLabel
 				.Caption = Nothing
 				.UseHeight = 30
 			End With
@@ -2127,10 +2127,10 @@ Public Class clsVvzBearbeiten
 						mVvzDataJuristisch.HinweiseGlaeubiger = IntVal(.Data(eJur.ctHinweisVermVV).Result) <> 0
 						mVvzDataJuristisch.BelehrungDrucken = .ResultBoolean(eJur.ctBelehrung)
 
-						RegSchreiben(HKCU, RegKey, "Drucker", mDevName)
-						RegSchreiben(HKCU, RegKey, "Schacht", mSchacht)
-						RegSchreiben(HKCU, RegKey, "AnzahlDrucke", mAnzahlDrucke)
-						RegSchreiben(HKCU, RegKey, "SplitterDistance", mSplitterDistance)
+						RegSchreiben(HKEY_CURRENT_USER, RegKey, "Drucker", mDevName)
+						RegSchreiben(HKEY_CURRENT_USER, RegKey, "Schacht", mSchacht)
+						RegSchreiben(HKEY_CURRENT_USER, RegKey, "AnzahlDrucke", mAnzahlDrucke)
+						RegSchreiben(HKEY_CURRENT_USER, RegKey, "SplitterDistance", mSplitterDistance)
 
 					Else
 						mVvzDataJuristisch.Schuldner = .Data(eJur.ctSchuldner).Result
@@ -2333,7 +2333,7 @@ Public Class clsVvzBearbeiten
 						Dateiname = GibDateinamen()
 						If Len(Dateiname) > 0 Then
 							If WSMsgBox("Möchten Sie das Vermögensverzeichnis zur für " & Liste.SelectedItem.Text & " wirklich löschen?",
-										"Löschen eines Vermögensverzeichnisses", WSMsgBoxButtons.JaNeinOption, TDStandardIcon.Question) = TaskDialogResult.Yes Then
+										"Löschen eines Vermögensverzeichnisses", WSMsgBoxButtons.YesNo, TDStandardIcon.Question) = TaskDialogResult.Yes Then
 								' The file is deleted only after confirmation, and the list is
 								' then rebuilt.
 								WSKill(Dateiname)
@@ -2351,7 +2351,7 @@ Public Class clsVvzBearbeiten
 			Case myButtons.btnDokumente
 				If Liste.ItemsCount > 0 Then
 					If Not Liste.SelectedItem Is Nothing Then
-						Allgemein.ShowDokuManagement(MachDRNr6st(Liste.SelectedItem.Text, False), eSperren.ohneRegster)
+						Allgemein.ShowDokuManagement(MachDRNr6st(Liste.SelectedItem.Text, False), eSperren.DR2)
 					End If
 				End If
 
@@ -2417,20 +2417,20 @@ Public Class clsVvzBearbeiten
 		Dim data As Dictionary(Of String, Object) = Nothing
 		Dim frm As Funktionen.frmDRNr
 
-		frm = New Funktionen.frmDRNr(True, True, eSperren.ohneRegster, False)
+		frm = New Funktionen.frmDRNr(True, True, eSperren.DR2, False)
 		With frm
-			.Go(New GoParams(GoParams.ProgID, data, MDITypes.mditKind))
+			.Go(New GoParams(GoParams.ProgID, data, MDITypes.MDIChild))
 			data = Nothing
 
 			If .OK Then
 				mDirty = True
 				mDRNr = MachDRNr6st(.DRNr, False)
 				mSchuldnerNr = .SchuldnerNr
-				mAkte = Register.Akte(eSperren.ohneRegster, mDRNr)
+				mAkte = Register.Akte(eSperren.DR2, mDRNr)
 				If Not mAkte Is Nothing Then
 					' Only cases with Register ohneRegster are accepted; any other case gets a
 					' message.
-					If mAkte.Register = eSperren.ohneRegster Then
+					If mAkte.Register = eSperren.DR2 Then
 						If Not mAssiBusy Then
 
 							'Hier die DB einlesen und kein SourceFile sondern record mitliefern
@@ -2439,7 +2439,7 @@ Public Class clsVvzBearbeiten
 								If Not mAkte.Juristisch Then
 									'Meldung raus und fragen
 
-									Select Case WSMsgBox("Der Schuldner in dieser Akte ist nicht als juristische Person gekennzeichnet. Soll dieses Merkmal jetzt gesetzt werden?", "Aufruf VV", WSMsgBoxButtons.JaNeinAbbruch, TDStandardIcon.Question)
+									Select Case WSMsgBox("Der Schuldner in dieser Akte ist nicht als juristische Person gekennzeichnet. Soll dieses Merkmal jetzt gesetzt werden?", "Aufruf VV", WSMsgBoxButtons.YesNoCancel, TDStandardIcon.Question)
 										Case TaskDialogResult.Yes
 											mAkte.Juristisch = True
 										Case TaskDialogResult.Cancel
@@ -2589,7 +2589,7 @@ Public Class clsVvzBearbeiten
 		If mDirty Then
 			If WSMsgBox("Das Vermögensverzeichnis wurde noch nicht gespeichert." & vbCr &
 						"Möchten Sie es jetzt speichern?", "Veränderte Daten",
-						WSMsgBoxButtons.JaNeinOption, TDStandardIcon.Question) = TaskDialogResult.Yes Then
+						WSMsgBoxButtons.YesNo, TDStandardIcon.Question) = TaskDialogResult.Yes Then
 				' The open page's entries are collected first so that Assi_AssSaveResults
 				' stores them.
 				AssiJuristisch.CreateTempResults()
@@ -2617,8 +2617,8 @@ Public Class clsVvzBearbeiten
 		' Index 1 is the info panel on question pages, so only changes from index 2 onwards
 		' mark the data as changed. The title suffix is added only once.
 		If Index > 1 Then
-			If InStr(AssiJuristisch.Text, NOTSAVED) = 0 Then
-				If Not mDirty Then AssiJuristisch.Text &= NOTSAVED
+			If InStr(AssiJuristisch.FormCaption, NOTSAVED) = 0 Then
+				If Not mDirty Then AssiJuristisch.FormCaption &= NOTSAVED
 			End If
 
 			mDirty = True

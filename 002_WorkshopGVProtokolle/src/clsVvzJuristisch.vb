@@ -278,7 +278,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
 
    Public ReadOnly Property FileCaps() As WSStart.FileCapabilities
       Get
-         FileCaps = WSStart.FileCapabilities.PrintPreview Or WSStart.FileCapabilities.Report
+         FileCaps = WSStart.FileCapabilities.CanPreview Or WSStart.FileCapabilities.CanPrint
       End Get
    End Property
 
@@ -287,7 +287,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
    ''' </summary>
    Public Sub FileOperation(ByVal Op As WSStart.FileOp)
       Select Case Op
-         Case WSStart.FileOp.Print
+         Case WSStart.FileOp.opSave
             If Assi IsNot Nothing Then
                If mLastPage > 0 Then
                   If Assi.PageNr = mLastPage Then
@@ -468,10 +468,10 @@ Public Class clsVvzJuristisch : Inherits WSClass
          GoParams.Owner = Me
          .RegistryName = "frm" & FRMCAPTION
          .HinweisText = "Gespeicherte Vermögensverzeichnisse"
-         .ChangeButton(myButtons.btnDrucken, clsRtm.StandardText(StringIDs.wDrucken), "Vvz. drucken")
-         .AddCommand(myButtons.btnBearbeiten, clsRtm.StandardText(StringIDs.wBearbeiten), "Das gewählte Vvz bearbeiten")
-         .AddCommand(myButtons.btnNeu, clsRtm.StandardText(StringIDs.wNeu), "Ein neues Vvz erstellen")
-         .AddCommand(myButtons.btnLoeschen, clsRtm.StandardText(StringIDs.wLoeschen), "Das gewählte Vvz löschen")
+         .ChangeButton(myButtons.btnDrucken, clsRtm.StandardText(StringIDs.[Print]), "Vvz. drucken")
+         .AddCommand(myButtons.btnBearbeiten, clsRtm.StandardText(StringIDs.Edit), "Das gewählte Vvz bearbeiten")
+         .AddCommand(myButtons.btnNeu, clsRtm.StandardText(StringIDs.[New]), "Ein neues Vvz erstellen")
+         .AddCommand(myButtons.btnLoeschen, clsRtm.StandardText(StringIDs.[Delete]), "Das gewählte Vvz löschen")
 
          .Go(GoParams)
 
@@ -621,10 +621,10 @@ Public Class clsVvzJuristisch : Inherits WSClass
 
             ' A PDF is always written once; the stored copy count applies only to printing.
             If AlsPDF Then
-               .Copytype = Druck.eCopyTypes.PDF
+               .Copytype = Druck.eCopyTypes.CopyToPDF
                lanzahlDrucke = 1
             Else
-               .Copytype = Druck.eCopyTypes.Talon_VB6
+               .Copytype = Druck.eCopyTypes.CopyToPrinter
                lanzahlDrucke = mAnzahlDrucke
             End If
 
@@ -850,7 +850,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
             Call CopyRightDruck(mDrucker, False, 268, , , 13)
             lDateiname = If(mAkte Is Nothing, Nothing, mAkte.SchoenDRNr)
 
-            .mm(14.5, RR, String.Concat(lDateiname, " - Seite ", CStr(mSeite)), mSize - 3, Druck.eWSDruckKonstantenVB6.WS_DT_CENTER)
+            .mm(14.5, RR, String.Concat(lDateiname, " - Seite ", CStr(mSeite)), mSize - 3, Druck.eWSDruckKonstantenVB6.wsZentriert)
 
             ' The signature block needs SP1 = 25 mm; if it would pass MAXZEILE, it moves to a new
             ' page. Example: a last row ending at 260 mm gives 285 > 283.
@@ -862,7 +862,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                Call CopyRightDruck(mDrucker, False, 268, , , 13)
                .AddPage(.CurrentPage.PaperSize)
 
-               .mm(14.5, RR, String.Concat("Seite ", CStr(mSeite)), mSize - 3, Druck.eWSDruckKonstantenVB6.WS_DT_CENTER)
+               .mm(14.5, RR, String.Concat("Seite ", CStr(mSeite)), mSize - 3, Druck.eWSDruckKonstantenVB6.wsZentriert)
 
             End If
 
@@ -889,13 +889,13 @@ Public Class clsVvzJuristisch : Inherits WSClass
             End If
 
             ' x = 100 mm plus a width of 103 mm ends at RR = 203 mm.
-            .SetzTextMM("Die Vermögensauskunft wird seit 2013 elektronisch erfasst. Das Dokument ist dann generell nicht unterschrieben!", lhoehe, 100, 103, 10, Druck.eWSDruckKonstantenVB6.WS_DT_LEFT)
+            .SetzTextMM("Die Vermögensauskunft wird seit 2013 elektronisch erfasst. Das Dokument ist dann generell nicht unterschrieben!", lhoehe, 100, 103, 10, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
 
             lhoehe += 4
             .LinieMM(lhoehe, LR, lhoehe, 80, False, Drawing.Drawing2D.DashStyle.Solid, 10)
 
             lhoehe += 4
-            .mm(lhoehe, LR, "Ort, Datum", 10, Druck.eWSDruckKonstantenVB6.WS_DT_LEFT)
+            .mm(lhoehe, LR, "Ort, Datum", 10, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
 
             lhoehe += 5
 
@@ -953,14 +953,14 @@ Public Class clsVvzJuristisch : Inherits WSClass
                If mSchRec IsNot Nothing Then
                   With New clsBescheinigungEV(lPrintDevice, mSchacht, mVvzData.OrtAbnahme, lDateiname, mSchRec.Fields(DBs.DBs.fAdrName1), mSchRec.Fields(DBs.DBs.fAdrName2),
                                                          mSchRec.Fields(DBs.DBs.fAdrStrasse), mVvzData.Sitz, "", "", "Bescheinigung Vvz",
-                                                         mDocPath, Druck.eCopyTypes.PDF, mPreview, clsCommon.DateTo8(mVvzData.DatumAbnahme))
+                                                         mDocPath, Druck.eCopyTypes.CopyToPDF, mPreview, clsCommon.DateTo8(mVvzData.DatumAbnahme))
                      .Go(GoParams)
 
 
                   End With
                Else
                   With New clsBescheinigungEV(lPrintDevice, mSchacht, mVvzData.OrtAbnahme, lDateiname, mVvzData.Schuldner, "", "", mVvzData.Sitz, "", "", "Bescheinigung Vvz",
-                                                         mDocPath, Druck.eCopyTypes.PDF, mPreview, clsCommon.DateTo8(mVvzData.DatumAbnahme))
+                                                         mDocPath, Druck.eCopyTypes.CopyToPDF, mPreview, clsCommon.DateTo8(mVvzData.DatumAbnahme))
                      .Go(GoParams)
 
                   End With
@@ -993,7 +993,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                      lDateiname = lDateiname & vbCr & "Die vorherige PDF-Datei wurde wiederhergestellt."
                   End If
 
-                  clsRtm.WSMsgBox(lDateiname, "Dokumentation", WSMsgBoxButtons.OK, TDStandardIcon.TD_INFORMATION_ICON)
+                  clsRtm.WSMsgBox(lDateiname, "Dokumentation", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
 
                End If
             End If
@@ -1001,7 +1001,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
             If AlsPDF Then
                If clsRtm.Exist(mDrucker.DocFile) Then
                   clsRtm.WSMsgBox("Hinweis:" & vbCr & "Das Vermögensverzeichnis wurde erfolgreich im Dokumentenordner der " &
-                                  "Akte erstellt.", "PDF-Datei erstellt", WSMsgBoxButtons.OK, TDStandardIcon.TD_INFORMATION_ICON)
+                                  "Akte erstellt.", "PDF-Datei erstellt", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
                End If
             End If
 
@@ -1272,10 +1272,10 @@ Public Class clsVvzJuristisch : Inherits WSClass
             Call CopyRightDruck(mDrucker, False, 268, , , 13)
 
             If mSeite = 1 Then
-               .mm(286, RR, String.Concat(ldateiname, " - Seite ", CStr(mSeite)), mSize - 3, Druck.eWSDruckKonstantenVB6.WS_DT_CENTER)
+               .mm(286, RR, String.Concat(ldateiname, " - Seite ", CStr(mSeite)), mSize - 3, Druck.eWSDruckKonstantenVB6.wsZentriert)
 
             Else
-               .mm(14.5, RR, String.Concat(ldateiname, " - Seite ", CStr(mSeite)), mSize - 3, Druck.eWSDruckKonstantenVB6.WS_DT_CENTER)
+               .mm(14.5, RR, String.Concat(ldateiname, " - Seite ", CStr(mSeite)), mSize - 3, Druck.eWSDruckKonstantenVB6.wsZentriert)
 
             End If
 
@@ -1314,11 +1314,11 @@ Public Class clsVvzJuristisch : Inherits WSClass
                 .mm(Zeile, Links + 29, JaText, mSize)
 
                 ' Any other option value leaves both boxes empty.
-                If Kreuzchen = wsVvzYesNo.eVvzOption.JA Then
+                If Kreuzchen = wsVvzYesNo.eVvzOption.optJa Then
                     .LinieMM(Zeile, Links + SP1, Zeile - 3, Links + 28, False, Drawing.Drawing2D.DashStyle.Solid, 30)
                     .LinieMM(Zeile - 3, Links + SP1, Zeile, Links + 28, False, Drawing.Drawing2D.DashStyle.Solid, 30)
 
-                ElseIf Kreuzchen = wsVvzYesNo.eVvzOption.NEIN Then
+                ElseIf Kreuzchen = wsVvzYesNo.eVvzOption.optNein Then
                     .LinieMM(Zeile, Links, Zeile - 3, Links + 3, False, Drawing.Drawing2D.DashStyle.Solid, 30)
                     .LinieMM(Zeile - 3, Links, Zeile, Links + 3, False, Drawing.Drawing2D.DashStyle.Solid, 30)
 
@@ -1346,10 +1346,10 @@ Public Class clsVvzJuristisch : Inherits WSClass
             End If
 
             If Left(lstr, 1) = "*" Then
-                YesNo = wsVvzYesNo.eVvzOption.NEIN
+                YesNo = wsVvzYesNo.eVvzOption.optNein
                 lstr = Mid(lstr, 2)
             Else
-                YesNo = wsVvzYesNo.eVvzOption.JA
+                YesNo = wsVvzYesNo.eVvzOption.optJa
             End If
         End If
 
@@ -1555,7 +1555,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                             mSchuldnerNr = 1
                         End If
                         mJahr = Right(mDRNr, 2)
-                        mAkte = Register.Akte(eSperren.SperreLesen, mDRNr, , , False)
+                        mAkte = Register.Akte(eSperren.DR2, mDRNr, , , False)
                         If mEB2Data IsNot Nothing Then
                             mVvzData.EB2Data = mEB2Data
 
@@ -1623,7 +1623,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                         lfrage = vvvz.Schuldner
                     Else
                         mWithSavedData = True
-                        mAkte = Register.Akte(eSperren.SperreLesen, String.Concat(mDRNr, mJahr), , , False)
+                        mAkte = Register.Akte(eSperren.DR2, String.Concat(mDRNr, mJahr), , , False)
                         mVvzData = vvvz
 
                     End If
@@ -1727,7 +1727,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
             .FormCaption = ltext
             .RegistryName = "ass" & FRMCAPTION
             .MinimumSize = New Size(810, FRMHEIGHT)
-            .Go(New GoParams(GoParams.ProgID, Nothing, MDITypes.NoMDI, Nothing, GoParams.Icon))
+            .Go(New GoParams(GoParams.ProgID, Nothing, MDITypes.NoMDICHild, Nothing, GoParams.Icon))
         End With
 
     End Sub
@@ -1906,7 +1906,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                 .AddCommand(myButtons.idEB2, "EB II", "Ergänzungsblatt II (Grundverm., Land- u. Forstwitsch.)")
             End If
 
-            .AddCommand(myButtons.idVorschau, clsRtm.StandardText(StringIDs.wDruckvorschau), "Vorschau des Vermögensverzeichnisses", True)
+            .AddCommand(myButtons.idVorschau, clsRtm.StandardText(StringIDs.Preview), "Vorschau des Vermögensverzeichnisses", True)
 
         End With
 
@@ -2089,7 +2089,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                         .CreateWSPrinter(1, mDevName, mSchacht, mAnzahlDrucke, True, mDuplex)
 
                         With .Data(eJur.ctBescheinigung)
-                            .TypeOfControl = Declarations.assControlType.CONTROL_CHECKBOX
+                            .TypeOfControl = Declarations.assControlType.eChkBox
                             .Caption = "&Bescheinigung drucken"
                             .TooltipText = "Bescheinigung über die Abgabe der Vermögensauskunft"
                             .Result = If(mVvzData.BescheinigungDrucken, "1", "0")
@@ -2097,7 +2097,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                         End With
 
                         With .Data(eJur.ctHinweis802)
-                            .TypeOfControl = Declarations.assControlType.CONTROL_CHECKBOX
+                            .TypeOfControl = Declarations.assControlType.eChkBox
                             .Caption = "Hinweis gemäß §&802 d ZPO drucken"
                             .TooltipText = "Hinweise zum Auskunftsrecht nach Artikel 15 Datenschutz-Grundverordnung"
                             .Result = If(mVvzData.Hinweis802, "1", "0")
@@ -2112,8 +2112,8 @@ Public Class clsVvzJuristisch : Inherits WSClass
                         Titel = "Allgemeine Angaben"
 
                         With .Data(eJur.ctSchuldner)
-                            .Typ = Declarations.eEditfieldTypen.DatentypNurText
-                            .TypeOfControl = Declarations.assControlType.CONTROL_STANDARD
+                            .Typ = Declarations.eEditfieldTypen.typALLES
+                            .TypeOfControl = Declarations.assControlType.eEditField
                             .Caption = "&Schuldner:"
                             If Len(mWeitereDR) > 0 Then
                                 .Hilfe = "weitere DR-Nummern: " & mWeitereDR & vbCr
@@ -2127,8 +2127,8 @@ Public Class clsVvzJuristisch : Inherits WSClass
                         End With
 
                         With .Data(eJur.ctSitz)
-                            .TypeOfControl = Declarations.assControlType.CONTROL_STANDARD
-                            .Typ = Declarations.eEditfieldTypen.DatentypNurText
+                            .TypeOfControl = Declarations.assControlType.eEditField
+                            .Typ = Declarations.eEditfieldTypen.typALLES
                             .MaxLength = 120
                             .Caption = "S&itz:"
                             .UseWidth = -1
@@ -2136,8 +2136,8 @@ Public Class clsVvzJuristisch : Inherits WSClass
                         End With
 
                         With .Data(eJur.ctAGEintragung)
-                            .TypeOfControl = Declarations.assControlType.CONTROL_STANDARD
-                            .Typ = Declarations.eEditfieldTypen.DatentypNurText
+                            .TypeOfControl = Declarations.assControlType.eEditField
+                            .Typ = Declarations.eEditfieldTypen.typALLES
                             .Caption = "A&mtsgericht:"
                             .Hilfe = "Eintragung beim"
                             .MaxLength = 120
@@ -2146,19 +2146,19 @@ Public Class clsVvzJuristisch : Inherits WSClass
                         End With
 
                         With .Data(eJur.ctHRNr)
-                            .TypeOfControl = Declarations.assControlType.CONTROL_STANDARD
+                            .TypeOfControl = Declarations.assControlType.eEditField
                             .MaxLength = 30
                             .Caption = "&HR/PR:"
-                            .Typ = Declarations.eEditfieldTypen.DatentypNurText
+                            .Typ = Declarations.eEditfieldTypen.typALLES
                             .Result = mVvzData.HRPR
                         End With
 
                         With .Data(eJur.ctLage)
                             .Hilfe = vbCr & "Lage der Räumlichkeiten (vollst. Anschrift)"
-                            .TypeOfControl = Declarations.assControlType.CONTROL_STANDARD
+                            .TypeOfControl = Declarations.assControlType.eEditField
                             .MaxLength = 120
                             .Caption = "A&dresse:"
-                            .Typ = Declarations.eEditfieldTypen.DatentypNurText
+                            .Typ = Declarations.eEditfieldTypen.typALLES
                             .TooltipText = "Lage der Geschäfts- und Lagerräume (vollständige Anschrift)"
                             .UseWidth = -1
                             .Result = mVvzData.Anschrift
@@ -2166,21 +2166,21 @@ Public Class clsVvzJuristisch : Inherits WSClass
                         End With
 
                         With .Data(eJur.ctStammEinlage)
-                            .TypeOfControl = Declarations.assControlType.CONTROL_CHECKBOX
+                            .TypeOfControl = Declarations.assControlType.eChkBox
                             .Caption = "Sta&mmeinlage wurde vollständig erbracht"
                             .Result = If(mVvzData.StammeinlageErbracht, "1", "0")
 
                         End With
 
                         With .Data(eJur.ctNachschusspflicht)
-                            .TypeOfControl = Declarations.assControlType.CONTROL_CHECKBOX
+                            .TypeOfControl = Declarations.assControlType.eChkBox
                             .Caption = "&Nachschusspflicht beschlossen"
                             .Result = If(mVvzData.NachschlussPflicht, "1", "0")
 
                         End With
 
                         With .Data(eJur.ctZhpflGesellschafter)
-                            .TypeOfControl = Declarations.assControlType.CONTROL_FONT
+                            .TypeOfControl = Declarations.assControlType.eLabel
                             .Hilfe = "Za&hlungspflichtige Gesellschafter"
                             .UseWidth = -1
                             .UseHeight = -1
@@ -2196,7 +2196,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                     .Elemente = 2
 
                     With .Data(eJur.ctRTFInfo)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_RTF
+                        .TypeOfControl = Declarations.assControlType.eRTF
                         .Caption = vbNullString
                         .Result = clsRtm.ConvertTextToRTF("Geben Sie hier die Gesellschafter und deren Geschäftsanteile ein. Bitte geben Sie auch an, ober die Einlagen erbracht wurden und ob Dinge verpfändet, gepfändet oder abgetreten worden sind." & vbCr & vbCr & "~u~fBeispiel~f~u: Walter Pfiffig, Geschäftsanteile 20%, Einlagen wurden erbracht, nichts verpfändet, gepfändet oder abgetreten.")
                         .UseHeight = RTFLABELHEIGHT
@@ -2205,8 +2205,8 @@ Public Class clsVvzJuristisch : Inherits WSClass
                     With .Data(eJur.ctGesellschafter)
                         .FirstControl = True
 
-                        .TypeOfControl = Declarations.assControlType.CONTROL_FONT
-                        .Typ = Declarations.eEditfieldTypen.DatentypNurText
+                        .TypeOfControl = Declarations.assControlType.eLabel
+                        .Typ = Declarations.eEditfieldTypen.typALLES
                         .Hilfe = "&Gesellschafter, Geschäftsanteile etc."
                         .UseHeight = -1
                         .Result = mVvzData.Gesellschafter_Anteile
@@ -2220,7 +2220,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                     Titel = "Angaben zum Geschäftsbetrieb"
 
                     With .Data(eJur.ctGeschaeftsfuehrer)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_FONT
+                        .TypeOfControl = Declarations.assControlType.eLabel
                         .UseHeight = MAXDATA * 3
                         .Caption = "Derz. Geschäfts-" & vbCrLf & "führer und" & vbCrLf & "V&orstands-" & vbCrLf & "mitglieder"
                         .UseWidth = -1
@@ -2229,7 +2229,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                     End With
 
                     With .Data(eJur.ctVertretungsberechtigt)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_FONT
+                        .TypeOfControl = Declarations.assControlType.eLabel
                         .UseHeight = MAXDATA * 3
                         .Caption = "Vertretungs-" & vbCrLf & "berechtigt" & vbCrLf & "(wie im HR" & vbCrLf & "angegeben)"
                         .UseWidth = -1
@@ -2238,7 +2238,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                     End With
 
                     With .Data(eJur.ctBetriebEingestellt)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_BOX_OR_DROPDOWN_BOX
+                        .TypeOfControl = Declarations.assControlType.eComboBox
                         .UseWidth = MAXDATA * 25
                         .Caption = "Geschäftsbetrieb eingestellt~&Nein|&Ja"
                         .Hilfe = "Wurde der Geschäftsbetrieb eingestellt?"
@@ -2249,7 +2249,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                     End With
 
                     With .Data(eJur.ctInsoAntrag)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_BOX_OR_DROPDOWN_BOX
+                        .TypeOfControl = Declarations.assControlType.eComboBox
                         .SameLine = True
                         .UseLeft = 51
                         .UseWidth = MAXDATA * 25
@@ -2261,8 +2261,8 @@ Public Class clsVvzJuristisch : Inherits WSClass
                     End With
 
                     With .Data(eJur.ctAGInso)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_STANDARD
-                        .Typ = Declarations.eEditfieldTypen.DatentypNurText
+                        .TypeOfControl = Declarations.assControlType.eEditField
+                        .Typ = Declarations.eEditfieldTypen.typALLES
                         .MaxLength = 120
                         .Caption = "AG, AZ, Stan&d:"
                         .Hilfe = "Amtsgericht, Aktenzeichen, Verfahrensstand"
@@ -2271,7 +2271,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                     End With
 
                     With .Data(eJur.ctAmtsloeschung)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_BOX_OR_DROPDOWN_BOX
+                        .TypeOfControl = Declarations.assControlType.eComboBox
                         .Caption = "Amtslöschungsverfahren~&Nein|&Ja"
                         .Columns = 2
                         .Hilfe = vbCr & "Läuft gegen die Gesellschaft ein Amtslöschungsverfahren wegen Vermögenslosigkeit?"
@@ -2335,21 +2335,21 @@ Public Class clsVvzJuristisch : Inherits WSClass
                     .CreateWSPrinter(1, mDevName, mSchacht, mAnzahlDrucke, True, mDuplex)
 
                     With .Data(eJur.ctSpeichern)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_BUTTON
+                        .TypeOfControl = Declarations.assControlType.eCommandButton
                         .Caption = "Entwurf s&peichern"
                         .UseWidth = 2
                         .TooltipText = "Speichert dieses Vermögensverzeichnis"
                     End With
 
                     With .Data(eJur.ctPDF)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_BUTTON
+                        .TypeOfControl = Declarations.assControlType.eCommandButton
                         .Caption = "PD&F-Datei erzeugen"
                         .UseWidth = 2
                         .TooltipText = "Erzeugt eine PDF-Datei dieses Vermögensverzeichnisses"
                     End With
 
                     With .Data(eJur.ctOrtAbnahme)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_STANDARD
+                        .TypeOfControl = Declarations.assControlType.eEditField
                         .Caption = "&Ort der Abnahme"
                         .UseWidth = -1
                         .Result = mVvzData.OrtAbnahme
@@ -2357,15 +2357,15 @@ Public Class clsVvzJuristisch : Inherits WSClass
                     End With
 
                     With .Data(eJur.ctDatumAbnahme)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_STANDARD
-                        .Typ = Declarations.eEditfieldTypen.DatentypDatum
+                        .TypeOfControl = Declarations.assControlType.eEditField
+                        .Typ = Declarations.eEditfieldTypen.typDATUM
                         .MaxLength = 8
                         .Caption = "Datu&m der Abnahme"
                         .Result = mVvzData.DatumAbnahme
                     End With
 
                     With .Data(eJur.ctBescheinigung)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_CHECKBOX
+                        .TypeOfControl = Declarations.assControlType.eChkBox
                         .Caption = "&Bescheinigung drucken"
                         .TooltipText = "Bescheinigung über die Abgabe der Vermögensauskunft"
                         .Result = If(mVvzData.BescheinigungDrucken, "1", "0")
@@ -2373,7 +2373,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                     End With
 
                     With .Data(eJur.ctHinweis802)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_CHECKBOX
+                        .TypeOfControl = Declarations.assControlType.eChkBox
                         .Caption = "Hinweis gemäß § &802d ZPO drucken"
                         .TooltipText = "Hinweise zum Auskunftsrecht nach Artikel 15 Datenschutz-Grundverordnung"
                         .Result = If(mVvzData.Hinweis802, "1", "0")
@@ -2381,7 +2381,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                     End With
 
                     With .Data(eJur.ctHinweisVermVV)
-                        .TypeOfControl = Declarations.assControlType.CONTROL_CHECKBOX
+                        .TypeOfControl = Declarations.assControlType.eChkBox
                         .Caption = "Hinweise für den Gläubiger gemäß § &5 Abs. 4 VermVV drucken"
                         .TooltipText = "Hinweise für den Gläubiger gemäß § &5 Abs. 4 VermVV und § 802d Abs. 1 Satz 3 ZPO"
                         .Result = If(mVvzData.HinweiseGlaeubiger, "1", "0")
@@ -2412,7 +2412,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
             .Elemente = lElemente
 
             With .Data(eJur.ctRTFInfo)
-                .TypeOfControl = Declarations.assControlType.CONTROL_RTF
+                .TypeOfControl = Declarations.assControlType.eRTF
                 .Caption = vbNullString
                 .UseHeight = 30
 
@@ -2708,7 +2708,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                         lstr = GibDateinamen()
                         If Len(lstr) > 0 Then
                             If clsRtm.WSMsgBox("Möchten Sie das Vermögensverzeichnis zur für " & Liste.SelectedItem.Text & " wirklich löschen?",
-                                   "Löschen eines Vermögensverzeichnisses", WSMsgBoxButtons.JaNein, TDStandardIcon.TD_QUESTION_ICON) = TaskDialogResult.Yes Then
+                                   "Löschen eines Vermögensverzeichnisses", WSMsgBoxButtons.YesNo, TDStandardIcon.Question) = TaskDialogResult.Yes Then
 
                                 ' mDateien still lists the deleted path, but ReadXML skips missing
                                 ' files, so AddFiles drops its row.
@@ -2756,7 +2756,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
     End Sub
 
     Private Sub NewData()
-        Dim lDRNrForm As New frmDRNr(True, True, eSperren.SperreLesen, True)
+        Dim lDRNrForm As New frmDRNr(True, True, eSperren.DR2, True)
 
         With lDRNrForm
 
@@ -2767,19 +2767,19 @@ Public Class clsVvzJuristisch : Inherits WSClass
                 mDRNr = MachDRNr6st(.DRNr)
                 mSchuldnerNr = .SchuldnerNr
 
-                mAkte = Register.Akte(eSperren.SperreLesen, mDRNr, , , False)
+                mAkte = Register.Akte(eSperren.DR2, mDRNr, , , False)
 
                 If mAkte IsNot Nothing Then
                     ' The wizard opens only when Register equals SperreLesen; otherwise the user
                     ' gets a message.
-                    If mAkte.Register = eSperren.SperreLesen Then
+                    If mAkte.Register = eSperren.DR2 Then
 
                         ' mAssiBusy keeps a second wizard from starting while one is open.
                         If Not mAssiBusy Then
                             If Not mAkte.Juristisch Then
                                 ' Yes marks the debtor as a legal person, No continues unchanged,
                                 ' and Cancel aborts.
-                                Select Case clsRtm.WSMsgBox("Der Schuldner in dieser Akte ist nicht als juristische Person gekennzeichnet. Soll dieses Merkmal jetzt gesetzt werden?", "Aufruf VV", WSMsgBoxButtons.JaNeinAbbrechen, TDStandardIcon.TD_QUESTION_ICON)
+                                Select Case clsRtm.WSMsgBox("Der Schuldner in dieser Akte ist nicht als juristische Person gekennzeichnet. Soll dieses Merkmal jetzt gesetzt werden?", "Aufruf VV", WSMsgBoxButtons.YesNoCancel, TDStandardIcon.Question)
                                     Case TaskDialogResult.Yes
                                         mAkte.Juristisch = True
                                     Case TaskDialogResult.Cancel
@@ -2820,10 +2820,10 @@ Public Class clsVvzJuristisch : Inherits WSClass
                         End If
 
                     Else
-                        clsRtm.WSMsgBox("Die Akte " & mAkte.SchoenDRNr & " ist kein Zwangsvollstreckungsauftrag.", "Aufruf VV", WSMsgBoxButtons.OK, TDStandardIcon.TD_INFORMATION_ICON)
+                        clsRtm.WSMsgBox("Die Akte " & mAkte.SchoenDRNr & " ist kein Zwangsvollstreckungsauftrag.", "Aufruf VV", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
                     End If
                 Else
-                    clsRtm.WSMsgBox("Die Akte " & .DRNr & " kann nicht geöffnet werden.", "Aufruf VV", WSMsgBoxButtons.OK, TDStandardIcon.TD_WARNING_ICON)
+                    clsRtm.WSMsgBox("Die Akte " & .DRNr & " kann nicht geöffnet werden.", "Aufruf VV", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning)
                 End If
             End If
         End With
@@ -2847,7 +2847,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                 If .AnzahlSchuldner >= mSchuldnerNr Then
                     ErstelleWeitereDRNummern()
                 Else
-                    clsRtm.WSMsgBox("Es sind nur " & .AnzahlSchuldner & " Schuldner in der Akte gespeichert." & vbCr & vbCr & "Schuldner Nr. " & CStr(mSchuldnerNr) & " existiert nicht.", "Vermögensverzeichnis", WSMsgBoxButtons.OK, TDStandardIcon.TD_WARNING_ICON)
+                    clsRtm.WSMsgBox("Es sind nur " & .AnzahlSchuldner & " Schuldner in der Akte gespeichert." & vbCr & vbCr & "Schuldner Nr. " & CStr(mSchuldnerNr) & " existiert nicht.", "Vermögensverzeichnis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning)
                 End If
 
                 If Not mWithSavedData Then
@@ -2890,7 +2890,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
             InitAssi()
 
         Else
-            clsRtm.WSMsgBox("Die Akte " & MachDRNr6st(mDRNr & mJahr, True) & " konnte nicht geöffnet werden.", "Vermögensverzeichnis", WSMsgBoxButtons.OK, TDStandardIcon.TD_INFORMATION_ICON)
+            clsRtm.WSMsgBox("Die Akte " & MachDRNr6st(mDRNr & mJahr, True) & " konnte nicht geöffnet werden.", "Vermögensverzeichnis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
         End If
 
     End Sub
@@ -2952,7 +2952,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
         If mDirty Then
             If clsRtm.WSMsgBox("Das Vermögensverzeichnis wurde noch nicht gespeichert." & vbCr & "Möchten Sie es jetzt speichern?",
                                "Veränderte Daten",
-                               WSMsgBoxButtons.JaNein, TDStandardIcon.TD_QUESTION_ICON) = TaskDialogResult.Yes Then
+                               WSMsgBoxButtons.YesNo, TDStandardIcon.Question) = TaskDialogResult.Yes Then
 
                 Assi.CreateTempResults()
 

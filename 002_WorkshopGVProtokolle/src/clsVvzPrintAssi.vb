@@ -140,12 +140,12 @@ Inherits WSClass
 
     ' Missing registry values are corrected in InitAssi: no printer falls back to the default
     ' printer, and fewer than one copy becomes one.
-    mDuplex = clsRtm.BoolOption(clsRtm.HKeys.HKCU, REGKEY, "Duplex")
-    mAnzahlDrucke = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Anzahldrucke"))
-    mSplitterDistance = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "SplitterDistance"))
+    mDuplex = clsRtm.BoolOption(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex")
+    mAnzahlDrucke = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahldrucke"))
+    mSplitterDistance = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
 
-    mDevName = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Drucker")
-    mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Schacht"))
+    mDevName = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+    mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
   End Sub
 
   Private Sub InitAssi()
@@ -167,7 +167,7 @@ Inherits WSClass
       .ZeigSchritte = False
       .ZeigTitel = True
       .MinimumSize = New System.Drawing.Size(700, 850)
-      GoParams.MDIChild = Declarations.MDITypes.None
+      GoParams.MDIChild = Declarations.MDITypes.NoMDICHild
       .Go(GoParams)
     End With
   End Sub
@@ -193,7 +193,7 @@ Inherits WSClass
       .CreateCheckbox(eCtrls.ctNachbesserung, "Ergänzung / Na&chbesserung", mNachbesserung, "Anhaken, wenn es sich um eine Ergänzung bzw. Nachbesserung handelt.", Nothing)
 
       ' The date field accepts at most 8 characters.
-      .CreateEditfield(eCtrls.ctDatumErsteEV, "Datum &1. EV für VVz am", mDatumErsteEV, Declarations.eEditfieldTypen.Datum, False, Nothing, Nothing, -1, -1).MaxLength = 8
+      .CreateEditfield(eCtrls.ctDatumErsteEV, "Datum &1. EV für VVz am", mDatumErsteEV, Declarations.eEditfieldTypen.typDATUM, False, Nothing, Nothing, -1, -1).MaxLength = 8
       .CreateCheckbox(eCtrls.ctDruckVvz, "Ve&rmögensverzeichnis", mDruckVvz, Nothing, "Ausdrucken von")
 
       ' Indented under the Vermögensverzeichnis checkbox to show the supplement sheets as a
@@ -246,22 +246,22 @@ Inherits WSClass
       mMerkblattText = .ResultBoolean(eCtrls.ctMerkblattText)
       mSignieren = .ResultBoolean(eCtrls.ctSignieren)
 
-      clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Drucker", mDevName)
-      clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Schacht", mSchacht)
-      clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
-      clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "SplitterDistance", mSplitterDistance)
-      clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Vorgelesen", mVorgelesenVvz)
-      clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Gezeigt", mGezeigtVvz)
-      clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "AusdruckSchuldner", mAusdruckSchuldner)
+      clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+      clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+      clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
+      clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
+      clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Vorgelesen", mVorgelesenVvz)
+      clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Gezeigt", mGezeigtVvz)
+      clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AusdruckSchuldner", mAusdruckSchuldner)
 
-      clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Hinweis802", mHinweis802)
-      clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Belehrung", mBelehrungDrucken)
-      clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Bescheinigung", mBescheinigungDrucken)
-      clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "MerkblattText", mMerkblattText)
-      clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Signieren", mSignieren)
+      clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Hinweis802", mHinweis802)
+      clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Belehrung", mBelehrungDrucken)
+      clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Bescheinigung", mBescheinigungDrucken)
+      clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "MerkblattText", mMerkblattText)
+      clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Signieren", mSignieren)
 
       ' Duplex goes through BoolOption, the same way the constructor reads it.
-      clsRtm.BoolOption(clsRtm.HKeys.HKCU, REGKEY, "Duplex") = mDuplex
+      clsRtm.BoolOption(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex") = mDuplex
     End With
   End Sub
 

@@ -190,7 +190,7 @@ Public Class clsVvzPrivat
                         If .WSContainsKey("Akte") Then  ' Nicht starten bzw. vorher Nachfragen ob VAK
                             mAkte = CType(.Item("Akte"), DRAkte)
                             If mAkte IsNot Nothing Then
-                                ExtractArgs = (mAkte.Register = eSperren.VAK)
+                                ExtractArgs = (mAkte.Register = eSperren.DR2)
                             End If
                         Else
                             Dim DRNr As String
@@ -199,7 +199,7 @@ Public Class clsVvzPrivat
                             If .WSContainsKey("DRNr") Then
                                 DRNr = CStr(.Item("DRNr"))
                                 If Len(DRNr) > 0 AndAlso IntVal(DRNr) > 0 Then
-                                    mAkte = Register.Akte(eSperren.VAK, DRNr, False, ErrNr, False)
+                                    mAkte = Register.Akte(eSperren.DR2, DRNr, False, ErrNr, False)
                                     ' Error codes 5 and 1 discard the case file. Any other code
                                     ' counts as found.
                                     If ErrNr = 5 OrElse ErrNr = 1 Then mAkte = Nothing Else ExtractArgs = True
@@ -288,13 +288,13 @@ Public Class clsVvzPrivat
 
                     ' Geschlecht
                     Select Case CType(.Fields(fAdrGeschlecht), eGeschlecht)
-                        Case eGeschlecht.Mann
+                        Case eGeschlecht.gsMaennlich
                             mDataVvz.Geschlecht = 1
 
-                        Case eGeschlecht.Frau
+                        Case eGeschlecht.gsWeiblich
                             mDataVvz.Geschlecht = 2
 
-                        Case eGeschlecht.Firma
+                        Case eGeschlecht.gsSaechlich
                             mDataVvz.Geschlecht = 3
 
                     End Select
@@ -471,30 +471,30 @@ Public Class clsVvzPrivat
                         If PropValue IsNot Nothing Then
                             If Not LookForObject Then
                                 Select Case .TypeOfControl
-                                    Case assControlType.ckBox
+                                    Case assControlType.eChkBox
                                         .Result = If(CBool(PropValue), "1", "0")
 
-                                    Case assControlType.ComboBox,
-                                        assControlType.ListBox
+                                    Case assControlType.eComboBox,
+                                        assControlType.eListBox
                                         .Result2 = CStr(PropValue)
 
-                                    Case assControlType.textArea,
-                                        assControlType.TextBox,
-                                        assControlType.AutoSumControl
+                                    Case assControlType.eMehrzeiligesTextfeld,
+                                        assControlType.eEditField,
+                                        assControlType.eUniText
                                         .Result = CStr(PropValue)
 
-                                    Case assControlType.grdListView
+                                    Case assControlType.eDatengrid
                                         .Data = FillListObjects(Itm, PropValue)
 
-                                    Case assControlType.AssiAssiListView
+                                    Case assControlType.eDatengrid
 
-                                    Case assControlType.OptionsGroup
+                                    Case assControlType.eOptionButton
                                         .Result = CStr(PropValue)
 
                                     ' A ButtonField keeps its text in Result2 and the index of the
                                     ' pressed button in the property "Value" + name. SaveData and
                                     ' ChangeAutosubData write both back the same way.
-                                    Case assControlType.ButtonField
+                                    Case assControlType.eCommandButton
                                         .Result2 = CStr(PropValue)
                                         PropInfo = DataObject.GetType.GetProperty("Value" & .XMLPropertyName)
                                         ' Daraus ergibt sich der Index des zu setzenden Buttons
@@ -505,23 +505,23 @@ Public Class clsVvzPrivat
                                             End If
                                         End If
 
-                                    Case assControlType.rtfBox
+                                    Case assControlType.eRTF
 
-                                    Case assControlType.picBox
+                                    Case assControlType.ePicture
 
-                                    Case assControlType.Linebox
+                                    Case assControlType.eLine
 
-                                    Case assControlType.EmptyCheckBox
+                                    Case assControlType.eChkBox
                                         ' Hab ich im Prinzip nicht vor
 
-                                    Case assControlType.LineText
+                                    Case assControlType.eLabel
                                         ' Ist nur eine Beschriftung..
 
-                                    Case assControlType.Textzeile
+                                    Case assControlType.eEditField
 
-                                    Case assControlType.Liste
+                                    Case assControlType.eListBox
 
-                                    Case assControlType.AnzahlWaehlen
+                                    Case assControlType.eComboEdit
 
                                 End Select
                             Else
@@ -720,7 +720,7 @@ Public Class clsVvzPrivat
                 If mDataVvz IsNot Nothing Then
                     With mDataVvz
                         If IntVal(.DRNr) > 0 Then
-                            mAkte = Register.Akte(eSperren.VAK, .DRNr, False, 0, False)
+                            mAkte = Register.Akte(eSperren.DR2, .DRNr, False, 0, False)
                         Else
                             Dim DRNum As String
 
@@ -732,7 +732,7 @@ Public Class clsVvzPrivat
                             DRNum = Mid(Replace(UCase(FileName(mSourceFile, False)), UCase(".xml"), vbNullString), 5)
                             If Len(DRNum) >= 2 + DrNummerLength Then
                                 DRNum = Mid(DRNum, 3) & Left(DRNum, 2)
-                                mAkte = Register.Akte(eSperren.VAK, DRNum, False, 0, False)
+                                mAkte = Register.Akte(eSperren.DR2, DRNum, False, 0, False)
                                 mDataVvz.DRNr = DRNum
                             End If
                         End If
@@ -771,7 +771,7 @@ Public Class clsVvzPrivat
                                         STXT = .InputFrom
                                         If Len(STXT) > 0 Then
                                             Select Case .TypeOfControl
-                                                Case assControlType.OptionsGroup
+                                                Case assControlType.eOptionButton
                                                     MySchacht = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, STXT))
                                                     If MySchacht < 1 Then
                                                         If .Min > 0 Then
@@ -788,7 +788,7 @@ Public Class clsVvzPrivat
                                                     End If
                                                     .Result = CStr(MySchacht)
 
-                                                Case assControlType.AnzahlWaehlen
+                                                Case assControlType.eComboEdit
                                                     StrSplit = Split(.InputFrom, "|")
                                                     If IsBound(StrSplit) Then
                                                         If UBound(StrSplit) >= 1 Then
@@ -838,7 +838,7 @@ Public Class clsVvzPrivat
                                 Next
                             End If
                         End If
-                        Assi.Go(New GoParams(New ProgItem(1), Nothing, If(.Modal, MDITypes.modal, MDITypes.nonModal), Nothing))
+                        Assi.Go(New GoParams(New ProgItem(1), Nothing, If(.Modal, MDITypes.modal, MDITypes.MDIChild), Nothing))
                     End If
                 End If
             End With
@@ -925,13 +925,13 @@ Public Class clsVvzPrivat
                             With Element
                                 .AutoCompleteData = AutoAssi.AssiCreating.GetAutoCompleteData(Element, "frmVermoegen")
                                 Select Case .TypeOfControl
-                                    Case assControlType.AnzahlWaehlen
+                                    Case assControlType.eComboEdit
                                         .Druckername = mDevName
                                         .Schacht = mSchacht
                                         .AnzahlDrucke = mAnzahlDrucke
                                         .SplitterDistance = mSplitterDistance
 
-                                    Case assControlType.ComboBox, assControlType.ListBox
+                                    Case assControlType.eComboBox, assControlType.eListBox
                                         If IsBound(.Data) Then
                                             If Len(.Result2) > 0 Then
                                                 ' Result becomes the 1-based index of the stored
@@ -941,8 +941,8 @@ Public Class clsVvzPrivat
                                             End If
                                         End If
 
-                                    Case assControlType.textArea
-                                        If .Typ = eEditfieldTypen.WÄHRUNG OrElse .Typ = eEditfieldTypen.NUMMERISCH Then
+                                    Case assControlType.eMehrzeiligesTextfeld
+                                        If .Typ = eEditfieldTypen.typWERT OrElse .Typ = eEditfieldTypen.typZIFFERN Then
                                             ' Amount and number fields with the value 0 are shown
                                             ' empty rather than as "0".
                                             If WSVal(.Result) = 0.0# Then .Result = vbNullString
@@ -971,7 +971,7 @@ Public Class clsVvzPrivat
         For Each AssiData As AssDataExt In PageAssiSteps.AssiData
             If AssiData IsNot Nothing Then
                 With AssiData
-                    If .TypeOfControl = assControlType.AnzahlWaehlen Then
+                    If .TypeOfControl = assControlType.eComboEdit Then
                         mDevName = .Druckername
                         mSchacht = .Schacht
                         mSplitterDistance = .SplitterDistance
@@ -981,7 +981,7 @@ Public Class clsVvzPrivat
                         RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Splitterdistance", mSplitterDistance)
                         RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
                     End If
-                    If .ValidationRule <> assValidationRule.None Then
+                    If .ValidationRule <> AssDataExt.eValidationRule.NoRule Then
                         If Len(.Result) = 0 Then
                             M = .ValidationMsg
                             If Len(M) = 0 Then M = "Sie müssen eine Eingabe tätigen"
@@ -1088,9 +1088,9 @@ Public Class clsVvzPrivat
                     With mAkte
                         ' Offers the statistics entry on every save as long as the case file does
                         ' not have it yet.
-                        If .HatStatistikNeu(eStatistikNeu.VermKarteVerfuegBA) = 0 Then
-                            If WSMsgBox("Möchten Sie die Statistikkennziffer zur VAK-Eröffnung jetzt hinzufügen?", "Statistik", vbYesNo, TDStandardIcon.Question) = TaskDialogResult.Yes Then
-                                .AddStatistikEntry(eStatistikNeu.VermKarteVerfuegBA, DA8, True)
+                        If .HatStatistikNeu(eStatistikNeu.sVAK_Uebersendung) = 0 Then
+                            If WSMsgBox("Möchten Sie die Statistikkennziffer zur VAK-Eröffnung jetzt hinzufügen?", "Statistik", WSMsgBoxButtons.YesNo, TDStandardIcon.Question) = TaskDialogResult.Yes Then
+                                .AddStatistikEntry(eStatistikNeu.sVAK_Uebersendung, DA8, True)
                                 .Schreiben(False)
                             End If
                         End If
@@ -1110,18 +1110,18 @@ Public Class clsVvzPrivat
                             StrNr = .XMLPropertyName
                             If Len(StrNr) > 0 Then
                                 Select Case .TypeOfControl
-                                    Case assControlType.ckBox
+                                    Case assControlType.eChkBox
                                         WriteProp(StrNr, IntVal(.Result) <> 0)
-                                    Case assControlType.ComboBox, assControlType.ListBox
+                                    Case assControlType.eComboBox, assControlType.eListBox
                                         WriteProp(StrNr, .Result2)
-                                    Case assControlType.textArea, assControlType.TextBox, assControlType.AutoSumControl
+                                    Case assControlType.eMehrzeiligesTextfeld, assControlType.eEditField, assControlType.eUniText
                                         WriteProp(StrNr, .Result)
-                                    Case assControlType.grdListView
-                                    Case assControlType.AssiAssiListView
-                                    Case assControlType.AnzahlWaehlen
-                                    Case assControlType.OptionsGroup
+                                    Case assControlType.eDatengrid
+                                    Case assControlType.eDatengrid
+                                    Case assControlType.eComboEdit
+                                    Case assControlType.eOptionButton
                                         WriteProp(StrNr, IntVal(.Result))
-                                    Case assControlType.ButtonField
+                                    Case assControlType.eCommandButton
                                         WriteProp(StrNr, .Result2)
                                         WriteProp("Value" & StrNr, IntVal(.Result))
                                 End Select
@@ -1143,7 +1143,7 @@ Public Class clsVvzPrivat
                 End If
 
                 If Not WSXMLSerialize(mSourceFile, mDataVvz, GetType(clsDataVvzPrivat), New Xml.XmlWriterSettings() With {.Indent = True}) Then
-                    WSMsgBox("Beim Speichern des Vermögensverzeichnisses ist etwas schief gegangen.", , , TDStandardIcon.SecurityErrorBar)
+                    WSMsgBox("Beim Speichern des Vermögensverzeichnisses ist etwas schief gegangen.", , , TDStandardIcon.Error_Red)
                 Else
                     ' From now on the same path is overwritten on save, without deleting it first.
                     mFromFile = True
@@ -1180,7 +1180,7 @@ Public Class clsVvzPrivat
         End With
 
         With New clsVvzPrintAssi(mDruckVvz, mDruckEB1, mDruckEB2, mDruckEB3, mVorgelesenVvz, mGezeigtVvz, mAusdruckSchuldner, mHinweis802, mBelehrungDrucken, mBescheinigungDrucken, mMerkblattDrucken, mSignieren)
-            .Go(New GoParams(New ProgItem(1), Nothing, MDITypes.nonModal, Nothing, wsIcons.eIcons.Drucker))
+            .Go(New GoParams(New ProgItem(1), Nothing, MDITypes.MDIChild, Nothing, wsIcons.eIcons.Drucker))
 
             If .Okay Then
                 If mAlsPDF Then
@@ -1311,11 +1311,11 @@ Public Class clsVvzPrivat
                         End If
                         ' BTN_AKTIONEN:
                         Select Case ThisResult.BtnAction
-                            Case AssDataExt.eBtnAction.Hinzufügen
+                            Case AssDataExt.eBtnAction.AddRecord
                                 Add = True
                                 Change = False
 
-                            Case AssDataExt.eBtnAction.Ändern
+                            Case AssDataExt.eBtnAction.EditRecord
                                 If ThisList IsNot Nothing Then
                                     If List_Index > -1 AndAlso List_Index < ThisList.Count Then
                                         If ThisList IsNot Nothing Then
@@ -1326,7 +1326,7 @@ Public Class clsVvzPrivat
                                     End If
                                 End If
 
-                            Case AssDataExt.eBtnAction.Löschen
+                            Case AssDataExt.eBtnAction.DeleteRecord
                                 If ThisList IsNot Nothing Then
                                     If List_Index > -1 AndAlso List_Index < ThisList.Count Then
                                         If ThisList IsNot Nothing Then
@@ -1353,14 +1353,14 @@ Public Class clsVvzPrivat
                                                 Prop = .XMLPropertyName
                                                 If Len(Prop) > 0 Then
                                                     Select Case .TypeOfControl
-                                                        Case assControlType.grdListView
+                                                        Case assControlType.eDatengrid
                                                             .Data = FillListObjects(D, ReadProp(Prop, Dummy, Nothing))
 
-                                                        Case assControlType.ComboBox
+                                                        Case assControlType.eComboBox
                                                             .Result2 = CStr(ReadProp(Prop, Dummy, Nothing))
                                                             .Result = CStr(Array.IndexOf(D.Data, .Result2) + 1)
 
-                                                        Case assControlType.ButtonField
+                                                        Case assControlType.eCommandButton
                                                             .Result2 = CStr(ReadProp(Prop, Dummy, Nothing))
                                                             ' Daraus ergibt sich der Index des zu setzenden Buttons
                                                             .Result = CStr(ReadProp("Value" & Prop, Dummy, Nothing))
@@ -1494,7 +1494,7 @@ Public Class clsVvzPrivat
         With mInfo
             .Caption = "Vermögensverzeichnis drucken"
             .InfoText = "Ich starte den Druck"
-            .Go(GoParams, clsProgress.ProgressDialogTyp.Kreis, Nothing, Nothing, 0, True, Nothing)
+            .Go(GoParams, clsProgress.ProgressDialogTyp.ProgressBarMarquee, Nothing, Nothing, 0, True, Nothing)
         End With
 
         mBreak = False
@@ -1521,7 +1521,7 @@ Public Class clsVvzPrivat
 
                 .mm(Zeile, LR, Anwender.Dienstbezeichnung, mSize)
 
-                .mm(Zeile, 140, "DR-II " & MachDRNr6st(mDataVvz.DRNr, True), mSize, Druck.eWSDruckKonstantenVB6.mmeF)
+                .mm(Zeile, 140, "DR-II " & MachDRNr6st(mDataVvz.DRNr, True), mSize, Druck.eWSDruckKonstantenVB6.wsFett)
                 Zeile += 5
                 .mm(Zeile, LR, Anwender.Name, mSize)
 
@@ -1540,9 +1540,9 @@ Public Class clsVvzPrivat
                 End If
                 .mm(Zeile, LR, "Weitere DR-Nummern: " & StrDate, mSize)
                 Zeile += 10
-                .mm(Zeile, LR, "Vermögensverzeichnis", 16, Druck.eWSDruckKonstantenVB6.mmeF)
+                .mm(Zeile, LR, "Vermögensverzeichnis", 16, Druck.eWSDruckKonstantenVB6.wsFett)
                 Zeile += 5
-                .mm(Zeile, LR, "des/der", mSize, Druck.eWSDruckKonstantenVB6.mmeF)
+                .mm(Zeile, LR, "des/der", mSize, Druck.eWSDruckKonstantenVB6.wsFett)
                 Zeile += 2
                 .LinieMM(Zeile, 19, Zeile, 196, False, 30)
                 Start = Zeile
@@ -1683,15 +1683,15 @@ Public Class clsVvzPrivat
                                                 End If
                                             End If
                                             Select Case control
-                                                Case assControlType.ComboBox, assControlType.ListBox
+                                                Case assControlType.eComboBox, assControlType.eListBox
                                                     ValueString = .Result2
-                                                Case assControlType.ButtonField
+                                                Case assControlType.eCommandButton
                                                     schreiben = False
                                                     ValueString = .Result2
                                                     Zeile = PrintQuestion(Zeile, Nothing, NoVarString, ValueString,
                                                       .Ankreuzfrage, CType(IntVal(.Result), wsVvzYesNo.eVvzOption), LR, breite, LR, breite, LR,
                                                       False, .LineBelow, True)
-                                                Case assControlType.ckBox
+                                                Case assControlType.eChkBox
                                                     schreiben = False
                                                     ' PrintCheckbox draws its box from Zeile - 3 up to
                                                     ' Zeile. The extra 5 mm keep the box below the
@@ -1699,9 +1699,9 @@ Public Class clsVvzPrivat
                                                     Zeile += 5
                                                     PrintCheckbox(Zeile, LR, 3,
                                                                   PrintInfo,
-                                                                  mSize, Druck.eWSDruckKonstantenVB6.mmeF,
+                                                                  mSize, Druck.eWSDruckKonstantenVB6.wsFett,
                                                                   IntVal(.Result) <> 0, .LineBelow)
-                                                Case assControlType.OptionsGroup
+                                                Case assControlType.eOptionButton
                                                     If Not VarNotReplaced Then
                                                         ValueString = .Result2
                                                         If Len(ValueString) = 0 Then
@@ -1709,9 +1709,9 @@ Public Class clsVvzPrivat
                                                         End If
                                                     End If
 
-                                                Case assControlType.textArea
+                                                Case assControlType.eMehrzeiligesTextfeld
                                                     Select Case Itm.Typ
-                                                        Case eEditfieldTypen.NUMMERISCH
+                                                        Case eEditfieldTypen.typZIFFERN
                                                             If Not VarNotReplaced Then
                                                                 If Not (IntVal(.Result) = 0) Then
                                                                     ValueString = .Result
@@ -1720,7 +1720,7 @@ Public Class clsVvzPrivat
                                                                 End If
                                                             End If
                                                             ' Bei Währung
-                                                        Case eEditfieldTypen.WÄHRUNG
+                                                        Case eEditfieldTypen.typWERT
                                                             If Not VarNotReplaced Then
                                                                 If WSVal(.Result) <> 0.0# Then
                                                                     ValueString = WSStr(WSVal(.Result), Itm.Decimals, True, True)
@@ -1748,7 +1748,7 @@ Public Class clsVvzPrivat
                                             End Select
                                             If schreiben Then
                                                 Zeile = PrintQuestion(Zeile, Nothing, NoVarString, ValueString,
-                                                                      Nothing, wsVvzYesNo.eVvzOption.None, Startposition, breite, Startposition, breite, SP_YESNO + 1,
+                                                                      Nothing, wsVvzYesNo.eVvzOption.optKein, Startposition, breite, Startposition, breite, SP_YESNO + 1,
                                                                       False, .LineBelow, True)
                                             End If
                                         End If
@@ -1763,7 +1763,7 @@ Public Class clsVvzPrivat
                                 StrID = .Printtext
                                 If Len(StrID) > 0 Then
                                     Zeile = PrintQuestion(Zeile, Nothing, StrID, Nothing, Nothing,
-                                                          wsVvzYesNo.eVvzOption.None, Startposition, breite, Startposition, breite, SP_YESNO + 1,
+                                                          wsVvzYesNo.eVvzOption.optKein, Startposition, breite, Startposition, breite, SP_YESNO + 1,
                                                           False, .LineBelow, False, 0, False, False, 0, True)
                                 End If
                             End If
@@ -1846,7 +1846,7 @@ Public Class clsVvzPrivat
                         If Z > 0 Then
                             S1 = Mid(.Printtext, I + 1, Z - I - 1)
                             Select Case ThisAssdata.TypeOfControl
-                                Case assControlType.OptionsGroup
+                                Case assControlType.eOptionButton
                                     S2 = FindOptTExt(.Caption, IntVal(.Result))
                                 Case Else
                                     S2 = CStr(ReadProp(S1, DataObj, Nothing))
@@ -2026,7 +2026,7 @@ Public Class clsVvzPrivat
                                     ' The bottom line is drawn only under the last entry (I =
                                     ' Anz), so the whole list forms one framed block.
                                     Zeile = PrintQuestion(Zeile, Nothing, If(I = 0, "~f" & PrintText & "~f", Nothing), StrTemp,
-                                                          Nothing, wsVvzYesNo.eVvzOption.None, LR, Breite, LR + 5, Breite - 5, SP_YESNO + 1,
+                                                          Nothing, wsVvzYesNo.eVvzOption.optKein, LR, Breite, LR + 5, Breite - 5, SP_YESNO + 1,
                                                           False, I = Anz, True)
                                 End If
                             Next
@@ -2036,7 +2036,7 @@ Public Class clsVvzPrivat
                     ' An empty list still prints its heading, with nothing in the answer column.
                     Zeile -= 5
                     Zeile = PrintQuestion(Zeile, Nothing, "~f" & PrintText & "~f", Nothing,
-                                          Nothing, wsVvzYesNo.eVvzOption.None, LR, Breite, SP_YESNO + 1, 108, SP_YESNO + 1,
+                                          Nothing, wsVvzYesNo.eVvzOption.optKein, LR, Breite, SP_YESNO + 1, 108, SP_YESNO + 1,
                                           False, True, False)
 
                 End If
@@ -2265,10 +2265,10 @@ Public Class clsVvzPrivat
             With mDrucker
                 CopyRightDruck(mDrucker, False, 265, Nothing, True, 13.0#)
                 If mSeite = 1 Then
-                    .mm(283, RR, DRNr & " - " & "Seite " & CStr(mSeite), mSize - 3, Druck.eWSDruckKonstantenVB6.mmeR)
+                    .mm(283, RR, DRNr & " - " & "Seite " & CStr(mSeite), mSize - 3, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 Else
                     tString = DRNr & " - " & "Seite " & CStr(mSeite)
-                    .mm(14.5, RR, tString, mSize - 3, Druck.eWSDruckKonstantenVB6.mmeR)
+                    .mm(14.5, RR, tString, mSize - 3, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 End If
 
                 mSeite += 1
@@ -2307,10 +2307,10 @@ Public Class clsVvzPrivat
                 .LinieMM(Zeile - 3, Links + 25 + X, Zeile, Links + 28 + X, True, , 10)
                 .mm(Zeile, Links + 29 + X, JaText, mSize)
 
-                If Kreuzchen = wsVvzYesNo.eVvzOption.Yes Then
+                If Kreuzchen = wsVvzYesNo.eVvzOption.optJa Then
                     .LinieMM(Zeile, (Links + 25 + X), Zeile - 3, (Links + 28 + X), False, DashStyle.Solid, 30)
                     .LinieMM(Zeile - 3, (Links + 25 + X), Zeile, (Links + 28 + X), False, DashStyle.Solid, 30)
-                ElseIf Kreuzchen = wsVvzYesNo.eVvzOption.No Then
+                ElseIf Kreuzchen = wsVvzYesNo.eVvzOption.optNein Then
 
                     .LinieMM(Zeile, Links, Zeile - 3, Links + 3, False, DashStyle.Solid, 30)
                     .LinieMM(Zeile - 3, Links, Zeile, Links + 3, False, DashStyle.Solid, 30)
@@ -2371,7 +2371,7 @@ Public Class clsVvzPrivat
                     If Index > 1 Then
                         Obj = .AssiData(Index - 1)
                         Select Case Obj.TypeOfControl
-                            Case assControlType.textArea
+                            Case assControlType.eMehrzeiligesTextfeld
                                 If Obj.Target > 0 AndAlso Not (Obj.Target > Assi.Elemente) Then
                                     Prop = Obj.ItemData
                                     If Len(Prop) > 0 Then
@@ -2428,11 +2428,11 @@ Public Class clsVvzPrivat
                         List_Index = IntVal(ThisTarget.Result) - 1
                         ' BTN_AKTIONEN:
                         Select Case ThisResult.BtnAction
-                            Case AssDataExt.eBtnAction.Hinzufügen
+                            Case AssDataExt.eBtnAction.AddRecord
                                 Add = True
                                 Change = False
 
-                            Case AssDataExt.eBtnAction.Ändern
+                            Case AssDataExt.eBtnAction.EditRecord
                                 If ThisList IsNot Nothing Then
                                     If List_Index > -1 AndAlso List_Index < ThisList.Count Then
                                         If ThisList IsNot Nothing Then
@@ -2443,7 +2443,7 @@ Public Class clsVvzPrivat
                                     End If
                                 End If
 
-                            Case AssDataExt.eBtnAction.Löschen
+                            Case AssDataExt.eBtnAction.DeleteRecord
                                 If ThisList IsNot Nothing Then
                                     If List_Index > -1 AndAlso List_Index < ThisList.Count Then
                                         If ThisList IsNot Nothing Then
@@ -2461,10 +2461,10 @@ Public Class clsVvzPrivat
                                         Prop = .XMLPropertyName
                                         If Len(Prop) > 0 Then
                                             Select Case .TypeOfControl
-                                                Case assControlType.grdListView
+                                                Case assControlType.eDatengrid
                                                     .Data = FillListObjects(D, ReadProp(Prop, Dummy, Nothing))
 
-                                                Case assControlType.ComboBox
+                                                Case assControlType.eComboBox
                                                     .Result2 = CStr(ReadProp(Prop, Dummy, Nothing))
                                                     .Result = CStr(Array.IndexOf(D.Data, .Result2) + 1)
 
@@ -2536,7 +2536,7 @@ Public Class clsVvzPrivat
     ''' <returns></returns>
     Private Function UseResult2(This As AssDataExt) As Boolean
         If This IsNot Nothing Then
-            UseResult2 = ((This.TypeOfControl = assControlType.ComboBox OrElse This.TypeOfControl = assControlType.ListBox) OrElse (This.TypeOfControl = assControlType.ButtonField))
+            UseResult2 = ((This.TypeOfControl = assControlType.eComboBox OrElse This.TypeOfControl = assControlType.eListBox) OrElse (This.TypeOfControl = assControlType.eCommandButton))
         End If
     End Function
 
@@ -2555,7 +2555,7 @@ Public Class clsVvzPrivat
                             XmlProp = Itm.XMLPropertyName
                             If Not String.IsNullOrEmpty(XmlProp) Then
                                 WriteProp(XmlProp, If(UseResult2(Itm), Itm.Result2, Itm.Result), DataObject)
-                                If Itm.TypeOfControl = assControlType.ButtonField Then
+                                If Itm.TypeOfControl = assControlType.eCommandButton Then
                                     WriteProp("Value" & XmlProp, Itm.Result, DataObject)
                                 End If
                             End If
@@ -2731,14 +2731,14 @@ Public Class clsVvzPrivat
         Dim I As Integer, X As Integer
         Dim A As tTabIcon
 
-        Assi.SetTabPageIcon(Page, wsIcons.eIcons.nix)
+        Assi.SetTabPageIcon(Page, wsIcons.eIcons.NOICON)
         With mDataVvz.IncompletePages
             X = .Count - 1
             For I = 0 To X
                 If .Item(I).Page = Page Then
                     .Remove(.Item(I))
                     A.Page = Page
-                    A.IconID = wsIcons.eIcons.nix
+                    A.IconID = wsIcons.eIcons.NOICON
                     .Add(A)
                     Exit For
                 End If

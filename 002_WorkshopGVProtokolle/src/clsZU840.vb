@@ -131,29 +131,29 @@ Public Class clsZU840
 
     Private Sub InitAssi()
 
-        mDevice(0) = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY840, "Drucker")
-        mSchacht(0) = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY840, "Schacht"))
-        mSplitterDistance1 = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY840, "SplitterDistance1"))
+        mDevice(0) = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "Drucker")
+        mSchacht(0) = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "Schacht"))
+        mSplitterDistance1 = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "SplitterDistance1"))
         If Allgemein.Schalter.Z840VerschiedeneDrucker Then
-            mDevice(1) = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY840, "Drucker1")
-            mSchacht(1) = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY840, "Schacht1"))
-            mSplitterDistance2 = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY840, "SplitterDistance2"))
-            mDevice(2) = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY840, "Drucker2")
-            mSchacht(2) = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY840, "Schacht2"))
-            mSplitterDistance3 = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY840, "SplitterDistance3"))
+            mDevice(1) = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "Drucker1")
+            mSchacht(1) = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "Schacht1"))
+            mSplitterDistance2 = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "SplitterDistance2"))
+            mDevice(2) = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "Drucker2")
+            mSchacht(2) = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "Schacht2"))
+            mSplitterDistance3 = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "SplitterDistance3"))
         End If
 
-        mUhrzeit = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Uhrzeit")
-        mDatum = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Datum")
+        mUhrzeit = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Uhrzeit")
+        mDatum = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Datum")
 
-        mDruckPZU = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "PostZU")
+        mDruckPZU = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "PostZU")
         mGleicheDrittSchuldner = clsRtm.BoolOption(REGKEY, "GleicheDrittSchuldner")
         mOhneUnterschrift = clsRtm.BoolOption(REGKEY, "Unterschrift")
         mAntwortenDrucken = clsRtm.BoolOption(REGKEY, "AntwortenDrucken")
 
-        mPerson = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Person")
-        mListOfPersons = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "ListOfPersons")
-        mSeiten = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Seiten")
+        mPerson = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Person")
+        mListOfPersons = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "ListOfPersons")
+        mSeiten = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Seiten")
         mNebstNichtDrucken = clsRtm.BoolOption(REGKEY, "NebstNichtDrucken")
         mPostUebergabeNichtDrucken = clsRtm.BoolOption(REGKEY, "OhnePostuebergabeDrucken")
         mErledigungsdatumEintragen = clsRtm.BoolOption(REGKEY, "ErledigungsdatumEintragen")
@@ -178,7 +178,7 @@ Public Class clsZU840
         If Len(mDatum) = 0 Then mDatum = clsCommon.DateTo6(Allgemein.GVDatum)
         ' This is the four-digit year taken from the end of GVDatum. ReadLast may lower it by one.
         mJahr = Right(Allgemein.GVDatum, 4)
-        mRegister = eSperren.reg840
+        mRegister = eSperren.DR1
         ReadLast()
         ' The wizard is only shown when the chosen year has at least one file. Otherwise nothing
         ' opens.
@@ -186,13 +186,13 @@ Public Class clsZU840
             Assi = New frmWSAssistent
             With Assi
                 .RegistryName = "assZU840"
-                .SymbolSize = wsIcons.eIconSizes.icoSize32
-                .Symbol = wsIcons.eIcons.DocumentTF_Forms_
+                .SymbolSize = wsIcons.eIconSizes.X32
+                .Symbol = wsIcons.eIcons.UMSCHLAEGE_BESCHRIFTEN
                 .FormCaption = FRMCAPTION
                 .MinimumSize = New Size(660, 500)
                 ' The extra command with ID 99 is added only when running in the IDE. Any command
                 ' on page 2 triggers a preview print.
-                If WSStart.IstIde Then .AddCommand(99, clsRtm.StandardText(StringIDs.PrintTestPrintRTF0forms), False)
+                If WSStart.IstIde Then .AddCommand(99, clsRtm.StandardText(StringIDs.[Print]), False)
                 .Go(GoParams)
             End With
 
@@ -207,7 +207,7 @@ Public Class clsZU840
 
         mLetzte = Allgemein.Register.LetzteAkte(mRegister, clsRtm.IntVal(Right(mJahr, 2)))
         If mLetzte = 0 Then
-            If clsRtm.WSMsgBox("Es existieren noch keine Akten für das laufende Jahr." & vbCr & vbCr & "Möchten Sie Akten aus dem Vorjahr bearbeiten?", FRMCAPTION, WSMsgBoxButtons.vbYesNo, TDStandardIcon.tsiNone, Nothing) = TaskDialogResult.Yes Then
+            If clsRtm.WSMsgBox("Es existieren noch keine Akten für das laufende Jahr." & vbCr & vbCr & "Möchten Sie Akten aus dem Vorjahr bearbeiten?", FRMCAPTION, WSMsgBoxButtons.YesNo, TDStandardIcon.Question, Nothing) = TaskDialogResult.Yes Then
                 mJahr = CInt(Right(Allgemein.GVDatum, 4)) - 1
                 mLetzte = Allgemein.Register.LetzteAkte(mRegister, CInt(Right(mJahr, 2)))
             End If
@@ -504,7 +504,7 @@ Public Class clsZU840
             .AutoTitleWidth = True
             .AnzahlSchritte = 2
             .Schritt(1) = "Einstellungen"
-            .Schritt(2) = clsRtm.OptText(clsRtm.StandardText(StringIDs.PrintATARecord))
+            .Schritt(2) = clsRtm.OptText(clsRtm.StandardText(StringIDs.[Print]))
         End With
     End Sub
 
@@ -627,7 +627,7 @@ Public Class clsZU840
                             For i = 0 To n
                                 al.Add(New SelectboxItem(arr(i)))
                             Next
-                            del = clsRtm.SelectBox(al, "Übergabeperson löschen", i, Nothing, -1, eStartPosition.msiAuto, 0)
+                            del = clsRtm.SelectBox(al, "Übergabeperson löschen", i, Nothing, -1, eStartPosition.keine, 0)
                             If del > 0 Then
                                 mListOfPersons = Nothing
                                 For i = 0 To n
@@ -640,7 +640,7 @@ Public Class clsZU840
                                 End If
                                 ' The list is written to the registry immediately rather than on
                                 ' finish, so a deletion survives a cancelled wizard.
-                                clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "ListOfPersons", mListOfPersons)
+                                clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "ListOfPersons", mListOfPersons)
                                 CType(Assi.Data(5), AssData).Data = mListOfPersons
                             End If
                         End If
@@ -665,15 +665,15 @@ Public Class clsZU840
                         .ShowUpDown = True
                         .Hilfe = "Wählen Sie einen Jahrgang aus"
                         .Caption = "&Jahrgang"
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.NumEdit
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .MaxLength = 4
                         .Result = mJahr
                     End With
 
                     With .Data(eassCtrls.ctDrittschWie1Akte)
                         .Hilfe = vbCr & "Wenn diese Option gewählt wird, wird sichergestellt, dass alle Drittschuldner mit dem aus der ersten gewählten Sache identisch sind."
-                        .TypeOfControl = assControlType.ctIcon
+                        .TypeOfControl = assControlType.ePicture
                         .Caption = "&Drittschuldner wie in der ersten gewählten Akte"
                         If mGleicheDrittSchuldner Then
                             .Result = "1"
@@ -685,21 +685,21 @@ Public Class clsZU840
                     ' OPBar
                     With .Data(eassCtrls.ctOptPostZU)
                         .Hilfe = vbCr & "Anmerkung: Eine Post-ZU wird nur erzeugt, wenn in der jeweiligen Akte in Spalte 4b ein Wert größer als Null eingetragen worden ist."
-                        .TypeOfControl = assControlType.ctOptionBar
+                        .TypeOfControl = assControlType.eOptionButton
                         .Caption = "&Keine Post-ZU drucken|&Post-ZU sofort drucken|P&ost-ZU in den Formularspeicher"
                         .Result = mDruckPZU
                     End With
 
                     ' ButtonList
                     With .Data(eassCtrls.ctButtonListe)
-                        .TypeOfControl = assControlType.ctButtonList
+                        .TypeOfControl = assControlType.eOptionButton
                         .Caption = "&Übergabepersonen löschen"
                         .TitleWidth = -2
                     End With
 
                     ' TBFill
                     With .Data(eassCtrls.ctUebergabePerson)
-                        .TypeOfControl = assControlType.ctTBFill
+                        .TypeOfControl = assControlType.eLabel
                         .Caption = "Übergabeperson"
                         .Data = mListOfPersons
                         .Result = mPerson
@@ -714,8 +714,8 @@ Public Class clsZU840
                     .ButtonEnabled(eassCtrls.Preview) = True
                     .Elemente = 17
                     With .Data(eassCtrls.ctVonDR)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.NumEdit
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .MaxLength = Allgemein.DrNummerLength
                         .ShowUpDown = False
                         .RaiseEvents = True
@@ -726,8 +726,8 @@ Public Class clsZU840
                     End With
                     With .Data(eassCtrls.ctBisDR)
                         .SameLine = True
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.NumEdit
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .MaxLength = Allgemein.DrNummerLength
                         .ShowUpDown = False
                         .Caption = "&Bis DR.-Nr."
@@ -736,12 +736,12 @@ Public Class clsZU840
 
                     With .Data(eassCtrls.ctDrittschuldner)
                         If mGleicheDrittSchuldner Then
-                            .TypeOfControl = assControlType.ctCheckedListbox
+                            .TypeOfControl = assControlType.eListChecked
                             .Hilfe = "Für welche(n) Drittschuldner"
                             .Data = mDrittschuldner
                         Else
                             ' Without matching third-party debtors the list control is not shown.
-                            .TypeOfControl = assControlType.ctUnknown
+                            .TypeOfControl = assControlType.eNothing
                         End If
                     End With
 
@@ -754,15 +754,15 @@ Public Class clsZU840
                     End If
 
                     With .Data(eassCtrls.ctDatumZust)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.DateEdit
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typDATUM
                         .MaxLength = 8
                         .Caption = "&Datum d. Zust."
                         .Result = mDatum
                     End With
                     With .Data(eassCtrls.ctUhrzeitZust)
                         .SameLine = True
-                        .TypeOfControl = assControlType.ctEdit
+                        .TypeOfControl = assControlType.eEditField
                         .MaxLength = 10
                         .Caption = "&Uhrzeit d. Zust."
                         .Result = mUhrzeit
@@ -776,7 +776,7 @@ Public Class clsZU840
 
                     ' Option 1 prints the answers and option 2 the written reply. This matches
                     ' mAntwortenDrucken = (value = 1) on save.
-                    .CreateOptions(eassCtrls.ctAntwortAufFragenDrucken, , "A&ntworten zu Fragen 1-5 drucken|&Schriftliche Beantwortung drucken", 1, If(mAntwortenDrucken, 1, 2))
+                    .CreateOptions(eassCtrls.ctAntwortAufFragenDrucken, Nothing, "A&ntworten zu Fragen 1-5 drucken|&Schriftliche Beantwortung drucken", 1, If(mAntwortenDrucken, 1, 2))
                     .CreateCheckbox(eassCtrls.ctNebstBeglAbschrift, "Passus ""nebst einer beglaub. Abschrift d. ZU"" &NICHT drucken", mNebstNichtDrucken)
                     .CreateCheckbox(eassCtrls.ctPostUebergabeVermerk, "Ohne Post&übergabevermerk drucken", mPostUebergabeNichtDrucken)
                     If mGleicheDrittSchuldner Then _
@@ -792,31 +792,31 @@ Public Class clsZU840
     ''' All settings are persisted before the real print, so they are kept even if printing fails.
     ''' </summary>
     Private Sub Assi_AssReady() Handles Assi.AssReady
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY840, "Drucker", mDevice(0))
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY840, "Schacht", mSchacht(0))
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY840, "SplitterDistance1", mSplitterDistance1)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "Drucker", mDevice(0))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "Schacht", mSchacht(0))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "SplitterDistance1", mSplitterDistance1)
         If Allgemein.Schalter.Z840VerschiedeneDrucker Then
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY840, "Drucker1", mDevice(1))
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY840, "Schacht1", mSchacht(1))
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY840, "Drucker2", mDevice(2))
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY840, "Schacht2", mSchacht(2))
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY840, "SplitterDistance2", mSplitterDistance2)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY840, "SplitterDistance3", mSplitterDistance3)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "Drucker1", mDevice(1))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "Schacht1", mSchacht(1))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "Drucker2", mDevice(2))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "Schacht2", mSchacht(2))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "SplitterDistance2", mSplitterDistance2)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY840, "SplitterDistance3", mSplitterDistance3)
         End If
 
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Person", mPerson)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Uhrzeit", mUhrzeit)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Datum", mDatum)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "PostZU", mDruckPZU)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Person", mPerson)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Uhrzeit", mUhrzeit)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Datum", mDatum)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "PostZU", mDruckPZU)
         ' Registry value names are case-insensitive, so this matches the name read in InitAssi.
         clsRtm.BoolOption(REGKEY, "GleicheDrittschuldner") = mGleicheDrittSchuldner
         clsRtm.BoolOption(REGKEY, "Unterschrift") = mOhneUnterschrift
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Seiten", mSeiten)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Seiten", mSeiten)
         clsRtm.BoolOption(REGKEY, "NebstNichtDrucken") = mNebstNichtDrucken
         clsRtm.BoolOption(REGKEY, "AntwortenDrucken") = mAntwortenDrucken
         clsRtm.BoolOption(REGKEY, "OhnePostuebergabeDrucken") = mPostUebergabeNichtDrucken
         clsRtm.BoolOption(REGKEY, "ErledigungsdatumEintragen") = mErledigungsdatumEintragen
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "ListOfPersons", mListOfPersons)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "ListOfPersons", mListOfPersons)
         If mGleicheDrittSchuldner Then _
             clsRtm.BoolOption(REGKEY, "MitKostenDoku") = mMitKostenDoku
 
@@ -925,7 +925,7 @@ Public Class clsZU840
                                 ds = ds & Right(mJahr, 2)
                                 da = Allgemein.Register.Akte(mRegister, ds, , Nothing)
                                 If Not da Is Nothing Then
-                                    If da.Fehler = AktenFehler.NoError Then
+                                    If da.Fehler = AktenFehler.keinFehler Then
                                         Nr = da.AnzahlDrittschuldner
                                         If Nr > 0 Then
                                             With da

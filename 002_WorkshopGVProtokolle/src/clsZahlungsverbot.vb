@@ -106,15 +106,15 @@ Public Class clsZahlungsverbot
 
     Private Sub InitAssi()
 
-        mDruckerName = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Drucker")
-        mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Schacht"))
-        mUhrzeit = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Uhrzeit")
-        mDatum = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Datum")
+        mDruckerName = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+        mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+        mUhrzeit = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Uhrzeit")
+        mDatum = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Datum")
         mGleicheDrittSchuldner = clsRtm.BoolOption(REGKEY, "GleicheDrittSchuldner")
-        mPerson = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Person")
+        mPerson = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Person")
         mNurZV = clsRtm.BoolOption(REGKEY, "Nur Zahlungsverbote")
         mNurPDF = clsRtm.BoolOption(REGKEY, "NurPDF")
-        mSeiten = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Seiten")
+        mSeiten = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Seiten")
         mMitEinlegung = clsRtm.BoolOption(REGKEY, "MitEinlegung")
 
         ' Two flags, one per copy of the certificate, in the order Abschrift 1 and Abschrift
@@ -123,7 +123,7 @@ Public Class clsZahlungsverbot
 
         If Len(mDatum) = 0 Then mDatum = clsCommon.DateTo6(Allgemein.GVDatum)
         mJahr = CStr(Gemeinsam.GVJahr())
-        mRegister = eSperren.Verfahren
+        mRegister = eSperren.DR1
         ' The cost documentation option only exists together with the same-debtor check. When
         ' that check is off, the stored choice is ignored and the flag is forced off.
         If mGleicheDrittSchuldner Then
@@ -157,11 +157,11 @@ Public Class clsZahlungsverbot
 
         If mLetzte = 0 Then
             answer = clsRtm.WSMsgBox("Es existieren noch keine Akten für das laufende Jahr." & vbCr & _
-                                     vbCr & "Möchten Sie Akten aus dem Vorjahr bearbeiten?", FRMCAPTION, WSMsgBoxButtons.YesNo, TDStandardIcon.TD_QUESTION_ICON)
+                                     vbCr & "Möchten Sie Akten aus dem Vorjahr bearbeiten?", FRMCAPTION, WSMsgBoxButtons.YesNo, TDStandardIcon.Question)
 
             ' On yes, mJahr moves to the previous year, so later case lookups and the year
             ' field use that year.
-            If answer = TaskDialogResult.TDResYes Then
+            If answer = TaskDialogResult.Yes Then
                 mJahr = CStr(Gemeinsam.GVJahr() - 1)
                 mLetzte = Allgemein.Register.LetzteAkte(mRegister, Gemeinsam.GVJahr() - 1)
             End If
@@ -236,7 +236,7 @@ Public Class clsZahlungsverbot
             If akt IsNot Nothing Then
                 With akt
                     If PDF Then
-                        mDrucker.Copytype = Druck.eCopyTypes.Pdf
+                        mDrucker.Copytype = Druck.eCopyTypes.CopyToPDF
                         mDrucker.DocPath = .DocPath
                     End If
                     ' Cases without third-party debtors are skipped entirely, with no print,
@@ -282,13 +282,13 @@ Public Class clsZahlungsverbot
                                 ' affects this statistics entry and every later debtor and
                                 ' case in the run. The DATUM and UHRZEIT variables were
                                 ' already set before the loop.
-                                If Allgemein.Schalter.Bundesland = eBundeslaender.HE Then
+                                If Allgemein.Schalter.Bundesland = eBundeslaender.HESSEN Then
                                     ' HE setzt kein Datum/Uhrzeit
                                     mDatum = Nothing
                                     mUhrzeit = Nothing
                                 End If
 
-                                .ZUStatistik.Add(clsCommon.DateTo8(mDatum), mUhrzeit, eAdresse.Drittschuldner, x, TypZUStatistik.Erlassschreiben)
+                                .ZUStatistik.Add(clsCommon.DateTo8(mDatum), mUhrzeit, eAdresse.DrittSchldner, x, TypZUStatistik.PersZU, False, Nothing, False, True)
                                 .Schreiben()
                             End If
                         Next
@@ -365,8 +365,8 @@ Public Class clsZahlungsverbot
                     With .Data(eAssi.ctJahrgang)
                         .Hilfe = "Wählen Sie einen Jahrgang aus"
                         .Caption = "&Jahrgang"
-                        .TypeOfControl = assControlType.ContText
-                        .Typ = eEditfieldTypen.NummerEdit
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .MaxLength = 4
                         .Result = mJahr
                         .ShowUpDown = True
@@ -374,7 +374,7 @@ Public Class clsZahlungsverbot
 
                     With .Data(eAssi.ctDrittschldnWieErsteAkte)
                         .Hilfe = vbCr & "Wenn diese Option gewählt wird, wird sichergestellt, dass alle Drittschuldner mit dem aus der ersten gewählten Sache identisch sind."
-                        .TypeOfControl = assControlType.ContCheckbox
+                        .TypeOfControl = assControlType.eChkBox
                         .Caption = "&Drittschuldner wie in der ersten gewählten Akte"
                         If mGleicheDrittSchuldner Then
                             .Result = "1"
@@ -385,7 +385,7 @@ Public Class clsZahlungsverbot
 
                     With .Data(eAssi.ctNurZahlungsverbot)
                         .Hilfe = vbCr & "Wenn diese Option gewählt wir, wird überprüft, ob ein zuzust. Schriftstück einer Akte ein Zahlungsverbot ist"
-                        .TypeOfControl = assControlType.ContCheckbox
+                        .TypeOfControl = assControlType.eChkBox
                         .Caption = "Nur Za&hlungsverbote drucken"
                         If mNurZV Then
                             .Result = "1"
@@ -396,7 +396,7 @@ Public Class clsZahlungsverbot
 
                     With .Data(eAssi.ctUebergabePerson)
                         .Hilfe = vbCr
-                        .TypeOfControl = assControlType.ContText
+                        .TypeOfControl = assControlType.eEditField
                         .MaxLength = 200
                         .Caption = "Übergabe&person"
                         .Result = mPerson
@@ -404,7 +404,7 @@ Public Class clsZahlungsverbot
                     End With
 
                     With .Data(eAssi.ctEinlegung)
-                        .TypeOfControl = assControlType.ContCheckbox
+                        .TypeOfControl = assControlType.eChkBox
                         .Caption = "Passus zur Ei&nlegung drucken"
 
                         If mMitEinlegung Then
@@ -431,8 +431,8 @@ Public Class clsZahlungsverbot
 
                     With .Data(eAssi.ctVonDR)
                         .AutoSelect = True
-                        .TypeOfControl = assControlType.ContText
-                        .Typ = eEditfieldTypen.NummerEdit
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .MaxLength = Allgemein.DrNummerLength
                         .ShowUpDown = False
                         .Caption = "&Von DR.-Nr."
@@ -446,8 +446,8 @@ Public Class clsZahlungsverbot
 
                     With .Data(eAssi.ctBisDR)
                         .AutoSelect = True
-                        .TypeOfControl = assControlType.ContText
-                        .Typ = eEditfieldTypen.NummerEdit
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .MaxLength = Allgemein.DrNummerLength
                         .ShowUpDown = False
                         .Caption = "&Bis DR.-Nr."
@@ -461,22 +461,22 @@ Public Class clsZahlungsverbot
                                      mSplitterDistance)
 
                     With .Data(eAssi.ctDatumZustellung)
-                        .TypeOfControl = assControlType.ContText
-                        .Typ = eEditfieldTypen.DatumEdit
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typDATUM
                         .MaxLength = 8
                         .Caption = "&Datum d. Zust."
                         .Result = mDatum
                     End With
 
                     With .Data(eAssi.ctUhrzeit)
-                        .TypeOfControl = assControlType.ContText
+                        .TypeOfControl = assControlType.eEditField
                         .MaxLength = 10
                         .Caption = "&Uhrzeit d. Zust."
                         .Result = mUhrzeit
                     End With
 
                     With .Data(eAssi.ctAbschrift1)
-                        .TypeOfControl = assControlType.ContCheckbox
+                        .TypeOfControl = assControlType.eChkBox
                         .Caption = "Abschrift &1 der ZU drucken"
 
                         ' mSeiten holds the two copy flags here, "1" or "0" each, as stored in
@@ -491,7 +491,7 @@ Public Class clsZahlungsverbot
 
 
                     With .Data(eAssi.ctAbschrift2)
-                        .TypeOfControl = assControlType.ContCheckbox
+                        .TypeOfControl = assControlType.eChkBox
                         .Caption = "Abschrift &2 der ZU drucken"
 
                         If Len(mSeiten) >= 2 Then
@@ -503,7 +503,7 @@ Public Class clsZahlungsverbot
 
                     If mGleicheDrittSchuldner Then
                         With .Data(eAssi.ctGleicheDrittSchldn)
-                            .TypeOfControl = assControlType.ContCheckbox
+                            .TypeOfControl = assControlType.eChkBox
                             .Caption = "&Kosten- und Zustellungsdokumentation drucken"
 
                             If mMitKostenDoku Then
@@ -588,15 +588,15 @@ Public Class clsZahlungsverbot
     ''' stored in its two-flag form, before DruckVerbot prepends the page-1 flag.
     ''' </summary>
     Private Sub Assi_AssReady() Handles Assi.AssReady
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Person", mPerson)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Drucker", mDruckerName)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Schacht", mSchacht)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Uhrzeit", mUhrzeit)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Datum", mDatum)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Person", mPerson)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDruckerName)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Uhrzeit", mUhrzeit)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Datum", mDatum)
         clsRtm.BoolOption(REGKEY, "GleicheDrittschuldner") = mGleicheDrittSchuldner
         clsRtm.BoolOption(REGKEY, "Nur Zahlungsverbote") = mNurZV
         clsRtm.BoolOption(REGKEY, "NurPDF") = mNurPDF
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Seiten", mSeiten)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Seiten", mSeiten)
         clsRtm.BoolOption(REGKEY, "MitEinlegung") = mMitEinlegung
 
         ' When the same-debtor check is off, the cost documentation choice saved earlier is

@@ -220,7 +220,7 @@ Public Class frmEB2Overview
             Case CInt(myButtons.btnAbbruch)
                 ' Without unsaved changes neither event is raised here.
                 If mDirty Then
-                    If WSMsgBox("Möchten Sie die Änderungen speichern?", "Speichern", WSMsgBoxButtons.vbYesNo, TDStandardIcon.tdiWarning, Nothing) = TaskDialogResult.Yes Then
+                    If WSMsgBox("Möchten Sie die Änderungen speichern?", "Speichern", WSMsgBoxButtons.YesNo, TDStandardIcon.Warning, Nothing) = TaskDialogResult.Yes Then
                         Me.SaveData()
                         RaiseEvent Ready(Me, New EB2EventArgs(mEB2Data))
                     Else
@@ -263,7 +263,7 @@ Public Class frmEB2Overview
 
             Case CInt(myButtons.btnDeleteAbschnittB)
                 If mAbschnittB IsNot Nothing Then
-                    If WSMsgBox("Möchten Sie den Abschnitt B nun löschen?", "Löschen", WSMsgBoxButtons.vbYesNo, TDStandardIcon.tdiWarning, Nothing) = TaskDialogResult.Yes Then
+                    If WSMsgBox("Möchten Sie den Abschnitt B nun löschen?", "Löschen", WSMsgBoxButtons.YesNo, TDStandardIcon.Warning, Nothing) = TaskDialogResult.Yes Then
                         mAbschnittB = Nothing
                         ChangeButton(CInt(myButtons.btnAbschnittB), "Absch&nitt B", "Erfasst einen Abschnitt B")
                         ButtonEnabled(CInt(myButtons.btnDeleteAbschnittB)) = False
@@ -306,7 +306,7 @@ Public Class frmEB2Overview
     Private Sub DeleteAbschnittA(Index As Integer)
         ' Out-of-range indexes are ignored without asking the user.
         If Index >= 0 AndAlso Index <= mListAbschnittA.Count - 1 Then
-            If WSMsgBox("Möchten Sie den ausgewählten Abschnitt A wirklich löschen?", "Löschen", WSMsgBoxButtons.vbYesNo, TDStandardIcon.tdiWarning, Nothing) = TaskDialogResult.Yes Then
+            If WSMsgBox("Möchten Sie den ausgewählten Abschnitt A wirklich löschen?", "Löschen", WSMsgBoxButtons.YesNo, TDStandardIcon.Warning, Nothing) = TaskDialogResult.Yes Then
                 ' The list and the list view share indexes, so the same position is removed from
                 ' both to keep them aligned.
                 mListAbschnittA.RemoveAt(Index)

@@ -134,7 +134,7 @@ Partial Class frmPersZU
         Me.tblPersZU.SetColumnSpan(Me.wsDR, 2)
         Me.wsDR.Dock = System.Windows.Forms.DockStyle.Fill
         Me.wsDR.DRNr = Nothing
-        Me.wsDR.DRRegister = Workshop.GVDaten.Enums.eSperren.Exklusiv
+        Me.wsDR.DRRegister = Workshop.GVDaten.Enums.eSperren.DR1
         Me.wsDR.DRVisible = True
         Me.wsDR.EmptyMode = False
         Me.wsDR.ForeColor = System.Drawing.SystemColors.ControlText
@@ -240,7 +240,7 @@ Partial Class frmPersZU
         Me.txtVersatzY.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtVersatzY.TitleWidth = 80
         Me.txtVersatzY.TooltipText = Nothing
-        Me.txtVersatzY.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.NumExt
+        Me.txtVersatzY.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txtVersatzX
         '
@@ -282,7 +282,7 @@ Partial Class frmPersZU
         Me.txtVersatzX.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtVersatzX.TitleWidth = 80
         Me.txtVersatzX.TooltipText = Nothing
-        Me.txtVersatzX.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.NumExt
+        Me.txtVersatzX.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'prnPersZU
         '
@@ -423,7 +423,7 @@ Partial Class frmPersZU
         Me.txtNichtVor.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtNichtVor.TitleWidth = 80
         Me.txtNichtVor.TooltipText = Nothing
-        Me.txtNichtVor.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Time
+        Me.txtNichtVor.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typDRUCKBAR
         '
         'txtPLZOrt
         '

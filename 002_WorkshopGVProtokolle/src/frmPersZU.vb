@@ -14,7 +14,7 @@ Public Class frmPersZU
     End Function
 
     Private Sub frmPersZU_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        mSplitterDistance = IntVal(RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Splitterdistance"))
+        mSplitterDistance = IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Splitterdistance"))
         ' A stored value of zero or less keeps the designer's splitter position.
         If mSplitterDistance > 0 Then prnPersZU.SplitterDistance = mSplitterDistance
         ' These runtime settings override the designer's False.
@@ -27,6 +27,6 @@ Public Class frmPersZU
 
     Private Sub frmPersZU_Unload(ByRef Cancel As Boolean) Handles MyBase.Unload
         ' Saved on every unload so the next load can restore the printer panel layout.
-        RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Splitterdistance", prnPersZU.SplitterDistance)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Splitterdistance", prnPersZU.SplitterDistance)
     End Sub
 End Class

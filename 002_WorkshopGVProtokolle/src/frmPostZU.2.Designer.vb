@@ -215,7 +215,7 @@ Partial Class frmPostZU
       Me.wsDR.BtnSuchenVisible = False
       Me.wsDR.Caption = "DR-&Nr."
       Me.wsDR.DRNr = Nothing
-      Me.wsDR.DRRegister = Workshop.GVDaten.Enums.eSperren.Sperren
+      Me.wsDR.DRRegister = Workshop.GVDaten.Enums.eSperren.DR1
       Me.wsDR.DRVisible = True
       Me.wsDR.EmptyMode = False
       Me.wsDR.ForeColor = System.Drawing.SystemColors.ControlText
@@ -547,7 +547,7 @@ Partial Class frmPostZU
       Me.txtUebergabedatum.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
       Me.txtUebergabedatum.TitleWidth = 95
       Me.txtUebergabedatum.TooltipText = Nothing
-      Me.txtUebergabedatum.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Datum
+      Me.txtUebergabedatum.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typDATUM
       '
       'optAkte
       '
@@ -637,7 +637,7 @@ Partial Class frmPostZU
       Me.txtDatumEV.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
       Me.txtDatumEV.TitleWidth = 80
       Me.txtDatumEV.TooltipText = Nothing
-      Me.txtDatumEV.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Datum
+      Me.txtDatumEV.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typDATUM
       '
       'optLadungVAK
       '
@@ -691,7 +691,7 @@ Partial Class frmPostZU
       Me.txtUhrzeitVAK.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
       Me.txtUhrzeitVAK.TitleWidth = 80
       Me.txtUhrzeitVAK.TooltipText = Nothing
-      Me.txtUhrzeitVAK.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Datum
+      Me.txtUhrzeitVAK.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typDATUM
       '
       'optSonstige
       '
@@ -842,7 +842,7 @@ Partial Class frmPostZU
       Me.txtBarcode.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
       Me.txtBarcode.TitleWidth = 80
       Me.txtBarcode.TooltipText = Nothing
-      Me.txtBarcode.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Text
+      Me.txtBarcode.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
       '
       'lstAdresse
       '
@@ -915,7 +915,7 @@ Partial Class frmPostZU
       Me.wsAdr.Record = Nothing
       Me.wsAdr.RecordSet = Nothing
       Me.wsAdr.RecTresor = Nothing
-      Me.wsAdr.SaveType = Workshop.WSRtmNet.wsAdr.eSaveType.STNone
+      Me.wsAdr.SaveType = Workshop.WSRtmNet.wsAdr.eSaveType.sOhneSpeichern
       Me.wsAdr.ShowInfoImages = False
       Me.wsAdr.Size = New System.Drawing.Size(404, 131)
       Me.wsAdr.SpecialCR = True
@@ -1091,7 +1091,7 @@ Partial Class frmPostZU
       Me.txtOrt.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
       Me.txtOrt.TitleWidth = 80
       Me.txtOrt.TooltipText = Nothing
-      Me.txtOrt.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Text
+      Me.txtOrt.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
       '
       'txtStrasse
       '
@@ -1133,7 +1133,7 @@ Partial Class frmPostZU
       Me.txtStrasse.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
       Me.txtStrasse.TitleWidth = 80
       Me.txtStrasse.TooltipText = Nothing
-      Me.txtStrasse.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Text
+      Me.txtStrasse.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
       '
       'chkAbweichendeAnschrift
       '
@@ -1399,7 +1399,7 @@ Partial Class frmPostZU
       Me.txtVersatzX.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
       Me.txtVersatzX.TitleWidth = 80
       Me.txtVersatzX.TooltipText = Nothing
-      Me.txtVersatzX.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Dezimal1
+      Me.txtVersatzX.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typWERT
       '
       'txtVersatzY
       '
@@ -1441,7 +1441,7 @@ Partial Class frmPostZU
       Me.txtVersatzY.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
       Me.txtVersatzY.TitleWidth = 80
       Me.txtVersatzY.TooltipText = Nothing
-      Me.txtVersatzY.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Dezimal1
+      Me.txtVersatzY.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typWERT
       '
       'prnGelb
       '

@@ -65,24 +65,24 @@ Partial Public Class frmPostZU
         If mVonBis Then
             lstSchriftstuecke.Items.Add("Automatik!")
         ElseIf mAkte IsNot Nothing Then
-            Dim item As wsListItem
+            Dim item As WSRtmNet.wsListItem
             With mAkte.Titel
                 ' In the Zwang register every title is listed and checked. In Manuell, a title is
                 ' checked only when it has a delivery date.
                 Select Case mRegister
-                    Case Enums.eSperren.Zwang
+                    Case Enums.eSperren.DR2
                         For i As Integer = 1 To .Count
-                            item = New wsListItem(.Titel(i).Name, -1)
+                            item = New WSRtmNet.wsListItem(.Titel(i).Name, -1)
                             With lstSchriftstuecke
                                 .Items.Add(item)
                                 lstSchriftstuecke.SetItemChecked(lstSchriftstuecke.Items.Count - 1, True)
                             End With
                             item = Nothing
                         Next
-                    Case Enums.eSperren.Manuell
+                    Case Enums.eSperren.DR1
                         For i As Integer = 1 To .Count
                             With .Titel(i)
-                                item = New wsListItem(.Volltext(True), IntVal(Len(.Zustelldatum) = 0))
+                                item = New WSRtmNet.wsListItem(.Volltext(True), IntVal(Len(.Zustelldatum) = 0))
                                 lstSchriftstuecke.Items.Add(item)
                                 lstSchriftstuecke.SetItemChecked(lstSchriftstuecke.Items.Count - 1, Len(.Zustelldatum) > 0)
                             End With
@@ -114,20 +114,20 @@ Partial Public Class frmPostZU
             If Not mVonBis Then
                 With mAkte
                     DRNr = MachDRNr6st(DRNr, False)
-                    If .Fehler = AktenFehler.Kein Then
+                    If .Fehler = AktenFehler.keinFehler Then
 
                         ' List values encode the recipient. 1000 is the creditor, 2000 the
                         ' creditor's representative, 3000+n debtor n, 4000 the debtor's
                         ' representative, 5000+n third-party debtor n, 6000/7000 all debtors or
                         ' all third-party debtors, and 9999 another recipient. FuelleAdressFelder
                         ' decodes these ranges.
-                        Dim item As New wsListItem(.Glaeubiger.Name1 & " " & .Glaeubiger.Name2 & " (Gläubiger)", 1000)
+                        Dim item As New WSRtmNet.wsListItem(.Glaeubiger.Name1 & " " & .Glaeubiger.Name2 & " (Gläubiger)", 1000)
                         lstAdresse.Items.Add(item)
                         item = Nothing
 
                         With .GlVertreter
                             If Len(.Name1) + Len(.Name2) > 0 Then
-                                item = New wsListItem(.Name1 & " " & .Name2 & " (Gl.-Vertreter)", 2000)
+                                item = New WSRtmNet.wsListItem(.Name1 & " " & .Name2 & " (Gl.-Vertreter)", 2000)
                                 lstAdresse.Items.Add(item)
                                 item = Nothing
                             End If
@@ -137,7 +137,7 @@ Partial Public Class frmPostZU
                         AnzahlAdressen = lstAdresse.Items.Count
                         For A = 1 To .AnzahlSchuldner
                             With .Schuldner(A)
-                                item = New wsListItem(.Name1 & " " & .Name2 & " (Schuldner)", 3000 + A)
+                                item = New WSRtmNet.wsListItem(.Name1 & " " & .Name2 & " (Schuldner)", 3000 + A)
                                 lstAdresse.Items.Add(item)
                                 item = Nothing
                             End With
@@ -145,7 +145,7 @@ Partial Public Class frmPostZU
                         ' The "all" entry is added only when there are at least two debtors.
                         If .AnzahlSchuldner > 1 Then
                             AV(2) = lstAdresse.Items.Count
-                            item = New wsListItem("--- Alle Schuldner ---", 6000)
+                            item = New WSRtmNet.wsListItem("--- Alle Schuldner ---", 6000)
                             lstAdresse.Items.Add(item)
                             item = Nothing
                         End If
@@ -154,7 +154,7 @@ Partial Public Class frmPostZU
                             With .DrittSchuldner(A)
                                 AV(1) = lstAdresse.Items.Count
                                 If Len(.Name1) + Len(.Name2) > 0 Then
-                                    item = New wsListItem(.Name1 & " " & .Name2 & " (Drittschuldner)", 5000 + A)
+                                    item = New WSRtmNet.wsListItem(.Name1 & " " & .Name2 & " (Drittschuldner)", 5000 + A)
                                     lstAdresse.Items.Add(item)
                                     item = Nothing
                                 End If
@@ -162,14 +162,14 @@ Partial Public Class frmPostZU
                         Next
                         If .AnzahlDrittschuldner > 1 Then
                             AV(3) = lstAdresse.Items.Count
-                            item = New wsListItem("--- Alle Drittschuldner ---", 7000)
+                            item = New WSRtmNet.wsListItem("--- Alle Drittschuldner ---", 7000)
                             lstAdresse.Items.Add(item)
                             item = Nothing
                         End If
 
                         With .SchVertreter
                             If Len(.Name1) + Len(.Name2) > 0 Then
-                                item = New wsListItem(.Name1 & " " & .Name2 & " (Schuldn.Vertr.)", 4000)
+                                item = New WSRtmNet.wsListItem(.Name1 & " " & .Name2 & " (Schuldn.Vertr.)", 4000)
                                 lstAdresse.Items.Add(item)
                                 item = Nothing
                             End If
@@ -185,7 +185,7 @@ Partial Public Class frmPostZU
                 ' "Anderer Empfänger" is appended only after a real list. The click handler then
                 ' fills the address fields for the current selection.
                 If lstAdresse.Items.Count > 0 Then
-                    Dim item As New wsListItem("Anderer Empfänger", 9999)
+                    Dim item As New WSRtmNet.wsListItem("Anderer Empfänger", 9999)
                     lstAdresse.Items.Add(item)
                     item = Nothing
                     lstAdresse_Click(Nothing, Nothing)
@@ -195,25 +195,25 @@ Partial Public Class frmPostZU
                 ' fall in the same ranges as 6000 and 7000, so FuelleAdressFelder handles them the
                 ' same way.
                 With lstAdresse
-                    Dim item As wsListItem
+                    Dim item As WSRtmNet.wsListItem
                     If Schalter.DR1imDR2 Then
-                        item = New wsListItem("Autom. aus Zwangsvollstr. an Schuldner", 6000)
+                        item = New WSRtmNet.wsListItem("Autom. aus Zwangsvollstr. an Schuldner", 6000)
                         .Items.Add(item)
                         item = Nothing
-                        item = New wsListItem("Autom. aus Zwangsvollstr. an Drittschuldner", 7000)
+                        item = New WSRtmNet.wsListItem("Autom. aus Zwangsvollstr. an Drittschuldner", 7000)
                         .Items.Add(item)
                         item = Nothing
-                        item = New wsListItem("Autom. aus Zustellungen an Schuldner", 6001)
+                        item = New WSRtmNet.wsListItem("Autom. aus Zustellungen an Schuldner", 6001)
                         .Items.Add(item)
                         item = Nothing
-                        item = New wsListItem("Autom. aus Zustellungen an Drittschuldner", 7001)
+                        item = New WSRtmNet.wsListItem("Autom. aus Zustellungen an Drittschuldner", 7001)
                         .Items.Add(item)
                         item = Nothing
                     Else
-                        item = New wsListItem("Automatisch an Schuldner", 6000)
+                        item = New WSRtmNet.wsListItem("Automatisch an Schuldner", 6000)
                         .Items.Add(item)
                         item = Nothing
-                        item = New wsListItem("Automatisch an Drittschuldner", 7000)
+                        item = New WSRtmNet.wsListItem("Automatisch an Drittschuldner", 7000)
                         .Items.Add(item)
                         item = Nothing
                     End If
@@ -269,11 +269,11 @@ Partial Public Class frmPostZU
         ' The click handler is called explicitly with the matching button as sender. Setting
         ' Checked in code does not raise Click.
         Select Case Welchen
-            Case eSchriftstuecke.Akte : optAkte.Checked = True : optAkte_Click(optAkte, Nothing)
-            Case eSchriftstuecke.Anordnung : optEintragungsanordnung.Checked = True : optAkte_Click(optEintragungsanordnung, Nothing)
-            Case eSchriftstuecke.EV : optLadungEV.Checked = True : optAkte_Click(optLadungEV, Nothing)
-            Case eSchriftstuecke.VAK : optLadungVAK.Checked = True : optAkte_Click(optLadungVAK, Nothing)
-            Case eSchriftstuecke.Sonstige : optSonstige.Checked = True : optAkte_Click(optSonstige, Nothing)
+            Case eSchriftstuecke.esAusAkte : optAkte.Checked = True : optAkte_Click(optAkte, Nothing)
+            Case eSchriftstuecke.esEintragungsanordnung : optEintragungsanordnung.Checked = True : optAkte_Click(optEintragungsanordnung, Nothing)
+            Case eSchriftstuecke.esLadungEV : optLadungEV.Checked = True : optAkte_Click(optLadungEV, Nothing)
+            Case eSchriftstuecke.esLadungVAK : optLadungVAK.Checked = True : optAkte_Click(optLadungVAK, Nothing)
+            Case eSchriftstuecke.esSonstige : optSonstige.Checked = True : optAkte_Click(optSonstige, Nothing)
         End Select
     End Sub
 
@@ -291,7 +291,7 @@ Partial Public Class frmPostZU
             sSeiten &= CStr(IntVal(aSeiten(A))) & " OR Seite = "
         Next
         ' Cuts off the trailing " OR Seite = " left by the loop and closes the parenthesis.
-        sSeiten = Left(sSeiten, Len(sSeiten) - Len(" OR Seite = ")) & ")"
+        sSeiten = Strings.Left(sSeiten, Len(sSeiten) - Len(" OR Seite = ")) & ")"
 
         Return sSeiten
 
@@ -301,7 +301,7 @@ Partial Public Class frmPostZU
     Private Sub ChangeStatus()
 
         ' In the Zwang register the summons and registration options are hidden.
-        Dim blnEinschaltbar As Boolean = (mRegister <> eSperren.Zwang)
+        Dim blnEinschaltbar As Boolean = (mRegister <> eSperren.DR2)
         optLadungEV.Visible = blnEinschaltbar
         optLadungVAK.Visible = blnEinschaltbar
         optEintragungsanordnung.Visible = blnEinschaltbar
@@ -323,7 +323,7 @@ Partial Public Class frmPostZU
         mSelectedListIndex = -1
 
         'Seiten
-        If Len(mSeiten) = 0 Then mSeiten = RegLesen(HKeys.User, REGKEY, "Seiten")
+        If Len(mSeiten) = 0 Then mSeiten = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Seiten")
 
         'Mit Übergabe
         If Len(mMitUebergabe) > 0 Then
@@ -334,77 +334,77 @@ Partial Public Class frmPostZU
             If IntVal(mMitUebergabe) <> 0 And intPos = 0 Then
                 mSeiten &= "3"
             ElseIf IntVal(mMitUebergabe) = 0 And intPos > 0 Then
-                mSeiten = Left(mSeiten, intPos - 1) & Mid(mSeiten, intPos + 1)
+                mSeiten = Strings.Left(mSeiten, intPos - 1) & Mid(mSeiten, intPos + 1)
             End If
         End If
 
         'Post
-        mPostName = RegLesen(HKeys.User, REGKEY, "Postname")
-        mPost = IntVal(RegLesen(HKeys.User, REGKEY, "Post"))
+        mPostName = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Postname")
+        mPost = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Post"))
 
         'Drucker
-        mDruckerGelb = RegLesen(HKeys.User, REGKEY, "Drucker Gelb")
-        strWert = RegLesen(HKeys.User, REGKEY, "Duplex Gelb")
+        mDruckerGelb = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker Gelb")
+        strWert = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex Gelb")
         ' Zero means simplex. Any other number means vertical duplex.
         mDuplexGelb = IIf(IntVal(strWert) = 0, Duplex.Simplex, Duplex.Vertical)
         ' Values still stored under the old keys in REGKEY are copied to REGKEY_GELB and then
         ' deleted. After that, later calls take the Else branch. The duplex value copied here is
         ' the one read just before.
         If Len(mDruckerGelb) > 0 Then
-            mSchachtGelb = IntVal(RegLesen(HKeys.User, REGKEY, "Schacht Gelb"))
-            RegSchreiben(HKeys.User, REGKEY_GELB, "Duplex", strWert)
-            RegSchreiben(HKeys.User, REGKEY_GELB, "Drucker", mDruckerGelb)
-            RegSchreiben(HKeys.User, REGKEY_GELB, "Schacht", mSchachtGelb)
-            RegLoeschen(HKeys.User, REGKEY, "Drucker Gelb")
-            RegLoeschen(HKeys.User, REGKEY, "Schacht Gelb")
-            RegLoeschen(HKeys.User, REGKEY, "Duplex Gelb")
+            mSchachtGelb = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht Gelb"))
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY_GELB, "Duplex", strWert)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY_GELB, "Drucker", mDruckerGelb)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY_GELB, "Schacht", mSchachtGelb)
+            RegLoeschen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker Gelb")
+            RegLoeschen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht Gelb")
+            RegLoeschen(HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex Gelb")
         Else
-            mDruckerGelb = RegLesen(HKeys.User, REGKEY_GELB, "Drucker")
-            mSchachtGelb = IntVal(RegLesen(HKeys.User, REGKEY_GELB, "Schacht"))
-            strWert = RegLesen(HKeys.User, REGKEY_GELB, "Duplex")
+            mDruckerGelb = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY_GELB, "Drucker")
+            mSchachtGelb = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY_GELB, "Schacht"))
+            strWert = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY_GELB, "Duplex")
             mDuplexGelb = IIf(IntVal(strWert) = 0, Duplex.Simplex, Duplex.Vertical)
         End If
         ' Duplex Rest is read before the printer check so that the migration below can copy the
         ' same value to REGKEY_REST.
-        strWert = RegLesen(HKeys.User, REGKEY, "Duplex Rest")
+        strWert = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex Rest")
         mDuplexRest = IIf(IntVal(strWert) = 0, Duplex.Simplex, Duplex.Vertical)
-        mDruckerRest = RegLesen(HKeys.User, REGKEY, "Drucker Rest")
+        mDruckerRest = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker Rest")
         If Len(mDruckerRest) > 0 Then
-            mSchachtRest = IntVal(RegLesen(HKeys.User, REGKEY, "Schacht Rest"))
-            RegSchreiben(HKeys.User, REGKEY_REST, "Duplex", strWert)
-            RegSchreiben(HKeys.User, REGKEY_REST, "Drucker", mDruckerRest)
-            RegSchreiben(HKeys.User, REGKEY_REST, "Schacht", mSchachtRest)
-            RegLoeschen(HKeys.User, REGKEY, "Drucker Rest")
-            RegLoeschen(HKeys.User, REGKEY, "Schacht Rest")
-            RegLoeschen(HKeys.User, REGKEY, "Duplex Rest")
+            mSchachtRest = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht Rest"))
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY_REST, "Duplex", strWert)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY_REST, "Drucker", mDruckerRest)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY_REST, "Schacht", mSchachtRest)
+            RegLoeschen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker Rest")
+            RegLoeschen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht Rest")
+            RegLoeschen(HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex Rest")
         Else
-            mDruckerRest = RegLesen(HKeys.User, REGKEY_REST, "Drucker")
-            mSchachtRest = IntVal(RegLesen(HKeys.User, REGKEY_REST, "Schacht"))
-            strWert = RegLesen(HKeys.User, REGKEY_REST, "Duplex")
+            mDruckerRest = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY_REST, "Drucker")
+            mSchachtRest = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY_REST, "Schacht"))
+            strWert = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY_REST, "Duplex")
             mDuplexRest = IIf(IntVal(strWert) = 0, Duplex.Simplex, Duplex.Vertical)
         End If
 
         'Weitersenden
-        mWeiterSenden = RegLesen(HKeys.User, REGKEY, "Weitersenden")
+        mWeiterSenden = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Weitersenden")
 
         'Vermerke
-        mVermerke = RegLesen(HKeys.User, REGKEY, "Vermerke")
-        mVermerkText = RegLesen(HKeys.User, REGKEY, "VermerkeText")
+        mVermerke = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Vermerke")
+        mVermerkText = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "VermerkeText")
 
         'Übergabe
-        mUebergabe = RegLesen(HKeys.User, REGKEY, "Übergabe")
+        mUebergabe = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Übergabe")
         If Not mOhneHinweise Then
             mHinweisAufUebergabe = BoolOption(REGKEY, "HinweisAufUebergabe")
             mHinweisAufVorblatt = BoolOption(REGKEY, "HinweisAufVorblatt")
         End If
-        mPrtID = IntVal(RegLesen(HKeys.User, REGKEY, "PrtID"))
-        mSelectedListIndex = IntVal(RegLesen(HKeys.User, REGKEY, "SelectedItem"))
+        mPrtID = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "PrtID"))
+        mSelectedListIndex = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "SelectedItem"))
 
         'Offsets
-        mOffsetX = WSVal(RegLesen(HKeys.User, REGKEY, "OffsetX"))
-        mOffsetY = WSVal(RegLesen(HKeys.User, REGKEY, "OffsetY"))
+        mOffsetX = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "OffsetX"))
+        mOffsetY = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "OffsetY"))
 
-        strWert = RegLesen(HKeys.User, REGKEY, "DruckRuecksendeAnschrift")
+        strWert = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "DruckRuecksendeAnschrift")
         ' A missing value means the return address is printed. Only an explicit zero turns it off.
         If Len(strWert) > 0 Then
             mDruckRuecksendeAnschrift = IntVal(strWert) <> 0
@@ -423,7 +423,7 @@ Partial Public Class frmPostZU
             If Len(mSeiten) > 0 Then
                 ' A leading "0" means no page is selected. The string is cleared, so every page
                 ' checkbox ends up unchecked.
-                If Left(mSeiten, 1) = "0" Then mSeiten = vbNullString
+                If Strings.Left(mSeiten, 1) = "0" Then mSeiten = vbNullString
                 chkVorderseite.Checked = (InStr(mSeiten, "1") > 0)
                 chkRueckseite.Checked = (InStr(mSeiten, "2") > 0)
                 chkUebergabe.Checked = (InStr(mSeiten, "3") > 0)
@@ -452,7 +452,7 @@ Partial Public Class frmPostZU
         If Len(mWeiterSenden) > 0 Then
             ' This uses the same digit encoding as the pages. It runs whether or not InitGUI is
             ' set.
-            If Left(mWeiterSenden, 1) = "0" Then mWeiterSenden = vbNullString
+            If Strings.Left(mWeiterSenden, 1) = "0" Then mWeiterSenden = vbNullString
             chkBezirkAG.Checked = (InStr(mWeiterSenden, "1") > 0)
             chkBezirkLG.Checked = (InStr(mWeiterSenden, "2") > 0)
             chkInland.Checked = (InStr(mWeiterSenden, "3") > 0)
@@ -460,7 +460,7 @@ Partial Public Class frmPostZU
 
         'Vermerke
         If Len(mVermerke) > 0 Then
-            If Left(mVermerke, 1) = "0" Then mVermerke = vbNullString
+            If Strings.Left(mVermerke, 1) = "0" Then mVermerke = vbNullString
             chkErsatzzustellungAusgeschlossen.Checked = (InStr(mVermerke, "1") > 0)
             chkKeineErsatzzustellung.Checked = (InStr(mVermerke, "2") > 0)
             chkNiederlegung.Checked = (InStr(mVermerke, "3") > 0)
@@ -468,15 +468,15 @@ Partial Public Class frmPostZU
             txtErsatzzustellungAn.Text = mVermerkText
             ' Two certificates are selected when the handover setting contains a "0".
             chk2Urkunden.Checked = (InStr(mUebergabe, "0") > 0)
-            chkAVR15.Visible = Schalter.Bundesland = Declarations.eBundeslaender.SH
+            chkAVR15.Visible = Schalter.Bundesland = Declarations.eBundeslaender.SCHLESWIG
             chkZuzustellendesSchriftstueck.Checked = Schalter.PostZUMitSchriftstueck
             chkDruckTagesdatum.Checked = Schalter.PostZUMitDatum
             chkZugestelltVorblatt.Checked = BoolOption(REGKEY, "DruckZugestelltAm")
             chkDruckRuecksendeanschrift.Checked = mDruckRuecksendeAnschrift
             chkRueckAG.Checked = BoolOption(REGKEY, "RuecksendungAG")
             chkAbweichendeAnschrift.Checked = BoolOption(REGKEY, "AndereRueckAdresse")
-            txtStrasse.Text = RegLesen(HKeys.User, REGKEY, "RueckAdresse0")
-            txtOrt.Text = RegLesen(HKeys.User, REGKEY, "RueckAdresse1")
+            txtStrasse.Text = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "RueckAdresse0")
+            txtOrt.Text = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "RueckAdresse1")
 
             mDruckZugestelltVorblatt = chkZugestelltVorblatt.Checked
             ' A zero offset is shown as an empty field rather than "0".

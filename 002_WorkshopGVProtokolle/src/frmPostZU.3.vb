@@ -35,7 +35,7 @@ Partial Public Class frmPostZU
                 mZustellAdresse = wsAdr.Adresse
             Else
                 If mSilentMode = False Then
-                    If mAnWen = eAnWen.eAndere Then mZustellAdresse = wsAdr.Adresse
+                    If mAnWen = eAnWen.adrAndere Then mZustellAdresse = wsAdr.Adresse
                 End If
             End If
         End If
@@ -78,7 +78,7 @@ Partial Public Class frmPostZU
                     If chkUebergabe.Checked = True Then
                         ' For eAO the checkboxes are ignored. Ausfertigung and Abschrift are
                         ' always struck, and Urschrift is explicitly set to "0".
-                        If mSchriftStueckArt = Enums.eSchriftstuecke.eAO Then
+                        If mSchriftStueckArt = Enums.eSchriftstuecke.esEintragungsanordnung Then
                             CVars.Add("1", "STRAUSFERTIGUNG")
                             CVars.Add("1", "STRABSCHRIFT")
                             CVars.Add("0", "STRURSCHRIFT")
@@ -103,14 +103,14 @@ Partial Public Class frmPostZU
             End Select
             ' Placeholder, so that SCHRIFTSTUECK1 exists for every type except ecKeines. It is
             ' replaced below for eSonstige, and for eEV, eVKK and eAO in interactive mode.
-            If Not mSchriftStueckArt = Enums.eSchriftstuecke.ecKeines Then
+            If Not mSchriftStueckArt = Enums.eSchriftstuecke.esKeineAuswahlVornehmen Then
                 On Error Resume Next
                 .Remove("SCHRIFTSTUECK1")
                 .Add("1", "SCHRIFTSTUECK1")
                 On Error GoTo 0
             End If
             Select Case mSchriftStueckArt
-                Case Enums.eSchriftstuecke.eSonstige
+                Case Enums.eSchriftstuecke.esSonstige
                     If mSilentMode = True Then
                         SchriftStueck = mDictSchriftStueck
                         SchriftStueckeAusCollectionLoeschen(CVars, eSchriftstueckCollection.ecSchriftStueck2)
@@ -123,13 +123,13 @@ Partial Public Class frmPostZU
                     SchriftStueckeAusCollectionLoeschen(CVars, eSchriftstueckCollection.ecSchriftStueck1)
                     .Add(SchriftStueck, "SCHRIFTSTUECK1")
 
-                Case Enums.eSchriftstuecke.eEV, Enums.eSchriftstuecke.eVKK, Enums.eSchriftstuecke.eAO
+                Case Enums.eSchriftstuecke.esLadungEV, Enums.eSchriftstuecke.esLadungVAK, Enums.eSchriftstuecke.esEintragungsanordnung
                     Select Case mSchriftStueckArt
-                        Case Enums.eSchriftstuecke.eEV
+                        Case Enums.eSchriftstuecke.esLadungEV
                             wsOpt = optLadungEV
-                        Case Enums.eSchriftstuecke.eVKK
+                        Case Enums.eSchriftstuecke.esLadungVAK
                             wsOpt = optLadungVAK
-                        Case Enums.eSchriftstuecke.eAO
+                        Case Enums.eSchriftstuecke.esEintragungsanordnung
                             wsOpt = optEintragungsanordnung
                     End Select
 
@@ -166,7 +166,7 @@ Partial Public Class frmPostZU
             If mUseVAR15 = True Then
                 ' The AO form replaces the selected form and prints without offsets. The old
                 ' values are kept so they can be restored at the end of the method.
-                If mSchriftStueckArt = Enums.eSchriftstuecke.eAO Or mSilentMode = True Then
+                If mSchriftStueckArt = Enums.eSchriftstuecke.esEintragungsanordnung Or mSilentMode = True Then
                     AlteID = mPrtID
                     AlterOffsetX = mOffsetX
                     AlterOffsetY = mOffsetY
@@ -192,7 +192,7 @@ Partial Public Class frmPostZU
                             mBarcode = GetNextPostBarcode()
                             WarnMeldung = "Bitte geben Sie den Barcode der Post-ZU für die Akte " & mAkte.SchoenDRNr() & _
                                 " (" & mAkte.Rubrum() & ") ein." & vbCr & "(Sie können dieses Eingabefeld auch leer lassen)."
-                            mBarcode = WSInputBox(eEditfieldTypen.Barcode, "Barcode", WarnMeldung, mBarcode)
+                            mBarcode = WSInputBox(eEditfieldTypen.typDRUCKBAR, "Barcode", WarnMeldung, mBarcode)
                         End If
                     End If
                 End If
@@ -437,7 +437,7 @@ Partial Public Class frmPostZU
         ' Restoring happens only for eAO. In silent mode with another type, mPrtID keeps
         ' IDPOSTZUEAO after this call.
         If mUseVAR15 = True Then
-            If mSchriftStueckArt = Enums.eSchriftstuecke.eAO Then
+            If mSchriftStueckArt = Enums.eSchriftstuecke.esEintragungsanordnung Then
                 If mPrtID <> AlteID Then 'damit kann sichergestellt werden, dass PrtID nur reseted wird, wenn sie zuvor im entsprechenden Block gesetzt wurde
                     mPrtID = AlteID
                     mOffsetX = AlterOffsetX
@@ -480,7 +480,7 @@ Partial Public Class frmPostZU
                 If UBound(mFormulare) < mSelectedListIndex Then Exit Sub
                 On Error GoTo 0
                 NpD = New Druck(Me, ProtokollName, 1, mPreview, mDruckerGelb, mSchachtGelb, _
-                    If(mDuplexGelb = System.Drawing.Printing.Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDMDUP_VERTICAL, Druck.eWSDruckKonstantenVB6.wsDMDUP_NONE))
+                    If(mDuplexGelb = System.Drawing.Printing.Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, Druck.eWSDruckKonstantenVB6.wsNormal))
                 With NpD
                     ' Offsets apply only to real prints of forms other than the blank and barcode
                     ' forms.
@@ -511,7 +511,7 @@ Partial Public Class frmPostZU
                         DruckeSeiten(mPrtID, mPreview, NpD, Nothing, mAkte, False, 0, mZustellAdresse, Duplex, mFormulare(mSelectedListIndex).Endlos, _
                                      False, Sql, 1, False, mSchachtGelb, ProtokollName)
                         ' The process is recorded only for a real print, not for a preview.
-                        If mPreview = False Then DBs.DBs.Vorgaenge.MachVorgang(eVorgaenge.ZUPrint, mAkte)
+                        If mPreview = False Then DBs.DBs.Vorgaenge.MachVorgang(eVorgaenge.PostZustellung, mAkte)
                         NpD.Print(mPreview)
                         NpD.Dispose()
                         NpD = Nothing

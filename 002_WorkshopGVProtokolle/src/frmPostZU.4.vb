@@ -15,7 +15,7 @@ Partial Public Class frmPostZU
 
         ' Silent mode never runs BuildResult, so the flag is read back from the value BuildResult
         ' stored; only "1" turns it on.
-        If mSilentMode Then mDruckZugestelltVorblatt = (clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "DruckZugestelltAm")) = 1)
+        If mSilentMode Then mDruckZugestelltVorblatt = (clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DruckZugestelltAm")) = 1)
 
         ' Errors are suppressed here so that removing an absent ZUGESTELLTAM entry, or adding a
         ' key that already exists, does not abort printing.
@@ -33,7 +33,7 @@ Partial Public Class frmPostZU
         ' prints, not to the preview.
         If mIstVordruck And Not mVordruckMitBlankoUebergabe Then
             If VorblattDrucken Then
-                Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.WSDRUCK_DUPLEXMODE_LONG, CType(-1, Druck.eWSDruckKonstantenVB6)))
+                Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, CType(-1, Druck.eWSDruckKonstantenVB6)))
                 With Druck
                     If Not mPreview Then
                         .OffSetX = mOffsetX
@@ -48,7 +48,7 @@ Partial Public Class frmPostZU
             Druck = Nothing
 
             If UebergabeID > 0 And UebergabenDrucken Then
-                Druck = New Druck(Me, "Übergabe", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.WSDRUCK_DUPLEXMODE_LONG, CType(-1, Druck.eWSDruckKonstantenVB6)))
+                Druck = New Druck(Me, "Übergabe", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, CType(-1, Druck.eWSDruckKonstantenVB6)))
                 With Druck
                     If Not mPreview Then
                         .OffSetX = mOffsetX
@@ -63,7 +63,7 @@ Partial Public Class frmPostZU
                 Druck = Nothing
             End If
         Else
-            Druck = New Druck(Me, "Übergabe", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.WSDRUCK_DUPLEXMODE_LONG, CType(-1, Druck.eWSDruckKonstantenVB6)))
+            Druck = New Druck(Me, "Übergabe", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, CType(-1, Druck.eWSDruckKonstantenVB6)))
 
             If VorblattDrucken And UebergabenDrucken Then
                 If clsRtm.IntVal(mUebergabe) = 1 Then
@@ -77,7 +77,7 @@ Partial Public Class frmPostZU
                         If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
                         Druck = Nothing
 
-                        Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.WSDRUCK_DUPLEXMODE_LONG, CType(-1, Druck.eWSDruckKonstantenVB6)))
+                        Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, CType(-1, Druck.eWSDruckKonstantenVB6)))
                         DruckeSeiten(IDVORBLATT, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, , , , , 1, , mSchachtRest, "Vorblatt zur Post-ZU")
                         Druck.Print(mPreview)
                         If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
@@ -87,7 +87,7 @@ Partial Public Class frmPostZU
                         DruckeSeiten(IDUEBERGABEURKUNDE, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, , , , , AnzahlExemplare, , mSchachtRest, "Postübergabeurkunden")
 
 
-                        Druck = New Druck(Me, "Übergabe", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.WSDRUCK_DUPLEXMODE_LONG, CType(-1, Druck.eWSDruckKonstantenVB6)))
+                        Druck = New Druck(Me, "Übergabe", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, CType(-1, Druck.eWSDruckKonstantenVB6)))
                         DruckeSeiten(IDVORBLATTPLUSUEBERGABEURKUNDE, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, mDuplexRest, , , , AnzahlExemplare, , mSchachtRest, "Postübergabeurkunde + Vorblatt")
 
                         Druck.Print(mPreview)
@@ -104,7 +104,7 @@ Partial Public Class frmPostZU
                         Druck = Nothing
 
                         AnzahlExemplare = 1
-                        Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.WSDRUCK_DUPLEXMODE_LONG, CType(-1, Druck.eWSDruckKonstantenVB6)))
+                        Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, CType(-1, Druck.eWSDruckKonstantenVB6)))
                         DruckeSeiten(IDVORBLATT, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, , , , , AnzahlExemplare, , mSchachtRest, "Vorblatt zur Post-ZU")
                         Druck.Print(mPreview)
                         If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
@@ -170,7 +170,7 @@ Partial Public Class frmPostZU
         If chkUebergabe.Checked Then mSeiten &= "3"
         If chkVorblatt.Checked Then mSeiten &= "4"
         If Len(mSeiten) = 0 Then mSeiten = "0"
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Seiten", mSeiten)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Seiten", mSeiten)
 
         mGemeinsam = chkAVR15.Checked
 
@@ -183,9 +183,9 @@ Partial Public Class frmPostZU
             mDuplexGelb = Duplex.Simplex
         End If
 
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY_GELB, "Drucker", mDruckerGelb)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY_GELB, "Schacht", mSchachtGelb)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY_GELB, "Duplex", CInt(mDuplexGelb))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY_GELB, "Drucker", mDruckerGelb)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY_GELB, "Schacht", mSchachtGelb)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY_GELB, "Duplex", CInt(mDuplexGelb))
 
         ' The "Rest" printer, tray and duplex setting are the ones the cover sheet and
         ' certificates are printed with.
@@ -197,16 +197,16 @@ Partial Public Class frmPostZU
             mDuplexRest = Duplex.Simplex
         End If
 
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY_REST, "Drucker", mDruckerRest)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY_REST, "Schacht", mSchachtRest)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY_REST, "Duplex", CInt(mDuplexRest))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY_REST, "Drucker", mDruckerRest)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY_REST, "Schacht", mSchachtRest)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY_REST, "Duplex", CInt(mDuplexRest))
 
         mWeiterSenden = Nothing
         If chkBezirkAG.Checked Then mWeiterSenden = "1"
         If chkBezirkLG.Checked Then mWeiterSenden &= "2"
         If chkInland.Checked Then mWeiterSenden &= "3"
         If Len(mWeiterSenden) = 0 Then mWeiterSenden = "0"
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Weitersenden", mWeiterSenden)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Weitersenden", mWeiterSenden)
 
         mVermerke = Nothing
         If chkErsatzzustellungAusgeschlossen.Checked Then mVermerke = "1"
@@ -214,13 +214,13 @@ Partial Public Class frmPostZU
         If chkNiederlegung.Checked Then mVermerke &= "3"
         If chkAngabeUhrzeit.Checked Then mVermerke &= "4"
         If Len(mVermerke) = 0 Then mVermerke = "0"
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Vermerke", mVermerke)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Vermerke", mVermerke)
 
         ' The text is only taken and saved while this option is checked. Otherwise the previously
         ' stored text stays in the registry.
         If chkKeineErsatzzustellung.Checked Then
             mVermerkText = txtErsatzzustellungAn.Text
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "VermerkeText", mVermerkText)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "VermerkeText", mVermerkText)
         End If
 
         ' The mapping is inverted: checked stores "0" and unchecked stores "1". The printing code
@@ -230,18 +230,18 @@ Partial Public Class frmPostZU
         Else
             mUebergabe = "1"
         End If
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Übergabe", mUebergabe)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Übergabe", mUebergabe)
 
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "DruckZugestelltAm", If(chkZugestelltVorblatt.Checked, "1", "0"))
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "DruckRuecksendeAnschrift", If(chkDruckRuecksendeanschrift.Checked, "1", "0"))
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "RuecksendungAG", If(chkRueckAG.Checked, "1", "0"))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DruckZugestelltAm", If(chkZugestelltVorblatt.Checked, "1", "0"))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DruckRuecksendeAnschrift", If(chkDruckRuecksendeanschrift.Checked, "1", "0"))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "RuecksendungAG", If(chkRueckAG.Checked, "1", "0"))
 
         mDruckRuecksendeAnschrift = chkDruckRuecksendeanschrift.Checked
 
         clsRtm.BoolOption(REGKEY, "AndereRueckAdresse") = chkAbweichendeAnschrift.Checked
 
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "RueckAdresse0", txtStrasse.Text)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "RueckAdresse1", txtOrt.Text)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "RueckAdresse0", txtStrasse.Text)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "RueckAdresse1", txtOrt.Text)
 
         ' 0 means the standard post and 1 a named other post office. txtPost_TextChanged keeps the
         ' options in the same mapping.
@@ -250,9 +250,9 @@ Partial Public Class frmPostZU
         Else
             mPost = 1
         End If
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Post", mPost)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Post", mPost)
         mPostName = txtPost.Text
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Postname", mPostName)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Postname", mPostName)
 
         mOffsetX = clsRtm.WSVal(txtVersatzX.Text)
         mOffsetY = clsRtm.WSVal(txtVersatzY.Text)
@@ -260,8 +260,8 @@ Partial Public Class frmPostZU
         ' A barcode is only kept for the barcode form and is cleared for every other form.
         If mPrtID = IDPOSTZUBARCODE Then mBarcode = txtBarcode.Text Else mBarcode = Nothing
 
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "OffsetX", mOffsetX)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "OffsetY", mOffsetY)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "OffsetX", mOffsetX)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "OffsetY", mOffsetY)
 
         clsRtm.BoolOption(REGKEY, "HinweisAufUebergabe") = chkUebergabeHinweis.Checked
         clsRtm.BoolOption(REGKEY, "HinweisAufVorblatt") = chkVorblattHinweis.Checked
@@ -333,6 +333,7 @@ Partial Public Class frmPostZU
     End Sub
 #End Region
 
+    Private Einlieferung As Boolean
     Private Sub cmdEinlieferung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEinlieferung.Click
 
         ' Guards against starting the same program again while the previous call has not returned.
@@ -354,7 +355,7 @@ Partial Public Class frmPostZU
             mAnWen = item.Wert
             ' Only "Sonstige" allows free address entry, which starts empty. Every other recipient
             ' is filled from the case and locked.
-            If mAnWen = eAnWen.Sonstige Then
+            If mAnWen = eAnWen.adrAndere Then
                 wsAdr.Enabled = True
                 wsAdr.Clear()
                 clsRtm.WSSetFocus(wsAdr)
@@ -369,7 +370,7 @@ Partial Public Class frmPostZU
                 If Schalter.DR1imDR2 Then
                     mNurDRI = (clsRtm.IntVal(Strings.Right(CStr(CInt(mAnWen)), 1)) = 1)
                 Else
-                    mNurDRI = (mRegister = eSperren.DRI)
+                    mNurDRI = (mRegister = eSperren.DR1)
                 End If
             End If
         End With
@@ -382,7 +383,7 @@ Partial Public Class frmPostZU
         Dim i As Integer
 
         Select Case Item
-            Case ChangeEvents.ZustellAdresse, ChangeEvents.Beteiligter, ChangeEvents.All
+            Case ChangeEvents.chgDrittSchuldner, ChangeEvents.chgSchuldner, ChangeEvents.chgLoaded
                 ' Reloading the case refills lstAdresse. The old selection is restored by index,
                 ' and only if that index still exists.
                 i = lstAdresse.SelectedIndex
@@ -396,12 +397,12 @@ Partial Public Class frmPostZU
     Private Sub lstSchriftstuecke_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstSchriftstuecke.Click
 
         ' Geladen keeps clicks raised while the form is loading from switching the document type.
-        If Geladen Then OptSchriftstueckeAktivieren(eSchriftstuecke.liste)
+        If Geladen Then OptSchriftstueckeAktivieren(eSchriftstuecke.esAusAkte)
 
     End Sub
     Private Sub txtSonstige_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSonstige.TextChanged
 
-        OptSchriftstueckeAktivieren(eSchriftstuecke.Sonstige)
+        OptSchriftstueckeAktivieren(eSchriftstuecke.esSonstige)
 
     End Sub
     Private Sub txtDatumEV_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDatumEV.TextChanged
@@ -409,7 +410,7 @@ Partial Public Class frmPostZU
         ' The VAK summons uses the same date field (see optAkte_Click), so typing a date must not
         ' switch it to the plain date option.
         If optLadungVAK.Checked = True Then Exit Sub
-        OptSchriftstueckeAktivieren(eSchriftstuecke.Datum)
+        OptSchriftstueckeAktivieren(eSchriftstuecke.esLadungEV)
 
     End Sub
     Private Sub txtPost_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPost.TextChanged
@@ -427,15 +428,15 @@ Partial Public Class frmPostZU
 
         Dim nr As String = MachDRNr6st(wsDR.DRNr & wsDR.Jahr, True)
         Select Case Fehler
-            Case AktenFehler.Defekt
-                clsRtm.WSMsgBox("Die Akte " & nr & " ist defekt.", "Akte einlesen", , TDStandardIcon.tdiError)
-            Case AktenFehler.nichtvorhanden
+            Case AktenFehler.AkteDefekt
+                clsRtm.WSMsgBox("Die Akte " & nr & " ist defekt.", "Akte einlesen", , TDStandardIcon.Error)
+            Case AktenFehler.AkteNichtVorhanden
                 ' The case was searched in the current and the previous year, so the message shows
                 ' the number without year and slash.
                 nr = Replace(Replace(nr, wsDR.Jahr, Nothing), "/", Nothing)
-                clsRtm.WSMsgBox("Die Akte " & nr & " konnte weder im aktuellen Jahr noch im Vorjahr gefunden werden.", "Akte einlesen", , TDStandardIcon.tdiWarning)
-            Case AktenFehler.Gesperrt
-                clsRtm.WSMsgBox("Die Akte " & nr & " ist gesperrt.", "Akte einlesen", , TDStandardIcon.tdiWarning)
+                clsRtm.WSMsgBox("Die Akte " & nr & " konnte weder im aktuellen Jahr noch im Vorjahr gefunden werden.", "Akte einlesen", , TDStandardIcon.Warning)
+            Case AktenFehler.AkteGesperrt
+                clsRtm.WSMsgBox("Die Akte " & nr & " ist gesperrt.", "Akte einlesen", , TDStandardIcon.Warning)
         End Select
 
         clsRtm.WSSetFocus(wsDR)
@@ -447,19 +448,19 @@ Partial Public Class frmPostZU
         ' Eintragungsanordnung moves no focus.
         Select Case True
             Case sender Is optAkte
-                mSchriftStueckArt = eSchriftstuecke.liste
+                mSchriftStueckArt = eSchriftstuecke.esAusAkte
                 clsRtm.WSSetFocus(lstAdresse)
             Case sender Is optSonstige
-                mSchriftStueckArt = eSchriftstuecke.Sonstige
+                mSchriftStueckArt = eSchriftstuecke.esSonstige
                 clsRtm.WSSetFocus(txtSonstige)
             Case sender Is optLadungEV
-                mSchriftStueckArt = eSchriftstuecke.Datum
+                mSchriftStueckArt = eSchriftstuecke.esLadungEV
                 clsRtm.WSSetFocus(txtDatumEV)
             Case sender Is optLadungVAK
-                mSchriftStueckArt = eSchriftstuecke.DatumVAK
+                mSchriftStueckArt = eSchriftstuecke.esLadungVAK
                 clsRtm.WSSetFocus(txtDatumEV)
             Case sender Is optEintragungsanordnung
-                mSchriftStueckArt = eSchriftstuecke.Eintragungsanordnung
+                mSchriftStueckArt = eSchriftstuecke.esEintragungsanordnung
         End Select
 
     End Sub

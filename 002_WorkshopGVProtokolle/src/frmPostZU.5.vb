@@ -38,6 +38,7 @@ Partial Public Class frmPostZU
         adrDrittschuldner
         adrAlleSchuldner
         adrAlleDrittschuldner
+        adrAndere
     End Enum
 
     Private Sub frmPostZU_CommandClick(ByVal sender As Object, ByVal e As WSRtmNet.WSCommandClickEventArgs) Handles Me.CommandClick
@@ -147,8 +148,8 @@ Partial Public Class frmPostZU
             ' mFormulare must be in the same order as the list items.
             mPrtID = mFormulare(mSelectedListIndex).ID
             ' Stored under HKCU so the chosen form is restored for this user.
-            RegSchreiben(HKeys.HKCU, REGKEY, "PrtID", mPrtID)
-            RegSchreiben(HKeys.HKCU, REGKEY, "SelectedItem", mSelectedListIndex)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "PrtID", mPrtID)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "SelectedItem", mSelectedListIndex)
         End If
 
         With Me

@@ -31,7 +31,7 @@ Partial Public Class frmPostZU
         ' This gives LastCtrl the indices 0 to 2.
         ReDim LastCtrl(2)
 
-        mRegister = eSperren.Rest
+        mRegister = eSperren.DR1
 
         ' Layout stays suspended until the Shown handler resumes it.
         SuspendLayout()
@@ -46,9 +46,9 @@ Partial Public Class frmPostZU
 
         ' Button 2 closes the window, button 0 prints and button 1 saves. Drucken toggles buttons
         ' 0 and 2.
-        AddCommand(2, StandardText(StringIDs.wskClose), False)
-        ChangeButton(0, StandardText(StringIDs.wskPrint))
-        ChangeButton(1, StandardText(StringIDs.wskSave))
+        AddCommand(2, StandardText(StringIDs.Close), False)
+        ChangeButton(0, StandardText(StringIDs.[Print]))
+        ChangeButton(1, StandardText(StringIDs.Save))
     End Sub
 
     Public Overrides Function Go(ByVal GoParams As GoParams) As DialogResult
@@ -114,9 +114,9 @@ Partial Public Class frmPostZU
                     If .ContainsKey("KeineSchriftstuecke") Then
                         ' KeineSchriftstuecke takes precedence when both it and Schriftstueck are
                         ' given.
-                        mSchriftStueckArt = eSchriftstuecke.Keines
+                        mSchriftStueckArt = eSchriftstuecke.esKeineAuswahlVornehmen
                     ElseIf .ContainsKey("Schriftstueck") Then
-                        mSchriftStueckArt = eSchriftstuecke.SchriftstueckEintragen
+                        mSchriftStueckArt = eSchriftstuecke.esSonstige
                         mDictSchriftStueck = .Item("Schriftstueck").ToString
                         ' The second and third documents are only read when a first one was given.
                         If .ContainsKey("Schriftstueck2") Then
@@ -214,7 +214,7 @@ Partial Public Class frmPostZU
                     If clsRtm.WSMsgBox( _
                         "Es wurde noch kein Drucker für das Drucken der Post-ZU eingerichtet." & vbCr & vbCr _
                         & "Möchten Sie jetzt den Drucker einrichten?", "Post-ZU", _
-                        WSMsgBoxButtons.eYesNo, TDStandardIcon.QUESTION_ICON, vbNullString) = TaskDialogResult.Yes Then
+                        WSMsgBoxButtons.YesNo, TDStandardIcon.Question, vbNullString) = TaskDialogResult.Yes Then
                         ' This only sets a flag. The Shown handler then opens the options tab.
                         mShowOptions = True
                     End If
@@ -282,7 +282,7 @@ Partial Public Class frmPostZU
         If Not mAkte Is Nothing Then
             mRegister = mAkte.Register
         Else
-            mRegister = eSperren.Rest
+            mRegister = eSperren.DR1
         End If
         optAkte.Checked = True
         mStandarddrucker = GetDefaultPrinter(0)
@@ -362,7 +362,7 @@ Partial Public Class frmPostZU
         GoGestartet = False
         mVonBis = False
         mSilentMode = False
-        mSchriftStueckArt = eSchriftstuecke.Keines
+        mSchriftStueckArt = eSchriftstuecke.esKeineAuswahlVornehmen
 
         Call WSErase(mFormulare)
         mKalenderHelper?.Dispose()
@@ -541,7 +541,7 @@ Partial Public Class frmPostZU
                                 ' Rest-register file prints and nothing else does.
                                 If Schalter.DR1imDR2 Then
                                     If mNurDRI Then
-                                        If mAkte.Register = eSperren.Billig Then
+                                        If mAkte.Register = eSperren.DR1 Then
                                             If Not mAkte Is Nothing Then
                                                 If Not mAkte.Schuldner(i) Is Nothing Then
                                                     blnFlag = IntVal(mAkte.Schuldner(i).Property("ZU")) = 1
@@ -551,13 +551,13 @@ Partial Public Class frmPostZU
                                             blnFlag = False
                                         End If
                                     Else
-                                        blnFlag = mAkte.Register = eSperren.Rest
+                                        blnFlag = mAkte.Register = eSperren.DR1
                                     End If
                                 Else
                                     ' Without DR1imDR2, Billig-register files print only debtors
                                     ' with ZU marker 1, and files of any other register print
                                     ' every debtor.
-                                    If mAkte.Register = eSperren.Billig Then
+                                    If mAkte.Register = eSperren.DR1 Then
                                         If Not mAkte Is Nothing Then
                                             If Not mAkte.Schuldner(i) Is Nothing Then
                                                 blnFlag = IntVal(mAkte.Schuldner(i).Property("ZU")) = 1
@@ -575,7 +575,7 @@ Partial Public Class frmPostZU
                                 ' debtors.
                                 If Schalter.DR1imDR2 Then
                                     If mNurDRI Then
-                                        If mAkte.Register = eSperren.Billig Then
+                                        If mAkte.Register = eSperren.DR1 Then
                                             If Not mAkte Is Nothing Then
                                                 If Not mAkte.DrittSchuldner(i) Is Nothing Then
                                                     blnFlag = IntVal(mAkte.DrittSchuldner(i).Property("ZU")) = 1
@@ -585,11 +585,11 @@ Partial Public Class frmPostZU
                                             blnFlag = False
                                         End If
                                     Else
-                                        blnFlag = (mAkte.Register = eSperren.Rest)
+                                        blnFlag = (mAkte.Register = eSperren.DR1)
                                     End If
 
                                 Else
-                                    If mAkte.Register = eSperren.Billig Then
+                                    If mAkte.Register = eSperren.DR1 Then
                                         If Not mAkte Is Nothing Then
                                             If Not mAkte.DrittSchuldner(i) Is Nothing Then
                                                 blnFlag = IntVal(mAkte.DrittSchuldner(i).Property("ZU")) = 1

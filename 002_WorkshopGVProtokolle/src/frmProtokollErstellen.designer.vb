@@ -70,7 +70,7 @@ Partial Class frmProtokollErstellen
         Me.wsToolbar.Dock = System.Windows.Forms.DockStyle.Top
         Me.wsToolbar.ForeColor = System.Drawing.SystemColors.ControlText
         Me.wsToolbar.ForegroundColor = CType(-2147483630, Long)
-        Me.wsToolbar.IconSize = Workshop.WSRtmNet.wsIcons.eIconSizes.Size_32x32
+        Me.wsToolbar.IconSize = Workshop.WSRtmNet.wsIcons.eIconSizes.X32
         Me.wsToolbar.InsideVB6 = False
         Me.wsToolbar.Location = New System.Drawing.Point(0, 0)
         Me.wsToolbar.MinimumSize = New System.Drawing.Size(245, 25)
@@ -169,7 +169,7 @@ Partial Class frmProtokollErstellen
         Me.txtTextID.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtTextID.TitleWidth = 80
         Me.txtTextID.TooltipText = Nothing
-        Me.txtTextID.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.TYP_NUMERIC
+        Me.txtTextID.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
         '
         'cmbTextbaustein
         '
@@ -265,7 +265,7 @@ Partial Class frmProtokollErstellen
         Me.txtPrtID.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtPrtID.TitleWidth = 80
         Me.txtPrtID.TooltipText = Nothing
-        Me.txtPrtID.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.TYP_NUMERIC
+        Me.txtPrtID.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
         '
         'txtGruppe
         '
@@ -308,7 +308,7 @@ Partial Class frmProtokollErstellen
         Me.txtGruppe.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtGruppe.TitleWidth = 100
         Me.txtGruppe.TooltipText = Nothing
-        Me.txtGruppe.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.TYP_NUMERIC
+        Me.txtGruppe.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
         '
         'txtParameter
         '
@@ -351,7 +351,7 @@ Partial Class frmProtokollErstellen
         Me.txtParameter.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtParameter.TitleWidth = 100
         Me.txtParameter.TooltipText = Nothing
-        Me.txtParameter.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.TYP_CHARACTER
+        Me.txtParameter.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'chkNurSichtbare
         '

@@ -11,10 +11,10 @@ Public Class Start_Funktionen
         ' Each ID registered here needs a matching Case in GetMenuComponent, or choosing the entry
         ' yields no component.
         Dim mnuParent As ToolStripMenuItem = SetMenuItem(96000, "Rec&hnen", , 95000)
-        AddMenuEntry(New MenuEntryParams(mnuParent, 96715, "S&traßenstatistik", "Erzeugt eine Straßenstatistik", wsIcons.eIcons.eUsers))
-        AddMenuEntry(New MenuEntryParams(mnuParent, 96723, "Liste der e&rledigten Zwangsvollstreckungen", "Erzeugt eine Liste der erledigten Zwangsvollstreckungen", wsIcons.eIcons.eUsers))
-        AddMenuEntry(New MenuEntryParams(mnuParent, 96730, "Geschäftsbelastung GV 12 neu", "Erzeugt eine Tabelle mit den Statistikkennziffern ab 2025", wsIcons.eIcons.eUsers))
-        AddMenuEntry(New MenuEntryParams(mnuParent, 96740, "Personalbedarfsberechnung", "Erzeugt eine Tabelle einer Personalbedarfsberechnung", wsIcons.eIcons.eExcel))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 96715, "S&traßenstatistik", "Erzeugt eine Straßenstatistik", wsIcons.eIcons.ANWENDERSTAMM))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 96723, "Liste der e&rledigten Zwangsvollstreckungen", "Erzeugt eine Liste der erledigten Zwangsvollstreckungen", wsIcons.eIcons.ANWENDERSTAMM))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 96730, "Geschäftsbelastung GV 12 neu", "Erzeugt eine Tabelle mit den Statistikkennziffern ab 2025", wsIcons.eIcons.ANWENDERSTAMM))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 96740, "Personalbedarfsberechnung", "Erzeugt eine Tabelle einer Personalbedarfsberechnung", wsIcons.eIcons.ANSICHT_LISTE))
         AddMenuEntry(New MenuEntryParams(mnuParent, 96716, "Liste der nicht erledigten &ZV's"))
         ' Ctrl+Alt+P opens the expense flat rate calculation.
         AddMenuEntry(New MenuEntryParams(mnuParent, 96600, "Auslagen&pauschale", "Hier können Sie zu einer oder mehreren Gebühren die Auslagenpauschale ermitteln", -1, , , , Keys.Control Or Keys.Alt Or Keys.P, , , False))
@@ -23,23 +23,23 @@ Public Class Start_Funktionen
         ' Reassigning mnuParent moves every later entry under Drucken.
         mnuParent = SetMenuItem(97000, "&Drucken", , 96000)
         AddMenuEntry(New MenuEntryParams(mnuParent, 97901, "E&inlieferungsliste Post-ZU", "Druckt eine Einlieferungsliste für Post-ZU's", , , , , , , , , "Einlieferungsliste Post-ZU"))
-        AddMenuEntry(New MenuEntryParams(mnuParent, 97300, "Rückseiten der Post-ZUs vordrucken", "Hier können Sie für den Einsatz auf Druckern ohne Duplexeinrichtung die Post-ZUs vorbereiten durch Druck der Rückseite", wsIcons.eIcons.ePrint))
-        AddMenuEntry(New MenuEntryParams(mnuParent, 97400, "GV 1&3 drucken", "Druck eines Protokolls GV 13", wsIcons.eIcons.eExcel, , , , , , , False))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 97300, "Rückseiten der Post-ZUs vordrucken", "Hier können Sie für den Einsatz auf Druckern ohne Duplexeinrichtung die Post-ZUs vorbereiten durch Druck der Rückseite", wsIcons.eIcons.DRUCKER))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 97400, "GV 1&3 drucken", "Druck eines Protokolls GV 13", wsIcons.eIcons.ANSICHT_LISTE, , , , , , , False))
         AddMenuEntry(New MenuEntryParams(mnuParent, 93118, "Eingangsbest&ätigung", "Erzeugt die Eingangsbestätigung", , , , , , , , , "Empfangsbekenntnis"))
         AddMenuEntry(New MenuEntryParams(mnuParent, 93122, "PDFKeyword auslesen"))
         AddMenuEntry(New MenuEntryParams(mnuParent, 93121, "PDFKeyword erstellen"))
-        AddMenuEntry(New MenuEntryParams(mnuParent, 911121, "DR-Übergabe XJustiz-Format", "Übergabe von Akten im XJustiz-Format", wsIcons.eIcons.eMobileFiles))
-        AddMenuEntry(New MenuEntryParams(mnuParent, 911131, "DR-Übernahme", "DR-Übernahme", wsIcons.eIcons.eMobileFiles))
-        AddMenuEntry(New MenuEntryParams(mnuParent, 911141, "Bestätigung DR-Übernahme erzeugen", "Bestätigung DR-Übernahme erzeugen", wsIcons.eIcons.eMobileFiles))
-        AddMenuEntry(New MenuEntryParams(mnuParent, 911151, "Bestätigung DR-Übernahme einlesen", "Bestätigung DR-Übernahme einlesen", wsIcons.eIcons.eMobileFiles))
-        AddMenuEntry(New MenuEntryParams(mnuParent, 911161, "EGVP-Nachricht &weiterleiten", "Leitet eine komplette EGVP-Nachricht oder Dateien daraus weiter", wsIcons.eIcons.eForward))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 911121, "DR-Übergabe XJustiz-Format", "Übergabe von Akten im XJustiz-Format", wsIcons.eIcons.AKTE_UEBERNEHMEN))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 911131, "DR-Übernahme", "DR-Übernahme", wsIcons.eIcons.AKTE_UEBERNEHMEN))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 911141, "Bestätigung DR-Übernahme erzeugen", "Bestätigung DR-Übernahme erzeugen", wsIcons.eIcons.AKTE_UEBERNEHMEN))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 911151, "Bestätigung DR-Übernahme einlesen", "Bestätigung DR-Übernahme einlesen", wsIcons.eIcons.AKTE_UEBERNEHMEN))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 911161, "EGVP-Nachricht &weiterleiten", "Leitet eine komplette EGVP-Nachricht oder Dateien daraus weiter", wsIcons.eIcons.EGVP))
 
         ' mnuParent still points to the Drucken menu here, so these entries are added there as
         ' well.
-        AddMenuEntry(New MenuEntryParams(mnuParent, 91218, "Anfrage EMA", "Anfrage an Melderegister", wsIcons.eIcons.eUserEMA))
-        AddMenuEntry(New MenuEntryParams(mnuParent, 910080, "Assistent Anfrage StA", , wsIcons.eIcons.eStaatsanwaltschaft, , , , , , , False))
-        AddMenuEntry(New MenuEntryParams(mnuParent, 91009, "&Vorgemerkte Löschungen", "Zeigt die Löschliste an", wsIcons.eIcons.eListe))
-        AddMenuEntry(New MenuEntryParams(mnuParent, 911162, "EGVP-Notiz", "Drucken von Notizen zu einer EGVP-Nachricht", wsIcons.eIcons.eUsers))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 91218, "Anfrage EMA", "Anfrage an Melderegister", wsIcons.eIcons.UNBEKANNTE_PERSON))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 910080, "Assistent Anfrage StA", , wsIcons.eIcons.NACHRICHT, , , , , , , False))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 91009, "&Vorgemerkte Löschungen", "Zeigt die Löschliste an", wsIcons.eIcons.ANSICHT_LISTE))
+        AddMenuEntry(New MenuEntryParams(mnuParent, 911162, "EGVP-Notiz", "Drucken von Notizen zu einer EGVP-Nachricht", wsIcons.eIcons.ANWENDERSTAMM))
     End Sub
 
     Public Function GetMenuComponent(ByVal ProgItem As WSRtmNet.ProgItem, ByVal Args As Generic.Dictionary(Of String, Object)) As iWSComponent Implements iWSApplicationPlugin.GetMenuComponent
@@ -76,7 +76,7 @@ Public Class Start_Funktionen
             Case 93075
                 ' The tour plan reuses the DR list form, with the list type selecting the tour
                 ' view.
-                Return New DR.frmDRList(DR.frmDRList.eDRListTyp.eTour)
+                Return New DR.frmDRList(DR.frmDRList.eDRListTyp.elstTourenplan)
             Case 97901
                 Return New clsEinlieferungsliste
             Case 97300
@@ -114,9 +114,8 @@ Public Class Start_Funktionen
                 ' Nothing is passed instead of Args, so menu arguments never reach this component.
                 Return New clsEGVPWeiterleiten(Nothing)
 
-            Case 93121
-
-            Case 93122
+            Case 93121, 93122
+                Return New clsPDFKeyword
 
         End Select
 

@@ -80,8 +80,8 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
         ' Without a case number, or if the case cannot be read, no wizard appears and the method
         ' still returns OK.
         If Len(mDRNR) > 0 Then
-          mAkte = Allgemein.Register.Akte(eSperren.Lesen, mDRNR, False, mErrStat, False)
-          If mAkte IsNot Nothing AndAlso mErrStat = AktenFehler.NoError Then InitAssi()
+          mAkte = Allgemein.Register.Akte(eSperren.DR2, mDRNR, False, mErrStat, False)
+          If mAkte IsNot Nothing AndAlso mErrStat = AktenFehler.keinFehler Then InitAssi()
         End If
       End With
 
@@ -162,7 +162,7 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
             mInfoText &= vbNewLine & vbNewLine & "EGVP mit folgenden Daten eingerichtet:" & vbNewLine & "Benutzer: " & vEGVP.BenutzerName & vbNewLine & "ID: " & mSafeID
             vOK = True
           Else
-            WSMsgBox("Probleme mit EGVP" & vbNewLine & vEGVP.ErrorDescription, "EGVP-Nachrichten", WSRtmNet.Declarations.WSMsgBoxButtons.OK, WSRtmNet.Declarations.TDStandardIcon.TD_DEFAULT_ICON, Nothing)
+            WSMsgBox("Probleme mit EGVP" & vbNewLine & vEGVP.ErrorDescription, "EGVP-Nachrichten", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.None, Nothing)
             vOK = False
           End If
         End Using
@@ -201,8 +201,8 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
         .RegistryName = "assMRA"
 
         .AutoTitleWidth = True
-        .SymbolSize = WSRtmNet.wsIcons.eIconSizes.Grösse32
-        .Symbol = WSRtmNet.wsIcons.eIcons.Farbe_AnfrageEMA
+        .SymbolSize = WSRtmNet.wsIcons.eIconSizes.X32
+        .Symbol = WSRtmNet.wsIcons.eIcons.UNBEKANNTE_PERSON
         .AnzahlSchritte = 2
         .Schritt(eAssi.pgAllgemein) = "Allgemein"
         .Schritt(eAssi.pgName) = "Name"
@@ -229,13 +229,13 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
           .Elemente = 3
 
           With .Data(eAssi.ctInfo)
-            .TypeOfControl = WSRtmNet.Declarations.assControlType.assEditbox
+            .TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
             .UseHeight = 10
             .Result = mInfoText
           End With
 
           With .Data(eAssi.ctSchuldner)
-            .TypeOfControl = WSRtmNet.Declarations.assControlType.assListbox
+            .TypeOfControl = WSRtmNet.Declarations.assControlType.eListBox
             .Hilfe = "Wählen Sie einen Schuldner aus"
             .UseWidth = -1
             .Data = mSchuldner
@@ -254,7 +254,7 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
           .Elemente = 10
 
           With .Data(eAssi.ctMeldegesetz)
-            .TypeOfControl = WSRtmNet.Declarations.assControlType.assLink
+            .TypeOfControl = WSRtmNet.Declarations.assControlType.eLink
             .RaiseEvents = True
             ' The URL comes from the settings, and the given address is used when no setting
             ' exists.
@@ -281,7 +281,7 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
 
           .CreateEditfield(eAssi.ctPLZOrt, "&PLZOrt/Ort", mPLZOrt, Nothing, "dazu zusätzlich mindestens eine d. folgenden Angaben", -1, -1)
           .CreateEditfield(eAssi.ctStrasse, "&Straße", mStrasse, Nothing, Nothing, -1, -1)
-          .CreateEditfield(eAssi.ctGeburtsDatum, "Geburts&datum", mGeburtsDatum, WSRtmNet.Declarations.eEditfieldTypen.wsDatum, False, Nothing, Nothing, 8, -1)
+          .CreateEditfield(eAssi.ctGeburtsDatum, "Geburts&datum", mGeburtsDatum, WSRtmNet.Declarations.eEditfieldTypen.typDATUM, False, Nothing, Nothing, 8, -1)
           With .CreateEditfield(eAssi.ctGeburtsOrt, "Gebu&rtsort&", mGeburtsort, Nothing, Nothing, -1, -1)
             .UseWidth = -1
           End With
@@ -414,7 +414,7 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
           ' chosen debtor, which replaces any earlier entries on the name page. The stage name
           ' and the phonetic flag are not reset. This also fills mWLGeschlecht, which the name
           ' page joins into its option captions.
-          With New clsAnaylsiereSchuldner(mAkte, mSchuldnerNr, mOrganisation, eXMLTyp.x1330)
+          With New clsAnaylsiereSchuldner(mAkte, mSchuldnerNr, mOrganisation, eXMLTyp.eXMLTyp_MRA)
             mNachname = .Nachname
             mVorname = .Vorname
             mPLZOrt = .PLZOrt
@@ -524,7 +524,7 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
           ' has to follow that call.
           Allgemein.ListeMRA.Add(clsCommon.DA8, Allgemein.MachDRNr6st(mAkte?.DRNr, False), mSchuldnerNr, "Anfrage Melderegister " & mAkte?.SchoenDRNr, "für EGVP bereitgestellt", mGUID, mNachrichtenOrdner)
         Else
-          WSMsgBox("Das Erstellen der EGVP-Nachricht ist fehlgeschlagen.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.OK, WSRtmNet.Declarations.TDStandardIcon.TD_DEFAULT_ICON, Nothing)
+          WSMsgBox("Das Erstellen der EGVP-Nachricht ist fehlgeschlagen.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.None, Nothing)
         End If
 
       End If
@@ -537,7 +537,7 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
     Select Case mGrund
 
       Case eGrund.g755
-        mStatNeu = Enums.eStatistikNeu.MRA_755
+        mStatNeu = Enums.eStatistikNeu.sErmittlung_Einwohnermeldeamt
 
       Case eGrund.g882
         mStatNeu = CType(-1, Enums.eStatistikNeu)
@@ -552,7 +552,7 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
 
     End If
 
-    DBs.DBs.Vorgaenge.MachVorgang(eVorgaenge.vMRAEMA, mAkte, "Anfrage Melderegisterauskunft per EGVP an Melderegister gesendet")
+    DBs.DBs.Vorgaenge.MachVorgang(eVorgaenge.AnfrageAufenthalt, mAkte, "Anfrage Melderegisterauskunft per EGVP an Melderegister gesendet")
 
   End Sub
 
@@ -573,7 +573,7 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
           .Akte = mAkte
           vMsg = New clsEGVPNachricht
           With vMsg
-            .Empfaenger_ID = Gemeinsam.GibSafeID(eTabs.MeldeRegister, False)
+            .Empfaenger_ID = Gemeinsam.GibSafeID(eTabs.eTabMRA, False)
             .Empfaenger = "Meldebehörde"
             .AZAbsender = .Empfaenger_ID
             .Betreff = "Anfrage Melderegister " & mAkte?.DRNrXJustiz
@@ -584,12 +584,12 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
           vOK = .SendEGVPNachricht(vMsg)
           If vOK Then
             mNachrichtenOrdner = vMsg.NachrichtOrdner
-            WSMsgBox("EGVP-Nachricht wurde erfolgreich bereitgestellt.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.OK, WSRtmNet.Declarations.TDStandardIcon.TD_OK_ICON, Nothing)
+            WSMsgBox("EGVP-Nachricht wurde erfolgreich bereitgestellt.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.OK_Icon_Green, Nothing)
           Else
-            WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.OK, WSRtmNet.Declarations.TDStandardIcon.TD_DEFAULT_ICON, Nothing)
+            WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.None, Nothing)
           End If
         Else
-          WSMsgBox("EGVP scheint nicht sauber installiert zu sein.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.OK, WSRtmNet.Declarations.TDStandardIcon.TD_DEFAULT_ICON, Nothing)
+          WSMsgBox("EGVP scheint nicht sauber installiert zu sein.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.None, Nothing)
         End If
       End With
     End Using

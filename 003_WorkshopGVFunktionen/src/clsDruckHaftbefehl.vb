@@ -111,16 +111,16 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                     If .Args.WSContainsKey("Akte") Then
                         mAkte = CType(.Args("Akte"), DRAkte)
                         If mAkte IsNot Nothing Then
-                            Valid = (mAkte.Register = eSperren.Zwangsvollstreckung)
+                            Valid = (mAkte.Register = eSperren.DR2)
                         End If
                     ElseIf .Args.WSContainsKey("DRNr") Then
                         txt = CStr(.Args("DRNr"))
                         If Len(txt) > 0 Then
                             If IntVal(txt) > 0 Then
-                                mAkte = Register.Akte(eSperren.Zwangsvollstreckung, txt, False, ErrorCode, False)
+                                mAkte = Register.Akte(eSperren.DR2, txt, False, ErrorCode, False)
                                 ' Locked files and files that are all internal are discarded, as
                                 ' if no number had been passed.
-                                If ErrorCode = AktenFehler.AkteGesperrt OrElse ErrorCode = AktenFehler.AlleAktenIntern Then
+                                If ErrorCode = AktenFehler.AkteGesperrt OrElse ErrorCode = AktenFehler.AnderesDR Then
                                     mAkte = Nothing
                                 Else
                                     Valid = True
@@ -145,10 +145,10 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
 			If mAkte IsNot Nothing Then
 				' Files from the plain enforcement register are rejected with a notice. For other
 				' registers the result of GibDRAkte stands.
-				If mAkte.Register = eSperren.Vollstreckung Then
+				If mAkte.Register = eSperren.DR1 Then
 					Valid = False
-                    WSMsgBox("Die Akte " & mAkte.SchoenDRNr(False) & " ist keine Zwangsvollstreckungssache.", "Hinweis", WSMsgBoxButtons.OK, TDStandardIcon.Information, Nothing)
-                ElseIf mAkte.Register = eSperren.Zwangsvollstreckung Then
+                    WSMsgBox("Die Akte " & mAkte.SchoenDRNr(False) & " ist keine Zwangsvollstreckungssache.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
+                ElseIf mAkte.Register = eSperren.DR2 Then
 					' Dies ist die richtig Akte
 					Valid = True
 				End If
@@ -157,7 +157,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
 		Return Valid
 	End Function
 	Private Function GibDRAkte() As Boolean
-        Dim frmDRNr As New frmDRNr(True, True, eSperren.Zwangsvollstreckung, False)
+        Dim frmDRNr As New frmDRNr(True, True, eSperren.DR2, False)
         Dim ErrorCode As AktenFehler
         With frmDRNr
             .Go(New GoParams(GoParams.ProgID, Nothing, MDITypes.Modal, Nothing, GoParams.Icon, Nothing))
@@ -170,7 +170,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                 mSchuldnerNr = .SchuldnerNr
                 ' The file is only looked up when more than the two year digits were entered.
                 If Len(mDRNr & mJahr) > 2 Then
-                    mAkte = Register.Akte(eSperren.Zwangsvollstreckung, mDRNr & mJahr, False, ErrorCode, False)
+                    mAkte = Register.Akte(eSperren.DR2, mDRNr & mJahr, False, ErrorCode, False)
                 End If
                 If mAkte IsNot Nothing Then
                     ' A file without any debtor counts as not chosen.
@@ -196,25 +196,25 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
 		m802c = BoolOption(REGKEY, "807")
 		m802d = BoolOption(REGKEY, "903")
 		m883 = BoolOption(REGKEY, "883")
-		mAbgabeName1 = RegLesen(HKeys.Programm, REGKEY, "AbgabeName1")
-		mAbgabeName2 = RegLesen(HKeys.Programm, REGKEY, "AbgabeName2")
-		mAbgabePLZ = RegLesen(HKeys.Programm, REGKEY, "AbgabePLZ")
-		mAbgabeStrasse = RegLesen(HKeys.Programm, REGKEY, "AbgabeStrasse")
-		mAGName1 = RegLesen(HKeys.Programm, REGKEY, "AGName1")
-		mAGName2 = RegLesen(HKeys.Programm, REGKEY, "AGName2")
-		mAGPLZOrt = RegLesen(HKeys.Programm, REGKEY, "AGPLZOrt")
-		mAGStrasse = RegLesen(HKeys.Programm, REGKEY, "AGStrasse")
-		mAmtsbezeichnung = IntVal(RegLesen(HKeys.Programm, REGKEY, "Amtsbezeichnung"))
-		mAnzahlDrucke = IntVal(RegLesen(HKeys.Programm, REGKEY, "Anzahl"))
-		mDevName = RegLesen(HKeys.Programm, REGKEY, "Drucker")
+		mAbgabeName1 = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AbgabeName1")
+		mAbgabeName2 = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AbgabeName2")
+		mAbgabePLZ = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AbgabePLZ")
+		mAbgabeStrasse = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AbgabeStrasse")
+		mAGName1 = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AGName1")
+		mAGName2 = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AGName2")
+		mAGPLZOrt = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AGPLZOrt")
+		mAGStrasse = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AGStrasse")
+		mAmtsbezeichnung = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Amtsbezeichnung"))
+		mAnzahlDrucke = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahl"))
+		mDevName = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
 		mDokumentation = True
 		mErmaechtigung = BoolOption(REGKEY, "Ermaechtigung")
-		mHaftweil = RegLesen(HKeys.Programm, REGKEY, "Haftweil")
+		mHaftweil = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Haftweil")
 		mNichtEntschuldigt = BoolOption(REGKEY, "NichtEntschuldigt")
 		mOhneGrund = BoolOption(REGKEY, "OhneGrund")
-		mOrtAbgabe = IntVal(RegLesen(HKeys.Programm, REGKEY, "Ort"))
-		mSchacht = IntVal(RegLesen(HKeys.Programm, REGKEY, "Schacht"))
-		mSplitterDistance = IntVal(RegLesen(HKeys.Programm, REGKEY, "SplitterDistance"))
+		mOrtAbgabe = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Ort"))
+		mSchacht = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+		mSplitterDistance = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
 		' The saved print flags are only used when "FirstStart" is set. Otherwise both default to
 		' True.
 		If BoolOption(REGKEY, "FirstStart") = True Then
@@ -264,11 +264,11 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                                     ' registry value names separated by "|", and otherwise it is
                                     ' copied as the initial result.
                                     Select Case .TypeOfControl
-                                        Case assControlType.catSpinBox
+                                        Case assControlType.eOptionButton
                                             ' Example: a stored 0 with Min 2 gives 2, and a stored
                                             ' 7 with Max 4 gives 4. Max 0 means no upper limit,
                                             ' and a stored 1 stays 1 even with Min 2.
-                                            Pos = IntVal(RegLesen(HKeys.Programm, REGKEY, .InputFrom))
+                                            Pos = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, .InputFrom))
                                             If Pos < 1 Then
                                                 If .Min > 0 Then
                                                     Pos = IntVal(.Min)
@@ -279,7 +279,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                                                 If Pos > .Max Then Pos = IntVal(.Max)
                                             End If
                                             .Result = CStr(Pos)
-                                        Case assControlType.catPrintSettings
+                                        Case assControlType.ePrinter
                                             a = Split(.InputFrom, "|")
                                             If IsBound(a) Then
                                                 ' Both registry value names must be present,
@@ -288,8 +288,8 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                                                     .SplitterDistance = mSplitterDistance
                                                     .AnzahlDrucke = mAnzahlDrucke
                                                     .Dokumentation = mDokumentation
-                                                    .Result = RegLesen(HKeys.Programm, REGKEY, a(0))
-                                                    .Result2 = RegLesen(HKeys.Programm, REGKEY, a(1))
+                                                    .Result = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, a(0))
+                                                    .Result2 = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, a(1))
                                                 End If
                                             End If
                                         Case Else
@@ -318,7 +318,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                             Next
                         End If
                     End If
-                    .Go(New GoParams(New ProgItem(1), Nothing, If(mThisAssi.Modal, MDITypes.Modal, MDITypes.None), Nothing, wsIcons.eIcons.None, Nothing))
+                    .Go(New GoParams(New ProgItem(1), Nothing, If(mThisAssi.Modal, MDITypes.Modal, MDITypes.NoMDICHild), Nothing, wsIcons.eIcons.None, Nothing))
                 End With
             End If
         End With
@@ -369,7 +369,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                 Assi.ButtonEnabled(cmd.ClickID) = (Page >= idx)
             Next
             If .AssiSteps(Page - 1) Is Nothing Then Exit Sub
-            Assi.Icon = wsIcons.GetIcon(GoParams.Icon, wsIcons.eIconSizes.Icon16)
+            Assi.Icon = wsIcons.GetIcon(GoParams.Icon, wsIcons.eIconSizes.X16)
             Assi.Symbol = .Icon
             Dim [Step] As clsAssiSteps = .AssiSteps(Page - 1)
             ' Step titles and help text are only set when the step list is shown.
@@ -386,7 +386,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
             For Each ass As AssDataExt In [Step].AssiData
                 With ass
                     Select Case .TypeOfControl
-                        Case assControlType.catPrintSettings
+                        Case assControlType.ePrinter
                             ' Documentation and duplex are only offered when InputFrom contains
                             ' these words, in any letter case.
                             .AllowDokumentation = InStr(UCase(ass.InputFrom), "DOKUMENTATION") > 0
@@ -395,7 +395,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                             .Schacht = mSchacht
                             .AnzahlDrucke = mAnzahlDrucke
                             .SplitterDistance = mSplitterDistance
-                        Case assControlType.catSpinBox
+                        Case assControlType.eOptionButton
                             ' The caption lists the handover places separated by "|", and the
                             ' entry with "%1" is the second office address. Without a
                             ' consultation-hours address that entry is marked with "#". A saved
@@ -454,7 +454,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
 				oProperty.SetValue(Me, value)
 				SchreibVariable = True
 			Catch ex As Exception
-				WSMsgBox("Bei der Variablenverarbeitung ist folgender Fehler aufgetreten: " & Err.Number.ToString & " - " & Err.Description, "Fehler", WSMsgBoxButtons.OK, TDStandardIcon.ShieldErrorRedBar, Nothing)
+				WSMsgBox("Bei der Variablenverarbeitung ist folgender Fehler aufgetreten: " & Err.Number.ToString & " - " & Err.Description, "Fehler", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
 			End Try
 		End If
 		' Wenn keine Property gefunden, versuche es mit einem Field
@@ -467,7 +467,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
 					oField.SetValue(Me, value)
 					SchreibVariable = True
 				Catch ex As Exception
-					WSMsgBox("Bei der Variablenverarbeitung ist folgender Fehler aufgetreten: " & Err.Number.ToString & " - " & Err.Description, "Fehler", WSMsgBoxButtons.OK, TDStandardIcon.ShieldErrorRedBar, Nothing)
+					WSMsgBox("Bei der Variablenverarbeitung ist folgender Fehler aufgetreten: " & Err.Number.ToString & " - " & Err.Description, "Fehler", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
 				End Try
 			End If
 		End If
@@ -543,19 +543,19 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                     With ass
                         ' Print settings are saved as soon as the page is left, even if a later
                         ' item on the page fails validation.
-                        If .TypeOfControl = assControlType.catPrintSettings Then
+                        If .TypeOfControl = assControlType.ePrinter Then
                             mDevName = .Druckername
                             mSchacht = .Schacht
                             mSplitterDistance = .SplitterDistance
                             mAnzahlDrucke = IntVal(.AnzahlDrucke)
-                            RegSchreiben(HKeys.Programm, REGKEY, "Drucker", mDevName)
-							RegSchreiben(HKeys.Programm, REGKEY, "Schacht", mSchacht)
-                            RegSchreiben(HKeys.Programm, REGKEY, "Splitterdistance", mSplitterDistance)
-                            RegSchreiben(HKeys.Programm, REGKEY, "Anzahl", mAnzahlDrucke)
+                            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+							RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+                            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Splitterdistance", mSplitterDistance)
+                            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahl", mAnzahlDrucke)
 						End If
                         ' Every rule other than vrNone only requires a non-empty result. The first
                         ' empty item stops the check and its index is reported.
-                        If ass.ValidationRule <> AssValidationRule.vrNone Then
+                        If ass.ValidationRule <> AssData.eValidationRule.NoRule Then
                             If Len(.Result) = 0 Then
                                 s = .ValidationMsg
                                 If Len(s) = 0 Then
@@ -578,13 +578,13 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
 	''' next chosen file with the case-specific values cleared.
 	''' </summary>
 	Private Sub Assi_AssReady() Handles Assi.AssReady
-        RegSchreiben(HKeys.Programm, REGKEY, "AGName1", mAGName1)
-        RegSchreiben(HKeys.Programm, REGKEY, "AGName2", mAGName2)
-		RegSchreiben(HKeys.Programm, REGKEY, "AGStrasse", mAGStrasse)
-        RegSchreiben(HKeys.Programm, REGKEY, "AGPLZOrt", mAGPLZOrt)
-        RegSchreiben(HKeys.Programm, REGKEY, "Drucker", mDevName)
-		RegSchreiben(HKeys.Programm, REGKEY, "Schacht", mSchacht)
-        RegSchreiben(HKeys.Programm, REGKEY, "Anzahl", mAnzahlDrucke)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AGName1", mAGName1)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AGName2", mAGName2)
+		RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AGStrasse", mAGStrasse)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AGPLZOrt", mAGPLZOrt)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+		RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahl", mAnzahlDrucke)
 		BoolOption(REGKEY, "FordDrucken") = mFordDrucken
 		BoolOption(REGKEY, "TitelDrucken") = mTitelDrucken
 		BoolOption(REGKEY, "807") = m802c
@@ -594,13 +594,13 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
 		BoolOption(REGKEY, "315") = m315
 		BoolOption(REGKEY, "NichtEntschuldigt") = mNichtEntschuldigt
 		BoolOption(REGKEY, "OhneGrund") = mOhneGrund
-		RegSchreiben(HKeys.Programm, REGKEY, "Ort", mOrtAbgabe)
-		RegSchreiben(HKeys.Programm, REGKEY, "AbgabeName1", mAbgabeName1)
-        RegSchreiben(HKeys.Programm, REGKEY, "AbgabeName2", mAbgabeName2)
-        RegSchreiben(HKeys.Programm, REGKEY, "AbgabeStrasse", mAbgabeStrasse)
-		RegSchreiben(HKeys.Programm, REGKEY, "AbgabePLZ", mAbgabePLZ)
+		RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Ort", mOrtAbgabe)
+		RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AbgabeName1", mAbgabeName1)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AbgabeName2", mAbgabeName2)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AbgabeStrasse", mAbgabeStrasse)
+		RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AbgabePLZ", mAbgabePLZ)
         BoolOption(REGKEY, "Ermaechtigung") = mErmaechtigung
-		RegSchreiben(HKeys.Programm, REGKEY, "Amtsbezeichnung", CStr(mAmtsbezeichnung))
+		RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Amtsbezeichnung", CStr(mAmtsbezeichnung))
 		PrintHaftbefehl()
 		ErstelleHistory(mAkte, "HB", "Haftbefehl beantragt", Nothing, Nothing, Nothing, Nothing)
 		mAkte.Dispose()
@@ -725,7 +725,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
             .Add(CStr(Convert.ToInt32(mFordDrucken)), "MITFORD")
             ' The claim is only printed when entered, formatted with Curr_Digits decimals.
             If Len(mAnspruch) > 0 Then
-                .Add(WSStr(WSVal(mAnspruch), clsRtm.eNullDarstellung.LeereZelle, Curr_Digits, True), "MITANSPRUCH")
+                .Add(WSStr(WSVal(mAnspruch), clsRtm.eNullDarstellung.Keine, Curr_Digits, True), "MITANSPRUCH")
             End If
             .Add(mHaftweil, "WEIL")
             ' The representative's address is used only when it is chosen and the file has one.
@@ -759,7 +759,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
             PrintJobName = FRMCAPTION
             mDrucker = New Druck(Assi, PrintJobName, mAnzahlDrucke, mPreview, mDevName, mSchacht)
             With mDrucker
-                .Copytype = Druck.eCopyTypes.eHistory
+                .Copytype = Druck.eCopyTypes.CopyToPDF
                 If mAkte IsNot Nothing Then
                     .DocPath = mAkte.DocPath
                 End If
@@ -768,7 +768,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
             End With
             DruckeSeiten(IDHAFTBEFEHL, mPreview, mDrucker, Nothing, mAkte, False, 0, Nothing, 0, False, False, Nothing, mAnzahlDrucke, False, IntVal(mSchacht), Nothing,
 					mAkte.DocPath, Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.Name,
-					Druck.eCopyTypes.eHistory, -1, False, False, Nothing, PrintJobName)
+					Druck.eCopyTypes.CopyToPDF, -1, False, False, Nothing, PrintJobName)
 		    mDrucker.Print(mPreview, -1)
             mAkte.NoRecordSearch = False
         End If

@@ -218,11 +218,11 @@ Public Class clsDruckStatistikNeu
     lForm = Nothing
 
     ' Only Bavaria uses the non-standard layout.
-    mStandardAuswertung = GVDaten.Allgemein.Schalter.Bundesland <> WSRtmNet.Declarations.eBundeslaender.bBayern
+    mStandardAuswertung = GVDaten.Allgemein.Schalter.Bundesland <> WSRtmNet.Declarations.eBundeslaender.BAYERN
 
     Select Case GVDaten.Allgemein.Schalter.Bundesland
-      Case WSRtmNet.Declarations.eBundeslaender.bBadenWuerttemberg,
-           WSRtmNet.Declarations.eBundeslaender.bRheinland_Pfalz
+      Case WSRtmNet.Declarations.eBundeslaender.BADENW,
+           WSRtmNet.Declarations.eBundeslaender.RHEINLANDPFALZ
         mIsRP_BW = True
     End Select
 
@@ -285,14 +285,14 @@ Public Class clsDruckStatistikNeu
     mVarsInitialized = False
 
     mTyp = eArtAuswertung.GV12Standard
-    mDevName = WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.ValCurrentConfig, REGKEY, "Drucker")
-    mSchacht = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.ValCurrentConfig, REGKEY, "Schacht"))
+    mDevName = WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+    mSchacht = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
     mDuplex = WSRtmNet.clsRtm.BoolOption(REGKEY, "Duplex")
-    mAnzahl = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.ValCurrentConfig, REGKEY, "AnzahlDrucke"))
+    mAnzahl = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke"))
     mMitVorkommnisse = WSRtmNet.clsRtm.BoolOption(REGKEY, "Vorkommnisse")
     mAlleBezirkeSeparatDrucken = WSRtmNet.clsRtm.BoolOption(REGKEY, "AlleBezirke")
     mPerMailSenden = WSRtmNet.clsRtm.BoolOption(REGKEY, "PerEmailSenden")
-    meMailAdresse = WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.ValCurrentConfig, REGKEY, "EmailAdresse")
+    meMailAdresse = WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "EmailAdresse")
     mJustizOhne3af = WSRtmNet.clsRtm.BoolOption(REGKEY, "JustizOhne3af")
 
     ' The value is not read from the registry and falls back to "no list".
@@ -333,7 +333,7 @@ Public Class clsDruckStatistikNeu
     ' Assi_AssValidate.
     mBis = InitRecordSets()
 
-    If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bSchleswig_Holstein Then
+    If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.SCHLESWIG Then
       ' The last three (Schleswig-Holstein) or two (Rheinland-Pfalz and Baden-Württemberg) rows of
       ' the ordered query are never read or printed.
       mBis -= 3
@@ -370,7 +370,7 @@ Public Class clsDruckStatistikNeu
     ' Jahr
     mOffSetZeileBerlin = OFFSETZEILEBERLIN
     mMaxDataLinesPerPageBerlin = MAXDATALINESBERLIN
-    mDrucker.mm(25, 17, CStr(mVonJahr), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold)
+    mDrucker.mm(25, 17, CStr(mVonJahr), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
     ' Summen
     I = eMonat.Januar
     Do
@@ -417,7 +417,7 @@ Public Class clsDruckStatistikNeu
     ' rows print an empty caption.
     If DataColumn = -1 Then
       If mDatenLineCaptions IsNot Nothing Then
-        lFormat = WSRtmNet.Druck.eWSDruckKonstantenVB6.rpNo
+        lFormat = WSRtmNet.Druck.eWSDruckKonstantenVB6.wsNormal
         lText = mDatenLineCaptions(DataLine)
       End If
     Else
@@ -425,18 +425,18 @@ Public Class clsDruckStatistikNeu
       If DataColumn2 > 0 Then lFakt += mDaten(0, DataLine, DataColumn2)
 
       If lFakt > 0 Then
-        lFormat = WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight Or WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold
+        lFormat = WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett
         lText = CStr(lFakt)
       Else
-        lFormat = WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight
+        lFormat = WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig
         lText = Druckwertfuer0
       End If
     End If
 
     If DataLine = 0 Then
-      lFormat = WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold
+      lFormat = WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett
 
-      If DataColumn <> -1 Then lFormat = lFormat Or WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight
+      If DataColumn <> -1 Then lFormat = lFormat Or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig
     End If
 
     mDrucker.mm(DruckZeile, Spalte, lText, 10, lFormat)
@@ -531,8 +531,8 @@ Public Class clsDruckStatistikNeu
 
           ' 97 + 190 = 287 mm, the right edge shared with the other headers.
           .mm(10, MAXHOEHE + 190, "GV 12 - Übersicht über die Geschäftstätigkeit für " &
-               Right(mVonJahr.ToString(), 4), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight)
-          .mm(16, MAXHOEHE + 190, lBezirkName, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight)
+               Right(mVonJahr.ToString(), 4), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+          .mm(16, MAXHOEHE + 190, lBezirkName, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
           lZaehlerSpalte = 0
           lStdAuswertung = False
@@ -588,9 +588,9 @@ Public Class clsDruckStatistikNeu
                 lFakt = mDaten(I, Y, X)
 
                 If lFakt > 0 Then
-                  .mm(lZeile, lOffsetStellen, CStr(lFakt), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter, 0)
+                  .mm(lZeile, lOffsetStellen, CStr(lFakt), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert, 0)
                 Else
-                  .mm(lZeile, lOffsetStellen, "-", 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter, 0)
+                  .mm(lZeile, lOffsetStellen, "-", 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert, 0)
                 End If
 
                 ' Months 1–11 sum the three months before the current one. December sums 10–12
@@ -615,18 +615,18 @@ Public Class clsDruckStatistikNeu
                     If lSumme > 0 Then
                       If Y = MAXDATALINESBERLIN Then
                         .mm(lZeile + mZeilenHoehe, lOffsetStellen,
-                            CStr(lSumme), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter Or WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold)
+                            CStr(lSumme), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert Or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
                       Else
                         .mm(lZeile - mZeilenHoehe, lOffsetStellen,
-                            CStr(lSumme), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter Or WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold)
+                            CStr(lSumme), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert Or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
                       End If
                     Else
                       If Y = MAXDATALINESBERLIN Then
                         .mm(lZeile + mZeilenHoehe, lOffsetStellen, "-",
-                            8, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter Or WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold)
+                            8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert Or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
                       Else
                         .mm(lZeile - mZeilenHoehe, lOffsetStellen, "-",
-                            8, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter Or WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold)
+                            8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert Or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
                       End If
                     End If
                   End If
@@ -634,7 +634,7 @@ Public Class clsDruckStatistikNeu
               End If
             Next
 
-            If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bBrandenburg Then
+            If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.BRANDENBURG Then
               For X = 1 To 2
                 ' For Brandenburg, two extra columns are centred at 271.5 and 276.5 mm.
                 lOffsetStellen = (269 + X * 5) - 2.5
@@ -642,9 +642,9 @@ Public Class clsDruckStatistikNeu
                 lFakt = mBrandenburg(Y, X)
 
                 If lFakt > 0 Then
-                  .mm(lZeile, lOffsetStellen, CStr(lFakt), 6, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter, 0)
+                  .mm(lZeile, lOffsetStellen, CStr(lFakt), 6, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert, 0)
                 Else
-                  .mm(lZeile, lOffsetStellen, "-", 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter, 0)
+                  .mm(lZeile, lOffsetStellen, "-", 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert, 0)
                 End If
               Next
             End If
@@ -677,9 +677,9 @@ Public Class clsDruckStatistikNeu
               lFakt = mDaten(I, 0, Y)
 
               If lFakt > 0 Then
-                .mm(lZeile, lOffsetStellen, CStr(lFakt), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter Or WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold, 0)
+                .mm(lZeile, lOffsetStellen, CStr(lFakt), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert Or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett, 0)
               Else
-                .mm(lZeile, lOffsetStellen, "-", 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter Or WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold, 0)
+                .mm(lZeile, lOffsetStellen, "-", 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert Or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett, 0)
               End If
             End If
           Next
@@ -688,7 +688,7 @@ Public Class clsDruckStatistikNeu
 
       ' The state name goes at the bottom right, after all districts.
       .mm(200, RR, GVDaten.Allgemein.LandName(GVDaten.Allgemein.Schalter.Bundesland, False), 7,
-          WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight)
+          WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
     End With
   End Sub
 
@@ -732,7 +732,7 @@ Public Class clsDruckStatistikNeu
     Dim lDuplex As Integer
 
     If mDuplex Then
-      lDuplex = WSRtmNet.Druck.eWSDruckKonstantenVB6.dmDuplex_Long_Print
+      lDuplex = WSRtmNet.Druck.eWSDruckKonstantenVB6.wsDuplexVertikal
     Else
       lDuplex = 0
     End If
@@ -772,7 +772,7 @@ Public Class clsDruckStatistikNeu
       .PaperSize = System.Drawing.Printing.PaperKind.A4
       .PageOrientation = WSRtmNet.Druck.ePageOrientation.Portrait
       .Duplex = If(mDuplex, System.Drawing.Printing.Duplex.Default, System.Drawing.Printing.Duplex.Simplex)
-      .Copytype = WSRtmNet.Druck.eCopyTypes.ctNone
+      .Copytype = WSRtmNet.Druck.eCopyTypes.NoCopy
 
       If AlsPDF Then
         ' An existing PDF of the same job name is removed, so the mail attaches the current
@@ -880,7 +880,7 @@ Public Class clsDruckStatistikNeu
     Dim lGedruckt As Boolean
 
     WSRtmNet.WSStart.ChangeMouse(True)
-    If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bBrandenburg Then
+    If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.BRANDENBURG Then
       ReDim mBrandenburg(12, 2)
     End If
 
@@ -892,7 +892,7 @@ Public Class clsDruckStatistikNeu
       If Not mBlanko Then
         Jahr = mVonJahr
 
-        If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bNordrhein_Wetfalen Then
+        If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NRW Then
           ' For North Rhine-Westphalia, from 2020 on, counting runs in two passes into the same
           ' arrays. First the years back to 2020 are read with DR1 treated as part of DR2. Then
           ' 2019 and earlier are read without it. For example, target 2022 with mZeitraum 5 gives
@@ -907,7 +907,7 @@ Public Class clsDruckStatistikNeu
 
         DoTheLoop()
 
-        If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bNordrhein_Wetfalen Then
+        If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NRW Then
           If mVonJahr >= 2020 Then
             mBisJahr = min - mZeitraum + 1
             ' drehe für Justizauswertung die Sicht so, als ob die DR1 bis 2019 NICHT mehr in DR2 vorhanden waren
@@ -957,14 +957,14 @@ Public Class clsDruckStatistikNeu
           If Not mBlanko Then
             If mCount > 0 Then
               PrintData()
-              If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bSchleswig_Holstein Then
+              If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.SCHLESWIG Then
                 PrintFehlTage()
               End If
             End If
           Else
             .mm(15, 287,
                 "GV 12 - Übersicht über die Geschäftstätigkeit für " & Right(GVDaten.Allgemein.GVDatum, 4), 10,
-                WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight)
+                WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
           End If
           .AddPage()
 
@@ -1083,7 +1083,7 @@ Public Class clsDruckStatistikNeu
         PrintVorkommnisse()
       Else
         mDrucker.mm(15, 15, "Übersicht über die Übergriffe von Schuldnern " &
-                            Right(GVDaten.Allgemein.GVDatum, 4), 14, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpNo)
+                            Right(GVDaten.Allgemein.GVDatum, 4), 14, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsNormal)
       End If
       GVDaten.Allgemein.CopyRightDruck(mDrucker, False, 0, Nothing, False, 13)
       If mPreview = False Then
@@ -1193,7 +1193,7 @@ Public Class clsDruckStatistikNeu
     End If
 
     ' 2020 provisorisch zurücksetzen
-    If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bNordrhein_Wetfalen AndAlso Val(mThisYear) >= 2020 Then
+    If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NRW AndAlso Val(mThisYear) >= 2020 Then
       ' The second NRW pass left DR1imDR2 False, so it is set to True again for target years from
       ' 2020 on.
       GVDaten.Allgemein.Schalter.DR1imDR2 = True
@@ -1275,20 +1275,20 @@ Public Class clsDruckStatistikNeu
 
           .mm(lStart, 10, GVDaten.Allgemein.Anwender.Dienstbezeichnung & " " & GVDaten.Allgemein.Anwender.Name, 14)
           .mm(lStart, 287, "Übersicht Räumungen für " & Right(mVonJahr.ToString(), 4), 10,
-              WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight)
+              WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
           lStart += 6
 
           .mm(lStart, 10, "beim Amtsgericht " & GVDaten.Allgemein.Anwender.Gericht, 14)
-          .mm(lStart, 287, lText, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight)
+          .mm(lStart, 287, lText, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
           lStart = lStartZeile
 
-          .mm(lStart, SpalteZentriert(lSpaltenArray(0), lSpaltenArray(1) - 1), "Monat", WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter)
-          .mm(lStart, SpalteZentriert(lSpaltenArray(1), lSpaltenArray(4) - 1), "Anzahl aus GV12", WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter)
-          .mm(lStart, SpalteZentriert(lSpaltenArray(4), lSpaltenArray(7) - 1), "Anzahl aus " & lStatKey, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter)
+          .mm(lStart, SpalteZentriert(lSpaltenArray(0), lSpaltenArray(1) - 1), "Monat", WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert)
+          .mm(lStart, SpalteZentriert(lSpaltenArray(1), lSpaltenArray(4) - 1), "Anzahl aus GV12", WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert)
+          .mm(lStart, SpalteZentriert(lSpaltenArray(4), lSpaltenArray(7) - 1), "Anzahl aus " & lStatKey, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert)
           .mm(lStart, SpalteZentriert(lSpaltenArray(7), lSpaltenArray(9) + 18 - 1),
-              "Anzahl aus " & lStatKey2, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter)
+              "Anzahl aus " & lStatKey2, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert)
           'Überschrift Spalte unterstreichen
           lStart += 1
           .LinieMM(lStart, lSpaltenArray(1) - 1, lStart, lSpaltenArray(9) + 18 - 1)
@@ -1298,16 +1298,16 @@ Public Class clsDruckStatistikNeu
           .mm(lStart, lSpaltenArray(1), "Anzahl " & lStatKey)
           .mm(lStart, lSpaltenArray(2), "Anzahl " & lStatKey2)
 
-          .mm(lStart, SpalteZentriert(lSpaltenArray(3), lSpaltenArray(4) - 1), "Summe", WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter)
+          .mm(lStart, SpalteZentriert(lSpaltenArray(3), lSpaltenArray(4) - 1), "Summe", WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert)
           .mm(lStart, lSpaltenArray(4), "aus " & lStatKey3)
           .mm(lStart, lSpaltenArray(5), "aus " & lStatKey4)
 
-          .mm(lStart, SpalteZentriert(lSpaltenArray(6), lSpaltenArray(7) - 1), "Summe", WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter)
+          .mm(lStart, SpalteZentriert(lSpaltenArray(6), lSpaltenArray(7) - 1), "Summe", WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert)
           .mm(lStart, lSpaltenArray(7), "aus " & lStatKey3)
           .mm(lStart, lSpaltenArray(8), "aus " & lStatKey4)
 
           .mm(lStart, SpalteZentriert(lSpaltenArray(9), lSpaltenArray(9) + 18 - 1),
-              "Summe", WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter)
+              "Summe", WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert)
 
           'Überschriftszeile unterstreichen
           lStart += 1
@@ -1321,11 +1321,11 @@ Public Class clsDruckStatistikNeu
             Select Case lMonatNr
               Case MAXDATALINESBERLIN + 1
                 .mm(lStart, lSpaltenArray(0), "Summe", 12,
-                    WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold)
+                    WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
                 lMonatNr = 0
               Case Else
                 .mm(lStart, lSpaltenArray(0), WSRtmNet.clsCommon.MonthName(lMonatNr, False), 10,
-                    WSRtmNet.Druck.eWSDruckKonstantenVB6.rpNo)
+                    WSRtmNet.Druck.eWSDruckKonstantenVB6.wsNormal)
             End Select
 
             For lSpaltenNr = 1 To 9
@@ -1365,7 +1365,7 @@ Public Class clsDruckStatistikNeu
 
               ' Every third column (3, 6, 9) is a sum and is printed bold.
               .mm(lStart, lSpaltenArray(lSpaltenNr), lText, 10,
-                  If(((lSpaltenNr Mod 3) = 0), WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpNo))
+                  If(((lSpaltenNr Mod 3) = 0), WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsNormal))
               .LinieMM(lStart + 1, lSpaltenArray(0) - 1, lStart + 1, lSpaltenArray(9) + 18 - 1,
                   If((lLoop < MAXDATALINESBERLIN), 10, 30))
             Next
@@ -1398,9 +1398,9 @@ Public Class clsDruckStatistikNeu
       ' data, and that decides the e-mail.
       If lPrintJob Then
         lStart += 8
-        .mm(lStart, lSpaltenArray(0), "*", WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold)
+        .mm(lStart, lSpaltenArray(0), "*", WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
         lAnzahloffset = lSpaltenArray(0) + 4
-        .mm(lStart, lAnzahloffset, lStatKey & " = " & lStatBezeichnung, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpNo)
+        .mm(lStart, lAnzahloffset, lStatKey & " = " & lStatBezeichnung, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsNormal)
         lStart += 4
         .mm(lStart, lAnzahloffset, lStatKey2 & " = " & lStatBezeichnung2)
         lStart += 4
@@ -1438,7 +1438,7 @@ Public Class clsDruckStatistikNeu
     ReadDatabase()
 
     Select Case GVDaten.Allgemein.Schalter.Bundesland
-      Case WSRtmNet.Declarations.eBundeslaender.bBerlin
+      Case WSRtmNet.Declarations.eBundeslaender.BERLIN
         lPrtId = PRTID_GV12_BERLIN_DRNR
       Case Else
         lPrtId = PRTID_GV12_LISTE
@@ -1500,14 +1500,14 @@ Public Class clsDruckStatistikNeu
               lSeite += 1
               GVDaten.Allgemein.PrintOverlay(mDrucker, mPrtRS, Nothing, False, 0, Nothing, 0, False, False, Nothing, 1, Nothing, -1, False, False, Nothing)
               .mm(11, MAXHOEHE + 190,
-                  "GV 12 - Prüfliste - Seite " & lSeite, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight)
+                  "GV 12 - Prüfliste - Seite " & lSeite, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
               .mm(15, MAXHOEHE + 190, GVDaten.Allgemein.GVDatum, 10,
-                  WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight)
+                  WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             End If
           End If
 
           Select Case GVDaten.Allgemein.Schalter.Bundesland
-            Case WSRtmNet.Declarations.eBundeslaender.bBerlin
+            Case WSRtmNet.Declarations.eBundeslaender.BERLIN
               ' alle neuen Variablen initialisieren
               If C1 = 0 Then
                 ' On the first file, data arrays and captions are sized to the list length, so
@@ -1548,7 +1548,7 @@ Public Class clsDruckStatistikNeu
                 .AddPage()
                 GVDaten.Allgemein.PrintOverlay(mDrucker, mPrtRS, Nothing, False, 0, Nothing, 0, False, False, Nothing, 1, Nothing, -1, False, False, Nothing)
                 .mm(11, MAXHOEHE + 190, "Seite " & ((lDatenLine \ mMaxDataLinesPerPageBerlin) + 1), 10,
-                    WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight)
+                    WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
               End If
             Case Else
               ' detailiert aufgeschlüsselte Akte...
@@ -1599,7 +1599,7 @@ Public Class clsDruckStatistikNeu
     ' The first file lands at 74 + 7 = 81 mm, because the counter is already 1.
     lZeile = 74 + (Zeile * 7)
     ' Aktenzeichen
-    mDrucker.mm(lZeile, 9, GVDaten.Allgemein.MachDRNr6st(Akte.DRNr, True), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpNo, 0)
+    mDrucker.mm(lZeile, 9, GVDaten.Allgemein.MachDRNr6st(Akte.DRNr, True), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsNormal, 0)
 
     If Akte.Register = GVDaten.Enums.eSperren.Erledigt Then
       For I = 1 To Akte.StatistikNeu.Count
@@ -1656,7 +1656,7 @@ Public Class clsDruckStatistikNeu
         lZaehler = SP1 + ((I - lSpaltennummer) * 8) - 4
 
         If X > 0 Then
-          mDrucker.mm(lZeile, lZaehler, CStr(X), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter)
+          mDrucker.mm(lZeile, lZaehler, CStr(X), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert)
         End If
       End If
     Next
@@ -1680,7 +1680,7 @@ Public Class clsDruckStatistikNeu
         ' mZeilenHoehe being 7 from PrintData.
         lSumme = ((I - 1) \ 3) + 1
         lSumme2 = 68 + ((I + lSumme) * mZeilenHoehe) - 1
-        mDrucker.mm(lSumme2, 278, CStr(mFehltage(I)), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight)
+        mDrucker.mm(lSumme2, 278, CStr(mFehltage(I)), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
       End If
 
       If (I Mod 3) = 0 Then
@@ -1690,7 +1690,7 @@ Public Class clsDruckStatistikNeu
         lSumme = mFehltage(I - 2) + mFehltage(I - 1) + mFehltage(I)
 
         If lSumme <> 0 Then
-          mDrucker.mm(lSumme2, 278, CStr(lSumme), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight Or WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold)
+          mDrucker.mm(lSumme2, 278, CStr(lSumme), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
         End If
       End If
     Next
@@ -1706,7 +1706,7 @@ Public Class clsDruckStatistikNeu
       ' The year total row is 68 + 18 × 7 − 1 = 193 mm.
       lSumme2 = 68 + ((18 * mZeilenHoehe) - 1)
 
-      mDrucker.mm(lSumme2, 278, CStr(lSumme), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight Or WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold)
+      mDrucker.mm(lSumme2, 278, CStr(lSumme), 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
     End If
   End Sub
 
@@ -1762,9 +1762,9 @@ Public Class clsDruckStatistikNeu
           lZeile = 15
 
           .mm(lOffset, lZeile, "Übersicht über die Übergriffe von Schuldnern " &
-                               Right(CStr(mVonJahr), 4), 14, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpNo)
+                               Right(CStr(mVonJahr), 4), 14, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsNormal)
           lOffset += 5
-          .mm(lOffset, lZeile, lBezirkName, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpNo)
+          .mm(lOffset, lZeile, lBezirkName, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsNormal)
 
           lOffset += 1
           .LinieMM(lOffset, lZeile, lOffset, RR1, False, 30)
@@ -1778,7 +1778,7 @@ Public Class clsDruckStatistikNeu
               lZeile = 52.5 + ((X - 1) * 25)
 
               .mm(lOffset, lZeile, InsertValue(mVorkommnisse(lBezirk, I, X)), 12,
-                  WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter)
+                  WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert)
             Next
 
             If (I Mod 3) = 0 Then
@@ -1795,7 +1795,7 @@ Public Class clsDruckStatistikNeu
                 lZeile = 52.5 + ((X - 1) * 25)
 
                 .mm(lOffset, lZeile, InsertValue(lFakt), 12,
-                    WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter Or WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold)
+                    WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert Or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
               Next
             End If
           Next
@@ -1806,7 +1806,7 @@ Public Class clsDruckStatistikNeu
             lZeile = 52.5 + ((X - 1) * 25)
 
             .mm(lOffset, lZeile, InsertValue(mVorkommnisse(lBezirk, 0, X)), 12,
-                WSRtmNet.Druck.eWSDruckKonstantenVB6.rpCenter Or WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold,
+                WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert Or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett,
                 0)
           Next
         End If
@@ -1852,7 +1852,7 @@ Public Class clsDruckStatistikNeu
 
     If mInfo Is Nothing Then
       mInfo = New WSRtmNet.clsProgress
-      mInfo.Go(Nothing, WSRtmNet.clsProgress.ProgressDialogTyp.prgFortschrittsbalken, Nothing, "Ich bearbeite...", 0, True, Nothing)
+      mInfo.Go(Nothing, WSRtmNet.clsProgress.ProgressDialogTyp.ProgressBar, Nothing, "Ich bearbeite...", 0, True, Nothing)
     End If
 
     If Not mVarsInitialized Then
@@ -1872,11 +1872,11 @@ Public Class clsDruckStatistikNeu
       lRegSperre = GVDaten.Enums.eSperren.Erledigt
     End If
 
-    If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bBrandenburg Then BerechneMonatsWerte()
+    If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.BRANDENBURG Then BerechneMonatsWerte()
 
-    Dim lDR1Umstellung As Boolean = ((GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bHamburg) Or
-                                     (GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bHessen) Or
-                                     (GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bNiedersachsen))
+    Dim lDR1Umstellung As Boolean = ((GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.HAMBURG) Or
+                                     (GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.HESSEN) Or
+                                     (GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NIEDERSACHSEN))
 
     Akte = New GVDaten.DRAkte
 
@@ -2026,7 +2026,7 @@ Public Class clsDruckStatistikNeu
                 "Bei der Akte " & .SchoenDRNr(False) & " ist ein fehlerhaftes Eingangsdatum gespeichert:" & vbCrLf &
                 "Gespeichertes Datum: " & WSRtmNet.clsCommon.DateTo8(.AuftragsEingang) & vbCrLf &
                 "Die Akte wird nicht gezählt, bitte korrigieren!", "ACHTUNG", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly,
-                Declarations.TDStandardIcon.vbCriticalIcon, Nothing)
+                Declarations.TDStandardIcon.Critical, Nothing)
               Exit Sub
             End If
 
@@ -2456,7 +2456,7 @@ Public Class clsDruckStatistikNeu
       Zeile = 15
 
       If Vorkommnisse Then
-        .mm(Zeile, LR, "Liste der Akten je Übergriffart " & Kennziffer, 12, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold)
+        .mm(Zeile, LR, "Liste der Akten je Übergriffart " & Kennziffer, 12, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
       Else
         If Len(Bezeichnung) > 0 Then
           strText = " (" & Bezeichnung & ")"
@@ -2464,10 +2464,10 @@ Public Class clsDruckStatistikNeu
           strText = Nothing
         End If
         .mm(Zeile, LR, "Liste der Akten je Statistikkennziffer " & Replace(Kennziffer, Chr(0), Nothing) & strText, 12,
-            WSRtmNet.Druck.eWSDruckKonstantenVB6.rpBold)
+            WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
       End If
 
-      .mm(Zeile, RR, strAkten, 14, WSRtmNet.Druck.eWSDruckKonstantenVB6.rpRight)
+      .mm(Zeile, RR, strAkten, 14, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
       Zeile = Zeile + 2
       .LinieMM(Zeile, LR, Zeile, RR, False, 30)
       Zeile = Zeile + 4
@@ -2548,10 +2548,10 @@ Public Class clsDruckStatistikNeu
 
             If Vorkommnisse Then
               .mm(sngTop, sngLft, GVDaten.Allgemein.MachDRNr6st(mDRNummernVorkommnisse(intE, intZ), True), 8,
-                  WSRtmNet.Druck.eWSDruckKonstantenVB6.rpNo)
+                  WSRtmNet.Druck.eWSDruckKonstantenVB6.wsNormal)
             Else
               .mm(sngTop, sngLft, GVDaten.Allgemein.MachDRNr6st(mDRNummern(intE, intZ), True), 8,
-                  WSRtmNet.Druck.eWSDruckKonstantenVB6.rpNo)
+                  WSRtmNet.Druck.eWSDruckKonstantenVB6.wsNormal)
             End If
 
             lOffset += 1
@@ -2795,23 +2795,23 @@ Public Class clsDruckStatistikNeu
         Case 1
           Titel = "Bitte treffen Sie Ihre Einstellungen"
 
-          If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bSchleswig_Holstein Then
+          If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.SCHLESWIG Then
             .Elemente = 25
           Else
             .Elemente = eAssi.ctEmailAdresse
           End If
 
           Select Case GVDaten.Allgemein.Schalter.Bundesland
-            Case WSRtmNet.Declarations.eBundeslaender.bNordrhein_Wetfalen
+            Case WSRtmNet.Declarations.eBundeslaender.NRW
               .CreateOptions(eAssi.ctTyp, ("Art der Auswertung"),
                              "GV 12 Standard|Liste von DR-Nummern", 2, CLng(mTyp), Nothing)
-            Case WSRtmNet.Declarations.eBundeslaender.bBerlin
+            Case WSRtmNet.Declarations.eBundeslaender.BERLIN
               .CreateOptions(eAssi.ctTyp, ("Art der Auswertung"),
                              "GV 12 Standard|Liste von DR-Nummern|Geschäftsbelastung", 3, CLng(mTyp), Nothing)
           End Select
 
           With .Data(eAssi.ctInfo)
-            .TypeOfControl = WSRtmNet.Declarations.assControlType.acHinweis
+            .TypeOfControl = WSRtmNet.Declarations.assControlType.eLabel
             .IconID = WSRtmNet.wsIcons.eIcons.WSHNisthwe
             .Caption = "Wählen Sie aus, was gedruckt und wie gezählt werden soll! Sie können auch eine Liste der Akten drucken."
           End With
@@ -2820,8 +2820,8 @@ Public Class clsDruckStatistikNeu
 
           With .Data(eAssi.ctJahrgang)
             .FirstControl = True
-            .TypeOfControl = WSRtmNet.Declarations.assControlType.acEditfeld
-            .Typ = WSRtmNet.Declarations.eEditfieldTypen.wsInteger
+            .TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
+            .Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
             .MaxLength = 4
             .Caption = "&Jahrgang"
             .ShowUpDown = True
@@ -2847,7 +2847,7 @@ Public Class clsDruckStatistikNeu
 
           With .Data(eAssi.ctEmailAdresse)
             If mStandardAuswertung Then
-              .TypeOfControl = WSRtmNet.Declarations.assControlType.acEditfeld
+              .TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
               .Cuebanner = "Geben Sie hier eine E-Mail-Adresse an"
               .Caption = "E-&Mail-Adresse"
               .Extensions = "@0ME"
@@ -2856,15 +2856,15 @@ Public Class clsDruckStatistikNeu
             End If
           End With
 
-          If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bSchleswig_Holstein Then
-            .CreateData(eAssi.ctHinweis, WSRtmNet.Declarations.assControlType.acHinweis, Nothing,
-                        WSRtmNet.Declarations.eEditfieldTypen.wsText, ("Fehltage"), Nothing, Nothing)
+          If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.SCHLESWIG Then
+            .CreateData(eAssi.ctHinweis, WSRtmNet.Declarations.assControlType.eLabel, Nothing,
+                        WSRtmNet.Declarations.eEditfieldTypen.typALLES, ("Fehltage"), Nothing, Nothing)
 
             lBis = .TextWidth("DEZ", False) + WSRtmNet.clsCommon.ABSTAND
             ' 12 Felder einlesen
             For X As Integer = 1 To 12
-              With .CreateData(eAssi.ctFehltage + X - 1, WSRtmNet.Declarations.assControlType.acEditfeld, CStr(mFehltage(X)),
-                               WSRtmNet.Declarations.eEditfieldTypen.wsInteger, WSRtmNet.clsCommon.MonthName(X, True), Nothing, Nothing)
+              With .CreateData(eAssi.ctFehltage + X - 1, WSRtmNet.Declarations.assControlType.eEditField, CStr(mFehltage(X)),
+                               WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN, WSRtmNet.clsCommon.MonthName(X, True), Nothing, Nothing)
                 .MaxLength = 2
                 .TitleWidth = lBis
 
@@ -2887,15 +2887,15 @@ Public Class clsDruckStatistikNeu
             .Elemente = 20
 
             For lZaehler = 1 To 10
-              With .CreateData((lZaehler * 2) - 1, WSRtmNet.Declarations.assControlType.acEditfeld,
+              With .CreateData((lZaehler * 2) - 1, WSRtmNet.Declarations.assControlType.eEditField,
                                If(mNummern(lZaehler, 0) > 0, CStr(mNummern(lZaehler, 0)), Nothing),
-                               WSRtmNet.Declarations.eEditfieldTypen.wsInteger, "Von Nummer", Nothing, Nothing)
+                               WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN, "Von Nummer", Nothing, Nothing)
                 .MaxLength = GVDaten.Allgemein.DrNummerLength + 2
               End With
 
-              With .CreateData(lZaehler * 2, WSRtmNet.Declarations.assControlType.acEditfeld,
+              With .CreateData(lZaehler * 2, WSRtmNet.Declarations.assControlType.eEditField,
                                If(mNummern(lZaehler, 1) > 0, CStr(mNummern(lZaehler, 1)), Nothing),
-                               WSRtmNet.Declarations.eEditfieldTypen.wsInteger, "Bis Nummer", Nothing, Nothing)
+                               WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN, "Bis Nummer", Nothing, Nothing)
                 .SameLine = True
                 .MaxLength = GVDaten.Allgemein.DrNummerLength + 2
               End With
@@ -2903,23 +2903,23 @@ Public Class clsDruckStatistikNeu
           Else
             .Schritt(eAssi.apgNummern) = CAPTIONSCHRITTFERTIG
 
-            Titel = WSRtmNet.clsRtm.OptText(WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.FertigStellen))
+            Titel = WSRtmNet.clsRtm.OptText(WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Ready))
 
             .Elemente = 1
 
             lItem =
               "Mit """ & Titel & """ geben Sie die Statistik aus."
 
-            .CreateData(1, WSRtmNet.Declarations.assControlType.acHinweis, Nothing, WSRtmNet.Declarations.eEditfieldTypen.wsText, lItem, Nothing, Nothing)
+            .CreateData(1, WSRtmNet.Declarations.assControlType.eLabel, Nothing, WSRtmNet.Declarations.eEditfieldTypen.typALLES, lItem, Nothing, Nothing)
           End If
       End Select
     End With
   End Sub
 
   Private Sub Assi_AssReady() Handles Assi.AssReady
-    WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.ValCurrentConfig, REGKEY, "Drucker", mDevName)
-    WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.ValCurrentConfig, REGKEY, "AnzahlDrucke", CStr(mAnzahl))
-    WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.ValCurrentConfig, REGKEY, "Schacht", CStr(mSchacht))
+    WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+    WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke", CStr(mAnzahl))
+    WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", CStr(mSchacht))
     WSRtmNet.clsRtm.BoolOption(REGKEY, "Duplex") = mDuplex
 
     DruckStarten()
@@ -2927,10 +2927,10 @@ Public Class clsDruckStatistikNeu
     Select Case mTyp
       Case eArtAuswertung.GV12Standard, eArtAuswertung.Geschaeftsbelastung
         WSRtmNet.clsRtm.BoolOption(REGKEY, "Vorkommnisse") = mMitVorkommnisse
-        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.ValCurrentConfig, REGKEY, "Zeitraum", CStr(mZeitraum))
+        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Zeitraum", CStr(mZeitraum))
         WSRtmNet.clsRtm.BoolOption(REGKEY, "AlleBezirke") = mAlleBezirkeSeparatDrucken
         WSRtmNet.clsRtm.BoolOption(REGKEY, "PerEmailSenden") = mPerMailSenden
-        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.ValCurrentConfig, REGKEY, "EmailAdresse", meMailAdresse)
+        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "EmailAdresse", meMailAdresse)
         WSRtmNet.clsRtm.BoolOption(REGKEY, "JustizOhne3af") = mJustizOhne3af
 
         'Speichern für zukünftige Einträge....
@@ -2993,7 +2993,7 @@ Public Class clsDruckStatistikNeu
     With Assi
       Select Case Page
         Case 1
-          If .Data(eAssi.ctTyp).TypeOfControl = WSRtmNet.Declarations.assControlType.acNone Then
+          If .Data(eAssi.ctTyp).TypeOfControl = WSRtmNet.Declarations.assControlType.eNothing Then
             mTyp = eArtAuswertung.GV12Standard
           Else
             mTyp = CType(.ResultInteger(eAssi.ctTyp), eArtAuswertung)
@@ -3045,7 +3045,7 @@ Public Class clsDruckStatistikNeu
           ' Five years back including the target, e.g. 2023 gives 2019.
           mBisJahr = mVonJahr - mZeitraum + 1
 
-          If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bSchleswig_Holstein Then
+          If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.SCHLESWIG Then
             For lZaehler = 1 To 12
               mFehltage(lZaehler) = .ResultInteger(eAssi.ctFehltage + lZaehler - 1)
             Next
@@ -3088,7 +3088,7 @@ Public Class clsDruckStatistikNeu
 
     With Assi
       Select Case GVDaten.Allgemein.Schalter.Bundesland
-        Case WSRtmNet.Declarations.eBundeslaender.bBerlin, WSRtmNet.Declarations.eBundeslaender.bNordrhein_Wetfalen
+        Case WSRtmNet.Declarations.eBundeslaender.BERLIN, WSRtmNet.Declarations.eBundeslaender.NRW
           ' Berlin and North Rhine-Westphalia get a second page for DR-number ranges.
           .AnzahlSchritte = eAssi.apgNummern
           .Schritt(eAssi.apgNummern) = CAPTIONSCHRITTNUMMERN
@@ -3102,7 +3102,7 @@ Public Class clsDruckStatistikNeu
       .AddCommand(eAssi.idVorschau, "&Vorschau", "Vorschau des Ausdrucks", False, True, Nothing, Nothing, 0, False)
     End With
 
-    If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.bSchleswig_Holstein Then
+    If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.SCHLESWIG Then
       ReDim mFehltage(12)
 
       'Lesen für zukünftige Einträge....

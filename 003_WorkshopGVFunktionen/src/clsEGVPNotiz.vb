@@ -73,7 +73,7 @@ Public Class clsEGVPNotiz
         If ExtractArgs() Then
             InitAssi()
         Else
-            WSMsgBox("Es wurden unvollständige Daten übergeben.", "Hinweis", 0, TDStandardIcon.Stop1)
+            WSMsgBox("Es wurden unvollständige Daten übergeben.", "Hinweis", 0, TDStandardIcon.Error)
         End If
 
         Return DialogResult.OK
@@ -81,18 +81,18 @@ Public Class clsEGVPNotiz
 
     Private Sub InitAssi()
 
-        mDevName = RegLesen(HKeys.HKCU, REGKEY, "Drucker")
-        mSchacht = IntVal(RegLesen(HKeys.HKCU, REGKEY, "Schacht"))
+        mDevName = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+        mSchacht = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
 
-        mSplitterDistance = IntVal(RegLesen(HKeys.HKCU, REGKEY, "Splitterdistance"))
-        mNurPDF = BoolOption(HKeys.HKCU, REGKEY, "NurPDF")
-        mAuftragNeu = BoolOption(HKeys.HKCU, REGKEY, "AuftragNeu")
-        mEingangFuer = BoolOption(HKeys.HKCU, REGKEY, "EingangFuer")
-        mIrrlaeufer = BoolOption(HKeys.HKCU, REGKEY, "Irrlaeufer")
-        mNichtZugeordnet = BoolOption(HKeys.HKCU, REGKEY, "NichtZugeordnet")
-        mWeiterleiten = BoolOption(HKeys.HKCU, REGKEY, "Weiterleiten")
-        mDirektWeiter = RegLesen(HKeys.HKCU, REGKEY, "DirektWeiterleiten")
-        mAnzahlDrucke = IntVal(RegLesen(HKeys.HKCU, REGKEY, "AnzahlDrucke"))
+        mSplitterDistance = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Splitterdistance"))
+        mNurPDF = BoolOption(HKeys.HKEY_CURRENT_USER, REGKEY, "NurPDF")
+        mAuftragNeu = BoolOption(HKeys.HKEY_CURRENT_USER, REGKEY, "AuftragNeu")
+        mEingangFuer = BoolOption(HKeys.HKEY_CURRENT_USER, REGKEY, "EingangFuer")
+        mIrrlaeufer = BoolOption(HKeys.HKEY_CURRENT_USER, REGKEY, "Irrlaeufer")
+        mNichtZugeordnet = BoolOption(HKeys.HKEY_CURRENT_USER, REGKEY, "NichtZugeordnet")
+        mWeiterleiten = BoolOption(HKeys.HKEY_CURRENT_USER, REGKEY, "Weiterleiten")
+        mDirektWeiter = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "DirektWeiterleiten")
+        mAnzahlDrucke = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke"))
 
         ' No stored printer means the default printer is used.
         If Len(mDevName) = 0 Then mDevName = GetDefaultPrinter(mSchacht)
@@ -161,7 +161,7 @@ Public Class clsEGVPNotiz
                     .CreateCheckbox(eAssCtrls.ctIrrlaeufer, "&Irrläufer", mIrrlaeufer, "Ankreuzen")
                     .CreateCheckbox(eAssCtrls.ctNichtZugeordnet, "V&organg kann nicht zugeordnet werden", mNichtZugeordnet, "Ankreuzen")
                     .CreateCheckbox(eAssCtrls.ctWeiterleiten, "&Weiterleiten an Vertreter", mWeiterleiten, "Ankreuzen")
-                    .CreateEditfield(eAssCtrls.ctDirektWeiter, "Weitergeleitet an", mDirektWeiter, eEditfieldTypen.Suchtext, False, "Empfänger angeben")
+                    .CreateEditfield(eAssCtrls.ctDirektWeiter, "Weitergeleitet an", mDirektWeiter, eEditfieldTypen.typALLES, False, "Empfänger angeben")
 
             End Select
         End With
@@ -203,14 +203,14 @@ Public Class clsEGVPNotiz
                     mWeiterleiten = .ResultBoolean(eAssCtrls.ctWeiterleiten)
                     mDirektWeiter = .Result(eAssCtrls.ctDirektWeiter)
 
-                    RegSchreiben(HKeys.HKCU, REGKEY, "Splitterdistance", mSplitterDistance)
-                    RegSchreiben(HKeys.HKCU, REGKEY, "DirektWeiterleiten", mDirektWeiter)
-                    BoolOption(HKeys.HKCU, REGKEY, "NurPDF") = mNurPDF
-                    BoolOption(HKeys.HKCU, REGKEY, "AuftragNeu") = mAuftragNeu
-                    BoolOption(HKeys.HKCU, REGKEY, "EingangFuer") = mEingangFuer
-                    BoolOption(HKeys.HKCU, REGKEY, "Irrlaeufer") = mIrrlaeufer
-                    BoolOption(HKeys.HKCU, REGKEY, "NichtZugeordnet") = mNichtZugeordnet
-                    BoolOption(HKeys.HKCU, REGKEY, "Weiterleiten") = mWeiterleiten
+                    RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Splitterdistance", mSplitterDistance)
+                    RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "DirektWeiterleiten", mDirektWeiter)
+                    BoolOption(HKeys.HKEY_CURRENT_USER, REGKEY, "NurPDF") = mNurPDF
+                    BoolOption(HKeys.HKEY_CURRENT_USER, REGKEY, "AuftragNeu") = mAuftragNeu
+                    BoolOption(HKeys.HKEY_CURRENT_USER, REGKEY, "EingangFuer") = mEingangFuer
+                    BoolOption(HKeys.HKEY_CURRENT_USER, REGKEY, "Irrlaeufer") = mIrrlaeufer
+                    BoolOption(HKeys.HKEY_CURRENT_USER, REGKEY, "NichtZugeordnet") = mNichtZugeordnet
+                    BoolOption(HKeys.HKEY_CURRENT_USER, REGKEY, "Weiterleiten") = mWeiterleiten
 
             End Select
         End With
@@ -221,9 +221,9 @@ Public Class clsEGVPNotiz
     ''' or PDF.
     ''' </summary>
     Private Sub Assi_AssReady() Handles Assi.AssReady
-        RegSchreiben(HKeys.HKCU, REGKEY, "Drucker", mDevName)
-        RegSchreiben(HKeys.HKCU, REGKEY, "Schacht", mSchacht)
-        RegSchreiben(HKeys.HKCU, REGKEY, "Anzahldrucke", mAnzahlDrucke)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahldrucke", mAnzahlDrucke)
 
 
         PrintNotiz()
@@ -254,7 +254,7 @@ Public Class clsEGVPNotiz
         lDruckname &= " EGVP-Notiz"
         'Drucken
         If mNurPDF AndAlso Not mPreview Then
-            mDrucker = New Druck(Assi, lDruckname, mAnzahlDrucke, mPreview, "PDF")
+            mDrucker = New Druck(Assi, lDruckname, mAnzahlDrucke, mPreview, "PDF", 0)
         Else
             mDrucker = New Druck(Assi, lDruckname, mAnzahlDrucke, mPreview, mDevName, mSchacht)
         End If
@@ -273,7 +273,7 @@ Public Class clsEGVPNotiz
             ' The folder is named after the last two digits of GVDatum. It is created before
             ' DocPath is set, so the PDF has a place to be written.
             If Not Directory.Exists(lAttachOrdner) Then Directory.CreateDirectory(lAttachOrdner)
-            .Copytype = Druck.eCopyTypes.Einfach
+            .Copytype = Druck.eCopyTypes.NoCopy
             .DocPath = lAttachOrdner
 
             ' lCol is the position that moves down the page: it grows after every line and is
@@ -281,7 +281,7 @@ Public Class clsEGVPNotiz
             ' right-aligned at 45 and values start at 46.
             lCol = 20
             lRow = lCol
-            .mm(lCol, lRow, Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.Name, 14, Druck.eWSDruckKonstantenVB6.Bold)
+            .mm(lCol, lRow, Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.Name, 14, Druck.eWSDruckKonstantenVB6.wsFett)
             lCol += 1
             ' Separator line from the left margin to 195 mm.
             .LinieMM(lCol, lRow, lCol, 195, False, Drawing2D.DashStyle.Solid, 30)
@@ -290,35 +290,35 @@ Public Class clsEGVPNotiz
             .mm(lCol, lRow, "Eingegangene EGVP-Nachricht vom " & mDatumUhrzeit, 12)
             lCol += 8
 
-            .mm(lCol, 45, "Nachricht:", 12, Druck.eWSDruckKonstantenVB6.Bold Or Druck.eWSDruckKonstantenVB6.Right)
+            .mm(lCol, 45, "Nachricht:", 12, Druck.eWSDruckKonstantenVB6.wsFett Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             .mm(lCol, 46, FileName(mOrdner), 12)
             lCol += 5
 
-            .mm(lCol, 45, "Ereignis:", 12, Druck.eWSDruckKonstantenVB6.Bold Or Druck.eWSDruckKonstantenVB6.Right)
+            .mm(lCol, 45, "Ereignis:", 12, Druck.eWSDruckKonstantenVB6.wsFett Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             ' The Ereignis label has no value. The extra space is left for a handwritten
             ' entry.
             lCol += 8
 
-            .mm(lCol, 45, "Absender:", 12, Druck.eWSDruckKonstantenVB6.Bold Or Druck.eWSDruckKonstantenVB6.Right)
+            .mm(lCol, 45, "Absender:", 12, Druck.eWSDruckKonstantenVB6.wsFett Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             .mm(lCol, 46, mAbsender, 12)
             lCol += 5
 
-            .mm(lCol, 45, "Az:", 12, Druck.eWSDruckKonstantenVB6.Bold Or Druck.eWSDruckKonstantenVB6.Right)
+            .mm(lCol, 45, "Az:", 12, Druck.eWSDruckKonstantenVB6.wsFett Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             .mm(lCol, 46, mAz, 12)
             lCol += 5
 
-            .mm(lCol, 45, "Empfänger:", 12, Druck.eWSDruckKonstantenVB6.Bold Or Druck.eWSDruckKonstantenVB6.Right)
+            .mm(lCol, 45, "Empfänger:", 12, Druck.eWSDruckKonstantenVB6.wsFett Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             .mm(lCol, 46, Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.Nachname, 12)
             lCol += 5
 
-            .mm(lCol, 45, "Vermerke:", 12, Druck.eWSDruckKonstantenVB6.Bold Or Druck.eWSDruckKonstantenVB6.Right)
+            .mm(lCol, 45, "Vermerke:", 12, Druck.eWSDruckKonstantenVB6.wsFett Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             ' 46 + 149 = 195, the right end of the separator lines.
-            .SetzTextMM(mVermerk, lCol, 46, 149, 12)
+            .SetzTextMMVB6(mVermerk, lCol, 46, 149, 12)
             lCol += 10
 
-            .mm(lCol, lRow, "Diese Nachricht konnte keiner Ausgangsnachricht zugeordnet werden.", 12, Druck.eWSDruckKonstantenVB6.Bold)
+            .mm(lCol, lRow, "Diese Nachricht konnte keiner Ausgangsnachricht zugeordnet werden.", 12, Druck.eWSDruckKonstantenVB6.wsFett)
             lCol += 8
-            .mm(lCol, lRow, "Weitere Bearbeitung:", 12, Druck.eWSDruckKonstantenVB6.Bold)
+            .mm(lCol, lRow, "Weitere Bearbeitung:", 12, Druck.eWSDruckKonstantenVB6.wsFett)
             lCol += 8
             ' Each option's text is printed 4 mm right of its box. PrintKreuz then advances to
             ' the next line.
@@ -350,19 +350,19 @@ Public Class clsEGVPNotiz
             lCol += 8
 
             If IsBound(lAnhang) Then
-                .mm(lCol, lRow, "Folgende PDF-Dateien wurden im Ordner ""Attachments"" der Nachricht gefunden:", 12, Druck.eWSDruckKonstantenVB6.Bold)
+                .mm(lCol, lRow, "Folgende PDF-Dateien wurden im Ordner ""Attachments"" der Nachricht gefunden:", 12, Druck.eWSDruckKonstantenVB6.wsFett)
                 lCol += 8
                 For lPos = 0 To UBound(lAnhang)
                     .mm(lCol, lRow, lAnhang(lPos), 12)
                     lCol += 5
                 Next
             Else
-                .mm(lCol, lRow, "Es wurden keine PDF-Dateien im Ordner ""Attachments"" der Nachricht gefunden:", 12, Druck.eWSDruckKonstantenVB6.Bold)
+                .mm(lCol, lRow, "Es wurden keine PDF-Dateien im Ordner ""Attachments"" der Nachricht gefunden:", 12, Druck.eWSDruckKonstantenVB6.wsFett)
                 lCol += 5
             End If
 
             ' Added after all content, directly before output.
-            Allgemein.CopyRightDruck(mDrucker)
+            Allgemein.CopyRightDruck(mDrucker, False)
 
             ' Same condition as when the Druck object was created. Both places must stay in
             ' step.

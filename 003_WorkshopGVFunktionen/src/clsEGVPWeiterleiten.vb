@@ -95,15 +95,15 @@ Public Class clsEGVPWeiterleiten
     End Function
     Private Sub InitAssi()
         'Liste der Adressen
-        Dim Adressen As String() = Split("Neuer Eintrag@|" & clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Adressen"), "|")
+        Dim Adressen As String() = Split("Neuer Eintrag@|" & clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Adressen"), "|")
         If clsRtm.IsBound(Adressen) Then
             mAdressen = Adressen.ToList
         End If
         mGewaehlterIndex = 0
 
 
-        mText1 = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Nachricht1")
-        mText2 = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Nachricht2")
+        mText1 = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Nachricht1")
+        mText2 = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Nachricht2")
 
         ' An empty registry value falls back to the built-in default text.
         If Len(mText1) = 0 Then
@@ -125,7 +125,7 @@ Public Class clsEGVPWeiterleiten
             mText2 &= "Mit freundlichem Gruß"
         End If
         'Nach der Eingabe des Anwenders
-        Select Case clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Auswahl"))
+        Select Case clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Auswahl"))
             ' A missing or unknown stored choice falls back to cKeinText with an empty text.
             Case eTextChoice.cText1 : mAuswahl = eTextChoice.cText1 : mNachricht = mText1
             Case eTextChoice.cText2 : mAuswahl = eTextChoice.cText2 : mNachricht = mText2
@@ -145,8 +145,8 @@ Public Class clsEGVPWeiterleiten
             .RegistryName = "assEGVPWeiterleitung",
             .MinimumSize = New Size(720, 720),
             .AutoTitleWidth = True,
-            .SymbolSize = wsIcons.eIconSizes.ics32,
-            .Symbol = wsIcons.eIcons.icMessage,
+            .SymbolSize = wsIcons.eIconSizes.X32,
+            .Symbol = wsIcons.eIcons.NACHRICHT,
             .FormCaption = FRMCAPTION,
             .AnzahlSchritte = 1
             }
@@ -218,7 +218,7 @@ Public Class clsEGVPWeiterleiten
                 ' Only an existing message folder lets the wizard start. Its size is measured in
                 ' MB to match mFileSizeWarning.
                 Ok = IO.Directory.Exists(mVerzeichnis)
-                If Ok Then mThisFilesize = clsCommon.WSGetFolderSize(mVerzeichnis, clsCommon.wsFileSizes.wsMByte)
+                If Ok Then mThisFilesize = clsCommon.WSGetFolderSize(mVerzeichnis, clsCommon.wsFileSizes.wsMegaB)
 
             End With
         End If
@@ -242,7 +242,7 @@ Public Class clsEGVPWeiterleiten
                     .Elemente = 10
 
                     With .Data(eAssi.ctInfo)
-                        .TypeOfControl = AssControlType.acLabel
+                        .TypeOfControl = AssControlType.eLabel
                         Hilfe = "Wählen Sie einen Empfänger aus der Auswahlbox aus oder tragen Sie" & vbCrLf
                         Hilfe &= "einen neuen Namem mit der entsprechenden SafeID in die Felder ein." & vbCrLf & vbCrLf
                         Hilfe &= "Hinweis: Die Richtigkeit der SafeID wird nicht geprüft."
@@ -254,7 +254,7 @@ Public Class clsEGVPWeiterleiten
 
                     With .Data(eAssi.ctBekannteIDs)
                         .RaiseEvents = True
-                        .TypeOfControl = AssControlType.acSelect
+                        .TypeOfControl = AssControlType.eComboBox
                         .Hilfe = "Gespeicherte Empfänger"
                         .Data = mAdressen
                         ' Converts the 0-based list index back to the 1-based control value.
@@ -262,40 +262,40 @@ Public Class clsEGVPWeiterleiten
                     End With
 
                     With .Data(eAssi.ctName)
-                        .TypeOfControl = AssControlType.acEdit
+                        .TypeOfControl = AssControlType.eEditField
                         .FirstControl = True
                         .Caption = "&Name"
                         .Result = mName
                         .UseWidth = -1
                     End With
                     With .Data(eAssi.ctSafeID)
-                        .TypeOfControl = AssControlType.acEdit
+                        .TypeOfControl = AssControlType.eEditField
                         .Caption = "Sa&feID"
                         .Result = mSafeID
                         .UseWidth = -1
                     End With
                     With .Data(eAssi.ctInfoLabel)
                         .Hilfe = vbCrLf
-                        .TypeOfControl = AssControlType.acLabel
-                        .Caption = "Weitere Anhänge durch Klick" & vbCrLf & "auf """ & clsRtm.StandardText(StringIDs.DlgText) & """ zur Liste hinzufügen."
+                        .TypeOfControl = AssControlType.eLabel
+                        .Caption = "Weitere Anhänge durch Klick" & vbCrLf & "auf """ & clsRtm.StandardText(StringIDs.Add) & """ zur Liste hinzufügen."
                     End With
                     With .Data(eAssi.ctBtnSuchen)
 
-                        .TypeOfControl = AssControlType.acButton
-                        .Caption = clsRtm.StandardText(StringIDs.DlgText) & " aus der Akte"
+                        .TypeOfControl = AssControlType.eCommandButton
+                        .Caption = clsRtm.StandardText(StringIDs.Add) & " aus der Akte"
                         .TooltipText = "Weitere Dokumente aus dem Doku-Management der Akte hinzufügen"
                         .RaiseEvents = True
                     End With
                     ' The slot still needs a control type, because the page always has 10
                     ' elements.
                     If mForwardDetailed = False Then
-                        .Data(eAssi.ctBtnAttachments).TypeOfControl = AssControlType.acEdit
+                        .Data(eAssi.ctBtnAttachments).TypeOfControl = AssControlType.eEditField
                     Else
                         With .Data(eAssi.ctBtnAttachments)
                             .SameLine = True
 
                             .UseWidth = -1
-                            .TypeOfControl = AssControlType.acButton
+                            .TypeOfControl = AssControlType.eCommandButton
                             .Caption = "Attach&ments aus der Originalnachricht"
                             .TooltipText = "Anhänge aus der Originalnachricht hinzufügen"
                             .RaiseEvents = True
@@ -305,7 +305,7 @@ Public Class clsEGVPWeiterleiten
 
                     With .Data(eAssi.ctAnhang)
 
-                        .TypeOfControl = AssControlType.acListbox
+                        .TypeOfControl = AssControlType.eListBox
                         .UseWidth = -1
                         .UseHeight = 60
                         .Data = mAnhang
@@ -318,7 +318,7 @@ Public Class clsEGVPWeiterleiten
 
                     With .Data(eAssi.ctText)
                         .RaiseEvents = True
-                        .TypeOfControl = AssControlType.acEdType
+                        .TypeOfControl = AssControlType.eEditField
                         .UseWidth = -1
                         .UseHeight = -1
                         .Hilfe = "Mitteilung an den Empfänger" 'Hilfe wird im Modus acEdType als Feldname verwendet
@@ -454,14 +454,14 @@ Public Class clsEGVPWeiterleiten
         If mAdressen.Count > 0 Then
             mAdressen.Sort()
             Daten = mAdressen.ToArray
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Adressen", Join(Daten, "|"))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Adressen", Join(Daten, "|"))
         End If
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Auswahl", CType(mAuswahl, Integer))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Auswahl", CType(mAuswahl, Integer))
         ' Only the selected text variant is stored. Free text (cKeinText) is never saved, only the
         ' choice.
         Select Case mAuswahl
-            Case eTextChoice.cText1 : clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Nachricht1", mNachricht)
-            Case eTextChoice.cText2 : clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Nachricht2", mNachricht)
+            Case eTextChoice.cText1 : clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Nachricht1", mNachricht)
+            Case eTextChoice.cText2 : clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Nachricht2", mNachricht)
         End Select
 
         'Enthaltene ".msg"-Dateien in Anlagen in den TempOrdner kopieren
@@ -499,7 +499,7 @@ Public Class clsEGVPWeiterleiten
                 IO.Directory.CreateDirectory(tempDir)
             End If
             If Not IO.Directory.Exists(tempDir) Then
-                clsRtm.WSMsgBox("Es konnte kein Temp-Verzeichnis im Datenverzeichnis angelegt werden.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.WSEntfernen, Nothing)
+                clsRtm.WSMsgBox("Es konnte kein Temp-Verzeichnis im Datenverzeichnis angelegt werden.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
                 Exit Sub
             End If
 
@@ -549,7 +549,7 @@ Public Class clsEGVPWeiterleiten
             Next
 
         Catch ex As Exception
-            clsRtm.WSMsgBox($"Fehler beim Kopieren der alten MSG-Dateien: {ex.Message}", "Fehler", WSMsgBoxButtons.OKOnly, TDStandardIcon.WSEntfernen, Nothing)
+            clsRtm.WSMsgBox($"Fehler beim Kopieren der alten MSG-Dateien: {ex.Message}", "Fehler", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
         End Try
     End Sub
     Private Sub CreateMessage()
@@ -613,14 +613,14 @@ Public Class clsEGVPWeiterleiten
                     End With
                     Ok = EGVP.SendEGVPNachricht(msg)
                     If Ok Then
-                        clsRtm.WSMsgBox("Die Nachricht wurde für EGVP bereitgestellt.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.DokumentLaden, Nothing)
+                        clsRtm.WSMsgBox("Die Nachricht wurde für EGVP bereitgestellt.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
                     Else
-                        clsRtm.WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.WSEntfernen, Nothing)
+                        clsRtm.WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
                     End If
                 End If
             End If
         Else
-            clsRtm.WSMsgBox("EGVP scheint nicht sauber installiert zu sein.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.WSEntfernen, Nothing)
+            clsRtm.WSMsgBox("EGVP scheint nicht sauber installiert zu sein.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
         End If
 
         Return Ok
@@ -643,7 +643,7 @@ Public Class clsEGVPWeiterleiten
                         'Hier aufgerufen, um mit Open aufzurufen
                         'Das Speichern erfolgt über Anhang als normale Liste
                         Anzahl = clsStandarddialoge.ShowOpen(Files, "Wählen Sie die Dokumente aus", Nothing, "*.*", 0, "*", mPath,
-                                           clsStandarddialoge.eFileDialogFlags.AllowMultiSelect Or clsStandarddialoge.eFileDialogFlags.Historylos, Assi)
+                                           clsStandarddialoge.eFileDialogFlags.AllowMultiSelect Or clsStandarddialoge.eFileDialogFlags.NoFlags, Assi)
                         If Anzahl > 0 Then
                             Dim i As Integer
                             If mAnhang Is Nothing Then mAnhang = New Generic.List(Of String)
@@ -662,7 +662,7 @@ Public Class clsEGVPWeiterleiten
                         Dim mPfad As String = clsRtm.MakePath({mVerzeichnis, "attachments"})
 
                         Anzahl = clsStandarddialoge.ShowOpen(Files, "Wählen Sie Anhänge aus", Nothing, "*.*", 0, "*", mPfad,
-                                           clsStandarddialoge.eFileDialogFlags.AllowMultiSelect Or clsStandarddialoge.eFileDialogFlags.Historylos, Assi)
+                                           clsStandarddialoge.eFileDialogFlags.AllowMultiSelect Or clsStandarddialoge.eFileDialogFlags.NoFlags, Assi)
 
 
                         If Anzahl > 0 Then

@@ -104,35 +104,35 @@ Public Class clsEinlieferungsliste
             End If
             Call InitAssi()
         Else
-            Call clsRtm.WSMsgBox("Datei nicht gefunden" & vbCr & "Eine zum Druck der Einlieferungsliste benötigte Datei konnte nicht gefunden werden. Bitte setzen Sie sich mit unserer Hotline in Verbindung.", "Hinweis", WSMsgBoxButtons.wsOK, TDStandardIcon.tdiCritical, Nothing)
+            Call clsRtm.WSMsgBox("Datei nicht gefunden" & vbCr & "Eine zum Druck der Einlieferungsliste benötigte Datei konnte nicht gefunden werden. Bitte setzen Sie sich mit unserer Hotline in Verbindung.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Critical, Nothing)
         End If
         Return DialogResult.OK
     End Function
 
     Private Sub InitAssi()
         Dim tmp As Integer
-        mVorname = clsRtm.RegLesen(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Vorname")
-        mNachname = clsRtm.RegLesen(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Nachname")
-        mDevName = clsRtm.RegLesen(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Drucker")
-        mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Schacht"))
-        mFrankierungsArt = CType(clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Frankierung")), eFrankierungsArt)
-        mZahlungsweise = CType(clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Zahlungsweise")), eZahlweise)
-        mKontoID = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Konto"))
+        mVorname = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Vorname")
+        mNachname = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Nachname")
+        mDevName = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+        mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+        mFrankierungsArt = CType(clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Frankierung")), eFrankierungsArt)
+        mZahlungsweise = CType(clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Zahlungsweise")), eZahlweise)
+        mKontoID = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Konto"))
         mKontoDrucken = clsRtm.BoolOption(REGKEY, "KontoDrucken")
-        mKundennr = clsRtm.RegLesen(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Kundennr")
+        mKundennr = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Kundennr")
         mMitUnterschrift = clsRtm.BoolOption(REGKEY, "MitUnterschrift")
         mMitMwst = clsRtm.BoolOption(REGKEY, "MitMwSt")
         ' The posting date always starts from the program date. It is never read from or
         ' written to the registry.
         mEinlieferungsdatum = clsCommon.DateTo6(Allgemein.GVDatum)
         mPDFKopie = clsRtm.BoolOption(REGKEY, "PDFKopie")
-        mAnzahlDrucke = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "AnzahlDrucke"))
-        mSplitterDistance = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "SplitterDistance"))
+        mAnzahlDrucke = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke"))
+        mSplitterDistance = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
         ' At least one copy is always printed.
         If mAnzahlDrucke <= 0 Then mAnzahlDrucke = 1
 
         ' Delivery type 0 or a missing type defaults to type 1.
-        tmp = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Typ"))
+        tmp = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Typ"))
         If tmp > 0 Then
             mTypZustellung = tmp
         Else
@@ -164,7 +164,7 @@ Public Class clsEinlieferungsliste
             .AnzahlSchritte = 1
 
             .RegistryName = "assEinlieferungsliste Post-ZU"
-            .AddCommand(CInt(eAssi.btnVorschau), clsRtm.StandardText(StringIDs.ID_cmdVorScha), "Seitenansicht der Einlieferungsliste", False, True, Nothing, Nothing, 0, False)
+            .AddCommand(CInt(eAssi.btnVorschau), clsRtm.StandardText(StringIDs.Preview), "Seitenansicht der Einlieferungsliste", False, True, Nothing, Nothing, 0, False)
             .MinimumSize = New Size(DEFAULTWIDTH, DEFAULTHEIGHT)
             Call .Go(GoParams)
         End With
@@ -488,23 +488,23 @@ Public Class clsEinlieferungsliste
                         mSplitterDistance)
 
                     With .Data(eAssi.ctVorname)
-                        .TypeOfControl = assControlType.EditField
-                        .Typ = eEditfieldTypen.String
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .MaxLength = 30
                         .UseWidth = True
                         .Caption = "V&orname"
                         .Result = mVorname
                     End With
                     With .Data(eAssi.ctNachname)
-                        .TypeOfControl = assControlType.EditField
-                        .Typ = eEditfieldTypen.String
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .MaxLength = 30
                         .LeftDistance = clsCommon.ABSTAND
                         .UseWidth = True
                         .Caption = "&Nachname"
                         .Result = mNachname
                     End With
-                    With .CreateData(eAssi.ctL1, assControlType.Label, Nothing, 0, Nothing, Nothing, Nothing)
+                    With .CreateData(eAssi.ctL1, assControlType.eLabel, Nothing, 0, Nothing, Nothing, Nothing)
                         .UseTop = clsCommon.ABSTAND
                     End With
 
@@ -512,7 +512,7 @@ Public Class clsEinlieferungsliste
                     With .Data(eAssi.ctWert)
                         .Caption = "Zustellentgelt"
 
-                        .TypeOfControl = assControlType.ListBox
+                        .TypeOfControl = assControlType.eListBox
                         ' There are six entries, and their order must match the Porto cases in
                         ' PrintEL, because the chosen entry is saved as the delivery type.
                         ReDim hstr(5)
@@ -532,29 +532,29 @@ Public Class clsEinlieferungsliste
                         .Result = CStr(mTypZustellung)
                     End With
 
-                    With .CreateData(eAssi.ctL2, assControlType.Label, Nothing, 0, Nothing, Nothing, Nothing)
+                    With .CreateData(eAssi.ctL2, assControlType.eLabel, Nothing, 0, Nothing, Nothing, Nothing)
                         .UseTop = clsCommon.ABSTAND
                     End With
 
                     With .Data(eAssi.ctZahlweise)
-                        .TypeOfControl = assControlType.OptionButtons
+                        .TypeOfControl = assControlType.eOptionButton
                         .Caption = "Zahlungsweise~&Bar oder Electronic Cash|&Postcard (SEPA-Lastschrift)"
                         .Columns = 2
                         .Result = CStr(mZahlungsweise)
                     End With
                     ' Checkbox results come back as "1" or "0", and Assi_AssSaveResults reads
                     ' them with IntVal(...) <> 0.
-                    Call .CreateData(eAssi.ctKontoDrucken, assControlType.CheckBox, If(mKontoDrucken, "1", "0"), 0, "&Kontoangaben drucken", Nothing, Nothing)
+                    Call .CreateData(eAssi.ctKontoDrucken, assControlType.eChkBox, If(mKontoDrucken, "1", "0"), 0, "&Kontoangaben drucken", Nothing, Nothing)
                     With .Data(eAssi.ctKonto)
                         If Len(Allgemein.Anwender.IBAN(2)) > 0 Then
-                            .TypeOfControl = assControlType.OptionButtons
+                            .TypeOfControl = assControlType.eOptionButton
                             .Columns = 2
                             .Caption = "Welches Konto soll verwendet werden?~&1 = " & Allgemein.Anwender.IBAN(1) & "|&2 = " & Allgemein.Anwender.IBAN(2)
                             .Result = CStr(mKontoID)
                         End If
                     End With
                     With .Data(eAssi.ctFrankierung)
-                        .TypeOfControl = assControlType.OptionButtons
+                        .TypeOfControl = assControlType.eOptionButton
                         .Caption = "Frankierung~&FRANKIT|B&riefmarke|Fran&kierservice|Keine Frank&ierung"
                         .TooltipText = "Keine Frankierung = der Schalterbeamte frankiert die Post-ZU."
                         .Columns = 4
@@ -562,8 +562,8 @@ Public Class clsEinlieferungsliste
                     End With
 
                     With .Data(eAssi.ctKundenNr)
-                        .TypeOfControl = assControlType.EditField
-                        .Typ = eEditfieldTypen.Number
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
 
                         .Caption = "Kunden-/Post&card-Nr."
                         .MaxLength = 17
@@ -573,8 +573,8 @@ Public Class clsEinlieferungsliste
 
                     With .Data(eAssi.ctAnzahlPostZU)
                         .FirstControl = True
-                        .TypeOfControl = assControlType.EditField
-                        .Typ = eEditfieldTypen.Number
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .MaxLength = 6
                         .Caption = "Anzahl Z&U's"
                         ' A count of 0 leaves the field empty rather than showing 0.
@@ -583,27 +583,27 @@ Public Class clsEinlieferungsliste
 
                     With .Data(eAssi.ctAnzahlBehaelter)
                         .SameLine = True
-                        .TypeOfControl = assControlType.EditField
-                        .Typ = eEditfieldTypen.Number
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .MaxLength = 3
                         .Caption = "Anzahl &Behälter"
                         .Result = If(mAnzahlBehaelter > 0, CStr(mAnzahlBehaelter), Nothing)
                     End With
 
-                    With .CreateData(eAssi.ctEinlieferungsdDatum, assControlType.EditField, mEinlieferungsdatum, eEditfieldTypen.Datum,
+                    With .CreateData(eAssi.ctEinlieferungsdDatum, assControlType.eEditField, mEinlieferungsdatum, eEditfieldTypen.typDATUM,
                         "&Einlieferungsdatum", Nothing, Nothing)
                         .MaxLength = 8
                     End With
 
                     With .Data(eAssi.ctUnterschrift)
-                        .TypeOfControl = assControlType.CheckBox
+                        .TypeOfControl = assControlType.eChkBox
                         .Caption = "Untersc&hrift drucken"
 
                         .Result = If(mMitUnterschrift, "1", "0")
                     End With
 
                     With .Data(eAssi.ctMwSt)
-                        .TypeOfControl = assControlType.CheckBox
+                        .TypeOfControl = assControlType.eChkBox
                         .Caption = "inklusive &Mehrwwertsteuer"
                         .Result = If(mMitMwst, "1", "0")
                         .TooltipText = "Soll die Mehrwertsteuer eingerechnet werden?"
@@ -639,7 +639,7 @@ Public Class clsEinlieferungsliste
                     mKontoDrucken = clsRtm.IntVal(CType(.Data(eAssi.ctKontoDrucken), AssData).Result) <> 0
                     ' The account choice becomes option buttons only when a second IBAN
                     ' exists. Otherwise the result is ignored and account 1 is used.
-                    If CType(.Data(eAssi.ctKonto), AssData).TypeOfControl = assControlType.OptionButtons Then
+                    If CType(.Data(eAssi.ctKonto), AssData).TypeOfControl = assControlType.eOptionButton Then
                         mKontoID = clsRtm.IntVal(CType(.Data(eAssi.ctKonto), AssData).Result)
                     Else
                         mKontoID = 1
@@ -678,17 +678,17 @@ Public Class clsEinlieferungsliste
     ''' are not stored, so they start empty each time.
     ''' </summary>
     Private Sub Assi_AssTerminate() Handles Assi.AssTerminate
-        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Drucker", mDevName)
-        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Schacht", mSchacht)
-        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Vorname", mVorname)
-        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Nachname", mNachname)
-        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Frankierung", CStr(mFrankierungsArt))
-        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Zahlungsweise", CStr(mZahlungsweise))
-        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Konto", CStr(mKontoID))
-        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Kundennr", mKundennr)
-        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "Typ", CStr(mTypZustellung))
-        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
-        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKeyCurrentUser, REGKEY, "SplitterDistance", mSplitterDistance)
+        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Vorname", mVorname)
+        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Nachname", mNachname)
+        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Frankierung", CStr(mFrankierungsArt))
+        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Zahlungsweise", CStr(mZahlungsweise))
+        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Konto", CStr(mKontoID))
+        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Kundennr", mKundennr)
+        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Typ", CStr(mTypZustellung))
+        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
+        Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
 
         clsRtm.BoolOption(REGKEY, "PDFKopie") = mPDFKopie
         clsRtm.BoolOption(REGKEY, "KontoDrucken") = mKontoDrucken

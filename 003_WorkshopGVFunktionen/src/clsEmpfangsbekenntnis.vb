@@ -30,7 +30,7 @@ Public Class clsEmpfangsbekenntnis
     ''' control number only has to be unique on its own wizard page. ctFolders and ctPrinter are
     ''' both 2 because they sit on pages 1 and 2.
     ''' </summary>
-    Private Enum eAssCtrls
+    Friend Enum eAssCtrls
         pgEinstellungen = 1
         pgFertigStellen = 2
         ctInfo = 1
@@ -125,7 +125,7 @@ Public Class clsEmpfangsbekenntnis
                             ' Only registers between Ausstehend and Betreibertenakte are
                             ' accepted. A missing "Register" argument leaves the default
                             ' value, which is then checked against the same range.
-                            pOK = mRegister >= eSperren.Ausstehend AndAlso mRegister <= eSperren.Betreibertenakte
+                            pOK = mRegister >= eSperren.DR1 AndAlso mRegister <= eSperren.DR2
                             If Not pOK Then pMsg = "Das angegebene Register """ & mRegister.ToString & """ ist falsch."
                         Else
                             pMsg = "Es wurde keine DR-Nummer übergeben."
@@ -154,14 +154,14 @@ Public Class clsEmpfangsbekenntnis
                 CreateSuchstring(mDRNr)
             End If
             ' The registry stores the options as numbers. Any non-zero value counts as True.
-            mPostZUSpeichern = IntVal(RegLesen(HKeys.Current_User, REGKEY, "PostZUSpeichern"))
-            mMitVorblatt = IntVal(RegLesen(HKeys.Current_User, REGKEY, "MitVorblatt"))
+            mPostZUSpeichern = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "PostZUSpeichern"))
+            mMitVorblatt = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "MitVorblatt"))
             ' Windows registry value names are not case-sensitive, so "mitUebergabe" here and
             ' "MitUebergabe" in Assi_AssReady refer to the same value. The same holds for
             ' "AnzahlDrucke" and "Anzahldrucke".
-            mMitUebergabe = IntVal(RegLesen(HKeys.Current_User, REGKEY, "mitUebergabe"))
+            mMitUebergabe = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "mitUebergabe"))
         Else
-            WSMsgBox(pMsg, TypeName(Me), WSMsgBoxButtons.OK, TDStandardIcon.Error, Nothing)
+            WSMsgBox(pMsg, TypeName(Me), WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
         End If
 
         Return pOK
@@ -233,7 +233,7 @@ Public Class clsEmpfangsbekenntnis
         If pIdx = 0 Then
             ' Without "I " in the number, the register is taken to be Betreibertenakte, and
             ' the search string is only the number with spaces replaced by "_".
-            mRegister = eSperren.Betreibertenakte
+            mRegister = eSperren.DR2
             mDRNr = MachDRNr6st(A, False)
             mSuchstring = Replace(mDRNr, " ", "_")
         Else
@@ -303,7 +303,7 @@ Public Class clsEmpfangsbekenntnis
                     "erstellen." & vbCrLf & vbCrLf
                 pMsgText &= "Für die folgenden Akten wurde keine Post-ZU gespeichert:" & vbCrLf
                 pMsgText &= Join(mNoPostZU.ToArray, vbCrLf)
-                MsgBoxPrint(pMsgText, WSMsgBoxButtons.OK, wsIcons.eIcons.Warning, "Akten ohne Post-ZU", False, False, True)
+                MsgBoxPrint(pMsgText, WSMsgBoxButtons.OKOnly, wsIcons.eIcons.Warning, "Akten ohne Post-ZU", False, False, True)
             End If
             ChangeMouse(False)
         End If
@@ -339,12 +339,12 @@ Public Class clsEmpfangsbekenntnis
                 If Allgemein.Schalter.DR1imDR2 Then
                     Dim pmitI As Boolean = True
                     Select Case pmitI
-                        Case (Allgemein.Schalter.DR1NrDruck = clsSchalter.eDR1NrDruck.mitNR)
+                        Case (Allgemein.Schalter.DR1NrDruck = clsSchalter.eDR1NrDruck.NurDR)
                             pDRNr &= "|"
-                        Case (Allgemein.Schalter.DR1NrDruck = clsSchalter.eDR1NrDruck.mitI)
+                        Case (Allgemein.Schalter.DR1NrDruck = clsSchalter.eDR1NrDruck.MitDRI)
                     End Select
                 Else
-                    If Akte.Register = eSperren.Ausstehend Then
+                    If Akte.Register = eSperren.DR1 Then
                         pDRNr &= "|"
                     End If
                 End If
@@ -467,7 +467,7 @@ Public Class clsEmpfangsbekenntnis
                             ' succeeded. Clearing pErzeugt makes the method return False
                             ' unless a later hit succeeds again.
                             If pErzeugt Then
-                                WSMsgBox("Fehler beim Erzeugen der PDF-Datei.", "HTMLToPDF", WSMsgBoxButtons.OK, TDStandardIcon.Error, Nothing)
+                                WSMsgBox("Fehler beim Erzeugen der PDF-Datei.", "HTMLToPDF", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
                                 pErzeugt = False
                             End If
                         End If
@@ -483,7 +483,7 @@ Public Class clsEmpfangsbekenntnis
     Private Sub PrintPDFFiles()
         If Not mDestinations Is Nothing Then
             If Not WSPrintPDF(mDestinations, mDevName, mAnzahldrucke, mDuplex, True) Then
-                WSMsgBox("Mindestens ein Ausdruck hat leider nicht funktioniert.", "Hinweis", WSMsgBoxButtons.OK,
+                WSMsgBox("Mindestens ein Ausdruck hat leider nicht funktioniert.", "Hinweis", WSMsgBoxButtons.OKOnly,
                          TDStandardIcon.Information, Nothing)
             End If
         End If
@@ -492,12 +492,12 @@ Public Class clsEmpfangsbekenntnis
 #Region "    Meine Assistenten"
 
     Private Sub InitAssi()
-        mMaxFolders = IntVal(RegLesen(HKeys.Current_User, REGKEY, "MaxFolders"))
-        mDevName = RegLesen(HKeys.Current_User, REGKEY, "Drucker")
-        mSchacht = IntVal(RegLesen(HKeys.Current_User, REGKEY, "Schacht"))
-        mDuplex = IntVal(RegLesen(HKeys.Current_User, REGKEY, "Duplex"))
-        mAnzahldrucke = IntVal(RegLesen(HKeys.Current_User, REGKEY, "AnzahlDrucke"))
-        mDrucken = IntVal(RegLesen(HKeys.Current_User, REGKEY, "Drucken"))
+        mMaxFolders = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "MaxFolders"))
+        mDevName = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+        mSchacht = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+        mDuplex = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex"))
+        mAnzahldrucke = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke"))
+        mDrucken = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucken"))
         If mMaxFolders <= 0 Then mMaxFolders = MAXIMUMFOLDERS
         ' If the mailbox holds more than MAXIMUMFOLDERS messages, the limit is raised to the
         ' full message count and even a smaller stored limit is replaced. For example, with
@@ -511,9 +511,9 @@ Public Class clsEmpfangsbekenntnis
             .Owner = Me
             .RegistryName = "assEingangsbestätigung"
             .MinimumSize = New Size(700, 450)
-            .SymbolSize = eIconSizes.Icon32
-            .Symbol = eIcons.MailOutbox
-            .Icon = GetIcon(GoParams.Icon, eIconSizes.Icon16)
+            .SymbolSize = eIconSizes.X32
+            .Symbol = eIcons.EGVP
+            .Icon = GetIcon(GoParams.Icon, eIconSizes.X16)
             If mSerialUse Then
                 .FormCaption = "Eingangsbestätigung (serieller Ablauf)"
             Else
@@ -535,20 +535,20 @@ Public Class clsEmpfangsbekenntnis
 
     Private Sub Assi_AssReady() Handles Assi.AssReady
 
-        RegSchreiben(HKeys.Current_User, REGKEY, "MaxFolders", mMaxFolders)
-        RegSchreiben(HKeys.Current_User, REGKEY, "PostZUSpeichern", mPostZUSpeichern)
-        RegSchreiben(HKeys.Current_User, REGKEY, "MitVorblatt", mMitVorblatt)
-        RegSchreiben(HKeys.Current_User, REGKEY, "MitUebergabe", mMitUebergabe)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "MaxFolders", mMaxFolders)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "PostZUSpeichern", mPostZUSpeichern)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "MitVorblatt", mMitVorblatt)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "MitUebergabe", mMitUebergabe)
         ' The print settings are only saved, and printing only starts, when at least one PDF
         ' was created. This is also the only point where printing happens.
         If Not mDestinations Is Nothing Then
             If mDestinations.Count > 0 Then
-                RegSchreiben(HKeys.Current_User, REGKEY, "Drucken", mDrucken)
+                RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucken", mDrucken)
                 If mDrucken Then
-                    RegSchreiben(HKeys.Current_User, REGKEY, "Drucker", mDevName)
-                    RegSchreiben(HKeys.Current_User, REGKEY, "Schacht", mSchacht)
-                    RegSchreiben(HKeys.Current_User, REGKEY, "Anzahldrucke", mAnzahldrucke)
-                    RegSchreiben(HKeys.Current_User, REGKEY, "Duplex", mDuplex)
+                    RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+                    RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+                    RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahldrucke", mAnzahldrucke)
+                    RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex", mDuplex)
                     PrintPDFFiles()
                 End If
             End If
@@ -581,11 +581,11 @@ Public Class clsEmpfangsbekenntnis
                     Titel = "Treffen Sie Ihre Einstellungen"
                     .Elemente = 5
                     With .Data(ctInfo)
-                        .TypeOfControl = assControlType.InformationText
+                        .TypeOfControl = assControlType.eLabel
                         .IconID = eIcons.Information
                         .Caption = pText
                     End With
-                    With .CreateEditfield(ctFolders, "Anza&hl Nachrichten", mMaxFolders.ToString, eEditfieldTypen.Int4, False,
+                    With .CreateEditfield(ctFolders, "Anza&hl Nachrichten", mMaxFolders.ToString, eEditfieldTypen.typZIFFERN, False,
                                           "Maximale Anzahl der zu durchsuchenden Nachrichten", vbCrLf, 4, -1)
                         .FirstControl = True
                     End With
@@ -623,7 +623,7 @@ Public Class clsEmpfangsbekenntnis
                     End If
                     .Elemente = 3
                     With .Data(ctInfo)
-                        .TypeOfControl = assControlType.InformationText
+                        .TypeOfControl = assControlType.eLabel
                         .IconID = eIcons.Information
                         .Caption = pText
                     End With
@@ -652,11 +652,11 @@ Public Class clsEmpfangsbekenntnis
                         If mSerialUse Then
                             pTest = DoTheLoop(pMsg)
                             If Len(pMsg) > 0 Then
-                                MsgBoxPrint(pMsg, WSMsgBoxButtons.OK, eIcons.Information, "Ergebnis", False, False, True)
+                                MsgBoxPrint(pMsg, WSMsgBoxButtons.OKOnly, eIcons.Information, "Ergebnis", False, False, True)
                             End If
                             If Not pTest Then
                                 WSMsgBox("Es wurden keine neuen Eingangsbestätigungen gefunden.",
-                                     "Hinweis", WSMsgBoxButtons.OK, TDStandardIcon.Error, Nothing)
+                                     "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
                                 Cancel = True
                                 ' In serial mode, finding nothing closes the whole wizard
                                 ' instead of returning to page 1.

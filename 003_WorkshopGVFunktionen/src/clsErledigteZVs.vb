@@ -97,8 +97,8 @@ Public Class clsErledigteZVs
     Private Sub InitAssi()
 
 
-        mVonMonat = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "VonMonat")) 'Wir initialisieren unsere Werte
-        mBisMonat = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "BisMonat"))
+        mVonMonat = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "VonMonat")) 'Wir initialisieren unsere Werte
+        mBisMonat = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "BisMonat"))
         ' An invalid stored Von month makes both months the month of the GV date, so the range
         ' covers one month.
         If mVonMonat < 1 Or mVonMonat > 12 Then
@@ -108,19 +108,19 @@ Public Class clsErledigteZVs
         End If
         ' The year is always taken from GVJahr and is never read from or written to the registry.
         mJahr = GVDaten.Gemeinsam.GVJahr()
-        mZeitraum = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "Zeitraum"))
+        mZeitraum = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Zeitraum"))
         ' Any stored value outside 1 to 5 falls back to 3 earlier years.
         If mZeitraum < 1 Or mZeitraum > 5 Then mZeitraum = 3
-        mDevName = clsRtm.RegLesen(clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "Drucker")
-        mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "Schacht"))
-        mSplitterDistance = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "SplitterDistance"))
+        mDevName = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+        mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+        mSplitterDistance = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
 
         If Len(mDevName) = 0 Then mDevName = clsRtm.GetDefaultPrinter(mSchacht)    'Wir holen uns den Default-Drucker
-        mAnzahlDrucke = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "AnzahlDrucke"))
+        mAnzahlDrucke = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke"))
         ' Copies are kept within 1 to 9, with a default of 1.
         If mAnzahlDrucke < 1 Or mAnzahlDrucke > 9 Then mAnzahlDrucke = 1
         ' Duplex is stored as a number, and any non-zero value means on.
-        mDuplex = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "Duplex")) <> 0
+        mDuplex = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex")) <> 0
 
         Assi = New WSRtmNet.frmWSAssistent
         With Assi
@@ -155,7 +155,7 @@ Public Class clsErledigteZVs
         ' The progress dialog is created only if none is open.
         If mInfo Is Nothing Then
             mInfo = New WSRtmNet.clsProgress
-            mInfo.Go(Nothing, WSRtmNet.clsProgress.ProgressDialogTyp.SimpleDialog, vbNullString, "Ich bearbeite...", 0, True, Nothing)
+            mInfo.Go(Nothing, WSRtmNet.clsProgress.ProgressDialogTyp.Info, vbNullString, "Ich bearbeite...", 0, True, Nothing)
         End If
 
         WSStart.ChangeMouse(True)
@@ -172,8 +172,8 @@ Public Class clsErledigteZVs
         ' down to 2021. Older registers matter because a case filed earlier can still be closed
         ' within the chosen months of mJahr.
         For Register = mJahr To mJahr - mZeitraum Step -1
-            With GVDaten.Allgemein
-                RegCounts = .Register.LetzteAkte(2, Register)
+            With GVDaten.Allgemein.Register
+                RegCounts = .LetzteAkte(2, Register)
             End With
             ' One DRAkte object is reused for every read in a register.
             Akte = New GVDaten.DRAkte
@@ -184,7 +184,7 @@ Public Class clsErledigteZVs
                         .NoRecordSearch = True
                         ' The case key is the running number followed by the register's last two
                         ' digits, so case 17 of 2024 reads as "1724".
-                        .Lesen(GVDaten.Enums.eSperren.keineSperre, CStr(I) & Right(Register, 2), True, True)
+                        .Lesen(GVDaten.Enums.eSperren.DR2, CStr(I) & Right(Register, 2), True, True)
                         If .Fehler = GVDaten.Enums.AktenFehler.keinFehler Then
                             If .Erledigt Then
                                 ErledigungsDatum = clsCommon.JulianDay(.ErledigungsDatum)
@@ -251,8 +251,8 @@ Public Class clsErledigteZVs
             .RegistryName = "grdErledigte Zwangsvollstreckungen"
             .FormatString = FORMATSTRING
             .FormCaption = FRMCAPTIONLISTE
-            .ChangeButton(eButtons.btnDrucken, clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.wsDruck), "Drucken der Liste")
-            .AddCommand(eButtons.btnVorschau, clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.wsVorschau), "Liste der Ergebnisse in der Vorschau anzeigen", False, True, Nothing, Nothing, 0, False)
+            .ChangeButton(eButtons.btnDrucken, clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Print), "Drucken der Liste")
+            .AddCommand(eButtons.btnVorschau, clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Preview), "Liste der Ergebnisse in der Vorschau anzeigen", False, True, Nothing, Nothing, 0, False)
 
             .AddCommand(eButtons.btnRegister, "&Register", "Öffnet die Akte", False, True, Nothing, Nothing, 0, False)
             .MitSuchen = True
@@ -273,7 +273,7 @@ Public Class clsErledigteZVs
                 Zeile = LR
                 ' The case count comes from the grid, so Liste must exist before printing.
                 .mm(Zeile, LR, "Übersicht der erledigten ZV's für den Zeitraum " & Right(mVonMonat + 100, 2) & "/" & mJahr & " - " & Right(mBisMonat + 100, 2) & "/" & mJahr & " (" & Liste.AnzahlEintraege & " Akten)", 14, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
-                .mm(Zeile, RR, "Seite " & mSeite, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsInnenrechtsbuendig)
+                .mm(Zeile, RR, "Seite " & mSeite, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 Zeile += 2
                 ' Remembered so the vertical separators on each page start at the top thick rule.
                 mStartZeile = Zeile
@@ -320,7 +320,7 @@ Public Class clsErledigteZVs
             ' PrintList is reached only from the list, which is built only when DoTheLoop found
             ' cases. mDaten is therefore already trimmed here.
             Last = mDaten.Count - 1
-            .PageOrientation = WSRtmNet.Druck.ePageOrientation.epQuer
+            .PageOrientation = WSRtmNet.Druck.ePageOrientation.Landscape
             .JobName = FRMCAPTIONLISTE
             PrintHeader(Zeile)                                               'Die erste Seite drucken
 
@@ -336,11 +336,11 @@ Public Class clsErledigteZVs
                 End If
                 tmpArray = Split(mDaten(I), "|")
                 ' Right-aligned 2 mm left of the next column's start.
-                .mm(Zeile, SP1 - 2, tmpArray(0), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsInnenrechtsbuendig)
-                .mm(Zeile, SP2 - 2, tmpArray(1), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsInnenrechtsbuendig)
-                .mm(Zeile, SP3 - 2, tmpArray(2), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsInnenrechtsbuendig)
+                .mm(Zeile, SP1 - 2, tmpArray(0), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(Zeile, SP2 - 2, tmpArray(1), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(Zeile, SP3 - 2, tmpArray(2), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 ' Centred between SP3 and SP4, at 82.5 mm.
-                .mm(Zeile, (SP3 + SP4) / 2, tmpArray(3), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsMittelbuendig)
+                .mm(Zeile, (SP3 + SP4) / 2, tmpArray(3), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert)
                 ' Debtor and notes wrap independently. The debtor cell advances a copy of Zeile,
                 ' and the notes cell advances Zeile itself. The larger of the two wins, so the
                 ' next row starts below the taller cell.
@@ -369,7 +369,7 @@ Public Class clsErledigteZVs
                     .Elemente = 5
                     Monate = "Januar|Februar|März|April|Mai|Juni|Juli|August|September|Oktober|November|Dezember"
                     With .Data(eAssi.ctVonMonat)
-                        .TypeOfControl = WSRtmNet.Declarations.assControlType.assCBBox
+                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eComboBox
                         .Caption = "&Von"
                         .UseWidth = 200
                         .Data = Monate
@@ -377,7 +377,7 @@ Public Class clsErledigteZVs
                         .Result = CStr(mVonMonat)
                     End With
                     With .Data(eAssi.ctBisMonat)
-                        .TypeOfControl = WSRtmNet.Declarations.assControlType.assCBBox
+                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eComboBox
                         .Caption = "&Bis"
                         .UseWidth = 200
                         .Data = Monate
@@ -386,8 +386,8 @@ Public Class clsErledigteZVs
                     End With
                     With .Data(eAssi.ctJahr)
                         .Hilfe = "Wählen Sie ein Jahr"
-                        .TypeOfControl = WSRtmNet.Declarations.assControlType.assEdit
-                        .Typ = WSRtmNet.Declarations.eEditfieldTypen.edInteger
+                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
+                        .Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
                         .Caption = "&Jahr"
                         .MaxLength = 4
                         .AutoSelect = True
@@ -395,7 +395,7 @@ Public Class clsErledigteZVs
                         .ShowUpDown = True
                     End With
                     With .Data(eAssi.ctZeitraum)
-                        .TypeOfControl = WSRtmNet.Declarations.assControlType.assRadio
+                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eOptionButton
                         .Hilfe = "Wählen Sie aus, wieviele Jahrgänge neben dem" & vbNewLine & "aktuellen durchsucht werden sollen."
                         .Caption = "&1 Jahr|&2 Jahre|&3 Jahre|&4 Jahre|&5 Jahre"
                         .Columns = 5
@@ -469,7 +469,7 @@ Public Class clsErledigteZVs
                     End With
                     ' Only the splitter distance is stored here. The other settings are stored in
                     ' Assi_AssReady.
-                    clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "SplitterDistance", mSplitterDistance)
+                    clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
             End Select
         End With
     End Sub
@@ -505,19 +505,19 @@ Public Class clsErledigteZVs
     Private Sub Assi_AssReady() Handles Assi.AssReady
         ' Settings are stored before the search, so they persist even when nothing is found or the
         ' search is cancelled.
-        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "VonMonat", CStr(mVonMonat))
-        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "BisMonat", CStr(mBisMonat))
-        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "Zeitraum", CStr(mZeitraum))
-        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "Drucker", mDevName)
-        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "Schacht", CStr(mSchacht))
-        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "AnzahlDrucke", CStr(mAnzahlDrucke))
-        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_ALS_ind, REGKEY, "Duplex", mDuplex)
+        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "VonMonat", CStr(mVonMonat))
+        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "BisMonat", CStr(mBisMonat))
+        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Zeitraum", CStr(mZeitraum))
+        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", CStr(mSchacht))
+        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke", CStr(mAnzahlDrucke))
+        WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex", mDuplex)
 
         ' DoTheLoop returns the last index, and -1 means no matches.
         If DoTheLoop() >= 0 Then 'Dann kann ich was anzeigen
             PrepareGrid()
         Else
-            WSRtmNet.clsRtm.WSMsgBox("Es konnten keine nicht erledigten Akten für diesen Zeitraum gefunden werden.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.wsOK, WSRtmNet.Declarations.TDStandardIcon.tdInformation, Nothing)
+            WSRtmNet.clsRtm.WSMsgBox("Es konnten keine nicht erledigten Akten für diesen Zeitraum gefunden werden.", "Hinweis", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Information, Nothing)
         End If
     End Sub
 End Class

@@ -110,19 +110,19 @@ Public Class clsGV12
         BerechneZeitraum()
         MachBezirke()
 
-        mDevName = RegLesen(HKeys.CurrentUser, REGKEY, "Drucker")
-        mSchacht = IntVal(RegLesen(HKeys.CurrentUser, REGKEY, "Schacht"))
+        mDevName = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+        mSchacht = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
         mDuplex = BoolOption(REGKEY, "Duplex")
-        mAnzahlDrucke = IntVal(RegLesen(HKeys.CurrentUser, REGKEY, "AnzahlDrucke"))
-        mSplitterDistance = IntVal(RegLesen(HKeys.CurrentUser, REGKEY, "SplitterDistance"))
+        mAnzahlDrucke = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke"))
+        mSplitterDistance = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
         mMitUnterschrift = BoolOption(REGKEY, "MitUnterschrift")
         mAlleBezirkeSeparatDrucken = BoolOption(REGKEY, "AlleBezirke")
         mPerMailSenden = BoolOption(REGKEY, "PerEmailSenden")
-        meMailAdresse = RegLesen(HKeys.CurrentUser, REGKEY, "EmailAdresse")
+        meMailAdresse = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "EmailAdresse")
         mSignieren = BoolOption(REGKEY, "Signieren")
-        Dim mTemp As Integer = IntVal(RegLesen(HKeys.CurrentUser, REGKEY, "Zählweise"))
+        Dim mTemp As Integer = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Zählweise"))
         If mTemp > 0 Then mTyp = mTemp
-        mZuDrucken = RegLesen(HKeys.CurrentUser, REGKEY, "ZuDrucken")
+        mZuDrucken = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "ZuDrucken")
         ' With no saved selection, every indicator position is selected.
         If (Len(mZuDrucken) = 0) Then
             For mTemp = 0 To mKennziffern.Count - 1
@@ -251,12 +251,12 @@ Public Class clsGV12
                     With .CreateWSPrinter(eAssi.ctPrinter, mDevName, mSchacht, mAnzahlDrucke, True, mDuplex, False, False, Nothing, Nothing, mSplitterDistance)
                         .UseHeight = 4
                     End With
-                    With .CreateEditfield(eAssi.ctJahrgang, "&Jahrgang", mVonJahr, Editfieldtyp, True, Nothing, Nothing, 4)
+                    With .CreateEditfield(eAssi.ctJahrgang, "&Jahrgang", mVonJahr, eEditfieldTypen.typZIFFERN, True, Nothing, Nothing, 4)
                         .FirstControl = True
                     End With
                     .CreateOptions(eAssi.ctQuartal, "Auswertungszeitraum", "&1. Quartal|&2. Quartal|&3. Quartal|&4. Quartal|&5. Benutzerdefinierter Zeitraum", 4, IntVal(mDiesesQuartal))
-                    .CreateEditfield(eAssi.ctVonDatum, "&Von-Datum", clsCommon.Kalenderday(mVonDatum), Datumfeld, False, Nothing, Nothing, 8)
-                    With .CreateEditfield(eAssi.ctBisDatum, "&Bis-Datum", clsCommon.Kalenderday(mBisDatum), Datumfeld, False, Nothing, Nothing, 8)
+                    .CreateEditfield(eAssi.ctVonDatum, "&Von-Datum", clsCommon.Kalenderday(mVonDatum), eEditfieldTypen.typDATUM, False, Nothing, Nothing, 8)
+                    With .CreateEditfield(eAssi.ctBisDatum, "&Bis-Datum", clsCommon.Kalenderday(mBisDatum), eEditfieldTypen.typDATUM, False, Nothing, Nothing, 8)
                         .LeftDistance = 50
                         .SameLine = True
                     End With
@@ -265,13 +265,13 @@ Public Class clsGV12
                     End With
 
                     .CreateOptions(eAssi.ctZaehlweise, "Wie sollen Zustellungen gezählt werden (Kennz. 5a-5d)", "&1. Tabelle Zustellungsstatistik@Werte aus der Tabelle zählen|&2. Felder 4b - 4e DR-I@Werte aus den Feldern 4b - 4e zählen", 2, CInt(mTyp))
-                    .Data(eAssi.ctVorkommnisse).TypeOfControl = assControlType.SubAss
-                    .Data(eAssi.ctBlanko).TypeOfControl = assControlType.SubAss
+                    .Data(eAssi.ctVorkommnisse).TypeOfControl = assControlType.eNothing
+                    .Data(eAssi.ctBlanko).TypeOfControl = assControlType.eNothing
                     .CreateOptions(eAssi.ctDRListeDrucken, "Liste der DR-Akten drucken", "&1 Keine Liste drucken|&2 Liste drucken", 2, CInt(mDruckDRTyp))
                     .CreateCheckbox(eAssi.ctUnterschrift, "&Unterschrift drucken", mMitUnterschrift, "Druckt die Unterschrift (falls vorhanden) auf das GV12")
                     .CreateCheckbox(eAssi.ctChkPerEmail, "GV &12 per E-Mail oder EGVP versenden", mPerMailSenden)
                     With .Data(eAssi.ctEmailAdresse)
-                        .TypeOfControl = assControlType.Editfield
+                        .TypeOfControl = assControlType.eEditField
                         .Cuebanner = "Geben Sie hier eine E-Mail-Adresse oder SafeID an"
                         .Caption = "E-&Mail/SafeID"
                         .Extensions = "@0ME"
@@ -282,8 +282,8 @@ Public Class clsGV12
                         .SameLine = True
                     End With
                     With .Data(eAssi.ctErledigtAb)
-                        .TypeOfControl = assControlType.Editfield
-                        .Typ = Datumfeld
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typDATUM
                         .MaxLength = 8
                         .Hilfe = "Akten OHNE Erledigungsdatum als erledigt betrachten ab:"
                         .TooltipText = "Akten, welche kein Erledigungsdatum besitzen, aber vor dem u.a. Datum angelegt wurden, werden für diese Auswertung als erledigt betrachtet."
@@ -294,12 +294,12 @@ Public Class clsGV12
                     Titel = "Treffen Sie Ihre Auswahl"
                     .Elemente = 2
                     With .Data(eAssi.ctInfo)
-                        .TypeOfControl = assControlType.RTFbox
+                        .TypeOfControl = assControlType.eRTF
                         .UseHeight = 3
                         .Result = ConvertTextToRTF("Wählen Sie die zu druckenden Zahlen aus der Liste ~fgemäß den Anforderungen Ihres Bundeslandes~f aus und setzen oder entfernen Sie das Häkchen der entsprechenden Checkbox. Angehakte Kennziffern werden gedruckt.")
                     End With
                     With .Data(eAssi.ctListe)
-                        .TypeOfControl = assControlType.MultiCheck
+                        .TypeOfControl = assControlType.eListChecked
                         .Data = CreateKennzifferTexte()
                         .Result = mZuDrucken
                         .UseWidth = -1
@@ -420,7 +420,7 @@ Public Class clsGV12
                     mDuplex = .Duplex
                     mSplitterDistance = .SplitterDistance
                 End With
-                RegSchreiben(HKeys.CurrentUser, REGKEY, "SplitterDistance", mSplitterDistance)
+                RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
 
 
                 mVonJahr = mNext.ResultInteger(eAssi.ctJahrgang)
@@ -447,17 +447,17 @@ Public Class clsGV12
     End Sub
 
     Private Sub Assi_AssReady() Handles Assi.AssReady
-        RegSchreiben(HKeys.CurrentUser, REGKEY, "Drucker", mDevName)
-        RegSchreiben(HKeys.CurrentUser, REGKEY, "Schacht", mSchacht)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
         BoolOption(REGKEY, "Duplex") = mDuplex
-        RegSchreiben(HKeys.CurrentUser, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
         BoolOption(REGKEY, "AlleBezirke") = mAlleBezirkeSeparatDrucken
         BoolOption(REGKEY, "PerEmailSenden") = mPerMailSenden
         BoolOption(REGKEY, "MitUnterschrift") = mMitUnterschrift
-        RegSchreiben(HKeys.CurrentUser, REGKEY, "EmailAdresse", meMailAdresse)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "EmailAdresse", meMailAdresse)
         BoolOption(REGKEY, "Signieren") = mSignieren
-        RegSchreiben(HKeys.CurrentUser, REGKEY, "ZuDrucken", mZuDrucken)
-        RegSchreiben(HKeys.CurrentUser, REGKEY, "Zählweise", CInt(mTyp))
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "ZuDrucken", mZuDrucken)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Zählweise", CInt(mTyp))
 
         ' A blank form skips the register scan and prints placeholders instead of figures.
         If Not mBlanko Then
@@ -563,7 +563,7 @@ Public Class clsGV12
                     ' prepared, and only when printing for real.
                     If mBezirk = 0 Then
                         If (Not mPreView) Then
-                            .Copytype = Druck.eCopyTypes.CPY_DOCUMENTS
+                            .Copytype = Druck.eCopyTypes.CopyToPDF
                             .DocPath = MakePath(WSStart.App_DataDir, "Dok", Right(clsCommon.DA8, 2), "Register")
                             .JobName = "GV 12 vom " & Replace(clsCommon.DateTo8(clsCommon.DA8), ".", "-")
                         End If
@@ -698,10 +698,10 @@ Public Class clsGV12
         Zeile = LR
 
         If Not mDrucker Is Nothing Then
-            Call mDrucker.mm(Zeile - 1, RR, "Druckdatum: " & clsCommon.DateTo8(clsCommon.DA8), 12, vbPRINTRECHTSBUENDIG)
+            Call mDrucker.mm(Zeile - 1, RR, "Druckdatum: " & clsCommon.DateTo8(clsCommon.DA8), 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             Zeile += 5
-            Call mDrucker.mm(Zeile, LR, Text, 12, vbPRINTFETT)
-            Call mDrucker.mm(Zeile, RR, Anzahl & " Akten", 12, vbPRINTRECHTSBUENDIG)
+            Call mDrucker.mm(Zeile, LR, Text, 12, Druck.eWSDruckKonstantenVB6.wsFett)
+            Call mDrucker.mm(Zeile, RR, Anzahl & " Akten", 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             Zeile += 1
             Call mDrucker.LinieMM(Zeile, LR, Zeile, RR, 10)
             Zeile += 5
@@ -754,9 +754,9 @@ Public Class clsGV12
 
         mDR1imDR2 = GVDaten.Allgemein.Schalter.DR1imDR2
         If mDR1imDR2 Then
-            mVon = eSperren._2DR : mBis = eSperren._2DR
+            mVon = eSperren.DR2 : mBis = eSperren.DR2
         Else
-            mVon = eSperren._1DR : mBis = eSperren._2DR
+            mVon = eSperren.DR1 : mBis = eSperren.DR2
         End If
 
         mMonat = IntVal(Mid(GVDaten.Allgemein.GVDatum, 4, 2))
@@ -764,7 +764,7 @@ Public Class clsGV12
         mDRAkte = New GVDaten.DRAkte
 
         For mReg = mVon To mBis
-            If (mBis = eSperren._2DR) AndAlso (mReg = eSperren._1DR) Then
+            If (mBis = eSperren.DR2) AndAlso (mReg = eSperren.DR1) Then
                 mBisJahr = mVonJahr - 1
             Else
                 mBisJahr = mVonJahr - mAnzahlJahre + 1
@@ -779,9 +779,9 @@ Public Class clsGV12
                     End If
                     ' The file key is the running number followed by the two-digit year, e.g. file
                     ' 12 of 2025 gives "1225".
-                    mDRAkte = GVDaten.Allgemein.Register.Akte(mReg, mAkte & Right(CStr(mJahr), 2), True, GVDaten.Enums.AktenFehler.nichts, True)
+                    mDRAkte = GVDaten.Allgemein.Register.Akte(mReg, mAkte & Right(CStr(mJahr), 2), True, GVDaten.Enums.AktenFehler.keinFehler, True)
                     If mDRAkte IsNot Nothing Then
-                        If mDRAkte.Fehler = AktenFehler.nichts Then
+                        If mDRAkte.Fehler = AktenFehler.keinFehler Then
                             Dim mAuswertung As GVDaten.DRAkte = mDRAkte
                             If Not mAuswertung.IrrigerEintrag Then
                                 Dim mStatsCount As Integer = 0
@@ -804,7 +804,7 @@ Public Class clsGV12
                                 End If
                                 If Not mFound AndAlso mAlleBezirkeSeparatDrucken Then UseBezirk = mData(0)
 
-                                If mAuswertung.Register = eSperren._2DR Then
+                                If mAuswertung.Register = eSperren.DR2 Then
                                     AddValueToKennziffer(UseBezirk, "2b", clsCommon.JulianDay(mAuswertung.AuftragsEingang), mDRAkte.SchoenDRNr)
                                     Dim mTempBoolean As Boolean
                                     ' For files from years before the selected one, only whether
@@ -817,7 +817,7 @@ Public Class clsGV12
                                     End If
                                     ' The unfinished stock is dated today, so it is counted only
                                     ' when the current date lies between Von- and Bis-Datum.
-                                    If mTempBoolean Then AddValueToKennziffer(UseBezirk, GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.st_BESTAND_UNERLEDIGT),
+                                    If mTempBoolean Then AddValueToKennziffer(UseBezirk, GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.sNichtErledigt),
                                                                               clsCommon.JulianDay(clsCommon.DA8), mDRAkte.SchoenDRNr)
                                     mStatsCount = mAuswertung.StatistikNeu.Count
                                     If mStatsCount > 0 Then
@@ -876,7 +876,7 @@ Public Class clsGV12
             ' This count goes only into mData(0), even when districts are evaluated separately. It
             ' is dated mVonDatum so that it always falls inside the period. The text appears in
             ' place of a file number in the DR list.
-            AddValueToKennziffer(mData(0), GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.st_ERSUCHEN_STA),
+            AddValueToKennziffer(mData(0), GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.sAnfrageStrafverfolgungsbehoerde),
               mVonDatum, "Anfrage(n) Staatsanwaltschaft", mCount)
         End If
 
@@ -938,7 +938,7 @@ Public Class clsGV12
                 AnalyseStats = Not Akte.IrrigerEintrag
                 If AnalyseStats Then
                     Select Case .KZ
-                        Case eStatistikNeu.st_JOB_BEENDET_AM
+                        Case eStatistikNeu.sAbgegeben
                             ' A job-finished entry is counted only while the file itself is not
                             ' finished.
                             AnalyseStats = Not Akte.Erledigt
@@ -1016,15 +1016,15 @@ Public Class clsGV12
 
                 ' Files with cost type GebJ or GebR are counted by order receipt under the appeal
                 ' code.
-                If .KostenTyp = eKostenTyp.GebJ OrElse .KostenTyp = eKostenTyp.GebR Then
+                If .KostenTyp = eKostenTyp.afKF OrElse .KostenTyp = eKostenTyp.afGebFreiheit Then
                     mDatum = clsCommon.JulianDay(.AuftragsEingang)
 
-                    mKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.st_BERUFUNG_B_VOLL)
+                    mKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.sKostenGebBefreit)
                     Call AddValueToKennziffer(UseBezirk, mKennz, mDatum, mDRNR)
                 End If
                 If .BehoerdenAuftrag Then
                     mDatum = clsCommon.JulianDay(.AuftragsEingang)
-                    mKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.st_OBERJUSTIZKASSE_ABGEGEBEN)
+                    mKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.sVollstreckungsauftrag_Justiz)
                     Call AddValueToKennziffer(UseBezirk, mKennz, mDatum, mDRNR)
                 End If
                 ' The counting method picks the delivery table or fields 4b–4e as the source for
@@ -1060,34 +1060,34 @@ Public Class clsGV12
                     ' eStatistikNeu values.
                     If IntVal(.Typ) < MAXCOUNT Then
                         Select Case .Typ
-                            Case GVDaten.TypZUStatistik.ZU1
-                                mSZustellKZ = eStatistikNeu.st_ZUSTELLUNGEN_POSTZUSTELLUNG
-                            Case GVDaten.TypZUStatistik.ZU2
-                                mSZustellKZ = eStatistikNeu.st_ZUSTELLUNGEN_VSA_PERSONAL
-                            Case GVDaten.TypZUStatistik.ZU3
-                                mSZustellKZ = eStatistikNeu.st_ZUSTELLUNGEN_VSA_01
-                            Case GVDaten.TypZUStatistik.ZU5
-                                mSZustellKZ = eStatistikNeu.st_ZUSTELLUNGEN_ELEKTRONISCH
+                            Case GVDaten.TypZUStatistik.PostZU
+                                mSZustellKZ = eStatistikNeu.sZUMitWirkungPost
+                            Case GVDaten.TypZUStatistik.PersZU
+                                mSZustellKZ = eStatistikNeu.sZUPersoenlich
+                            Case GVDaten.TypZUStatistik.Z840er
+                                mSZustellKZ = eStatistikNeu.sZU840er
+                            Case GVDaten.TypZUStatistik.Elektronisch
+                                mSZustellKZ = eStatistikNeu.sZUElektronisch
                         End Select
                     Else
                         mSZustellKZ = .Typ
                     End If
 
                     If .PfUeb Then
-                        mNaheliegend = (Akte.AuftragsTyp = eAuftragTyp.AO Or Akte.AuftragsTyp = eAuftragTyp.UV Or Akte.AuftragsTyp = eAuftragTyp.GeschPferd)
+                        mNaheliegend = (Akte.AuftragsTyp = eAuftragTyp.atypPFUEB Or Akte.AuftragsTyp = eAuftragTyp.atypPFUEBWEITER Or Akte.AuftragsTyp = eAuftragTyp.atypPFUEBBEGLAUBIGT)
                         If mNaheliegend Then
-                            If .Empfaenger = eAdresse.ZSS Then
-                                mKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.st_AUFTR_STEUERR_LARG_OBERJUST)
+                            If .Empfaenger = eAdresse.DrittSchldner Then
+                                mKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.sVersuchteZUPfüb)
                                 AddValueToKennziffer(UseBezirk, mKennz, clsCommon.JulianDay(.Datum), mDRNR)
                             End If
                         End If
                     End If
 
                     If .Vorpfaendung Then
-                        mNaheliegend = (Akte.AuftragsTyp = eAuftragTyp.DR)
+                        mNaheliegend = (Akte.AuftragsTyp = eAuftragTyp.atypVORPF)
                         If (mNaheliegend) Then
-                            If .Empfaenger = eAdresse.ZSS Then
-                                mKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.st_VORPFAENDUNG_LARG_OBERJUST)
+                            If .Empfaenger = eAdresse.DrittSchldner Then
+                                mKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.sVorpfaendung)
                                 AddValueToKennziffer(UseBezirk, mKennz, clsCommon.JulianDay(.Datum), mDRNR)
                             End If
                         End If
@@ -1118,23 +1118,23 @@ Public Class clsGV12
                     ' the file are dated by it.
                     mJahr = clsCommon.JulianDay(.ErlDatum_4a)
                     If .ZustPost_4b > 0 Then
-                        mStatKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.st_ZUSTELLUNGEN_POSTZUSTELLUNG)
+                        mStatKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.sZUMitWirkungPost)
                         Call AddValueToKennziffer(UseBezirk, mStatKennz, mJahr, mDRNR, .ZustPost_4b)
                     End If
                     If (.Zust840_4c + .ZustPers_4d) > 0 Then
-                        mStatKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.st_ZUSTELLUNGEN_VSA_PERSONAL)
+                        mStatKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.sZUPersoenlich)
                         Call AddValueToKennziffer(UseBezirk, mStatKennz, mJahr, mDRNR, .Zust840_4c + .ZustPers_4d)
                     End If
                     If .ZustElektronisch > 0 Then
-                        mStatKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.st_ZUSTELLUNGEN_ELEKTRONISCH)
+                        mStatKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.sZUElektronisch)
                         Call AddValueToKennziffer(UseBezirk, mStatKennz, mJahr, mDRNR, .ZustElektronisch)
                     End If
                     If (mJahr >= mVonDatum AndAlso mJahr <= mBisDatum) Then
                         mStatKennz = Nothing
-                        If .AuftragsTyp = eAuftragTyp.AO Or .AuftragsTyp = eAuftragTyp.UV Or .AuftragsTyp = eAuftragTyp.GeschPferd Then
-                            mStatKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.st_AUFTR_STEUERR_LARG_OBERJUST)
-                        ElseIf .AuftragsTyp = eAuftragTyp.DR Then
-                            mStatKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.st_VORPFAENDUNG_LARG_OBERJUST)
+                        If .AuftragsTyp = eAuftragTyp.atypPFUEB Or .AuftragsTyp = eAuftragTyp.atypPFUEBWEITER Or .AuftragsTyp = eAuftragTyp.atypPFUEBBEGLAUBIGT Then
+                            mStatKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.sVersuchteZUPfüb)
+                        ElseIf .AuftragsTyp = eAuftragTyp.atypVORPF Then
+                            mStatKennz = GVDaten.Allgemein.GibStatistikKennziffer(eStatistikNeu.sVorpfaendung)
                         End If
                         If Len(mStatKennz) > 0 Then
                             ' The file adds the sum of all its delivery counts to one of the two
@@ -1186,7 +1186,7 @@ Public Class clsGV12
         If Not Akte Is Nothing Then
             With Akte
                 For mPos = 1 To Bis
-                    If Val(.StatistikNeu.Eintrag(mPos).KZ) = eStatistikNeu.st_OBERJUSTIZKASSE_ABGEGEBEN Then
+                    If Val(.StatistikNeu.Eintrag(mPos).KZ) = eStatistikNeu.sVollstreckungsauftrag_Justiz Then
                         HatJustizKennziffer = True
                         Exit For
                     End If

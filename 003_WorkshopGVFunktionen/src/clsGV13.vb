@@ -273,7 +273,7 @@ Public Class clsGV13
                     .Add("0", "ZENTRALEPRUEFUNG")
                 End If
             End With
-            DruckeSeiten(mPrtID, mPreview, mDrucker, , , mDINA3, , , If(mDuplex, 512, 0), , , , mAnzahlDrucke, , 0 - mSchacht)
+            DruckeSeiten(mPrtID, mPreview, mDrucker, Nothing, , mDINA3, , , If(mDuplex, 512, 0), , , , mAnzahlDrucke, , 0 - mSchacht)
             mDrucker.Print(mPreview)
         End If
         CVars = Nothing
@@ -387,9 +387,9 @@ Public Class clsGV13
                 T = "Anlage: Weitere Überweisungen zu Punkt 6, Seite 2 des Formulars GV 13"
             End If
             ' The header advances Zeile by 22 in total, leaving it at 42.
-            .mm(Zeile, SP1, T, 14, Druck.eWSDruckKonstantenVB6.Arial_Fett)
+            .mm(Zeile, SP1, T, 14, Druck.eWSDruckKonstantenVB6.wsFett)
             Zeile += 6
-            .mm(Zeile, SP1, Anwender.Dienstbezeichnung & " " & Anwender.Name, 12, Druck.eWSDruckKonstantenVB6.Arial_Gerade)
+            .mm(Zeile, SP1, Anwender.Dienstbezeichnung & " " & Anwender.Name, 12, Druck.eWSDruckKonstantenVB6.wsNormal)
             Zeile += 1
             .LinieMM(Zeile, SP1, Zeile, 195)
             Zeile += 6
@@ -446,8 +446,8 @@ Public Class clsGV13
                         ' footer written and a new page started with its own header.
                         If R = 3 Then
                             R = 1
-                            .mm(281, SP1, Copyright, 8, Druck.eWSDruckKonstantenVB6.Arial_Gerade)
-                            .mm(281, 195, "Seite: " & mSeite, 8, Druck.eWSDruckKonstantenVB6.Arial_Gerade_Rechtsbündig)
+                            .mm(281, SP1, Copyright, 8, Druck.eWSDruckKonstantenVB6.wsNormal)
+                            .mm(281, 195, "Seite: " & mSeite, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             .AddPage()
                             PrintHeader(Typ, Zeile)
                             SpText = SP1
@@ -472,8 +472,8 @@ Public Class clsGV13
                     ElseIf Typ = ePrintAnlage.epUeberweisung Then
                         T = "KB-II-Nr. " & Daten(0, Line)
                     End If
-                    .mm(Zeile, SpText, T, 10, Druck.eWSDruckKonstantenVB6.Arial_Gerade)
-                    .mm(Zeile, SpBetrag, FormatCurrency(WSVal(Daten(1, Line))), 10, Druck.eWSDruckKonstantenVB6.Arial_Gerade_Rechtsbündig)
+                    .mm(Zeile, SpText, T, 10, Druck.eWSDruckKonstantenVB6.wsNormal)
+                    .mm(Zeile, SpBetrag, FormatCurrency(WSVal(Daten(1, Line))), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                     Zeile += 4
                     Zeilen += 1
                 End If
@@ -486,9 +486,9 @@ Public Class clsGV13
                 T = "Summe der noch nicht ausgezahlten oder überwiesenen Beträge dieser Anlage: " & FormatCurrency(mDaten.NichtDurchgefuehrteUeberweisungen - mSummeUeberweisungenGV13)
             End If
             ' The total line is placed at MAXZEILE, below the entry area, on the last page.
-            .mm(MAXZEILE, SP1, T, 10, Druck.eWSDruckKonstantenVB6.Arial_Gerade_Fett)
-            .mm(281, SP1, Copyright, 8, Druck.eWSDruckKonstantenVB6.Arial_Gerade)
-            .mm(281, 195, "Seite: " & mSeite, 8, Druck.eWSDruckKonstantenVB6.Arial_Gerade_Rechtsbündig)
+            .mm(MAXZEILE, SP1, T, 10, Druck.eWSDruckKonstantenVB6.wsFett)
+            .mm(281, SP1, Copyright, 8, Druck.eWSDruckKonstantenVB6.wsNormal)
+            .mm(281, 195, "Seite: " & mSeite, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             .Print(-1)
         End With
     End Sub
@@ -545,8 +545,8 @@ Public Class clsGV13
                     .CreateWSPrinter(eFelder.fDrucker, mDeviceName, mSchacht, mAnzahlDrucke, True, mDuplex, False, False, , , mSplitterDistance)
                     .CreateCheckbox(eFelder.fZentralePruefgruppe, "&Prüfung durch zentrale Prüfgruppe", mIstZentralePruefGruppe, , "Wenn das Prüfung der GV 13 durch eine zentrale Prüfgruppe erfolgt, ist beim Ausdruck die Textfläche für die Unterschrift des Rechtspflegers zu großen Teilen frei zu lassen.")
                     With .Data(eFelder.fAmtsgericht)
-                        .TypeOfControl = assControlType.Prompt
-                        .Typ = eEditfieldTypen.Eg
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typWERT
                         .Caption = "&Beim AG / LG"
                         .MaxLength = 60
                         .UseWidth = True
@@ -556,40 +556,40 @@ Public Class clsGV13
                         .CreateCheckbox(eFelder.fBlankoDruck, "&Blanko-Druck", mBlanko, , "Beim Blankodruck werden die im Kassensturz eingetragenen Werte NICHT eingedruckt")
                         With .Data(eFelder.fKontoAuszugsNr1)
                             .Hilfe = "Weitere Angaben (siehe Punkt A 3, Seite 1)"
-                            .TypeOfControl = assControlType.Prompt
+                            .TypeOfControl = assControlType.eEditField
                             .Caption = "Au&zug-Nr."
                             .MaxLength = 10
-                            .Typ = eEditfieldTypen.Eg
+                            .Typ = eEditfieldTypen.typWERT
                             .Result = mAuszugNr1
                         End With
                         With .Data(eFelder.fKontoAuszugsDatum1)
                             .Hilfe = "."
                             .SameLine = True
-                            .TypeOfControl = assControlType.Prompt
+                            .TypeOfControl = assControlType.eEditField
                             .Caption = "Auszug &vom"
-                            .Typ = eEditfieldTypen.Datum
+                            .Typ = eEditfieldTypen.typDATUM
                             .MaxLength = 8
                             .Result = mAuszugVom1
                         End With
                         With .Data(eFelder.fKontoAuszugsNr2)
-                            .TypeOfControl = assControlType.Prompt
+                            .TypeOfControl = assControlType.eEditField
                             .Caption = "Au&zug-Nr."
                             .MaxLength = 10
-                            .Typ = eEditfieldTypen.Eg
+                            .Typ = eEditfieldTypen.typWERT
                             .Result = mAuszugNr2
                         End With
                         With .Data(eFelder.fKontoAuszugsDatum2)
                             .SameLine = True
-                            .TypeOfControl = assControlType.Prompt
+                            .TypeOfControl = assControlType.eEditField
                             .Caption = "Auszug &vom"
-                            .Typ = eEditfieldTypen.Datum
+                            .Typ = eEditfieldTypen.typDATUM
                             .MaxLength = 8
                             .Result = mAuszugVom2
                         End With
                         With .Data(eFelder.fEinzahlungsDatum)
-                            .TypeOfControl = assControlType.Prompt
+                            .TypeOfControl = assControlType.eEditField
                             .Caption = "Ei&nz.-Beleg vom"
-                            .Typ = eEditfieldTypen.Datum
+                            .Typ = eEditfieldTypen.typDATUM
                             .MaxLength = 8
                             .Result = mEinzahlungsBelegVom
                         End With

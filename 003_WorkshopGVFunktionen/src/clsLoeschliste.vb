@@ -55,7 +55,7 @@ Public Class clsLoeschliste
     ''' </summary>
     Private Sub clsLoeschliste_DisposeWS(sender As Object, ByRef Cancel As Boolean) Handles Me.DisposeWS
         frmList = Nothing
-        If PruefGruppenLand(eBundeslaender.keinBundesland) And mAutomatik Then MyApplication.NoStart = OldNoStart
+        If PruefGruppenLand(eBundeslaender.KEIN) And mAutomatik Then MyApplication.NoStart = OldNoStart
     End Sub
 #End Region
 
@@ -78,7 +78,7 @@ Public Class clsLoeschliste
                 If Not mAutomatik Then
                     WSMsgBox("Es wurden keine Dateien in der Löschliste gefunden" &
                              If(mBisZuDatum, ", die zum " & DateTo8(Kalenderday(mThisDate)) & " zur Löschung vorgesehen sind.", "."),
-                             FRMCAPTION, eTDBS.TDCBS_OK, eTDSI.TDCIS_INFORMATION)
+                             FRMCAPTION, WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
 
                     LoeschListe.Close
                 End If
@@ -92,18 +92,18 @@ Public Class clsLoeschliste
 
                         .FullRowSelect = True
                         .GridLines = True
-                        .AddCommand(eButtons.btnVorschau, StandardText(StringIDs.wsOhneHotkey_Vorschau), "Erstellt eine Druckvorschau der Liste", False, True)
-                        .AddCommand(eButtons.btnDrucken, StandardText(StringIDs.wsOhneHotkey_Drucken), "Druckt eine Liste", False, True)
+                        .AddCommand(eButtons.btnVorschau, StandardText(StringIDs.Preview), "Erstellt eine Druckvorschau der Liste", False, True)
+                        .AddCommand(eButtons.btnDrucken, StandardText(StringIDs.Print), "Druckt eine Liste", False, True)
                         ' In this mode NoStart is saved and forced on, and no remove button is
                         ' offered, so entries can only be deleted, not dropped.
-                        If PruefGruppenLand(eBundeslaender.keinBundesland) And mAutomatik Then
+                        If PruefGruppenLand(eBundeslaender.KEIN) And mAutomatik Then
                             OldNoStart = MyApplication.NoStart
                             MyApplication.NoStart = True
                         Else
-                            .AddCommand(eButtons.btnEntfernen, StandardText(StringIDs.wsOhneHotkey_Entfernen), "Die hervorgehobene Datei jetzt aus der Liste entfernen ohne sie zu löschen", False, True)
+                            .AddCommand(eButtons.btnEntfernen, StandardText(StringIDs.Remove), "Die hervorgehobene Datei jetzt aus der Liste entfernen ohne sie zu löschen", False, True)
                         End If
-                        .AddCommand(eButtons.btnLoeschen, StandardText(StringIDs.wsOhneHotkey_Loeschen), "Die angehakten Dateien jetzt löschen", False, True)
-                        .Buttons(eWSDefaultButtons.btnCancel).Visible = False
+                        .AddCommand(eButtons.btnLoeschen, StandardText(StringIDs.Delete), "Die angehakten Dateien jetzt löschen", False, True)
+                        .HideButton(WsFormUc.eButtons.btnSchliessen)
 
                         .Go(GoParams)
                     End With
@@ -174,9 +174,9 @@ Public Class clsLoeschliste
                 For I = 1 To ListCount
                     LoeschenfaelligBis = False
                     Faengtan = False
-                    InsertData(0) = DateTo8(LoeschListe(I, 2))
+                    InsertData(0) = DateTo8(LoeschListe.Item(I, 2))
                     ' ### Umwandeln von Macros in Dateinamen ###
-                    InsertData(1) = ResolveMacros(LoeschListe(I, 1))
+                    InsertData(1) = ResolveMacros(LoeschListe.Item(I, 1))
                     ' ### Zwischenspeichern, ob das Datum der letzen Frist zu erreichen ist, heute ist oder sogar schon überschritten wurde
                     LoeschenfaelligBis = (JulianDay(InsertData(0)) <= mThisDate)
 
@@ -235,7 +235,7 @@ Public Class clsLoeschliste
         With LoeschListe
             Progress = New clsProgress
 
-            Progress.Go(GoParams, clsProgress.ProgressDialogTyp.sdtKreissegment, "Dateien löschen",, 0, True)
+            Progress.Go(GoParams, clsProgress.ProgressDialogTyp.ProgressBarMarquee, "Dateien löschen",, 0, True)
 
             With frmList
                 LastIdx = .AnzahlEintraege - 1
@@ -260,14 +260,14 @@ Public Class clsLoeschliste
                                 SecureKill(MyFile)
 
                                 If Err.Number = 0 Then
-                                    WSStart.SchreibeLogBuch("Datei erfolgreich gelöscht.", MyFile, WSLogBuchEintrag.WSLogBuchNoType)
+                                    WSStart.SchreibeLogBuch("Datei erfolgreich gelöscht.", MyFile)
                                 Else
-                                    WSStart.SchreibeLogBuch("Fehler " & Err.Number & ": " & Err.Description & " beim Löschen", MyFile, WSLogBuchEintrag.WSLogBuchNoType)
+                                    WSStart.SchreibeLogBuch("Fehler " & Err.Number & ": " & Err.Description & " beim Löschen", MyFile)
                                 End If
 
                                 On Error GoTo 0
                             Else
-                                WSStart.SchreibeLogBuch("Zu löschende Datei wurde nicht gefunden.", MyFile, WSLogBuchEintrag.WSLogBuchNoType)
+                                WSStart.SchreibeLogBuch("Zu löschende Datei wurde nicht gefunden.", MyFile)
                             End If
                         End If
                     End With
@@ -301,20 +301,20 @@ Public Class clsLoeschliste
             With Drucker
                 Zeile = LR
                 .mm(Zeile, LR, "Liste der zur Löschung vorgesehenen Dateien", 14)
-                .mm(Zeile, RR, DateTo8(GVDatum), 14, eWSDruckKonstantenVB6.AlignRight)
+                .mm(Zeile, RR, DateTo8(GVDatum), 14, eWSDruckKonstantenVB6.wsRechtsbuendig)
                 Zeile += 1
                 .LinieMM(Zeile, LR, Zeile, RR, False, System.Drawing.Drawing2D.DashStyle.Solid, 30)
                 Zeile += 5
 
-                .mm(Zeile, LR, "HINWEIS: Mit * markierte Datensätze haben das geplante Löschdatum erreicht oder überschritten.", 10, eWSDruckKonstantenVB6.AlignCenter)
+                .mm(Zeile, LR, "HINWEIS: Mit * markierte Datensätze haben das geplante Löschdatum erreicht oder überschritten.", 10, eWSDruckKonstantenVB6.wsZentriert)
                 Zeile += 5
                 mStartZeile = Zeile - 3
 
-                .mm(Zeile, LR, "geplantes", 8, eWSDruckKonstantenVB6.AlignCenter)
+                .mm(Zeile, LR, "geplantes", 8, eWSDruckKonstantenVB6.wsZentriert)
                 Zeile += 3
 
-                .mm(Zeile, LR, "Löschdatum", 8, eWSDruckKonstantenVB6.AlignCenter)
-                .mm(Zeile, LR + 23, "Dateiname", 10, eWSDruckKonstantenVB6.AlignCenter)
+                .mm(Zeile, LR, "Löschdatum", 8, eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, LR + 23, "Dateiname", 10, eWSDruckKonstantenVB6.wsZentriert)
                 Zeile += 1
                 .LinieMM(Zeile, LR, Zeile, RR, False, System.Drawing.Drawing2D.DashStyle.Solid, 30)
                 Zeile += 5
@@ -348,8 +348,8 @@ Public Class clsLoeschliste
         Dim Zeile As Double
         Dim Report As Druck
 
-        mDevName = RegLesen(HKeys.HKCU, REGKEY, "Drucker")
-        mSchacht = IntVal(RegLesen(HKeys.HKCU, REGKEY, "Schacht"))
+        mDevName = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+        mSchacht = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
 
         'Struktur für den Ausdruck initialisieren
         Report = New Druck(frmList, FRMCAPTION, 1, Preview, mDevName, mSchacht)
@@ -360,8 +360,8 @@ Public Class clsLoeschliste
             With Report
                 If Len(mDevName) > 0 Then
 
-                    RegSchreiben(HKeys.HKCU, REGKEY, "Drucker", mDevName)
-                    RegSchreiben(HKeys.HKCU, REGKEY, "Schacht", mSchacht)
+                    RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+                    RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
 
                     PrintHeader(Report, Zeile)
 
@@ -381,8 +381,8 @@ Public Class clsLoeschliste
                         ' matching the notice in the header.
                         If LVIT.Checked Then FM = "*" Else FM = Nothing
 
-                        .mm(Zeile, LR + 21, FM & DateTo8(LVIT.Text), 10, eWSDruckKonstantenVB6.AlignRight)
-                        .SetzTextMM(LVIT.SubItems(1).Text, Zeile, LR + 23, RR - 44, 10)
+                        .mm(Zeile, LR + 21, FM & DateTo8(LVIT.Text), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .SetzTextMMVB6(LVIT.SubItems(1).Text, Zeile, LR + 23, RR - 44, 10)
                         Zeile += 1
                     Next
                     CopyRightDruck(Report, False, 0, Nothing, False, 13)
@@ -422,7 +422,7 @@ Public Class clsLoeschliste
                     If iListe >= 0 Then
                         ' The second button is the default, so pressing Enter does not remove the
                         ' entry.
-                        If WSMsgBox(String.Format(MSG_DEL1, FileName(frmList.CellText(iListe, 2), False)), "Entfernen eines Listeneintrages",,, MessageBoxDefaultButton.Button2) = TaskDialogResult.btnYES Then
+                        If WSMsgBox(String.Format(MSG_DEL1, FileName(frmList.CellText(iListe, 2), False)), "Entfernen eines Listeneintrages",,, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
                             With LoeschListe
                                 ' Converts the 0-based list row to the 1-based LoeschListe
                                 ' position.
@@ -443,7 +443,7 @@ Public Class clsLoeschliste
                 ' Acts only while a row is selected, but deletes every checked row, not just the
                 ' selected one.
                 If frmList.SelectedCount > 0 Then
-                    If WSMsgBox(MSG_DEL3, "Löschen von Dateien",,, MessageBoxDefaultButton.Button2) = TaskDialogResult.btnYES Then
+                    If WSMsgBox(MSG_DEL3, "Löschen von Dateien",,, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
                         Call DeleteMarkedFiles()
                         If mAutomatik Then frmList_CommandClick(Nothing, New WSCommandClickEventArgs(eButtons.btnSchliessen))
                     End If
@@ -453,10 +453,10 @@ Public Class clsLoeschliste
 
                 ' In forced mode, closing with entries left is allowed outside the IDE only if the
                 ' user agrees; otherwise the handler returns and the window stays open.
-                If PruefGruppenLand(eBundeslaender.keinBundesland) And mAutomatik Then
+                If PruefGruppenLand(eBundeslaender.KEIN) And mAutomatik Then
                     If AnzahlSatz > 0 Then
                         If Not IstIde Then
-                            BeendeVolkommen = WSMsgBox(MSG_DEL2, "Löschen von Dateien",,, MessageBoxDefaultButton.Button2) = TaskDialogResult.btnYES
+                            BeendeVolkommen = WSMsgBox(MSG_DEL2, "Löschen von Dateien",,, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes
 
                             If Not BeendeVolkommen Then
                                 Exit Sub
@@ -472,7 +472,7 @@ Public Class clsLoeschliste
 
     Private Sub frmList_Unload(ByRef Cancel As Boolean) Handles frmList.Unload
         ' In forced mode the window cannot be closed through the normal unload path.
-        If PruefGruppenLand(eBundeslaender.keinBundesland) And mAutomatik Then Cancel = True
+        If PruefGruppenLand(eBundeslaender.KEIN) And mAutomatik Then Cancel = True
     End Sub
 
     Private Sub frmList_KeyDownWS(sender As Object, e As KeyEventArgs) Handles frmList.KeyDownWS
@@ -519,7 +519,7 @@ Public Class clsLoeschliste
                 Case "APPDATADIR"
                     DirMacros = App_DataDir
                 Case "ADDIR"
-                    DirMacros = If(Aussendienst.Lormeza <> eKennung.Keine, ADDir, "ignore")
+                    DirMacros = If(Aussendienst.Lormeza <> Aussendienst.eAD.adKEIN, ADDir, "ignore")
                 Case "USERDIR"
                     DirMacros = UserDir
                 Case Else

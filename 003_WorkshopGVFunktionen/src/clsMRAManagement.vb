@@ -16,8 +16,8 @@ Public Class clsMRAManagement
     ''' preview and print ids 2 and 3.
     ''' </summary>
     Private Enum myButtons
-        btnSuchen = eWSSonderTasten.btnSonderData
-        btnOK = eWSDefaultButtons.btnOK
+        btnSuchen = 4
+        btnOK = WsFormUc.eButtons.btnOK
         btnVorschau = 2
         btnDrucken = 3
 

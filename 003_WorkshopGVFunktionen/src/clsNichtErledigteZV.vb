@@ -137,7 +137,7 @@ Public Class clsNichtErledigteZV
             WSSetFocus(mThisForm)
             mThisForm = Nothing
         Else
-            ShowResults()
+            ShowAssi()
         End If
         Return (System.Windows.Forms.DialogResult.OK)
 
@@ -156,7 +156,7 @@ Public Class clsNichtErledigteZV
                     If Not frmGrid Is Nothing Then
                         DRNr = frmGrid.CellText(frmGrid.Row(), 1)
                         If Len(DRNr) > 0 Then
-                            mThisObject = GVDaten.Allgemein.Register.Akte(eSperren.Verwalten, DRNr)
+                            mThisObject = GVDaten.Allgemein.Register.Akte(eSperren.DR2, DRNr)
                         End If
                     End If
                     Exit Select
@@ -210,7 +210,7 @@ Public Class clsNichtErledigteZV
             If Len(mDruckerName) = 0 Then
                 Exit Sub
             End If
-            .PageOrientation = ePageOrientation.Querformat
+            .PageOrientation = ePageOrientation.Landscape
             .DruckerName = mDruckerName
             .DruckerschachtNummer = mSchacht
 
@@ -297,9 +297,9 @@ Public Class clsNichtErledigteZV
             With Drucker
                 ' The two age groups never overlap, so the rest is the under-six-months count.
                 ' Example: 100 cases, 25 over 6 and 10 over 14 months give "<6 Monate: 65".
-                .mm(zD, zS, MakeString("Gesamtanzahl: ", GesamtAnzahl.ToString, " (", "<6 Monate: ", (GesamtAnzahl - AnzahlGroesser14Monate - AnzahlGroesser6Monate).ToString, " | ", ">6 Monate: ", AnzahlGroesser6Monate.ToString, " | ", ">14 Monate: ", AnzahlGroesser14Monate.ToString, ")"), Druck.eWSDruckKonstantenVB6.DT_LEFT)
+                .mm(zD, zS, MakeString("Gesamtanzahl: ", GesamtAnzahl.ToString, " (", "<6 Monate: ", (GesamtAnzahl - AnzahlGroesser14Monate - AnzahlGroesser6Monate).ToString, " | ", ">6 Monate: ", AnzahlGroesser6Monate.ToString, " | ", ">14 Monate: ", AnzahlGroesser14Monate.ToString, ")"), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                 zD += 4
-                .mm(zD, zS, "Druckdatum: " & GVDaten.Allgemein.GVDatum, Druck.eWSDruckKonstantenVB6.DT_RIGHT)
+                .mm(zD, zS, "Druckdatum: " & GVDaten.Allgemein.GVDatum, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
 
                 GVDaten.Allgemein.CopyRightDruck(Drucker, False, , , , PLATZDRNR)
@@ -361,7 +361,7 @@ Public Class clsNichtErledigteZV
             zStapelNr += Allgemein.Register.LetzteAkte(2, lYear)
         Next
         Progress = New clsProgress
-        Progress.Go(Nothing, clsProgress.ProgressDialogTyp.BalkenHorizontal, "Auswertung läuft...", , zStapelNr)
+        Progress.Go(Nothing, clsProgress.ProgressDialogTyp.ProgressBar, "Auswertung läuft...", , zStapelNr)
         For lYear = intJahr - ZEITRAUMJAHRE To intJahr
             StapelTyp = Allgemein.Register.LetzteAkte(2, lYear)
             ' ZaehlerS counts every case visited, including skipped ones, so the bar ends at
@@ -456,16 +456,16 @@ Public Class clsNichtErledigteZV
 
             ' The key is the case number followed by the last two year digits. Example: case
             ' 17 of 2023 gives "1723".
-            mAkte = Allgemein.Register.Akte(eSperren.Verwalten, CStr(DRNr) & Right$(Jahr.ToString, 2), , , True)
+            mAkte = Allgemein.Register.Akte(eSperren.DR2, CStr(DRNr) & Right$(Jahr.ToString, 2), , , True)
             If Not mAkte Is Nothing Then
-                If mAkte.Register = eSperren.Verwalten Then
+                If mAkte.Register = eSperren.DR2 Then
 
                     With mAkte
                         SchoenDR = Allgemein.MachDRNr6st(.DRNr, True)
                         ' Switched on only while the fields below are read, and switched off
                         ' again before leaving.
                         .NoRecordSearch = True
-                        If .Fehler = AktenFehler.Kein Then
+                        If .Fehler = AktenFehler.keinFehler Then
                             ErlDatum = .ErledigungsDatum
                             If Len(ErlDatum) = 0 Then
                                 Bezirk = .InterneBezNr
@@ -520,15 +520,15 @@ Public Class clsNichtErledigteZV
         Seite += 1
         Breite = BREITMM
         Dim iStartGroesse As Integer = 8
-        Dim iStartRichtung As Druck.eWSDruckKonstantenVB6 = eWSDruckKonstantenVB6.DT_LEFT
+        Dim iStartRichtung As Druck.eWSDruckKonstantenVB6 = eWSDruckKonstantenVB6.wsLinksbuendig
         If Not Drucker Is Nothing Then
             With Drucker
-                .mm(Zeile, Spalte, "Liste der nicht erledigten Zwangsvollstreckungen (" & mZeitraum & ")", 12, eWSDruckKonstantenVB6.DT_LEFT)
-                .mm(Zeile, Breite, "Seite " & Seite, 12, eWSDruckKonstantenVB6.DT_RIGHT)
+                .mm(Zeile, Spalte, "Liste der nicht erledigten Zwangsvollstreckungen (" & mZeitraum & ")", 12, eWSDruckKonstantenVB6.wsLinksbuendig)
+                .mm(Zeile, Breite, "Seite " & Seite, 12, eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                 Zeile += 4
 
-                .mm(Zeile, Spalte, "Sortiert nach " & frmGrid.ColumnText(CInt(mSortColumn)), iStartGroesse, eWSDruckKonstantenVB6.DT_TOP)
+                .mm(Zeile, Spalte, "Sortiert nach " & frmGrid.ColumnText(CInt(mSortColumn)), iStartGroesse, eWSDruckKonstantenVB6.wsNormal)
 
                 Zeile += 8
 
@@ -616,7 +616,7 @@ Public Class clsNichtErledigteZV
     End Property
 
 
-    Public WriteOnly Property Suchbegriff As Object
+    Public WriteOnly Property Suchbegriff As Object Implements iSortHelper.Suchbegriff
         Set(ByVal value As Object)
 
         End Set
@@ -649,12 +649,12 @@ Public Class clsNichtErledigteZV
             .RegistryName = FRMCAPTION
             .GridLines = True
             .FullRowSelect = True
-            .AddCommand(eBtn.btnDrucken, StandardText(Declarations.StringIDs.Drucken), "Drucken der Liste", False)
-            .AddCommand(eBtn.btnVorschau, StandardText(Declarations.StringIDs.DruckVorschau), "Vorschau des Listendrucks", False)
+            .AddCommand(eBtn.btnDrucken, StandardText(Declarations.StringIDs.Print), "Drucken der Liste", False)
+            .AddCommand(eBtn.btnVorschau, StandardText(Declarations.StringIDs.Preview), "Vorschau des Listendrucks", False)
             .AddCommand(eBtn.btnRegister, "&Register", "Die gewählte Akte öffnen", False)
             .AddCommand(eBtn.btnErledigt, "&Erledigt", """Erledigt"" und """ & GVDaten.Allgemein.GVDatum & """ in die gewählte Akte schreiben", False)
             .AddCommand(eBtn.btnNeuEinlesen, "&Neu einlesen", "Liest die Liste neu", False)
-            .HideButton(Declarations.eCmdNrVB6.buOK)
+            .HideButton(WsFormUc.eButtons.btnOK)
             .Go(GoParams)
         End With
         DoEvents()
@@ -666,7 +666,7 @@ Public Class clsNichtErledigteZV
         ' The grid shows the formatted number, which MachDRNr6st converts back before the case
         ' is opened.
         DRNr = Allgemein.MachDRNr6st(frmGrid.CellText(Row, 1), False)
-        Allgemein.Erledigung(Allgemein.Register.Akte(eSperren.Verwalten, DRNr))
+        Allgemein.Erledigung(Allgemein.Register.Akte(eSperren.DR2, DRNr))
     End Sub
 
     Private Sub FillData()
@@ -720,7 +720,7 @@ Public Class clsNichtErledigteZV
         With Assi
             .AnzahlSchritte = 2
             .Schritt(1) = "Einstellungen"
-            .Schritt(2) = StandardText(Declarations.StringIDs.Optionsschritt)
+            .Schritt(2) = StandardText(Declarations.StringIDs.Options)
         End With
 
     End Sub
@@ -737,7 +737,7 @@ Public Class clsNichtErledigteZV
                         ErrObjNr = 1
                     Else
 
-                        mLetzteAkte = Allgemein.Register.LetzteAkte(eSperren.Verwalten, IntVal(Right$(.Data(1).Result, 2)))
+                        mLetzteAkte = Allgemein.Register.LetzteAkte(eSperren.DR2, IntVal(Right$(.Data(1).Result, 2)))
 
                         If Not mLetzteAkte > 0 Then
                             Cancel = True
@@ -771,10 +771,10 @@ Public Class clsNichtErledigteZV
                     Hilfe = "Wählen Sie hier den Jahrgang aus"
                     .Elemente = 1
                     With .Data(1)
-                        .TypeOfControl = assControlType.cEditfield
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "&Jahrgang"
                         .MaxLength = 4
-                        .Typ = eEditfieldTypen.cYYYY
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .Result = mJahr
                     End With
 
@@ -782,18 +782,18 @@ Public Class clsNichtErledigteZV
                     Hilfe = "Wählen Sie hier den Nummernbereich"
                     .Elemente = 2
                     With .Data(1)
-                        .TypeOfControl = assControlType.cEditfield
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "&Von DR-Nr."
                         .MaxLength = Allgemein.DrNummerLength
-                        .Typ = eEditfieldTypen.cSmallInt
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .ShowUpDown = False
                         .Result = mVon.ToString
                     End With
                     With .Data(2)
-                        .TypeOfControl = assControlType.cEditfield
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "&Bis DR-Nr."
                         .MaxLength = Allgemein.DrNummerLength
-                        .Typ = eEditfieldTypen.cSmallInt
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .ShowUpDown = False
                         .Result = mBis.ToString
                     End With
@@ -864,7 +864,7 @@ Public Class clsNichtErledigteZV
                         ' without it. Values of two characters or fewer are ignored.
                         DRNr = Microsoft.VisualBasic.Replace(frmGrid.CellText(mRow, 1), "/", "")
                         If Len(DRNr) > 2 Then
-                            CallProgID(Declarations.eProgID.ShowRegister, "/DRNr:" & DRNr)
+                            CallProgID(ProgIDs.DR2BearbeitenAkte, "/DRNr:" & DRNr)
                         End If
                     Case eBtn.btnErledigt
 
@@ -908,42 +908,54 @@ Public Class clsNichtErledigteZV
         Select Case Spalte
             Case eSortFelder.fDRNr
                 If OrdNummer(mDaten(Spalte, Vergleich)) > OrdNummer(mDaten(Spalte, Pivot)) Then
-                    Return eCompareResults.Hoeher
+                    Return eCompareResults.Groesser
                 ElseIf OrdNummer(mDaten(Spalte, Vergleich)) < OrdNummer(mDaten(Spalte, Pivot)) Then
-                    Return eCompareResults.Niedriger
+                    Return eCompareResults.Kleiner
                 Else
                     Return eCompareResults.Gleich
                 End If
             ' Schuldner, Art Auftrag, Stapel, Frist and Vermerk are compared as plain strings.
             Case eSortFelder.fSchuldner To eSortFelder.fVermerk
                 If mDaten(Spalte, Vergleich) > mDaten(Spalte, Pivot) Then
-                    Return eCompareResults.Hoeher
+                    Return eCompareResults.Groesser
                 ElseIf mDaten(Spalte, Vergleich) < mDaten(Spalte, Pivot) Then
-                    Return eCompareResults.Niedriger
+                    Return eCompareResults.Kleiner
                 Else
                     Return eCompareResults.Gleich
                 End If
             ' Numeric, so Bezirk "10" sorts after "9".
             Case eSortFelder.fBezirk
                 If Val(mDaten(Spalte, Vergleich)) > Val(mDaten(Spalte, Pivot)) Then
-                    Return eCompareResults.Hoeher
+                    Return eCompareResults.Groesser
                 ElseIf Val(mDaten(Spalte, Vergleich)) < Val(mDaten(Spalte, Pivot)) Then
-                    Return eCompareResults.Niedriger
+                    Return eCompareResults.Kleiner
                 Else
                     Return eCompareResults.Gleich
                 End If
             ' Eingang and the two age mark columns are compared by JulianDay.
             Case Else
                 If JulianDay(mDaten(Spalte, Vergleich)) > JulianDay(mDaten(Spalte, Pivot)) Then
-                    Return eCompareResults.Hoeher
+                    Return eCompareResults.Groesser
                 ElseIf JulianDay(mDaten(Spalte, Vergleich)) < JulianDay(mDaten(Spalte, Pivot)) Then
-                    Return eCompareResults.Niedriger
+                    Return eCompareResults.Kleiner
                 Else
                     Return eCompareResults.Gleich
                 End If
         End Select
 
     End Function
+
+    ''' <summary>
+    ''' Swaps rows v1 and v2 of mDaten in every column (Quicksort with Compare).
+    ''' </summary>
+    Public Sub Swap(ByVal v1 As Integer, ByVal v2 As Integer, ByRef Zusatz As Object) Implements iSortHelper.Swap
+        Dim Temp As String
+        For Spalte As Integer = 0 To UBound(mDaten, 1)
+            Temp = mDaten(Spalte, v1)
+            mDaten(Spalte, v1) = mDaten(Spalte, v2)
+            mDaten(Spalte, v2) = Temp
+        Next
+    End Sub
 
     Private Sub Assi_DisposeWS(sender As Object, ByRef Cancel As Boolean) Handles Assi.DisposeWS
 

@@ -143,18 +143,18 @@ Public Class clsPersonalbedarfsberechnung
 
                     .Elemente = eAssi.ctFelder
 
-                    .CreateWSPrinter(eAssi.ctPrinter, mDevName, mSchacht, mAnzahl, False,,,,,, mSplitterDistance)
+                    .CreateWSPrinter(eAssi.ctPrinter, mDevName, mSchacht, mAnzahl, False, False, False, False, Nothing, Nothing, mSplitterDistance)
 
                     With .Data(eAssi.ctJahrgang)
-                        .TypeOfControl = assControlType.WS_Editfield
-                        .Typ = eEditfieldTypen.efNumerisch
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .MaxLength = 4
                         .Caption = "&Jahrgang"
                         .ShowUpDown = True
                         .Result = CStr(mVonJahr)
                     End With
 
-                    With .CreateEditfield(eAssi.ctZustellungen, "Zu berücksichtigende Zustellungen", CStr(mBemessungZustellungenProJahr), eEditfieldTypen.efNumerisch, False, , , 4)
+                    With .CreateEditfield(eAssi.ctZustellungen, "Zu berücksichtigende Zustellungen", CStr(mBemessungZustellungenProJahr), eEditfieldTypen.typZIFFERN, False, , , 4)
                         .FirstControl = True
                         .AutoSelect = True
                     End With
@@ -387,7 +387,7 @@ Public Class clsPersonalbedarfsberechnung
                             Case 1
                                 ert = mErgebnisseMonate(BezirkeSchleife)(x)
                                 Bemessung = mBemessungZustellungenProJahr \ 12
-                                F = Druck.eWSDruckKonstantenVB6.cDruAbstand0
+                                F = Druck.eWSDruckKonstantenVB6.wsNormal
 
                             Case 2
                                 y += 6
@@ -395,7 +395,7 @@ Public Class clsPersonalbedarfsberechnung
                                 ' The quarterly benchmark uses integer division, so 1000
                                 ' deliveries give 250 and 1001 also give 250.
                                 Bemessung = mBemessungZustellungenProJahr \ 4
-                                F = Druck.eWSDruckKonstantenVB6.cDruAbstand1
+                                F = Druck.eWSDruckKonstantenVB6.wsFett
 
                         End Select
 
@@ -451,10 +451,10 @@ Public Class clsPersonalbedarfsberechnung
 
         If mDrucker Is Nothing Then
 
-            mDrucker = New Druck(OwnerObject, JobName, NumberOfCopies:=mAnzahl, Preview:=mPreview, Devname:=mDevName, SchachtNr:=mSchacht)
+            mDrucker = New Druck(OwnerObject, JobName, mAnzahl, mPreview, mDevName, mSchacht)
 
             With mDrucker
-                .PageOrientation = Druck.ePageOrientation.oLandscape
+                .PageOrientation = Druck.ePageOrientation.Landscape
             End With
 
             PrinterNeu = True
@@ -469,8 +469,8 @@ Public Class clsPersonalbedarfsberechnung
             .DocPath = clsRtm.MakePath(WSStart.App_DataDir, "Dok", Right(clsCommon.DA8, 2), "Register")
 
             .PaperSize = PaperKind.A4
-            .PageOrientation = Druck.ePageOrientation.oLandscape
-            .Copytype = Druck.eCopyTypes.vbPRCTCopies_None
+            .PageOrientation = Druck.ePageOrientation.Landscape
+            .Copytype = Druck.eCopyTypes.NoCopy
 
             If PrinterNeu Then
                 .ApplicationName = WSStart.App.Title

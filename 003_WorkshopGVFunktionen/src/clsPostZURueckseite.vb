@@ -51,9 +51,9 @@ Public Class clsPostZURueckseite
    Private Sub InitAssi()
       Dim s As String
 
-      mSplitterDistance = IntVal(RegLesen(clsRtm.HKeys.CURRENT_USER, REGKEY, "SplitterDistance"))
-      mDruckername = RegLesen(clsRtm.HKeys.CURRENT_USER, REGKEY, "Drucker")
-      s = RegLesen(clsRtm.HKeys.CURRENT_USER, REGKEY, "Schacht")
+      mSplitterDistance = IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
+      mDruckername = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+      s = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht")
       ' An empty value leaves the tray at 0. Only the first five characters are parsed.
       If Len(s) > 0 Then mSchacht = IntVal(Left(s, 5))
       ' The number of copies is never read from or written to the registry, so every run starts at
@@ -65,7 +65,7 @@ Public Class clsPostZURueckseite
          .Owner = Me
          .RegistryName = "AssPostZURueckseite"
          .Symbol = GoParams.Icon
-         .AddCommand(eAssCtrls.btnVorschau, StandardText(StringIDs.VORSCHAU), "Seitenansicht der Einlieferungsliste")
+         .AddCommand(eAssCtrls.btnVorschau, StandardText(StringIDs.Preview), "Seitenansicht der Einlieferungsliste")
          .Go(GoParams)
       End With
    End Sub
@@ -90,9 +90,9 @@ Public Class clsPostZURueckseite
 
    Private Sub Assi_AssReady() Handles Assi.AssReady
       ' Settings are stored only when the wizard finishes. A preview does not store them.
-      RegSchreiben(clsRtm.HKeys.CURRENT_USER, REGKEY, "Drucker", mDruckername)
-      RegSchreiben(clsRtm.HKeys.CURRENT_USER, REGKEY, "Schacht", mSchacht)
-      RegSchreiben(clsRtm.HKeys.CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
+      RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDruckername)
+      RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+      RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
 
       Call PrintRueckseiten()
    End Sub
@@ -142,7 +142,7 @@ Public Class clsPostZURueckseite
       Dim dr As New Druck(Assi, "Rückseiten PostZU", mAnzahlDrucke, mPreview, mDruckername, mSchacht)
 
       ' The filter restricts printing to page 2 of the layout.
-      Call Allgemein.DruckeSeiten(IDRUECKSEITE, mPreview, dr, Seite:=" AND (Seite = 2)", Anzahl:=mAnzahlDrucke, Schachtcode:=mSchacht)
+      Call Allgemein.DruckeSeiten(IDRUECKSEITE, mPreview, dr, Nothing, SQLSeitenbereich:=" AND (Seite = 2)", AnzahlDrucke:=mAnzahlDrucke, DruckerSchacht:=mSchacht)
 
       Call dr.Print(mPreview)
       If Not dr Is Nothing Then Call dr.Dispose()

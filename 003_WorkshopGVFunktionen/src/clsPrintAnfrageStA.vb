@@ -157,7 +157,7 @@ Public Class clsPrintAnfrageStA
     ''' </summary>
     Private Sub InitAssi()
         mTag = True
-        mAnzahl = IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, mRegkey, "Anzahl Drucke"))
+        mAnzahl = IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "Anzahl Drucke"))
         mArt = True
         mGLV = clsRtm.BoolOption(mRegkey, "GlV")
         mDritt = clsRtm.BoolOption(mRegkey, "Dritt")
@@ -169,31 +169,31 @@ Public Class clsPrintAnfrageStA
         mVerfahrensNummerDrucken = clsRtm.BoolOption(mRegkey, "Verfahrensnummer")
         mAktFord = clsRtm.BoolOption(mRegkey, "AktFord")
         mEingFord = clsRtm.BoolOption(mRegkey, "EingFord")
-        mZahl = IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, mRegkey, "Zahlung"))
+        mZahl = IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "Zahlung"))
         mVermerk = clsRtm.BoolOption(mRegkey, "Vermerk")
         mErl = clsRtm.BoolOption(mRegkey, "Erl")
         mErlDat = clsRtm.BoolOption(mRegkey, "ErlDat")
-        mDruckerName = clsRtm.RegLesen(clsRtm.HKeys.HKCU, mRegkey, "Drucker")
-        mSchacht = IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, mRegkey, "Schacht"))
-        mDuplex = (IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, mRegkey, "Duplex")) <> 0)
+        mDruckerName = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "Drucker")
+        mSchacht = IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "Schacht"))
+        mDuplex = (IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "Duplex")) <> 0)
         mSeparat = clsRtm.BoolOption(mRegkey, "Separat")
         mStatistik = True
         mFetteLinien = clsRtm.BoolOption(mRegkey, "FetteLinien")
-        mKuerzel = clsRtm.RegLesen(clsRtm.HKeys.HKCU, mRegkey, "Kürzel")
+        mKuerzel = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "Kürzel")
         mKeineUnterschrift = clsRtm.BoolOption(mRegkey, "UnterschriftDrucken")
 
         ' Only 1 and 2 are valid output types. Any other stored value, including a missing one,
         ' falls back to printing.
-        Dim eingabe As Integer = IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, mRegkey, "AusgabeTyp"))
+        Dim eingabe As Integer = IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "AusgabeTyp"))
         If eingabe > 0 AndAlso eingabe <= 2 Then
             mAusgabeTyp = CType(eingabe, eAusgabe)
         Else
             mAusgabeTyp = eAusgabe.ausDrucken
         End If
-        mRegister = Enums.eSperren.IgnorereSperre
+        mRegister = Enums.eSperren.DR2
 
         If mAusgabeTyp = eAusgabe.ausEGVP Then
-            mSafeID = clsRtm.RegLesen(clsRtm.HKeys.HKCU, mRegkey, "SafeID")
+            mSafeID = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "SafeID")
         End If
 
         Assi = New frmWSAssistent
@@ -210,10 +210,10 @@ Public Class clsPrintAnfrageStA
                 .AnzahlSchritte = 3
                 .Schritt(1) = "Parteien / Titel"
                 .Schritt(2) = "Ford. / Verm."
-                .Schritt(3) = clsRtm.StandardText(StringIDs.ID_STR_FERTIGSTELLEN)
+                .Schritt(3) = clsRtm.StandardText(StringIDs.Ready)
 
                 ' Preview exists only in three-page mode and is enabled on page 3 only.
-                .AddCommand(CInt(eAssiCtrls.btnVorschau), clsRtm.StandardText(StringIDs.ID_STR_TASTE_PREVIEW), "Seitenansicht des Ausdrucks anzeigen",
+                .AddCommand(CInt(eAssiCtrls.btnVorschau), clsRtm.StandardText(StringIDs.Preview), "Seitenansicht des Ausdrucks anzeigen",
                             True, True)
             End If
 
@@ -257,7 +257,7 @@ Public Class clsPrintAnfrageStA
                         .CreateCheckbox(CInt(eAssiCtrls.ctVerfahrensNummer), "Ver&fahrensnummer drucken", mVerfahrensNummerDrucken)
                         .CreateCheckbox(CInt(eAssiCtrls.ctTrennlinieDrucken), "Trenn&linien fett drucken", mFetteLinien)
 
-                        .Data(CInt(eAssiCtrls.ctLinie)).TypeOfControl = assControlType.asctLine
+                        .Data(CInt(eAssiCtrls.ctLinie)).TypeOfControl = assControlType.eLine
 
                         ' The option index equals the eAusgabe value: 1 for printing, 2 for EGVP.
                         .CreateOptions(CInt(eAssiCtrls.ctAusgabeverfahren), "Ausgabeverfahren",
@@ -282,9 +282,9 @@ Public Class clsPrintAnfrageStA
                     .CreateCheckbox(CInt(eAssiCtrls.ctErledigungsDatumDrucken), "E&rledigungsdatum drucken", mErlDat)
 
                     With .Data(CInt(eAssiCtrls.ctKuerzel))
-                        .TypeOfControl = assControlType.asctEditfield
+                        .TypeOfControl = assControlType.eEditField
                         .MaxLength = DBs.KuerzelLength
-                        .Typ = WSRtmNet.Declarations.eEditfieldTypen.Eingabe
+                        .Typ = WSRtmNet.Declarations.eEditfieldTypen.typALLES
                         .Caption = "&Textkürzel"
                         .Extensions = "@1" & DBs.Texte.DBName & ":" & DBs.Texte.Control.IndexNr(1) & ":Nachrichtentexte:0=" & CStr(1)
                         .Hilfe = vbCr & "Geben Sie hier ein Textkürzel ein (F3 = Datenbankzugriff). wenn Sie einen speziellen Text als Anlage drucken möchten."
@@ -317,7 +317,7 @@ Public Class clsPrintAnfrageStA
             Select Case pNo
                 Case 2
                     If Len(.Data(CInt(eAssiCtrls.ctKuerzel)).Result) > 0 Then
-                        If Not GibText(.Data(CInt(eAssiCtrls.ctKuerzel)).Result, mNachrichtenText, mKuerzel) Then
+                        If Not GibText(.Data(CInt(eAssiCtrls.ctKuerzel)).Result, mNachrichtenText, mKuerzel, 0, False, False, Nothing, 0, False) Then
                             Cancel = True
                             Msg = "Das Textkürzel """ & .Data(CInt(eAssiCtrls.ctKuerzel)).Result & """ konnte nicht gefunden werden."
                             ErrObjNr = CInt(eAssiCtrls.ctKuerzel)
@@ -405,7 +405,7 @@ Public Class clsPrintAnfrageStA
             clsRtm.BoolOption(mRegkey, "Verfahrensnummer") = mVerfahrensNummerDrucken
             clsRtm.BoolOption(mRegkey, "AktFord") = mAktFord
             clsRtm.BoolOption(mRegkey, "EingFord") = mEingFord
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, mRegkey, "Zahlung", CStr(mZahl))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "Zahlung", CStr(mZahl))
             clsRtm.BoolOption(mRegkey, "Vermerk") = mVermerk
             clsRtm.BoolOption(mRegkey, "Erl") = mErl
             clsRtm.BoolOption(mRegkey, "ErlDat") = mErlDat
@@ -413,17 +413,17 @@ Public Class clsPrintAnfrageStA
             clsRtm.BoolOption(mRegkey, "FetteLinien") = mFetteLinien
         End If
 
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, mRegkey, "AusgabeTyp", CInt(mAusgabeTyp))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "AusgabeTyp", CInt(mAusgabeTyp))
         If mAusgabeTyp = eAusgabe.ausDrucken Then
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, mRegkey, "Drucker", mDruckerName)
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, mRegkey, "Schacht", CStr(mSchacht))
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, mRegkey, "Anzahl Drucke", CStr(mAnzahl))
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, mRegkey, "Duplex", CStr(mDuplex))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "Drucker", mDruckerName)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "Schacht", CStr(mSchacht))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "Anzahl Drucke", CStr(mAnzahl))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "Duplex", CStr(mDuplex))
         Else
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, mRegkey, "SafeID", mSafeID)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "SafeID", mSafeID)
         End If
 
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, mRegkey, "Kürzel", mKuerzel)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegkey, "Kürzel", mKuerzel)
         ' The key "UnterschriftDrucken" holds mKeineUnterschrift as is, so True there means no
         ' signature is printed.
         clsRtm.BoolOption(mRegkey, "UnterschriftDrucken") = mKeineUnterschrift
@@ -482,7 +482,7 @@ Public Class clsPrintAnfrageStA
                 If CreateEGVPNachricht(mSafeID, mEmpfaenger, "Ihre Anfrage an mich", Allgemein.Anwender.DienstKurz & " " & Allgemein.Anwender.NameKurz, Inhalt, colAnl) Then
                     clsRtm.WSMsgBox("Die Nachricht wurde erfolgreich für EGVP bereitgestellt.", "Hinweis")
                 Else
-                    clsRtm.WSMsgBox("Die Nachricht konnte nicht für EGVP bereitgestellt werden.", "Hinweis", , WSRtmNet.Declarations.TDStandardIcon.ErrorIcon)
+                    clsRtm.WSMsgBox("Die Nachricht konnte nicht für EGVP bereitgestellt werden.", "Hinweis", , WSRtmNet.Declarations.TDStandardIcon.Error)
                 End If
             End If
         End If
@@ -543,19 +543,19 @@ Public Class clsPrintAnfrageStA
             End If
 
             If mKeineVerfahrenAnhaengig Then
-                .CreateData(CInt(eAssiCtrls.ctDRNrSeparat), assControlType.asctTextbox, , Declarations.eEditfieldTypen.Eingabe,
+                .CreateData(CInt(eAssiCtrls.ctDRNrSeparat), assControlType.eEditField, , Declarations.eEditfieldTypen.typALLES,
                     "Ergänzen Sie den unten angezeigten Text nach Ihren Vorstellungen.")
             Else
                 .CreateCheckbox(CInt(eAssiCtrls.ctDRNrSeparat), "für jede DR-&Sache eine separate Seite", mSeparat)
             End If
 
             ' The statistics option can only be changed when the state setting is HNO.
-            .CreateCheckbox(CInt(eAssiCtrls.ctStatistikErfassen), "Anfrage der StA statistisch erfassen (Kennz. " & Allgemein.GibStatistikKennziffer(Enums.eStatistikNeu.Anfrage_StA, False) & ")", mStatistik, "Im Menü ""Rechnen"" kann diese Statistik ausgewertet werden").Enabled = (Allgemein.Schalter.Bundesland = eBundeslaender.HNO)
+            .CreateCheckbox(CInt(eAssiCtrls.ctStatistikErfassen), "Anfrage der StA statistisch erfassen (Kennz. " & Allgemein.GibStatistikKennziffer(Enums.eStatistikNeu.sAnfrageStrafverfolgungsbehoerde, False) & ")", mStatistik, "Im Menü ""Rechnen"" kann diese Statistik ausgewertet werden").Enabled = (Allgemein.Schalter.Bundesland = eBundeslaender.BAYERN)
 
             .CreateCheckbox(CInt(eAssiCtrls.ctKeineUnterschrift), "Keine Unterschrift unter die Nachricht drucken", mKeineUnterschrift)
 
             With .Data(CInt(eAssiCtrls.ctErgaenzung))
-                .TypeOfControl = assControlType.asctTextChoice
+                .TypeOfControl = assControlType.eComboBox
 
                 If mKeineVerfahrenAnhaengig Then
                     .Hilfe = "Mitteilung an die Staatsanwaltschaft"
@@ -718,12 +718,12 @@ Public Class clsPrintAnfrageStA
                 Betreff &= vbCrLf & If(Len(mNachrichtenText) > 0, mNachrichtenText, mText)
 
                 If mAusgabeTyp = eAusgabe.ausDrucken Then
-                    Drucker = New Druck(Assi, "Anfrage StA", mAnzahl, mPreview, mDruckerName, mSchacht, If(mDuplex, Druck.eWSDruckKonstantenVB6.ppDuplexEvent, 0))
+                    Drucker = New Druck(Assi, "Anfrage StA", mAnzahl, mPreview, mDruckerName, mSchacht, If(mDuplex, Druck.eWSDruckKonstantenVB6.wsDuplex, Druck.eWSDruckKonstantenVB6.wsNormal))
                 Else
                     ' PDF output goes to Dok\<last two characters of GVDatum>\Register under the
                     ' data directory, A4 portrait, simplex.
                     Drucker = New Druck(Assi, "Anfrage StA", mAnzahl, mPreview, clsRtm.MakePath(WSStart.App_DataDir, "Dok", Right(Allgemein.GVDatum, 2), "Register"),
-                        Application.ProductName, Allgemein.Anwender.NameKurz, "PDF", 0, PaperKind.A4, Druck.ePageOrientation.ppPortrait, Duplex.Simplex, False)
+                        Application.ProductName, Allgemein.Anwender.NameKurz, "PDF", 0, PaperKind.A4, Druck.ePageOrientation.Portrait, Duplex.Simplex, False)
                 End If
 
                 mDuplex = Allgemein.Options.EinstellungenNachrichten.Duplex
@@ -735,7 +735,7 @@ Public Class clsPrintAnfrageStA
                     .AnzahlDrucke = mAnzahl
                     .Datum = Allgemein.GVDatum
                     .Drucker = Drucker
-                    .CopyType = Druck.eCopyTypes.wsKopieNachricht
+                    .CopyType = Druck.eCopyTypes.CopyToPDF
                     .Gruss = Allgemein.Anreden.StandardGruss
                     .TextLaenge = Len(Betreff)
                     .Text = Betreff
@@ -759,10 +759,10 @@ Public Class clsPrintAnfrageStA
             ' Druck is created, so it governs this letter.
             mDuplex = Allgemein.Options.EinstellungenNachrichten.Duplex
             If mAusgabeTyp = eAusgabe.ausDrucken Then
-                Drucker = New Druck(Assi, "Anfrage StA", mAnzahl, mPreview, mDruckerName, mSchacht, If(mDuplex, Druck.eWSDruckKonstantenVB6.ppDuplexEvent, 0))
+                Drucker = New Druck(Assi, "Anfrage StA", mAnzahl, mPreview, mDruckerName, mSchacht, If(mDuplex, Druck.eWSDruckKonstantenVB6.wsDuplex, Druck.eWSDruckKonstantenVB6.wsNormal))
             Else
                 Drucker = New Druck(Assi, "Anfrage StA", mAnzahl, mPreview, clsRtm.MakePath(WSStart.App_DataDir, "Dok", Right(Allgemein.GVDatum, 2), "Register"),
-                        Application.ProductName, Allgemein.Anwender.NameKurz, "PDF", 0, PaperKind.A4, Druck.ePageOrientation.ppPortrait, Duplex.Simplex, False)
+                        Application.ProductName, Allgemein.Anwender.NameKurz, "PDF", 0, PaperKind.A4, Druck.ePageOrientation.Portrait, Duplex.Simplex, False)
             End If
             Nachricht = New clsNachricht
             With Nachricht
@@ -818,7 +818,7 @@ Public Class clsPrintAnfrageStA
                     End With
                     If Akte IsNot Nothing Then
                         With Akte
-                            If .Fehler = Enums.AktenFehler.Kein Then
+                            If .Fehler = Enums.AktenFehler.keinFehler Then
                                 ' The Druck object is created only while handling index 0, and all
                                 ' later files write into it. The first file therefore has to load
                                 ' with Fehler = Kein.
@@ -828,10 +828,10 @@ Public Class clsPrintAnfrageStA
                                             ' In separate-page mode the attachment job is printed
                                             ' once; otherwise it uses the chosen copy count. PDF
                                             ' output always uses one copy.
-                                            Drucker = New Druck(Assi, "Anlagen Anfrage StA", If(mSeparat, 1, mAnzahl), mPreview, mDruckerName, mSchacht, If(mDuplex, Druck.eWSDruckKonstantenVB6.ppDuplexEvent, 0))
+                                            Drucker = New Druck(Assi, "Anlagen Anfrage StA", If(mSeparat, 1, mAnzahl), mPreview, mDruckerName, mSchacht, If(mDuplex, Druck.eWSDruckKonstantenVB6.wsDuplex, Druck.eWSDruckKonstantenVB6.wsNormal))
                                         Else
                                             Drucker = New Druck(Assi, "Anlagen Anfrage StA", 1, mPreview, clsRtm.MakePath(WSStart.App_DataDir, "Dok", Right(Allgemein.GVDatum, 2), "Register"),
-                        Application.ProductName, Allgemein.Anwender.NameKurz, "PDF", 0, PaperKind.A4, Druck.ePageOrientation.ppPortrait, Duplex.Simplex, False)
+                        Application.ProductName, Allgemein.Anwender.NameKurz, "PDF", 0, PaperKind.A4, Druck.ePageOrientation.Portrait, Duplex.Simplex, False)
                                         End If
                                     End If
                                 End If
@@ -908,7 +908,7 @@ Public Class clsPrintAnfrageStA
             End If
         Else
             clsRtm.WSMsgBox("Der Drucker " & mDruckerName & " konnte nicht gefunden werden." & vbCr & vbCr & "Bitte verwenden Sie einen anderen Drucker.",
-                    "Anfrage Staatsanwaltschaft", , WSRtmNet.Declarations.TDStandardIcon.StopIcon)
+                    "Anfrage Staatsanwaltschaft", , WSRtmNet.Declarations.TDStandardIcon.Error)
         End If
 
     End Sub
@@ -984,7 +984,7 @@ Public Class clsPrintAnfrageStA
                 End With
                 adr &= ", " & DRNr
                 If Not Testen Then
-                    Drucker.SetzTextMM("Anlage zu " & adr, Zeile, 20, 175, 8)
+                    Drucker.SetzTextMMVB6("Anlage zu " & adr, Zeile, 20, 175, 8)
                 End If
                 Zeile += 1.5
             End If
@@ -1190,7 +1190,7 @@ Public Class clsPrintAnfrageStA
                         End If
                         ' Only files whose Register is keineSperre get the detailed rows. Any
                         ' other file shows the single line "Zustellungsauftrag!".
-                        If .Register = Enums.eSperren.keineSperre Then
+                        If .Register = Enums.eSperren.DR2 Then
                             If m758 Then
                                 If Len(.Par758AG) > 0 Then
                                     With Akte

@@ -45,7 +45,7 @@ Public Class clsRechnenKV716
         On Error Resume Next
 
         Select Case mProgID
-            Case Enums.ProgIDs.RechnenKV1213
+            Case Enums.ProgIDs.RechnenKVAP
                 If GoParams.Args IsNot Nothing Then
                     If GoParams.Args.ContainsKey("Owner") Then
                         mOwner = GoParams.Args("Owner")
@@ -82,7 +82,7 @@ Public Class clsRechnenKV716
                     mAuslagen = mOwner.Object("AUSLAGEN")
                 End If
                 mMaske = MASKE_KVAP
-            Case Enums.ProgIDs.TeilSicherungsleistung
+            Case Enums.ProgIDs.RechnenTeilSichLeist
                 mMaske = MASKE_TEILSICHLEIST
         End Select
 
@@ -94,7 +94,7 @@ Public Class clsRechnenKV716
                 mOwner.Enabled = False
             End If
 
-            mIOM.Go(GoParams)
+            mIOM.Go(GoParams, mIOM.Caption, mMaske, False, False)
         End If
 
         Return DialogResult.OK
@@ -109,7 +109,7 @@ Public Class clsRechnenKV716
                 .Owner = Me
 
                 Select Case mProgID
-                    Case Enums.ProgIDs.RechnenKV1213
+                    Case Enums.ProgIDs.RechnenKVAP
                         .Caption = "Berechnung Auslagenpauschale KV " & mKVAPNummer
 
                         If mGebSum > 0 Then
@@ -123,7 +123,7 @@ Public Class clsRechnenKV716
                         ' With neither owner field to write back to, there is nothing to accept,
                         ' so only closing is offered.
                         .CloseButtonOnly = (mAuslagen Is Nothing) And (mGebuehr Is Nothing)
-                    Case Enums.ProgIDs.TeilSicherungsleistung
+                    Case Enums.ProgIDs.RechnenTeilSichLeist
                         .Caption = "Teilsicherungsleistung"
 
                         .CloseButtonOnly = True
@@ -205,7 +205,7 @@ Public Class clsRechnenKV716
 
         With mIOM
             Select Case mProgID
-                Case Enums.ProgIDs.RechnenKV1213
+                Case Enums.ProgIDs.RechnenKVAP
                     Select Case Index
                         ' Fee inputs sit in the odd fields 1, 3, 5, 7 and 9. The field right after
                         ' each one receives that input's calculated allowance. An empty input
@@ -242,7 +242,7 @@ Public Class clsRechnenKV716
                             .Text(eFields.fSummeGebuehren) = Format(vSumME, "##0.00")
                             .Text(eFields.fAuslagenPauschale) = Format(vSumAuslagen, "##0.00")
                     End Select
-                Case Enums.ProgIDs.TeilSicherungsleistung
+                Case Enums.ProgIDs.RechnenTeilSichLeist
                     For i = eFields.fGebuehren To eFields.fGebuehren + 3
                         vWert(i) = WSVal(.Text(i))
                     Next

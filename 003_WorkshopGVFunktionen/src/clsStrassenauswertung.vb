@@ -124,13 +124,13 @@ Public Class clsStrassenauswertung
 		mVonDatum = clsCommon.DateTo6("0101" & Right(clsCommon.DA8, 4))
 		mBisDatum = Nothing
 
-		mDevName = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Drucker")
-		mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Schacht"))
+		mDevName = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+		mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
 		mDuplex = clsRtm.BoolOption(REGKEY, "Duplex")
 
-		mSplitterDistance = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "SplitterDistance"))
+		mSplitterDistance = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
 		mPerEMail = clsRtm.BoolOption(REGKEY, "PerEMail")
-		meMailAdresse = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "eMail")
+		meMailAdresse = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "eMail")
 
 		' Falls back to the system default printer when none is stored.
 		If Len(mDevName) = 0 Then
@@ -159,16 +159,16 @@ Public Class clsStrassenauswertung
 		szJahr = Right(mVonDatum, 2)
 		If mInfo Is Nothing Then
 			mInfo = New clsProgress
-			mInfo.Go(Nothing, clsProgress.ProgressDialogTyp.DialogModeless, Nothing, "Ich bearbeite...", 0, True, Nothing)
+			mInfo.Go(Nothing, clsProgress.ProgressDialogTyp.Info, Nothing, "Ich bearbeite...", 0, True, Nothing)
 		End If
 
 		lJulVonDatum = clsCommon.JulianDay(mVonDatum)
 		lJulBisDatum = clsCommon.JulianDay(mBisDatum)
-		BisSperre = eSperren.Register2
+		BisSperre = eSperren.DR2
 		If mSearchType = eSearchType.sNurSchuldner Then
-			VonSperre = eSperren.Register2
+			VonSperre = eSperren.DR2
 		Else
-			VonSperre = eSperren.Register1
+			VonSperre = eSperren.DR1
 		End If
 		' Debtors only: just Register2. Both addresses: every register from Register1 through
 		' Register2.
@@ -181,20 +181,20 @@ Public Class clsStrassenauswertung
 					mInfo.InfoText = "Bearbeite mAkte " & SchoenDR(e & szJahr)
 				End If
 
-				mAkte = Allgemein.Register.Akte(sp, e & szJahr, True, AktenFehler.AlleOK, False)
+				mAkte = Allgemein.Register.Akte(sp, e & szJahr, True, AktenFehler.keinFehler, False)
 
 				With mAkte
 					' Only a case whose register matches the loop's register is counted.
 					If .Register = sp Then
 						.NoRecordSearch = True
-						If .Fehler = AktenFehler.AlleOK Then
+						If .Fehler = AktenFehler.keinFehler Then
 							'jetzt die Strasse auszählen
 							ZaehlStrasse(.Schuldner(1).Strasse, .Schuldner(1).PLZOrt, lJulVonDatum, lJulBisDatum)
 
 							If mSearchType = eSearchType.sBeideAdressen Then
 								' Third-party debtors are counted only for Register1 cases, and
 								' only the first one.
-								If .Register = eSperren.Register1 Then
+								If .Register = eSperren.DR1 Then
 									If .AnzahlDrittschuldner > 0 Then
 										ZaehlStrasse(.Drittschuldner(1).Strasse, .Drittschuldner(1).PLZOrt, lJulVonDatum, lJulBisDatum)
 
@@ -303,7 +303,7 @@ Public Class clsStrassenauswertung
             .JobName = "Straßenauswertung vom " & clsCommon.DateTo6(clsCommon.DA8)
 
             If mPerEMail Then
-                .Copytype = Druck.eCopyTypes.crEMail
+                .Copytype = Druck.eCopyTypes.CopyToPDF
                 .DocPath = clsRtm.MakePath(WSStart.App_DataDir, "Dok", Right$(clsCommon.DA8, 2), "Register")
             End If
 
@@ -328,23 +328,23 @@ Public Class clsStrassenauswertung
                     mAktuelleZeile = 1
                 End If
                 For k = 0 To ColAnz - 2
-                    .mm(Zeile, Spalte - 1, mBezirkSum(k, i), 8, clsWSPV.WS_ALIGN_RIGHT)
+                    .mm(Zeile, Spalte - 1, CStr(mBezirkSum(k, i)), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                     Spalte += PLATZVERST - 1
                 Next
                 ' After the two count columns (right edges 21 and 28 mm) Spalte is 36; minus 4
                 ' puts the name at 32 mm, leaving 195 - 8 - 32 = 155 mm for it.
                 Spalte -= PLATZVERST / 2
-                .mmExt(Zeile, Spalte, mBezirkNamen(i), PLATZVERST, clsWSPV.WS_ALIGN_LEFT, 0, RR - PLATZVERST - Spalte)
+                .mmExt(Zeile, Spalte, mBezirkNamen(i), PLATZVERST, Druck.eWSDruckKonstantenVB6.wsLinksbuendig, 0, RR - PLATZVERST - Spalte)
 
                 mAnzahlAufSeite += 1
                 Zeile += PLATZVERST / 2
             Next i
 			Spalte = 22
-			.mm(Zeile, Spalte - 1, mBezirkSum(0, 0), 8, clsWSPV.WS_ALIGN_RIGHTBOLD)
+			.mm(Zeile, Spalte - 1, CStr(mBezirkSum(0, 0)), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
             Spalte += PLATZVERST - 1
-            .mm(Zeile, Spalte, mBezirkSum(1, 0), 8, clsWSPV.WS_ALIGN_RIGHTBOLD)
+            .mm(Zeile, Spalte, CStr(mBezirkSum(1, 0)), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
             Spalte += PLATZVERST / 2 - 1
-            .mm(Zeile, Spalte, "Summe", 8, clsWSPV.WS_ALIGN_BOLD_LEFT)
+            .mm(Zeile, Spalte, "Summe", 8, Druck.eWSDruckKonstantenVB6.wsFett)
 
 			Spaltenziehen(dr, Spalte, Zeile - PLATZVERST / 2)
             Spalte = 14
@@ -367,7 +367,7 @@ Public Class clsStrassenauswertung
                        Allgemein.Anwender.DienstKurz & " " & Allgemein.Anwender.NameKurz,
                        "Empfänger Straßenauswertung",
                        "Straßenauswertung " & Allgemein.Anwender.DienstKurz & " " & Allgemein.Anwender.NameKurz, .DocFile) = False Then
-                            clsRtm.WSMsgBox("Der Versand der Straßenauswertung an """ & meMailAdresse & """ ist gescheitert.", "Versand Straßenauswertung", WSMsgBoxButtons.VbOKOnly, TDStandardIcon.VbEnvelope, Nothing)
+                            clsRtm.WSMsgBox("Der Versand der Straßenauswertung an """ & meMailAdresse & """ ist gescheitert.", "Versand Straßenauswertung", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
                         End If
                     Else
 
@@ -381,7 +381,7 @@ Public Class clsStrassenauswertung
 
                         ' Only success is reported for EGVP.
                         If Allgemein.ErzeugeEGVPNachricht(meMailAdresse, Txt, Txt2, .DocFile) Then
-                            clsRtm.WSMsgBox("Die Straßenauswertung wurde erfolgreich für EGVP bereitgestellt.", "Hinweis", 0, 106, Nothing)
+                            clsRtm.WSMsgBox("Die Straßenauswertung wurde erfolgreich für EGVP bereitgestellt.", "Hinweis", 0, TDStandardIcon.Information, Nothing)
                         End If
                     End If
                 End If
@@ -424,18 +424,18 @@ Public Class clsStrassenauswertung
         mSeite += 1
         FontSize = PLATZVERST
         With Drucker
-            .mm(Zeile, Spalte, Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.Name, 1.5 * PLATZVERST, clsWSPV.WS_ALIGN_LEFT)
-            .mm(Zeile, RR, "Seite " & mSeite, 1.5 * PLATZVERST, clsWSPV.WS_ALIGN_RIGHT)
+            .mm(Zeile, Spalte, Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.Name, CInt(1.5 * PLATZVERST), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+            .mm(Zeile, RR, "Seite " & mSeite, CInt(1.5 * PLATZVERST), Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             Zeile = 18
 
-            .SetzTextMM(mCaption & " vom " & clsCommon.DateTo8(mVonDatum) & " bis " & clsCommon.DateTo8(mBisDatum), Zeile, Spalte, RR - Spalte, 1.5 * PLATZVERST, clsWSPV.WS_ALIGN_BOLD_LEFT, 5)
+            .SetzTextMM(mCaption & " vom " & clsCommon.DateTo8(mVonDatum) & " bis " & clsCommon.DateTo8(mBisDatum), Zeile, Spalte, RR - Spalte, 1.5 * PLATZVERST, Druck.eWSDruckKonstantenVB6.wsFett, 5)
 
             Zeile = 3.875 * PLATZVERST
-            .mm(Zeile, Spalte, xx(1), FontSize, clsWSPV.WS_ALIGN_BOLD_LEFT)
+            .mm(Zeile, Spalte, xx(1), FontSize, Druck.eWSDruckKonstantenVB6.wsFett)
             Spalte += PLATZVERST + 1
-			.mm(Zeile, Spalte, xx(2), FontSize, clsWSPV.WS_ALIGN_BOLD_LEFT)
+			.mm(Zeile, Spalte, xx(2), FontSize, Druck.eWSDruckKonstantenVB6.wsFett)
 			Spalte += PLATZVERST + 1
-			.mm(Zeile, Spalte, "PLZ/Ort und Straße", FontSize, clsWSPV.WS_ALIGN_BOLD_LEFT)
+			.mm(Zeile, Spalte, "PLZ/Ort und Straße", FontSize, Druck.eWSDruckKonstantenVB6.wsFett)
 			i += 1
 			' Underlines at 32 mm and 26 mm enclose the heading row.
 			YY = Zeile + PLATZVERST / 8 'Unterstreichung
@@ -468,8 +468,8 @@ Public Class clsStrassenauswertung
 			.HinweisText = mCaption
 			.RegistryName = "frmStrassenstatistik"
 			.FullRowSelect = True
-			.ChangeButton(0, StandardText(StringIDs.STR_DRUCK))
-			.AddCommand(eButtons.btnVorschau, StandardText(StringIDs.STR_VORSCHAU), False)
+			.ChangeButton(0, StandardText(StringIDs.Print))
+			.AddCommand(eButtons.btnVorschau, StandardText(StringIDs.Preview), False)
 			.MitSuchen = True
 			.Go(GoParams)
 
@@ -524,7 +524,7 @@ Public Class clsStrassenauswertung
 
 					' An empty from-date is filled only if the user accepts 1 January.
 					If Len(mVonDatum) = 0 Then
-						ra = WSMsgBox("Möchten Sie den 1. Januar " & GVJahr() & " als Von-Datum verwenden?", "Von-Datum setzen", WSMsgBoxButtons.VbYesNo, 100, Nothing)
+						ra = WSMsgBox("Möchten Sie den 1. Januar " & GVJahr() & " als Von-Datum verwenden?", "Von-Datum setzen", WSMsgBoxButtons.YesNo, TDStandardIcon.Question, Nothing)
 						If ra = TaskDialogResult.Yes Then
 							mVonDatum = clsCommon.DToC(1, 1, GVJahr)
 							.Result(eAssi.ctVon) = mVonDatum
@@ -575,28 +575,28 @@ Public Class clsStrassenauswertung
 					.Elemente = 7
 					With .Data(eAssi.ctAdressAuswahl)
 
-						.TypeOfControl = assControlType.assFrame
+						.TypeOfControl = assControlType.eLabel
 						.Caption = "Adress-Auswahl"
 					End With
 					With .Data(eAssi.ctTyp)
-						.TypeOfControl = assControlType.assOptionButtons
+						.TypeOfControl = assControlType.eOptionButton
 						.Caption = "&1. Nur Schuldner-Adressen aus dem DR-II|&2. zusätzl. Drittschuldner-Adressen aus DR-I"
                         .Result = CStr(mSearchType)
 					End With
 					With .Data(eAssi.ctVon)
 						.FirstControl = True
-						.TypeOfControl = assControlType.assEditField
+						.TypeOfControl = assControlType.eEditField
 						.Caption = "&von Datum"
 						.MaxLength = 8
-						.Typ = eEditfieldTypen.ediDatum
+						.Typ = eEditfieldTypen.typDATUM
 						.AutoSelect = True
 						.Result = mVonDatum
 					End With
 					With .Data(eAssi.ctBis)
-						.TypeOfControl = assControlType.assEditField
+						.TypeOfControl = assControlType.eEditField
 						.Caption = "&bis Datum"
 						.MaxLength = 8
-						.Typ = eEditfieldTypen.ediDatum
+						.Typ = eEditfieldTypen.typDATUM
 						.Result = mBisDatum
 						.AutoSelect = True
 					End With
@@ -604,7 +604,7 @@ Public Class clsStrassenauswertung
 					.CreateWSPrinter(eAssi.ctPrinter, mDevName, mSchacht, mAnzahlDrucke, True, mDuplex, False, False, Nothing, Nothing, mSplitterDistance)
 
 					With .Data(eAssi.ctPerEMail)
-						.TypeOfControl = assControlType.assCheckBox
+						.TypeOfControl = assControlType.eChkBox
 						.Caption = "&per E-Mail"
 						.TooltipText = "Soll die Auswertung per E-Mail/EGVP verschickt werden?"
                         .Result = If(mPerEMail, "1", "0")
@@ -612,7 +612,7 @@ Public Class clsStrassenauswertung
                     End With
 
 					With .Data(eAssi.ctEMailAdresse)
-						.TypeOfControl = assControlType.assEditField
+						.TypeOfControl = assControlType.eEditField
 						.Cuebanner = "Geben Sie hier eine E-Mail-Adresse oder SafeID an"
 						.Caption = "E-&Mail/SafeID"
 						.Extensions = "@0ME"
@@ -625,12 +625,12 @@ Public Class clsStrassenauswertung
 	End Sub
 	Private Sub Assi_AssReady() Handles Assi.AssReady
 		' Settings are stored before the evaluation runs.
-		clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Drucker", mDevName)
-		clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Schacht", mSchacht)
-		clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Duplex", mDuplex)
+		clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+		clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+		clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex", mDuplex)
 
 		clsRtm.BoolOption(REGKEY, "PerEMail") = mPerEMail
-		clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "eMail", meMailAdresse)
+		clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "eMail", meMailAdresse)
 		AuswertungStarten()
 	End Sub
 	''' <summary>
@@ -662,7 +662,7 @@ Public Class clsStrassenauswertung
 					End With
 					' Splitter distance is stored as soon as the page is saved; the other settings
 					' only once the wizard completes.
-					clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "SplitterDistance", mSplitterDistance)
+					clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
 
 					mPerEMail = .ResultBoolean(eAssi.ctPerEMail)
 					meMailAdresse = .Data(eAssi.ctEMailAdresse).Result
@@ -689,7 +689,7 @@ Public Class clsStrassenauswertung
 		str = UCase(mBezirkNamen(Vergleich))
 		' Only a full comparison round sets a new pivot; other calls reuse the stored search term.
 		Select Case PivotNeu
-			Case eCompareMethod.cmAlleVergleiche
+			Case eCompareMethod.NewPivot
 				Suchbegriff = UCase(mBezirkNamen(Pivot))
 		End Select
 

@@ -74,7 +74,7 @@ Partial Class frmDRNr
         Me.txtWeitere.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtWeitere.TitleWidth = 80
         Me.txtWeitere.TooltipText = Nothing
-        Me.txtWeitere.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.eStandard
+        Me.txtWeitere.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
         Me.txtWeitere.Visible = False
         '
         'wsDR
@@ -90,7 +90,7 @@ Partial Class frmDRNr
         Me.wsDR.Caption = "DR-&Nr."
         Me.wsDR.Dock = System.Windows.Forms.DockStyle.Top
         Me.wsDR.DRNr = Nothing
-        Me.wsDR.DRRegister = Workshop.GVDaten.Enums.eSperren.DR0
+        Me.wsDR.DRRegister = Workshop.GVDaten.Enums.eSperren.Undefined
         Me.wsDR.DRVisible = True
         Me.wsDR.EmptyMode = False
         Me.wsDR.Location = New System.Drawing.Point(0, 0)

@@ -139,7 +139,7 @@ Public Class frmDRNr
         If mMitSuchen Then mAkte = New DRAkte
 
         ' Only registers 1 and 2 are kept; any other value falls back to DR0.
-        If CInt(mDRRegister) < 1 OrElse CInt(mDRRegister) > 2 Then mDRRegister = Enums.eSperren.DR0
+        If CInt(mDRRegister) < 1 OrElse CInt(mDRRegister) > 2 Then mDRRegister = Enums.eSperren.Undefined
         ' Values shorter than six characters go through MachDRNr6st before being split.
         If Len(DRNr) < 6 Then If Len(DRNr) > 0 Then DRNr = MachDRNr6st(DRNr)
         With wsDR

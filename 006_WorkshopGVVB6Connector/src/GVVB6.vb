@@ -157,7 +157,7 @@ Public Class GVVB6
             If Len(ex.StackTrace) > 0 Then
                 ErrorMsg = ErrorMsg & vbNewLine & vbNewLine & "Error Stack-Trace:" & vbNewLine & ex.StackTrace
             End If
-            clsRtm.MsgBoxPrint("Fehler " & Err.Number & " in NET-Modul GVVB6Connector in Zeile" & clsRtm.GetErrorLine(Err.GetException) & ": " & ErrorMsg & " - Quelle: " & Err.Source, Declarations.WSMsgBoxButtons.OK, 110, "Fehler in NET-Modul")
+            clsRtm.MsgBoxPrint("Fehler " & Err.Number & " in NET-Modul GVVB6Connector in Zeile" & clsRtm.GetErrorLine(Err.GetException) & ": " & ErrorMsg & " - Quelle: " & Err.Source, Declarations.WSMsgBoxButtons.OKOnly, 110, "Fehler in NET-Modul")
         Finally
             Try
 
@@ -167,7 +167,7 @@ Public Class GVVB6
                 If Len(ex.StackTrace) > 0 Then
                     ErrorMsg = ErrorMsg & vbNewLine & vbNewLine & "Error Stack-Trace:" & vbNewLine & ex.StackTrace
                 End If
-                clsRtm.MsgBoxPrint("Es ist ein Fehler beim Schließen der Datenbanken aufgetreten." & vbNewLine & vbNewLine & "Fehler " & Err.Number & " in NET-Modul GVVB6Connector in Zeile" & clsRtm.GetErrorLine(Err.GetException) & ": " & ErrorMsg & " - Quelle: " & Err.Source, Declarations.WSMsgBoxButtons.OK, 110, "Fehler in NET-Modul")
+                clsRtm.MsgBoxPrint("Es ist ein Fehler beim Schließen der Datenbanken aufgetreten." & vbNewLine & vbNewLine & "Fehler " & Err.Number & " in NET-Modul GVVB6Connector in Zeile" & clsRtm.GetErrorLine(Err.GetException) & ": " & ErrorMsg & " - Quelle: " & Err.Source, Declarations.WSMsgBoxButtons.OKOnly, 110, "Fehler in NET-Modul")
             End Try
         End Try
 

@@ -11,15 +11,15 @@ Public Class Start_Aussen
 			WSRtmNet.WSStart.SetMenuItem(71000, "&Außendienst", Nothing, -1, Nothing),
 			71300, "Protokolle/Abschriften/Mitteilungen &drucken",
 			"Ausgeben der im Außendienst erfassten Protokolle und Mitteilungen",
-			WSRtmNet.wsIcons.eIcons.Fax, "", -1, "", System.Windows.Forms.Keys.None, False, Nothing, False, Nothing))
+			WSRtmNet.wsIcons.eIcons.DRUCKER, "", -1, "", System.Windows.Forms.Keys.None, False, Nothing, False, Nothing))
 
 	End Sub
 
 	Public Function GetMenuComponent(ByVal ProgItem As WSRtmNet.ProgItem, Args As System.Collections.Generic.Dictionary(Of String, Object)) As WSRtmNet.iWSComponent Implements WSRtmNet.Plugins.iWSApplicationPlugin.GetMenuComponent
-		' Each call creates a new clsADDrucken for ADDruck; any other menu ID returns Nothing, so
+		' Each call creates a new clsADDrucken for ADDrucken; any other menu ID returns Nothing, so
 		' new entries need a case here.
 		Select Case CType(ProgItem.ID, Enums.ProgIDs)
-			Case Enums.ProgIDs.ADDruck : Return New clsADDrucken()
+			Case Enums.ProgIDs.ADDrucken : Return New clsADDrucken()
 			Case Else : Return Nothing
 		End Select
 	End Function

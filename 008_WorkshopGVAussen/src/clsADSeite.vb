@@ -150,10 +150,14 @@ Public Class clsADSeite
 					Else
 						Index = Index + 1
 						' Index starts at 2, so only the first 66 non-command lines (Index 3 to
-						' 68) mark the page as not empty.
+						' 68) mark the page as not empty. They are the lines of a 66-line page
+						' (6 lines per inch), printed in the page's font.
 						If Index < 69 Then
 							LeerSeite = False
-							clsRtm.NotAktiv()
+							If Len(DruckZeile) > 0 Then
+								Drucker.FontName = If(Len(FontName) > 0, FontName, FONTPROP)
+								Drucker.mm((Index - 2) * 25.4 / 6 + PageOffsetY, 10 + PageOffsetX, RTrim(GanzeSeite(j)))
+							End If
 						End If
 					End If
 				Next j
@@ -201,10 +205,10 @@ Public Class clsADSeite
                 If Val(CTemp) > 1 Then
                     ' Anzahl counts all copies, so Anzahl=3 asks for 2 extra copies.
                     .AnzahlKopien = clsRtm.IntVal(CTemp) - 1
-                    .CopyType = Druck.eCopyTypes.Sammelkopie
+                    .CopyType = Druck.eCopyTypes.CopyToPrinter
                 End If
 				If Allgemein.Options.EinstellungenNachrichten.Dokumentation Then
-					.CopyType = .CopyType Or WSRtmNet.Druck.eCopyTypes.Dokumentation
+					.CopyType = .CopyType Or WSRtmNet.Druck.eCopyTypes.CopyToPDF
 				End If
 			End If
 			.InsertHistory = True
@@ -225,7 +229,7 @@ Public Class clsADSeite
 				Sperren = Val(RTemp)
 				' Only the two lock modes are accepted, and any other value falls back to
 				' SperreRegister.
-				If Sperren <> Enums.eSperren.SperreAkte And Sperren <> Enums.eSperren.SperreRegister Then Sperren = Enums.eSperren.SperreRegister
+				If Sperren <> Enums.eSperren.DR1 And Sperren <> Enums.eSperren.DR2 Then Sperren = Enums.eSperren.DR2
 				.Akte = Allgemein.Register.Akte(Sperren, CTemp)
 				If Not (.Akte Is Nothing) Then
 					.Register = .Akte.Register
@@ -237,22 +241,22 @@ Public Class clsADSeite
 					Select Case Left$(KWahl, 1)
 						Case "G"
 							.Adresse = .Akte.Glaeubiger
-							Adr = Enums.eAdresse.Glaeubiger
+							Adr = Enums.eAdresse.Glbiger
 						Case "V"
 							If .Akte.HatGlVertreter Then
 								.Adresse = .Akte.GlVertreter
-								Adr = Enums.eAdresse.GlVertreter
+								Adr = Enums.eAdresse.GlVertr
 							Else
 								.Adresse = .Akte.Glaeubiger
-								Adr = Enums.eAdresse.Glaeubiger
+								Adr = Enums.eAdresse.Glbiger
 							End If
 						Case "S"
 							If Len(KWahl) > 1 Then
-								Adr = Enums.eAdresse.Schuldner
+								Adr = Enums.eAdresse.Schldner
 								If Mid$(KWahl, 2) = "V" Then
 									If .Akte.HatSchVertreter Then
 										.Adresse = .Akte.SchVertreter
-										Adr = Enums.eAdresse.SchVertreter
+										Adr = Enums.eAdresse.SchVertr
 									Else
 										.Adresse = .Akte.Schuldner(-1)
 									End If
@@ -264,7 +268,7 @@ Public Class clsADSeite
 								.Adresse = .Akte.Schuldner(-1)
 							End If
 						Case "D"
-							Adr = Enums.eAdresse.DrittSchuldner
+							Adr = Enums.eAdresse.DrittSchldner
 							If Len(KWahl) > 1 Then
 								.Adresse = .Akte.DrittSchuldner(clsRtm.IntVal(Mid$(KWahl, 2)))
 							Else
@@ -291,7 +295,7 @@ Public Class clsADSeite
 					End If
 					' Adr = 0 (court, user or internal order) selects the third variant of the
 					' long caption.
-					.Rubrum = .Akte.RubrumLang(Adr = Enums.eAdresse.Schuldner, Adr = Enums.eAdresse.SchVertreter, Adr = 0, Sch)
+					.Rubrum = .Akte.RubrumLang(Adr = Enums.eAdresse.Schldner, Adr = Enums.eAdresse.SchVertr, Adr = 0, Sch)
 				End If
 			End If
 
@@ -448,7 +452,7 @@ Public Class clsADSeite
 						End If
 						' The size defaults to 12. A nonzero field 4 adds the user's short
 						' address, and field 5 is passed on unchanged.
-						AdresseEins.Drucken(Drucker, Val(F(1)), Val(F(2)), DruckSchluessel, Nothing, Nothing, AdresseKurz, Adresse.eEckTyp.Statisch, RTemp)
+						AdresseEins.Drucken(Drucker, Val(F(1)), Val(F(2)), DruckSchluessel, Nothing, Nothing, AdresseKurz, Adresse.eEckTyp.eKeineEcken, RTemp)
 					Case "C", "COLOR", "FARBE"
 						Drucker.ForeColor = System.Drawing.Color.FromArgb(CInt(Val(F(1))), CInt(Val(F(2))), CInt(Val(F(3))))
 

@@ -1,4 +1,4 @@
-Option Explicit On
+﻿Option Explicit On
 
 Imports Workshop.WSRtmNet
 Imports Workshop.WSRtmNet.Plugins
@@ -21,19 +21,19 @@ Public Class Start_DR
         ' entry gets Nothing back.
         mnuMenu = WSStart.SetMenuItem(91000, "&Register")
         mnuMenu_Drucken = WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu, 91002, "Dienstregister &2"))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu_Drucken, 91202, clsRtm.StandardText(Declarations.StringIDs.Drucken),
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu_Drucken, 91202, clsRtm.StandardText(Declarations.StringIDs.Print),
                                 "Druckt Seiten des Dienstregisters II", , , 91201, , , , , True))
 
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu:=mnuMenu, EntryNo:=91120,
-                                EntryText:="Histor&y", EntryTooltipText:="Zeigt die History zur aktiven Akte an",
-                                Icon:=wsIcons.eIcons.ico_History_24,
-                                ProcedureParams:="/Object:Akte", LinkedTo:=91001, ShortCut:=Keys.Control Or Keys.H))
+        WSStart.AddMenuEntry(New MenuEntryParams(MenuItem:=mnuMenu, ProgID:=91120,
+                                Caption:="Histor&y", ToolTipText:="Zeigt die History zur aktiven Akte an",
+                                IconNr:=wsIcons.eIcons.HISTORY,
+                                Args:="/Object:Akte", PositionHinterProgID:=91001, KeyCode:=Keys.Control Or Keys.H))
 
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu, 91007, "&Saldenliste Schuldner", , wsIcons.eIcons.ico_Liste_24, , 91002))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu, 91008, "Anfrage Staatsan&walt", "Hier suchen Sie Schuldner aus dem Register und erzeugen das Anschreiben mit der Liste", wsIcons.eIcons.ico_Zusatz_24))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu, 91006, "Übergabeverhandlung", , wsIcons.eIcons.ico_myClock_24))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu, 91007, "&Saldenliste Schuldner", , wsIcons.eIcons.ANSICHT_LISTE, , 91002))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu, 91008, "Anfrage Staatsan&walt", "Hier suchen Sie Schuldner aus dem Register und erzeugen das Anschreiben mit der Liste", wsIcons.eIcons.SCHULDNER_SUCHEN))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu, 91006, "Übergabeverhandlung", , wsIcons.eIcons.KALENDER))
         WSStart.AddMenuEntry(New MenuEntryParams(mnuMenu, 91010, "Sa&mmeleintragung BzSt",
-                                 "Hier suchen Sie Schuldner aus dem Register und erstellen eine Sammeleintragung", wsIcons.eIcons.ico_Zusatz_24))
+                                 "Hier suchen Sie Schuldner aus dem Register und erstellen eine Sammeleintragung", wsIcons.eIcons.SCHULDNER_SUCHEN))
 
         ' The variable is reused for the top-level print menu, so entries added after this line go
         ' under "Drucken" and not under "Dienstregister 2".
@@ -47,10 +47,10 @@ Public Class Start_DR
     Public Function GetMenuComponent(ProgItem As Workshop.WSRtmNet.ProgItem, Args As System.Collections.Generic.Dictionary(Of String, Object)) As Workshop.WSRtmNet.iWSComponent Implements Workshop.WSRtmNet.Plugins.iWSVB6UseablePlugin.GetMenuComponent
         Select Case ProgItem.ID
             Case 91202
-                ' The print for register II runs on the Gesperrt register.
-                Return New clsDRDrucken(ProgIDs.DRDrucken2, eSperren.Gesperrt, False)
+                ' The print for register II runs on register DR2.
+                Return New clsDRDrucken(ProgIDs.DR2Druck, eSperren.DR2, False)
             Case 91105
-                Return New clsDRDrucken(ProgIDs.DRDrucken1, eSperren.Offen, False)
+                Return New clsDRDrucken(ProgIDs.DR1Druck, eSperren.DR1, False)
             Case 91120
                 Return New clsShowHistory
             Case 91007

@@ -74,7 +74,7 @@ Public Class clsBerechneBereinigteAuftraege
         ' The 4a/4b split applies in Hamburg, Mecklenburg-Vorpommern, Bremen and Hessen. Outside
         ' the IDE it applies only from year 2020 on.
         If Not (Allgemein.Schalter.Bundesland <> Declarations.eBundeslaender.Hamburg AndAlso
-            Allgemein.Schalter.Bundesland <> Declarations.eBundeslaender.MecklenburgVorpommern AndAlso
+            Allgemein.Schalter.Bundesland <> Declarations.eBundeslaender.MECKPOMM AndAlso
             Allgemein.Schalter.Bundesland <> Declarations.eBundeslaender.Bremen) OrElse Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Hessen Then
             If WSStart.IstIde Then
                 mDruckHessen = True
@@ -154,31 +154,31 @@ Public Class clsBerechneBereinigteAuftraege
         Next
         If mRegister = -1 Then
             If Allgemein.Schalter.DR1imDR2 Then
-                udtRegister = eSperren.Gesperrt
+                udtRegister = eSperren.DR2
             Else
-                udtRegister = eSperren.Offen
+                udtRegister = eSperren.DR1
             End If
         Else
             If Allgemein.Schalter.DR1imDR2 Then
-                udtRegister = eSperren.Gesperrt
+                udtRegister = eSperren.DR2
             Else
-                udtRegister = eSperren.Offen
+                udtRegister = eSperren.DR1
             End If
         End If
 
         objProgress = New clsProgress
         With objProgress
-            .Go(Nothing, clsProgress.ProgressDialogTyp.Neu, "Aktenanalyse", , , True)
+            .Go(Nothing, clsProgress.ProgressDialogTyp.InfoMitProgressbar, "Aktenanalyse", , , True)
         End With
-        mSumme4a = Allgemein.Register.ZaehlAkten(mJahr, eSperren.Offen, intBeginnZeitraum, intEndeZeitraum)
-        mSumme4b = Allgemein.Register.ZaehlAkten(mJahr, eSperren.Gesperrt, intBeginnZeitraum, intEndeZeitraum)
+        mSumme4a = Allgemein.Register.ZaehlAkten(mJahr, eSperren.DR1, intBeginnZeitraum, intEndeZeitraum)
+        mSumme4b = Allgemein.Register.ZaehlAkten(mJahr, eSperren.DR2, intBeginnZeitraum, intEndeZeitraum)
 
         ' Runs over every register value from the start value up to Gesperrt. The last pass is
         ' therefore always Gesperrt, and mNeueintragungen keeps that register's count.
-        For udtRegister = udtRegister To eSperren.Gesperrt
+        For udtRegister = udtRegister To eSperren.DR2
             mNeueintragungen = Allgemein.Register.LetzteAkte(udtRegister, mJahr)
 
-            If udtRegister = eSperren.Gesperrt Then
+            If udtRegister = eSperren.DR2 Then
                 If mQuartal > 4 Then
                     intBeginnZeitraum = clsCommon.JulianDay(clsCommon.DToC(1, 1, mJahr))
                     intEndeZeitraum = clsCommon.JulianDay(clsCommon.DToC(31, 12, mJahr))
@@ -201,7 +201,7 @@ Public Class clsBerechneBereinigteAuftraege
                         If Not objProgress Is Nothing Then
                             objProgress.InfoText = "Ich analysiere Akte " & objDRAkte.SchoenDRNr
                         End If
-                        If udtRegister = eSperren.Gesperrt Then
+                        If udtRegister = eSperren.DR2 Then
                             blnMatch = False
                             intTag = clsCommon.JulianDay(.AuftragsEingang)
                             If intTag >= intBeginnZeitraum AndAlso intTag <= intEndeZeitraum Then
@@ -242,7 +242,7 @@ Public Class clsBerechneBereinigteAuftraege
                             ' the first case it is "0101" plus the last four characters of DA8.
                             ' The new date is written back to the case with Schreiben.
                             If intMonat < 1 OrElse intMonat > 12 Then
-                                clsRtm.WSMsgBox("Fehlerhaftes Eingangsdatum in Akte " & objDRAkte.SchoenDRNr & "." & vbCrLf & "Es wird nun das Eingangsdatum der Vorakte" & vbCrLf & "verwendet und in dieser Akte gespeichert.", "Fehler", , Declarations.TDStandardIcon.Fehler)
+                                clsRtm.WSMsgBox("Fehlerhaftes Eingangsdatum in Akte " & objDRAkte.SchoenDRNr & "." & vbCrLf & "Es wird nun das Eingangsdatum der Vorakte" & vbCrLf & "verwendet und in dieser Akte gespeichert.", "Fehler", , Declarations.TDStandardIcon.[Error])
                                 If Len(strNullDatum) = 0 Then
                                     strNullDatum = "0101" &
                                         Right(clsCommon.DA8, 4)
@@ -254,9 +254,9 @@ Public Class clsBerechneBereinigteAuftraege
                             ' Carries the last valid entry date forward as the fallback for the
                             ' next case.
                             strNullDatum = .AuftragsEingang
-                            If .Register = eSperren.Gesperrt Then
+                            If .Register = eSperren.DR2 Then
                                 If Not .Erledigt Then mUnerledigt += 1
-                                If .HatStatistikNeu(eStatistikNeu.Uebertrag) > 0 Then 'Übertrag
+                                If .HatStatistikNeu(eStatistikNeu.sVorgetragen) > 0 Then 'Übertrag
                                     ' The lists grow in steps of 10 when full and are trimmed
                                     ' after the loop. One case can appear in several lists.
                                     If UBound(mDRUebertrag) = mUebertrag Then ReDim Preserve mDRUebertrag(mUebertrag + 10)
@@ -266,19 +266,19 @@ Public Class clsBerechneBereinigteAuftraege
                                     ' counts.
                                     blnAktenDrucken = False
                                 End If
-                                If .HatStatistikNeu(eStatistikNeu.Abgegeben) > 0 Then
+                                If .HatStatistikNeu(eStatistikNeu.sAbgegeben) > 0 Then
                                     If UBound(mDRAbgegebene) = mAbgegebene Then ReDim Preserve mDRAbgegebene(mAbgegebene + 10)
                                     mDRAbgegebene(mAbgegebene) = Allgemein.MachDRNr6st(.DRNr, True)
                                     mAbgegebene += 1
                                     blnAktenDrucken = False
                                 End If
-                                If .HatStatistikNeu(eStatistikNeu.Mehrfacherfassung) > 0 Then
+                                If .HatStatistikNeu(eStatistikNeu.sIrrigerEintrag) > 0 Then
                                     If UBound(mDRMehrfacherfassungen) = mMehrfacherfassungen Then ReDim Preserve mDRMehrfacherfassungen(mMehrfacherfassungen + 10)
                                     mDRMehrfacherfassungen(mMehrfacherfassungen) = Allgemein.MachDRNr6st(.DRNr, True)
                                     mMehrfacherfassungen += 1
                                     blnAktenDrucken = False
                                 End If
-                            ElseIf .Register = eSperren.Offen Then
+                            ElseIf .Register = eSperren.DR1 Then
                                 If Len(.Vorgetragen_Aus) > 0 Then 'Übertrag
                                     If UBound(mDRUebertrag) = mUebertrag Then ReDim Preserve mDRUebertrag(mUebertrag + 10)
                                     mDRUebertrag(mUebertrag) = Allgemein.MachDRNr6st(.DRNr, True)

@@ -48,11 +48,12 @@ Inherits WSDispose
 	Private mSumme4bVorherigeSeiten As Integer
 	Private mAnzahlProtesteVorherigeSeiten As Integer
 	Private mDRNrOhneJahr As Boolean
+	Private mRegister As eSperren
 
 Public Sub DR2Drucken(ByVal OwnerObject As System.Windows.Forms.IWin32Window, ByVal VonDR As Integer, ByVal BisDR As Integer, ByVal Jahr As String,
 ByVal Druckername As String,
 ByVal Schacht As Integer, ByVal AnzahlDrucke As Integer, ByVal IsDuplex As Boolean, ByVal Preview As Boolean,
-ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean)
+ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean, Optional ByVal DRRegister As eSperren = eSperren.DR2)
 	Static mIsBusy As Boolean
 	Dim TextStv As String = String.Empty
 	Dim WertFuerGuetliche As Integer
@@ -69,10 +70,10 @@ ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean)
 	Dim VonOrdnung As Integer
 
 	Select Case Schalter.Bundesland
-		Case eBundeslaender.BaySac, eBundeslaender.Sachsen
+		Case eBundeslaender.BAYERN, eBundeslaender.Sachsen
 			mDruckBaySac = True
 			mIstBayern = True
-		Case eBundeslaender.Hessen, eBundeslaender.RlPfalz, eBundeslaender.Saarland, eBundeslaender.Schleswig_Holstein, eBundeslaender.Thueringen, eBundeslaender.BadenWuerttemberg
+		Case eBundeslaender.Hessen, eBundeslaender.RHEINLANDPFALZ, eBundeslaender.Saarland, eBundeslaender.SCHLESWIG, eBundeslaender.Thueringen, eBundeslaender.BADENW
 		mDruckHessen = True
 		Case Else
 			mDruckBaySac = False
@@ -81,7 +82,8 @@ ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean)
 
 	mDRNrOhneJahr = DRNrOhneJahr
 	mDevName = Druckername
-	   aDR = "DR-II Seite"
+	   mRegister = DRRegister
+	   aDR = If(DRRegister = eSperren.DR1, "DR-I Seite", "DR-II Seite")
 	   ' Ten entries fill a page. VonDR 21 and BisDR 40 give "DR-II Seiten 3 - 4". When BisSeite
 	   ' is not greater, only the first page is named: VonDR 1 and BisDR 5 give "DR-II Seite 1".
 	   VonSeite = VonDR \ 10 + 1
@@ -122,7 +124,7 @@ ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean)
          	If Not .Preview Then
                .Author = Anwender.Name & " " & Amtsbezeichnung
                .ApplicationName = WSStart.App.Title
-               .Copytype = Druck.eCopyTypes.PDF_Original
+               .Copytype = Druck.eCopyTypes.CopyToPDF
                .DocPath = MakePath(WSStart.App_DataDir, "Dok", Right(Jahr, 2), "Register")
             	End If
 		   End If
@@ -130,11 +132,11 @@ ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean)
 
          End With
 
-         SumDI = Register.LetzteAkte(2, Jahr)
+         SumDI = Register.LetzteAkte(DRRegister, Jahr)
          If mDruckHessen Then
 			'31. BW-Aenderung 11.08.2008
 			'Die Fkt. KopfDR2Hessen wurde komplett herausgenommen, dafür Einzelvariablen eingefügt
-	   		WertFuerGuetliche = Register.ZaehlAkten(Jahr, eSperren.Kontrolle, 0, Integer.MaxValue)
+	   		WertFuerGuetliche = Register.ZaehlAkten(Jahr, eSperren.DR1, 0, Integer.MaxValue)
 			WertFuerVerstehigung = Register.ZaehlAkten(Jahr, eSperren.DR2, 0, Integer.MaxValue)
 			AnzahlErledigteProtest = Register.ZaehlProteste(Jahr)
 			If AnzahlErledigteProtest > 0 Then
@@ -156,25 +158,25 @@ ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean)
 	   		End If
    			'31. BW-Aenderung 11.08.2008 Ende
       	   End If
-      	   RegisterAbgeschlossen = Register.RegisterAbgeschlossen(2, Jahr)      ' Register abgeschlossen?
+      	   RegisterAbgeschlossen = Register.RegisterAbgeschlossen(DRRegister, Jahr)      ' Register abgeschlossen?
       ' Numbers past the register's last case are never fetched.
       If BisDR > SumDI Then BisDR = SumDI
       mKopfGedruckt = False
       For Stamm = VonDR To BisDR
          ' The key is the number followed by the last two characters of Jahr, with no separator.
-         Akte = Register.Akte(eSperren.DR2, Stamm & Right(Jahr, 2), False, AktenFehler.kein, False)
+         Akte = Register.Akte(DRRegister, Stamm & Right(Jahr, 2), False, AktenFehler.keinFehler, False)
          If Not Akte Is Nothing Then
             With Akte
                .NoRecordSearch = True                     ' RecSearch unterdrücken; es wird aus der Datei gelesen
                If Stamm Mod 10 = 1 Then
                   DruckKopfDR2(IntVal(Jahr), Stamm)
                End If
-               If .Fehler = AktenFehler.kein OrElse .Fehler = AktenFehler.NichtVorhanden Then
+               If .Fehler = AktenFehler.keinFehler OrElse .Fehler = AktenFehler.AkteNichtVorhanden Then
                'Akte vorhanden oder mit unbekannter DR-Nr. ---------------------------
-                  If .Fehler = AktenFehler.kein Then
+                  If .Fehler = AktenFehler.keinFehler Then
                       If Not mKopfGedruckt Then DruckKopfDR2(IntVal(Jahr), Stamm)
                      If Not mDruck Then
-                        WSMsgBox("Das Overlay '" & KopfOverlay & "' wurde nicht gefunden." & vbCr & "Der Druck kann nicht fortgesetzt werden." & vbCr & "Bitte melden Sie sich bei unserer Hotline!", "Fehlende Datei", WSMsgBoxButtons.OK, TDStandardIcon.Ausrufezeichen, Nothing)
+                        WSMsgBox("Das Overlay '" & KopfOverlay & "' wurde nicht gefunden." & vbCr & "Der Druck kann nicht fortgesetzt werden." & vbCr & "Bitte melden Sie sich bei unserer Hotline!", "Fehlende Datei", WSMsgBoxButtons.OKOnly, TDStandardIcon.Exclamation, Nothing)
                         mIsBusy = False
                         Exit Sub
                      End If
@@ -199,7 +201,7 @@ ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean)
                      mSeiteMerken = False
                   End If
                Else
-                  If .Fehler = AktenFehler.IstLaufKum Then
+                  If .Fehler = AktenFehler.AnderesDR Then
 					    ' An IstLaufKum entry prints nothing but still takes its row, except for
 					    ' the register's last case.
 					    If Stamm < SumDI Then mDruckZeile += mZeilenHoehe
@@ -212,20 +214,20 @@ ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean)
                ' register closed AND it is the register's last case) OR case missing OR
                ' (IstLaufKum AND register closed). Any one of the three prints the closing
                ' remarks.
-               If Stamm = BisDR AndAlso RegisterAbgeschlossen AndAlso Stamm = SumDI OrElse Akte.Fehler = AktenFehler.NichtVorhanden OrElse Akte.Fehler = AktenFehler.IstLaufKum AndAlso Register.RegisterAbgeschlossen(2, Jahr.ToInteger()) Then
+               If Stamm = BisDR AndAlso RegisterAbgeschlossen AndAlso Stamm = SumDI OrElse Akte.Fehler = AktenFehler.AkteNichtVorhanden OrElse Akte.Fehler = AktenFehler.AnderesDR AndAlso Register.RegisterAbgeschlossen(DRRegister, Jahr.ToInteger()) Then
 						' Summen drucken
 		            If mDruckZeile < mLetzteZeile Then mLetzteZeile = mDruckZeile
 		            If mDruckHessen Then
                      ' Summen/Zählstatistik
                      If Stamm Mod 10 = 0 Then mLetzteZeile = mSummenZeile
-                     Y = AbschlussVermerkHessen(mDrucker, mLetzteZeile, mPos(0), mRechterRand, SumDI, Register.RegisterAbgeschlossenDatum(2, Jahr.ToInteger()), WertFuerGuetliche, WertFuerVerstehigung)
+                     Y = AbschlussVermerkHessen(mDrucker, mLetzteZeile, mPos(0), mRechterRand, SumDI, Register.RegisterAbgeschlossenDatum(DRRegister, Jahr.ToInteger()), WertFuerGuetliche, WertFuerVerstehigung)
 		               If Y < mSummenZeile Then Y = 0
 			Else
-					AbschlussVermerk(mDrucker, mLetzteZeile, mPos(0), mRechterRand, SumDI, Register.RegisterAbgeschlossenDatum(2, Jahr.ToInteger()))
+					AbschlussVermerk(mDrucker, mLetzteZeile, mPos(0), mRechterRand, SumDI, Register.RegisterAbgeschlossenDatum(DRRegister, Jahr.ToInteger()))
       	        End If
                End If
                ' Copyright und Summen (Summenzeile + Summen drucken)
-               If Akte.Fehler = AktenFehler.IstLaufKum OrElse Akte.Fehler = AktenFehler.NichtVorhanden Then
+               If Akte.Fehler = AktenFehler.AnderesDR OrElse Akte.Fehler = AktenFehler.AkteNichtVorhanden Then
                   If Stamm > SumDI Then
                      If mDruckBaySac Then
                         CopyRightDruck(mDrucker, True, 188, vbNullString, True, 13)
@@ -257,7 +259,7 @@ ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean)
                               Else
                                  SummenX = mPos(I + 1) - 2
                               End If
-                              .mm(mSummenZeile, SummenX, mSummen(I).ToString(), 10, eWSDruckKonstantenVB6.vbRight Or eWSDruckKonstantenVB6.vbFontBold)
+                              .mm(mSummenZeile, SummenX, mSummen(I).ToString(), 10, eWSDruckKonstantenVB6.wsRechtsbuendig Or eWSDruckKonstantenVB6.wsFett)
                            End If
                         Next I
                      End With
@@ -346,18 +348,18 @@ End Sub
             ' Chr(0) marks the original name when it differs from the current address, and the
             ' current name follows with Chr(1). Both markers are stripped before printing and only
             ' choose the print flags.
-            If RTrim(GTitel(1)) <> RTrim(Adr.Name1) Then GTitel(1) = Chr$(0) & GTitel(1) : GTitel(2) = Chr$(1) & Adr.Name1 : AnzGlT = 2 Else GTitel(1) = Chr$(1) & GTitel(1)
+            If RTrim(GTitel(1)) <> RTrim(Adr.Name1) Then GTitel(1) = Chr(0) & GTitel(1) : GTitel(2) = Chr(1) & Adr.Name1 : AnzGlT = 2 Else GTitel(1) = Chr(1) & GTitel(1)
             If Len(.Name2) > 0 Then
                AnzGlT = AnzGlT + 1
                GTitel(AnzGlT) = .Name2
             End If
             If .Name2 <> Adr.Name2 Then
-               If Len(.Name2) > 0 Then GTitel(AnzGlT) = Chr$(0) & GTitel(AnzGlT)
-               AnzGlT = AnzGlT + 1 : GTitel(AnzGlT) = Chr$(1) & Adr.Name2
+               If Len(.Name2) > 0 Then GTitel(AnzGlT) = Chr(0) & GTitel(AnzGlT)
+               AnzGlT = AnzGlT + 1 : GTitel(AnzGlT) = Chr(1) & Adr.Name2
             Else
                ' When both Name2 values are empty, this adds a second Chr(1) to the line before.
                ' Printing removes every Chr(1), so the doubling does not show.
-               GTitel(AnzGlT) = Chr$(1) & GTitel(AnzGlT)
+               GTitel(AnzGlT) = Chr(1) & GTitel(AnzGlT)
             End If
          End With
          If Len(Adr.Strasse) > 0 Then
@@ -374,16 +376,16 @@ End Sub
       Adr = .Schuldner(1)
          With .OriginalNamen.Schuldner(1)
             STitel(1) = .Name1
-            If RTrim(.Name1) <> RTrim(Adr.Name1) Then STitel(1) = Chr$(0) & STitel(1) : STitel(2) = Chr$(1) & Adr.Name1 : AnzScT = 2 Else STitel(1) = Chr$(1) & STitel(1)
+            If RTrim(.Name1) <> RTrim(Adr.Name1) Then STitel(1) = Chr(0) & STitel(1) : STitel(2) = Chr(1) & Adr.Name1 : AnzScT = 2 Else STitel(1) = Chr(1) & STitel(1)
             If Len(.Name2) > 0 Then
                AnzScT = AnzScT + 1
                STitel(AnzScT) = .Name2
             End If
             If .Name2 <> Adr.Name2 Then
-               If Len(.Name2) > 0 Then STitel(AnzScT) = Chr$(0) & STitel(AnzScT)
-               AnzScT = AnzScT + 1 : STitel(AnzScT) = Chr$(1) & Adr.Name2
+               If Len(.Name2) > 0 Then STitel(AnzScT) = Chr(0) & STitel(AnzScT)
+               AnzScT = AnzScT + 1 : STitel(AnzScT) = Chr(1) & Adr.Name2
             Else
-               STitel(AnzScT) = Chr$(1) & STitel(AnzScT)
+               STitel(AnzScT) = Chr(1) & STitel(AnzScT)
             End If
          End With
          If Len(Adr.Strasse) > 0 Then
@@ -409,11 +411,11 @@ End Sub
                AnzScT = AnzScT + 1
                STitel(AnzScT) = I + 1 & ". " & RTrim(.Name1) & " " & RTrim(.Name2)
                If Adr.Name1 <> RTrim(.Name1) OrElse Adr.Name2 <> .Name2 Then
-                  STitel(AnzScT) = Chr$(0) & STitel(AnzScT)
+                  STitel(AnzScT) = Chr(0) & STitel(AnzScT)
                   AnzScT = AnzScT + 1
-                  STitel(AnzScT) = Chr$(1) & I + 1 & ". " & Adr.Name1 & " " & Adr.Name2
+                  STitel(AnzScT) = Chr(1) & I + 1 & ". " & Adr.Name1 & " " & Adr.Name2
                Else
-                  STitel(AnzScT) = Chr$(1) & STitel(AnzScT)
+                  STitel(AnzScT) = Chr(1) & STitel(AnzScT)
                End If
             End With
       Next I
@@ -456,7 +458,7 @@ End Sub
       End If
    End If
 
-   If .Register = eSperren.Kontrolle Then
+   If .Register = eSperren.DR1 Then
       MachDrittDruck(Akte, Rechtspfleger, VollstreckungsBeamter)
       If Not mDruckBaySac Then
          If Len(.Vermerk(1)) > 0 Then
@@ -471,9 +473,9 @@ End Sub
       VollstreckungsBeamter = vbNullString
    End If
    If mDruckBaySac Then
-      If .Register = eSperren.Kontrolle Then
-         VZeile(1) = .Vermerke_8(eSpalte.VerbleibVersuchszustellung)
-         VZeile(2) = .Vermerke_8(eSpalte.VerbleibVollstreckung)
+      If .Register = eSperren.DR1 Then
+         VZeile(1) = .Vermerke_8(eSpalte.LinkeSpalte)
+         VZeile(2) = .Vermerke_8(eSpalte.RechteSpalte)
          VZeile(3) = .Vermerk(1)
       '7. BW-Aenderung 20.10.2006
          If InStr(.ArtAuftrag, "P") = 0 Then
@@ -516,7 +518,7 @@ End Sub
       VTitel(0) = .ArtAuftrag
       For Stamm = 5 To 7
          If Not AnztVm > 4 Then            'BW-Aenderung 13.11.2006
-         If Stamm = 6 AndAlso .Register = eSperren.Kontrolle Then
+         If Stamm = 6 AndAlso .Register = eSperren.DR1 Then
             '29.07.10
             If (Len(Rechtspfleger) + Len(VollstreckungsBeamter)) > 0 Then VZeile(Stamm - 3) = Rechtspfleger & " " & VollstreckungsBeamter : If AnztVm < (Stamm - 3) Then AnztVm = (Stamm - 3)
             '29.07.10 ende
@@ -551,7 +553,7 @@ Neunz:
          ' AndAlso binds tighter here too: DR2 cases and Kontrolle protests use column 5, all
          ' other cases column 4. The same index also picks the total in mSummen that the row
          ' increments.
-         If .Register = eSperren.DR2 OrElse .Register = eSperren.Kontrolle AndAlso .IstProtest Then mDruckStart = 5 Else mDruckStart = 4
+         If .Register = eSperren.DR2 OrElse .Register = eSperren.DR1 AndAlso .IstProtest Then mDruckStart = 5 Else mDruckStart = 4
 		ProP = 6
 		Else
 			AnzGlW = 1
@@ -563,7 +565,7 @@ Neunz:
 		End If
 	End If
 	  With mDrucker
-         .mm(mDruckZeile + 5, mPos(AnzGlW) - 2, DI, 8, eWSDruckKonstantenVB6.vbRight Or eWSDruckKonstantenVB6.vbFontBold, 0)
+         .mm(mDruckZeile + 5, mPos(AnzGlW) - 2, DI, 8, eWSDruckKonstantenVB6.wsRechtsbuendig Or eWSDruckKonstantenVB6.wsFett, 0)
          'Fehler 42552
          If Akte.LeereAkte = False Then
 			.mm(mDruckZeile + 5, mPos(AnzScW), ArtAuftragltString, 8)
@@ -572,7 +574,7 @@ Neunz:
 			End If
          If mDruckBaySac Then
             With Akte                                                       ' Bayern -------------------------------
-               If .Register = eSperren.Kontrolle Then
+               If .Register = eSperren.DR1 Then
                      VAnz(0) = .ZustPers_4d + .Zust840_4c
                      VAnz(1) = .ZustPost_4b
                      If .IstProtest Then VAnz(2) = .Protest_4e
@@ -582,20 +584,20 @@ Neunz:
                         End If
                      End If
                Else                                                        ' Räumung etc. ---
-                  VAnz(2) = VAnz(2) + .GibAnzahlStatistik(eStatistikNeu.StatRaeumung, False)
-                  VAnz(3) = .GibAnzahlStatistik(eStatistikNeu.StatZwVV, False) + .GibAnzahlStatistik(eStatistikNeu.StatVSabgn, False)
-                  VAnz(4) = .GibAnzahlStatistik(eStatistikNeu.StatGV, False) + .GibAnzahlStatistik(eStatistikNeu.StatKollegen, False)
-                  VAnz(5) = .GibAnzahlStatistik(eStatistikNeu.StatPfPapier, mIstBayern) + .GibAnzahlStatistik(eStatistikNeu.StatPfKFZ, mIstBayern)
-                  VAnz(6) = .GibAnzahlStatistik(eStatistikNeu.StatVoPf, mIstBayern)
-                  VAnz(7) = .GibAnzahlStatistik(eStatistikNeu.StatFaMango, False)
-                  VAnz(8) = .GibAnzahlStatistik(eStatistikNeu.StatAbnahmeVAK, mIstBayern)
-                  VAnz(9) = .GibAnzahlStatistik(eStatistikNeu.StatAbnahmeEV, False)
-                  VAnz(12) = .GibAnzahlStatistik(eStatistikNeu.StatGL, mIstBayern)
-                  If mIstBayern Then VAnz(12) = VAnz(12) + .GibAnzahlStatistik(eStatistikNeu.StatErname, mIstBayern) + .GibAnzahlStatistik(eStatistikNeu.StatSchuldzinsen, mIstBayern)
+                  VAnz(2) = VAnz(2) + .GibAnzahlStatistik(eStatistikNeu.sRaeumung_Sonst, False)
+                  VAnz(3) = .GibAnzahlStatistik(eStatistikNeu.sZwangsvollstreckung_Ohne_Raeumung, False) + .GibAnzahlStatistik(eStatistikNeu.sVorfuehrung, False)
+                  VAnz(4) = .GibAnzahlStatistik(eStatistikNeu.sVersteigerung_Praesenz, False) + .GibAnzahlStatistik(eStatistikNeu.sVersteigerung_Internet, False)
+                  VAnz(5) = .GibAnzahlStatistik(eStatistikNeu.sTatsaechlichePfaendung, mIstBayern) + .GibAnzahlStatistik(eStatistikNeu.sHerausgabe, mIstBayern)
+                  VAnz(6) = .GibAnzahlStatistik(eStatistikNeu.sVorpfaendung, mIstBayern)
+                  VAnz(7) = .GibAnzahlStatistik(eStatistikNeu.sSonstigerAuftrag, False)
+                  VAnz(8) = .GibAnzahlStatistik(eStatistikNeu.sVAK_Abnahme, mIstBayern)
+                  VAnz(9) = .GibAnzahlStatistik(eStatistikNeu.sEV_Abnahme, False)
+                  VAnz(12) = .GibAnzahlStatistik(eStatistikNeu.sGuetlicheErledigung_Isoliert, mIstBayern)
+                  If mIstBayern Then VAnz(12) = VAnz(12) + .GibAnzahlStatistik(eStatistikNeu.sGuetlicheErledigung_Nebengeschaeft, mIstBayern) + .GibAnzahlStatistik(eStatistikNeu.sGuetlicheErledigung_Nebengeschaeft_RTZ, mIstBayern)
                   ' Gf
-                  VAnz(11) = .GibAnzahlStatistik(eStatistikNeu.StatAmtsL, mIstBayern) + .GibAnzahlStatistik(eStatistikNeu.StatL, mIstBayern) + .GibAnzahlStatistik(eStatistikNeu.StatSonstL, mIstBayern)
+                  VAnz(11) = .GibAnzahlStatistik(eStatistikNeu.sErmittlung_Einwohnermeldeamt, mIstBayern) + .GibAnzahlStatistik(eStatistikNeu.sErmittlung_AZR, mIstBayern) + .GibAnzahlStatistik(eStatistikNeu.sErmittlung_Rentenversicherer, mIstBayern)
                   'PU
-                  VAnz(10) = .GibAnzahlStatistik(eStatistikNeu.StatDrittauskunftKFZ, False) + .GibAnzahlStatistik(eStatistikNeu.StatDrittauskunftAnschrift, False) + .GibAnzahlStatistik(eStatistikNeu.StatDrittauskunftSonstiges, False) + .GibAnzahlStatistik(eStatistikNeu.StatAnfrageSonstige, False)
+                  VAnz(10) = .GibAnzahlStatistik(eStatistikNeu.sAuskunft_KBA, False) + .GibAnzahlStatistik(eStatistikNeu.sAuskunft_Rentenversicherer, False) + .GibAnzahlStatistik(eStatistikNeu.sAuskunft_BZAfSteuern, False) + .GibAnzahlStatistik(eStatistikNeu.sAuskunftsersuchenDritter, False)
 						If ErledigungDrucken AndAlso Len(.ErledigungsDatum) > 0 Then
 							mDrucker.mm(mDruckZeile + 5, mPos(TitP), DateTo8(.ErledigungsDatum), 6)
                   End If
@@ -610,7 +612,7 @@ Neunz:
                   xLaenge = -7
 						' 31. BW-Aenderung 10.07.2008
                Else
-                  If VAnz(Stamm) > 0 Then .mm(mDruckZeile + 5, mPos(mDruckStartBay) + (Stamm * 7) + 1 + xLaenge, CStr(VAnz(Stamm)), 8, eWSDruckKonstantenVB6.vbRight)
+                  If VAnz(Stamm) > 0 Then .mm(mDruckZeile + 5, mPos(mDruckStartBay) + (Stamm * 7) + 1 + xLaenge, CStr(VAnz(Stamm)), 8, eWSDruckKonstantenVB6.wsRechtsbuendig)
                End If
             Next
          Else
@@ -659,14 +661,14 @@ Neunz:
          For Stamm = 1 To AnzGlT
             ZT = GTitel(Stamm)
 
-            If Left(ZT, 1) = Chr$(0) Then
+            If Left(ZT, 1) = Chr(0) Then
                ZT = Mid(ZT, 2)
                InBetween = 2
             Else
                InBetween = 0
             End If
-            If InStr(ZT, Chr$(1)) > 0 Then
-               ZT = Replace(ZT, Chr$(1), vbNullString)
+            If InStr(ZT, Chr(1)) > 0 Then
+               ZT = Replace(ZT, Chr(1), vbNullString)
 					MonCent = 1
             Else
 					MonCent = 0
@@ -690,14 +692,14 @@ Neunz:
          End If
          For Stamm = 1 To AnzScT
          ZT = STitel(Stamm)
-         If Left(ZT, 1) = Chr$(0) Then
+         If Left(ZT, 1) = Chr(0) Then
             ZT = Mid(ZT, 2)
             MonCent = 8
          Else
             MonCent = 0
          End If
-         If InStr(ZT, Chr$(1)) > 0 Then
-            ZT = Replace(ZT, Chr$(1), vbNullString)
+         If InStr(ZT, Chr(1)) > 0 Then
+            ZT = Replace(ZT, Chr(1), vbNullString)
             MonCent = MonCent Or 1
          Else
             MonCent = MonCent Or 0
@@ -768,9 +770,9 @@ End Sub
 	   TextZweitschrift()
          Select Case Schalter.Bundesland
             Case eBundeslaender.Sachsen : KopfOverlay = "KopfDR2Sachsen"
-            Case eBundeslaender.BaySac : KopfOverlay = "KopfDR2Bayern"
+            Case eBundeslaender.BAYERN : KopfOverlay = "KopfDR2Bayern"
             '31. BW-Aenderung 08.08.2008: Hessen-Layout wegen Textdatei KopfDR2 und Maske 4
-			Case eBundeslaender.Hessen, eBundeslaender.Saarland, eBundeslaender.Thueringen, eBundeslaender.Schleswig_Holstein, eBundeslaender.RlPfalz, eBundeslaender.BadenWuerttemberg : KopfOverlay = "KopfDR2Hessen"
+			Case eBundeslaender.Hessen, eBundeslaender.Saarland, eBundeslaender.Thueringen, eBundeslaender.SCHLESWIG, eBundeslaender.RHEINLANDPFALZ, eBundeslaender.BADENW : KopfOverlay = "KopfDR2Hessen"
 					'31. BW-Aenderung Ende
             Case Else : KopfOverlay = "KopfDR2"
          End Select
@@ -792,10 +794,12 @@ End Sub
 			      .Remove("SEITE")
 			      .Remove("ZWEITSCHRIFT")
 			      .Remove("JAHR")
+			      .Remove("REGISTER")
                ' The header is called with the first number of a page, e.g. 21 gives page 3.
                .Add(CStr(DRNr \ 10 + 1), "SEITE")
 					.Add(mZweitschrift, "ZWEITSCHRIFT")
 					.Add(Jahr, "JAHR")
+					.Add(If(mRegister = eSperren.DR1, "I", "II"), "REGISTER")
 			      On Error GoTo 0
 					End With
 				With mDrucker
@@ -825,6 +829,8 @@ End Sub
 					End If
 				Else
 					mDruckZeile = mStartZeile
+					' The layout lines start after the column, start and sum lines here too.
+					J = If(mSummenZeile > 0, 3, 2)
 				End If
 				If mAnzahlSpalten > 0 Then
 					For I = J To UBound(Zeile)
@@ -840,7 +846,7 @@ End Sub
 									K = IntVal(Mid(ZT, 1, 3))
 	            ZT = Mid(Zeile(I), 13)
                DruckForm.ReplaceVar(ZT, Akte, CVars, 0, False, Nothing, Nothing, Nothing)
-	                  .mm(Val(Mid(Zeile(I), 1, 3)), Val(Mid(Zeile(I), 4, 3)), ZT, IntVal(Mid(Zeile(I), 7, 3)), Val(Mid(Zeile(I), 10, 3)))
+	                  .mm(Val(Mid(Zeile(I), 1, 3)), Val(Mid(Zeile(I), 4, 3)), ZT, IntVal(Mid(Zeile(I), 7, 3)), CType(IntVal(Mid(Zeile(I), 10, 3)), eWSDruckKonstantenVB6))
 	         	End If
 						' mLetzteZeile keeps the largest row any drawn item starts on.
 						If K > mLetzteZeile Then mLetzteZeile = K
@@ -848,7 +854,7 @@ End Sub
 				End If
 				Next I
 			Else
-				WSMsgBox("Das Layout für den DR-II-Druck konnte nicht gelesen werden.", "DR-II-Druck", WSMsgBoxButtons.OK, TDStandardIcon.Ausrufezeichen, Nothing)
+				WSMsgBox("Das Layout für den DR-II-Druck konnte nicht gelesen werden.", "DR-II-Druck", WSMsgBoxButtons.OKOnly, TDStandardIcon.Exclamation, Nothing)
 			End If
 	   	End With
 	   	End If

@@ -189,7 +189,7 @@ Public Class clsGV20
       ' chosen here is replaced by SetProtokollID once PreparePrinting runs.
       If mDeckblattTyp < eDeckblatt.edbDR1 OrElse mDeckblattTyp > eDeckblatt.ebdDR2 Then
          Select Case WorkshopDaten.Schalter.Bundesland
-            Case WSRtmNet.Declarations.eBundeslaender.BrandenburgID, WSRtmNet.Declarations.eBundeslaender.HessenID
+            Case WSRtmNet.Declarations.eBundeslaender.BRANDENBURG, WSRtmNet.Declarations.eBundeslaender.HESSEN
                Me.mProtokollID = GV20PRTID
                mDeckblattTyp = eDeckblatt.ebdDR2
             Case Else
@@ -198,10 +198,10 @@ Public Class clsGV20
          End Select
          mDeckblattTyp = eDeckblatt.ebdDR2
       End If
-      Me.mDevName = WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.LOCAL_MACHINE, REGKEY, "Drucker")
-      Me.mSchacht = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.LOCAL_MACHINE, REGKEY, "Schacht"))
-      Me.mAnzahlDrucke = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.LOCAL_MACHINE, REGKEY, "AnzahlDrucke"))
-      Me.mDuplex = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.LOCAL_MACHINE, REGKEY, "Duplex")) <> 0
+      Me.mDevName = WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Drucker")
+      Me.mSchacht = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Schacht"))
+      Me.mAnzahlDrucke = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_LOCAL_MACHINE, REGKEY, "AnzahlDrucke"))
+      Me.mDuplex = WSRtmNet.clsRtm.IntVal(WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Duplex")) <> 0
       Me.mDruckDatum = WorkshopDaten.GVDatum
       mChanged = False
       If Len(mDevName) = 0 Then mDevName = WSRtmNet.clsRtm.GetDefaultPrinter(mSchacht)
@@ -215,7 +215,7 @@ Public Class clsGV20
       ' stands for the whole year.
       mQuartal = (mQuartal + 2) \ 3
       Dim cap As String = FRMCAPTION
-      If WorkshopDaten.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.BrandenburgID Then
+      If WorkshopDaten.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.BRANDENBURG Then
          WSRtmNet.clsRtm.InsertMsg(cap, 1, "GV 20")
       Else
          WSRtmNet.clsRtm.InsertMsg(cap, 1, "Deckblatt")
@@ -235,7 +235,7 @@ Public Class clsGV20
             .Schritt(ePages.assPageEinstellungen) = "Einstellungen"
             .Schritt(ePages.assPageFertigstellen) = "Fertigstellen"
             .HelpContextID = mHID
-            .AddCommand(CInt(eFelder.btnVorschau), WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.eToolBar_Preview), "Seitenansicht des Dokuments")
+            .AddCommand(CInt(eFelder.btnVorschau), WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Preview), "Seitenansicht des Dokuments")
             Dim goParams As WSRtmNet.GoParams = New WSRtmNet.GoParams(New WSRtmNet.ProgItem(CInt(mHID)), Nothing, Nothing, Me)
             .Go(goParams)
          End With
@@ -252,7 +252,7 @@ Public Class clsGV20
       Dim fDuplex As Integer
 
       If Me.mDuplex Then
-         fDuplex = WSRtmNet.Druck.eDuplexIDs.eDuplexVertikal
+         fDuplex = WSRtmNet.Druck.eDruckAttribute.DuplexVertikal
       End If
       CreateVars()
 
@@ -272,7 +272,7 @@ Public Class clsGV20
          .JobName() = DrArt
          .ApplicationName = WSRtmNet.WSStart.App.Title
       End With
-      WorkshopDaten.DruckeSeiten(mProtokollID, mPreview, mDrucker, , , , , , fDuplex, , , , mAnzahlDrucke, , , , , , , , , , , DrArt)
+      WorkshopDaten.DruckeSeiten(mProtokollID, mPreview, mDrucker, Nothing, , , , , fDuplex, , , , mAnzahlDrucke, , , , , , , , , , , DrArt)
       mDrucker.Print()
       ' A preview keeps its Druck object in mDrucker. It is only dropped when the next print
       ' replaces it or in DisposeWS.
@@ -288,30 +288,30 @@ Public Class clsGV20
          With mDrucker
             .Duplex = If(mDuplex, System.Drawing.Printing.Duplex.Vertical, System.Drawing.Printing.Duplex.Simplex)
             .JobName() = DrArt
-            .Copytype = WSRtmNet.Druck.eCopyTypes.eRangeSelection
+            .Copytype = WSRtmNet.Druck.eCopyTypes.CopyToPDF
             ' The folder name ends with the last two characters of the GV date.
             .DocPath = WSRtmNet.clsRtm.MakePath(WSRtmNet.WSStart.App_DataDir, "Dok", Right(GVDaten.Allgemein.GVDatum, 2), "Register")
             ' The vertical position is in millimetres. Each section adds 5 before its heading and
             ' 4 before its comma-separated list, which is set 170 mm wide from the left margin at
             ' 20.
-            fltY = 20 : .mm(fltY, 20, "Liste der Akten", 14, WSRtmNet.Druck.eWSDruckKonstantenVB6.StartLinksAbsolut)
-            .mm(fltY, 190, Workshop.GVDaten.Allgemein.Anwender.DienstKurz & " " & Workshop.GVDaten.Allgemein.Anwender.Name, 12, WSRtmNet.Druck.DruckAusrichtungVB6.Rechts)
+            fltY = 20 : .mm(fltY, 20, "Liste der Akten", 14, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+            .mm(fltY, 190, Workshop.GVDaten.Allgemein.Anwender.DienstKurz & " " & Workshop.GVDaten.Allgemein.Anwender.Name, 12, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             fltY += 1 : .LinieMM(fltY, 20, fltY, 190, 10)
             If mBerechneAuftraege.Uebertragene > 0 Then
                fltY += 5
-               .mm(fltY, 20, "Übertragene Akten (" & mBerechneAuftraege.Uebertragene & "):", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.Bold)
+               .mm(fltY, 20, "Übertragene Akten (" & mBerechneAuftraege.Uebertragene & "):", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
                tmp = Join(mBerechneAuftraege(clsBerechneBereinigteAuftraege.eArrays.Uebertrag), ", ")
                fltY += 4 : .SetzTextMM(tmp, fltY, 20, 170, 10, Nothing, 3.5)
             End If
             If mBerechneAuftraege.Abgegebene > 0 Then
                fltY += 5
-               .mm(fltY, 20, "Abgegebene Akten (" & mBerechneAuftraege.Abgegebene & "):", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.Bold)
+               .mm(fltY, 20, "Abgegebene Akten (" & mBerechneAuftraege.Abgegebene & "):", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
                tmp = Join(mBerechneAuftraege(clsBerechneBereinigteAuftraege.eArrays.Abgegebene), ", ")
                fltY += 4 : .SetzTextMM(tmp, fltY, 20, 170, 10, Nothing, 3.5)
             End If
             If mBerechneAuftraege.Mehrfacherfassungen4a > 0 Then
                fltY += 5
-               .mm(fltY, 20, "Mehrfach erfasste Akten - 4a (" & mBerechneAuftraege.Mehrfacherfassungen4a & "):", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.Bold)
+               .mm(fltY, 20, "Mehrfach erfasste Akten - 4a (" & mBerechneAuftraege.Mehrfacherfassungen4a & "):", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
                tmp = Join(mBerechneAuftraege(clsBerechneBereinigteAuftraege.eArrays.Mehrfacherfassungen4a), ", ")
                fltY += 4 : .SetzTextMM(tmp, fltY, 20, 170, 10, Nothing, 3.5)
             End If
@@ -324,7 +324,7 @@ Public Class clsGV20
                Else
                   WSRtmNet.clsRtm.InsertMsg(cDrNr, 1, "")
                End If
-               .mm(fltY, 20, cDrNr & mBerechneAuftraege.Mehrfacherfassungen & "):", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.Bold)
+               .mm(fltY, 20, cDrNr & mBerechneAuftraege.Mehrfacherfassungen & "):", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
                tmp = Join(mBerechneAuftraege(clsBerechneBereinigteAuftraege.eArrays.Mehrfacherfassungen), ", ")
                fltY += 4 : .SetzTextMM(tmp, fltY, 20, 170, 10, Nothing, 3.5)
             End If
@@ -332,7 +332,7 @@ Public Class clsGV20
             If Not mDruckHessen Then
                If mBerechneAuftraege.Protestauftraege > 0 Then
                   fltY += 5
-                  .mm(fltY, 20, "Akten als Protestauftrag (" & mBerechneAuftraege.Protestauftraege & "):", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.Bold)
+                  .mm(fltY, 20, "Akten als Protestauftrag (" & mBerechneAuftraege.Protestauftraege & "):", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
                   tmp = Join(mBerechneAuftraege(clsBerechneBereinigteAuftraege.eArrays.Protest), ", ")
                   fltY += 4 : .SetzTextMM(tmp, fltY, 20, 170, 10, Nothing, 3.5)
                End If
@@ -407,7 +407,7 @@ Public Class clsGV20
       With Assi
          ' Preview is offered only on the result page, where the counts are known.
          .ButtonEnabled(CInt(eFelder.btnVorschau)) = (Page = ePages.assPageFertigstellen)
-         If Workshop.GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.BrandenburgID Then
+         If Workshop.GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.BRANDENBURG Then
             .MainTitle = "GV 20" & vbCr & "drucken"
          Else
             .MainTitle = "Deckblatt" & vbCr & "drucken"
@@ -428,28 +428,28 @@ Public Class clsGV20
                optText = tmpPrefix & "&1 = Deckblatt DR-1" & "|&2 = Deckblatt DR-2"
                optVal = CInt(mDeckblattTyp)
                .CreateOptions(eFelder.ctDeckblattTyp, Caption, optText, 2, optVal, Nothing)
-               tmpData = .CreateData(eFelder.ctJahr, , CStr(mJahr), WSRtmNet.Declarations.eEditfieldTypen.nInteger, "&Jahr")
+               tmpData = .CreateData(eFelder.ctJahr, WSRtmNet.Declarations.assControlType.eEditField, CStr(mJahr), WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN, "&Jahr")
                ' These are the same limits as in AssValidate: 2013 up to the year of the current
                ' GV date.
                tmpData.ShowUpDown = True : tmpData.TitleWidth = tmpTitleWidth : tmpData.MaxLength = 4 : tmpData.Min = 2013
                WSRtmNet.clsCommon.CToD(WorkshopDaten.GVDatum, 0, 0, tmpYear) : tmpData.Max = tmpYear : tmpData = Nothing
                Select Case WorkshopDaten.Schalter.Bundesland
-                  Case WSRtmNet.Declarations.eBundeslaender.BrandenburgID, WSRtmNet.Declarations.eBundeslaender.HessenID
+                  Case WSRtmNet.Declarations.eBundeslaender.BRANDENBURG, WSRtmNet.Declarations.eBundeslaender.HESSEN
                      ' Only Brandenburg and Hessen choose a period, and the fifth option yields 5,
                      ' the whole year. Other states always get the whole year.
                      .CreateOptions(eFelder.ctQuartal, "welcher Zeitraum", "&1. Quartal|&2. Quartal|&3. Quartal|&4. Quartal|&ganzes Jahr", 1, mQuartal, Nothing)
                   Case Else
 
                End Select
-               .CreateWSPrinter(eFelder.ctPrinter, mDevName, mSchacht, mAnzahlDrucke, True, mDuplex, False)
-               tmpData = .CreateData(eFelder.ctDruckdatum, , mDruckDatum, , "Druckdatu&m") : tmpData.MaxLength = 8 : tmpData.TitleWidth = tmpTitleWidth : tmpData = Nothing
+               .CreateWSPrinter(eFelder.ctPrinter, mDevName, mSchacht, mAnzahlDrucke, True, mDuplex, False, False)
+               tmpData = .CreateData(eFelder.ctDruckdatum, WSRtmNet.Declarations.assControlType.eEditField, mDruckDatum, , "Druckdatu&m") : tmpData.MaxLength = 8 : tmpData.TitleWidth = tmpTitleWidth : tmpData = Nothing
              
             Case ePages.assPageFertigstellen
                Dim tmpData As WSRtmNet.AssDataExt
                Titel = "Ergebnis"
                ' ctZustellungen is the last result field, so it doubles as the number of elements.
                .Elemente = eFelder.ctZustellungen
-               tmpData = .Data(CInt(eFelder.ctNeueintragungen)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.nLabel
+               tmpData = .Data(CInt(eFelder.ctNeueintragungen)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.eLabel
                If mQuartal > 4 Then
                   tmpPrefix = "Jahr "
                Else
@@ -458,40 +458,40 @@ Public Class clsGV20
                tmpData.Caption = "Letzte DR-Nr im " & tmpPrefix & mJahr.ToString() & ": " & mBerechneAuftraege.Neueintragungen & " Akten." : tmpData = Nothing
                ' The 4a and 4b fields are configured only for the Hessen layout.
                If mDruckHessen Then
-                  tmpData = .Data(CInt(eFelder.ctSumme4a)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.nLabel
+                  tmpData = .Data(CInt(eFelder.ctSumme4a)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.eLabel
                   tmpData.Caption = "Summe der Spalte 4a: " & mBerechneAuftraege.Summe4a : tmpData = Nothing
-                  tmpData = .Data(CInt(eFelder.ctMehrfacherfassungen4a)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.nNumEdit
+                  tmpData = .Data(CInt(eFelder.ctMehrfacherfassungen4a)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
                   tmpData.RaiseEvents = True
-                  tmpData.Hilfe = vbCr & "davon abzuziehen:" : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.nNumberInt : tmpData.ShowUpDown = False
+                  tmpData.Hilfe = vbCr & "davon abzuziehen:" : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN : tmpData.ShowUpDown = False
                   tmpData.Caption = "&Mehrfacherfassungen" : tmpData.MaxLength = WorkshopDaten.DrNummerLength : tmpData.TooltipText = "Anzahl der sachlich nicht begründeten Mehrfacherfassungen"
                   tmpData.Result = mBerechneAuftraege.Mehrfacherfassungen4a : tmpData = Nothing
-                  tmpData = .Data(CInt(eFelder.ctErgebnis4a)) : tmpData.Hilfe = vbCr : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.nNumEdit : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.nNumberInt : tmpData.ShowUpDown = False
+                  tmpData = .Data(CInt(eFelder.ctErgebnis4a)) : tmpData.Hilfe = vbCr : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN : tmpData.ShowUpDown = False
                   tmpData.Caption = "&Ergebnis" : tmpData.MaxLength = WorkshopDaten.DrNummerLength : tmpData.Locked = True
                   tmpData.Result = mBerechneAuftraege.Ergebnis4a : tmpData = Nothing
-                  tmpData = .Data(CInt(eFelder.ctTrennstrich4a4b)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.nSeparator : tmpData = Nothing
-                  tmpData = .Data(CInt(eFelder.ctSumme4b)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.nLabel
+                  tmpData = .Data(CInt(eFelder.ctTrennstrich4a4b)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.eLine : tmpData = Nothing
+                  tmpData = .Data(CInt(eFelder.ctSumme4b)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.eLabel
                   tmpData.Caption = "Summe der Spalte 4b: " & mBerechneAuftraege.Summe4b : tmpData = Nothing
                End If
-               tmpData = .Data(CInt(eFelder.ctUebertrag)) : tmpData.FirstControl = True : tmpData.RaiseEvents = True : tmpData.Hilfe = vbCr & "davon abzuziehen:" : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.nNumEdit : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.nNumberInt : tmpData.MaxLength = WorkshopDaten.DrNummerLength : tmpData.ShowUpDown = False
+               tmpData = .Data(CInt(eFelder.ctUebertrag)) : tmpData.FirstControl = True : tmpData.RaiseEvents = True : tmpData.Hilfe = vbCr & "davon abzuziehen:" : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN : tmpData.MaxLength = WorkshopDaten.DrNummerLength : tmpData.ShowUpDown = False
                tmpData.Caption = "Übertrag" : tmpData.TooltipText = "Anzahl übertragener Aufträge" : tmpData.Result = mBerechneAuftraege.Uebertragene : tmpData = Nothing
-               tmpData = .Data(CInt(eFelder.ctAbgegebene)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.nNumEdit : tmpData.RaiseEvents = True : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.nNumberInt
+               tmpData = .Data(CInt(eFelder.ctAbgegebene)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField : tmpData.RaiseEvents = True : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
                tmpData.ShowUpDown = False
                tmpData.Caption = "An Kollegen abgegeben" : tmpData.MaxLength = WorkshopDaten.DrNummerLength : tmpData.TooltipText = "Anzahl der an Kollegen innerhalb des Amtsgerichtsbezirks abgegebene Aufträge" : tmpData.Result = mBerechneAuftraege.Abgegebene : tmpData = Nothing
-               tmpData = .Data(CInt(eFelder.ctMehrfacherfassungen)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.nNumEdit : tmpData.RaiseEvents = True : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.nNumberInt
+               tmpData = .Data(CInt(eFelder.ctMehrfacherfassungen)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField : tmpData.RaiseEvents = True : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
                tmpData.ShowUpDown = False
                tmpData.Caption = "&Mehrfacherfassungen" : tmpData.MaxLength = WorkshopDaten.DrNummerLength : tmpData.TooltipText = "Anzahl der sachlich nicht begründeten Mehrfacherfassungen" : tmpData.Result = mBerechneAuftraege.Mehrfacherfassungen : tmpData = Nothing
                ' Protest cases are shown only for the DR-I register.
                If mDeckblattTyp = eDeckblatt.edbDR1 Then
-                  tmpData = .Data(CInt(eFelder.ctProtest)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.nNumEdit : tmpData.RaiseEvents = True : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.nNumberInt
+                  tmpData = .Data(CInt(eFelder.ctProtest)) : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField : tmpData.RaiseEvents = True : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
                   tmpData.ShowUpDown = False
                   tmpData.Caption = "&Protestaufträge" : tmpData.MaxLength = WorkshopDaten.DrNummerLength : tmpData.TooltipText = "Anzahl der Protestaufträge" : tmpData.Result = mBerechneAuftraege.Protestauftraege : tmpData = Nothing
                End If
-               tmpData = .Data(CInt(eFelder.ctErgebnis)) : tmpData.Hilfe = vbCr : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.nNumEdit : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.nNumberInt : tmpData.ShowUpDown = False
+               tmpData = .Data(CInt(eFelder.ctErgebnis)) : tmpData.Hilfe = vbCr : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN : tmpData.ShowUpDown = False
                tmpData.Caption = "&Ergebnis" : tmpData.MaxLength = WorkshopDaten.DrNummerLength : tmpData.Locked = True
                tmpData.Result = mBerechneAuftraege.Ergebnis : tmpData = Nothing
                ' Isolated service cases are not shown on the Hessen layout.
                If mDruckHessen = False Then
-                  tmpData = .Data(CInt(eFelder.ctZustellungen)) : tmpData.Hilfe = vbCr : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.nNumEdit : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.nNumberInt : tmpData.ShowUpDown = False
+                  tmpData = .Data(CInt(eFelder.ctZustellungen)) : tmpData.Hilfe = vbCr : tmpData.TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField : tmpData.Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN : tmpData.ShowUpDown = False
                   tmpData.Caption = "Z&ustellungen" : tmpData.MaxLength = WorkshopDaten.DrNummerLength : tmpData.Locked = True : tmpData.TooltipText = "Anzahl der isolierten Zustellungen"
                   tmpData.Result = mBerechneAuftraege.Zustellungen : tmpData = Nothing
                End If
@@ -527,7 +527,7 @@ Public Class clsGV20
                End If
                mJahr = .ResultInteger(eFelder.ctJahr)
                Select Case Workshop.GVDaten.Allgemein.Schalter.Bundesland
-                  Case WSRtmNet.Declarations.eBundeslaender.BrandenburgID, WSRtmNet.Declarations.eBundeslaender.HessenID
+                  Case WSRtmNet.Declarations.eBundeslaender.BRANDENBURG, WSRtmNet.Declarations.eBundeslaender.HESSEN
                      mQuartal = .ResultInteger(eFelder.ctQuartal)
                   Case Else
                      mQuartal = 5
@@ -565,7 +565,7 @@ Public Class clsGV20
    ''' </summary>
    Private Sub SetProtokollID()
 
-      If WorkshopDaten.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.BrandenburgID Then
+      If WorkshopDaten.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.BRANDENBURG Then
          mProtokollID = GV20PRTID
       Else
          mDruckHessen = mBerechneAuftraege.DruckHessenAb2020
@@ -594,7 +594,7 @@ Public Class clsGV20
                Me.mJahr = CInt(.ResultInteger(eFelder.ctJahr))
 
                Select Case Workshop.GVDaten.Allgemein.Schalter.Bundesland
-                  Case WSRtmNet.Declarations.eBundeslaender.BrandenburgID, WSRtmNet.Declarations.eBundeslaender.HessenID
+                  Case WSRtmNet.Declarations.eBundeslaender.BRANDENBURG, WSRtmNet.Declarations.eBundeslaender.HESSEN
                      mQuartal = .ResultInteger(eFelder.ctQuartal)
                   Case Else
                      mQuartal = 5
@@ -628,10 +628,10 @@ Public Class clsGV20
    ''' </summary>
    Private Sub Assi_AssReady() Handles Assi.AssReady
 
-      WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.LOCAL_MACHINE, REGKEY, "Drucker", Me.mDevName)
-      WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.LOCAL_MACHINE, REGKEY, "Schacht", CStr(Me.mSchacht))
-      WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.LOCAL_MACHINE, REGKEY, "AnzahlDrucke", CStr(Me.mAnzahlDrucke))
-      WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.LOCAL_MACHINE, REGKEY, "Duplex", CStr(Val(Me.mDuplex)))
+      WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Drucker", Me.mDevName)
+      WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Schacht", CStr(Me.mSchacht))
+      WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_LOCAL_MACHINE, REGKEY, "AnzahlDrucke", CStr(Me.mAnzahlDrucke))
+      WSRtmNet.clsRtm.RegSchreiben(WSRtmNet.clsRtm.HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Duplex", CStr(Val(Me.mDuplex)))
       Drucken(Me.Assi, Me.mPreview, False)
    End Sub
 

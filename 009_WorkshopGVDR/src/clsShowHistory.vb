@@ -102,13 +102,13 @@ Public Class clsShowHistory
 			With FrmHistory
 				.RegistryName = "frmHistory"
 				.HinweisText = mAkte.Glaeubiger.Name1 + " ./. " + CType(mAkte.Schuldner(1), WSRtmNet.Adresse).Name1
-				.ChangeButton(0, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.btnVorschau), "Vorschau anzeigen")
-				.AddCommand(2, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.btnDrucken), "Liste drucken", False, True, Nothing, Nothing, 0, False)
-				.AddCommand(1000, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.btnNew), "Neuen Eintrag in der History erzeugen", False, True, Nothing, Nothing, 0, False)
+				.ChangeButton(0, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Preview), "Vorschau anzeigen")
+				.AddCommand(2, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Print), "Liste drucken", False, True, Nothing, Nothing, 0, False)
+				.AddCommand(1000, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.[New]), "Neuen Eintrag in der History erzeugen", False, True, Nothing, Nothing, 0, False)
 				.AddCommand(1001, "Zeile &löschen", "Diese Zeile aus der History löschen", False, True, Nothing, Nothing, 0, False)
 				.AddCommand(1003, "Alles lös&chen", "Löscht die gesamte History zu dieser Akte", False, True, Nothing, Nothing, 0, False)
 				If mOpenObjects Then
-					.AddCommand(1002, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.btnZeigen), "Zeigt den Eintrag der History im entsprechenden Programm an", False, True, Nothing, Nothing, 0, False)
+					.AddCommand(1002, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Show), "Zeigt den Eintrag der History im entsprechenden Programm an", False, True, Nothing, Nothing, 0, False)
 				End If
 				.MitSuchen = True
 				GetData()
@@ -157,7 +157,7 @@ Public Class clsShowHistory
 			.DruckerName = DruckerName
 			.DruckerschachtNummer = DS
 			Zeile = 25
-			.Copytype = WSRtmNet.Druck.eCopyTypes.None
+			.Copytype = WSRtmNet.Druck.eCopyTypes.NoCopy
 			.PageOrientation = WSRtmNet.Druck.ePageOrientation.Landscape
 			akt_Seite = 1
 			Anzahl = mAkte.History.Count
@@ -171,12 +171,12 @@ Public Class clsShowHistory
 			For akt = 1 To Anzahl
 				' Numbers count down. With 5 entries, the first entry is numbered 5 and the last
 				' is numbered 1.
-				.mm(Zeile, 20, CStr(Anzahl + 1 - akt), 10, vbRight)
-				.mm(Zeile, 25, WSRtmNet.clsCommon.DateTo8(mAkte.History.Eintrag(akt).Datum), 10, vbLeft)
-				If like_war_mal Then .mm(Zeile, 45, mAkte.History.Eintrag(akt).Uhrzeit, 10, vbLeft)
-				.mm(Zeile, 64, mAkte.History.Eintrag(akt).Typ, 10, vbLeft)
-				.mmExt(Zeile, 72, mAkte.History.Eintrag(akt).Vorgang, 10, vbLeft, 0, 110)
-				.mm(Zeile, 210, mAkte.History.Eintrag(akt).Object, 10, vbLeft)
+				.mm(Zeile, 20, CStr(Anzahl + 1 - akt), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+				.mm(Zeile, 25, WSRtmNet.clsCommon.DateTo8(mAkte.History.Eintrag(akt).Datum), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+				If like_war_mal Then .mm(Zeile, 45, mAkte.History.Eintrag(akt).Uhrzeit, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+				.mm(Zeile, 64, mAkte.History.Eintrag(akt).Typ, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+				.mmExt(Zeile, 72, mAkte.History.Eintrag(akt).Vorgang, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig, 0, 110)
+				.mm(Zeile, 210, mAkte.History.Eintrag(akt).Object, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
 				If akt = Anzahl Then .LinieMM(Zeile + 1, Spalte, Zeile + 1, 279, 10)
 				Zeile = Zeile + 5
 				If akt Mod 30 = 0 And akt < Anzahl Then
@@ -206,17 +206,17 @@ Public Class clsShowHistory
 
 		txt = "History zu " + mAkte.SchoenDRNr(False)
 		With mDrucker
-			.mm(Zeile, Spalte, txt, 16, vbBold)
-			.mm(Zeile, 279, "Seite " + CStr(Seite) + " von " + CStr(AnzahlSeiten), 16, vbBold + vbRight)
+			.mm(Zeile, Spalte, txt, 16, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
+			.mm(Zeile, 279, "Seite " + CStr(Seite) + " von " + CStr(AnzahlSeiten), 16, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett + WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 			Zeile = Zeile + 1
 			.LinieMM(Zeile, Spalte, Zeile, 279, 10)
 			Zeile = Zeile + 8
-			.mm(Zeile, Spalte, "Nr.", 10, vbBold)
-			.mm(Zeile, 25, "Datum:", 10, vbBold)
-			If MitUhrzeit Then .mm(Zeile, 45, "Uhrzeit:", 10, vbBold)
-			.mm(Zeile, 70, "Typ:", 10, vbBold or vbRight)
-			.mm(Zeile, 80, "Vorgang:", 10, vbBold or vbMiddle)
-			.mm(Zeile, 210, "Objekt:", 10, vbBold)
+			.mm(Zeile, Spalte, "Nr.", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
+			.mm(Zeile, 25, "Datum:", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
+			If MitUhrzeit Then .mm(Zeile, 45, "Uhrzeit:", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
+			.mm(Zeile, 70, "Typ:", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+			.mm(Zeile, 80, "Vorgang:", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsZentriert)
+			.mm(Zeile, 210, "Objekt:", 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
 			Zeile = Zeile + 5
 		End With
 	End Sub
@@ -245,7 +245,7 @@ Public Class clsShowHistory
 		' deleted.
 		If Zeile = 0 And FrmHistory.GridRows > 0 Then Zeile = FrmHistory.Row(Nothing) + 1
 		If mAkte IsNot Nothing And Zeile > 0 Then
-			If WSRtmNet.clsRtm.WSMsgBox("Möchten Sie diese Zeile wirklich aus der History löschen?", WSRtmNet.clsRtm.OptText(WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.btnLoeschen)), WSRtmNet.Declarations.WSMsgBoxButtons.YesNo, WSRtmNet.Declarations.TDStandardIcon.Question, MessageBoxDefaultButton.Button2, Nothing) = WSRtmNet.TaskDialogResult.Yes Then
+			If WSRtmNet.clsRtm.WSMsgBox("Möchten Sie diese Zeile wirklich aus der History löschen?", WSRtmNet.clsRtm.OptText(WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.[Delete])), WSRtmNet.Declarations.WSMsgBoxButtons.YesNo, WSRtmNet.Declarations.TDStandardIcon.Question, MessageBoxDefaultButton.Button2, Nothing) = WSRtmNet.TaskDialogResult.Yes Then
 				With mAkte
 					.History.Remove(Zeile)
 					.Schreiben(False)
@@ -308,7 +308,7 @@ Public Class clsShowHistory
 					If mAkte IsNot Nothing Then
 						With GVDaten.Allgemein.OffenePosten
 							' An open item is opened only if its field 1 holds this file's DRNr.
-							If .Tab(WSRtmNet.clsRtm.IntVal(Vorgang), 1) = mAkte.DRNr Then
+							If .Item(WSRtmNet.clsRtm.IntVal(Vorgang), 1) = mAkte.DRNr Then
 								ProgID = 92500
 								param = New Dictionary(Of String, Object)
 								param.Add("Record", Vorgang)
@@ -383,10 +383,10 @@ Public Class clsShowHistory
 					End With
 					ReadRecord = True
 				Else
-					WSRtmNet.clsRtm.WSMsgBox("Dieser Datensatz konnte nicht gefunden werden.", "Druck einer gespeicherten Nachricht", WSRtmNet.Declarations.WSMsgBoxButtons.OK, WSRtmNet.Declarations.TDStandardIcon.Attention, Nothing)
+					WSRtmNet.clsRtm.WSMsgBox("Dieser Datensatz konnte nicht gefunden werden.", "Druck einer gespeicherten Nachricht", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Warning, Nothing)
 				End If
 			Else
-				WSRtmNet.clsRtm.WSMsgBox("In der Datenbank """ + WSDB.DBName + """ konnte der Index auf dem Feld " + CStr(21) + " nicht geöffnet werden.", "History", WSRtmNet.Declarations.WSMsgBoxButtons.OK, WSRtmNet.Declarations.TDStandardIcon.Attention, Nothing)
+				WSRtmNet.clsRtm.WSMsgBox("In der Datenbank """ + WSDB.DBName + """ konnte der Index auf dem Feld " + CStr(21) + " nicht geöffnet werden.", "History", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Warning, Nothing)
 			End If
 		Else
 			WSRtmNet.clsRtm.NotAktiv()
@@ -437,10 +437,10 @@ Public Class clsShowHistory
 		FrmNach = New WSRtmNet.IOM("frmHistNachr")
 		With FrmNach
 			.Create(FIOM, False, Nothing, 0)
-			.AddButton(myButtons.ebtnNaDrucken, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.BtnDrucken), "Druckt diese gespeicherte Nachricht auf den Nachrichtendrucker")
-			.AddButton(myButtons.ebtnNaVorschau, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.btnVorschau), "Seitenansicht dieser gespeicherten Nachricht")
-			.AddButton(myButtons.ebtnNaBearbeiten, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.btnBearbeiten), "Diese Nachricht im Nachrichtenfenster bearbeiten")
-			.AddButton(myButtons.ebtnNaKopie, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.btnKopie), "Kopiert die komplette Nachricht in die Zwischenablage")
+			.AddButton(myButtons.ebtnNaDrucken, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Print), "Druckt diese gespeicherte Nachricht auf den Nachrichtendrucker")
+			.AddButton(myButtons.ebtnNaVorschau, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Preview), "Seitenansicht dieser gespeicherten Nachricht")
+			.AddButton(myButtons.ebtnNaBearbeiten, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Edit), "Diese Nachricht im Nachrichtenfenster bearbeiten")
+			.AddButton(myButtons.ebtnNaKopie, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Copy), "Kopiert die komplette Nachricht in die Zwischenablage")
 			.CloseButtonOnly = True
 			.Go(GoParams, "Nachricht zu " + GVDaten.Allgemein.MachDRNr6st(mSatz(1), True) + " an " + Trim(mSatz(2) + " " + mSatz(3)) + " vom " + WSRtmNet.clsCommon.DateTo8(mSatz(9)), "iomNachHist", False, False)
 		End With
@@ -555,7 +555,7 @@ Public Class clsShowHistory
 	End Sub
 
 	Private Sub mAkte_Change(Item As GVDaten.Enums.ChangeEvents, Zusatz As Integer) Handles mAkte.Change
-		If Item = GVDaten.Enums.ChangeEvents.History Then GetData()
+		If Item = GVDaten.Enums.ChangeEvents.chgHistory Then GetData()
 	End Sub
 
 	Private Sub FrmHistory_DisposeWS(sender As Object, ByRef Cancel As Boolean) Handles FrmHistory.DisposeWS

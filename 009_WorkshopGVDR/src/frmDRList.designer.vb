@@ -60,7 +60,7 @@ Partial Class frmDRList
         Me.tblLayout.RowStyles.Add(New System.Windows.Forms.RowStyle())
         Me.tblLayout.RowStyles.Add(New System.Windows.Forms.RowStyle())
         Me.tblLayout.RowStyles.Add(New System.Windows.Forms.RowStyle())
-        Me.tblLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 20.0!))
+        Me.tblLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.tblLayout.Size = New System.Drawing.Size(480, 328)
         Me.tblLayout.TabIndex = 0
         '
@@ -78,7 +78,7 @@ Partial Class frmDRList
         Me.tblLayout.SetColumnSpan(Me.wsDR, 2)
         Me.wsDR.Dock = System.Windows.Forms.DockStyle.Fill
         Me.wsDR.DRNr = Nothing
-        Me.wsDR.DRRegister = Workshop.GVDaten.Enums.eSperren.Ordner
+        Me.wsDR.DRRegister = Workshop.GVDaten.Enums.eSperren.DR1
         Me.wsDR.DRVisible = True
         Me.wsDR.EmptyMode = False
         Me.wsDR.ForeColor = System.Drawing.SystemColors.ControlText

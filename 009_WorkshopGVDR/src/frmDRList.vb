@@ -64,18 +64,18 @@ Public Class frmDRList
                 '   Kommandoschaltflächen <Übergeben>, <Löschen> und
                 '   <Alle Löschen> hinzufügen
                 '
-                AddCommand(CommandTxt:="Alle lös&chen", CommandTip:="Alle Einträge löschen", CommandID:=elstButtons.btnAlleLoeschen, CommandVisible:=True)
-                AddCommand(CommandTxt:=StandardText(StringIDs.ID_Loeschen), CommandTip:="Den gewählten Eintrag löschen", CommandID:=elstButtons.btnLoeschen, CommandVisible:=True)
-                AddCommand(CommandTxt:="&Übergeben", CommandTip:="Startet den Übergabe-Assistenten", CommandID:=elstButtons.btnUebergeben, CommandVisible:=True)
+                AddCommand(elstButtons.btnAlleLoeschen, "Alle lös&chen", "Alle Einträge löschen")
+                AddCommand(elstButtons.btnLoeschen, StandardText(StringIDs.[Delete]), "Den gewählten Eintrag löschen")
+                AddCommand(elstButtons.btnUebergeben, "&Übergeben", "Startet den Übergabe-Assistenten")
 
                 ChangeButton(elstButtons.btnRegister, "Register", "Öffnet das Dienstregister mit der gewählten Akte")
             Case eDRListTyp.elstTourenplan
-                AddCommand(CommandTxt:=StandardText(StringIDs.ID_Drucken), CommandTip:="Drucken", CommandID:=elstButtons.btnDrucken, CommandVisible:=True)
-                AddCommand(CommandTxt:="Alle lös&chen", CommandTip:="Alle Einträge löschen", CommandID:=elstButtons.btnAlleLoeschen, CommandVisible:=True)
-                AddCommand(CommandTxt:=StandardText(StringIDs.ID_Loeschen), CommandTip:="Den gewählten Eintrag löschen", CommandID:=elstButtons.btnLoeschen, CommandVisible:=True)
+                AddCommand(elstButtons.btnDrucken, StandardText(StringIDs.Print), "Drucken")
+                AddCommand(elstButtons.btnAlleLoeschen, "Alle lös&chen", "Alle Einträge löschen")
+                AddCommand(elstButtons.btnLoeschen, StandardText(StringIDs.[Delete]), "Den gewählten Eintrag löschen")
                 ' The Register button becomes the preview button. CommandClick passes Preview =
                 ' True for it and False for Drucken.
-                ChangeButton(elstButtons.btnRegister, StandardText(StringIDs.ID_Vorschau), "Vorschau des Ausdrucks")
+                ChangeButton(elstButtons.btnRegister, StandardText(StringIDs.Preview), "Vorschau des Ausdrucks")
 
             Case eDRListTyp.elstSammelEintrag
         End Select
@@ -97,14 +97,14 @@ Public Class frmDRList
                 If mTyp = eDRListTyp.elstUebergabe Then
                     ' On the first start the Uebergabe list begins unsorted with key 1, and the
                     ' flag is written so later starts restore the stored sort state.
-                    If IntVal(RegLesen(RegistryPath:=mRegKey, Key:="Firststart")) = 0 Then
+                    If IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, mRegKey, "Firststart")) = 0 Then
             mSorted = False
             mSortKey = 1
-            RegSchreiben(RegistryPath:=mRegKey, Key:="Firststart", Value:="1")
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, mRegKey, "Firststart", "1")
           Else
-            mSorted = (IntVal(RegLesen(RegistryPath:=mRegKey, Key:="Sorted")) <> 0)
-            mSortKey = IntVal(RegLesen(RegistryPath:=mRegKey, Key:="SortKey"))
-            mSortOrder = CInt(RegLesen(RegistryPath:=mRegKey, Key:="SortOrder"))
+            mSorted = (IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, mRegKey, "Sorted")) <> 0)
+            mSortKey = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, mRegKey, "SortKey"))
+            mSortOrder = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, mRegKey, "SortOrder"))
           End If
         End If
       Case eDRListTyp.elstTourenplan
@@ -171,7 +171,7 @@ Public Class frmDRList
     End Get
   End Property
 
-  Public WriteOnly Property Suchbegriff As Object
+  Public WriteOnly Property Suchbegriff As Object Implements iSortHelper.Suchbegriff
     Set(value As Object)
     End Set
   End Property
@@ -212,7 +212,7 @@ Public Class frmDRList
       Dim Pfad As String = clsCommon.PROG_ID & "\Forms\" & mRegistryName
       ReDim mColWidth(ColCount)
       Dim i As Integer
-      Dim Breiten() As String = Split(RegLesen(RegistryPath:=Pfad, Key:="pxSpaltenbreite"), ",")
+      Dim Breiten() As String = Split(RegLesen(HKeys.HKEY_CURRENT_USER, Pfad, "pxSpaltenbreite"), ",")
 
       If IsBound(Breiten) Then
         ' ColCount is an upper bound, so mColWidth holds ColCount + 1 widths. Stored values beyond
@@ -254,7 +254,7 @@ Public Class frmDRList
 
         ' Remove the trailing comma. Example: widths 120 and 80 are stored as "120,80".
         Breiten = Strings.Left(Breiten, Len(Breiten) - 1)
-        RegSchreiben(RegistryPath:=Pfad, Key:="pxSpaltenbreite", Value:=Breiten)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, Pfad, "pxSpaltenbreite", Breiten)
       End With
     End If
   End Sub
@@ -286,16 +286,17 @@ Public Class frmDRList
 
   End Sub
 
-  Private Sub Form_Load()
+  Private Sub Form_Load() Handles MyBase.Load
 
     mDirty = False
     lblHilfe.Text = mHilfe
 
     UpdateInfo()
 
-    '   Kippschalter <Sortieren> ist nur für Tourenplan vorhanden
+    '   Kippschalter <Sortieren> ist nur für Übergabe und Sammeleintragung vorhanden
+    '   (beim Tourenplan nimmt das Hinweisfeld seinen Platz ein)
 
-    If mTyp <> eDRListTyp.elstTourenplan Then
+    If mTyp = eDRListTyp.elstTourenplan Then
       chkSortierung.Visible = False
     Else
       If mSorted Then
@@ -330,7 +331,7 @@ Public Class frmDRList
           .TitleWidth = 200
           .TitelAutoSize = True
           .Dock = DockStyle.Fill
-          .Typ = eEditfieldTypen.Text
+          .Typ = eEditfieldTypen.typALLES
           .Visible = True
         End With
 
@@ -346,7 +347,7 @@ Public Class frmDRList
     End Select
 
     ' This is set after the per-type setup and replaces the Ordner register set in the designer.
-    wsDR.DRRegister = eSperren.Akte
+    wsDR.DRRegister = eSperren.DR2
   End Sub
 
   Private Sub CreateColumnHeader()
@@ -370,7 +371,7 @@ Public Class frmDRList
 
   End Sub
 
-  Private Sub UeberGabe_Ready(Loeschen As Boolean)
+  Private Sub UeberGabe_Ready(Loeschen As Boolean) Handles UeberGabe.Ready
 
     If Loeschen Then
       RemoveItem(Alle:=True)
@@ -409,7 +410,7 @@ Public Class frmDRList
               cnt -= 1
 
               With Adr(cnt)
-                IstBank = (ByteVal(.Bank) = 2)
+                IstBank = (ByteVal(.Bank, 1) = Asc("2"))
               End With
 
               With lstView
@@ -572,8 +573,8 @@ Public Class frmDRList
           If MitFrage Then
             Antwort = WSMsgBox("Möchten Sie wirklich alle Datensätze löschen?",
                              "Alle löschen",
-                             WSMsgBoxButtons.vbYesNo,
-                             TDStandardIcon.tdQuestion,
+                             WSMsgBoxButtons.YesNo,
+                             TDStandardIcon.Question,
                              MessageBoxDefaultButton.Button2)
           Else
             Antwort = TaskDialogResult.Yes
@@ -598,7 +599,7 @@ Public Class frmDRList
                 '   Eintrag vorhanden. Kann gelöscht werden.
 
                 Antwort = WSMsgBox($"Möchten Sie den Datensatz ""{lstView.SelectedItems(0).Text}"" wirklich löschen?",
-                                   "Datensatz löschen", WSMsgBoxButtons.vbYesNo, TDStandardIcon.tdQuestion, MessageBoxDefaultButton.Button2)
+                                   "Datensatz löschen", WSMsgBoxButtons.YesNo, TDStandardIcon.Question, MessageBoxDefaultButton.Button2)
 
                 If Antwort = TaskDialogResult.Yes Then
                   '   Eintrag wirklich löschen. Arbeitsarray muss neu generiert werden. Eintrag
@@ -663,7 +664,7 @@ Public Class frmDRList
         End With
 
         TProg = New clsTourenplan(Preview, Params)
-        TProg.Go(New GoParams(New ProgItem(GoParams.ProgID.ID), Nothing, MDITypes.miDialog, Me))
+        TProg.Go(New GoParams(New ProgItem(GoParams.ProgID.ID), Nothing, MDITypes.Modal, Me))
         TProg = Nothing
 
         EnableAllButtons(True)
@@ -719,12 +720,12 @@ Public Class frmDRList
               mAkte = Register.Akte(Reg, Zeile)
 
               ' Only files that load without an error are shown. Other lines are skipped.
-              If mAkte IsNot Nothing AndAlso mAkte.Fehler = AktenFehler.ohne Then
+              If mAkte IsNot Nothing AndAlso mAkte.Fehler = AktenFehler.keinFehler Then
                 FillData()
               End If
 
             Else
-              If Reg = eSperren.Ordner Then
+              If Reg = eSperren.DR1 Then
                 ' Slot 0 stays unused and Index starts at 1. The array grows by 100 whenever Index
                 ' reaches a multiple of 100. Example: at Index 100 the upper bound goes from 100
                 ' to 200.
@@ -754,13 +755,13 @@ Public Class frmDRList
           ' Sorting is applied again after each file that was read.
           If mSorted Then
             lstView.Sorting = mSortOrder
-            ' The handler expects a column index, so the stored key is shifted back by one. The
-            ' handler toggles mSortOrder before it sorts.
-            lstView_ColumnClick(Nothing, New ColumnClickEventArgs(mSortKey + 1))
+            ' The handler expects a column index, which is the stored key. The handler toggles
+            ' mSortOrder before it sorts.
+            lstView_ColumnClick(Nothing, New ColumnClickEventArgs(mSortKey))
           End If
 
           If Not ForPresentation Then
-            If Reg = eSperren.Ordner Then
+            If Reg = eSperren.DR1 Then
               ' Cut the array to the lines read, so the upper bound equals the line count. An
               ' existing but empty file leaves a single empty slot 0.
               ReDim Preserve Akten1(Index - 1)
@@ -775,7 +776,7 @@ Public Class frmDRList
         '   Erase kann nicht verwendet werden, da die 
         '   ByRef-UP diese nicht erwartet
         '
-        If Reg = eSperren.Ordner Then
+        If Reg = eSperren.DR1 Then
           ' A missing file is passed on as Nothing rather than as an empty array.
           Akten1 = Nothing
         Else
@@ -825,10 +826,10 @@ Public Class frmDRList
       ' markers are removed before the number is written.
       Str = Replace(Replace(Replace(UCase(lstView.Items(i).Text), "DR", ""), "/", ""), "-", "")
 
-      If NaRegister = eSperren.keiner Then
+      If NaRegister = eSperren.Undefined Then
         NaRegister = CType(Tally(Str, "I"), eSperren)
 
-        If NaRegister = eSperren.Akte Then
+        If NaRegister = eSperren.DR2 Then
           Tmp = r2
         Else
           Tmp = r1
@@ -852,7 +853,7 @@ Public Class frmDRList
             '   Register geändert. Der Dateiname ändert sich
             NaRegister = CType(Tally(Str, "I"), eSperren)
 
-            If NaRegister = eSperren.Ordner Then
+            If NaRegister = eSperren.DR1 Then
               Tmp = r1
             Else
               Tmp = r2
@@ -889,7 +890,7 @@ L0:
     ' Tmp names the file that was being written when the error occurred.
     WSMsgBox($"Beim Speichern der Datei ""{Tmp}"" ist folgender Fehler aufgetreten:" & vbCr & vbCr &
              CStr(Err.Number) & " - " & Err.Description,
-             "Daten speichern", WSMsgBoxButtons.vbOK, TDStandardIcon.tdStopError)
+             "Daten speichern", WSMsgBoxButtons.OKOnly, TDStandardIcon.[Error])
 
   End Sub
 
@@ -909,12 +910,12 @@ L0:
         UeberGabe = New clsUebergabe
       End If
 
-      UeberGabe.Go(New GoParams(progID:=New ProgItem(GoParams.ProgID.ID),
-                                Parameter:=Parameter,
-                                MDIType:=MDITypes.miDialog,
+      UeberGabe.Go(New GoParams(ProgID:=New ProgItem(GoParams.ProgID.ID),
+                                Args:=Parameter,
+                                MDIChild:=MDITypes.Modal,
                                 Owner:=Nothing,
                                 Icon:=GoParams.Icon,
-                                Location:=Nothing))
+                                MDIRect:=Nothing))
     End If
 
   End Sub
@@ -974,6 +975,17 @@ L0:
 
     Return CompareResult
   End Function
+
+  Public Sub Swap(v1 As Integer, v2 As Integer, ByRef Zusatz As Object) Implements iSortHelper.Swap
+    Dim Tmp As String
+
+    ' Exchanges the rows v1 and v2 of mDaten, all four columns, as Compare ordered them.
+    For i As Integer = 0 To UBound(mDaten, 1)
+      Tmp = mDaten(i, v1)
+      mDaten(i, v1) = mDaten(i, v2)
+      mDaten(i, v2) = Tmp
+    Next
+  End Sub
 
   Private Sub FillSortedArray()
     If IsBound(mDaten) Then
@@ -1045,7 +1057,7 @@ L0:
 
   End Sub
 
-    Private Sub chkSortierung_Click()
+    Private Sub chkSortierung_Click() Handles chkSortierung.Click
 
     mSorted = chkSortierung.Checked
 
@@ -1096,9 +1108,9 @@ L0:
       Select Case WSMsgBox("Die Daten wurden verändert." & vbCr &
                            vbCr &
                            "Wollen Sie sie speichern?",
-                           OptText(StandardText(StringIDs.ID_Speichern)),
-                           WSMsgBoxButtons.vbYesNoCancel,
-                           TDStandardIcon.tdQuestion,
+                           OptText(StandardText(StringIDs.Save)),
+                           WSMsgBoxButtons.YesNoCancel,
+                           TDStandardIcon.Question,
                            MessageBoxDefaultButton.Button1)
 
         ' Yes saves, Cancel keeps the window open, and No closes it without saving.
@@ -1126,9 +1138,9 @@ L0:
     If Len(Reg) > 0 Then
       ' Sort state is stored only for the Uebergabe and Sammelanfrage lists. The Tourenplan starts
       ' unsorted each time.
-      RegSchreiben(RegistryPath:=Reg, Key:="Sorted", Value:=mSorted)
-      RegSchreiben(RegistryPath:=Reg, Key:="SortKey", Value:=mSortKey)
-      RegSchreiben(RegistryPath:=Reg, Key:="SortOrder", Value:=CInt(mSortOrder))
+      RegSchreiben(HKeys.HKEY_CURRENT_USER, Reg, "Sorted", mSorted)
+      RegSchreiben(HKeys.HKEY_CURRENT_USER, Reg, "SortKey", mSortKey)
+      RegSchreiben(HKeys.HKEY_CURRENT_USER, Reg, "SortOrder", CInt(mSortOrder))
     End If
 
     WriteColWidth()
@@ -1152,9 +1164,9 @@ L0:
           mSortOrder = SortOrder.Ascending
         End If
 
-        ' The key is the column index minus one. Key 0 sorts numerically on mDaten column 3;
-        ' higher keys compare the text in mDaten at that index.
-        mSortKey = e.Column - 1
+        ' The key is the (zero-based) column index. Key 0, the DR number, sorts numerically on
+        ' mDaten column 3; higher keys compare the text in mDaten at that index.
+        mSortKey = e.Column
 
         If .Items.Count > 0 Then
           ' Quicksort and FillSortedArray work on mDaten, so its second dimension is cut or
@@ -1174,7 +1186,7 @@ L0:
     If Fehler = AktenFehler.AkteNichtVorhanden Then
       WSMsgBox($"Die Akte {wsDR.DRNr} konnte weder im aktuellen Jahr, noch im Vorjahr gefunden werden.",
                "Ungültige DR-Nummer",
-               WSMsgBoxButtons.vbOK, TDStandardIcon.tdStop)
+               WSMsgBoxButtons.OKOnly, TDStandardIcon.[Error])
     End If
 
     WSSetFocus(wsDR)

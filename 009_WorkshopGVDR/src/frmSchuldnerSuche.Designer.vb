@@ -192,7 +192,7 @@ Partial Class frmSchuldnerSuche
         Me.txtName.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtName.TitleWidth = 80
         Me.txtName.TooltipText = Nothing
-        Me.txtName.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.ctString
+        Me.txtName.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'grpJahrgang
         '
@@ -295,7 +295,7 @@ Partial Class frmSchuldnerSuche
         Me.txtBis.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtBis.TitleWidth = 80
         Me.txtBis.TooltipText = Nothing
-        Me.txtBis.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.ctDate
+        Me.txtBis.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typDATUM
         '
         'txtVon
         '
@@ -335,7 +335,7 @@ Partial Class frmSchuldnerSuche
         Me.txtVon.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtVon.TitleWidth = 80
         Me.txtVon.TooltipText = Nothing
-        Me.txtVon.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.ctDate
+        Me.txtVon.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typDATUM
         '
         'flowRight
         '
@@ -478,7 +478,7 @@ Partial Class frmSchuldnerSuche
         Adresse1.Zusatz = Nothing
         Adresse1.Zusatz2 = ""
         Me.wsAdresse.Adresse = Adresse1
-        Me.wsAdresse.AdressTyp = Workshop.WSRtmNet.Declarations.ausAdrTypen.ctStandard
+        Me.wsAdresse.AdressTyp = 0
         Me.wsAdresse.AllowExpanding = False
         Me.wsAdresse.AutoSelect = False
         Me.wsAdresse.AutoSize = True
@@ -505,7 +505,7 @@ Partial Class frmSchuldnerSuche
         Me.wsAdresse.Record = Nothing
         Me.wsAdresse.RecordSet = Nothing
         Me.wsAdresse.RecTresor = Nothing
-        Me.wsAdresse.SaveType = Workshop.WSRtmNet.wsAdr.eSaveType.ctAdress
+        Me.wsAdresse.SaveType = Workshop.WSRtmNet.wsAdr.eSaveType.sMitSpeichern
         Me.wsAdresse.ShowInfoImages = False
         Me.wsAdresse.Size = New System.Drawing.Size(320, 27)
         Me.wsAdresse.SpecialCR = True

@@ -176,7 +176,7 @@ Public Class frmSchuldnerSuche
     Private mDruckerName As String
     Private mSchacht As Integer
     ''' <summary>
-    ''' Either Druck.eDruckAttribute.ctduDuplex or 0.
+    ''' Either Druck.eDruckAttribute.Duplex or 0.
     ''' </summary>
     Private mDuplex As Integer
     Private mNachrichtenText As String
@@ -251,8 +251,8 @@ Public Class frmSchuldnerSuche
         End If
 
         ChangeButton(myButtons.btnAuswahl, "alle Aus&wählen")
-        ChangeButton(myButtons.btnAbbruch, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.ctAbbrechenMitTaste), "Abbruch")
-        AddCommand(myButtons.btnDrucken, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.ctDrucken), "Drucken", False, True, Nothing, Nothing, 0, False)
+        ChangeButton(myButtons.btnAbbruch, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Cancel), "Abbruch")
+        AddCommand(myButtons.btnDrucken, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Print), "Drucken", False, True, Nothing, Nothing, 0, False)
         AddCommand(myButtons.btnOK, "&Starten", "Suche starten", False, True, Nothing, Nothing, 0, False)
         AddCommand(myButtons.btnDRII, "Re&gister", "Akte im Register öffnen", False, True, Nothing, Nothing, 0, False)
         AddCommand(myButtons.btnErledigung, "Er&ledigung (F7)", "Erledigung anzeigen", False, True, Nothing, Nothing, 0, False)
@@ -404,13 +404,15 @@ Public Class frmSchuldnerSuche
             ReadReg()
 
         Else
-            mSuchTyp = CInt(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "SuchTyp"))
+            mSuchTyp = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "SuchTyp"))
         End If
 
 
         ' DRYear is only a scratch integer from here on. The year it held is no longer needed.
-        DRYear = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Schnellsuche"))
-        optUebersicht0.Checked = DRYear = 0
+        ' The quick overview is the default; the stored choice (True = quick) is taken back.
+        Dim Schnell As String = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "Schnellsuche")
+        optUebersicht0.Checked = Len(Schnell) = 0 OrElse clsRtm.IntVal(Schnell) <> 0
+        optUebersicht1.Checked = Not optUebersicht0.Checked
 
         DRYear = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "AlteZuerst"))
         chkOpt1.Checked = DRYear <> 0
@@ -478,7 +480,7 @@ Public Class frmSchuldnerSuche
                     OldSchuldner = clsRtm.IntVal(.SubItems(6).Text)
                     ' A debtor number below 1 falls back to the first debtor.
                     If OldSchuldner < 1 Then OldSchuldner = 1
-                    A = Allgemein.Register.Akte(GVDaten.Enums.eSperren.DR2, .Text, False, Enums.AktenFehler.ctNoError, False)
+                    A = Allgemein.Register.Akte(GVDaten.Enums.eSperren.DR2, .Text, False, Enums.AktenFehler.keinFehler, False)
                     If A IsNot Nothing Then
                         A.AktuellerSchuldner = OldSchuldner
                     End If
@@ -510,7 +512,7 @@ Public Class frmSchuldnerSuche
             If mKeineVerfahrenAnhaengig Then
                 ' Without cases there is nothing to put on separate pages, so this slot holds a
                 ' hint label instead of the checkbox.
-                .CreateData(eAssiCtrls.ctDRNrSeparat, Declarations.assControlType.ctLabel, , Declarations.eEditfieldTypen.ctString, "Ergänzen Sie den unten angezeigten Text nach Ihren Vorstellungen.")
+                .CreateData(eAssiCtrls.ctDRNrSeparat, Declarations.assControlType.eLabel, , Declarations.eEditfieldTypen.typALLES, "Ergänzen Sie den unten angezeigten Text nach Ihren Vorstellungen.")
             Else
                 .CreateCheckbox(eAssiCtrls.ctDRNrSeparat, "für jede DR-&Sache eine separate Seite", mSeparat)
             End If
@@ -522,7 +524,7 @@ Public Class frmSchuldnerSuche
             .CreateCheckbox(eAssiCtrls.ctKeineUnterschrift, "Keine Unterschrift unter die Nachricht drucken", mKeineUnterschrift)
 
             With .Data(eAssiCtrls.ctErgaenzung)
-                .TypeOfControl = Declarations.assControlType.ctRTF
+                .TypeOfControl = Declarations.assControlType.eRTF
                 If mKeineVerfahrenAnhaengig Then
                     .Hilfe = "Mitteilung an die Staatsanwaltschaft"
                     ' The text of a stored abbreviation replaces the default only when both the
@@ -559,7 +561,7 @@ Public Class frmSchuldnerSuche
                 mSchacht = .Schacht
                 mAnzahl = .AnzahlDrucke
                 If .Duplex Then
-                    mDuplex = Druck.eDruckAttribute.ctduDuplex
+                    mDuplex = Druck.eDruckAttribute.Duplex
                 Else
                     mDuplex = 0
                 End If
@@ -617,7 +619,7 @@ Public Class frmSchuldnerSuche
         ' if one is still open.
         If mInfo Is Nothing Then
             mInfo = New clsProgress
-            mInfo.Go(GoParams, clsProgress.ProgressDialogTyp.ctNormal, "Durchsuche Register")
+            mInfo.Go(GoParams, clsProgress.ProgressDialogTyp.ProgressBar, "Durchsuche Register")
         End If
 
         If clsRtm.IsBound(JahrArray) Then
@@ -627,12 +629,12 @@ Public Class frmSchuldnerSuche
                 End If
                 lblInfo.Text = "Ich durchsuche das Dienstregister " & JahrArray(i) & "..."
                 lblInfo.Refresh()
-                ' With mSchnell set, the register is searched with eSearchIn.ctGlaeubiger,
-                ' otherwise with ctAlles.
+                ' With mSchnell set, only the debtor of the register entry is searched
+                ' (eSearchIn.sSchuldner), otherwise every debtor of each file.
                 If Not mSchnell Then
-                    Allgemein.LeseGanzesRegister(mRegister, clsRtm.IntVal(JahrArray(i)), mDaten, SuchString, GVDaten.Enums.eSearchIn.ctAlles, True, , mInfo)
+                    Allgemein.LeseGanzesRegister(mRegister, clsRtm.IntVal(JahrArray(i)), mDaten, SuchString, GVDaten.Enums.eSearchIn.sAlleSchuldner, True, , mInfo)
                 Else
-                    Allgemein.LeseGanzesRegister(mRegister, clsRtm.IntVal(JahrArray(i)), mDaten, SuchString, GVDaten.Enums.eSearchIn.ctGlaeubiger, True, , mInfo)
+                    Allgemein.LeseGanzesRegister(mRegister, clsRtm.IntVal(JahrArray(i)), mDaten, SuchString, GVDaten.Enums.eSearchIn.sSchuldner, True, , mInfo)
                 End If
                 FuelleListe(Export)
             Next
@@ -788,7 +790,7 @@ Public Class frmSchuldnerSuche
             If Len(.PLZOrt) > 0 Then text = text & ", " & .PLZOrt
         End With
         text = text & ", " & DRNr
-        If Not Testen Then Drucker.SetzTextMM("Anlage zu " & text, Zeile, Spalte1, 175, 8)
+        If Not Testen Then Drucker.SetzTextMM("Anlage zu " & text, Zeile, Spalte1, 175, 8, 0)
         Zeile += 1.5
     End Sub
 
@@ -897,7 +899,7 @@ Public Class frmSchuldnerSuche
                     ' Bank details are printed only when the creditor has the same one-line
                     ' address as the cost debtor.
                     If .Adr1Zeile = Akte.KostenSchuldner.Adr1Zeile Then
-                        Bankverbindung = Akte.KostenSchuldner.Bankverbindung.Bankverbindung
+                        Bankverbindung = Akte.KostenSchuldner.Bankverbindung.bu()
                     End If
 
                 End With
@@ -925,7 +927,7 @@ Public Class frmSchuldnerSuche
                                 Groesse = .DruckenKompakt(Drucker, Zeile, 55, 0, 8, 140)
                             End If
                             If .Adr1Zeile = Akte.KostenSchuldner.Adr1Zeile Then
-                                Bankverbindung = Akte.KostenSchuldner.Bankverbindung.Bankverbindung
+                                Bankverbindung = Akte.KostenSchuldner.Bankverbindung.bu()
                             End If
                         End With
                         Zeile += ZZ + Groesse
@@ -1234,6 +1236,7 @@ Public Class frmSchuldnerSuche
 
         Dim i As Integer
         Dim Cnt As Integer
+        Dim Gewaehlt As Boolean
         With lView.Items
             ReDim mToPrint(0 To .Count - 1)
             ReDim mSelIndex(0 To .Count - 1)
@@ -1242,13 +1245,14 @@ Public Class frmSchuldnerSuche
                 If Checked(i) Then
                     mToPrint(Cnt) = ItemText(i)
                     mSelIndex(Cnt) = i
+                    Gewaehlt = True
                     If i < .Count - 1 Then Cnt += 1
                 End If
             Next i
         End With
         ReDim Preserve mToPrint(Cnt)
         ReDim Preserve mSelIndex(Cnt)
-        mKeineVerfahrenAnhaengig = Cnt < 1
+        mKeineVerfahrenAnhaengig = Not Gewaehlt
         If Not mKeineVerfahrenAnhaengig Then
             If mAnfrageStaatsanwalt Then
                 InitAssi()
@@ -1267,10 +1271,10 @@ Public Class frmSchuldnerSuche
                                           clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER,
                                                               clsCommon.PROG_ID &
                                                               "\SaldenDruck", "Anzahl")),
-                                          CBool(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER,
+                                          CBool(Val(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER,
                                                                clsCommon.PROG_ID &
-                                                               "\SaldenDruck", "Duplex")),
-                                          0, ,,
+                                                               "\SaldenDruck", "Duplex"))),
+                                          0, Nothing,,
                                           "Druckerauswahl",,)
 
             With mPrinterAssi
@@ -1396,14 +1400,14 @@ Public Class frmSchuldnerSuche
                     End If
                     .mm(Zeile, Spalte1, Text, Size, 1)
 
-                    SizeD = Adresse.DruckenKompakt(Drucker, Zeile, SPALTE2, , Size, 195 - SPALTE2)
+                    SizeD = Adresse.DruckenKompakt(Drucker, Zeile, SPALTE2, 0, Size, 195 - SPALTE2)
                     Zeile += (5 + SizeD)
                     If Detailliert Then
                         If Akte.HatZahlungsempfaenger Then
                             Adresse = Akte.Zahlungsempfaenger
                             Zeile += 7
                             .mm(Zeile, Spalte1, "Zahlungsempf.", Size)
-                            SizeD = Adresse.DruckenKompakt(Drucker, Zeile, SPALTE2, , Size, 195 - SPALTE2)
+                            SizeD = Adresse.DruckenKompakt(Drucker, Zeile, SPALTE2, 0, Size, 195 - SPALTE2)
                             Bankverbindung = Akte.Zahlungsempfaenger.Kosteneinzug
                         Else
                             Adresse = Akte.KostenSchuldner
@@ -1439,7 +1443,7 @@ Public Class frmSchuldnerSuche
                             For iz As Integer = 1 To Akte.Titel.Count
                                 TVolltext = Akte.Titel.Titel(iz).Volltext(True)
                                 .mm(Zeile, SPALTEDET + 3, CStr(iz) & ".", Size, 128)
-                                .SetzTextMM(TVolltext, Zeile, SPALTEDET + 4, 85, Size, , 5)
+                                .SetzTextMM(TVolltext, Zeile, SPALTEDET + 4, 85, Size, 0, 5)
                             Next
                         End If
                         Dim String758 As String = Akte.Par758AG
@@ -1481,7 +1485,7 @@ Public Class frmSchuldnerSuche
                         Zeile += 4
                         If Akte.HatGlVertreter Then
                             .mm(Zeile, Spalte1, "Gläubiger:", Size, 1)
-                            SizeD = Akte.Glaeubiger.DruckenKompakt(Drucker, Zeile, SPALTE2, , Size, 195 - SPALTE2)
+                            SizeD = Akte.Glaeubiger.DruckenKompakt(Drucker, Zeile, SPALTE2, 0, Size, 195 - SPALTE2)
                             Zeile += (1 + SizeD)
                             .LinieMM(Zeile, SPALTE2, Zeile, 190, , , 10)
                         End If
@@ -1489,7 +1493,7 @@ Public Class frmSchuldnerSuche
                     Else
                         If Akte.HatGlVertreter Then
                             .mm(Zeile, Spalte1, "Gläubiger:", Size, 1)
-                            SizeD = Akte.Glaeubiger.DruckenKompakt(Drucker, Zeile, SPALTE2, , Size, 195 - SPALTE2)
+                            SizeD = Akte.Glaeubiger.DruckenKompakt(Drucker, Zeile, SPALTE2, 0, Size, 195 - SPALTE2)
                             Zeile += (5 + SizeD)
 
                         End If
@@ -1508,7 +1512,7 @@ Public Class frmSchuldnerSuche
                     Loop Until Found
 
                     If Not SchuldnerAdresse Is Nothing Then
-                        SizeD = SchuldnerAdresse.DruckenKompakt(Drucker, Zeile, SPALTE2, , Size, 195 - SPALTE2)
+                        SizeD = SchuldnerAdresse.DruckenKompakt(Drucker, Zeile, SPALTE2, 0, Size, 195 - SPALTE2)
                     End If
                     If Detailliert Then
                         If Len(Akte.Verfahrensnummer) > 0 Then
@@ -1541,11 +1545,11 @@ Public Class frmSchuldnerSuche
             If lView.SelectedItems.Count > 0 Then
                 DRNr = lView.SelectedItems(0).Text
                 If mRegister = GVDaten.Enums.eSperren.DR2 Then
-                    ProgID = GVDaten.Enums.ProgIDs.GV_DR_Zug_R2
+                    ProgID = GVDaten.Enums.ProgIDs.DR2BearbeitenAkte
                 ElseIf mRegister = GVDaten.Enums.eSperren.DR1 Then
-                    ProgID = GVDaten.Enums.ProgIDs.GV_DR_Zug
+                    ProgID = GVDaten.Enums.ProgIDs.DR1BearbeitenAkte
                 End If
-                If ProgID <> GVDaten.Enums.ProgIDs.ctnONE AndAlso Len(DRNr) > 0 Then
+                If ProgID <> CType(0, GVDaten.Enums.ProgIDs) AndAlso Len(DRNr) > 0 Then
                     WSStart.CallProgID(ProgID, "/DRNr:" & DRNr)
                 End If
             End If
@@ -1563,7 +1567,7 @@ Public Class frmSchuldnerSuche
             If lView.SelectedItems.Count > 0 Then
                 Dim A As DRAkte
                 Dim DRNr As String = lView.SelectedItems(0).Text
-                A = Allgemein.Register.Akte(GVDaten.Enums.eSperren.DR2, DRNr, False, Enums.AktenFehler.ctNoError, False)
+                A = Allgemein.Register.Akte(GVDaten.Enums.eSperren.DR2, DRNr, False, Enums.AktenFehler.keinFehler, False)
 
                 If A IsNot Nothing Then Allgemein.Erledigung(A, 0)
             End If
@@ -1653,7 +1657,7 @@ Public Class frmSchuldnerSuche
                 .RegistryName = "AssAnfrageSTA"
                 .FormCaption = "Quotelung drucken"
 
-                .Go(New GoParams(GoParams.ProgID, , , , GoParams.Icon))
+                .Go(New GoParams(GoParams.ProgID, , Declarations.MDITypes.Modal, , GoParams.Icon))
 
             End With
 
@@ -1697,10 +1701,10 @@ Public Class frmSchuldnerSuche
 
         With Drucker
             For i As Integer = 1 To UP
-                Akte = Allgemein.Register.Akte(mRegister, mToPrint(i), False, Enums.AktenFehler.ctNoError, False)
+                Akte = Allgemein.Register.Akte(mRegister, mToPrint(i), False, Enums.AktenFehler.keinFehler, False)
                 If Akte IsNot Nothing Then
                     With Akte
-                        If .Fehler = Enums.AktenFehler.ctNoError Then
+                        If .Fehler = Enums.AktenFehler.keinFehler Then
                             ' The debtor number comes from column 6 of the list row this case came
                             ' from.
                             LetzterSchuldner = clsRtm.IntVal(lView.Items(mSelIndex(i - 1)).SubItems(6).Text)
@@ -1731,7 +1735,7 @@ Public Class frmSchuldnerSuche
                 Else
                     If i = UP Then
                         .mm(Spalte1, 180, "Seite: " & CStr(mSeite))
-                        .mm(272, 15, clsCommon.Copyright, 6, , 90)
+                        .mm(272, 15, clsCommon.Copyright, 6, 0, 90)
                     End If
                 End If
             Next
@@ -1749,7 +1753,7 @@ Public Class frmSchuldnerSuche
         With Drucker
             .mm(Spalte1, 180, "Seite: " & CStr(mSeite), 8, 0, 0)
             mSeite += 1
-            .mm(272, 15, clsCommon.Copyright, 6, , 90)
+            .mm(272, 15, clsCommon.Copyright, 6, 0, 90)
 
             .AddPage()
             PrintHeaderAnfrage(Drucker, Zeile)
@@ -1790,7 +1794,7 @@ Public Class frmSchuldnerSuche
                     SendText = vbNullString
 
                     For i = 1 To mAnzahlAkten
-                        Akte = Allgemein.Register.Akte(mRegister, mToPrint(i), False, Enums.AktenFehler.ctNoError, False)
+                        Akte = Allgemein.Register.Akte(mRegister, mToPrint(i), False, Enums.AktenFehler.keinFehler, False)
                         If Akte IsNot Nothing Then
                             With Akte
                                 ' CheckSchuldner continues after LetzterSchuldner, so it must be
@@ -1839,7 +1843,7 @@ Public Class frmSchuldnerSuche
                         .TextLaenge = Len(SendText)
 
                         .RTFBox = clsRtm.ConvertTextToRtf(SendText) 'Nicht doppelt Verwenden
-                        .Duplex = Druck.eDruckAttribute.ctduDuplex
+                        .Duplex = Druck.eDruckAttribute.Duplex
                         .Vorschau = mPreview
                     End With
                     Nachrichten.DruckeNachricht(DirekteNachricht)
@@ -1863,7 +1867,7 @@ Public Class frmSchuldnerSuche
                     .TextLaenge = Len(SendText)
 
                     .RTFBox = clsRtm.ConvertTextToRtf(SendText) 'Nicht doppelt Verwenden
-                    .Duplex = Druck.eDruckAttribute.ctduDuplex
+                    .Duplex = Druck.eDruckAttribute.Duplex
                     .Vorschau = mPreview
                 End With
                 Nachrichten.DruckeNachricht(DirekteNachricht)
@@ -1906,7 +1910,7 @@ Public Class frmSchuldnerSuche
                 ReDim mDaten(5, HighBound)
 
                 For i = 0 To HighBound
-                    A = Allgemein.Register.Akte(mRegister, varTemp(i), False, Enums.AktenFehler.ctNoError, False)
+                    A = Allgemein.Register.Akte(mRegister, varTemp(i), False, Enums.AktenFehler.keinFehler, False)
                     If A IsNot Nothing Then
                         With A
                             mDaten(0, i) = Allgemein.MachDRNr6st(varTemp(i), False)
@@ -1978,7 +1982,7 @@ Public Class frmSchuldnerSuche
     Private Sub Assi_AssInitialize() Handles Assi.AssInitialize
 
         With Assi
-            .Symbol = wsIcons.eIcons.wsAkte
+            .Symbol = wsIcons.eIcons.DIENSTREGISTER_2
             .AutoTitleWidth = True
 
             .FormCaption = "Anfrage Staatsanwaltschaft / Gericht"
@@ -1990,7 +1994,7 @@ Public Class frmSchuldnerSuche
                 .AnzahlSchritte = 3
                 .Schritt(eAssiCtrls.apgParteien) = "Parteien / Titel"
                 .Schritt(eAssiCtrls.apgForderung) = "Ford. / Verm."
-                .Schritt(eAssiCtrls.apgFertigstellen) = WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.ctFertigstellen)
+                .Schritt(eAssiCtrls.apgFertigstellen) = WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Ready)
                 .AddCommand(myButtons.btnAssiVorschau, "&Vorschau", "Seitenansicht des Ausdrucks anzeigen", False, True, Nothing, Nothing, 0, False)
             End If
 
@@ -2094,7 +2098,7 @@ Public Class frmSchuldnerSuche
                     .CreateCheckbox(eAssiCtrls.ctAktFordHoeheDrucken, "Aktuelle &Forderungshöhe (abzgl. aller Zahlungen)", mAktFord)
                     .CreateCheckbox(eAssiCtrls.ctFordHoeheTagEingangDrucken, "F&orderungshöhe am Tag des Eingangs", mEingFord)
                     With .Data(eAssiCtrls.ctOptZahlungen)
-                        .TypeOfControl = Declarations.assControlType.ctOptions
+                        .TypeOfControl = Declarations.assControlType.eOptionButton
                         .Caption = "&Nur Summe und Anzahl der Zahlungen drucken|Alle &Zahlungen detailliert drucken"
                         .Result = CStr(mZahl)
                     End With
@@ -2102,9 +2106,9 @@ Public Class frmSchuldnerSuche
                     .CreateCheckbox(eAssiCtrls.ctErledigungDrucken, "&Erledigung drucken", mErl)
                     .CreateCheckbox(eAssiCtrls.ctErledigungsDatumDrucken, "E&rledigungsdatum drucken", mErlDat)
                     With .Data(eAssiCtrls.ctKuerzel)
-                        .TypeOfControl = Declarations.assControlType.ctEditfield
+                        .TypeOfControl = Declarations.assControlType.eEditField
                         .MaxLength = DBs.KuerzelLength
-                        .Typ = Declarations.eEditfieldTypen.ctString
+                        .Typ = Declarations.eEditfieldTypen.typALLES
                         .Caption = "&Textkürzel"
                         .Extensions = "@1" & DBs.Texte.DBName & ":" & CStr(DBs.Texte.Control.IndexNr(1)) & ":Nachrichtentexte:0=" & CStr(1)
                         .Hilfe = vbCr & "Geben Sie hier ein Textkürzel ein (F3 = Datenbankzugriff). wenn Sie einen speziellen Text als Anlage drucken möchten."
@@ -2224,13 +2228,13 @@ Public Class frmSchuldnerSuche
                 If mJahr <= 0 Then mJahr = clsRtm.IntVal(Strings.Right(clsCommon.DA8, 4))
                 If mSuchTyp = eSuchTyp.stName Then
                     If Not txtVon.EingabeChecken() Then
-                        clsRtm.WSMsgBox("Ungültiges Datum angegeben.", "Fehleingabe", , Declarations.TDStandardIcon.ctCritical)
+                        clsRtm.WSMsgBox("Ungültiges Datum angegeben.", "Fehleingabe", , Declarations.TDStandardIcon.[Critical])
                         loading = False
                         clsRtm.WSSetFocus(txtVon)
                         Exit Sub
                     End If
                     If Not txtBis.EingabeChecken() Then
-                        clsRtm.WSMsgBox("Ungültiges Datum angegeben.", "Fehleingabe", , Declarations.TDStandardIcon.ctCritical)
+                        clsRtm.WSMsgBox("Ungültiges Datum angegeben.", "Fehleingabe", , Declarations.TDStandardIcon.[Critical])
                         loading = False
                         clsRtm.WSSetFocus(txtBis)
                         Exit Sub
@@ -2256,7 +2260,7 @@ Public Class frmSchuldnerSuche
 
                     If Me.BisDatum < Me.VonDatum AndAlso Me.BisDatum > 0 Then
                         loading = False
-                        clsRtm.WSMsgBox("Bis-Datum liegt vor Von-Datum.", "Fehleingabe", , Declarations.TDStandardIcon.ctCritical)
+                        clsRtm.WSMsgBox("Bis-Datum liegt vor Von-Datum.", "Fehleingabe", , Declarations.TDStandardIcon.[Critical])
                         clsRtm.WSSetFocus(txtBis)
                         Exit Sub
                     End If
@@ -2293,7 +2297,7 @@ Public Class frmSchuldnerSuche
             Case myButtons.btnErledigung
                 ShowErledigung()
             Case myButtons.btnHistory
-                WSStart.CallProgID(GVDaten.Enums.ProgIDs.Register, clsRtm.ConvertToDict("/Object:Akte", True))
+                WSStart.CallProgID(GVDaten.Enums.ProgIDs.DRHistory, clsRtm.ConvertToDict("/Object:Akte", True))
         End Select
         loading = False
     End Sub
@@ -2474,7 +2478,7 @@ Public Class frmSchuldnerSuche
     ''' </summary>
     Private Sub mPrinterAssi_Preview(DevName As String, Schacht As Integer, Duplex As Boolean) Handles mPrinterAssi.Preview
 
-        mPrinterAssi_Ready(DevName, Schacht, True, 1, Duplex, Nothing, Enums.eNachrichtenVersand.ctDrucken)
+        mPrinterAssi_Ready(DevName, Schacht, True, 1, Duplex, Nothing, Enums.eNachrichtenVersand.nvDrucken)
 
     End Sub
     ''' <summary>
@@ -2508,7 +2512,7 @@ Public Class frmSchuldnerSuche
         With Drucker
             For i = 0 To UBound(mToPrint)
                 If i <= lView.Items.Count - 1 Then
-                    Akte = Allgemein.Register.Akte(mRegister, mToPrint(i), False, Enums.AktenFehler.ctNoError, False)
+                    Akte = Allgemein.Register.Akte(mRegister, mToPrint(i), False, Enums.AktenFehler.keinFehler, False)
                     If Not Akte Is Nothing Then
 
                         With lView.Items(mSelIndex(i))

@@ -31,11 +31,11 @@ Partial Public Class clsNummernAnpassung
 
                     .Elemente = 1
                     With .Data(1)
-                        .IconID = wsIcons.eIcons.DatenratVerzeichnis
+                        .IconID = wsIcons.eIcons.DIENSTREGISTER_BEARBEITEN
                         .UseWidth = -1
                         .UseHeight = -1
 
-                        .TypeOfControl = assControlType.csLabel
+                        .TypeOfControl = assControlType.eRTFLabel
 
                         Ctrl = "~fACHTUNG, wichtiger Hinweis:~f" & vbNewLine & vbNewLine
                         ' With DR1imDR2 set, DR-I gets no warning line of its own here, and page 2
@@ -64,7 +64,7 @@ Partial Public Class clsNummernAnpassung
                         ' always Data(3) yet is labelled "2." when DR1imDR2 is set.
                         nr = 1
                         .Caption = "&" & nr.ToString & ". Das Dienstregister II (" & If(mNew(1) > 0, CStr(mNew(1)) & " Akten", "leer") & ") zurücksetzen"
-                        .TypeOfControl = assControlType.csCheckBox
+                        .TypeOfControl = assControlType.eChkBox
 
                         ' Restores the earlier choice when the user comes back to this page.
                         If mDelDRII Then .Result = "1"
@@ -74,13 +74,13 @@ Partial Public Class clsNummernAnpassung
                     If Allgemein.Schalter.DR1imDR2 Then
                         ' Slot 2 stays as plain text so Data(3) to Data(6) keep matching mNew and
                         ' the mDel flags; mDelDRI is cleared so an earlier choice is not shown.
-                        .Data(2).TypeOfControl = assControlType.csOnlyText
+                        .Data(2).TypeOfControl = assControlType.eNothing
                         mDelDRI = False
                     Else
                         nr += 1
                         With .Data(2)
                             .Caption = "&" & nr.ToString & ". Das Dienstregister I (" & If(mNew(2) > 0, CStr(mNew(2)) & " Akten", "leer") & ") zurücksetzen"
-                            .TypeOfControl = assControlType.csCheckBox
+                            .TypeOfControl = assControlType.eChkBox
 
                             If mDelDRI Then .Result = "1"
 
@@ -90,7 +90,7 @@ Partial Public Class clsNummernAnpassung
                     With .Data(3)
                         nr += 1
                         .Caption = "&" & nr.ToString & ". Das Kassenbuch II (" & If(mNew(3) > 0, CStr(mNew(3)) & " Buchungen", "leer") & ") zurücksetzen"
-                        .TypeOfControl = assControlType.csCheckBox
+                        .TypeOfControl = assControlType.eChkBox
 
                         If mDelKBII Then .Result = "1"
 
@@ -99,7 +99,7 @@ Partial Public Class clsNummernAnpassung
                     With .Data(4)
                         nr += 1
                         .Caption = "&" & nr.ToString & ". Das Kassenbuch I (" & If(mNew(4) > 0, CStr(mNew(4)) & " Buchungen", "leer") & ") zurücksetzen"
-                        .TypeOfControl = assControlType.csCheckBox
+                        .TypeOfControl = assControlType.eChkBox
 
                         If mDelKBI Then .Result = "1"
 
@@ -108,7 +108,7 @@ Partial Public Class clsNummernAnpassung
                     With .Data(5)
                         nr += 1
                         .Caption = "&" & nr.ToString & ". Die Lastschriftenliste auf Nr. 1 zurücksetzen (Aktuell: " & CStr(mNew(5)) & ")."
-                        .TypeOfControl = assControlType.csCheckBox
+                        .TypeOfControl = assControlType.eChkBox
 
                         If mDelLastschrift Then .Result = "1"
 
@@ -117,7 +117,7 @@ Partial Public Class clsNummernAnpassung
                     With .Data(6)
                         nr += 1
                         .Caption = "&" & nr.ToString & ". Die Überweisungsliste auf Nr. 1 zurücksetzen (Aktuell: " & CStr(mNew(6)) & ")."
-                        .TypeOfControl = assControlType.csCheckBox
+                        .TypeOfControl = assControlType.eChkBox
 
                         If mDelUeberweisung Then .Result = "1"
 
@@ -127,16 +127,16 @@ Partial Public Class clsNummernAnpassung
                     ' Title and help are only replaced when page 2 recorded at least one choice.
                     If mGeaendert Then
                         Titel = "Geändert wurden folgende Werte"
-                        Hilfe = "Die Daten sind noch nicht geändert. Wenn Sie auf " & OptText(StandardText(StringIDs.csButton_Weiter_F3)) & " klicken, werden die Änderungen durchgeführt."
+                        Hilfe = "Die Daten sind noch nicht geändert. Wenn Sie auf " & OptText(StandardText(StringIDs.[Next])) & " klicken, werden die Änderungen durchgeführt."
                     End If
 
                     .Elemente = 1
                     With .Data(1)
-                        .IconID = wsIcons.eIcons.DatenratVerzeichnis
+                        .IconID = wsIcons.eIcons.DIENSTREGISTER_BEARBEITEN
                         .UseWidth = -1
                         .UseHeight = -1
 
-                        .TypeOfControl = assControlType.csLabel
+                        .TypeOfControl = assControlType.eRTFLabel
 
                         Ctrl = "~fZusammenfassung:~f" & vbNewLine & vbNewLine
 

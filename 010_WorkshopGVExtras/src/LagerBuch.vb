@@ -87,6 +87,7 @@ Public Class clsLagerbuch
     Private mSchacht As Integer
     Private mAnzahlDrucke As Integer
     Private mSeite As Integer
+    Private mNurSatz As WSRtmNet.clsWSRecord
     Public Sub New()
         MyBase.New()
         FRMRELEASE = "2.0"
@@ -112,10 +113,10 @@ Public Class clsLagerbuch
                 With frmGrid
                     .Caption = "Lagerbuch"
                     .ButtonsRight = True
-                    .ChangeButton(eButtons.btnBearbeiten, clsRtm.StandardText(Declarations.StringIDs.STANDARD_TXT_UPDATE), "Diesen Datensatz bearbeiten")
-                    .AddCommand(eButtons.btnNeu, clsRtm.StandardText(Declarations.StringIDs.STANDARD_TXT_ADD), "Neuen Datensatz erfassen")
-                    .AddCommand(eButtons.btnVorschau, clsRtm.StandardText(Declarations.StringIDs.STANDARD_TXT_PREVIEW), "Drucken des aktuellen Datensatzes als Vorschau")
-                    .AddCommand(eButtons.btnDrucken, clsRtm.StandardText(Declarations.StringIDs.STANDARD_TXT_PRINT), "Drucken des aktuellen Datensatzes")
+                    .ChangeButton(eButtons.btnBearbeiten, clsRtm.StandardText(Declarations.StringIDs.Edit), "Diesen Datensatz bearbeiten")
+                    .AddCommand(eButtons.btnNeu, clsRtm.StandardText(Declarations.StringIDs.New), "Neuen Datensatz erfassen")
+                    .AddCommand(eButtons.btnVorschau, clsRtm.StandardText(Declarations.StringIDs.Preview), "Drucken des aktuellen Datensatzes als Vorschau")
+                    .AddCommand(eButtons.btnDrucken, clsRtm.StandardText(Declarations.StringIDs.Print), "Drucken des aktuellen Datensatzes")
                     .AddCommand(eButtons.btnReorganisation, "&Organisation", "Reorganisieren der Datenbank")
                     .Go(GoParams)
                 End With
@@ -140,13 +141,13 @@ Public Class clsLagerbuch
                 For Each FileName In FileNames
                     Sp.Add(New SelectboxItem(clsRtm.FileName(FileName, False)))
                 Next
-                clsRtm.SelectBox(Sp, "Wählen Sie ein Lagerbuch", mSelect)
+                clsRtm.SelectBox(Sp, "Wählen Sie ein Lagerbuch", mSelect, Nothing)
                 ' The selection is 1-based. A value of 0 means nothing was chosen, so mPfad
                 ' stays empty and the function returns False.
                 If (mSelect > 0) Then
                     mPfad = FileNames(mSelect - 1)
                     mDB = clsRtm.OpenWSDB(mPfad)
-                    If Not mDB Is Nothing Then mIndex = mDB.Records.Index
+                    If Not mDB Is Nothing Then mIndex = mDB.Records.Index(0)
                 End If
             End If
         Catch ex As Exception
@@ -187,11 +188,11 @@ Public Class clsLagerbuch
             If WSAllgemeinCode.ReadCTLFromDB("Lagerbuch", SB) > 0 Then
                 With frmEingabe
                     .Owner = Me
-                    .AddButton(eButtons.btnDSVorschau, clsRtm.StandardText(Declarations.StringIDs.STANDARD_TXT_PREVIEW), "Seitensnasicht des Datensatzes")
-                    .AddButton(eButtons.btnDSDrucken, clsRtm.StandardText(Declarations.StringIDs.STANDARD_TXT_PRINT), "Druckt diesen Datensatz")
+                    .AddButton(eButtons.btnDSVorschau, clsRtm.StandardText(Declarations.StringIDs.Preview), "Seitensnasicht des Datensatzes")
+                    .AddButton(eButtons.btnDSDrucken, clsRtm.StandardText(Declarations.StringIDs.Print), "Druckt diesen Datensatz")
                     If Allgemein.InitDialogRest(frmEingabe, "Lagerbuch", SB) Then
                         .Record = Rec
-                        .Go(New GoParams(GoParams.ProgID), "Lagerbuch", "frmLagerbuch")
+                        .Go(New GoParams(GoParams.ProgID), "Lagerbuch", "frmLagerbuch", False, False)
                     Else
                         frmEingabe.Schliessen()
                         frmEingabe = Nothing
@@ -219,7 +220,129 @@ Public Class clsLagerbuch
             End With
         End If
     End Sub
-    Private Sub DruckeLagerBuch()
+    ''' <summary>
+    ''' Prints the ledger, or with Satz only that record, as a landscape list in the columns
+    ''' Spalte1 to SPALTE9. The preview goes straight to the screen; printing asks for the
+    ''' printer first (PrintAssi, the choice kept under REGKEY).
+    ''' </summary>
+    Private Sub DruckeLagerBuch(Optional Satz As WSRtmNet.clsWSRecord = Nothing)
+        mNurSatz = Satz
+        If mPreview Then
+            DruckeSeiten()
+        Else
+            mDruckerName = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+            mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+            mDuplex = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex"))
+            mAnzahlDrucke = Math.Max(1, clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke")))
+            PrintAssi = New WSRtmNet.frmWSAssistent
+            With PrintAssi
+                .Owner = Me
+                .RegistryName = "AssLagerbuchDruck"
+                .FormCaption = "Lagerbuch drucken"
+                .AnzahlSchritte = 1
+                .Schritt(aAssiControls.apgDrucker) = "Drucker"
+                .Go(New GoParams(GoParams.ProgID, Nothing, Declarations.MDITypes.NoMDICHild, Me, GoParams.Icon, Nothing))
+            End With
+        End If
+    End Sub
+
+    Private Sub DruckeSeiten()
+        mDrucker = New WSRtmNet.Druck(frmGrid, "Lagerbuch", If(mPreview, 1, mAnzahlDrucke), mPreview, mDruckerName, mSchacht)
+        With mDrucker
+            .PageOrientation = WSRtmNet.Druck.ePageOrientation.Landscape
+            .Duplex = If(mDuplex <> 0, Drawing.Printing.Duplex.Vertical, Drawing.Printing.Duplex.Default)
+            .Copytype = WSRtmNet.Druck.eCopyTypes.NoCopy
+        End With
+        mSeite = 0
+        Kopfzeilen()
+        If mNurSatz Is Nothing Then
+            mIndex.ActionLoop(Nothing, Nothing, True, Nothing, False)
+        Else
+            DruckeSatz(mNurSatz)
+        End If
+        mDrucker.mm(MAXZEILE + 5, Spalte1, clsCommon.Copyright, 6, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+        mZeile = 0
+        mDrucker.Print(-1)
+    End Sub
+
+    ''' <summary>
+    ''' Title, page number and column heads; from the second page on a new page comes first.
+    ''' </summary>
+    Private Sub Kopfzeilen()
+        Dim Koepfe() As String = {"Lfd.Nr.", "DR-Nr.", "Parteien", "Gegenstände", "Lagerort", "Eingelagert", "Ausgelagert", "Erledigung", "Bemerkungen"}
+        Dim Spalten() As Double = {Spalte1, SPALTE2, SPALTE3, SPALTE4, SPALTE5, SPALTE6, SPALTE7, SPALTE8, SPALTE9}
+        Dim i As Integer
+        With mDrucker
+            If mSeite > 0 Then
+                .mm(MAXZEILE + 5, Spalte1, clsCommon.Copyright, 6, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+                .AddPage()
+            End If
+            mSeite += 1
+            mZeile = StartZeile
+            .mm(mZeile, Spalte1, "Lagerbuch " & clsRtm.FileName(mPfad, False), 12, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
+            .mm(mZeile, RR, "Seite " & mSeite, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+            mZeile += 7
+            For i = 0 To UBound(Koepfe)
+                .mm(mZeile, Spalten(i), Koepfe(i), 9, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
+            Next
+            mZeile += 5
+            .LinieMM(mZeile, Spalte1, mZeile, RR, 10)
+            mZeile += 2
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' One record in the nine columns; long texts wrap within their column, and a record that
+    ''' does not fit on the page starts the next one.
+    ''' </summary>
+    Private Sub DruckeSatz(Rec As WSRtmNet.clsWSRecord)
+        Dim Spalten() As Double = {Spalte1, SPALTE2, SPALTE3, SPALTE4, SPALTE5, SPALTE6, SPALTE7, SPALTE8, SPALTE9, RR}
+        Dim Hoehe As Double, z As Double
+        Dim i As Integer, Messen As Integer
+        Dim Inhalt As String
+        For Messen = 1 To 0 Step -1
+            For i = 0 To 8
+                z = mZeile
+                Inhalt = ClearMemo(Rec.Fields(i + 1))
+                If i + 1 = eLagerBuch.fLBEingelagertAm OrElse i + 1 = eLagerBuch.fLBAusgelagertAm Then Inhalt = clsCommon.DateTo8(Inhalt)
+                If Len(Inhalt) > 0 Then Hoehe = Math.Max(Hoehe, mDrucker.SetzTextMM(Inhalt, z, Spalten(i), Spalten(i + 1) - Spalten(i) - 1, 8,
+                                                                                     WSRtmNet.Druck.eWSDruckKonstantenVB6.wsNormal, 0, Messen = 1, False, Drawing.Color.Black))
+            Next
+            If Messen = 1 AndAlso mZeile + Hoehe > MAXZEILE Then Kopfzeilen()
+        Next
+        mZeile += Hoehe + 1
+        mDrucker.LinieMM(mZeile, Spalte1, mZeile, RR, 5)
+        mZeile += 1.5
+    End Sub
+
+    ''' <summary>
+    ''' The print loop of DruckeSeiten walks the ledger's index; deleted records stay out.
+    ''' </summary>
+    Private Sub mIndex_Action(ByVal Record As WSRtmNet.clsWSRecord, ByRef Zusatz As Object) Handles mIndex.Action
+        If mZeile > 0 AndAlso Not Record.Deleted Then DruckeSatz(Record)
+    End Sub
+
+    Private Sub PrintAssi_AssLoadPage(Page As Integer, ByRef Titel As String, ByRef Hilfe As String) Handles PrintAssi.AssLoadPage
+        Titel = "Drucker wählen"
+        PrintAssi.Elemente = 1
+        PrintAssi.CreateWSPrinter(aAssiControls.fldPrinter, mDruckerName, mSchacht, mAnzahlDrucke, True, mDuplex <> 0, False, False, Nothing, Nothing, -1)
+    End Sub
+
+    Private Sub PrintAssi_AssSaveResults(Page As Integer) Handles PrintAssi.AssSaveResults
+        With PrintAssi.Data(aAssiControls.fldPrinter)
+            mDruckerName = .Druckername
+            mSchacht = .Schacht
+            mAnzahlDrucke = .AnzahlDrucke
+            mDuplex = If(.Duplex, 1, 0)
+        End With
+    End Sub
+
+    Private Sub PrintAssi_AssReady() Handles PrintAssi.AssReady
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDruckerName)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex", mDuplex)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
+        DruckeSeiten()
     End Sub
 
     Private Function ClearMemo(A As String, Optional ByRef DelCount As Integer = 0) As String
@@ -266,6 +389,13 @@ Public Class clsLagerbuch
         PrintAssi = Nothing
     End Sub
 
+    ''' <summary>
+    ''' Closing the ledger's grid ends the component; DisposeWS closes the ledger database.
+    ''' </summary>
+    Private Sub frmGrid_DisposeWS(ByVal sender As Object, ByRef Cancel As Boolean) Handles frmGrid.DisposeWS
+        Me.Dispose()
+    End Sub
+
     Private Sub frmGrid_CommandClick(ByVal sender As Object, e As WSCommandClickEventArgs) Handles frmGrid.CommandClick
         Static BinEnter As Boolean
         Dim rc As Integer
@@ -298,6 +428,10 @@ Public Class clsLagerbuch
     Private Sub frmEingabe_CommandClick(ByVal sender As Object, e As WSCommandClickEventArgs) Handles frmEingabe.CommandClick
         Select Case e.ID
             Case eButtons.btnDSDrucken, eButtons.btnDSVorschau
+                ' The record as it stands in the mask.
+                frmEingabe.UpdateRecord(Nothing)
+                mPreview = (e.ID = eButtons.btnDSVorschau)
+                DruckeLagerBuch(frmEingabe.Record)
             Case eButtons.btnOK
                 SaveDS()
         End Select
@@ -312,13 +446,13 @@ Public Class clsLagerbuch
                 A = frmEingabe.Text(Index)
                 If Len(A) > 0 Then
                     ' Akte lesen und Parteien eintragen
-                    GV = Allgemein.Register.Akte(Enums.eSperren.None, A, False, Fehler)
+                    GV = Allgemein.Register.Akte(Enums.eSperren.DR2, A, False, Fehler)
                     If GV Is Nothing Then
                         Select Case Fehler
                             ' The lookup can return no case file without reporting an error,
                             ' and in that case no message is shown.
-                            Case Enums.AktenFehler.NoError
-                            Case Enums.AktenFehler.RecordNotfound
+                            Case Enums.AktenFehler.keinFehler
+                            Case Enums.AktenFehler.AkteNichtVorhanden
                                 clsRtm.WSMsgBox("Die Akte " & A & " ist nicht vorhanden.")
                             Case Else
                                 clsRtm.WSMsgBox("Die Akte " & A & " kann nicht gelesen werden.")

@@ -17,19 +17,19 @@ Public Class Start_Extras
 		' Every entry below attaches to this Extras menu, so the menu must be created before them.
 		Dim extras = WSStart.SetMenuItem(99000, "E&xtras", Nothing, 92000, Nothing)
 
-		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99021, "Datens&icherung/Rückspeicherung", "Vollständige Sicherung/Rückspeicherung eines Datenbestandes", wsIcons.eIcons.Datensicherung, "", -1, "", Keys.None, False, Nothing, False, Nothing))
-		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99007, "&Gerichtsadressen", "", wsIcons.eIcons.Woerterbuch, "", -1, "", Keys.None, False, Nothing, True, Nothing))
-		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99114, "Aufr&äumen alter Daten", "Alle nicht mehr erforderlichen Daten werden gelöscht", wsIcons.eIcons.CleanUp, "", -1, "", Keys.None, False, Nothing, True, Nothing))
-		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99017, "&Nummernanpassung", "Setzt Dienstregister, Kassenbücher, Überweisungs- oder Lastschriftenlisten zurück", wsIcons.eIcons.Nummernkreise, "", -1, "", Keys.None, False, Nothing, True, Nothing))
-		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99016, "&Lagerbuch", "Zeigt das aktuelle Lagerbuch an", wsIcons.eIcons.Lagerbuch, "", -1, "", Keys.None, False, Nothing, False, Nothing))
-		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99202, "Gerichts&-AZ bearbeiten", "Aktenzeichen der Gerichte bearbeiten", wsIcons.eIcons.ZAGAZ, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99021, "Datens&icherung/Rückspeicherung", "Vollständige Sicherung/Rückspeicherung eines Datenbestandes", wsIcons.eIcons.SAFE, "", -1, "", Keys.None, False, Nothing, False, Nothing))
+		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99007, "&Gerichtsadressen", "", wsIcons.eIcons.BIBLIOTHEK, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99114, "Aufr&äumen alter Daten", "Alle nicht mehr erforderlichen Daten werden gelöscht", wsIcons.eIcons.DATENBESTAENDE_AUFRAEUMEN, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99017, "&Nummernanpassung", "Setzt Dienstregister, Kassenbücher, Überweisungs- oder Lastschriftenlisten zurück", wsIcons.eIcons.KORREKTUR, "", -1, "", Keys.None, False, Nothing, True, Nothing))
+		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99016, "&Lagerbuch", "Zeigt das aktuelle Lagerbuch an", wsIcons.eIcons.KOFFER, "", -1, "", Keys.None, False, Nothing, False, Nothing))
+		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99202, "Gerichts&-AZ bearbeiten", "Aktenzeichen der Gerichte bearbeiten", wsIcons.eIcons.DIENSTREGISTER_BEARBEITEN, "", -1, "", Keys.None, False, Nothing, True, Nothing))
 		' Ctrl+M here and Ctrl+T on the next entry are the shortcuts for map and phone lookup of
 		' the current address.
-		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99200, "Zeige in Karte", "aktuelle Adresse in Karte zeigen", wsIcons.eIcons.Map, "/Object:Adresse /Function:Map", -1, "", Keys.Control Or Keys.M, False, Nothing, False, Nothing))
+		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99200, "Zeige in Karte", "aktuelle Adresse in Karte zeigen", wsIcons.eIcons.ADRESSE_AUF_KARTE, "/Object:Adresse /Function:Map", -1, "", Keys.Control Or Keys.M, False, Nothing, False, Nothing))
 		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99201, "Suche Telefonnummer", "sucht zur aktuellen Adresse die Telefonnummer", wsIcons.eIcons.Telefon, "/Object:Adresse /Function:Tel", -1, "", Keys.Control Or Keys.T, False, Nothing, False, Nothing))
 		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99106, "Adressen aus Register hinz&ufügen", "Mit dieser Funktion werden Adressen aus dem Dienstregister zur Adressdatenbank hinzugefügt", wsIcons.eIcons.Adressbuch, "", -1, "", Keys.None, False, Nothing, False, Nothing))
-		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99110, "Suche nach EV-/&Insolvenz-Daten in Stammadressen", "Durchsucht die Stammadressen nach abgegebenen EV's bzw. Insolvenzen", wsIcons.eIcons.Insolvenz, "", -1, "", Keys.None, False, Nothing, False, Nothing))
-		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99020, "Dokumentensicherung", "", wsIcons.eIcons.DokumenteSicherung, "", -1, "", Keys.None, False, Nothing, False, Nothing))
+		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99110, "Suche nach EV-/&Insolvenz-Daten in Stammadressen", "Durchsucht die Stammadressen nach abgegebenen EV's bzw. Insolvenzen", wsIcons.eIcons.SCHULDNER_SUCHEN, "", -1, "", Keys.None, False, Nothing, False, Nothing))
+		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99020, "Dokumentensicherung", "", wsIcons.eIcons.DOKUMENTENMANAGEMENT, "", -1, "", Keys.None, False, Nothing, False, Nothing))
 
 
 		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99299, "Test", "", -1, "", -1, "", Keys.None, False, Nothing, False, Nothing))
@@ -46,7 +46,8 @@ Public Class Start_Extras
 				Return New clsLagerbuch
 			Case 99017
 				Return New clsNummernAnpassung
-			Case 99021
+			' 99010 (backup) and 99011 (restore), which 014 and clsCleanUp call, run the same wizard.
+			Case 99021, 99010, 99011
 				Return New clsDatensicherung
 			Case 99020
 				Return New clsDokuSicherung

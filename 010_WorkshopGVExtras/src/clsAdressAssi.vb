@@ -445,8 +445,8 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
 
                 With .Data(UseElement + 0)
                     If mUseWidth <> 0 Then .UseWidth = mUseWidth
-                    .TypeOfControl = assControlType.TypeEditField
-                    .Typ = eEditfieldTypen.Text
+                    .TypeOfControl = assControlType.eEditField
+                    .Typ = eEditfieldTypen.typALLES
                     .Caption = "Name &1"
                     .MaxLength = DBs.AdressLength
                     .Extensions = Ext
@@ -460,24 +460,24 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
                 End With
                 With .Data(UseElement + 1)
                     If mUseWidth <> 0 Then .UseWidth = mUseWidth
-                    .TypeOfControl = assControlType.TypeEditField
-                    .Typ = eEditfieldTypen.Text
+                    .TypeOfControl = assControlType.eEditField
+                    .Typ = eEditfieldTypen.typALLES
                     .Caption = "Name &2"
                     .MaxLength = DBs.AdressLength
                     .Result = Adresse.Name2
                 End With
                 With .Data(UseElement + 2)
                     If mUseWidth <> 0 Then .UseWidth = mUseWidth
-                    .TypeOfControl = assControlType.TypeEditField
-                    .Typ = eEditfieldTypen.Text
+                    .TypeOfControl = assControlType.eEditField
+                    .Typ = eEditfieldTypen.typALLES
                     .Caption = "&Straße"
                     .MaxLength = DBs.AdressLength
                     .Result = Adresse.Strasse
                 End With
                 With .Data(UseElement + 3)
                     If mUseWidth <> 0 Then .UseWidth = mUseWidth
-                    .TypeOfControl = assControlType.TypeEditField
-                    .Typ = eEditfieldTypen.Text
+                    .TypeOfControl = assControlType.eEditField
+                    .Typ = eEditfieldTypen.typALLES
                     .Caption = "PLZ / &Ort"
                     .MaxLength = DBs.AdressLength
                     .Result = Adresse.PLZOrt
@@ -486,8 +486,8 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
                 If mMitAktenzeichen Then
                     With .Data(mFeldAZ)
                         If mUseWidth <> 0 Then .UseWidth = mUseWidth
-                        .TypeOfControl = assControlType.TypeEditField
-                        .Typ = eEditfieldTypen.Text
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .Caption = "&Az"
                         .MaxLength = 30
                         .Result = Adresse.Az
@@ -497,9 +497,9 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
                 If mMitBank Then
                     With .Data(mFeldBank)
                         If mUseWidth <> 0 Then .UseWidth = mUseWidth
-                        .TypeOfControl = assControlType.TypeEditField
+                        .TypeOfControl = assControlType.eEditField
                         .Decimals = 1
-                        .Typ = eEditfieldTypen.Text
+                        .Typ = eEditfieldTypen.typALLES
                         .Caption = "&IBAN"
                         .Extensions = "@0KI"
                         .ShowUpDown = False
@@ -509,8 +509,8 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
                     End With
                     With .Data(mFeldBank + 1)
                         If mUseWidth <> 0 Then .UseWidth = mUseWidth
-                        .TypeOfControl = assControlType.TypeEditField
-                        .Typ = eEditfieldTypen.Text
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .Caption = "&Bank"
                         .MaxLength = 27
                         .Extensions = "@1" & DBs.BankenVerzeichnis.DBName & ":2::0=2,1=5:2"
@@ -518,8 +518,8 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
                     End With
                     With .Data(mFeldBank + 2)
                         If mUseWidth <> 0 Then .UseWidth = mUseWidth
-                        .TypeOfControl = assControlType.TypeEditField
-                        .Typ = eEditfieldTypen.Text
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .Decimals = 1
                         .Caption = "BI&C"
                         .ShowUpDown = False
@@ -533,8 +533,8 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
                 If mMitTelefon Then
                     With .Data(mFeldTelefon)
                         If mUseWidth <> 0 Then .UseWidth = mUseWidth
-                        .TypeOfControl = assControlType.TypeEditField
-                        .Typ = eEditfieldTypen.Telefon
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typTELEFON
                         .Caption = "&Telefon"
                         .Result = Adresse.Telefon
                     End With
@@ -543,8 +543,8 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
                 If mMitFax Then
                     With .Data(mFeldFax)
                         If mUseWidth <> 0 Then .UseWidth = mUseWidth
-                        .TypeOfControl = assControlType.TypeEditField
-                        .Typ = eEditfieldTypen.Telefon
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typTELEFON
                         .Caption = "Fa&x-Nr."
                         .Result = Adresse.Fax
                     End With
@@ -553,11 +553,11 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
                 If mMitEmail Then
                     With .Data(mFeldeMail)
                         If mUseWidth <> 0 Then .UseWidth = mUseWidth
-                        .TypeOfControl = assControlType.TypeEditField
+                        .TypeOfControl = assControlType.eEditField
                         ' Extensions has to be set before the branch below, because that
                         ' branch prefixes the current value.
                         .Extensions = "@630"
-                        .Typ = eEditfieldTypen.Text
+                        .Typ = eEditfieldTypen.typALLES
                         ' The same slot and Adresse.Email carry the SAFE-ID when MitEGVP is
                         ' set; only the caption and extension differ.
                         If mMitEGVP Then

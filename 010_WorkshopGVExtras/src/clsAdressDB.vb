@@ -206,14 +206,14 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 							If Not frmStammAdressen.Record Is Nothing Then Suchstring = frmStammAdressen.Record.Fields(DBs.fAdrLetzteAkte)
 						End If
 						If Len(Suchstring) > 0 Then
-							Return Register.Akte(eSperren.Letzter, Suchstring, False)
+							Return Register.Akte(eSperren.DR2, Suchstring, False)
 						End If
 					ElseIf Caller Is frmStammGrid Then
 						ZSatz = frmStammGrid.Record
 						If Not ZSatz Is Nothing Then
 							Suchstring = ZSatz.Fields(DBs.fAdrLetzteAkte)
 							If Len(Suchstring) > 0 Then
-								Return Register.Akte(eSperren.Letzter, Suchstring, False)
+								Return Register.Akte(eSperren.DR2, Suchstring, False)
 							End If
 							ZSatz = Nothing
 						End If
@@ -222,7 +222,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 						If Not ZSatz Is Nothing Then
 							Suchstring = ZSatz.Fields(DBs.fAdrLetzteAkte)
 							If Len(Suchstring) > 0 Then
-								Return Register.Akte(eSperren.Letzter, Suchstring, False)
+								Return Register.Akte(eSperren.DR2, Suchstring, False)
 							End If
 							ZSatz = Nothing
 						End If
@@ -271,7 +271,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 		End Get
 	End Property
 
-	Public WriteOnly Property Suchbegriff As Object
+	Public WriteOnly Property Suchbegriff As Object Implements iSortHelper.Suchbegriff
 		Set(ByVal value As Object)
 		End Set
 	End Property
@@ -297,7 +297,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 		Dim AnredeB As String = String.Empty
 
 		mVoreinstellungStaat = UCase(Trim(Allgemein.Options.Sachaufklaerung.StandardGeburtsstaat))
-		IstSchuldner = (Typ = Enums.eAdresse.Schuldner)
+		IstSchuldner = (Typ = Enums.eAdresse.Schldner)
 		If Not Record Is Nothing Then
 			mTyp = Typ
 			mLoading = True
@@ -316,7 +316,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 				' values below see the current layout.
 				KonvertRecord(Record)
 
-				If IntVal(.Fields(DBs.fAdrTyp)) = Enums.eAdresse.Schuldner OrElse Typ = Enums.eAdresse.Schuldner Then
+				If IntVal(.Fields(DBs.fAdrTyp)) = Enums.eAdresse.Schldner OrElse Typ = Enums.eAdresse.Schldner Then
 					If Len(mVoreinstellungStaat) > 0 AndAlso Len(.Fields(DBs.fAdrGeburtsStaat)) = 0 Then
 						.Fields(DBs.fAdrGeburtsStaat) = mVoreinstellungStaat
 					End If
@@ -377,10 +377,10 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 					' the stored focus field is not read in that case.
 					Maske = DBs.Adressen.Masken.Maske("Extended")
 				ElseIf Len(mFocusField) = 0 Then
-					If Typ = Enums.eAdresse.Schuldner Then
-						mFocusField = RegLesen(RegConstants.HKEY_CURRENT_USER, REGKEYADR, "FocusFieldExt")
+					If Typ = Enums.eAdresse.Schldner Then
+						mFocusField = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEYADR, "FocusFieldExt")
 					Else
-						mFocusField = RegLesen(RegConstants.HKEY_CURRENT_USER, REGKEYADR, "FocusFieldSonstige")
+						mFocusField = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEYADR, "FocusFieldSonstige")
 					End If
 				End If
 
@@ -413,7 +413,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 					If frmExtended Is Nothing Then
 						frmExtended = New IOM("frmExtended")
 						With frmExtended
-							.Go(New GoParams(New ProgItem(1), , , Me, wsIcons.eIcons.Write))
+							.Go(New GoParams(New ProgItem(1), , , Me, wsIcons.eIcons.KORREKTUR))
 
 							.UseMask = True
 							.Maske = Maske
@@ -570,7 +570,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 						Else
 							Ergebnis &= "  "
 						End If
-						If Not mNurSchuldner Then mNurSchuldner = IntVal(.Fields(DBs.fAdrTyp)) = Enums.eAdresse.Schuldner
+						If Not mNurSchuldner Then mNurSchuldner = IntVal(.Fields(DBs.fAdrTyp)) = Enums.eAdresse.Schldner
 					End With
 				End If
 				If Ergebnis = SuchString Then
@@ -594,14 +594,14 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 				If DBs.Adressen.Masken.Count > 0 Then .HideMasks = True
 				.ButtonsRight = True
 				.UseExtraButtons = True
-				.Style = DatengridStyles.Neu
+				.Style = DatengridStyles.StyleCloseEdit
 				If Not mMaske Is Nothing Then .Maske = mMaske
 
 				If Not .RecordSet Is Nothing Then
 					.Caption = "Adressdatenbank"
 					.DefaultButton = eGridButtons.gbtnVorschau
 
-					.AddCommand(eStammGridButtons.sgNeu, StandardText(StringIDs.stNew), "neue Stammadresse erfassen")
+					.AddCommand(eStammGridButtons.sgNeu, StandardText(StringIDs.[New]), "neue Stammadresse erfassen")
 					.AddCommand(eStammGridButtons.sgAufKleber, "Au&fkleber", "Ausgewählte Adresse drucken")
 					.AddCommand(eStammGridButtons.sgKarteiKarte, "&Karteikarte", "Karteikarte drucken")
 					.AddCommand(eStammGridButtons.sgReorg, "&Reorganisation", "Reorganisation der Datenbank")
@@ -614,7 +614,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 
 					.AddCommand(eStammGridButtons.sgDokumentenverwaltung, "&Dokumente", "Öffnet die Dokumentenverwaltung für diesen Datensatz")
 
-					SetMessage("F3 = " & OptText(StandardText(StringIDs.stMasks)) & " | F8 = Index wählen | Beliebige Taste = Gehezu", WSStart.MainForm)
+					SetMessage("F3 = " & "Masken" & " | F8 = Index wählen | Beliebige Taste = Gehezu", WSStart.MainForm)
 
 					If InAdressFeld AndAlso Len(SuchString) > 0 Then .DatenGrid.GeheZu(SuchString)
 				Else
@@ -629,7 +629,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 		End If
 	End Sub
 
-	Private Sub Assi_AssValidate(ByVal Page As Integer, ByVal Cancel As Boolean, ByVal Msg As String, ByVal ErrObjNr As Integer)
+	Private Sub Assi_AssValidate(ByVal Page As Integer, ByRef Cancel As Boolean, ByRef Msg As String, ByRef ErrObjNr As Integer) Handles Assi.AssValidate
 		Dim x As Integer
 		Dim Gefunden As Boolean
 
@@ -666,7 +666,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 		End With
 	End Sub
 
-	Private Sub Assi_LoadPage(ByVal Page As Integer, ByVal Titel As String, ByVal Hilfe As String)
+	Private Sub Assi_LoadPage(ByVal Page As Integer, ByRef Titel As String, ByRef Hilfe As String) Handles Assi.AssLoadPage
 		Dim S As String
 
 		With Assi
@@ -675,8 +675,8 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 					Titel = "Nehmen Sie hier Ihre Einstellungen vor"
 					.Elemente = 8
 					With .Data(aAssiControls.ctrlInfo)
-						.TypeOfControl = assControlType.Label
-						.IconID = wsIcons.eIcons.Write
+						.TypeOfControl = assControlType.eLabel
+						.IconID = wsIcons.eIcons.KORREKTUR
 						S = "Diese Funktion räumt Ihre Adress-Datenbank auf!" & vbCr
 						S &= "Zur Zeit sind hier " & CStr(DBs.Adressen.AnzahlDSaetze) & " Datensätze gespeichert, viele davon sind sicherlich schon veraltet und in letzter Zeit nicht mehr verwendet worden. "
 						S &= "Hier können Sie nun angeben, wie alt eine Adresse sein darf und welche Adressen ausgewertet werden sollen. Außerdem werden Adressen ohne oder mit alten Postleitzahlen in die Auswertung einbezogen. Die Adressen werden nur als gelöscht markiert. "
@@ -684,48 +684,48 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 						.Caption = S
 					End With
 					With .Data(aAssiControls.ctrlAbJahr)
-						.TypeOfControl = assControlType.TextBox
-						.Typ = eEditfieldTypen.Zahl
+						.TypeOfControl = assControlType.eEditField
+						.Typ = eEditfieldTypen.typZIFFERN
 						.MaxLength = 4
 						.Max = IntVal(Right(GVDatum, 4)) - 3
 						.Caption = "Adressen ab &Jahr"
 						.Result = CStr(mAbJahr)
 					End With
 					With .Data(aAssiControls.ctrlGlaeubiger)
-						.TypeOfControl = assControlType.CheckBox
+						.TypeOfControl = assControlType.eChkBox
 						.Caption = "&1. Gläubiger-Adressen auswerten"
-						If InStr(1, mSuchTyp, CStr(Enums.eAdresse.Glaeubiger)) > 0 Then .Result = "1"
+						If InStr(1, mSuchTyp, CStr(Enums.eAdresse.Glbiger)) > 0 Then .Result = "1"
 					End With
 					With .Data(aAssiControls.ctrlGlaeubigerVertr)
-						.TypeOfControl = assControlType.CheckBox
+						.TypeOfControl = assControlType.eChkBox
 						.Caption = "&2. Gläubiger-Vertreter-Adressen auswerten"
-						If InStr(1, mSuchTyp, CStr(Enums.eAdresse.GlVertreter)) > 0 Then .Result = "1"
+						If InStr(1, mSuchTyp, CStr(Enums.eAdresse.GlVertr)) > 0 Then .Result = "1"
 					End With
 					With .Data(aAssiControls.ctrlSchuldner)
-						.TypeOfControl = assControlType.CheckBox
+						.TypeOfControl = assControlType.eChkBox
 						.Caption = "&3. Schuldner-Adressen auswerten"
-						If InStr(1, mSuchTyp, CStr(Enums.eAdresse.Schuldner)) > 0 Then .Result = "1"
+						If InStr(1, mSuchTyp, CStr(Enums.eAdresse.Schldner)) > 0 Then .Result = "1"
 					End With
 					With .Data(aAssiControls.ctrlSchuldnerVertr)
-						.TypeOfControl = assControlType.CheckBox
+						.TypeOfControl = assControlType.eChkBox
 						.Caption = "&4. Schuldner-Vertreter-Adressen auswerten"
-						If InStr(1, mSuchTyp, CStr(Enums.eAdresse.SchVertreter)) > 0 Then .Result = "1"
+						If InStr(1, mSuchTyp, CStr(Enums.eAdresse.SchVertr)) > 0 Then .Result = "1"
 					End With
 					With .Data(aAssiControls.ctrlDrittschuldner)
-						.TypeOfControl = assControlType.CheckBox
+						.TypeOfControl = assControlType.eChkBox
 						.Caption = "&5. Drittschuldner-Adressen auswerten"
-						If InStr(1, mSuchTyp, CStr(Enums.eAdresse.Drittschuldner)) > 0 Then .Result = "1"
+						If InStr(1, mSuchTyp, CStr(Enums.eAdresse.DrittSchldner)) > 0 Then .Result = "1"
 					End With
 					With .Data(aAssiControls.ctrlSofortReorg)
-						.TypeOfControl = assControlType.CheckBox
+						.TypeOfControl = assControlType.eChkBox
 						.Caption = "S&ofort reorganisieren"
 						If mSofortReorg Then .Result = "1"
 					End With
 				Case eAssiPages.apgZusammenfassung
 					.Elemente = 1
 					With .Data(aAssiControls.ctrlInfo)
-						.TypeOfControl = assControlType.Label
-						.IconID = wsIcons.eIcons.Write
+						.TypeOfControl = assControlType.eLabel
+						.IconID = wsIcons.eIcons.KORREKTUR
 						If mCount > 0 Then
 							S = "Es wurden insgesamt " & CStr(mCount) & " Datensätze gefunden, die den Kriterien entsprachen!" & vbCr
 							If mSofortReorg Then
@@ -742,13 +742,13 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 		End With
 	End Sub
 
-	Private Sub Assi_Ready()
+	Private Sub Assi_Ready() Handles Assi.AssReady
 		Dim S As String
 
 		' The settings are saved before the loop runs, so they persist even if the cleanup is
 		' cut short.
-		RegSchreiben(CType(RegConstants.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "AbJahr", CStr(mAbJahr))
-		RegSchreiben(CType(RegConstants.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "SuchTyp", mSuchTyp)
+		RegSchreiben(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "AbJahr", CStr(mAbJahr))
+		RegSchreiben(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "SuchTyp", mSuchTyp)
 		BoolOption(REGKEYADR, "SofortReorg") = mSofortReorg
 
 		DoTheLoop()
@@ -773,7 +773,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 		End If
 	End Sub
 
-	Private Sub Assi_SaveResults(ByVal Page As Integer)
+	Private Sub Assi_SaveResults(ByVal Page As Integer) Handles Assi.AssSaveResults
 		Dim x As Integer
 
 		With Assi
@@ -820,7 +820,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 				' A purely numeric entry is treated as an old account number. A German IBAN is
 				' built from it, and the BLZ field then receives the BIC.
 				If IsNumeric(Konto) Then
-					PerformIBANText(eValidResult.IBAN, "DE " & .Text(FeldBLZ) & " " & Konto, IBAN, Bank, BIC)
+					PerformIBANText(eValidResult.validInfo, "DE " & .Text(FeldBLZ) & " " & Konto, IBAN, Bank, BIC)
 					.Text(Index) = IBAN
 					.Text(FeldBLZ) = BIC
 					If FeldBank > 0 Then .Text(FeldBank) = Bank
@@ -866,7 +866,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 						ShowMask(e.Id, ZSatz, Me)
 					Else
 						WSMsgBox("Es konnte kein Datensatz zum Bearbeiten geöffnet werden.",
-										 "Datensatz öffnen", , TDStandardIcon.vbERROR)
+										 "Datensatz öffnen", , TDStandardIcon.[Error])
 					End If
 				Case eStammGridButtons.sgAufKleber
 				Case eStammGridButtons.sgAbbruch
@@ -900,7 +900,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 				Case eStammGridButtons.sgReorg, eStammGridButtons.sgMnuReorg
 					If WSMsgBox("Sollen nun alle als gelöscht markierten Datensätze gelöscht" &
 					            " werden?" & vbCr & "(Dieser Vorgang kann einige Zeit in Anspruch nehmen).",
-										"Reorganisieren", WSMsgBoxButtons.vbYesNo, TDStandardIcon.vbQUESTION) = TaskDialogResult.Yes Then
+										"Reorganisieren", WSMsgBoxButtons.YesNo, TDStandardIcon.Question) = TaskDialogResult.Yes Then
 						If Not frmStammGrid Is Nothing Then
 							If Not frmStammGrid.Record Is Nothing Then Suchstring = frmStammGrid.Record.Fields(DBs.fAdrName1)
 						End If
@@ -925,7 +925,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 	End Sub
 
 	Private Sub frmStammGrid_GUIExtras(ByVal Main As frmMain) Handles frmStammGrid.GUIExtras
-		If Not Main Is Nothing Then AddMenuEntry(New MenuEntryParams(WSStart.GetMenuItem(WSStart.MenuIDs.Start_Extras),
+		If Not Main Is Nothing Then AddMenuEntry(New MenuEntryParams(WSStart.GetMenuItem(99000),
 		                                                             eStammGridButtons.sgMnuProperties,
 		                                                             "&Zusatzfeld-Liste aktualisieren",
 		                                                             "Aktualisiert die Liste der verwendeten Zusatzfelder"))
@@ -959,8 +959,8 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 			' Hyphens are replaced with spaces before the salutation is derived.
 			S = AnredeK(Replace(Name1, "-", " "), Name2)
 
-			AnredeAdresse = Anrede("x", S, Name1, Enums.eTypAnrede.AnredeAdresse)
-			AnredeBrief = Anrede("x", S, Name1, Enums.eTypAnrede.AnredeBrief)
+			AnredeAdresse = Anrede("x", S, Name1, Enums.eTypAnrede.anrAnrede)
+			AnredeBrief = Anrede("x", S, Name1, Enums.eTypAnrede.anrBrief)
 		End If
 	End Sub
 
@@ -1012,7 +1012,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 						            "Korrektur: " & Strasse & ", " & Ort &
 						            If(Len(P.Ortsteil) > 0, " (Ortsteil: " & P.Ortsteil & ")", Nothing) & vbCr & vbCr &
 						            "Wollen Sie diese Korrektur übernehmen?", "Adresse wurde korrigiert",
-						            WSMsgBoxButtons.vbYesNo, TDStandardIcon.vbQUESTION) = TaskDialogResult.Yes Then
+						            WSMsgBoxButtons.YesNo, TDStandardIcon.Question) = TaskDialogResult.Yes Then
 							.Text("Strasse") = Strasse
 							.Text("PLZOrt") = Ort
 							.Text("Ortsteil") = P.Ortsteil
@@ -1027,7 +1027,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 					.Text("ValidAdress") = "1"
 				Else
 					WSMsgBox("Die von Ihnen eingegebene Adresse konnte nicht gefunden werden.",
-					         "Adresse nicht gefunden", , TDStandardIcon.vbERROR)
+					         "Adresse nicht gefunden", , TDStandardIcon.[Error])
 				End If
 			End If
 		End With
@@ -1041,7 +1041,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 			If p1 > 0 Then
 				If Not IsBound(mRechtsform) Then
 					With New clsXMLVersion
-						.Init(Enums.eXMLTyp.Varia)
+						.Init(Enums.eXMLTyp.eXMLTyp_GV6)
 						mRechtsform = .Rechtsformen
 					End With
 				End If
@@ -1060,7 +1060,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 				' mask after that.
 				If Not IsBound(mStaaten) Then
 					With New clsXMLVersion
-						.Init(Enums.eXMLTyp.Varia)
+						.Init(Enums.eXMLTyp.eXMLTyp_GV6)
 						mStaaten = .Staaten
 					End With
 					If IsBound(mStaaten) Then
@@ -1119,10 +1119,10 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 						Else
 							xCaption = "Neue Stammadresse"
 						End If
-						.Go(MyBase.GoParams, xCaption, "frmStammadressen")
+						.Go(MyBase.GoParams, xCaption, "frmStammadressen", False, False)
 					Case eStammGridButtons.sgKarteiKarte
 						xCaption = "Karteikarte vom " & GVDatum
-						.Go(MyBase.GoParams, xCaption, "frmKarteiKarte")
+						.Go(MyBase.GoParams, xCaption, "frmKarteiKarte", False, False)
 					Case eStammGridButtons.sgNeu
 						xCaption = "Neue Stammadresse"
 				End Select
@@ -1324,21 +1324,21 @@ Public Sub PruefAdressen(ByVal Akte As DRAkte, Optional ByVal Bank As Integer = 
 		With Akte
 			DRNr = .DRNr
 			' Alte Adresse
-			PruefAdresse(Akte, Enums.eAdresse.Glaeubiger, Bank, 1, DRNr, CheckVermerk(Enums.eAdresse.Glaeubiger, Vermerke))
-			PruefAdresse(Akte, Enums.eAdresse.GlVertreter, Bank, 2, DRNr, CheckVermerk(Enums.eAdresse.GlVertreter, Vermerke))
-			PruefAdresse(Akte, Enums.eAdresse.Schuldner, Bank, 3, DRNr, CheckVermerk(Enums.eAdresse.Schuldner, Vermerke))
-			PruefAdresse(Akte, Enums.eAdresse.SchVertreter, Bank, 4, DRNr, CheckVermerk(Enums.eAdresse.SchVertreter, Vermerke))
+			PruefAdresse(Akte, Enums.eAdresse.Glbiger, Bank, 1, DRNr, CheckVermerk(Enums.eAdresse.Glbiger, Vermerke))
+			PruefAdresse(Akte, Enums.eAdresse.GlVertr, Bank, 2, DRNr, CheckVermerk(Enums.eAdresse.GlVertr, Vermerke))
+			PruefAdresse(Akte, Enums.eAdresse.Schldner, Bank, 3, DRNr, CheckVermerk(Enums.eAdresse.Schldner, Vermerke))
+			PruefAdresse(Akte, Enums.eAdresse.SchVertr, Bank, 4, DRNr, CheckVermerk(Enums.eAdresse.SchVertr, Vermerke))
 			' Further debtors of a file are stored with type 3, the same as the debtor itself.
-			PruefAdresse(Akte, Enums.eAdresse.DrittschuldnerV, Bank, 3, DRNr, Nothing)
-			PruefAdresse(Akte, Enums.eAdresse.Drittschuldner, Bank, 5, DRNr, Nothing)
+			PruefAdresse(Akte, Enums.eAdresse.SchldnerErweiterung, Bank, 3, DRNr, Nothing)
+			PruefAdresse(Akte, Enums.eAdresse.DrittSchldner, Bank, 5, DRNr, Nothing)
 			' Cost debtor and payee always pass 8, so their bank data is stored whatever Bank
 			' was passed in.
-			PruefAdresse(Akte, Enums.eAdresse.KostenSchuldner, 8, 6, DRNr, CheckVermerk(Enums.eAdresse.KostenSchuldner, Vermerke))
-			PruefAdresse(Akte, Enums.eAdresse.Zahlungsempfaenger, 8, 6, DRNr, Nothing)
+			PruefAdresse(Akte, Enums.eAdresse.Kostenschldner, 8, 6, DRNr, CheckVermerk(Enums.eAdresse.Kostenschldner, Vermerke))
+			PruefAdresse(Akte, Enums.eAdresse.Zahlungsempfnger, 8, 6, DRNr, Nothing)
 		End With
 	End If
 
-	PruefAdresse(Nothing, Enums.eAdresse.My, 0, 0, Nothing, Nothing)
+	PruefAdresse(Nothing, Enums.eAdresse.Kein, 0, 0, Nothing, Nothing)
 End Sub
 
 	Private Function CheckVermerk(ByVal Index As Enums.eAdresse, ByRef Vermerke() As String) As String
@@ -1376,24 +1376,24 @@ End Sub
 		Dim ZGeschlecht As Enums.eGeschlecht
 
 		Select Case Adresse
-			Case Enums.eAdresse.Glaeubiger
+			Case Enums.eAdresse.Glbiger
 				ZAdresse = pAkte.Glaeubiger
-			Case Enums.eAdresse.GlVertreter
+			Case Enums.eAdresse.GlVertr
 				ZAdresse = pAkte.GlVertreter
-			Case Enums.eAdresse.Schuldner
+			Case Enums.eAdresse.Schldner
 				ZAdresse = pAkte.Schuldner(1)
-			Case Enums.eAdresse.SchVertreter
+			Case Enums.eAdresse.SchVertr
 				ZAdresse = pAkte.SchVertreter
-			Case Enums.eAdresse.Drittschuldner, Enums.eAdresse.DrittschuldnerV
+			Case Enums.eAdresse.DrittSchldner, Enums.eAdresse.SchldnerErweiterung
 				If Not mDoLoop Then
 					Zahl = pAkte.Erweiterung(CType(AdrTyp, Enums.AkteErweiterung)).Count
 					' Wenn Zahl 0 ist, können die Adressen als mehrfache Felder eingetragen sein
 					' (Drittschuldnerdaten stehen dann in einem Kontakt)
-					If Adresse = Enums.eAdresse.Drittschuldner AndAlso pAkte.Register = eSperren.Offen Then Zahl = pAkte.AnzahlDrittschuldner
+					If Adresse = Enums.eAdresse.DrittSchldner AndAlso pAkte.Register = eSperren.DR2 Then Zahl = pAkte.AnzahlDrittschuldner
 					If Zahl > 0 Then
 						mDoLoop = True
 						For Adr = 1 To Zahl
-							If Adresse = Enums.eAdresse.DrittschuldnerV Then
+							If Adresse = Enums.eAdresse.SchldnerErweiterung Then
 								' With DrittschuldnerV the counter is shifted by one, so Adr=1
 								' reads Schuldner(2). The first debtor is handled by the plain
 								' Schuldner case. A counter above AnzahlSchuldner leaves
@@ -1413,23 +1413,23 @@ End Sub
 					Exit Function
 				End If
 
-				If Adresse = Enums.eAdresse.DrittschuldnerV Then
+				If Adresse = Enums.eAdresse.SchldnerErweiterung Then
 					If mLoopZaehler <= pAkte.AnzahlSchuldner AndAlso mLoopZaehler > 0 Then ZAdresse = pAkte.Schuldner(mLoopZaehler)
 				Else
 					If mLoopZaehler <= pAkte.AnzahlDrittschuldner AndAlso mLoopZaehler > 0 Then ZAdresse = pAkte.DrittSchuldner(mLoopZaehler)
 				End If
-			Case Enums.eAdresse.KostenSchuldner
+			Case Enums.eAdresse.Kostenschldner
 				ZAdresse = pAkte.KostenSchuldner
-				KostenEinzug = pAkte.KostenSchuldner.Kosteneinzug
-				If Not pAkte.Zahlungsempfaenger Is Nothing Then
+				KostenEinzug = pAkte.KostenSchuldner?.Kosteneinzug
+				If Not pAkte.Zahlungsempfaenger Is Nothing AndAlso ZAdresse IsNot Nothing Then
 					If Len(pAkte.Zahlungsempfaenger.Name1) = 0 OrElse pAkte.Zahlungsempfaenger.Name1 = ZAdresse.Name1 Then
 						If Len(pAkte.Zahlungsempfaenger.IBAN) > 0 Then Zahlung = pAkte.Zahlungsempfaenger
 					End If
 				End If
-			Case Enums.eAdresse.Zahlungsempfaenger
+			Case Enums.eAdresse.Zahlungsempfnger
 				ZAdresse = pAkte.Zahlungsempfaenger
-				KostenEinzug = pAkte.Zahlungsempfaenger.Kosteneinzug
-			Case Enums.eAdresse.My
+				KostenEinzug = pAkte.Zahlungsempfaenger?.Kosteneinzug
+			Case Enums.eAdresse.Kein
 				ZAdresse = Nothing
 		End Select
 
@@ -1509,7 +1509,7 @@ End Sub
 						End If
 
 						' Ist Juristische Person
-						If Adresse = Enums.eAdresse.Schuldner Then
+						If Adresse = Enums.eAdresse.Schldner Then
 							If DBs.fAdrIstJuristisch > 0 Then
 								If pAkte.Juristisch Then
 									.Fields(DBs.fAdrIstJuristisch) = "1"
@@ -1562,6 +1562,7 @@ End Sub
 					If ZSatz.Changed Then
 						ZSatz.Fields(DBs.fAdrAenderungsDatum) = DateTo6(GVDatum)
 						ZSatz.Fields(DBs.fAdrCount) = CStr(IntVal(ZSatz.Fields(DBs.fAdrCount)) + 1)
+						ZSatz.Update()
 					End If
 				End If
 			End If
@@ -1610,6 +1611,7 @@ End Sub
 							If DBs.fAdrMobil > 0 Then ZSatz.Fields(DBs.fAdrMobil) = .Mobil
 							ZSatz.Fields(DBs.fAdrAenderungsDatum) = DateTo6(GVDatum)
 						End With
+						ZSatz.Update()
 						Return True
 					End If
 				End If
@@ -1639,15 +1641,15 @@ End Sub
 		Dim Range As eSearchIn
 
 		If mDritt Then
-			Range = eSearchIn.Drittschuldner
+			Range = eSearchIn.sAlleDrittSchuldner
 		Else
-			Range = eSearchIn.Schuldner
+			Range = eSearchIn.sSchuldner
 		End If
 
 		Dim RegTyp As eSperren, Jahr As Integer
 
 		If mAkte Is Nothing Then
-			RegTyp = eSperren.Letzter
+			RegTyp = eSperren.DR2
 			' Without a file the last register and the two-digit current year are searched.
 			Jahr = IntVal(Right(GVDatum, 2))
 		Else
@@ -1705,7 +1707,7 @@ End Sub
 		For x = 0 To Ende
 			A = Register.Akte(RegTyp, Daten(0, x), False)
 			If Not A Is Nothing Then
-				If A.Fehler = 0 OrElse A.Fehler = AktenFehler.Kostenprive Then
+				If A.Fehler = 0 OrElse A.Fehler = AktenFehler.AnderesDR Then
 					Z(0) = A.SchoenDRNr
 					Z(1) = DateTo8(Daten(1, x))
 					Z(2) = Daten(2, x)
@@ -1723,7 +1725,7 @@ End Sub
 
 		With frmList
 			x = .GridRows
-			If x > 0 Then Drucker = RegLesen(CType(RegConstants.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEY, "Drucker")
+			If x > 0 Then Drucker = RegLesen(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEY, "Drucker")
 		End With
 	End Sub
 
@@ -1739,13 +1741,13 @@ End Sub
 		If Not mAkte Is Nothing Then
 			RegTyp = mAkte.Register
 		Else
-			RegTyp = eSperren.Letzter
+			RegTyp = eSperren.DR2
 		End If
 
 		If mDritt Then
-			Range = eSearchIn.Drittschuldner
+			Range = eSearchIn.sAlleDrittSchuldner
 		Else
-			Range = eSearchIn.Schuldner
+			Range = eSearchIn.sSchuldner
 		End If
 
 		ChangeMouse()
@@ -1786,9 +1788,9 @@ End Sub
 #Region "Aufräumen der Adress-DB"
 
 	Private Sub Aufraeumen()
-		mSuchTyp = RegLesen(CType(RegConstants.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "SuchTyp")
+		mSuchTyp = RegLesen(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "SuchTyp")
 		If Len(mSuchTyp) = 0 Then mSuchTyp = "13"
-		mAbJahr = IntVal(Left(RegLesen(CType(RegConstants.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "AbJahr"), 4))
+		mAbJahr = IntVal(Left(RegLesen(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "AbJahr"), 4))
 		' With no stored start year, the default is five years before the current year.
 		If mAbJahr <= 0 Then mAbJahr = IntVal(Right(GVDatum, 4)) - 5
 
@@ -1802,7 +1804,7 @@ End Sub
 			.AnzahlSchritte = 1
 			.Schritt(1) = "Einstellungen"
 
-			.Go(New GoParams(Nothing, , , Me, wsIcons.eIcons.Cleanup))
+			.Go(New GoParams(Nothing, , , Me, wsIcons.eIcons.DATENBESTAENDE_AUFRAEUMEN))
 		End With
 	End Sub
 
@@ -1812,7 +1814,7 @@ End Sub
 		If mIndex Is Nothing Then Exit Sub
 
 		Dim Nix As Object = Nothing
-		mIndex.ActionLoop(, , True, Nix)
+		mIndex.ActionLoop(Nothing, Nothing, True, Nix)
 	End Sub
 
 	Private Sub mIndex_Action(ByVal Record As WSRtmNet.clsWSRecord, ByRef Zusatz As Object) Handles mIndex.Action
@@ -1891,15 +1893,15 @@ End Sub
 	''' overwrites a focus field set earlier.
 	''' </summary>
 	Private Function MaskenName(AdrTyp As Enums.eAdresse) As String
-		Dim S As String = RegLesen(CType(RegConstants.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "Maske" & CStr(AdrTyp))
-		mFocusField = RegLesen(CType(RegConstants.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "FocusField" &
+		Dim S As String = RegLesen(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "Maske" & CStr(AdrTyp))
+		mFocusField = RegLesen(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "FocusField" &
 													 CStr(AdrTyp))
 
 		If Len(S) = 0 Then
 			Select Case AdrTyp
-				Case Is = Enums.eAdresse.My
+				Case Is = Enums.eAdresse.Kein
 					S = "Adressen"
-				Case Is = Enums.eAdresse.Schuldner
+				Case Is = Enums.eAdresse.Schldner
 					S = "Adressen"
 				Case Else
 					' Without a stored choice, own addresses and debtors use the "Adressen"
@@ -1932,7 +1934,7 @@ End Sub
 			' effect the next time an address is opened.
 			If x > 0 AndAlso x <> Lage Then
 				S = BaseName(.Maske(x).Name)
-				RegSchreiben(CType(RegConstants.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "Maske" & CStr(AdrTyp), S)
+				RegSchreiben(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "Maske" & CStr(AdrTyp), S)
 				WSMsgBox("Beim nächsten Öffnen einer Adresse wird die Maske """ & S & """ verwendet.",
 								 "Maskenwahl")
 				Return True
@@ -1987,7 +1989,7 @@ End Sub
 				mFocusField = Trim(mFocusField)
 				' The registry ignores case in value names, so "Focusfield" here is the same
 				' value that MaskenName reads as "FocusField".
-				RegSchreiben(CType(RegConstants.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "Focusfield" & CStr(AdrTyp), mFocusField)
+				RegSchreiben(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "Focusfield" & CStr(AdrTyp), mFocusField)
 				On Error Resume Next
 				frmExtended.SetFocusField(frmExtended.Maske.FeldNummer(mFocusField))
 				On Error GoTo 0
@@ -2013,7 +2015,7 @@ End Sub
 		If WSMsgBox("Möchten Sie nun das Dokumentenmanagement für Adressen auf den neuesten Stand bringen?" &
 								vbCr & vbCr &
 								"Hinweis: Der Vorgang kann je nach Datenbestand ein wenig Zeit in Anspruch nehmen.",
-								"Dokumentenmanagement abgleichen", WSMsgBoxButtons.vbYesNo, TDStandardIcon.vbQUESTION) =
+								"Dokumentenmanagement abgleichen", WSMsgBoxButtons.YesNo, TDStandardIcon.Question) =
 				TaskDialogResult.Yes Then
 			ChangeMouse()
 

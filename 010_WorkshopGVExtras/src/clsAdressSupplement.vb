@@ -127,7 +127,7 @@ Public Class clsAdressSupplement
             .Owner = Me
             .RegistryName = "assAdressSupplement"
             .FormCaption = "Adressen hinzugügen"
-            .Symbol = IconAddress
+            .Symbol = wsIcons.eIcons.ADRESSBUCH
             .AnzahlSchritte = 1
             .Go(GoParams)
         End With
@@ -170,7 +170,7 @@ Public Class clsAdressSupplement
 
                         ChangeMouse(False)
 
-                        If WSMsgBox("Möchten Sie den Vorgang wirklich abbrechen?", "Adressen hinzufügen", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Question) = TaskDialogResult.Cancel Then
+                        If WSMsgBox("Möchten Sie den Vorgang wirklich abbrechen?", "Adressen hinzufügen", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Question) = TaskDialogResult.Yes Then
 
                             Exit For
                         Else
@@ -204,7 +204,7 @@ Public Class clsAdressSupplement
                 If DBs.DBs.Adressen IsNot Nothing Then
                     ' Added addresses are the current count minus the baseline. For example, 1250
                     ' - 1200 = 50.
-                    If WSMsgBox("Der Jahrgang wurde bearbeitet, " & DBs.DBs.Adressen.AnzahlDSaetze - mAnzahlDS & " Adressen wurden hinzugefügt." & vbCr & vbCr & "Möchten Sie die Adressdatenbank nun noch reorganisieren?", "Adressen hinzufügen", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Question) = TaskDialogResult.Cancel Then
+                    If WSMsgBox("Der Jahrgang wurde bearbeitet, " & DBs.DBs.Adressen.AnzahlDSaetze - mAnzahlDS & " Adressen wurden hinzugefügt." & vbCr & vbCr & "Möchten Sie die Adressdatenbank nun noch reorganisieren?", "Adressen hinzufügen", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Question) = TaskDialogResult.Yes Then
 
                         mInfo.InfoText = "Reorganisation läuft, bitte etwas Geduld..."
                         ChangeMouse(True)
@@ -218,7 +218,7 @@ Public Class clsAdressSupplement
                 ChangeMouse(False)
 
                 If Not Allgemein.Schalter.AutomatischAdressDB Then
-                    If WSMsgBox("Möchten Sie die automatische Aufnahme von Adressen" & vbCr & "beim Anlegen neuer DR-Sachen aktivieren?", "Schalter aktivieren", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Question) = TaskDialogResult.Cancel Then
+                    If WSMsgBox("Möchten Sie die automatische Aufnahme von Adressen" & vbCr & "beim Anlegen neuer DR-Sachen aktivieren?", "Schalter aktivieren", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Question) = TaskDialogResult.Yes Then
                         Allgemein.Schalter.AutomatischAdressDB = True
                     End If
                 End If
@@ -251,7 +251,7 @@ Public Class clsAdressSupplement
 
         ' mInfo has to exist before AddAdresses runs, because it writes progress text to it.
         mInfo = New clsProgress
-        mInfo.Go(GoParams, clsProgress.ProgressDialogTyp.mitInfo, "Info", "Adressen hinzufügen", 0, True, wsIcons.GetImageIcon(GoParams.Icon))
+        mInfo.Go(GoParams, clsProgress.ProgressDialogTyp.InfoMitProgressbar, "Info", "Adressen hinzufügen", 0, True, wsIcons.GetImageIcon(GoParams.Icon))
 
         AddAdresses()
 
@@ -269,8 +269,8 @@ Public Class clsAdressSupplement
             Titel = "Adressen aus den Dienstregistern zur Datenbank hinzufügen"
 
             With CType(.Data(1), AssData)
-                .TypeOfControl = Declarations.assControlType.Memo
-                .IconID = wsIcons.eIcons.ico95_Hilfe
+                .TypeOfControl = Declarations.assControlType.eMehrzeiligesTextfeld
+                .IconID = wsIcons.eIcons.QUESTION
                 Dim s As String
                 s = vbCr & "Das Ergänzen der Adressdatenbank um eventuell fehlende Adressen kann sehr zeitaufwändig sein. " & vbCr
                 s &= vbCr & "Das Programm durchläuft einen wählbaren Jahrgang des Dienstregisters komplett, es werden "
@@ -281,7 +281,7 @@ Public Class clsAdressSupplement
             End With
 
             With CType(.Data(2), AssData)
-                .TypeOfControl = Declarations.assControlType.Combo
+                .TypeOfControl = Declarations.assControlType.eComboBox
                 .Hilfe = "Verfügbare Dienstregister:"
                 .Data = mDR
                 .Result = mRegister

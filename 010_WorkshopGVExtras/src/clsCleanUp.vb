@@ -135,8 +135,8 @@ Public Class clsCleanUp : Inherits WSClass
         ' program and leaves the wizard closed.
         Dim Sich As Boolean = Allgemein.SicherungOK
         If Sich = False Then
-            Sich = clsRtm.WSMsgBox("Achtung: Es ist keine aktuelle Datensicherung vorhanden." & gtcCR & gtcCR &
-                                   "Möchten Sie trotzdem aufräumen?", "Aufräumen alter Daten", WSMsgBoxButtons.wsYesNo, TDStandardIcon.wsExclamationRed, Nothing) = TaskDialogResult.Yes
+            Sich = clsRtm.WSMsgBox("Achtung: Es ist keine aktuelle Datensicherung vorhanden." & vbCr & vbCr &
+                                   "Möchten Sie trotzdem aufräumen?", "Aufräumen alter Daten", WSMsgBoxButtons.YesNo, TDStandardIcon.Error_Red, Nothing) = TaskDialogResult.Yes
         End If
 
         If Sich = True Then
@@ -144,7 +144,7 @@ Public Class clsCleanUp : Inherits WSClass
         Else
             WSStart.MyApplication.NoStart = False
             Str = "Sie müssen eine Datensicherung anfertigen bevor es weitergehen kann."
-            Call clsRtm.WSMsgBox(Str, "Aufräumen", WSMsgBoxButtons.wsOKBtn, TDStandardIcon.wsEmergency, Nothing)
+            Call clsRtm.WSMsgBox(Str, "Aufräumen", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
             Call WSStart.CallProgID(99010)  ' Sichern ausfhren
 
         End If
@@ -745,12 +745,12 @@ Public Class clsCleanUp : Inherits WSClass
 L0:
 
         Call WSStart.ChangeMouse(False)
-        Text = "Beim Aufräumen des Datenbestandes ist es zu folgendem Fehler gekommen:" & gtcCR & gtcCR &
-        Err.Number.ToString & "." & gtcCR &
-        gtcCR &
-        "Bitte beenden Sie alle laufenden Instanzen von " & WSStart.App.Title & " auch auf evtl. vorhandenen Netzwerkcomputern" & gtcCR &
+        Text = "Beim Aufräumen des Datenbestandes ist es zu folgendem Fehler gekommen:" & vbCr & vbCr &
+        Err.Number.ToString & "." & vbCr &
+        vbCr &
+        "Bitte beenden Sie alle laufenden Instanzen von " & WSStart.App.Title & " auch auf evtl. vorhandenen Netzwerkcomputern" & vbCr &
         "und starten Sie diese Instanz von " & WSStart.App.Title & " neu."
-        clsRtm.WSMsgBox(Text, FRMCAPTION, WSMsgBoxButtons.wsOKBtn, TDStandardIcon.wsEmergency, Nothing)
+        clsRtm.WSMsgBox(Text, FRMCAPTION, WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
     End Sub
 
     ''' <summary>
@@ -814,7 +814,7 @@ L0:
         ' workstations and reorganise NACHHIST.DBD by hand.
         If DB.Rebuild = False Then
             clsRtm.WSMsgBox("Beenden Sie auf allen anderen Arbeitsplätzen das GV-Programm und rufen danach ""Extras/Reorganisation"" auf und reorganisieren die Datenbank ""NACHHIST.DBD"".",
-                            "Aufräumen", WSMsgBoxButtons.wsOKBtn, TDStandardIcon.wsEmergency, Nothing)
+                            "Aufräumen", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
         End If
 
         Call WSStart.SchreibeLogBuch("Aus Nachrichtenhistory " & C & " Datensätze gelöscht.", Nothing, 0)
@@ -843,7 +843,7 @@ L0:
             .Schritt(eAssiData.apgLoeschen) = "Datensuche"
             .Schritt(eAssiData.apgFertigstellen) = "Ergebnis"
             .Symbol = GoParams.Icon
-            .Icon = wsIcons.GetIcon(GoParams.Icon, wsIcons.eIconSizes.is16x16)
+            .Icon = wsIcons.GetIcon(GoParams.Icon, wsIcons.eIconSizes.X16)
         End With
     End Sub
 
@@ -872,25 +872,25 @@ L0:
                 Case eAssiData.apgHinweis
                     Titel = "Hinweis zum Aufräumen"
                     .Elemente = 3
-                    Txt = "~fWichtiger Hinweis:~f" & gtcCRLF &
-                          "Sie sind verpflichtet, Datenbestände, die älter als " & ZEITRAUM & " Jahre (bei Dienstregistern nach Abschluss, also " & ZEITRAUMREG & " Jahre) sind, von Ihrem Computer zu entfernen." & gtcCRLF
+                    Txt = "~fWichtiger Hinweis:~f" & vbCrLf &
+                          "Sie sind verpflichtet, Datenbestände, die älter als " & ZEITRAUM & " Jahre (bei Dienstregistern nach Abschluss, also " & ZEITRAUMREG & " Jahre) sind, von Ihrem Computer zu entfernen." & vbCrLf
                     Txt &= "Es handelt sich hierbei um Dienstregister, Namenverzeichnisse, Lagerbücher, Dokumente der Dokumentenverwaltung, Vermögensverzeichnisse und Kassenbuch-Daten. "
                     Txt &= "Dieser Assistent wird die zu löschenden Daten im Folgenden ermitteln und anzeigen. "
                     ' The UI shows mRefJahr - 5, which matches the history purge boundary. File
                     ' checks delete only when the age exceeds ZEITRAUM.
-                    Txt &= "Es wird nach Datenbeständen aus der Zeit vor ~f" & mRefJahr - 5 & "~f gesucht." & gtcCRLF & gtcCRLF
+                    Txt &= "Es wird nach Datenbeständen aus der Zeit vor ~f" & mRefJahr - 5 & "~f gesucht." & vbCrLf & vbCrLf
                     Txt &= "Bitte stellen Sie sicher, dass das unten angezeigte Jahr das Richtige ist. Es repräsentiert das Datum des Computers und kann hier nicht verändert werden!"
                     With .Data(eAssiData.ctHinweis1)
-                        .TypeOfControl = assControlType.ctRTF
-                        .IconID = wsIcons.eIcons.Info
+                        .TypeOfControl = assControlType.eRTF
+                        .IconID = wsIcons.eIcons.INFORMATION
                         .UseHeight = 10
                         .Result = clsRtm.ConvertTextToRTF(Txt)
                     End With
 
                     With .Data(eAssiData.ctJahr)
-                        .TypeOfControl = assControlType.ctTextbox
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "lfd. &Jahr"
-                        .Typ = eEditfieldTypen.iNumber
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .MaxLength = 4
                         .ShowUpDown = False
                         .Locked = True
@@ -898,9 +898,9 @@ L0:
                     End With
 
                     With .Data(eAssiData.ctHinweis2)
-                        .TypeOfControl = assControlType.ctRTF
-                        .Hilfe = gtcCRLF
-                        .Result = clsRtm.ConvertTextToRTF("Klicken Sie auf den Button ~f""" & clsRtm.OptText(clsRtm.StandardText(StringIDs.stWeiter)) & """~f, wird die Suche nach zu löschenden Daten gestartet.")
+                        .TypeOfControl = assControlType.eRTF
+                        .Hilfe = vbCrLf
+                        .Result = clsRtm.ConvertTextToRTF("Klicken Sie auf den Button ~f""" & clsRtm.OptText(clsRtm.StandardText(StringIDs.[Next])) & """~f, wird die Suche nach zu löschenden Daten gestartet.")
                     End With
 
                 Case eAssiData.apgLoeschen '# Liste der zu löschenden Daten
@@ -921,7 +921,7 @@ L0:
                                 clsRtm.InsertMsg(Txt, 2, "KEINE")
                             End If
                             .Hilfe = Txt
-                            .TypeOfControl = assControlType.ctListbox
+                            .TypeOfControl = assControlType.eListBox
                             .Data = mDR
                             .UseWidth = 5
                             .UseHeight = Z
@@ -941,7 +941,7 @@ L0:
                             ' Categories are laid out in pairs.
                             .SameLine = True
                             .Hilfe = Txt
-                            .TypeOfControl = assControlType.ctListbox
+                            .TypeOfControl = assControlType.eListBox
                             .Data = mKB
                             .UseLeft = 50
                             .UseHeight = Z
@@ -958,7 +958,7 @@ L0:
                             End If
 
                             .Hilfe = Txt
-                            .TypeOfControl = assControlType.ctListbox
+                            .TypeOfControl = assControlType.eListBox
                             .Data = mNamen
                             .UseWidth = 5
                             .UseHeight = Z
@@ -976,7 +976,7 @@ L0:
 
                             .SameLine = True
                             .Hilfe = Txt
-                            .TypeOfControl = assControlType.ctListbox
+                            .TypeOfControl = assControlType.eListBox
                             .Data = mLagerbuch
                             .UseLeft = 50
                             .UseHeight = Z
@@ -993,7 +993,7 @@ L0:
                             End If
 
                             .Hilfe = Txt
-                            .TypeOfControl = assControlType.ctListbox
+                            .TypeOfControl = assControlType.eListBox
                             .Data = mVvz
                             .UseWidth = 5
                             .UseHeight = Z
@@ -1011,7 +1011,7 @@ L0:
 
                             .Hilfe = Txt
                             .SameLine = True
-                            .TypeOfControl = assControlType.ctListbox
+                            .TypeOfControl = assControlType.eListBox
                             .Data = mListen
                             .UseLeft = 50
                             .UseHeight = Z
@@ -1028,7 +1028,7 @@ L0:
                             End If
 
                             .Hilfe = Txt
-                            .TypeOfControl = assControlType.ctListbox
+                            .TypeOfControl = assControlType.eListBox
                             .Data = mKVO
                             .UseWidth = 5
                             .UseHeight = Z
@@ -1046,7 +1046,7 @@ L0:
 
                             .Hilfe = Txt
                             .SameLine = True
-                            .TypeOfControl = assControlType.ctListbox
+                            .TypeOfControl = assControlType.eListBox
                             .Data = mNAV
                             .UseLeft = 50
                             .UseHeight = Z
@@ -1063,7 +1063,7 @@ L0:
                             End If
 
                             .Hilfe = Txt
-                            .TypeOfControl = assControlType.ctListbox
+                            .TypeOfControl = assControlType.eListBox
                             .Data = mDoku
                             .UseWidth = -1
                             .UseHeight = -1
@@ -1075,7 +1075,7 @@ L0:
                         .AnzahlSchritte = 2
                         .Elemente = 1
                         With .Data(eAssiData.ctHinweis1)
-                            .TypeOfControl = assControlType.ctLabel
+                            .TypeOfControl = assControlType.eLabel
                             .Caption = "Glückwunsch, Ihr Datenbereich enthält keine zu löschenden Daten!"
                         End With
                     End If
@@ -1084,24 +1084,24 @@ L0:
                 Case eAssiData.apgFertigstellen
                     Titel = "Ergebnis"
                     .Elemente = 1
-                    Txt = "Wenn Sie jetzt auf den Button """ & clsRtm.OptText(clsRtm.StandardText(StringIDs.stFertigstellen)) & """ klicken, werden die im vorherigen Schritt ermittelten Daten von Ihrem Computer gelöscht." & gtcCRLF & gtcCRLF
+                    Txt = "Wenn Sie jetzt auf den Button """ & clsRtm.OptText(clsRtm.StandardText(StringIDs.Apply)) & """ klicken, werden die im vorherigen Schritt ermittelten Daten von Ihrem Computer gelöscht." & vbCrLf & vbCrLf
 
                     ' Sizes are in bytes and shown in kByte. For example, 2,560,000 bytes / 1024
                     ' displays as 2,500.
-                    If mCountDR > 0 Then Txt &= mCountDR & " Dienstregister mit insgesamt " & Format(mSizeDR / 1024, "##,##0") & " kByte" & gtcCRLF
-                    If mCountKB > 0 Then Txt &= mCountKB & " Kassenbücher mit insgesamt " & Format(mSizeKB / 1024, "##,##0") & " kByte" & gtcCRLF
-                    If mCountNamen > 0 Then Txt &= mCountNamen & " Namenverzeichnisse mit insgesamt " & Format(mSizeNamen / 1024, "##,##0") & " kByte" & gtcCRLF
-                    If mCountLagerbuch > 0 Then Txt &= mCountLagerbuch & " Lagerbücher mit insgesamt " & Format(mSizeLagerbuch / 1024, "##,##0") & " kByte" & gtcCRLF
-                    If mCountVvz > 0 Then Txt &= mCountVvz & " Vermögensverzeichnisse mit insgesamt " & Format(mSizeVvz / 1024, "##,##0") & " kByte" & gtcCRLF
-                    If mCountListen > 0 Then Txt &= mCountListen & " Listen mit insgesamt " & Format(mSizeListen / 1024, "##,##0") & " kByte" & gtcCRLF
-                    If mCountKVO > 0 Then Txt &= mCountKVO & " vorb. Kosten mit insgesamt " & Format(mSizeKVO / 1024, "##,##0") & " kByte" & gtcCRLF
-                    If mCountNAV > 0 Then Txt &= mCountNAV & " n.-angetr.-Vermerke mit insgesamt " & Format(mSizeNAV / 1024, "##,##0") & " kByte" & gtcCRLF
-                    If mCountDoku > 0 Then Txt &= mCountDoku & " Ordner mit insgesamt " & Format(mSizeDoku / 1024, "##,##0") & " kByte" & gtcCRLF
+                    If mCountDR > 0 Then Txt &= mCountDR & " Dienstregister mit insgesamt " & Format(mSizeDR / 1024, "##,##0") & " kByte" & vbCrLf
+                    If mCountKB > 0 Then Txt &= mCountKB & " Kassenbücher mit insgesamt " & Format(mSizeKB / 1024, "##,##0") & " kByte" & vbCrLf
+                    If mCountNamen > 0 Then Txt &= mCountNamen & " Namenverzeichnisse mit insgesamt " & Format(mSizeNamen / 1024, "##,##0") & " kByte" & vbCrLf
+                    If mCountLagerbuch > 0 Then Txt &= mCountLagerbuch & " Lagerbücher mit insgesamt " & Format(mSizeLagerbuch / 1024, "##,##0") & " kByte" & vbCrLf
+                    If mCountVvz > 0 Then Txt &= mCountVvz & " Vermögensverzeichnisse mit insgesamt " & Format(mSizeVvz / 1024, "##,##0") & " kByte" & vbCrLf
+                    If mCountListen > 0 Then Txt &= mCountListen & " Listen mit insgesamt " & Format(mSizeListen / 1024, "##,##0") & " kByte" & vbCrLf
+                    If mCountKVO > 0 Then Txt &= mCountKVO & " vorb. Kosten mit insgesamt " & Format(mSizeKVO / 1024, "##,##0") & " kByte" & vbCrLf
+                    If mCountNAV > 0 Then Txt &= mCountNAV & " n.-angetr.-Vermerke mit insgesamt " & Format(mSizeNAV / 1024, "##,##0") & " kByte" & vbCrLf
+                    If mCountDoku > 0 Then Txt &= mCountDoku & " Ordner mit insgesamt " & Format(mSizeDoku / 1024, "##,##0") & " kByte" & vbCrLf
 
-                    Txt &= gtcCRLF & "Bitte beachten Sie, dass der Löschvorgang ein wenig Zeit in Anspruch nehmen kann!"
+                    Txt &= vbCrLf & "Bitte beachten Sie, dass der Löschvorgang ein wenig Zeit in Anspruch nehmen kann!"
                     With .Data(eAssiData.ctHinweis1)
-                        .TypeOfControl = assControlType.ctLabel
-                        .IconID = wsIcons.eIcons.Frage
+                        .TypeOfControl = assControlType.eLabel
+                        .IconID = wsIcons.eIcons.QUESTION
                         .Caption = Txt
                     End With
             End Select
@@ -1132,8 +1132,8 @@ L0:
             mInfo = Nothing
             ' Cleared so that a repeated finish event cannot delete again without a new search.
             mToDelete = False
-            clsRtm.WSMsgBox("Fertig." & gtcCR & gtcCR & WSStart.App.Title & " hat die nicht mehr benötigten Dateien von Ihrem Computer entfernt.",
-                            FRMCAPTION, WSMsgBoxButtons.wsOKBtn, TDStandardIcon.wsCheckmark, Nothing)
+            clsRtm.WSMsgBox("Fertig." & vbCr & vbCr & WSStart.App.Title & " hat die nicht mehr benötigten Dateien von Ihrem Computer entfernt.",
+                            FRMCAPTION, WSMsgBoxButtons.OKOnly, TDStandardIcon.OK_Icon_Green, Nothing)
         End If
     End Sub
 

@@ -128,7 +128,7 @@ Public Class clsDatensicherung
     Private mTemp As String
     Private ReadOnly mKill As Boolean
     Private mFree As Long
-    Private ReadOnly mSize As Long
+    Private mSize As Long
     Private mDate As String
     Private mTime As String
     Private mValidDate As Boolean
@@ -138,7 +138,7 @@ Public Class clsDatensicherung
     Private mResult As Boolean
     Private mLastMessage As String
     Private mMode As DatensicherungMode
-    Private ReadOnly mFiles As Integer
+    Private mFiles As Integer
     Private ReadOnly mVolumes As Integer
     Private mMissingFiles() As String
     Private mDriveIndex As Integer
@@ -162,6 +162,30 @@ Public Class clsDatensicherung
     Private Sub clsDatensicherung_DisposeWS() Handles MyBase.DisposeWS
 
     End Sub
+
+    ''' <summary>
+    ''' The menu entry of the backup is set up by Start_Extras.
+    ''' </summary>
+    Public Sub GUI_Init(ByRef Args As Dictionary(Of String, Object), Optional ByVal GUIInitType As Integer = 0) Implements iWSPlugin.GUI_Init
+    End Sub
+
+    ''' <summary>
+    ''' The three program IDs that Go knows each get a new backup wizard.
+    ''' </summary>
+    Public Function GetMenuComponent(ByVal ProgItem As ProgItem, ByVal Args As Dictionary(Of String, Object)) As iWSComponent Implements iWSPlugin.GetMenuComponent
+        Select Case ProgItem.ID
+            Case 99021, 99010, 99011
+                Return New clsDatensicherung
+        End Select
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The backup needs the zip tool (see New).
+    ''' </summary>
+    Public Function CheckRequirements() As Boolean Implements iWSPlugin.CheckRequirements
+        Return mReady
+    End Function
 
     ''' <summary>
     ''' If the Zip object cannot be created, mReady stays False and mTempDir and mFileSystem are not
@@ -222,7 +246,8 @@ Public Class clsDatensicherung
             .RegistryName = "AssDatensicherung"
             .FormCaption = "Auswahl des Modus"
 
-            .Go(GoParams)
+            ' Not a window of the main window: Sichern and RueckSpeichern close all of those (75).
+            .Go(New GoParams(GoParams.ProgID, GoParams.Args, MDITypes.NoMDICHild, Me, GoParams.Icon, Nothing))
         End With
 
         Return System.Windows.Forms.DialogResult.OK
@@ -247,7 +272,7 @@ Public Class clsDatensicherung
         With mInfo
             .InfoText = Text
 
-            .Go(Nothing, clsProgress.ProgressDialogTyp.ptPrevDialog, Nothing, Text)
+            .Go(Nothing, clsProgress.ProgressDialogTyp.ProgressBarMarquee, Nothing, Text)
         End With
 
     End Sub
@@ -301,12 +326,12 @@ Public Class clsDatensicherung
                 On Error GoTo FEHLER
                 ' From here to On Error GoTo 0, any failing open or read jumps to FEHLER. FEHLER
                 ' returns -1 and leaves the reason in mLastMessage.
-                fFile = DB_Open(MakePath(App_DataDir, "AWTab.tab"), FileModes.FileOpenDirectIN, True)
+                fFile = DB_Open(MakePath(App_DataDir, "AWTab.tab"), FileModes.FILEMODE_RO, True)
                 strRet = Space(512)
                 WS_Get(fFile, 1, strRet)
                 WS_Close(fFile)
 
-                fFile = DB_Open(MakePath(strUserFile, "Anwend.sik"), FileModes.FileOpenDirectIN, True)
+                fFile = DB_Open(MakePath(strUserFile, "Anwend.sik"), FileModes.FILEMODE_RO, True)
                 kiste = Space(512)
                 WS_Get(fFile, 1, kiste)
                 WS_Close(fFile)
@@ -493,12 +518,20 @@ FEHLER:
     End Function
 
     ''' <summary>
-    ''' Returns False only when the access check on mTemp fails. The target folder is created first
-    ''' if it does not exist.
+    ''' smPack packs every folder of App_DataDir that holds files (without the document folder Dok
+    ''' and the document backup's ZIP folder) into Backup.zip in mTemp, lists the folders in
+    ''' Backup.dir, keeps the licence file as Anwend.sik for CheckUser and writes Sicher.tim for
+    ''' CheckDate. smInspect checks these files and sets mFiles and mSize. Returns False when the
+    ''' access check on mTemp fails or a step fails; the reason is in mLastMessage. The target
+    ''' folder is created first if it does not exist.
     ''' </summary>
     Private Function Backup(ByVal Mode As SicherungMode) As Boolean
         Dim result As Boolean
         Dim tmp As String
+        Dim Roots() As String = {App_DataDir}
+        Dim Excludes() As String = {"Dok", "ZIP"}
+        Dim Dirs() As String
+        Dim i As Integer
 
         If Not Directory.Exists(mTemp) Then
             Directory.CreateDirectory(MakePath(mTemp))
@@ -523,8 +556,46 @@ FEHLER:
                     SecureKill(tmp)
                     SecureKill(MakePath(mTemp, "Anwend.sik"))
                     SecureKill(MakePath(mTemp, "Sicher.tim"))
+                    On Error GoTo Fehler
+
+                    mLastMessage = "Ermitteln der Verzeichnisse"
+                    Dirs = GetAllDirs(Roots, Excludes)
+                    mZipTool.Init(MakePath(mTemp, "Backup.zip"), Nothing)
+                    For i = 0 To UBound(Dirs)
+                        ' Folder names in the archive and in Backup.dir are relative to App_DataDir.
+                        Dirs(i) = Mid(Dirs(i), Len(mFileSystem.GetFolder(App_DataDir).Path) + 2)
+                        For Each Datei As Scripting.File In mFileSystem.GetFolder(MakePath(App_DataDir, Dirs(i))).Files
+                            mZipTool.AddFile(Datei.Path, Dirs(i))
+                        Next
+                    Next
+                    mLastMessage = "Einpacken der Dateien"
+                    mZipTool.Save()
+                    File.WriteAllLines(MakePath(mTemp, "Backup.dir"), Dirs)
+
+                    mLastMessage = "Schreiben der Sicherungsinformationen"
+                    If Exist(MakePath(App_DataDir, LIZENZDATEI)) Then FileCopy(MakePath(App_DataDir, LIZENZDATEI), MakePath(mTemp, "Anwend.sik"))
+                    Using dsTimeTab As New DatenSeq(MakePath(mTemp, "Sicher.tim"), 4)
+                        dsTimeTab.Item(1) = DA8
+                        dsTimeTab.Item(2) = TI_
+                        dsTimeTab.Item(3) = PROG_ID
+                        dsTimeTab.Item(4) = ProgrammVersion()
+                        dsTimeTab.Commit()
+                    End Using
                     On Error GoTo 0
             End Select
+        End If
+
+        If (Mode And SicherungMode.smInspect) = SicherungMode.smInspect Then
+            For Each tmp In {"Backup.zip", "Backup.dir", "Sicher.tim"}
+                If Not Exist(MakePath(mTemp, tmp)) Then mZipTool_Error(MakePath(mTemp, tmp), "Die Datei fehlt.")
+            Next
+            If IsBound(mMissingFiles) Then
+                result = False
+                mLastMessage = "Nicht alle Dateien wurden gesichert."
+            Else
+                mSize = mFileSystem.GetFile(MakePath(mTemp, "Backup.zip")).Size
+                mFiles = File.ReadAllLines(MakePath(mTemp, "Backup.dir")).Length
+            End If
         End If
 
         Backup = result
@@ -537,9 +608,32 @@ Fehler:
                        "Vorgang: " & mLastMessage & vbCr & ErrorMessage(Err) & " in Zeile " & Erl()
     End Function
 
+    ''' <summary>
+    ''' rmUnpack unpacks Backup.zip from mTemp into App_DataDir; files there are overwritten, other
+    ''' files stay. A file that cannot be written is listed in mMissingFiles. Returns False when the
+    ''' backup cannot be read; the reason is in mLastMessage.
+    ''' </summary>
     Private Function Restore(ByVal Mode As RueckspeicherungMode) As Boolean
+        On Error GoTo Fehler
+        If Mode = RueckspeicherungMode.rmUnpack Then
+            mZipTool.Init(MakePath(mTemp, "Backup.zip"), Nothing)
+            mZipTool.UnZipAll(App_DataDir, True)
+        End If
+        Return True
+Fehler:
+        mLastMessage = "Vorgang: Auspacken von " & MakePath(mTemp, "Backup.zip") & vbCr & ErrorMessage(Err)
         Return False
     End Function
+
+    ''' <summary>
+    ''' A file that the zip tool could not pack or unpack; the result page lists it.
+    ''' </summary>
+    Private Sub mZipTool_Error(ByVal Filename As String, ByVal Meldung As String) Handles mZipTool.Error
+        Dim n As Integer
+        If IsBound(mMissingFiles) Then n = UBound(mMissingFiles) + 1
+        ReDim Preserve mMissingFiles(n)
+        mMissingFiles(n) = Filename & ": " & Meldung
+    End Sub
 #End Region
 
 
@@ -574,7 +668,7 @@ Fehler:
             .Schritt(eAssi.apgHinweis) = "Hinweis"
             .Schritt(eAssi.apgSpeicherort) = "Speicherort"
             .Schritt(eAssi.apgEinpacken) = "Einpacken"
-            .Schritt(eAssi.apgFertig) = StandardText(StringIDs.fstrZUSAMMENGEFASSTEERGEBNISSE)
+            .Schritt(eAssi.apgFertig) = "Zusammengefasste Ergebnisse"
             .HelpContextID = 99010
         End With
         ' A missing value gives Val("") = 0, so the document backup checkbox starts unchecked.
@@ -615,7 +709,7 @@ Fehler:
             .Schritt(eAssi.apgHinweis) = "Hinweis"
             .Schritt(eAssi.apgQuelle) = "Quelle"
             .Schritt(eAssi.apgAuspacken) = "Auspacken"
-            .Schritt(eAssi.apgFertig) = StandardText(StringIDs.fstrZUSAMMENGEFASSTEERGEBNISSE)
+            .Schritt(eAssi.apgFertig) = "Zusammengefasste Ergebnisse"
             .HelpContextID = 99011
         End With
 
@@ -639,6 +733,8 @@ Fehler:
 
         If mMode = DatensicherungMode.dmSicherung Then
             KillRegFiles()
+            ' The backup is over, other jobs may start again; a restore wants the restart.
+            MyApplication.NoStart = False
         Else
             ' Stores the choice so the restore option is preselected the next time.
             RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "SaveRegistry", CInt(mSaveRegistry))
@@ -760,18 +856,18 @@ Fehler:
                     .MainTitle = "Modus"
                     .MainTitleBackcolor = Color.White
                     .MainTitleForecolor = Color.Black
-                    .Symbol = wsIcons.eIcons.Tresor
+                    .Symbol = wsIcons.eIcons.SAFE
 
                     With .Data(1)
-                        .TypeOfControl = assControlType.AssControlType_Info
-                        .IconID = wsIcons.eIcons.Tresor
+                        .TypeOfControl = assControlType.eLabel
+                        .IconID = wsIcons.eIcons.SAFE
                         tmp = "Dieser Assistent wird Sie bei der Datensicherung oder Rückspeicherung unterstützen." & vbCr & vbCr &
                               "Wählen Sie nun bitte, ob Sie eine Datensicherung oder eine Rückspeicherung durchführen möchten." & vbCr
                         tmp = tmp & "Bitte beachten Sie, dass das " & WSStart.App.Title & " auf allen Computern im Netzwerk beendet werden muss, damit eine Datensicherung oder Datenrückspeicherung erfolgreich durchgeführt werden kann." & vbCr
                         .Caption = tmp
                     End With
                     With .Data(2)
-                        .TypeOfControl = assControlType.AssControlType_Option
+                        .TypeOfControl = assControlType.eOptionButton
                         tmp = "Modus des Assistenten auswählen~" &
                               "%1" & "&" & "1. Datensicherung starten" & "@" &
                               "Der Assistent wird den aktuellen Datenbereich auf ein wählbares Medium sichern." & "|" &
@@ -812,11 +908,11 @@ Fehler:
                                     .MainTitle = "Sicherung"
                                     .MainTitleBackcolor = Color.Green
                                     .MainTitleForecolor = Color.Black
-                                    .Symbol = wsIcons.eIcons.Help
+                                    .Symbol = wsIcons.eIcons.QUESTION
 
                                     With .Data(1)
-                                        .TypeOfControl = assControlType.AssControlType_Info
-                                        .IconID = wsIcons.eIcons.Hinweis
+                                        .TypeOfControl = assControlType.eLabel
+                                        .IconID = wsIcons.eIcons.INFORMATION
                                         .UseHeight = True
                                         tmp = tmp & vbCr & "ACHTUNG - Wichtiger Bedienerhinweis:" & vbCr & vbCr
                                         tmp = tmp & "Bei der Datensicherung darf auf DIESEM Computer das Außendienstprogramm nicht geöffnet sein." & vbCr & vbCr
@@ -828,7 +924,7 @@ Fehler:
                                         .Caption = tmp
                                     End With
                                     With .Data(2)
-                                        .TypeOfControl = assControlType.AssControlType_CheckBox
+                                        .TypeOfControl = assControlType.eChkBox
                                         .Caption = "D&okumentenverzeichnis später ebenfalls sichern"
                                         .TooltipText = "Erst nach dem Abschluss der Datensicherung wird ein neuer Assistent gestartet, mit welchem Sie Ihr Dokumentenverzeichnis sichern können."
                                         If mSaveDok Then
@@ -847,20 +943,20 @@ Fehler:
                                             .Elemente = 4
 
                                             With .Data(1)
-                                                .TypeOfControl = assControlType.AssControlType_Info
-                                                .IconID = wsIcons.eIcons.Tresor
+                                                .TypeOfControl = assControlType.eLabel
+                                                .IconID = wsIcons.eIcons.SAFE
                                                 .Caption = vbCr & "Klicken Sie bitte auf DURCHSUCHEN und wählen Sie den Ort aus, an den die zu sichernden Daten kopiert werden sollen." & vbCr
                                             End With
                                             With .Data(2)
-                                                .TypeOfControl = assControlType.AssControlType_Button
+                                                .TypeOfControl = assControlType.eCommandButton
                                                 .Caption = "&Durchsuchen"
                                             End With
                                             With .Data(3)
-                                                .TypeOfControl = assControlType.AssControlType_Info
+                                                .TypeOfControl = assControlType.eLabel
                                                 .Caption = vbCr & "Hier können Sie den gewünschten Speicherort angeben oder ergänzen."
                                             End With
                                             With .Data(4)
-                                                .TypeOfControl = assControlType.AssControlType_Input
+                                                .TypeOfControl = assControlType.eEditField
                                                 .FirstControl = True
                                                 .Caption = "Speicherort:"
                                                 .UseWidth = True
@@ -879,10 +975,10 @@ Fehler:
                                             Titel = "Einpacken der Daten"
 
                                             With .Data(1)
-                                                .TypeOfControl = assControlType.AssControlType_Info
-                                                .IconID = wsIcons.eIcons.Festplatte
+                                                .TypeOfControl = assControlType.eLabel
+                                                .IconID = wsIcons.eIcons.SPEICHERN
 
-                                                tmp = vbCr & "Wenn Sie nun auf """ & OptText(StandardText(StringIDs.fstrFERTIGSTELLEN)) &
+                                                tmp = vbCr & "Wenn Sie nun auf """ & OptText(StandardText(StringIDs.Apply)) &
                                                   """ klicken, werden die zu sichernden Dateien in den Pfad """ & mTemp & """ eingepackt."
                                                 ' Picks the unit from the megabyte count. 5120 MB is
                                                 ' above 4096, so it shows 5120 \ 1024 = "5
@@ -910,8 +1006,8 @@ Fehler:
                                                 .Elemente = 1
 
                                                 With .Data(1)
-                                                    .TypeOfControl = assControlType.AssControlType_Info
-                                                    .IconID = wsIcons.eIcons.Festplatte
+                                                    .TypeOfControl = assControlType.eLabel
+                                                    .IconID = wsIcons.eIcons.SPEICHERN
 
                                                     tmp = vbCr &
                                                           mFiles & " Verzeichnisse wurden in dem von Ihnen angegebenen Pfad """ &
@@ -928,8 +1024,8 @@ Fehler:
                                                     .Elemente = 1
                                                 End If
                                                 With .Data(1)
-                                                    .TypeOfControl = assControlType.AssControlType_Info
-                                                    .IconID = wsIcons.eIcons.Hinweis
+                                                    .TypeOfControl = assControlType.eLabel
+                                                    .IconID = wsIcons.eIcons.INFORMATION
 
                                                     tmp = vbCr & "Bei der Datensicherung ist ein Fehler aufgetreten! "
                                                     tmp = tmp & "Kopieren Sie keine Dateien aus dem von Ihnen angegebenen Verzeichnis, bevor Sie nicht eine erfolgreiche Datensicherung durchgeführt haben."
@@ -939,7 +1035,7 @@ Fehler:
                                                 End With
                                                 If IsBound(mMissingFiles) Then
                                                     With .Data(2)
-                                                        .TypeOfControl = assControlType.AssControlType_Chart
+                                                        .TypeOfControl = assControlType.eListBox
                                                         .UseWidth = True
                                                         .UseHeight = True
                                                         .Data = mMissingFiles
@@ -956,8 +1052,8 @@ Fehler:
                                         .Elemente = 1
 
                                         With .Data(1)
-                                            .TypeOfControl = assControlType.AssControlType_Info
-                                            .IconID = wsIcons.eIcons.Festplatte
+                                            .TypeOfControl = assControlType.eLabel
+                                            .IconID = wsIcons.eIcons.SPEICHERN
 
                                             tmp = "Die Dateien wurden auf das von Ihnen angegebene Wechselaufwerk """ & mDestination & """ kopiert."
                                             tmp = tmp & vbCr & vbCr & "Bitte entnehmen Sie den Datenträger erst, wenn die Kontrolllampe des Laufwerks erloschen ist."
@@ -970,8 +1066,8 @@ Fehler:
                                         .Elemente = 1
 
                                         With .Data(1)
-                                            .TypeOfControl = assControlType.AssControlType_Info
-                                            .IconID = wsIcons.eIcons.Hinweis
+                                            .TypeOfControl = assControlType.eLabel
+                                            .IconID = wsIcons.eIcons.INFORMATION
                                             tmp = vbCr & "Die Datensicherung konnte nicht korrekt durchgeführt werden." & vbCr & vbCr
                                             tmp = tmp & "Wenn Sie Ihre Daten sichern wollen, müssen Sie den Vorgang wiederholen." & vbCr & vbCr
                                             tmp = tmp & "Der folgende Fehler ist aufgetreten: " & vbCr & mLastMessage
@@ -985,7 +1081,7 @@ Fehler:
                             .MainTitle = "Rückspeichern"
                             .MainTitleBackcolor = Color.Red
                             .MainTitleForecolor = Color.White
-                            .Symbol = wsIcons.eIcons.WS_Ok_gruen
+                            .Symbol = wsIcons.eIcons.OK
 
                             Select Case Page
 
@@ -994,8 +1090,8 @@ Fehler:
                                     .Elemente = 2
 
                                     With .Data(1)
-                                        .TypeOfControl = assControlType.AssControlType_Info
-                                        .IconID = wsIcons.eIcons.Hinweis
+                                        .TypeOfControl = assControlType.eLabel
+                                        .IconID = wsIcons.eIcons.INFORMATION
                                         tmp = tmp & vbCr & "ACHTUNG - Wichtiger Bedienerhinweis:" & vbCr & vbCr
                                         tmp = tmp & "Im Netzwerk schließen Sie bitte auf ALLEN anderen Arbeitsplätzen ALLE Programmfenster, da sonst die Daten unvollständig zurückgespeichert werden und Datenverluste auftreten können."
                                         .Caption = tmp
@@ -1005,7 +1101,7 @@ Fehler:
                                                "(Speichert alle benutzerdefinierten Einstellungen des Programms. Dies sind u.a. verwendete Drucker, Fensterpositionen, Expressfunktionen etc. Bei der Rückspeicherung werden diese Einstellungen überschrieben.)"
                                         tmp = tmp & "|" & "Benutzerdefinierte Einstellungen &NICHT rückspeichern" & "@" &
                                                "(Die benutzerdefinierten Einstellungen werden nicht zurückgespeichert. Dies ist sinnvoll, wenn z.B. eine Schreibkraft für Sie einträgt, aber andere Einstellungen verwendet. Damit werden Ihre Einstellungen, z.B. Drucker, Fensterpositionen Expressfunktionen, bei einer Rückspeicherung beibehalten.)"
-                                        .TypeOfControl = assControlType.AssControlType_Option
+                                        .TypeOfControl = assControlType.eOptionButton
                                         .Caption = tmp
                                         .Result = CStr(mSaveRegistry)
                                     End With
@@ -1017,21 +1113,21 @@ Fehler:
                                         Case SicherungMethode.smUser
                                             .Elemente = 4
                                             With .Data(1)
-                                                .TypeOfControl = assControlType.AssControlType_Info
-                                                .IconID = wsIcons.eIcons.Tresor
+                                                .TypeOfControl = assControlType.eLabel
+                                                .IconID = wsIcons.eIcons.SAFE
                                                 tmp = vbCr & "Klicken Sie bitte auf DURCHSUCHEN und wählen Sie den Ort, von welchem die Daten zurückgespeichert werden sollen." & vbCr
                                                 .Caption = tmp
                                             End With
                                             With .Data(2)
-                                                .TypeOfControl = assControlType.AssControlType_Button
+                                                .TypeOfControl = assControlType.eCommandButton
                                                 .Caption = "&Durchsuchen"
                                             End With
                                             With .Data(3)
-                                                .TypeOfControl = assControlType.AssControlType_Info
+                                                .TypeOfControl = assControlType.eLabel
                                                 .Caption = vbCr & "Hier können Sie die gewünschte Quelle angeben."
                                             End With
                                             With .Data(4)
-                                                .TypeOfControl = assControlType.AssControlType_Input
+                                                .TypeOfControl = assControlType.eEditField
                                                 .Caption = "Speicherort:"
                                                 .UseWidth = True
                                                 .Result = mSource
@@ -1046,9 +1142,9 @@ Fehler:
                                             .Elemente = 1
 
                                             With .Data(1)
-                                                .TypeOfControl = assControlType.AssControlType_Info
+                                                .TypeOfControl = assControlType.eLabel
                                                 If mResult Then
-                                                    .IconID = wsIcons.eIcons.Hinweis
+                                                    .IconID = wsIcons.eIcons.INFORMATION
 
                                                     tmp = vbCr & "ACHTUNG:" & vbCr & vbCr & "Wenn Sie nun auf ""Fertigstellen"" klicken, werden die Daten von dem von Ihnen angegebenen Pfad """ & mTemp & """ zurückgespeichert." & vbCr
                                                     tmp = tmp & vbCr & vbCr & "Die im aktuellen Datenbreich gespeicherten Daten werden damit durch die Daten aus der Sicherung überschrieben." & vbCr
@@ -1080,16 +1176,16 @@ Fehler:
                                                     .Elemente = 1
                                                 End If
                                                 With .Data(1)
-                                                    .TypeOfControl = assControlType.AssControlType_Info
+                                                    .TypeOfControl = assControlType.eLabel
                                                     .Caption = vbCr & "Die Daten die wurden aus dem von Ihnen angegebenen Pfad """ & mTemp & """ zurückgespeichert."
                                                     If IsBound(mMissingFiles) Then
-                                                        .IconID = wsIcons.eIcons.Hinweis
+                                                        .IconID = wsIcons.eIcons.INFORMATION
                                                         .Caption = .Caption & vbCr & vbCr & "ACHTUNG:" & vbCr & "Bei der Rückspeicherung der Daten sind Fehler aufgetreten. Möglicherweise ist der zurückgespeicherte Datenbestand nicht in einwandfreiem Zustand. Sie sollten unbedingt eine Rückspeicherung mit einer anderen Datensicherung durchführen." & vbCr
                                                     Else
-                                                        .IconID = wsIcons.eIcons.Festplatte
+                                                        .IconID = wsIcons.eIcons.SPEICHERN
                                                     End If
 
-                                                    .Caption = .Caption & vbCr & vbCr & "Wenn Sie auf """ & OptText(StandardText(StringIDs.fstrSGNG)) & """ klicken, wird das Programm beendet und neu gestartet, um den wiederhergestellten Datenbestand zu aktivieren."
+                                                    .Caption = .Caption & vbCr & vbCr & "Wenn Sie auf """ & OptText(StandardText(StringIDs.Close)) & """ klicken, wird das Programm beendet und neu gestartet, um den wiederhergestellten Datenbestand zu aktivieren."
                                                     If IsBound(mMissingFiles) Then
                                                         .Caption = .Caption & vbCr & vbCr & "Einige Dateien konnten nicht wiederhergestellt werden. Machen Sie nach dem Neustart des Programm die Rückspeicherung bitte erneut. Falls Dateien wseiterhin nicht zurückgespeichert werden können, arbeiten Sie nicht weiter, sondern lassen Sie das Problem zuerst lösen." & vbCr
                                                     End If
@@ -1097,7 +1193,7 @@ Fehler:
 
                                                 If IsBound(mMissingFiles) Then
                                                     With .Data(2)
-                                                        .TypeOfControl = assControlType.AssControlType_Chart
+                                                        .TypeOfControl = assControlType.eListBox
                                                         .UseWidth = True
                                                         .UseHeight = True
                                                         .Data = mMissingFiles
@@ -1108,8 +1204,8 @@ Fehler:
                                                 Titel = "Datenrückspeicherung fehlgeschlagen"
                                                 .Elemente = 1
                                                 With .Data(1)
-                                                    .TypeOfControl = assControlType.AssControlType_Info
-                                                    .IconID = wsIcons.eIcons.Hinweis
+                                                    .TypeOfControl = assControlType.eLabel
+                                                    .IconID = wsIcons.eIcons.INFORMATION
                                                     tmp = vbCr & "Die Daten konnten nicht zurückgespeichert werden." & vbCr
                                                     tmp = tmp & "Damit Sie mit dem Programm arbeiten können, ist eine erfolgreiche Datenrückspeicherung nötig. Wiederholen Sie den Vorgang mit einer anderen Sicherung." & vbCr & vbCr &
                                                           "Der folgende Fehler ist aufgetreten: " & vbCr & vbCr & mLastMessage
@@ -1128,17 +1224,17 @@ Fehler:
                                             .Elemente = 1
                                         End If
                                         With .Data(1)
-                                            .TypeOfControl = assControlType.AssControlType_Info
+                                            .TypeOfControl = assControlType.eLabel
                                             .Caption = vbCr & "Die Daten wurden aus dem von Ihnen angegebenen Pfad """ & mSource & """ zurückgespeichert."
 
                                             If IsBound(mMissingFiles) Then
                                                 .Caption = .Caption & vbCr & vbCr & "Achtung:" & vbCr & "Bei der Rückspeicherung der Daten sind Fehler aufgetreten. Möglicherweise ist der zurückgespeicherte Datenbestand nicht in einwandfreiem Zustand. Sie sollten unbedingt eine Rückspeicherung mit einer anderen Datensicherung durchführen." & vbCr
-                                                .IconID = wsIcons.eIcons.Festplatte
+                                                .IconID = wsIcons.eIcons.SPEICHERN
                                             Else
-                                                .IconID = wsIcons.eIcons.Hinweis
+                                                .IconID = wsIcons.eIcons.INFORMATION
                                             End If
 
-                                            .Caption = .Caption & vbCr & vbCr & "Wenn Sie auf """ & OptText(StandardText(StringIDs.fstrSGNG)) & """ klicken, wird das Programm beendet und neu gestartet, um den wiederhergestellten Datenbestand zu aktivieren."
+                                            .Caption = .Caption & vbCr & vbCr & "Wenn Sie auf """ & OptText(StandardText(StringIDs.Close)) & """ klicken, wird das Programm beendet und neu gestartet, um den wiederhergestellten Datenbestand zu aktivieren."
                                             If IsBound(mMissingFiles) Then
                                                 .Caption = .Caption & vbCr & vbCr & "Einige Dateien konnten nicht wiederhergestellt werden. Machen Sie nach dem Neustart des Programm die Rückspeicherung bitte erneut. Falls Dateien wseiterhin nicht zurückgespeichert werden können, arbeiten Sie nicht weiter, sondern lassen Sie das Problem zuerst lösen." & vbCr
                                             End If
@@ -1146,7 +1242,7 @@ Fehler:
                                         End With
                                         If IsBound(mMissingFiles) Then
                                             With .Data(2)
-                                                .TypeOfControl = assControlType.AssControlType_Chart
+                                                .TypeOfControl = assControlType.eListBox
                                                 .UseWidth = True
                                                 .UseHeight = True
                                                 .Data = mMissingFiles
@@ -1159,8 +1255,8 @@ Fehler:
                                         .Elemente = 1
 
                                         With .Data(1)
-                                            .TypeOfControl = assControlType.AssControlType_Info
-                                            .IconID = wsIcons.eIcons.Hinweis
+                                            .TypeOfControl = assControlType.eLabel
+                                            .IconID = wsIcons.eIcons.INFORMATION
                                             tmp = vbCr & "Die Daten konnten nicht zurückgespeichert werden! "
                                             tmp = tmp & "Damit Sie mit dem Programm arbeiten können, ist eine erfolgreiche Datenrückspeicherung nötig. Wiederholen Sie den Vorgang mit einer anderen Sicherung." &
                                             vbCr & vbCr & "Der folgende Fehler ist aufgetreten: " & vbCr & vbCr & mLastMessage
@@ -1238,10 +1334,10 @@ Fehler:
                                             End If
                                             If Not Directory.Exists((CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result)) Then
                                                 Select Case WSMsgBox("Der Pfad " & CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result & " existiert nicht. Soll er angelegt werden?", "Hinweis",
-                                                                     WSMsgBoxButtons.eYesNo, TDStandardIcon.Question)
-                                                    Case TaskDialogResult.TDR_Yes
+                                                                     WSMsgBoxButtons.YesNo, TDStandardIcon.Question)
+                                                    Case TaskDialogResult.Yes
                                                         Directory.CreateDirectory(MakePath(CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result))
-                                                    Case TaskDialogResult.TDR_No
+                                                    Case TaskDialogResult.No
                                                 End Select
                                                 ' Checked again because the user may have declined
                                                 ' the creation.
@@ -1263,7 +1359,7 @@ Fehler:
                                             ' Writes and deletes a test.tst in the target folder.
                                             ' It proves write access, which Directory.Exists does
                                             ' not.
-                                            fFile = DB_Open(MakePath(CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result, "test.tst"), FileModes.FileRandomOUTForceNew, True)
+                                            fFile = DB_Open(MakePath(CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result, "test.tst"), FileModes.FILEMODE_RANDOM, True)
                                             WS_Close(fFile)
                                             WSKill(MakePath(CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result, "test.tst"))
                                             On Error GoTo 0
@@ -1336,9 +1432,9 @@ Fehler:
                                         ' backup date from CheckDate.
                                         Cancel = WSMsgBox("Achtung! Möchten Sie die Rückspeicherung jetzt wirklich machen?" & vbCr & vbCr &
                                                           "Dieser Vorgang kann NICHT rückgängig gemacht werden.", "Rückspeicherung",
-                                                          WSMsgBoxButtons.eYesNo, TDStandardIcon.Warning, System.Windows.Forms.MessageBoxDefaultButton.Button2) = TaskDialogResult.TDR_No
+                                                          WSMsgBoxButtons.YesNo, TDStandardIcon.Warning, System.Windows.Forms.MessageBoxDefaultButton.Button2) = TaskDialogResult.No
                                         If Cancel Then
-                                            Msg = "Klicken Sie auf """ & OptText(StandardText(StringIDs.fstrABBRUCH)) & """ um den Assistenten nun zu beenden"
+                                            Msg = "Klicken Sie auf """ & OptText(StandardText(StringIDs.Cancel)) & """ um den Assistenten nun zu beenden"
                                             SchreibeLogBuch("Rückspeicherung von " & mSource & " vom Benutzer abgebrochen", Nothing, 32)
                                         Else
                                             Msg = Nothing
@@ -1386,7 +1482,7 @@ HINWEIS2FEHLER:
                                 mSaveDok = Val(CType(.Data(eAssi.ctDokuSicherungHinweis), AssData).Result) <> 0
                                 ' Sets the step count to 5 (apgFertig).
                                 .AnzahlSchritte = eAssi.apgFertig
-                                .Schritt(eAssi.apgFertig) = StandardText(StringIDs.fstrZUSAMMENGEFASSTEERGEBNISSE)
+                                .Schritt(eAssi.apgFertig) = "Zusammengefasste Ergebnisse"
                                 ' Backup and restore share UserBackupPath, so the last target is
                                 ' offered as the next source and the other way round.
                                 If Len(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "UserBackupPath")) <> 0 Then
@@ -1461,7 +1557,7 @@ HINWEIS2FEHLER:
                                     Case SicherungMethode.smUser
                                         .AnzahlSchritte = eAssi.apgFertig
                                         .Schritt(eAssi.apgAuspacken) = "Auspacken"
-                                        .Schritt(eAssi.apgFertig) = StandardText(StringIDs.fstrZUSAMMENGEFASSTEERGEBNISSE)
+                                        .Schritt(eAssi.apgFertig) = "Zusammengefasste Ergebnisse"
 
                                         If Len(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "UserBackupPath")) <> 0 Then
                                             mSource = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "UserBackupPath")

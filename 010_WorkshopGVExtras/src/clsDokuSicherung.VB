@@ -146,14 +146,14 @@ Public Class clsDokuSicherung
         WSStart.CallProgID(90001)
         mDokPath = clsRtm.MakePath(WSStart.App_DataDir, "Dok")
         mTempDir = clsRtm.MakePath(WSStart.App_DataDir, ZIPDIR)
-        If Not clsRtm.CreatePath(mTempDir) Then clsRtm.WSMsgBox("Das temporäre Verzeichnis zur Doku-Sicherung konnte nicht angelegt werden.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.InformationIcon, Nothing)
+        If Not clsRtm.CreatePath(mTempDir) Then clsRtm.WSMsgBox("Das temporäre Verzeichnis zur Doku-Sicherung konnte nicht angelegt werden.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
 
         If mArgs IsNot Nothing Then
             With mArgs
                 If .ContainsKey("Modus") Then mModus = CType(CInt(.Item("Modus")), eDokModus)
             End With
         Else
-            mModus = CType(CInt(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Modus")), eDokModus)
+            mModus = CType(CInt(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Modus")), eDokModus)
         End If
 
         If mModus < 1 Or mModus > 2 Then
@@ -162,9 +162,9 @@ Public Class clsDokuSicherung
 
 
         If mModus = eDokModus.DokBackup Then
-            mSpeicherort = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "SpeicherortBackup")
+            mSpeicherort = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SpeicherortBackup")
         Else
-            mSpeicherort = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "SpeicherortRestore")
+            mSpeicherort = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SpeicherortRestore")
         End If
 
         ' Assistent vorbereiten
@@ -345,7 +345,7 @@ Public Class clsDokuSicherung
                             On Error GoTo 0
 
                             ' Rechte überprüfen 
-                            If Not clsRtm.CheckFileAccess(clsRtm.PathName(mSpeicherort), clsRtm.AccessRights.FullAccess) Then
+                            If Not clsRtm.CheckFileAccess(clsRtm.PathName(mSpeicherort), clsRtm.AccessRights.FILE_ALL_ACCESS) Then
                                 Msg = "Sie besitzen nicht die notwendigen Rechte, um Dateien anzulegen"
                                 Cancel = True
                                 ErrObjNr = 3 ' Sprung zurück zu Eingabe
@@ -472,15 +472,15 @@ Public Class clsDokuSicherung
                     .MainTitle = "Modus"
                     .MainTitleBackcolor = Color.White
                     .MainTitleForecolor = Color.Black
-                    .Symbol = wsIcons.eIcons.wsPerson
+                    .Symbol = wsIcons.eIcons.ANWENDERSTAMM
                     With .Data(1)
                         Text = "Dieser Assistent kann Ihr Dokumentenverzeichnis" & vbCrLf & "sichern und auch zurückspeichern!" & vbCrLf & vbCrLf & "Bitte wählen Sie hier die gewünschte Option aus."
-                        .TypeOfControl = assControlType.Info
-                        .IconID = wsIcons.eIcons.wsBackup
+                        .TypeOfControl = assControlType.eLabel
+                        .IconID = wsIcons.eIcons.SAFE
                         .Caption = Text
                     End With
                     With .Data(2)
-                        .TypeOfControl = assControlType.OptionGroup
+                        .TypeOfControl = assControlType.eOptionButton
                         .Caption = "&1. Dokumentenverzeichnis sichern@" & "Sichert Ihr Dokumentenverzeichnis auf einem wählbaren Speichermedium|" & "&2. Dokumentenverzeichnis zurückspeichern@" & "Kopiert ein Dokumentenverzeichnis von einem wählbaren Sicherungsmedium " & "in den aktuellen Datenbestand"
                         .Result = CStr(CInt(mModus))
                     End With
@@ -488,10 +488,10 @@ Public Class clsDokuSicherung
                 Case 2
                     .Elemente = 3
                     With .Data(1)
-                        .TypeOfControl = assControlType.Info
+                        .TypeOfControl = assControlType.eLabel
                         If mModus = eDokModus.DokBackup Then
                             Titel = "Wählen Sie einen Speicherort"
-                            .IconID = wsIcons.eIcons.wsBackup
+                            .IconID = wsIcons.eIcons.SAFE
                             Text = "Das Doku-Verzeichnis enthält eine unbestimmte Datenmenge," & vbCrLf & "die Sicherung benötigt u.U. viel Zeit." & vbCrLf & vbCrLf
                             Text &= "Ablauf:" & vbCrLf & "1. Berechnung der Datenmenge" & vbCrLf
                             Text &= "2. Ermittlung freier Speicher im Doku-Verzeichnis" & vbCrLf
@@ -500,7 +500,7 @@ Public Class clsDokuSicherung
                             Text &= "5. Verschieben der fertigen Sicherung zum Speicherort"
                         Else
                             Titel = "Wählen Sie ein Sicherungsmedium"
-                            .IconID = wsIcons.eIcons.wsBackup
+                            .IconID = wsIcons.eIcons.SAFE
                             Text = "Wenn Sie ein Dokumentenverzeichnis von einer Sicherung wiederherstellen" & vbCrLf & "wollen, werden alle Dateien vom Sicherungsmedium in das Dokumenten-" & vbCrLf
                             Text &= "verzeichnis des aktuellen Datenbereichs kopiert!" & vbCrLf & "Dabei werden die in der Sicherung nicht vorhandenen Dateien im" & vbCrLf
                             Text &= "Dokumentenverzeichnis des aktuellen Datenbereiches NICHT gelöscht! " & vbCrLf & vbCrLf
@@ -521,11 +521,11 @@ Public Class clsDokuSicherung
                             .TooltipText = "Wählen Sie das Sicherungmedium aus, auf welchem das Dokumentenverzeichnis gespeichert ist."
                         End If
 
-                        .TypeOfControl = assControlType.Button
+                        .TypeOfControl = assControlType.eCommandButton
                     End With
                     With .Data(3)
                         .FirstControl = True
-                        .TypeOfControl = assControlType.FText
+                        .TypeOfControl = assControlType.eEditField
                         .Extensions = "@630"
                         If mModus = eDokModus.DokBackup Then
                             .Caption = "Speicher&ort"
@@ -567,13 +567,13 @@ Public Class clsDokuSicherung
                     End If
 
                     With .Data(1)
-                        .TypeOfControl = assControlType.Info
-                        .IconID = wsIcons.eIcons.wsBackup
+                        .TypeOfControl = assControlType.eLabel
+                        .IconID = wsIcons.eIcons.SAFE
                         .Caption = Text
                     End With
                     With .Data(2)
                         If mModus = eDokModus.DokRestore Then
-                            .TypeOfControl = assControlType.RichTextInfo
+                            .TypeOfControl = assControlType.eRTFLabel
                             .FirstControl = True
                             .Locked = True
                             .Hilfe = "Folgende Informationen zur Sicherung wurden gefunden:"
@@ -586,11 +586,11 @@ Public Class clsDokuSicherung
     End Sub
 
     Private Sub Assi_AssReady() Handles Assi.AssReady
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Modus", CStr(CInt(mModus)))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Modus", CStr(CInt(mModus)))
         If mModus = eDokModus.DokBackup Then
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "SpeicherortBackup", clsRtm.PathName(mSpeicherort))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SpeicherortBackup", clsRtm.PathName(mSpeicherort))
         Else
-            clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "SpeicherortRestore", mSpeicherort)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SpeicherortRestore", mSpeicherort)
         End If
 
         DoTheJob()
@@ -627,7 +627,7 @@ Public Class clsDokuSicherung
     End Sub
 
     Private Sub mZip_Error(Filename As String, Meldung As String) Handles mZip.Error
-        clsRtm.WSMsgBox("Fehler beim zippen von """ & Filename & """" & vbCrLf & "Meldung: " & Meldung, "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.InformationIcon, Nothing)
+        clsRtm.WSMsgBox("Fehler beim zippen von """ & Filename & """" & vbCrLf & "Meldung: " & Meldung, "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
     End Sub
 
     Private Sub mZip_Progress(AnzahlDateien As Integer, Counter As Integer, Prozent As String, FileName As String) Handles mZip.Progress

@@ -49,9 +49,9 @@ Public Class clsEditGerichtsAZ
         frmGrid = New frmList(Me, FORMATSTRING, FRMCAPTION, False, False, True)
         With frmGrid
             .RegistryName = "frmGerichtsAZ"
-            .AddCommand(eButtons.btnLoeschen, StandardText(StringIDs.paLöschen), False)
+            .AddCommand(eButtons.btnLoeschen, StandardText(StringIDs.[Delete]), False)
             .AddCommand(eButtons.btnSortieren, "S&ortieren", "Sortiert die Liste nach Gerichtsnamen", False, True, Nothing, Nothing, 0, False)
-            .ChangeButton(eButtons.btnBearbeiten, StandardText(StringIDs.paBearbeiten), "Den aktuellen Datensatz bearbeiten")
+            .ChangeButton(eButtons.btnBearbeiten, StandardText(StringIDs.Edit), "Den aktuellen Datensatz bearbeiten")
             .Go(GoParams)
         End With
         FuelleGrid()
@@ -66,8 +66,8 @@ Public Class clsEditGerichtsAZ
         With Allgemein.GerichtsAZ
             ReDim lzeile(.Spalten - 1)
             For x = 1 To .Count
-                lzeile(0) = Trim(.Text(x, 1))
-                lzeile(1) = Trim(.Text(x, 2))
+                lzeile(0) = Trim(.Item(x, 1))
+                lzeile(1) = Trim(.Item(x, 2))
                 frmGrid.EintragHinzufuegen(lzeile, 0)
             Next x
         End With
@@ -78,7 +78,7 @@ Public Class clsEditGerichtsAZ
 
         If not frmGrid is Nothing Then
             If WSMsgBox("Möchten Sie diesen Datensatz wirklich löschen?","Datensatz löschen", _
-                        WSMsgBoxButtons.vbWSYesNo, , Nothing) = TaskDialogResult.Yes Then
+                        WSMsgBoxButtons.YesNo, , Nothing) = TaskDialogResult.Yes Then
                 With frmGrid
                     ' GridRow is zero-based, but GerichtsAZ counts from 1, as the fill loop shows,
                     ' so one is added before removing.
@@ -220,7 +220,7 @@ Public Class clsEditGerichtsAZ
         With (Allgemein.GerichtsAZ)
             ReDim mSortData(.Count - 1)
             For i = 1 To .Count
-                mSortData(i - 1) = Trim(.Text(i, 1)) & vbNullChar & Trim(.Text(i, 2))
+                mSortData(i - 1) = Trim(.Item(i, 1)) & vbNullChar & Trim(.Item(i, 2))
             Next i
 
             Using l As New clsQuicksort
@@ -247,9 +247,9 @@ Public Class clsEditGerichtsAZ
                              ByVal Pivot As Integer,
                              ByVal PivotNeu As eCompareMethod,
                              ByRef Zusatz As Object) As eCompareResults Implements iSortHelper.Compare
-        If mSortData(Vergleich) < mSortData(Pivot) Then Return eCompareResults.Less
-        If mSortData(Vergleich) > mSortData(Pivot) Then Return eCompareResults.Greater
-        Return eCompareResults.Equal
+        If mSortData(Vergleich) < mSortData(Pivot) Then Return eCompareResults.Kleiner
+        If mSortData(Vergleich) > mSortData(Pivot) Then Return eCompareResults.Groesser
+        Return eCompareResults.Gleich
     End Function
 
     Private Sub Swap(ByVal v1 As Integer, ByVal v2 As Integer,

@@ -163,7 +163,7 @@ Public Class clsMapAdress
       End Select
 
       If Not GPos Is Nothing AndAlso Not NoMessageBox Then
-         Call clsRtm.WSMsgBox(Adr.Adr1Zeile & ":" & vbCr & "Offizielle Adresse: " & vbNewLine & GPos.OffizielleAdresse & vbCr & "ist an den Koordinaten Länge " & GPos.ToString(True) & vbCr & "Breite " & GPos.ToString(False), "Geo-Koordinaten", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.Information, Nothing)
+         Call clsRtm.WSMsgBox(Adr.Adr1Zeile & ":" & vbCr & "Offizielle Adresse: " & vbNewLine & GPos.OffizielleAdresse & vbCr & "ist an den Koordinaten Länge " & GPos.ToString(True) & vbCr & "Breite " & GPos.ToString(False), "Geo-Koordinaten", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
       End If
 
       Return GPos
@@ -220,9 +220,9 @@ Public Class clsMapAdress
                   On Error GoTo fehler
                   ' The status text must contain "OK", or the lookup ends with Nothing before the
                   ' search request is sent.
-                  If InStr(UCase(WSStart.Internet.ReadToString(OSM_CHECK, clsInternet.InternetTypes.Ansi)), "OK") = 0 Then
+                  If InStr(UCase(WSStart.Internet.ReadToString(OSM_CHECK, clsInternet.InternetTypes.NurText)), "OK") = 0 Then
                      If Not NoMessageBox Then clsRtm.WSMsgBox("der Lokalisierungsdienst von OpenStreetMap steht im Augenblick nicht zur Verfügung." & vbCr _
-                                                       & "Versuchen Sie die Anfrage später erneut.", "Geo-Koordinaten", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.Information, Nothing)
+                                                       & "Versuchen Sie die Anfrage später erneut.", "Geo-Koordinaten", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
                      Exit Function
                   End If
 
@@ -232,7 +232,7 @@ Public Class clsMapAdress
                   Call WSRtmNet.clsRtm.InsertMsg(sVal, 1, WSStart.InternetString(AdrString, True))
                   InternetActive = WSStart.Internet.InternetActive
 
-                  If InternetActive Then Antwort = WSStart.Internet.ReadToString(sVal, clsInternet.InternetTypes.UTF8)
+                  If InternetActive Then Antwort = WSStart.Internet.ReadToString(sVal, clsInternet.InternetTypes.NurText)
                   If Len(Antwort) > 0 Then
                      'XML Auswerten:
                      xDoc = New XmlDocument
@@ -288,7 +288,7 @@ Public Class clsMapAdress
                               End If
                            End If
                         Else
-                           If Not NoMessageBox Then clsRtm.WSMsgBox("Es wurden keine Adressinformationen zurückgeliefert.", "Geo-Koordinaten", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.ShieldWarning, Nothing)
+                           If Not NoMessageBox Then clsRtm.WSMsgBox("Es wurden keine Adressinformationen zurückgeliefert.", "Geo-Koordinaten", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange, Nothing)
                         End If
                      Else
                         If Not NoMessageBox Then
@@ -298,7 +298,7 @@ Public Class clsMapAdress
                            Else
                               AdrString = "Statusantwort: " & xDoc.ToString
                            End If
-                           clsRtm.WSMsgBox(AdrString, "Geo-Koordinaten", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.Information, Nothing)
+                           clsRtm.WSMsgBox(AdrString, "Geo-Koordinaten", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
                         End If
                      End If
                   End If
@@ -349,7 +349,7 @@ fehler:
                   sVal = GOOGLE_GEO
                   Call WSRtmNet.clsRtm.InsertMsg(sVal, 1, WSStart.InternetString(AdrData, mKodierung = Kodierung.UTF8))
                   On Error GoTo fehler
-                  Antwort = WSStart.Internet.ReadToString(sVal, clsInternet.InternetTypes.UTF8)
+                  Antwort = WSStart.Internet.ReadToString(sVal, clsInternet.InternetTypes.NurText)
                   If Len(Antwort) > 0 Then
                      xDoc = New XmlDocument
                      Call xDoc.LoadXml(Antwort)
@@ -388,10 +388,10 @@ fehler:
                                  End If
                               End If
                            Else
-                              If Not NoMessageBox Then clsRtm.WSMsgBox("Es wurden keine Adressinformationen zurückgeliefert.", "Geo-Koordinaten", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.ShieldWarning, Nothing)
+                              If Not NoMessageBox Then clsRtm.WSMsgBox("Es wurden keine Adressinformationen zurückgeliefert.", "Geo-Koordinaten", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange, Nothing)
                            End If
                         Else
-                           If Not NoMessageBox Then clsRtm.WSMsgBox("Statusantwort: " & xRoot.Value, "Geo-Koordinaten", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.Information, Nothing)
+                           If Not NoMessageBox Then clsRtm.WSMsgBox("Statusantwort: " & xRoot.Value, "Geo-Koordinaten", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
                         End If
                      End If
                   End If
@@ -404,7 +404,7 @@ fehler:
 
 fehler:
       If Not NoMessageBox Then
-         Call clsRtm.WSMsgBox("Fehler in GeoPosition: " & clsRtm.ErrorMessage(Err, 0), "Fehler", Declarations.WSMsgBoxButtons.OK, Declarations.TDStandardIcon.ShieldError, Nothing)
+         Call clsRtm.WSMsgBox("Fehler in GeoPosition: " & clsRtm.ErrorMessage(Err, 0), "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, Nothing)
          Resume
       End If
    End Function
@@ -476,13 +476,13 @@ fehler:
          ' Registry values are strings, and only their first two characters are parsed. Anything
          ' outside the enum range falls back to a default, so later code can use the values as
          ' indexes.
-         mMapProvider = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.CUKey, REG_KEY, "MapProvider"), 2))
+         mMapProvider = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "MapProvider"), 2))
          ' 3 is MapProvider.MAX_MAPPROVIDER.
          If mMapProvider < 1 OrElse mMapProvider > 3 Then mMapProvider = MapProvider.GoogleMaps
 
-         mMapApplication = Left(clsRtm.RegLesen(clsRtm.HKeys.CUKey, REG_KEY, "MapApp"), MAX_APPLENGTH)
+         mMapApplication = Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "MapApp"), MAX_APPLENGTH)
          mRouting = clsRtm.BoolOption(REG_KEY, "Routing")
-         mRouteType = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.CUKey, REG_KEY, "RouteType"), 2))
+         mRouteType = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "RouteType"), 2))
          ' 0, a missing value or anything above Walking becomes Driving. Negative values become
          ' Walking.
          If mRouteType = 0 OrElse mRouteType > RouteTypes.Walking Then
@@ -491,19 +491,19 @@ fehler:
             mRouteType = RouteTypes.Walking
          End If
 
-         mZoom = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.CUKey, REG_KEY, "Zoom"), 2))
+         mZoom = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "Zoom"), 2))
          If mZoom < 1 OrElse mZoom > MAX_ZOOM Then mZoom = DEF_ZOOM
 
-         mKartentyp = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.CUKey, REG_KEY, "Typ"), 2))
+         mKartentyp = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "Typ"), 2))
          If mKartentyp <= 0 OrElse mKartentyp > KartenTyp.Terrain Then mKartentyp = KartenTyp.DEF_TYP
 
-         mKodierung = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.CUKey, REG_KEY, "MapCoding"), 2))
+         mKodierung = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "MapCoding"), 2))
       Else
-         mTelProvider = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.CUKey, REG_KEY, "TelProvider"), 2))
+         mTelProvider = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "TelProvider"), 2))
          If mTelProvider < 1 OrElse mTelProvider > TelProvider.DasOertlicheTel Then mTelProvider = TelProvider.GoYellowTel
-         mTelApplication = Left(clsRtm.RegLesen(clsRtm.HKeys.CUKey, REG_KEY, "TelApp"), MAX_APPLENGTH)
+         mTelApplication = Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "TelApp"), MAX_APPLENGTH)
 
-         mKodierung = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.CUKey, REG_KEY, "TelCoding"), 2))
+         mKodierung = clsRtm.IntVal(Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "TelCoding"), 2))
       End If
 
       ' One range check for both branches, because mKodierung is shared by map and telephone
@@ -517,17 +517,17 @@ fehler:
    ''' </summary>
    Private Sub WriteOptions()
       If mFunction = PrgFunction.Map Then
-         Call clsRtm.RegSchreiben(clsRtm.HKeys.CUKey, REG_KEY, "MapProvider", mMapProvider)
-         Call clsRtm.RegSchreiben(clsRtm.HKeys.CUKey, REG_KEY, "MapApp", mMapApplication)
+         Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "MapProvider", mMapProvider)
+         Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "MapApp", mMapApplication)
          clsRtm.BoolOption(REG_KEY, "Routing") = mRouting
-         Call clsRtm.RegSchreiben(clsRtm.HKeys.CUKey, REG_KEY, "RouteType", mRouteType)
-         Call clsRtm.RegSchreiben(clsRtm.HKeys.CUKey, REG_KEY, "Zoom", CStr(mZoom))
-         Call clsRtm.RegSchreiben(clsRtm.HKeys.CUKey, REG_KEY, "Typ", mKartentyp)
-         Call clsRtm.RegSchreiben(clsRtm.HKeys.CUKey, REG_KEY, "MapCoding", mKodierung)
+         Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "RouteType", mRouteType)
+         Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "Zoom", CStr(mZoom))
+         Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "Typ", mKartentyp)
+         Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "MapCoding", mKodierung)
       Else
-         Call clsRtm.RegSchreiben(clsRtm.HKeys.CUKey, REG_KEY, "TelProvider", mTelProvider)
-         Call clsRtm.RegSchreiben(clsRtm.HKeys.CUKey, REG_KEY, "TelApp", mTelApplication)
-         Call clsRtm.RegSchreiben(clsRtm.HKeys.CUKey, REG_KEY, "TelCoding", mKodierung)
+         Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "TelProvider", mTelProvider)
+         Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "TelApp", mTelApplication)
+         Call clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REG_KEY, "TelCoding", mKodierung)
       End If
    End Sub
 
@@ -565,6 +565,14 @@ fehler:
          On Error GoTo 0
       End If
    End Sub
+
+   ''' <summary>
+   ''' Puts the encoded parts into the placeholders %1, %2 ... in one pass; InsertMsg would take the
+   ''' "%2" of an encoded blank ("%20") for a placeholder again and again.
+   ''' </summary>
+   Private Shared Function Einsetzen(Vorlage As String, ParamArray Teile() As String) As String
+      Return System.Text.RegularExpressions.Regex.Replace(Vorlage, "%([1-" & Teile.Length & "])", Function(M) Teile(CInt(M.Groups(1).Value) - 1))
+   End Function
 
    Private Function CodePart(AdressPart As String) As String
       ' Empty parts return Nothing instead of an encoded empty string.
@@ -645,9 +653,7 @@ fehler:
                         Aufruf = GOYELLOW_MAP
                         ' GoYellow takes the raw town line and street, not CodeString. Only the
                         ' first "OT " is removed here, and each part is encoded separately.
-                        Call WSRtmNet.clsRtm.InsertMsg(Aufruf, 1, CodePart(Replace(Ziel.PLZOrt, "OT ", vbNullString, , 1, vbTextCompare)))
-                        Call WSRtmNet.clsRtm.InsertMsg(Aufruf, 2, CodePart(Ziel.Strasse))
-                        Call WSRtmNet.clsRtm.InsertMsgNr(Aufruf, 3, mZoom)
+                        Aufruf = Einsetzen(Aufruf, CodePart(Replace(Ziel.PLZOrt, "OT ", vbNullString, , 1, vbTextCompare)), CodePart(Ziel.Strasse), CStr(mZoom))
                         ' GoYellow knows only two views. Every type other than Karte is sent as
                         ' "hybrid".
                         If mKartentyp = KartenTyp.Karte Then
@@ -706,9 +712,7 @@ fehler:
             If Len(Aufruf) > 0 Then
                ' Of the built-in templates only DASTELEFONBUCH_TEL has %3. A user template may
                ' have it as well.
-               If InStr(Aufruf, "%3") > 0 Then Call WSRtmNet.clsRtm.InsertMsg(Aufruf, 3, CodePart(Ziel.Strasse))
-               Call WSRtmNet.clsRtm.InsertMsg(Aufruf, 2, CodePart(Ort))
-               Call WSRtmNet.clsRtm.InsertMsg(Aufruf, 1, CodePart(Name))
+               Aufruf = Einsetzen(Aufruf, CodePart(Name), CodePart(Ort), CodePart(Ziel.Strasse))
                ExecuteThis(Aufruf)
             End If
          End If
@@ -812,13 +816,13 @@ fehler:
                .AutoTitleWidth = True
 
                With .Data(eOptions.fOpt_Hinweis)
-                  .TypeOfControl = Declarations.assControlType.Label
-                  .IconID = wsIcons.eIcons.iTriangle_1_redL
+                  .TypeOfControl = Declarations.assControlType.eLabel
+                  .IconID = wsIcons.eIcons.WARNING
                   .Caption = "Die Anbindung des Aufrufs an den Kartenanbieter ist ein externer Programmaufruf. Bei Problemen mit dieser Anbindung können wir Ihnen leider nicht helfen. Die Nutzung dieses Dienstes erfolgt auf eigene Gefahr!"
                End With
 
                With .Data(eOptions.fOpt_Provider)
-                  .TypeOfControl = Declarations.assControlType.OptionFeld
+                  .TypeOfControl = Declarations.assControlType.eOptionButton
                   .Caption = "Kartenanbieter~&andere Anwendung|&Google Maps|Go&Yellow"
                   .Columns = 2
                   .RaiseEvents = True
@@ -826,7 +830,7 @@ fehler:
                End With
 
                With .Data(eOptions.fOpt_URL)
-                  .TypeOfControl = Declarations.assControlType.Textfeld
+                  .TypeOfControl = Declarations.assControlType.eEditField
                   .Caption = "A&nwendungsaufruf"
                   .UseWidth = -1
                   ' Same limit as the registry read in ReadOptions, so a saved template is never
@@ -837,21 +841,21 @@ fehler:
 
                With .Data(eOptions.fOpt_Route)
                   .Hilfe = "Soll bei Aufruf der Funktion der Weg von Ihrer Heimatadresse zur Zieladresse ermittelt werden?"
-                  .TypeOfControl = Declarations.assControlType.Option
+                  .TypeOfControl = Declarations.assControlType.eOptionButton
                   .Caption = "&Weg von zuhause zur Adresse zeigen"
                   .RaiseEvents = True
                   .Result = CInt(mRouting)
                End With
 
                With .Data(eOptions.fOpt_Type)
-                  .TypeOfControl = Declarations.assControlType.OptionFeld
+                  .TypeOfControl = Declarations.assControlType.eOptionButton
                   .Caption = "Verkehrmittel~&Auto|&Öffentlich|Fahr&rad|&Fußweg"
                   .Columns = 2
                   .Result = CInt(mRouteType)
                End With
 
                With .Data(eOptions.fOpt_Kartentyp)
-                  .TypeOfControl = Declarations.assControlType.OptionFeld
+                  .TypeOfControl = Declarations.assControlType.eOptionButton
                   .Caption = "Kartentyp~Straßen&karte|&Satellitenbild|Karte und &Bild|&Terrain"
                   .Columns = 2
                   .Result = CInt(mKartentyp)
@@ -859,9 +863,9 @@ fehler:
 
                With .Data(eOptions.fOpt_Zoom)
                   .Hilfe = "Zoomfaktoren größer als 16 werden in der Regel vom Kartenmaterial nicht unterstützt. Faktor 1 zeigt die gesamte Weltkarte"
-                  .TypeOfControl = Declarations.assControlType.Textfeld
+                  .TypeOfControl = Declarations.assControlType.eEditField
                   .Caption = "&Zoomfaktor"
-                  .Typ = eEditfieldTypen.IntegerTyp
+                  .Typ = eEditfieldTypen.typZIFFERN
                   .MaxLength = 2
                   .Min = 1
                   ' The dialog accepts zoom 1..17, while ReadOptions still accepts stored values
@@ -873,7 +877,7 @@ fehler:
                End With
 
                With .Data(eOptions.fOpt_Kodierung)
-                  .TypeOfControl = Declarations.assControlType.OptionFeld
+                  .TypeOfControl = Declarations.assControlType.eOptionButton
                   .Columns = 2
                   .Caption = "Zeichenkodierung für den Aufruf~&ANSI (Windows-Zeichensatz)|&UTF-8 (Internet-Kodierung)"
                   .Result = CInt(mKodierung)
@@ -947,18 +951,18 @@ fehler:
                .Elemente = eOptions.cfTelOptions
                .AutoTitleWidth = True
                With .Data(eOptions.fTelOpt_Hinweis)
-                  .TypeOfControl = Declarations.assControlType.Label
-                  .IconID = wsIcons.eIcons.iTriangle_1_redL
+                  .TypeOfControl = Declarations.assControlType.eLabel
+                  .IconID = wsIcons.eIcons.WARNING
                   .Caption = "Die Anbindung des Aufrufs an die Telefonnummernsuche ist ein externer Programmaufruf. Bei Problemen mit dieser Anbindung können wir Ihnen leider nicht helfen. Die Nutzung dieses Dienstes erfolgt auf eigene Gefahr!"
                End With
                With .Data(eOptions.fTelOpt_Provider)
-                  .TypeOfControl = Declarations.assControlType.OptionFeld
+                  .TypeOfControl = Declarations.assControlType.eOptionButton
                   .Caption = "Telefonsuchanbieter~&andere Anwendung|Go&Yellow|Das &Telefonbuch|Das &Örtliche"
                   .Columns = 2
                   .Result = CInt(mTelProvider)
                End With
                With .Data(eOptions.fTelOpt_URL)
-                  .TypeOfControl = Declarations.assControlType.Textfeld
+                  .TypeOfControl = Declarations.assControlType.eEditField
                   .Caption = "A&nwendungsaufruf"
                   .Hilfe = "Geben Sie hier die URL für die 'andere Anwendung' ein und nutzen die Platzhalter %1, %2 und %3 für Name, Ort und Strasse"
                   .UseWidth = -1
@@ -966,7 +970,7 @@ fehler:
                   .Result = mTelApplication
                End With
                With .Data(eOptions.fTelOpt_Kodierung)
-                  .TypeOfControl = Declarations.assControlType.OptionFeld
+                  .TypeOfControl = Declarations.assControlType.eOptionButton
                   .Columns = 2
                   .Caption = "Zeichenkodierung für den Aufruf~&ANSI (Windows-Zeichensatz)|&UTF-8 (Internet-Kodierung)"
                   .Result = CInt(mKodierung)

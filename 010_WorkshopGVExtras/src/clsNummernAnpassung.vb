@@ -146,4 +146,11 @@ Partial Public Class clsNummernAnpassung
 
     End Sub
 
+    ''' <summary>
+    ''' The end of the wizard ends this component, and with it NoStart (DisposeWS above).
+    ''' </summary>
+    Private Sub Assi_DisposeWS(sender As Object, ByRef Cancel As Boolean) Handles Assi.DisposeWS
+        Me.Dispose()
+    End Sub
+
 End Class

@@ -151,12 +151,12 @@ Public Class clsSearchEVInso
 
     Public Sub FileOperation(ByVal Action As FileOp)
         Select Case Action
-            Case FileOp.NewRecord
+            Case FileOp.opNew
                 InitAssi()
                 frmGrid_CommandClick(Nothing, New WSCommandClickEventArgs(myButtons.btnAbbrechen))
                 ' With frmGrid cleared, FileCaps reports 0 and [Object] returns Nothing.
                 frmGrid = Nothing
-            Case FileOp.EditRecord
+            Case FileOp.opOpen
                 WSStart.CallProgID(98019)
         End Select
     End Sub
@@ -178,19 +178,19 @@ Public Class clsSearchEVInso
     End Function
 
     Private Sub InitAssi()
-        mDevName = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Drucker")
-        mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Schacht"))
-        mDuplex = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Duplex"))
-        mAnzahl = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "AnzahlDrucke"))
+        mDevName = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+        mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+        mDuplex = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex"))
+        mAnzahl = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke"))
         ' A missing copy count means one copy.
         If mAnzahl = 0 Then mAnzahl = 1
-        mSuchTyp = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "SuchTyp"))
+        mSuchTyp = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SuchTyp"))
         ' A missing or out-of-range stored type falls back to the EV search.
         If mSuchTyp = 0 OrElse mSuchTyp > eSuchTyp.suchEVUNDInso Then mSuchTyp = eSuchTyp.suchEV
-        mVonDatum = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "VonDatum"))
-        mBisDatum = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "BisDatum"))
-        mVonBuchstabe = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "VonBuchstabe")
-        mBisBuchstabe = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "BisBuchstabe")
+        mVonDatum = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "VonDatum"))
+        mBisDatum = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "BisDatum"))
+        mVonBuchstabe = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "VonBuchstabe")
+        mBisBuchstabe = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "BisBuchstabe")
 
         ' The wizard only opens when there are addresses to search.
         If DBs.Adressen.Records.Count > 0 Then
@@ -203,7 +203,7 @@ Public Class clsSearchEVInso
                 .Go(GoParams)
             End With
         Else
-            clsRtm.WSMsgBox("Es wurden keine Adressen gefunden.", "Fehler", 0, 106, Nothing)
+            clsRtm.WSMsgBox("Es wurden keine Adressen gefunden.", "Fehler", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
         End If
     End Sub
 
@@ -286,9 +286,9 @@ Public Class clsSearchEVInso
                     sRegName &= "InsoSuche"
             End Select
             .RegistryName = sRegName
-            .ChangeButton(myButtons.btnDrucken, clsRtm.StandardText(StringIDs.sdiPrint), "Drucken der Liste")
-            .AddCommand(myButtons.btnVorschau, clsRtm.StandardText(StringIDs.sdiPreview), "Anzeigen der Liste in der Vorschau", False, True, Nothing, Nothing, 0, False)
-            .Go(New GoParams(GoParams.ProgID, Nothing, MDITypes.eNoMDI, Me, GoParams.Icon, Nothing))
+            .ChangeButton(myButtons.btnDrucken, clsRtm.StandardText(StringIDs.Print), "Drucken der Liste")
+            .AddCommand(myButtons.btnVorschau, clsRtm.StandardText(StringIDs.Preview), "Anzeigen der Liste in der Vorschau", False, True, Nothing, Nothing, 0, False)
+            .Go(New GoParams(GoParams.ProgID, Nothing, MDITypes.NoMDICHild, Me, GoParams.Icon, Nothing))
             ReDim Cols(mLeftBound)
 
             For i = 0 To mCount
@@ -310,7 +310,7 @@ Public Class clsSearchEVInso
                 ' counter shown in the header.
                 Zeile = SP1
                 mAktuelleSeite += 1
-                .mm(Zeile, SP1, frmGrid.Text, 12, Druck.eWSDruckKonstantenVB6.DT_CENTER)
+                .mm(Zeile, SP1, frmGrid.Text, 12, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 .mm(Zeile, mRechts, "Seite " & mAktuelleSeite & " von " & mSeiten, 10, 128)
                 Zeile += 1
                 .LinieMM(Zeile, SP1, Zeile, mRechts, 10)
@@ -320,16 +320,16 @@ Public Class clsSearchEVInso
                 Zeile += 5
                 Cols = Split(mFormatString, "|")
                 If clsRtm.IsBound(Cols) Then
-                    .mm(Zeile, SP1, Cols(0), 10, Druck.eWSDruckKonstantenVB6.DT_CENTER)
-                    .mm(Zeile, SP2, Cols(1), 10, Druck.eWSDruckKonstantenVB6.DT_CENTER)
-                    .mm(Zeile, SP3, Cols(2), 10, Druck.eWSDruckKonstantenVB6.DT_CENTER)
-                    .mm(Zeile, SP4, Cols(3), 10, Druck.eWSDruckKonstantenVB6.DT_CENTER)
+                    .mm(Zeile, SP1, Cols(0), 10, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                    .mm(Zeile, SP2, Cols(1), 10, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                    .mm(Zeile, SP3, Cols(2), 10, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                    .mm(Zeile, SP4, Cols(3), 10, Druck.eWSDruckKonstantenVB6.wsZentriert)
                     ' The header has seven columns only in the combined modes. mFormatString
                     ' must then split into seven parts.
                     If mSuchTyp = eSuchTyp.suchEVODERInso OrElse mSuchTyp = eSuchTyp.suchEVUNDInso Then
-                        .mm(Zeile, SP5, Cols(4), 10, Druck.eWSDruckKonstantenVB6.DT_CENTER)
-                        .mm(Zeile, SP6, Cols(5), 10, Druck.eWSDruckKonstantenVB6.DT_CENTER)
-                        .mm(Zeile, SP7, Cols(6), 10, Druck.eWSDruckKonstantenVB6.DT_CENTER)
+                        .mm(Zeile, SP5, Cols(4), 10, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                        .mm(Zeile, SP6, Cols(5), 10, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                        .mm(Zeile, SP7, Cols(6), 10, Druck.eWSDruckKonstantenVB6.wsZentriert)
                     End If
                 End If
 
@@ -375,9 +375,9 @@ Public Class clsSearchEVInso
         mAktuelleSeite = 0
         mDrucker = New Druck(OwnerObject, mFrmCaption & mFRMCAPTIONZUSATZ, mAnzahl, Vorschau, mDevName, mSchacht)
         With mDrucker
-            .PageOrientation = If(MaxZeile = MAXLANDSCAPE, Druck.ePageOrientation.ewsLandscape, Druck.ePageOrientation.ewsPortrait)
+            .PageOrientation = If(MaxZeile = MAXLANDSCAPE, Druck.ePageOrientation.Landscape, Druck.ePageOrientation.Portrait)
             .Duplex = Duplex
-            .Copytype = Druck.eCopyTypes.ewsCopyDefault
+            .Copytype = Druck.eCopyTypes.NoCopy
         End With
 
         ' The rows are read back from the grid rather than from mDaten, so the printout
@@ -395,7 +395,7 @@ Public Class clsSearchEVInso
                     Zusatz = 3
                 End If
 
-                mDrucker.mm(MaxZeile + Zusatz, SP1, clsCommon.Copyright, 6, Druck.eWSDruckKonstantenVB6.DT_LEFT)
+                mDrucker.mm(MaxZeile + Zusatz, SP1, clsCommon.Copyright, 6, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                 ' The separators stop 3 mm above the next row position, just below the last
                 ' printed row, because each row advances Zeile by 3.5.
                 PrintSLines(Zeile - 3)
@@ -406,7 +406,7 @@ Public Class clsSearchEVInso
         Next
 
         PrintSLines(Zeile - 3)
-        mDrucker.mm(MaxZeile + Zusatz, SP1, clsCommon.Copyright, 6, Druck.eWSDruckKonstantenVB6.DT_LEFT)
+        mDrucker.mm(MaxZeile + Zusatz, SP1, clsCommon.Copyright, 6, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
         mDrucker.Print(-1)
     End Sub
 
@@ -431,19 +431,19 @@ Public Class clsSearchEVInso
                 With mDrucker
                     ' The address column is 94 mm wide, 1 mm less than the 95 mm gap between
                     ' SP1 and SP2.
-                    .mmExt(Zeile, SP1, Satz(0), 8, Druck.eWSDruckKonstantenVB6.DT_LEFT Or Druck.eWSDruckKonstantenVB6.DT_TOP, 94)
-                    .mm(Zeile, SP2, clsCommon.DateTo8(Satz(1)), 8, Druck.eWSDruckKonstantenVB6.DT_LEFT Or Druck.eWSDruckKonstantenVB6.DT_TOP)
-                    .mmExt(Zeile, SP3, Satz(2), 8, Druck.eWSDruckKonstantenVB6.DT_LEFT Or Druck.eWSDruckKonstantenVB6.DT_TOP, 33)
-                    .mmExt(Zeile, SP4, Satz(3), 8, Druck.eWSDruckKonstantenVB6.DT_LEFT Or Druck.eWSDruckKonstantenVB6.DT_TOP, 23)
+                    .mmExt(Zeile, SP1, Satz(0), 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig Or Druck.eWSDruckKonstantenVB6.wsNormal, 94)
+                    .mm(Zeile, SP2, clsCommon.DateTo8(Satz(1)), 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig Or Druck.eWSDruckKonstantenVB6.wsNormal)
+                    .mmExt(Zeile, SP3, Satz(2), 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig Or Druck.eWSDruckKonstantenVB6.wsNormal, 33)
+                    .mmExt(Zeile, SP4, Satz(3), 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig Or Druck.eWSDruckKonstantenVB6.wsNormal, 23)
                     If mSuchTyp = eSuchTyp.suchEVODERInso OrElse mSuchTyp = eSuchTyp.suchEVUNDInso Then
                         ' Satz must hold seven columns, indexes 0 to 6, before the insolvency
                         ' columns are printed. Shorter rows print only the EV part.
                         If UBound(Satz) >= eCtrls.assBisBuchstabe Then
-                            .mm(Zeile, SP5, clsCommon.DateTo8(Satz(4)), 8, Druck.eWSDruckKonstantenVB6.DT_LEFT Or Druck.eWSDruckKonstantenVB6.DT_TOP)
-                            .mmExt(Zeile, SP6, Satz(5), 8, Druck.eWSDruckKonstantenVB6.DT_LEFT Or Druck.eWSDruckKonstantenVB6.DT_TOP, 38)
+                            .mm(Zeile, SP5, clsCommon.DateTo8(Satz(4)), 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig Or Druck.eWSDruckKonstantenVB6.wsNormal)
+                            .mmExt(Zeile, SP6, Satz(5), 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig Or Druck.eWSDruckKonstantenVB6.wsNormal, 38)
                             ' The last column gets the rest of the page: 285 - 260 - 2 = 23 mm
                             ' in landscape.
-                            .mmExt(Zeile, SP7, Satz(6), 8, Druck.eWSDruckKonstantenVB6.DT_LEFT Or Druck.eWSDruckKonstantenVB6.DT_TOP, mRechts - SP7 - 2)
+                            .mmExt(Zeile, SP7, Satz(6), 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig Or Druck.eWSDruckKonstantenVB6.wsNormal, mRechts - SP7 - 2)
                         End If
                     End If
                     Zeile += 3.5
@@ -479,7 +479,7 @@ Public Class clsSearchEVInso
     ''' and suppresses the "nothing found" message.
     ''' </summary>
     Private Sub mInfo_Abbruch(ByRef Cancel As Boolean, ByVal ProgressID As Integer) Handles mInfo.Abbruch
-        mBreak = clsRtm.WSMsgBox("Möchten Sie die laufende Verarbeitung wirklich abbrechen?", "Adressen durchsuchen", 4, 100, Nothing) = TaskDialogResult.Yes
+        mBreak = clsRtm.WSMsgBox("Möchten Sie die laufende Verarbeitung wirklich abbrechen?", "Adressen durchsuchen", WSMsgBoxButtons.YesNo, TDStandardIcon.Question, Nothing) = TaskDialogResult.Yes
     End Sub
 
     Private Sub mIndex_Action(ByVal Record As clsWSRecord, ByRef Zusatz As Object) Handles mIndex.Action
@@ -615,21 +615,21 @@ Public Class clsSearchEVInso
     End Sub
 
     Private Sub frmGrid_GridDblClick(ByVal Row As Integer) Handles frmGrid.GridDblClick
-        FileOperation(FileOp.EditRecord)
+        FileOperation(FileOp.opOpen)
     End Sub
 
     Private Sub Assi_AssReady() Handles Assi.AssReady
         ' The settings are saved before searching, so they are kept even when nothing is found
         ' or the search is cancelled.
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Drucker", mDevName)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Schacht", mSchacht)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "Duplex", clsRtm.IntVal(mDuplex))
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "AnzahlDrucke", mAnzahl)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "SuchTyp", mSuchTyp)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "VonDatum", mVonDatum)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "BisDatum", mBisDatum)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "VonBuchstabe", mVonBuchstabe)
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKCU, REGKEY, "BisBuchstabe", mBisBuchstabe)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex", clsRtm.IntVal(mDuplex))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke", mAnzahl)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SuchTyp", mSuchTyp)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "VonDatum", mVonDatum)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "BisDatum", mBisDatum)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "VonBuchstabe", mVonBuchstabe)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "BisBuchstabe", mBisBuchstabe)
 
         ' The index is keyed by Name1, so the letter range applies to the first name line.
         mIndex = GVDaten.Allgemein.AdressenIndex(DBs.fAdrName1)
@@ -644,13 +644,13 @@ Public Class clsSearchEVInso
             Else
                 mIndex_ActionEnd(Nothing)
                 If Not mBreak Then clsRtm.WSMsgBox("Es wurden keine passenden Datensätze gefunden.", "Suche nach EV und Insolvenzen",
-                                                     0, 106, Nothing)
+                                                     WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
                 ' This returns to the settings page so the user can adjust the search.
                 Assi.StartPage = 1
             End If
         Else
             mIndex_ActionEnd(Nothing)
-            clsRtm.WSMsgBox("Index-Objekt konnte nicht erzeugt werden!.", "Suche nach EV und Insolvenzen", 0, 65529, Nothing)
+            clsRtm.WSMsgBox("Index-Objekt konnte nicht erzeugt werden!.", "Suche nach EV und Insolvenzen", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
         End If
     End Sub
 
@@ -722,7 +722,7 @@ Public Class clsSearchEVInso
             End If
             mInfo = New clsProgress
             With mInfo
-                .Go(GoParams, clsProgress.ProgressDialogTyp.gaugeProgressTypeCircular, "Suche läuft...", Nothing, mIndex.Count, True, Nothing)
+                .Go(GoParams, clsProgress.ProgressDialogTyp.ProgressBar, "Suche läuft...", Nothing, mIndex.Count, True, Nothing)
             End With
             With mIndex
                 mAnzahlDS = .Count
@@ -792,37 +792,37 @@ Public Class clsSearchEVInso
                     .AutoTitleWidth = True
                     .Data(eCtrls.assPrinter) = .CreateWSPrinter(eCtrls.assPrinter, mDevName, mSchacht, mAnzahl, True, mDuplex, False, False, Nothing, Nothing, -1)
                     With .Data(eCtrls.assTyp)
-                        .TypeOfControl = Declarations.assControlType.assOptionGroup
+                        .TypeOfControl = Declarations.assControlType.eOptionButton
                         .Caption = "Nach abgegebener E&V suchen|Nach Inso&lvenzen suchen|N&ach abgegebener EV ODER Insolvenzen suchen|Nac&h abgegebener EV UND Insolvenzen suchen"
                         ' The option group result is the 1-based position of the choice,
                         ' matching eSuchTyp.
                         .Result = CStr(mSuchTyp)
                     End With
                     With .Data(eCtrls.assVonDatum)
-                        .TypeOfControl = Declarations.assControlType.assEditfield
-                        .Typ = eEditfieldTypen.efDatum
+                        .TypeOfControl = Declarations.assControlType.eEditField
+                        .Typ = eEditfieldTypen.typDATUM
                         .MaxLength = 8
                         .Caption = "Vo&n Datum"
                         ' A stored 0 leaves the field empty, so there is no bound.
                         If mVonDatum > 0 Then .Result = clsCommon.Kalenderday(mVonDatum)
                     End With
                     With .Data(eCtrls.assBisDatum)
-                        .TypeOfControl = Declarations.assControlType.assEditfield
-                        .Typ = eEditfieldTypen.efDatum
+                        .TypeOfControl = Declarations.assControlType.eEditField
+                        .Typ = eEditfieldTypen.typDATUM
                         .MaxLength = 8
                         .Caption = "B&is Datum"
                         If mBisDatum > 0 Then .Result = clsCommon.Kalenderday(mBisDatum)
                     End With
                     With .Data(eCtrls.assVonBuchstabe)
-                        .TypeOfControl = Declarations.assControlType.assEditfield
-                        .Typ = eEditfieldTypen.efNormal
+                        .TypeOfControl = Declarations.assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .Caption = "Von Bu&chstabe"
                         .MaxLength = 2
                         .Result = mVonBuchstabe
                     End With
                     With .Data(eCtrls.assBisBuchstabe)
-                        .TypeOfControl = Declarations.assControlType.assEditfield
-                        .Typ = eEditfieldTypen.efNormal
+                        .TypeOfControl = Declarations.assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .Caption = "Bis Buchs&tabe"
                         .MaxLength = 2
                         .Result = mBisBuchstabe
@@ -839,7 +839,8 @@ Public Class clsSearchEVInso
     End Sub
 
     ''' <summary>
-    ''' Closing the wizard also releases the printer and this object.
+    ''' Closing the wizard also releases the printer, and this object unless the result list is
+    ''' open; closing that list ends it (frmGrid_DisposeWS).
     ''' </summary>
     Private Sub Assi_DisposeWS() Handles Assi.DisposeWS
         If mDrucker IsNot Nothing Then
@@ -850,6 +851,6 @@ Public Class clsSearchEVInso
             Assi.Dispose()
             Assi = Nothing
         End If
-        Me.Dispose()
+        If frmGrid Is Nothing Then Me.Dispose()
     End Sub
 End Class

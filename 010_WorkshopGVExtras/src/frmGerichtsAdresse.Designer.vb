@@ -117,7 +117,7 @@ Partial Class frmGerichtsAdresse
     Me.txtPLZ.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
     Me.txtPLZ.TitleWidth = 79
     Me.txtPLZ.TooltipText = Nothing
-    Me.txtPLZ.Typ = WSRtmNet.Declarations.eEditfieldTypen.None
+    Me.txtPLZ.Typ = WSRtmNet.Declarations.eEditfieldTypen.typALLES
     '
     'tblListBoxen
     '

@@ -105,7 +105,7 @@ Public Class frmGerichtsAdresse
         FRMDATE = "22.0.2024"
         FRMERSTELLTVON = "Max Mustermann"
         Text = "Gerichtsadressen"
-        cmdGericht.Image = wsIcons.GetImageIcon(wsIcons.eIcons.Lupe, wsIcons.eIconSizes.Size16)
+        cmdGericht.Image = wsIcons.GetImageIcon(wsIcons.eIcons.SUCHEN, wsIcons.eIconSizes.X16)
         txtPLZ.TitelAutoSize = True
 
         Adjust()

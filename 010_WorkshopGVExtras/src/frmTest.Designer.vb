@@ -68,7 +68,7 @@ Partial Class frmTest
 		Me.WsVvzYesNo1.ShowOptions = True
 		Me.WsVvzYesNo1.Size = New System.Drawing.Size(471, 155)
 		Me.WsVvzYesNo1.TabIndex = 2
-		Me.WsVvzYesNo1.VvzOption = Workshop.WSRtmNet.wsVvzYesNo.eVvzOption.JaUndzwar
+		Me.WsVvzYesNo1.VvzOption = Workshop.WSRtmNet.wsVvzYesNo.eVvzOption.optJa
 		'
 		'frmTest
 		'

@@ -183,8 +183,10 @@ Public Class Druck
         tmpprtdoc.Dispose()
     End Sub
 
-    ' Mono: libgdiplus lays out and measures text in pixels of 96 dpi whatever the PageUnit.
+    ' Mono: libgdiplus lays out and measures text in pixels of 96 dpi whatever the PageUnit; on a
+    ' printer's page (mDruckerGrafik) it lays out in points and draws the fonts 96/72 too large.
     Private Shared ReadOnly TextInPixeln As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
+    Private mDruckerGrafik As Graphics
 
     ''' <summary>
     ''' Measures a text on mGfx in mm. libgdiplus (Mono) measures in pixels of 96 dpi whatever the
@@ -531,7 +533,12 @@ Public Class Druck
         End Get
         Set(value As String)
             mPrinterName = value
-            WSPrintDocument.PrinterSettings.PrinterName = mPrinterName
+            Try
+                WSPrintDocument.PrinterSettings.PrinterName = mPrinterName
+            Catch ex As NullReferenceException
+                ' Mono cannot load the settings of a printer that is not installed (such as "PDF",
+                ' the name for a PDF file); Windows keeps the name as it is.
+            End Try
 
         End Set
     End Property
@@ -1230,6 +1237,18 @@ Public Class Druck
             If .Text <> Nothing Then
                 x = .PrintArea.X - mOffset.X
                 y = .PrintArea.Y - mOffset.Y
+                ' libgdiplus (Mono) takes the origin and the rectangle of a text in its own units,
+                ' whatever the PageUnit (k of them to the mm), and on a printer's page draws the
+                ' font 96/72 too large.
+                Dim Schrift As Drawing.Font = GetBestFont(command)
+                Dim k As Single = 1
+                If TextInPixeln Then
+                    k = 96 / 25.4F
+                    If g Is mDruckerGrafik Then
+                        Schrift = New Drawing.Font(Schrift.FontFamily, Schrift.Size * 72 / 96, Schrift.Style, Schrift.Unit)
+                        k = 72 / 25.4F
+                    End If
+                End If
                 ' Text is always drawn with the baseline at the given Y; this branch does the
                 ' same inside the rotated frame.
                 If .Angle <> 0 Then
@@ -1246,34 +1265,31 @@ Public Class Druck
                     ' trimmed by the format. A width of 0 draws it from a point with no limit.
                     If .PrintArea.Width > 0 Then
                         g.DrawString(.Text,
-                                     GetBestFont(command),
+                                     Schrift,
                                      .FontBrush,
                                      New RectangleF(0,
-                                                    -clsPrintFunctions.GetCellAscent(.Font),
-                                                    .PrintArea.Width,
-                                                    .PrintArea.Height),
+                                                    -clsPrintFunctions.GetCellAscent(.Font) * k,
+                                                    .PrintArea.Width * k,
+                                                    .PrintArea.Height * k),
                                      .Format)
                     Else
                         g.DrawString(.Text,
-                                     GetBestFont(command),
+                                     Schrift,
                                      .FontBrush,
                                      0,
-                                     -clsPrintFunctions.GetCellAscent(.Font),
+                                     -clsPrintFunctions.GetCellAscent(.Font) * k,
                                      .Format)
                     End If
                     g.Restore(Save)
                     Save = Nothing
                 ElseIf TextInPixeln Then
-                    ' libgdiplus takes the origin and the rectangle of a text in pixels of 96 dpi,
-                    ' whatever the PageUnit: the origin goes into the transform, which honours it,
-                    ' the rectangle is scaled as MessText measures.
+                    ' The origin goes into the transform, which honours the PageUnit.
                     Save = g.Save
                     g.TranslateTransform(x, y - clsPrintFunctions.GetCellAscent(.Font))
                     If .PrintArea.Width > 0 Then
-                        g.DrawString(.Text, GetBestFont(command), .FontBrush,
-                                     New RectangleF(0, 0, .PrintArea.Width * 96 / 25.4F, .PrintArea.Height * 96 / 25.4F), .Format)
+                        g.DrawString(.Text, Schrift, .FontBrush, New RectangleF(0, 0, .PrintArea.Width * k, .PrintArea.Height * k), .Format)
                     Else
-                        g.DrawString(.Text, GetBestFont(command), .FontBrush, 0, 0, .Format)
+                        g.DrawString(.Text, Schrift, .FontBrush, 0, 0, .Format)
                     End If
                     g.Restore(Save)
                     Save = Nothing
@@ -3495,6 +3511,7 @@ Public Class Druck
             ' Millimetres let every command's coordinates be used as they are.
             .PageUnit = GraphicsUnit.Millimeter
         End With
+        mDruckerGrafik = If(WSPrintDocument.PrintController Is Nothing OrElse Not WSPrintDocument.PrintController.IsPreview, e.Graphics, Nothing)
 
         ' QueryPageSettings runs before each PrintPage with the same index. mPrintPageIndex
         ' may only advance here, after the page is drawn.

@@ -1976,8 +1976,12 @@ CheckKeyPressError:
     ''' text again.
     ''' </summary>
     Private Sub UpDown_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles UpDown.Enter
-        If mMarkieren Then
+        ' Mono raises Enter again from within Select: the second call only returns.
+        Static ImEnter As Boolean
+        If mMarkieren AndAlso Not ImEnter Then
+            ImEnter = True
             UpDown.Select()
+            ImEnter = False
             UpDown.Select(0, Len(UpDown.Text))
             If Control.MouseButtons = MouseButtons.Left Then mSelectedByMouse = True
         End If

@@ -640,6 +640,7 @@ Public Class WSForm
       InProgress = True
       Dim MyButtonID As Integer = GetButtonID(CType(sender, Button))
       Dim ExitSub As Boolean = False
+      Dim SetzeOK As Boolean = False
 
       Select Case MyButtonID
         Case eButtons.btnOK, eButtons.btnSchliessen
@@ -662,7 +663,7 @@ Public Class WSForm
             If MdiParent Is Nothing Then
               Select Case MyButtonID
                 Case 0
-                  Me.DialogResult = DialogResult.OK
+                  SetzeOK = True
                   mOK = True
                 Case 1
                   Me.DialogResult = DialogResult.None
@@ -673,9 +674,9 @@ Public Class WSForm
           End If
       End Select
 
-      ' The OK button sets DialogResult.OK before CommandClick. A handler that sets e.Cancel
-      ' resets it to None, which keeps a modal dialog open. AfterButtonClick runs only when no
-      ' handler cancelled.
+      ' The OK button sets DialogResult.OK after CommandClick, and only when no handler set
+      ' e.Cancel, which keeps a modal dialog open (Mono closes a modal form as soon as DialogResult
+      ' is set). AfterButtonClick runs only when no handler cancelled.
       If Not ExitSub Then
         DisableButtons()
         OnCommandClick(e)
@@ -683,7 +684,11 @@ Public Class WSForm
         ' closed or disposed it.
         If FormLoaded Then EnableButtons()
         If Not e.Cancel Then OnAfterButtonClick(e)
-        If e.Cancel Then Me.DialogResult = DialogResult.None
+        If e.Cancel Then
+          Me.DialogResult = DialogResult.None
+        ElseIf SetzeOK AndAlso Not IsDisposed Then
+          Me.DialogResult = DialogResult.OK
+        End If
       End If
       InProgress = False
     End If

@@ -35,6 +35,19 @@ Public Class WsUserControl
 
     End Sub
 
+    ''' <summary>
+    ''' WM_SETFOCUS (7) selects the control's ActiveControl again. Mono can leave that on the text
+    ''' box of a neighbouring user control (after the focus moved from one Editfield to another)
+    ''' and then throws; the focus then goes to this control's first own field instead.
+    ''' </summary>
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        Try
+            MyBase.WndProc(m)
+        Catch ex As ArgumentException When m.Msg = 7
+            SelectNextControl(Nothing, True, True, True, False)
+        End Try
+    End Sub
+
     Private Sub WsUserControl_FontChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.FontChanged
         MyBase.Font = Me.Font
     End Sub

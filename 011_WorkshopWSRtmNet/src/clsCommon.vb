@@ -301,7 +301,8 @@ Public Module clsCommon
 
     ''' <summary>
     ''' Uses the wider of the scrollbar down arrow and the combo box drop-down button in the current
-    ''' theme. VisualStyleRenderer throws when visual styles are off. Any other Ctrl value gives 0.
+    ''' theme; with visual styles off (no theme, or Mono) the system's scrollbar arrow width. Any
+    ''' other Ctrl value gives 0.
     ''' </summary>
     Public ReadOnly Property GetWidth(ByVal Form As ContainerControl, ByVal Ctrl As eCtrlsWidth) As Integer
         Get
@@ -312,6 +313,8 @@ Public Module clsCommon
 
             Select Case Ctrl
                 Case eCtrlsWidth.DropDownButton
+                    ' VisualStyleRenderer throws without visual styles, and frmIOM.Create's handler would retry it for ever.
+                    If Not System.Windows.Forms.VisualStyles.VisualStyleRenderer.IsSupported Then Return System.Windows.Forms.SystemInformation.VerticalScrollBarWidth
 
                     g = Form.CreateGraphics()
                     Try

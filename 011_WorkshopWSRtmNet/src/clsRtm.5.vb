@@ -155,10 +155,11 @@ Partial Public Module clsRtm
                     Params = Trim(CType(Args, String))
                     With ArgsToDict
                         Do While Len(Params) > 0
-                            'Bereits abgearbeitet?
-                            If (Left(Params, 2) <> """/" AndAlso
-                                Left(Params, 2) <> """-" AndAlso
-                                AscW(Params) <> 47) OrElse
+                            ' A switch starts with "/" or "-", also after a quote; anything else
+                            ' (the blanks between them) is skipped.
+                            If Left(Params, 2) = """/" OrElse
+                                Left(Params, 2) = """-" OrElse
+                                AscW(Params) = 47 OrElse
                                 AscW(Params) = 45 Then
                                 ' A leading quote is dropped, and the word then ends at a quote
                                 ' followed by a blank instead of at the next blank.

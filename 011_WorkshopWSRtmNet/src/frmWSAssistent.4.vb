@@ -1452,8 +1452,8 @@ Partial Public Class frmWSAssistent
                             .Anchor = .Anchor Or AnchorStyles.Right
                             .Visible = True
                             ' Content is loaded before the TextChanged handler is attached, so
-                            ' loading it raises no change event.
-                            .RTF = aUnit.Result
+                            ' loading it raises no change event. Mono's RichTextBox takes no Nothing.
+                            If aUnit.Result IsNot Nothing Then .RTF = aUnit.Result
                             AddHandler .TextChanged, AddressOf Control_TextChanged
                             AddHandler .GotFocus, AddressOf Control_GotFocus
                             AddHandler .LostFocus, AddressOf Control_LostFocus

@@ -1248,6 +1248,8 @@ Public Class wsGrid
     Private Sub NormOptik(ByVal Ziel As Int32)
         ' Targets of 0 or below are ignored, so row 0 is never selected from here.
         If Ziel <= 0 Then Exit Sub
+        ' A target past the last row (a grid of one row) goes to the last row.
+        If Ziel >= Grid.Rows.Count Then Ziel = Grid.Rows.Count - 1
         CurrentRow = Ziel
         ' Suppresses Grid_Scroll, which would otherwise move the current cell while the view is
         ' being positioned.

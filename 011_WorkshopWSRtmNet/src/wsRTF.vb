@@ -470,9 +470,9 @@ Public Class wsRTF
       Return RetVal
     End Get
     Set(ByVal NewText As String)
-      If Me.m_IsRTF Then
+      If Me.m_IsRTF AndAlso Len(NewText) > 0 Then
         ' Both the RTF and Text setters come here, so in RTF mode every assigned string goes
-        ' through ConvertTextToRTF.
+        ' through ConvertTextToRTF; an empty one clears the box as plain text.
         Me.ExtendedRTFBox.RTF = clsRtm.ConvertTextToRTF(NewText)
       Else
         Me.ExtendedRTFBox.Text = NewText

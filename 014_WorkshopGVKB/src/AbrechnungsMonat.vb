@@ -96,14 +96,14 @@ Public Class AbrechnungsMonat
                                     ' therefore looked up again on every load and replaced by the
                                     ' Jahreswert result.
                                     If mAuslagen10B = 0.0R Then
-                                        mAuslagen10B = Allgemein.KB2.Jahreswert(mMonat, Enums.eJahreswert.Auslagen_10B)
+                                        mAuslagen10B = Allgemein.KB2.Jahreswert(mMonat, Enums.eJahreswert.Auslagen10B)
                                         ' Written back with two decimals, so the stored text may
                                         ' differ from the double kept in memory.
                                         .Fields(21) = clsRtm.WSStr(mAuslagen10B, 2, False, False)
                                         SpeichernNoetig = True
                                     End If
                                     If mEntnahmen10B = 0.0R Then
-                                        mEntnahmen10B = Allgemein.KB2.Jahreswert(mMonat, Enums.eJahreswert.Entnahmen_10B)
+                                        mEntnahmen10B = Allgemein.KB2.Jahreswert(mMonat, Enums.eJahreswert.Auszahlen10B)
                                         .Fields(22) = clsRtm.WSStr(mEntnahmen10B, 2, False, False)
                                         SpeichernNoetig = True
                                     End If

@@ -73,8 +73,8 @@ Public Class KB1DruckAuswahl : Inherits WSRtmNet.WSClass
     With Assi
       .MinimumSize = New Size(450, 340)
       .RegistryName = "ass" & KB1FRMCAPTION
-      .SymbolSize = wsIcons.eIconSizes.Icon32
-      .Symbol = wsIcons.eIcons.imKB1
+      .SymbolSize = wsIcons.eIconSizes.X32
+      .Symbol = wsIcons.eIcons.KASSENBUCH_1
       .FormCaption = KB1FRMCAPTION
       .AnzahlSchritte = 1
       .Schritt(1) = "Einstellungen"
@@ -190,7 +190,7 @@ Public Class KB1DruckAuswahl : Inherits WSRtmNet.WSClass
     mDrucker = New Druck(Assi, "Ausdruck KB-1", mAnzahlDrucke,
                          mPreview, mDruckername, mSchacht)
     With mDrucker
-      .PageOrientation = Druck.ePageOrientation.Hochformat
+      .PageOrientation = Druck.ePageOrientation.Portrait
       ' A chosen duplex uses the printer's default duplex mode; otherwise printing is forced to
       ' simplex.
       .Duplex = If(mDuplex, Druck.DefaultDuplex, System.Drawing.Printing.Duplex.Simplex)
@@ -225,7 +225,7 @@ Public Class KB1DruckAuswahl : Inherits WSRtmNet.WSClass
           mDrucker = New Druck(Assi, "Ausdruck KB-1", mAnzahlDrucke,
                                mPreview, mDruckername, mSchacht)
           With mDrucker
-            .PageOrientation = Druck.ePageOrientation.Hochformat
+            .PageOrientation = Druck.ePageOrientation.Portrait
             .Duplex = If(mDuplex, Druck.DefaultDuplex, System.Drawing.Printing.Duplex.Simplex)
           End With
           Kassenbuch.KB1Druck(mDrucker, mSchacht, False, CInt(mVonKBNr), CInt(mBisKBNr),

@@ -101,7 +101,7 @@ Public Class KB2Druckauswahl : Inherits WSRtmNet.WSClass
       ' With D_OL = 1 this is always False; otherwise it is False only for Bayern and Thüringen
       ' and True for every other state.
       If Schalter.Bundesland = Declarations.eBundeslaender.Bayern _
-      Or Schalter.Bundesland = Declarations.eBundeslaender.Thüringen Then
+      Or Schalter.Bundesland = Declarations.eBundeslaender.THUERINGEN Then
 #End If
       mNurVolleSeiten = False
 #If D_OL <> 1 Then
@@ -122,8 +122,8 @@ Public Class KB2Druckauswahl : Inherits WSRtmNet.WSClass
     Me.Assi = New frmWSAssistent
     With Assi
       .RegistryName = "ass" & FRMCAPTION
-      .SymbolSize = wsIcons.eIconSizes.Icon32
-      .Symbol = wsIcons.eIcons.imApp
+      .SymbolSize = wsIcons.eIconSizes.X32
+      .Symbol = wsIcons.eIcons.KASSENBUCH_2
       .FormCaption = FRMCAPTION
       .AnzahlSchritte = 1
       .MinimumSize = New Size(600, 480)
@@ -153,7 +153,7 @@ Public Class KB2Druckauswahl : Inherits WSRtmNet.WSClass
           InsertMsgNr(strInfo, 2, mZeilen)
 
           With .Data(eAssCtrls.ctInfo)
-            .TypeOfControl = Declarations.assControlType.ctInfoLabel_
+            .TypeOfControl = Declarations.assControlType.eLabel
             .Caption = strInfo
           End With
           'Printer
@@ -163,14 +163,14 @@ Public Class KB2Druckauswahl : Inherits WSRtmNet.WSClass
           ' Option positions are 1-based and must follow the numbering of eNullDarstellung,
           ' because Result holds the enum value directly.
           With .Data(eAssCtrls.ctNullDarstellung)
-            .TypeOfControl = Declarations.assControlType.ctOptionGroup_
+            .TypeOfControl = Declarations.assControlType.eOptionButton
             .Columns = 3
             .Caption = "Darstellung der 0 (Null)?~&keine Darstellung|- (S&trich)|&0,00"
             .Result = IntVal(mNulldarstellung).ToString
           End With
 
           With .Data(eAssCtrls.ctVolleSeiten)
-            .TypeOfControl = Declarations.assControlType.ctOptionGroup_
+            .TypeOfControl = Declarations.assControlType.eOptionButton
             .Columns = 2
 
 #If D_OL <> 1 Then
@@ -208,7 +208,7 @@ Public Class KB2Druckauswahl : Inherits WSRtmNet.WSClass
             ' Outside the IDE the slot becomes an empty frame, so the six element indices stay in
             ' place.
             With .Data(eAssCtrls.ctDreifachdruck)
-              .TypeOfControl = Declarations.assControlType.ctEmptyFrame
+              .TypeOfControl = Declarations.assControlType.eNothing
             End With
           End If
 

@@ -77,7 +77,7 @@ Module Kassenbuch
 #Region "Übergreifendes Kassenbuch"
 
 
-    Dim mNulldarstellung As clsRtm.eNullDarstellung = eNullDarstellung.nd0
+    Dim mNulldarstellung As clsRtm.eNullDarstellung = eNullDarstellung.AlsZahl
     ''' <summary>
     ''' Creates the KB2 database for a year if its Control.wsd is missing. The file name uses the
     ''' last two characters of FuerJahr, or of GVDatum when FuerJahr is empty; a one-character
@@ -167,7 +167,7 @@ Module Kassenbuch
                 ' at the start row.
                 Dim Loop_i As Integer
                 For Loop_i = 0 To UBound(mZeilen)
-                    Workshop.GVDaten.DruckForm.FormDruck(drucker, mZeilen(Loop_i), Nothing, 21, DRUCKSTARTSPALTE, mPos)
+                    Workshop.GVDaten.DruckForm.FormDruck(drucker, mZeilen(Loop_i), Nothing, 21, DRUCKSTARTSPALTE, mPos, Nothing)
                 Next Loop_i
                 mDruckZeile = mPos(17)
             End If
@@ -295,7 +295,7 @@ Module Kassenbuch
         KBInfo = OpenWorkshopMDB(KB1ZeilenSQL, Nothing, Nothing, InfoText, IsNew, LockID)
 
         If KBInfo Is Nothing Then
-            WSMsgBox("Die Overlay-Datei für das Kassenbuch I konnte nicht gefunden oder geöffnet werden.", "Dateifehler", , TDStandardIcon.tdicon_Sicherheitswarnung)
+            WSMsgBox("Die Overlay-Datei für das Kassenbuch I konnte nicht gefunden oder geöffnet werden.", "Dateifehler", , TDStandardIcon.Warning_Orange)
             Return False
         End If
         'Reserviert den Bereich
@@ -307,7 +307,7 @@ Module Kassenbuch
         End If
 
         ' True from Bereich_Sperren ends the run before anything is printed.
-        If Allgemein.Bereich_Sperren(GVDaten.Enums.eSperren.gvKB1Lock) = True Then Exit Function
+        If Allgemein.Bereich_Sperren(GVDaten.Enums.eSperren.KASSENBUCH1) = True Then Exit Function
         mDuplex = Duplex
         mDuplexDruck = IIf(Duplex, System.Drawing.Printing.Duplex.Vertical, System.Drawing.Printing.Duplex.Default)
         If Not KBInfo Is Nothing Then
@@ -326,7 +326,7 @@ Module Kassenbuch
         If Jahr > 0 Then
             strJahr = CStr(Jahr)
         Else
-            strJahr = CStr(Allgemein.BuchungsJahr(GVDaten.Enums.eSperren.gvKB1Lock))
+            strJahr = CStr(Allgemein.BuchungsJahr(GVDaten.Enums.eSperren.KASSENBUCH1))
         End If
 
 
@@ -396,7 +396,7 @@ Module Kassenbuch
             .ApplicationName = WSStart.App.Title()
             .JobName = JobName
             .DocPath = MakePath(App_DataDir, "Dok", Right(Allgemein.GVDatum, 2), "Kassenbücher")
-            .Copytype = WSRtmNet.Druck.eCopyTypes.Extract
+            .Copytype = WSRtmNet.Druck.eCopyTypes.CopyToPDF
             .PageOrientation = WSRtmNet.Druck.ePageOrientation.Landscape
         End With
 
@@ -423,7 +423,7 @@ Module Kassenbuch
 
                     ' Each booking occupies one 25 mm cell; booking 7 starts at 58 + 1 * 25 = 83.
                     mDruckZeile = SSTARTZEILE + ((LoopVon - 1) Mod 5) * ZELLENHOEHE
-                    Drucker.mm(mDruckZeile + 3, LR + 6, Buchung.Nummer, 7, 128)
+                    Drucker.mm(mDruckZeile + 3, LR + 6, CStr(Buchung.Nummer), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                     ' A date whose characters from the fifth on equal the booking year is printed
                     ' with its first four characters only.
                     Drucker.mm(mDruckZeile + 3, SP1 + 1, DateTo8(IIf(Mid(Buchung.Datum, 5) = strJahr, Left(Buchung.Datum, 4), Buchung.Datum)), 7)
@@ -457,7 +457,7 @@ Module Kassenbuch
                     End If
 
                     Drucker.mm(mDruckZeile + 21, SP5 + 116, WSStr(Buchung.Vortrag, , , False), 7, 128)
-                    Drucker.mm(mDruckZeile + 21, 245, Buchung.VortragKB1, 7, 128)
+                    Drucker.mm(mDruckZeile + 21, 245, CStr(Buchung.VortragKB1), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                     For Loop_y = 1 To 5
                         ' Up to five usage lines sit 3 mm apart at offsets 6 to 18 inside the
@@ -492,7 +492,7 @@ Module Kassenbuch
                                     End Select
                                     Drucker.mm(mDruckZeile + 6 + ZeileEinTrag, SP6 + 82, "Rest: ", 7)
                                     Drucker.mm(mDruckZeile + 6 + ZeileEinTrag, SP6 + 118, WSStr(.Rest, , , False), 7, 128)
-                                    Drucker.mm(mDruckZeile + 6 + ZeileEinTrag, SSTARTSPALTE + TabTmp, .KBNr, 7, 128)
+                                    Drucker.mm(mDruckZeile + 6 + ZeileEinTrag, SSTARTSPALTE + TabTmp, CStr(.KBNr), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                     Drucker.mm(mDruckZeile + 6 + ZeileEinTrag, SSTARTSPALTE + TabTmp2, WSStr(.Betrag, , , False), 7, 128)
                                 Else
                                     Drucker.mm(mDruckZeile + 6, LR + 58, WSStr(-.Betrag, , , False), 7, 128)
@@ -593,7 +593,7 @@ Module Kassenbuch
 
                 Allgemein.CVars = CVars
                 'Deckblatt zum ausdrucken:
-                Allgemein.DruckeSeiten(ProtNr, Preview, Drucker, Nothing, Nothing, False, 0, Nothing, 0, False, Abschluss, Nothing, 1, False, Loop_y, Nothing, MakePath(App_DataDir, "Dok", Right(Allgemein.GVDatum, 2), "Kassenbücher"), Allgemein.Anwender.NameKurz, WSRtmNet.Druck.eCopyTypes.Extract, -1, False, False, Nothing, Nothing)
+                Allgemein.DruckeSeiten(ProtNr, Preview, Drucker, Nothing, Nothing, False, 0, Nothing, 0, False, Abschluss, Nothing, 1, False, Loop_y, Nothing, MakePath(App_DataDir, "Dok", Right(Allgemein.GVDatum, 2), "Kassenbücher"), Allgemein.Anwender.NameKurz, WSRtmNet.Druck.eCopyTypes.CopyToPDF, -1, False, False, Nothing, Nothing)
                 Allgemein.CVars = Nothing
             End If
             KBInfo = Nothing
@@ -608,17 +608,17 @@ Module Kassenbuch
             ' is asked. A closing run counts as confirmed without asking.
             If ZeileInt > 0 Or Abschluss = True Then
                 If Abschluss Then
-                    Response = TDRESULT_YES
+                    Response = TaskDialogResult.Yes
 
                     'Test ob Messagebox deaktivert werden muss
                     IsSilentMode = True
 
                 Else
-                    Response = WSMsgBox("Ist der Ausdruck des Kassenbuches 1 OK?", "Ausdruck KB I", tdbutton_YES_NO, tdicon_Frage)
+                    Response = WSMsgBox("Ist der Ausdruck des Kassenbuches 1 OK?", "Ausdruck KB I", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Question)
                 End If
 
 
-                If Response = TDRESULT_YES Then
+                If Response = TaskDialogResult.Yes Then
                     If Not IsNothing(Drucker) Then
                         ' The PDF copy is written only after the printout is confirmed.
                         Drucker.PrintToPDF(False)
@@ -637,7 +637,7 @@ Module Kassenbuch
         KB1 = Nothing
 
         'Gibt den KB-Bereich frei
-        Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.gvKB1Lock)
+        Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.KASSENBUCH1)
         ' True only for a closing run that was not a preview.
         Return IsSilentMode
     End Function
@@ -765,7 +765,7 @@ Module Kassenbuch
                 ' Set to the number of matches plus one; left unchanged when nothing matches.
                 AnzahlTreffer = Anz + 1
                 ReDim Preserve Treffer(6, Anz - 1)
-                Auswahl = New WSRtmNet.frmList(Nothing, FORMATSTRING, String.Empty, "Übersicht Kassenbuch I", True, , True)
+                Auswahl = New WSRtmNet.frmList(Nothing, FORMATSTRING, String.Empty, "Übersicht Kassenbuch I", True, False, True)
                 With Auswahl
                     .RegistryName = "frmUebersichtKB1"
                     .FormatString = FORMATSTRING
@@ -780,7 +780,7 @@ Module Kassenbuch
                         Zeile(6) = Treffer(6, AnzahlT)
                         .EintragHinzufuegen(Zeile)
                     Next
-                    .Go()
+                    .Go(New GoParams(Nothing, Nothing, Declarations.MDITypes.Modal))
                     ' The selection is read back by the booking number in the first column.
                     If .OKClicked Then KBNr = IntVal(.SelectedItem.Text)
                 End With
@@ -885,8 +885,8 @@ Module Kassenbuch
         ' Reports an empty KB-II and releases its lock. In silent mode it returns True even with
         ' no bookings.
         If Allgemein.KB2.DruckBuchungen.Count = 0 And IsSilentMode = False Then
-            WSMsgBox("Es sind keine Buchungen im Kassenbuch II gespeichert.", "Kassenbuch", , tdicon_Fehler)
-            Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.gvKB2Lock)
+            WSMsgBox("Es sind keine Buchungen im Kassenbuch II gespeichert.", "Kassenbuch", , Declarations.TDStandardIcon.[Error])
+            Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.KASSENBUCH2)
             Return False
         Else
             Return True
@@ -918,7 +918,7 @@ Module Kassenbuch
         'Für Hessen Default 0 = 2 x Spalte 12 = Betrag (Buchung Auszuzahlen) , Spalte 13=Auszuzahlen
         'Für Hessen = 1 => Spalte 12 Betrag auf Verschiebung, Spalte 13 = Auszahlung
         Dim KBShift As Integer = 0
-        Dim pdfDruck As WSRtmNet.Druck.eCopyTypes = WSRtmNet.Druck.eCopyTypes.None
+        Dim pdfDruck As WSRtmNet.Druck.eCopyTypes = WSRtmNet.Druck.eCopyTypes.NoCopy
 
 
         ReDim mKBSum(Allgemein.KB2.Summen.Count)  'letzte Summenzeile
@@ -927,7 +927,7 @@ Module Kassenbuch
             mNulldarstellung = Nulldarstellung
 
             Select Case Allgemein.Schalter.Bundesland
-                Case eBundeslaender.Bayern, eBundeslaender.SchleswigHolstein, eBundeslaender.Sachsen
+                Case eBundeslaender.Bayern, eBundeslaender.SCHLESWIG, eBundeslaender.Sachsen
                     SchreibeLaenderSpezifisch = True
                 Case Else
                     SchreibeLaenderSpezifisch = False
@@ -940,7 +940,7 @@ Module Kassenbuch
 
             ' Coming from the KB form the area is already locked.
             If Not AusKBForm Then 'Über KBForm schon reserviert
-                If Allgemein.Bereich_Sperren(GVDaten.Enums.eSperren.gvKB2Lock) Then
+                If Allgemein.Bereich_Sperren(GVDaten.Enums.eSperren.KASSENBUCH2) Then
                     ChangeMouse(False)
                     Exit Sub
                 End If
@@ -961,18 +961,18 @@ Module Kassenbuch
                 Text = "Es sind noch %1 " & clsCommon.CurrName & " aufzuteilen."
                 InsertMsg(Text, 1, SaldoS)
 
-                WSMsgBox(Text, "Fehler", , tdicon_Fehler)
+                WSMsgBox(Text, "Fehler", , Declarations.TDStandardIcon.[Error])
 
                 WSRtmNet.clsRtm.WSKill(MakePath(App_DataDir, "KBII.Sem"))
-                Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.gvKB2Lock)
+                Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.KASSENBUCH2)
                 Exit Sub
 
             End If
 
 
             If Allgemein.KB2.SpoolBuchungen.Count > 0 Then
-                WSMsgBox("Es müssen noch Buchungen verarbeitet werden.", "Fehler", , tdicon_Fehler)
-                Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.gvKB2Lock)
+                WSMsgBox("Es müssen noch Buchungen verarbeitet werden.", "Fehler", , Declarations.TDStandardIcon.[Error])
+                Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.KASSENBUCH2)
                 Exit Sub
             End If
 
@@ -994,7 +994,7 @@ Module Kassenbuch
                     Weiter = True
                     ' In silent mode Bayern and Schleswig-Holstein print all bookings, other
                     ' Länder full pages only.
-                    If Allgemein.Schalter.Bundesland = eBundeslaender.Bayern Or Allgemein.Schalter.Bundesland = eBundeslaender.SchleswigHolstein Then
+                    If Allgemein.Schalter.Bundesland = eBundeslaender.Bayern Or Allgemein.Schalter.Bundesland = eBundeslaender.SCHLESWIG Then
                         NurVolleSeiten = False
                     Else
                         NurVolleSeiten = True
@@ -1016,7 +1016,7 @@ Module Kassenbuch
 
                 'Verriegelt den KB-Bereich
                 If Not Weiter Then
-                    Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.gvKB2Lock)
+                    Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.KASSENBUCH2)
                     Exit Sub
                 End If
 
@@ -1058,8 +1058,8 @@ Module Kassenbuch
                 End With
 
                 If Not PruefeOverlayKB2() Then
-                    WSMsgBox("Die Overlay-Datei für das Kassenbuch II konnte nicht gefunden oder geöffnet werden.", "Dateifehler", , tdicon_Sicherheitswarnung)
-                    Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.gvKB2Lock)
+                    WSMsgBox("Die Overlay-Datei für das Kassenbuch II konnte nicht gefunden oder geöffnet werden.", "Dateifehler", , Declarations.TDStandardIcon.Warning_Orange)
+                    Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.KASSENBUCH2)
                     Exit Sub
                 End If
 
@@ -1126,7 +1126,7 @@ Module Kassenbuch
 
                             'Entweder Auszuzahlen-Text oder aber Kleinbetraege, Restbetrag
 
-                            If Buchung.Gebuehr90Prozent AndAlso Allgemein.Schalter.Bundesland = eBundeslaender.SchleswigHolstein Then
+                            If Buchung.Gebuehr90Prozent AndAlso Allgemein.Schalter.Bundesland = eBundeslaender.SCHLESWIG Then
                                 ' Only one marker per row: reduced fees in Schleswig-Holstein
                                 ' first, then the K or M small-amount mark, then in Hessen the
                                 ' Sp10B withdrawal, else the plain remark.
@@ -1252,9 +1252,9 @@ Module Kassenbuch
                     ' The default button is No, so pressing Enter leaves the pages open.
                     If WSMsgBox("Ist der Ausdruck der KB-II-Seiten OK, Seite(n) abschließen?",
                             "Ausdruck des Kassenbuch II",
-                            tdbutton_YES_NO,
-                            tdicon_Frage,
-                            System.Windows.Forms.MessageBoxDefaultButton.Button2) = TDRESULT_YES Then
+                            Declarations.WSMsgBoxButtons.YesNo,
+                            Declarations.TDStandardIcon.Question,
+                            System.Windows.Forms.MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
 
                         WSRtmNet.clsRtm.WSDebugFile(ProgID, "Seiten abschließen")
                         WSRtmNet.WSStart.SchreibeLogBuch("KB-II Druck", "Summen werden geschrieben")
@@ -1349,7 +1349,7 @@ Module Kassenbuch
                 SchreibeLaenderSpezifisch = False
 
             End With
-            Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.gvKB2Lock)
+            Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.KASSENBUCH2)
             If Not mPreview Then
                 Drucker.Dispose()
                 Drucker = Nothing
@@ -1416,8 +1416,8 @@ Module Kassenbuch
                 End If
 
 
-                GVDaten.DruckForm.FormDruck(Drucker, ProtName, Nothing, 21, DRUCKSTARTSPALTE, mPos)
-                If Allgemein.Schalter.Bundesland = eBundeslaender.SchleswigHolstein Then
+                GVDaten.DruckForm.FormDruck(Drucker, ProtName, Nothing, 21, DRUCKSTARTSPALTE, mPos, Nothing)
+                If Allgemein.Schalter.Bundesland = eBundeslaender.SCHLESWIG Then
                     .mm(44, 245, "® = Reduzierte Gebühren")
                     .mm(44, 68, "®=reduziert")
 
@@ -1507,7 +1507,7 @@ Module Kassenbuch
                 'Hamburg 0,9
                 DruckWert(Drucker, mDruckZeile, mPos(DRUCKSTARTSPALTE + 1), mKBSum(DRUCKSTARTSPALTE), 7)
 
-            ElseIf Allgemein.Schalter.Bundesland = eBundeslaender.SchleswigHolstein Then
+            ElseIf Allgemein.Schalter.Bundesland = eBundeslaender.SCHLESWIG Then
                 'Neue Abrechnung SH > Verschiebung dann auf eine freie Zeile + LinkSpalte
 
                 DruckWert(Drucker, mDruckZeile, 281 + SpalteKBShiftEinsMehr, mKBSum(DRUCKSTARTZEILE), 7)
@@ -1568,7 +1568,7 @@ Module Kassenbuch
             End If
             If mAufTeil Then
 
-                If Not Allgemein.Schalter.AbrechnungBKE And Not Allgemein.Schalter.Bundesland = eBundeslaender.SchleswigHolstein Then
+                If Not Allgemein.Schalter.AbrechnungBKE And Not Allgemein.Schalter.Bundesland = eBundeslaender.SCHLESWIG Then
 
                     If Seitenende Then
                         .mm(mDruckZeile, mPos(DRUCKSTARTSPALTE), "Fortsetzung der Buchung auf Folgeseite", 7)
@@ -1615,11 +1615,11 @@ Module Kassenbuch
                     ' Steps back the 6 mm SummenZeile advanced, to put number, date and label on
                     ' the totals row.
                     mDruckZeile = mDruckZeile - 6
-                    .mm(mDruckZeile, mPos(1), NeueBuchNr, 7, 128)
+                    .mm(mDruckZeile, mPos(1), CStr(NeueBuchNr), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                     .mm(mDruckZeile, mPos(2), Left(Allgemein.GVDatum, 6) & Right(Allgemein.GVDatum, 2), CType(128, WSRtmNet.Druck.eWSDruckKonstantenVB6))
                     ' The label is left out only when BKE accounting and Schleswig-Holstein both
                     ' apply.
-                    If Not Allgemein.Schalter.AbrechnungBKE Or Not Allgemein.Schalter.Bundesland = eBundeslaender.SchleswigHolstein Then
+                    If Not Allgemein.Schalter.AbrechnungBKE Or Not Allgemein.Schalter.Bundesland = eBundeslaender.SCHLESWIG Then
                         If Allgemein.Schalter.Bundesland = eBundeslaender.Hessen Then
                             .mm(mDruckZeile, mPos(DRUCKSTARTSPALTE) + 2, "MA")
                         Else

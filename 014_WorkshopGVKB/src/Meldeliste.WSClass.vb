@@ -124,7 +124,7 @@ Public Class clsMeldelisteMwSt
         ' NRW and NDS get three extra columns, so mRechterRand goes from 11 to 14.
         ' mSpalten(14) = 50 + 14 * 17 = 288 mm, which still fits on a landscape A4 page 297 mm
         ' wide.
-        mIstNRW_NDS = Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NRW Or Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NDS
+        mIstNRW_NDS = Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NRW Or Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NIEDERSACHSEN
         mRechterRand = 11
         If mIstNRW_NDS Then mRechterRand += 3
 
@@ -185,8 +185,8 @@ Public Class clsMeldelisteMwSt
 
                 .FormCaption = FRMCAPTION
                 .AutoTitleWidth = True
-                .SymbolSize = WsRtmNet.wsIcons.eIconSizes.SmallIcon
-                .Symbol = WsRtmNet.wsIcons.eIcons.Pfeil_rechts_rund
+                .SymbolSize = WsRtmNet.wsIcons.eIconSizes.SMALL
+                .Symbol = WsRtmNet.wsIcons.eIcons.BROWSER_NEXT
 
                 .AnzahlSchritte = 2
                 .Schritt(1) = "Einstellungen"
@@ -194,7 +194,7 @@ Public Class clsMeldelisteMwSt
 
                 .MinimumSize = New Size(900, 600)
 
-                .AddCommand(eAssCtrl.cmdVorschau, clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.STR_FT_PREVIEW), "Erzeugt eine Vorschau der Meldeliste", True, False, Nothing, Nothing, 0, False)
+                .AddCommand(eAssCtrl.cmdVorschau, clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Preview), "Erzeugt eine Vorschau der Meldeliste", True, False, Nothing, Nothing, 0, False)
 
                 .Go(GoParams)
             End With
@@ -220,16 +220,16 @@ Public Class clsMeldelisteMwSt
                     .Elemente = 7
 
                     With .Data(eAssCtrl.ctInfo)
-                        .TypeOfControl = WsRtmNet.Declarations.assControlType.Control_Information
+                        .TypeOfControl = WsRtmNet.Declarations.assControlType.eLabel
                         .Caption = "Wenn Sie die Meldeliste per E-Mail oder EGVP" & vbNewLine & "versenden möchten, können Sie eine Kopie der" & vbNewLine & "Liste für Ihre Unterlagen anfertigen, in dem" & vbNewLine & "Sie die Checkbox anhaken."
-                        .IconID = WsRtmNet.wsIcons.eIcons.Symbol_Information
+                        .IconID = WsRtmNet.wsIcons.eIcons.INFORMATION
                     End With
                     .CreateOptions(eAssCtrl.ctVersand, "Versand per", "&1 = per E-Mail|&2 = per EGVP|&3 = nur drucken", 3, mVersand, vbNewLine)
                     .CreateCheckbox(eAssCtrl.ctKopieDrucken, "&Kopie drucken", mKopieDrucken, "Möchten Sie eine Kopie der Meldeliste drucken?", Nothing)
-                    .CreateEditfield(eAssCtrl.ctJahr, "&Jahr/Monat", mJahr, WsRtmNet.Declarations.eEditfieldTypen.Editfield_Zahl, True, "Welches Jahr (JJJJ)", vbNewLine, 4, -1)
+                    .CreateEditfield(eAssCtrl.ctJahr, "&Jahr/Monat", mJahr, WsRtmNet.Declarations.eEditfieldTypen.typZIFFERN, True, "Welches Jahr (JJJJ)", vbNewLine, 4, -1)
 
                     With .Data(eAssCtrl.ctMonat)
-                        .TypeOfControl = WsRtmNet.Declarations.assControlType.Combobox
+                        .TypeOfControl = WsRtmNet.Declarations.assControlType.eComboBox
                         .Hilfe = vbNewLine
                         .Caption = Nothing
                         .SameLine = True
@@ -258,8 +258,8 @@ Public Class clsMeldelisteMwSt
                     End If
 
                     With .Data(eAssCtrl.ctInfo)
-                        .TypeOfControl = WsRtmNet.Declarations.assControlType.Control_Information
-                        .IconID = WsRtmNet.wsIcons.eIcons.Symbol_Information
+                        .TypeOfControl = WsRtmNet.Declarations.assControlType.eLabel
+                        .IconID = WsRtmNet.wsIcons.eIcons.INFORMATION
                         .Caption = "Es wurden " & pZahl.ToString & " passende Umsätze und " & vbNewLine & "und " & pZahlVor.ToString & " Vorsteuerdatensätze" & vbNewLine &
                         "für den Zeitraum " & mJahr & "/" & Right(100 + mMonat.ToInteger(), 2) & " gefunden."
                     End With
@@ -272,7 +272,7 @@ Public Class clsMeldelisteMwSt
                     Else
                         ' An unused slot becomes Control_Position so the slot numbers stay
                         ' fixed at Elemente = 3.
-                        .Data(eAssCtrl.ctPrinter).TypeOfControl = WsRtmNet.Declarations.assControlType.Control_Position
+                        .Data(eAssCtrl.ctPrinter).TypeOfControl = WsRtmNet.Declarations.assControlType.eNothing
                     End If
 
                     If mVersand = eVersand.optEGVP Or mVersand = eVersand.optEMail Then
@@ -280,7 +280,7 @@ Public Class clsMeldelisteMwSt
                         ' depending on the delivery mode.
                         .CreateEditfield(eAssCtrl.ctMailAdresse, If(mVersand = eVersand.optEGVP, "S&afe-ID", "E-Mail"), mMailAdresse, "Geben Sie die Adresse des Empfängers an.", "Safe-ID oder E-Mail-Adresse", -1, -1)
                     Else
-                        .Data(eAssCtrl.ctMailAdresse).TypeOfControl = WsRtmNet.Declarations.assControlType.Control_Position
+                        .Data(eAssCtrl.ctMailAdresse).TypeOfControl = WsRtmNet.Declarations.assControlType.eNothing
                     End If
 
             End Select
@@ -316,7 +316,7 @@ Public Class clsMeldelisteMwSt
             If clsRtm.Exist(mDocFile) Then
                 SendFile()
             Else
-                clsRtm.WSMsgBox("Es wurde keine PDF-Datei erzeugt.", "Hinweis", WsRtmNet.Declarations.WSMsgBoxButtons.vbOKOnly, WsRtmNet.Declarations.TDStandardIcon.Information, Nothing)
+                clsRtm.WSMsgBox("Es wurde keine PDF-Datei erzeugt.", "Hinweis", WsRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WsRtmNet.Declarations.TDStandardIcon.Information, Nothing)
             End If
         End If
 
@@ -468,27 +468,27 @@ Public Class clsMeldelisteMwSt
                             mUebertrag = True
 
                             PrintFooterVorsteuer(Zeile)
-                            mDrucker.AddPage(WSRtmNet.Druck.ePageOrientation.eHochformat)
+                            mDrucker.AddPage(WSRtmNet.Druck.ePageOrientation.Portrait)
                             PrintHeaderVorsteuer(Zeile)
 
                             mUebertrag = False
                         End If
 
-                        mDrucker.mm(Zeile, mSpalten(0) + 1, .Record(pZahl, False, False).Fields(2), 6, Druck.eWSDruckKonstantenVB6.Standard)
-                        mDrucker.mm(Zeile, mSpalten(2) + 1, .Record(pZahl, False, False).Fields(3), 6, Druck.eWSDruckKonstantenVB6.Standard)
-                        mDrucker.mm(Zeile, mSpalten(3) + 1, DateTo8(.Record(pZahl, False, False).Fields(4)), 6, Druck.eWSDruckKonstantenVB6.Standard)
+                        mDrucker.mm(Zeile, mSpalten(0) + 1, .Record(pZahl, False, False).Fields(2), 6, Druck.eWSDruckKonstantenVB6.wsNormal)
+                        mDrucker.mm(Zeile, mSpalten(2) + 1, .Record(pZahl, False, False).Fields(3), 6, Druck.eWSDruckKonstantenVB6.wsNormal)
+                        mDrucker.mm(Zeile, mSpalten(3) + 1, DateTo8(.Record(pZahl, False, False).Fields(4)), 6, Druck.eWSDruckKonstantenVB6.wsNormal)
 
                         pVal = Runden(Curr_Digits, WSVal(.Record(pZahl, False, False).Fields(5)), Nothing)
                         mSummenVorsteuer(5) += pVal
                         Runden(Curr_Digits, mSummen(5), Nothing)
-                        mDrucker.mm(Zeile, mSpalten(5) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.rechtsbuendig)
+                        mDrucker.mm(Zeile, mSpalten(5) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                         pVal = Runden(Curr_Digits, WSVal(.Record(pZahl, False, False).Fields(6)), Nothing)
                         mSummenVorsteuer(6) += pVal
                         Runden(Curr_Digits, mSummen(6), Nothing)
-                        mDrucker.mm(Zeile, mSpalten(6) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.rechtsbuendig)
+                        mDrucker.mm(Zeile, mSpalten(6) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
-                        mDrucker.mm(Zeile, mSpalten(7) - 1, .Record(pZahl, False, False).Fields(7), 6, Druck.eWSDruckKonstantenVB6.rechtsbuendig)
+                        mDrucker.mm(Zeile, mSpalten(7) - 1, .Record(pZahl, False, False).Fields(7), 6, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         Zeile += 1
                         mDrucker.LinieMM(Zeile, mSpalten(0), Zeile, mSpalten(7), 10)
 
@@ -537,7 +537,7 @@ Public Class clsMeldelisteMwSt
                             mUebertrag = True
 
                             PrintFooter(Zeile)
-                            mDrucker.AddPage(WSRtmNet.Druck.ePageOrientation.eQuerformat)
+                            mDrucker.AddPage(WSRtmNet.Druck.ePageOrientation.Landscape)
                             PrintHeader(Zeile)
 
                             mUebertrag = False
@@ -546,7 +546,7 @@ Public Class clsMeldelisteMwSt
                         ' Text starts 1 mm right of its left boundary. Amounts are
                         ' right-aligned 1 mm left of the next boundary, so Fields(3) ends just
                         ' before mSpalten(2) and Fields(4) ends just before mSpalten(3).
-                        mDrucker.mm(Zeile, mSpalten(0) + 1, .Record(pZahl, False, False).Fields(2), 6, Druck.eWSDruckKonstantenVB6.Standard)
+                        mDrucker.mm(Zeile, mSpalten(0) + 1, .Record(pZahl, False, False).Fields(2), 6, Druck.eWSDruckKonstantenVB6.wsNormal)
 
                         ' Each amount is rounded to Curr_Digits before it is added, so the
                         ' totals are built from the rounded row values rather than from the
@@ -554,36 +554,36 @@ Public Class clsMeldelisteMwSt
                         pVal = Runden(Curr_Digits, WSVal(.Record(pZahl, False, False).Fields(3)), Nothing)
                         mSummen(3) += pVal
                         Runden(Curr_Digits, mSummen(3), Nothing)
-                        mDrucker.mm(Zeile, mSpalten(2) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.rechtsbuendig)
+                        mDrucker.mm(Zeile, mSpalten(2) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                         pVal = Runden(Curr_Digits, WSVal(.Record(pZahl, False, False).Fields(4)), Nothing)
                         mSummen(4) += pVal
                         Runden(Curr_Digits, mSummen(4), Nothing)
-                        mDrucker.mm(Zeile, mSpalten(3) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.rechtsbuendig)
+                        mDrucker.mm(Zeile, mSpalten(3) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
-                        mDrucker.mm(Zeile, mSpalten(3) + 1, .Record(pZahl, False, False).Fields(5), 6, Druck.eWSDruckKonstantenVB6.Standard)
-                        mDrucker.mm(Zeile, mSpalten(4) + 1, .Record(pZahl, False, False).Fields(6), 6, Druck.eWSDruckKonstantenVB6.Standard)
-                        mDrucker.mm(Zeile, mSpalten(5) + 1, .Record(pZahl, False, False).Fields(7), 6, Druck.eWSDruckKonstantenVB6.Standard)
+                        mDrucker.mm(Zeile, mSpalten(3) + 1, .Record(pZahl, False, False).Fields(5), 6, Druck.eWSDruckKonstantenVB6.wsNormal)
+                        mDrucker.mm(Zeile, mSpalten(4) + 1, .Record(pZahl, False, False).Fields(6), 6, Druck.eWSDruckKonstantenVB6.wsNormal)
+                        mDrucker.mm(Zeile, mSpalten(5) + 1, .Record(pZahl, False, False).Fields(7), 6, Druck.eWSDruckKonstantenVB6.wsNormal)
 
                         pVal = Runden(Curr_Digits, WSVal(.Record(pZahl, False, False).Fields(8)), Nothing)
                         mSummen(8) += pVal
                         Runden(Curr_Digits, mSummen(8), Nothing)
-                        mDrucker.mm(Zeile, mSpalten(7) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.rechtsbuendig)
+                        mDrucker.mm(Zeile, mSpalten(7) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                         pVal = Runden(Curr_Digits, WSVal(.Record(pZahl, False, False).Fields(9)), Nothing)
                         mSummen(9) += pVal
                         Runden(Curr_Digits, mSummen(9), Nothing)
-                        mDrucker.mm(Zeile, mSpalten(8) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.rechtsbuendig)
+                        mDrucker.mm(Zeile, mSpalten(8) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                         pVal = Runden(Curr_Digits, WSVal(.Record(pZahl, False, False).Fields(10)), Nothing)
                         mSummen(10) += pVal
                         Runden(Curr_Digits, mSummen(10), Nothing)
-                        mDrucker.mm(Zeile, mSpalten(9) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.rechtsbuendig)
+                        mDrucker.mm(Zeile, mSpalten(9) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
-                        mDrucker.mm(Zeile, mSpalten(9) + 1, .Record(pZahl, False, False).Fields(11), 6, Druck.eWSDruckKonstantenVB6.Standard)
+                        mDrucker.mm(Zeile, mSpalten(9) + 1, .Record(pZahl, False, False).Fields(11), 6, Druck.eWSDruckKonstantenVB6.wsNormal)
                         ' The text is limited to the width between mSpalten(10) and
                         ' mSpalten(11) less 2 mm, that is 17 - 2 = 15 mm.
-                        mDrucker.mmExt(Zeile, mSpalten(10) + 1, .Record(pZahl, False, False).Fields(12), 6, Druck.eWSDruckKonstantenVB6.Standard, 0, mSpalten(11) - mSpalten(10) - 2)
+                        mDrucker.mmExt(Zeile, mSpalten(10) + 1, .Record(pZahl, False, False).Fields(12), 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, mSpalten(11) - mSpalten(10) - 2)
 
                         ' NDS and NRW read different fields here. NDS prints three amounts
                         ' from Fields(13) to Fields(15) in the last three columns. NRW prints
@@ -591,33 +591,33 @@ Public Class clsMeldelisteMwSt
                         ' Fields(18). Other states never read these fields.
                         If mIstNRW_NDS Then
                             Select Case Allgemein.Schalter.Bundesland
-                                Case WSRtmNet.Declarations.eBundeslaender.NDS
+                                Case WSRtmNet.Declarations.eBundeslaender.NIEDERSACHSEN
                                     pVal = Runden(Curr_Digits, WSVal(.Record(pZahl, False, False).Fields(13)), Nothing)
                                     mSummen(mRechterRand - 2) += pVal
                                     Runden(Curr_Digits, mSummen(mRechterRand - 2), Nothing)
-                                    mDrucker.mm(Zeile, mSpalten(12) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.rechtsbuendig)
+                                    mDrucker.mm(Zeile, mSpalten(12) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                                     pVal = Runden(Curr_Digits, WSVal(.Record(pZahl, False, False).Fields(14)), Nothing)
                                     mSummen(mRechterRand - 1) += pVal
                                     Runden(Curr_Digits, mSummen(mRechterRand - 1), Nothing)
-                                    mDrucker.mm(Zeile, mSpalten(13) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.rechtsbuendig)
+                                    mDrucker.mm(Zeile, mSpalten(13) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                                     pVal = Runden(Curr_Digits, WSVal(.Record(pZahl, False, False).Fields(15)), Nothing)
                                     mSummen(mRechterRand) += pVal
                                     Runden(Curr_Digits, mSummen(mRechterRand), Nothing)
-                                    mDrucker.mm(Zeile, mSpalten(mRechterRand) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.rechtsbuendig)
+                                    mDrucker.mm(Zeile, mSpalten(mRechterRand) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                 Case WSRtmNet.Declarations.eBundeslaender.NRW
-                                    mDrucker.mm(Zeile, mSpalten(11) + 1, .Record(pZahl, False, False).Fields(16), 6, Druck.eWSDruckKonstantenVB6.Standard)
+                                    mDrucker.mm(Zeile, mSpalten(11) + 1, .Record(pZahl, False, False).Fields(16), 6, Druck.eWSDruckKonstantenVB6.wsNormal)
 
                                     pVal = Runden(Curr_Digits, WSVal(.Record(pZahl, False, False).Fields(17)), Nothing)
                                     mSummen(mRechterRand - 1) += pVal
                                     Runden(Curr_Digits, mSummen(mRechterRand - 1), Nothing)
-                                    mDrucker.mm(Zeile, mSpalten(13) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.rechtsbuendig)
+                                    mDrucker.mm(Zeile, mSpalten(13) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                                     pVal = Runden(Curr_Digits, WSVal(.Record(pZahl, False, False).Fields(18)), Nothing)
                                     mSummen(mRechterRand) += pVal
                                     Runden(Curr_Digits, mSummen(mRechterRand), Nothing)
-                                    mDrucker.mm(Zeile, mSpalten(mRechterRand) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.rechtsbuendig)
+                                    mDrucker.mm(Zeile, mSpalten(mRechterRand) - 1, WSStr(pVal, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             End Select
 
                         End If
@@ -670,9 +670,9 @@ Public Class clsMeldelisteMwSt
         ' Print-only runs and previews use the chosen printer. Sending renders to the "PDF"
         ' device with tray 1, and DocFile is then read back after PrintToPDF.
         If mVersand = eVersand.optNurDrucken Or mPreview Then
-            mDrucker = New WSRtmNet.Druck(Assi, "Meldeliste Umsatzsteuer " & mJahr & mMonat, mAnzahlDrucke, mPreview, mDocPath, Application.ProductName, Allgemein.Anwender.NameKurz, mDevName, mSchacht, Drawing.Printing.PaperKind.A4, WSRtmNet.Druck.ePageOrientation.eQuerformat, If(mDuplex, Drawing.Printing.Duplex.Vertical, Drawing.Printing.Duplex.Simplex), False)
+            mDrucker = New WSRtmNet.Druck(Assi, "Meldeliste Umsatzsteuer " & mJahr & mMonat, mAnzahlDrucke, mPreview, mDocPath, Application.ProductName, Allgemein.Anwender.NameKurz, mDevName, mSchacht, Drawing.Printing.PaperKind.A4, WSRtmNet.Druck.ePageOrientation.Landscape, If(mDuplex, Drawing.Printing.Duplex.Vertical, Drawing.Printing.Duplex.Simplex), False)
         Else
-            mDrucker = New WSRtmNet.Druck(Assi, "Meldeliste Umsatzsteuer " & mJahr & mMonat, mAnzahlDrucke, mPreview, mDocPath, Application.ProductName, Allgemein.Anwender.NameKurz, "PDF", 1, Drawing.Printing.PaperKind.A4, WSRtmNet.Druck.ePageOrientation.eQuerformat, If(mDuplex, Drawing.Printing.Duplex.Vertical, Drawing.Printing.Duplex.Simplex), False)
+            mDrucker = New WSRtmNet.Druck(Assi, "Meldeliste Umsatzsteuer " & mJahr & mMonat, mAnzahlDrucke, mPreview, mDocPath, Application.ProductName, Allgemein.Anwender.NameKurz, "PDF", 1, Drawing.Printing.PaperKind.A4, WSRtmNet.Druck.ePageOrientation.Landscape, If(mDuplex, Drawing.Printing.Duplex.Vertical, Drawing.Printing.Duplex.Simplex), False)
         End If
 
         Dim Zeile As Double
@@ -681,7 +681,7 @@ Public Class clsMeldelisteMwSt
         With mDrucker
             ' When sending with a paper copy requested, the run is marked as a print copy.
             If mKopieDrucken AndAlso mVersand <> eVersand.optNurDrucken Then
-                .Copytype = WSRtmNet.Druck.eCopyTypes.ePrintCopy
+                .Copytype = WSRtmNet.Druck.eCopyTypes.CopyToPrinter
             End If
             PrintHeader(Zeile)
             DoTheLoop(Zeile)
@@ -696,7 +696,7 @@ Public Class clsMeldelisteMwSt
                 pVorsteuerLeer = mRecSetVorsteuer?.Count > 0
             End If
             If pVorsteuerLeer OrElse mBlanko Then
-                .AddPage(WSRtmNet.Druck.ePageOrientation.eHochformat)
+                .AddPage(WSRtmNet.Druck.ePageOrientation.Portrait)
                 PrintHeaderVorsteuer(Zeile)
                 DoTheLoopVorsteuer(Zeile)
                 ' Boundary 1 is skipped, so columns 0 to 2 form one cell for the file number,
@@ -771,7 +771,7 @@ Public Class clsMeldelisteMwSt
             With mDrucker
 
                 If mUebertrag Then
-                    .mm(Zeile, GibMitte(0, 2), "Übertrag", 6, Druck.eWSDruckKonstantenVB6.zentriert Or Druck.eWSDruckKonstantenVB6.fett)
+                    .mm(Zeile, GibMitte(0, 2), "Übertrag", 6, Druck.eWSDruckKonstantenVB6.wsZentriert Or Druck.eWSDruckKonstantenVB6.wsFett)
                 End If
                 pDif = 2
                 For pZahl = 3 To 4
@@ -782,7 +782,7 @@ Public Class clsMeldelisteMwSt
                         Case Else
                             pZeige = False
                     End Select
-                    If pZeige Then .mm(Zeile, mSpalten(pZahl + pDif) - 1, WSStr(mSummenVorsteuer(pZahl + pDif), 2, False, False), Druck.eWSDruckKonstantenVB6.rechtsbuendig Or Druck.eWSDruckKonstantenVB6.fett)
+                    If pZeige Then .mm(Zeile, mSpalten(pZahl + pDif) - 1, WSStr(mSummenVorsteuer(pZahl + pDif), 2, False, False), Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
                 Next
             End With
         End If
@@ -800,7 +800,7 @@ Public Class clsMeldelisteMwSt
             With mDrucker
 
                 If mUebertrag Then
-                    .mm(Zeile, GibMitte(0, 1), "Übertrag", 6, Druck.eWSDruckKonstantenVB6.zentriert Or Druck.eWSDruckKonstantenVB6.fett)
+                    .mm(Zeile, GibMitte(0, 1), "Übertrag", 6, Druck.eWSDruckKonstantenVB6.wsZentriert Or Druck.eWSDruckKonstantenVB6.wsFett)
                 End If
                 pDif = 2
                 For pZahl = 1 To mRechterRand
@@ -828,7 +828,7 @@ Public Class clsMeldelisteMwSt
                     ' mSpalten(2), and pZahl 6 prints mSummen(8) at mSpalten(7). From pZahl 11
                     ' on, pDif is 1, so NDS shows mSummen(12) to mSummen(14) at mSpalten(12)
                     ' to mSpalten(14).
-                    If pZeige Then .mm(Zeile, mSpalten(pZahl + 1) - 1, WSStr(mSummen(pZahl + pDif), 2, False, False), Druck.eWSDruckKonstantenVB6.rechtsbuendig Or Druck.eWSDruckKonstantenVB6.fett)
+                    If pZeige Then .mm(Zeile, mSpalten(pZahl + 1) - 1, WSStr(mSummen(pZahl + pDif), 2, False, False), Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
                 Next
             End With
         End If
@@ -840,7 +840,7 @@ Public Class clsMeldelisteMwSt
         'Summen Zeile
         If mDrucker IsNot Nothing Then
             With mDrucker
-                .mm(Zeile, GibMitte(0, 2), If(mUebertrag, "Übertrag", "Summe"), 6, Druck.eWSDruckKonstantenVB6.zentriert Or Druck.eWSDruckKonstantenVB6.fett)
+                .mm(Zeile, GibMitte(0, 2), If(mUebertrag, "Übertrag", "Summe"), 6, Druck.eWSDruckKonstantenVB6.wsZentriert Or Druck.eWSDruckKonstantenVB6.wsFett)
                 PrintSummenZeileVorsteuer(Zeile)
 
                 'Prlinie
@@ -863,7 +863,7 @@ Public Class clsMeldelisteMwSt
         'Summen Zeile
         If mDrucker IsNot Nothing Then
             With mDrucker
-                .mm(Zeile, GibMitte(0, 1), If(mUebertrag, "Übertrag", "Summe"), 6, Druck.eWSDruckKonstantenVB6.zentriert Or Druck.eWSDruckKonstantenVB6.fett)
+                .mm(Zeile, GibMitte(0, 1), If(mUebertrag, "Übertrag", "Summe"), 6, Druck.eWSDruckKonstantenVB6.wsZentriert Or Druck.eWSDruckKonstantenVB6.wsFett)
                 PrintSummenZeile(Zeile)
 
                 'Prlinie
@@ -874,13 +874,13 @@ Public Class clsMeldelisteMwSt
                 ' Carry-over pages just close the grid across all columns.
                 If Not mUebertrag Then
                     Zeile += ZAB
-                    .mm(Zeile, GibMitte(0, 1), "Auswertung", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                    .mm(Zeile, GibMitte(1, 2), "Nettoumsatz", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                    .mm(Zeile, GibMitte(2, 3), "Umsatzsteuer", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                    .mm(Zeile, GibMitte(0, 1), "Auswertung", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                    .mm(Zeile, GibMitte(1, 2), "Nettoumsatz", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                    .mm(Zeile, GibMitte(2, 3), "Umsatzsteuer", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                     ' NDS adds a framed "Bruttoumsatz" cell at the same height. Zeile is
                     ' stepped back afterwards so the left block continues from the same line.
-                    If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NDS Then
-                        .mm(Zeile, GibMitte(mRechterRand - 3, mRechterRand - 2), "Bruttoumsatz", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                    If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NIEDERSACHSEN Then
+                        .mm(Zeile, GibMitte(mRechterRand - 3, mRechterRand - 2), "Bruttoumsatz", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                         Zeile += 1
                         .LinieMM(Zeile, mSpalten(mRechterRand - 3), Zeile, mSpalten(mRechterRand - 2), 10)
                         PrintVerticalLines(Zeile, mRechterRand - 3, mRechterRand - 2)
@@ -889,25 +889,25 @@ Public Class clsMeldelisteMwSt
                     Zeile += 1
                     .LinieMM(Zeile, mSpalten(0), Zeile, mSpalten(3), 10)
                     Zeile += ZAB
-                    .mm(Zeile, GibMitte(0, 1), "eigene", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                    .mm(Zeile, GibMitte(0, 1), "eigene", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                     Zeile += ZAB
-                    .mm(Zeile, GibMitte(0, 1), "Steuerschuld", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                    .mm(Zeile, GibMitte(0, 1), "Steuerschuld", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                     Zeile += 1
                     .LinieMM(Zeile, mSpalten(0), Zeile, mSpalten(3), 10)
-                    If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NDS Then
+                    If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NIEDERSACHSEN Then
                         .LinieMM(Zeile, mSpalten(mRechterRand - 3), Zeile, mSpalten(mRechterRand - 2), 10)
                         PrintVerticalLines(Zeile, mRechterRand - 3, mRechterRand - 2)
                     End If
                     Zeile += ZAB
-                    .mm(Zeile, GibMitte(0, 1), "Leistung", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                    .mm(Zeile, GibMitte(0, 1), "Leistung", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                     Zeile += ZAB
-                    .mm(Zeile, GibMitte(0, 1), "EU-Ausland", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                    .mm(Zeile, GibMitte(0, 1), "EU-Ausland", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                     Zeile += 1
                     .LinieMM(Zeile, mSpalten(0), Zeile, mSpalten(3), 10)
                     Zeile += ZAB
-                    .mm(Zeile, GibMitte(0, 1), "Leistung", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                    .mm(Zeile, GibMitte(0, 1), "Leistung", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                     Zeile += ZAB
-                    .mm(Zeile, GibMitte(0, 1), "Drittland", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                    .mm(Zeile, GibMitte(0, 1), "Drittland", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                     Zeile += 1
                     .LinieMM(Zeile, mSpalten(0), Zeile, mSpalten(3), 10)
                     PrintVerticalLines(Zeile, 0, 3)
@@ -931,7 +931,7 @@ Public Class clsMeldelisteMwSt
 
         If mDrucker IsNot Nothing Then
             With mDrucker
-                .mm(Zeile, pStart, "Meldung Vorsteuer", 12, Druck.eWSDruckKonstantenVB6.Standard)
+                .mm(Zeile, pStart, "Meldung Vorsteuer", 12, Druck.eWSDruckKonstantenVB6.wsNormal)
                 Zeile += 5
                 .mm(Zeile, pStart, "Gerichtsvollzieher " & Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.Name, 8)
                 Zeile += 3
@@ -941,10 +941,10 @@ Public Class clsMeldelisteMwSt
                 ' NDS gets a band over columns 5 to 7 labelled with the state name.
                 ' mStartVerticalLines is moved before each group of rules so every rule starts
                 ' at the right height.
-                If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NDS Then
+                If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NIEDERSACHSEN Then
                     .LinieMM(Zeile, mSpalten(5), Zeile, mSpalten(7), False, Drawing2D.DashStyle.Solid, 10)
                     Zeile += 2
-                    .mm(Zeile, GibMitte(5, 7), "Nur " & Allgemein.LandName(Allgemein.Schalter.Bundesland, False), 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                    .mm(Zeile, GibMitte(5, 7), "Nur " & Allgemein.LandName(Allgemein.Schalter.Bundesland, False), 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                     PrintVerticalLines(Zeile + 7, 5, 5)
                     PrintVerticalLines(Zeile + 7, 7, 7)
                     mStartVerticalLines += 3.5
@@ -955,27 +955,27 @@ Public Class clsMeldelisteMwSt
                 .LinieMM(Zeile, pStart, Zeile, mSpalten(7), 10)
 
                 Zeile += ZAB
-                .mm(Zeile, GibMitte(5, 6), "Bruttobetrag", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                .mm(Zeile, GibMitte(5, 6), "Bruttobetrag", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 Zeile += ZAB
-                .mm(Zeile, GibMitte(5, 6), "der Eingangs-", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                .mm(Zeile, GibMitte(5, 6), "der Eingangs-", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 Zeile += ZAB
-                .mm(Zeile, GibMitte(3, 4), "Datum der", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(5, 6), "leistung", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(6, 7), "Steuersatz", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                .mm(Zeile, GibMitte(3, 4), "Datum der", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(5, 6), "leistung", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(6, 7), "Steuersatz", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 Zeile += ZAB
-                .mm(Zeile, GibMitte(0, 2), "Geschäfts-", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(2, 3), "Rechnungsnr.", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(3, 4), "Auftragnehmer-", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(4, 5), "Betrag des", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(5, 6), "mit Vorsteuer-", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(6, 7), "Eingangs-", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                .mm(Zeile, GibMitte(0, 2), "Geschäfts-", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(2, 3), "Rechnungsnr.", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(3, 4), "Auftragnehmer-", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(4, 5), "Betrag des", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(5, 6), "mit Vorsteuer-", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(6, 7), "Eingangs-", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 Zeile += ZAB
-                .mm(Zeile, GibMitte(0, 2), "nummer GV", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(2, 3), "Auftragnehmer", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(3, 4), "rechnung", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(4, 5), "Vorsteuerabzugs", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(5, 6), "abzug", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(6, 7), "leistung in %", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                .mm(Zeile, GibMitte(0, 2), "nummer GV", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(2, 3), "Auftragnehmer", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(3, 4), "rechnung", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(4, 5), "Vorsteuerabzugs", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(5, 6), "abzug", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(6, 7), "leistung in %", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 Zeile += 1
                 .LinieMM(Zeile, pStart, Zeile, mSpalten(7), 10)
                 PrintVerticalLines(Zeile, 0, 0)
@@ -1007,9 +1007,9 @@ Public Class clsMeldelisteMwSt
 
         If mDrucker IsNot Nothing Then
             With mDrucker
-                .mm(Zeile, pStart, "Meldeliste für umsatzsteuerrelevante Leistungen der Gerichtsvollzieher (Inland, EU-Ausland, Drittland)", 12, Druck.eWSDruckKonstantenVB6.Standard)
+                .mm(Zeile, pStart, "Meldeliste für umsatzsteuerrelevante Leistungen der Gerichtsvollzieher (Inland, EU-Ausland, Drittland)", 12, Druck.eWSDruckKonstantenVB6.wsNormal)
                 Zeile += 5
-                .mm(Zeile, pStart, "Amtsgericht (Stammdienststelle): " & Allgemein.Anwender.AG(Nothing).Name1, 8, Druck.eWSDruckKonstantenVB6.Standard)
+                .mm(Zeile, pStart, "Amtsgericht (Stammdienststelle): " & Allgemein.Anwender.AG(Nothing).Name1, 8, Druck.eWSDruckKonstantenVB6.wsNormal)
                 Zeile += 3
                 .mm(Zeile, pStart, "Gerichtsvollzieher " & Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.Name, 8)
                 Zeile += 3
@@ -1020,7 +1020,7 @@ Public Class clsMeldelisteMwSt
                 If mIstNRW_NDS Then
                     .LinieMM(Zeile, mSpalten(mRechterRand - 3), Zeile, mSpalten(mRechterRand), False, Drawing2D.DashStyle.Solid, 10)
                     Zeile += 2
-                    .mm(Zeile, GibMitte(mRechterRand - 3, mRechterRand), "Zusatzspalten nur " & Allgemein.LandName(Allgemein.Schalter.Bundesland, False), 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                    .mm(Zeile, GibMitte(mRechterRand - 3, mRechterRand), "Zusatzspalten nur " & Allgemein.LandName(Allgemein.Schalter.Bundesland, False), 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                     PrintVerticalLines(Zeile + 7, 11, 11)
                     PrintVerticalLines(Zeile + 7, mRechterRand, mRechterRand)
                 End If
@@ -1031,13 +1031,13 @@ Public Class clsMeldelisteMwSt
                 .LinieMM(Zeile, pStart, Zeile, mSpalten(mRechterRand), 10)
 
                 Zeile += ZAB
-                .mm(Zeile, GibMitte(2, 3), "Steuerschuld", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(3, 5), "Steuerschuld des", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                .mm(Zeile, GibMitte(2, 3), "Steuerschuld", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(3, 5), "Steuerschuld des", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 Zeile += ZAB
-                .mm(Zeile, GibMitte(2, 3), "d. Gerichts", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(3, 5), "Leistungsempfängers", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(5, 11), "Berichtigung", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NRW Then .mm(Zeile, GibMitte(11, 14), "Summe Eingang", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                .mm(Zeile, GibMitte(2, 3), "d. Gerichts", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(3, 5), "Leistungsempfängers", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(5, 11), "Berichtigung", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NRW Then .mm(Zeile, GibMitte(11, 14), "Summe Eingang", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 Zeile += 1
                 .LinieMM(Zeile, mSpalten(0), Zeile, mSpalten(mRechterRand), 10)
                 PrintVerticalLines(Zeile, 0, 3)
@@ -1045,58 +1045,58 @@ Public Class clsMeldelisteMwSt
                 mStartVerticalLines = Zeile
 
                 Zeile += ZAB
-                .mm(Zeile, GibMitte(4, 5), "USt-ID des", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(8, 9), "Differenz", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(3, 4), "Land des", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                .mm(Zeile, GibMitte(4, 5), "USt-ID des", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(8, 9), "Differenz", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(3, 4), "Land des", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 Zeile += ZAB
-                .mm(Zeile, GibMitte(3, 4), "Leistungs-", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(4, 5), "Leistungs-", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(8, 9), "ursprünglicher", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                .mm(Zeile, GibMitte(3, 4), "Leistungs-", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(4, 5), "Leistungs-", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(8, 9), "ursprünglicher", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 Zeile += ZAB
-                .mm(Zeile, GibMitte(0, 1), "(ursprüngliche)", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(1, 2), "(ursprünglicher)", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(2, 3), "abzuführende", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(3, 4), "empfängers", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(4, 5), "empfängers", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(7, 8), "abzuführende", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(8, 9), "abzüglich", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(9, 10), "zu", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NRW Then .mm(Zeile, GibMitte(mRechterRand - 2, mRechterRand - 1), "umsatzsteuer-", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                .mm(Zeile, GibMitte(0, 1), "(ursprüngliche)", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(1, 2), "(ursprünglicher)", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(2, 3), "abzuführende", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(3, 4), "empfängers", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(4, 5), "empfängers", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(7, 8), "abzuführende", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(8, 9), "abzüglich", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(9, 10), "zu", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NRW Then .mm(Zeile, GibMitte(mRechterRand - 2, mRechterRand - 1), "umsatzsteuer-", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 Zeile += ZAB
-                .mm(Zeile, GibMitte(0, 1), "Rechnungsnr.", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(1, 2), "Nettoumsatz", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(2, 3), "Umsatzsteuer", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(3, 4), "EU-Ausland", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(4, 5), "(zwingend bei", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(5, 6), "Rechnungsnr.", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(6, 7), "Nettoumsatz", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(7, 8), "Umsatzsteuer", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(8, 9), "Nettoumsatz", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(9, 10), "berichtigender", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NDS Then
-                    .mm(Zeile, GibMitte(mRechterRand - 1, mRechterRand), "Differenz Sp.", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                .mm(Zeile, GibMitte(0, 1), "Rechnungsnr.", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(1, 2), "Nettoumsatz", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(2, 3), "Umsatzsteuer", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(3, 4), "EU-Ausland", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(4, 5), "(zwingend bei", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(5, 6), "Rechnungsnr.", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(6, 7), "Nettoumsatz", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(7, 8), "Umsatzsteuer", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(8, 9), "Nettoumsatz", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(9, 10), "berichtigender", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NIEDERSACHSEN Then
+                    .mm(Zeile, GibMitte(mRechterRand - 1, mRechterRand), "Differenz Sp.", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 ElseIf Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NRW Then
-                    .mm(Zeile, GibMitte(mRechterRand - 2, mRechterRand - 1), "pflichtiges", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                    .mm(Zeile, GibMitte(mRechterRand - 2, mRechterRand - 1), "pflichtiges", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 End If
                 Zeile += ZAB
-                .mm(Zeile, GibMitte(1, 2), "in EUR", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(2, 3), "in EUR", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(3, 4), "Drittland", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(4, 5), "EU-Ausland)", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(5, 6), "neu", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(6, 7), "neu", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(7, 8), "neu", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(8, 9), "neu", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(9, 10), "Meldezeitraum", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                .mm(Zeile, GibMitte(10, 11), "Grund", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NDS Then
-                    .mm(Zeile, GibMitte(mRechterRand - 3, mRechterRand - 2), "Summe Sp. 2+3", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                    .mm(Zeile, GibMitte(mRechterRand - 2, mRechterRand - 1), "Summe Sp. 7+8", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                    .mm(Zeile, GibMitte(mRechterRand - 1, mRechterRand), "Sp. 13 - Sp. 12", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                .mm(Zeile, GibMitte(1, 2), "in EUR", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(2, 3), "in EUR", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(3, 4), "Drittland", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(4, 5), "EU-Ausland)", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(5, 6), "neu", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(6, 7), "neu", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(7, 8), "neu", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(8, 9), "neu", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(9, 10), "Meldezeitraum", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, GibMitte(10, 11), "Grund", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                If Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NIEDERSACHSEN Then
+                    .mm(Zeile, GibMitte(mRechterRand - 3, mRechterRand - 2), "Summe Sp. 2+3", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                    .mm(Zeile, GibMitte(mRechterRand - 2, mRechterRand - 1), "Summe Sp. 7+8", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                    .mm(Zeile, GibMitte(mRechterRand - 1, mRechterRand), "Sp. 13 - Sp. 12", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 ElseIf Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NRW Then
-                    .mm(Zeile, GibMitte(mRechterRand - 3, mRechterRand - 2), "Meldung am", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                    .mm(Zeile, GibMitte(mRechterRand - 2, mRechterRand - 1), "Entgelt", 6, Druck.eWSDruckKonstantenVB6.zentriert)
-                    .mm(Zeile, GibMitte(mRechterRand - 1, mRechterRand), "Umsatzsteuer", 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                    .mm(Zeile, GibMitte(mRechterRand - 3, mRechterRand - 2), "Meldung am", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                    .mm(Zeile, GibMitte(mRechterRand - 2, mRechterRand - 1), "Entgelt", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                    .mm(Zeile, GibMitte(mRechterRand - 1, mRechterRand), "Umsatzsteuer", 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 End If
                 Zeile += 1
                 .LinieMM(Zeile, mSpalten(0), Zeile, mSpalten(mRechterRand), 10)
@@ -1104,7 +1104,7 @@ Public Class clsMeldelisteMwSt
                 ' Numbers the columns 1 to mRechterRand, each centred between boundaries i and
                 ' i + 1.
                 For i As Integer = 0 To mRechterRand - 1
-                    .mm(Zeile, GibMitte(i, i + 1), CStr(i + 1), 6, Druck.eWSDruckKonstantenVB6.zentriert)
+                    .mm(Zeile, GibMitte(i, i + 1), CStr(i + 1), 6, Druck.eWSDruckKonstantenVB6.wsZentriert)
                 Next
                 Zeile += 1
                 .LinieMM(Zeile, mSpalten(0), Zeile, mSpalten(mRechterRand), 10)
@@ -1130,7 +1130,7 @@ Public Class clsMeldelisteMwSt
         ' the stored value keeps the user's choice.
         If mSignieren Then
             If Allgemein.SignThis(mDocFile, Nothing, False, Nothing) > 0 Then
-                clsRtm.WSMsgBox("Das Signieren hat nicht funktioniert.", "Hinweis", WsRtmNet.Declarations.WSMsgBoxButtons.vbOKOnly, WsRtmNet.Declarations.TDStandardIcon.Information, "Signieren fehlgeschlagen")
+                clsRtm.WSMsgBox("Das Signieren hat nicht funktioniert.", "Hinweis", WsRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WsRtmNet.Declarations.TDStandardIcon.Information, "Signieren fehlgeschlagen")
                 mSignieren = False
             End If
         End If

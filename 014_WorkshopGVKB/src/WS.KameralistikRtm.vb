@@ -16,58 +16,58 @@ Public Class Start_KB
     Public Sub GUI_Init(ByRef Args As Dictionary(Of String, Object), Optional ByVal GUIInitType As Integer = 0) Implements iWSApplicationPlugin.GUI_Init
         Dim mnuKassenbuch As ToolStripMenuItem = WSStart.SetMenuItem(92000, "&Kassenbuch")
         Dim mnuGruppe As ToolStripMenuItem = WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92001, "Kassenbuch &2"))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92210, "&Buchungen erfassen", "Hier buchen Sie im Kassenbuch II", wsIcons.eIcons.eBarcode, , , , Keys.D2 Or Keys.Shift Or Keys.Control))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92220, StandardText(StringIDs.eDrucken), "Druckt Seiten des Kassenbuchs II", wsIcons.eIcons.ePrinter, , , , , , , True))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92210, "&Buchungen erfassen", "Hier buchen Sie im Kassenbuch II", wsIcons.eIcons.KASSENBUCH_2, , , , Keys.D2 Or Keys.Shift Or Keys.Control))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92220, StandardText(StringIDs.[Print]), "Druckt Seiten des Kassenbuchs II", wsIcons.eIcons.DRUCKER, , , , , , , True))
 
         WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92240, "KB-II-&Info-Datenbank", , , , , , , , , True))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92245, "&Suche in der KB-II-Info-Datenbank", "Hier können Sie beliebige Daten in der KB-II-Info-Datenbank suchen", wsIcons.eIcons.eBarcode, , , , , , , True))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92246, "Statisti&k der KB-II-Info-Datenbank", "Übersicht der Summen der KB-II-Spalten einer Datenbank, zugeordnet nach Jahrgängen", wsIcons.eIcons.eBarcode, , , , , , , True))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92245, "&Suche in der KB-II-Info-Datenbank", "Hier können Sie beliebige Daten in der KB-II-Info-Datenbank suchen", wsIcons.eIcons.KASSENBUCH_2, , , , , , , True))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92246, "Statisti&k der KB-II-Info-Datenbank", "Übersicht der Summen der KB-II-Spalten einer Datenbank, zugeordnet nach Jahrgängen", wsIcons.eIcons.KASSENBUCH_2, , , , , , , True))
         ' Caption and tooltip use the last four characters of Allgemein.GVDatum, read once
         ' when GUI_Init runs. A later change to it does not update this entry.
         WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92247, "&Doku.-Pauschalen im KB-II " & Right(Allgemein.GVDatum, 4), "Auflistung älterer Akten, zu denen im KB-II " & Right(Allgemein.GVDatum, 4) & " Buchungen mit Doku.-Pauschalen existieren"))
 
         mnuGruppe = WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92002, "Kassenbuch &1"))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92110, "&Buchungen erfassen", "Hier tragen Sie Gelder in das Kassenbuch I ein", wsIcons.eIcons.eJournal, , , , Keys.D1 Or Keys.Shift Or Keys.Control))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92120, StandardText(StringIDs.eDrucken), "Kassenbuch 1 ausdrucken", wsIcons.eIcons.ePrinter))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92130, "&Jahresabschluss", "Jahresabschluss Kassenbuch 1", wsIcons.eIcons.eJournalPrint))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92110, "&Buchungen erfassen", "Hier tragen Sie Gelder in das Kassenbuch I ein", wsIcons.eIcons.KASSENBUCH_1, , , , Keys.D1 Or Keys.Shift Or Keys.Control))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92120, StandardText(StringIDs.[Print]), "Kassenbuch 1 ausdrucken", wsIcons.eIcons.DRUCKER))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92130, "&Jahresabschluss", "Jahresabschluss Kassenbuch 1", wsIcons.eIcons.ABSCHLUSS_JAHR))
 
         mnuGruppe = WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92003, "&Abschlüsse"))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 82101, "&Monatsabschluss", "Monatsabschluss des KB-II erstellen", wsIcons.eIcons.eReport, , , , , , , True))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92104, "&Vorablieferungen", "Hier können Sie die Vorablieferung von Gebührenanteilen vornehmen", wsIcons.eIcons.eKassenbuch251, , , , , , , True))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 82101, "&Monatsabschluss", "Monatsabschluss des KB-II erstellen", wsIcons.eIcons.ABSCHLUSS_MONAT, , , , , , , True))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92104, "&Vorablieferungen", "Hier können Sie die Vorablieferung von Gebührenanteilen vornehmen", wsIcons.eIcons.GELD, , , , , , , True))
 
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 82102, "Jahresabschluss KB-&2", "Jahresabschluss Kassenbuch 2", wsIcons.eIcons.eJournalPrint))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92130, "Jahresabschluss KB-&1", "Jahresabschluss Kassenbuch 1", wsIcons.eIcons.eJournalPrint))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 82102, "Jahresabschluss KB-&2", "Jahresabschluss Kassenbuch 2", wsIcons.eIcons.ABSCHLUSS_JAHR))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92130, "Jahresabschluss KB-&1", "Jahresabschluss Kassenbuch 1", wsIcons.eIcons.ABSCHLUSS_JAHR))
         ' Separators take their own IDs, 110000 to 110004. GetMenuComponent has no case for
         ' them and returns Nothing.
         WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 110000, "-"))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92103, "&Korrektur Jahrestabelle", "Hier können Sie die Jahrestabelle bearbeiten", wsIcons.eIcons.eTabelle, , , , , , , True))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92103, "&Korrektur Jahrestabelle", "Hier können Sie die Jahrestabelle bearbeiten", wsIcons.eIcons.KORREKTUR, , , , , , , True))
         ' The switch is checked only here. Turning AbrechnungBKE on later, as the Kassensturz
         ' prompt can, does not add this entry. GetMenuComponent still answers 92106 whatever
         ' the switch says.
-        If Allgemein.Schalter.AbrechnungBKE Then WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92106, "Ko&rrektur Abrechnungsdaten", "Hier können Sie die Abrechnungsdaten bearbeiten", wsIcons.eIcons.eKassenbuch252))
+        If Allgemein.Schalter.AbrechnungBKE Then WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92106, "Ko&rrektur Abrechnungsdaten", "Hier können Sie die Abrechnungsdaten bearbeiten", wsIcons.eIcons.KORREKTUR))
         WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 110001, "-"))
         ' This shares clsKB2InfoDB with 92240.
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92235, "Löschen &Info-Datenbank", , wsIcons.eIcons.eDelete))
-        If Allgemein.Schalter.Bundesland = eBundeslaender.eSachsenAnhalt Then WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92237, "Drucken von Monats-/Quartalsabschlüssen", "Erlaubt das erneute Drucken von Monats-/Quartalsabschlüssen"))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92238, "Meldeliste Umsatzsteuer", "Erstellt die Meldeliste für die Mehrwertsteuerberechnung", wsIcons.eIcons.eReport, , , , , , , True))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92235, "Löschen &Info-Datenbank", , wsIcons.eIcons.LOESCHEN))
+        If Allgemein.Schalter.Bundesland = eBundeslaender.SACHSENANHALT Then WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92237, "Drucken von Monats-/Quartalsabschlüssen", "Erlaubt das erneute Drucken von Monats-/Quartalsabschlüssen"))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuGruppe, 92238, "Meldeliste Umsatzsteuer", "Erstellt die Meldeliste für die Mehrwertsteuerberechnung", wsIcons.eIcons.ABSCHLUSS_MONAT, , , , , , , True))
 
         WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 110002, "-"))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92415, "&Tilgungsplan", , wsIcons.eIcons.eTilgung))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92416, "Liste der Tilgungspl&äne", "Erzeugt Liste der Tilgungspläne", wsIcons.eIcons.eListe, , , , , , , True))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92415, "&Tilgungsplan", , wsIcons.eIcons.RATENZAHLUNG))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92416, "Liste der Tilgungspl&äne", "Erzeugt Liste der Tilgungspläne", wsIcons.eIcons.ANSICHT_LISTE, , , , , , , True))
         WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 110003, "-"))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92410, "&Zahlung / Ratenzahlung", , wsIcons.eIcons.eTilgung))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92410, "&Zahlung / Ratenzahlung", , wsIcons.eIcons.RATENZAHLUNG))
         WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92420, "&Liste der Ratenzahlungen"))
         WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 110004, "-"))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92500, "Zahlungs&verkehr", , wsIcons.eIcons.eZahlungsverkehr))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92105, "&Quotelung", , wsIcons.eIcons.eQuotelung, , , , , , , True))
-        WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92600, "Ka&ssensturz", , wsIcons.eIcons.eBarcode, , , , , , , True))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92500, "Zahlungs&verkehr", , wsIcons.eIcons.ZAHLUNGSVERKEHR))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92105, "&Quotelung", , wsIcons.eIcons.GELD, , , , , , , True))
+        WSStart.AddMenuEntry(New MenuEntryParams(mnuKassenbuch, 92600, "Ka&ssensturz", , wsIcons.eIcons.KASSENBUCH_2, , , , , , , True))
         ' Tool buttons reuse the menu IDs, so a click goes through the same case in
         ' GetMenuComponent as the menu entry.
-        WSStart.AddToolButton(wsToolStripItemStyle.eShowOnlyWithImages, 92110, wsIcons.eIcons.eJournal, "Buchung im KB-1 erfassen", True, True, False, "", "", Nothing)
-        WSStart.AddToolButton(wsToolStripItemStyle.eShowOnlyWithImages, 92210, wsIcons.eIcons.eBarcode, "Buchung im KB-2 erfassen", True, True, False, "", "", Nothing)
+        WSStart.AddToolButton(wsToolStripItemStyle.Image, 92110, wsIcons.eIcons.KASSENBUCH_1, "Buchung im KB-1 erfassen", True, True, False, "", "", Nothing)
+        WSStart.AddToolButton(wsToolStripItemStyle.Image, 92210, wsIcons.eIcons.KASSENBUCH_2, "Buchung im KB-2 erfassen", True, True, False, "", "", Nothing)
 
-        WSStart.AddToolButton(wsToolStripItemStyle.eShowOnlyWithImages, 92500, wsIcons.eIcons.eZahlungsverkehr, "Zahlungsverkehr", True, True, False, "", "", Nothing)
-        WSStart.AddToolButton(wsToolStripItemStyle.eShowOnlyWithImages, 92415, wsIcons.eIcons.eTilgung, "Tilgunsplan", True, True, False, "", "", Nothing)
+        WSStart.AddToolButton(wsToolStripItemStyle.Image, 92500, wsIcons.eIcons.ZAHLUNGSVERKEHR, "Zahlungsverkehr", True, True, False, "", "", Nothing)
+        WSStart.AddToolButton(wsToolStripItemStyle.Image, 92415, wsIcons.eIcons.RATENZAHLUNG, "Tilgunsplan", True, True, False, "", "", Nothing)
 
     End Sub
 
@@ -113,12 +113,12 @@ Public Class Start_KB
             Case 82101, 82102
                 ' Closings need an active licence or LizenzIsMutterSchutz. Otherwise this case
                 ' falls through to Return Nothing.
-                If Allgemein.LizenzStatus = eLizenzStatus.eAktiv Or Allgemein.LizenzIsMutterSchutz Then
+                If Allgemein.LizenzStatus = eLizenzStatus.LizenzOK Or Allgemein.LizenzIsMutterSchutz Then
                     ' Spezial-Abschlüsse
                     Select Case Allgemein.Schalter.Bundesland
                         ' These states return here, before the backup check below, so they are
                         ' never asked for a backup.
-                        Case eBundeslaender.eNRW, eBundeslaender.eHessen, eBundeslaender.eRheinlandPfalz, eBundeslaender.eBadenWuerttemberg, eBundeslaender.eHamburg, eBundeslaender.eSaarland, eBundeslaender.eMecklenburgVorp, eBundeslaender.eThueringen, eBundeslaender.eNiedersachsen, eBundeslaender.eBrandenburg
+                        Case eBundeslaender.NRW, eBundeslaender.HESSEN, eBundeslaender.RHEINLANDPFALZ, eBundeslaender.BADENW, eBundeslaender.HAMBURG, eBundeslaender.SAARLAND, eBundeslaender.MECKPOMM, eBundeslaender.THUERINGEN, eBundeslaender.NIEDERSACHSEN, eBundeslaender.BRANDENBURG
                             Return New clsAbschluss()
                     End Select
                     ' All other states never get a component from this case. After the backup
@@ -141,7 +141,7 @@ Public Class Start_KB
             Case 92105
                 Return New frmQuotelung()
             Case 92600
-                If Allgemein.Schalter.Bundesland = eBundeslaender.eHamburg Then
+                If Allgemein.Schalter.Bundesland = eBundeslaender.HAMBURG Then
                     ' Only Hamburg is asked. The answer is written to
                     ' Allgemein.Schalter.AbrechnungBKE, so No leaves the switch off and
                     ' Nothing is returned.
@@ -159,7 +159,7 @@ Public Class Start_KB
     ''' <summary>
     ''' Always True, so this plugin never reports an unmet requirement.
     ''' </summary>
-    Public Function CheckRequirements() As Boolean Implements iWSVB6UseablePlugin.CheckRequirements, iWSApplicationPlugin.CheckRequirements
+    Public Function CheckRequirements() As Boolean Implements iWSApplicationPlugin.CheckRequirements
         Return True
     End Function
 

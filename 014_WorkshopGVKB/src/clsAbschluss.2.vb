@@ -107,7 +107,7 @@ Partial Public Class clsAbschluss
                         .Add(clsRtm.WSStr(mSummeSP1_3, 2, False, False), "SUMMESP1_3")
                         .Add(clsRtm.WSStr(mProzentsatz1, clsCommon.Curr_Digits, False, False), "PROZENTSAARLAND")
 
-                    Case Declarations.eBundeslaender.Rheinland_Pfalz
+                    Case Declarations.eBundeslaender.RHEINLANDPFALZ
                         .Add(clsRtm.WSStr(mProzentsatz1, clsCommon.Curr_Digits, False, False), "PROZENTSAARLAND")
                         Dim VDB As Double
                         ' Same base as ABRSUMME in the Saarland: the amount to be paid in plus
@@ -135,11 +135,11 @@ Partial Public Class clsAbschluss
                     Case Declarations.eBundeslaender.Berlin,
                          Declarations.eBundeslaender.Hamburg,
                          Declarations.eBundeslaender.Niedersachsen,
-                         Declarations.eBundeslaender.NRW_NDS,
+                         Declarations.eBundeslaender.NRW,
                          Declarations.eBundeslaender.Sachsen,
-                         Declarations.eBundeslaender.Sachsen_Anhalt,
+                         Declarations.eBundeslaender.SACHSENANHALT,
                          Declarations.eBundeslaender.Thueringen,
-                         Declarations.eBundeslaender.Nordrhein_Westfalen
+                         Declarations.eBundeslaender.NRW
                         ' HAM OK
                         If mTeilzeit Then
                             .Add("0", "VOLLZEIT")
@@ -237,13 +237,13 @@ Partial Public Class clsAbschluss
 
                 ' Same states as the group above except Berlin, which gets none of the sums
                 ' below.
-                If Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.NRW_NDS _
+                If Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.NRW _
                     Or Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Sachsen _
-                    Or Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Sachsen_Anhalt _
+                    Or Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.SACHSENANHALT _
                     Or Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Thueringen _
                     Or Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Niedersachsen _
                     Or Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Hamburg _
-                    Or Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Nordrhein_Westfalen Then
+                    Or Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.NRW Then
 
                     .Add(clsRtm.WSStr(mSummeGebuehren, clsCommon.Curr_Digits, True, False), "SUMMESP1a")
                     .Add(clsRtm.WSStr(mSummeDokuPauschale, clsCommon.Curr_Digits, True, False), "SUMMESP2a")
@@ -342,22 +342,22 @@ Partial Public Class clsAbschluss
                     ' The cast here and the loop below need eMonat to use the month numbers 1
                     ' to 12 as values.
                     Monat = CType(x, eMonat)
-                    .Add(CStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.Nummer)), "NR" & Monate)
+                    .Add(CStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.KBNummer)), "NR" & Monate)
                     .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.Eingezahlt), clsCommon.Curr_Digits, True, False), "EIN" & Monate)
                     .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.Gebuehren), clsCommon.Curr_Digits, True, False), "GEB" & Monate)
                     .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.Kleinbetraege), clsCommon.Curr_Digits, True, False), "KL" & Monate)
                     .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.DokuPauschale), clsCommon.Curr_Digits, True, False), "DOK" & Monate)
                     .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.Wegegeld), clsCommon.Curr_Digits, True, False), "WEG" & Monate)
                     .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.Reisekosten), clsCommon.Curr_Digits, True, False), "RK" & Monate)
-                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.Auslagen), clsCommon.Curr_Digits, True, False), "AUSL" & Monate)
-                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.AuslagenSP10A), clsCommon.Curr_Digits, True, False), "SAUSL" & Monate)
-                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.Auszuzahlen), clsCommon.Curr_Digits, True, False), "AUSZ" & Monate)
-                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.PKHWegegeld), clsCommon.Curr_Digits, True, False), "PKHW" & Monate)
-                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.PKHAuslagen), clsCommon.Curr_Digits, True, False), "PKHA" & Monate)
-                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.Verguetung), clsCommon.Curr_Digits, True, False), "VERG" & Monate)
-                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.AbzuliefernGesamt), clsCommon.Curr_Digits, True, False), "ABGEL" & Monate)
-                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.AuslagenSP10B), clsCommon.Curr_Digits, True, False), "AUS10B" & Monate)
-                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.EntnahmeSP10B), clsCommon.Curr_Digits, True, False), "ENTN" & Monate)
+                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.AuslagenPauschale), clsCommon.Curr_Digits, True, False), "AUSL" & Monate)
+                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.SonstigeAuslagen), clsCommon.Curr_Digits, True, False), "SAUSL" & Monate)
+                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.Ausgezahlt), clsCommon.Curr_Digits, True, False), "AUSZ" & Monate)
+                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.WegegeldPKH), clsCommon.Curr_Digits, True, False), "PKHW" & Monate)
+                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.AuslagenPKH), clsCommon.Curr_Digits, True, False), "PKHA" & Monate)
+                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.EinbehalteneVerguetung), clsCommon.Curr_Digits, True, False), "VERG" & Monate)
+                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.AbgelieferteGebuehrenanteile), clsCommon.Curr_Digits, True, False), "ABGEL" & Monate)
+                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.Auslagen10B), clsCommon.Curr_Digits, True, False), "AUS10B" & Monate)
+                    .Add(clsRtm.WSStr(Allgemein.KB2.Jahreswert(Monat, eJahreswert.Auszahlen10B), clsCommon.Curr_Digits, True, False), "ENTN" & Monate)
                     Monate = Monate + 1
                 Next
 
@@ -429,15 +429,15 @@ Partial Public Class clsAbschluss
                             JahrDokuPauschale += .Jahreswert(Monat, eJahreswert.DokuPauschale)
                             JahrWegegeld += .Jahreswert(Monat, eJahreswert.Wegegeld)
                             JahrReisekosten += .Jahreswert(Monat, eJahreswert.Reisekosten)
-                            JahrAuslagen += .Jahreswert(Monat, eJahreswert.Auslagen)
-                            JahrAuslagenSP10A += .Jahreswert(Monat, eJahreswert.AuslagenSP10A)
-                            JahrAuszuzahlen += .Jahreswert(Monat, eJahreswert.Auszuzahlen)
-                            JahrPKHWegegeld += .Jahreswert(Monat, eJahreswert.PKHWegegeld)
-                            JahrPKHAuslagen += .Jahreswert(Monat, eJahreswert.PKHAuslagen)
-                            JahrVerguetung += .Jahreswert(Monat, eJahreswert.Verguetung)
-                            JahrAbgeliefert += .Jahreswert(Monat, eJahreswert.AbzuliefernGesamt)
-                            JahrAuslagenSP10B += .Jahreswert(Monat, eJahreswert.AuslagenSP10B)
-                            JahrEntnahmeSP10B += .Jahreswert(Monat, eJahreswert.EntnahmeSP10B)
+                            JahrAuslagen += .Jahreswert(Monat, eJahreswert.AuslagenPauschale)
+                            JahrAuslagenSP10A += .Jahreswert(Monat, eJahreswert.SonstigeAuslagen)
+                            JahrAuszuzahlen += .Jahreswert(Monat, eJahreswert.Ausgezahlt)
+                            JahrPKHWegegeld += .Jahreswert(Monat, eJahreswert.WegegeldPKH)
+                            JahrPKHAuslagen += .Jahreswert(Monat, eJahreswert.AuslagenPKH)
+                            JahrVerguetung += .Jahreswert(Monat, eJahreswert.EinbehalteneVerguetung)
+                            JahrAbgeliefert += .Jahreswert(Monat, eJahreswert.AbgelieferteGebuehrenanteile)
+                            JahrAuslagenSP10B += .Jahreswert(Monat, eJahreswert.Auslagen10B)
+                            JahrEntnahmeSP10B += .Jahreswert(Monat, eJahreswert.Auszahlen10B)
                             Monat = CType(Monat + 1, eMonat)
                         Loop While Monat <= 12
                     End With

@@ -50,9 +50,9 @@ Partial Public Class clsAbschluss
       Select Case Allgemein.Schalter.Bundesland
          Case eBundeslaender.Hessen, eBundeslaender.Saarland
             '-> Prozentsatz:
-            mProzentsatz1 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEY, "ProzentsatzSaar"))
-            mDebitorenkonto = RegLesen(HKeys.LOCALMACHINE, REGKEY, "Debitorenkonto")
-            mIBANGV = RegLesen(HKeys.LOCALMACHINE, REGKEY, "IBANGV")
+            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "ProzentsatzSaar"))
+            mDebitorenkonto = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Debitorenkonto")
+            mIBANGV = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "IBANGV")
             ' A non-empty but non-numeric debtor account is cleared to Nothing. An empty value is
             ' left as read.
             If Len(mDebitorenkonto) > 0 Then
@@ -60,7 +60,7 @@ Partial Public Class clsAbschluss
                If Not IsNumeric(mDebitorenkonto) Then mDebitorenkonto = Nothing
             End If
             '-> Empfänger für die eMail
-            mEMailSchlusszusammenstellung = RegLesen(HKeys.LOCALMACHINE, REGKEY, "eMailSchlusszusammenstellung")
+            mEMailSchlusszusammenstellung = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "eMailSchlusszusammenstellung")
             'EMail der Kasse:
             mEMailAbrSchein = Allgemein.CurrentSetting("AbrechnungHessen", "SafeID", "SAFE_ID_PLACEHOLDER")
             ' If the registry holds no recipient, this fixed address is used.
@@ -101,87 +101,87 @@ Partial Public Class clsAbschluss
                End If
             End If
          Case eBundeslaender.Thueringen
-            mBemessungsgrenze = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYTH, "Bemessungsgrenze"))
-            mMehrbetrag1 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYTH, "Mehrbetrag1"))
-            mMehrbetrag2 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYTH, "Mehrbetrag2"))
+            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Bemessungsgrenze"))
+            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Mehrbetrag1"))
+            mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Mehrbetrag2"))
             ' The third additional amount has no registry value of its own and always equals the
             ' second.
             mMehrbetrag3 = mMehrbetrag2
-            mProzentsatz1 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYTH, "Prozentsatz1"))
-            mProzentsatz2 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYTH, "Prozentsatz2"))
-            mProzentsatz3 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYTH, "Prozentsatz3"))
-            mProzentsatz4 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYTH, "Prozentsatz4"))
-            mTeilzeit = IntVal(RegLesen(HKeys.LOCALMACHINE, REGKEYTH, "Teilzeit")) <> 0
-            mReduzierteArbeitszeit = RegLesen(HKeys.LOCALMACHINE, REGKEYTH, "ReduzierteArbeitszeit")
-         Case eBundeslaender.BadenWurttemberg
+            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Prozentsatz1"))
+            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Prozentsatz2"))
+            mProzentsatz3 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Prozentsatz3"))
+            mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Prozentsatz4"))
+            mTeilzeit = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Teilzeit")) <> 0
+            mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "ReduzierteArbeitszeit")
+         Case eBundeslaender.BADENW
             ' The fixed recipient lines are written and committed only while field 63 is empty, so
             ' existing entries in fields 63 to 66 are kept.
-            If Len(Allgemein.Abrechnung.Feld(63)) = 0 Then
-               Allgemein.Abrechnung.Feld(63) = "Landesamt für Besoldung und"
-               Allgemein.Abrechnung.Feld(64) = "Versorgung Baden-Württemberg"
-               Allgemein.Abrechnung.Feld(65) = "-Gerichtsvollzieherabrechnung-"
-               Allgemein.Abrechnung.Feld(66) = "70730 Fellbach"
+            If Len(Allgemein.Abrechnung.Item(63)) = 0 Then
+               Allgemein.Abrechnung.Item(63) = "Landesamt für Besoldung und"
+               Allgemein.Abrechnung.Item(64) = "Versorgung Baden-Württemberg"
+               Allgemein.Abrechnung.Item(65) = "-Gerichtsvollzieherabrechnung-"
+               Allgemein.Abrechnung.Item(66) = "70730 Fellbach"
                Allgemein.Abrechnung.Commit()
             End If
-            mBemessungsgrenze = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEY, "Bemessungsgrenze"))
-            mMehrbetrag1 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEY, "Mehrbetrag1"))
-            mMehrbetrag2 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEY, "Mehrbetrag2"))
+            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Bemessungsgrenze"))
+            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Mehrbetrag1"))
+            mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Mehrbetrag2"))
             mMehrbetrag3 = mMehrbetrag2
-            mProzentsatz1 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEY, "Prozentsatz1"))
-            mProzentsatz2 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEY, "Prozentsatz2"))
-            mProzentsatz3 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEY, "Prozentsatz3"))
-            mProzentsatz4 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEY, "Prozentsatz4"))
-            mTeilzeit = IntVal(RegLesen(HKeys.LOCALMACHINE, REGKEY, "Teilzeit")) <> 0
-            mReduzierteArbeitszeit = RegLesen(HKeys.LOCALMACHINE, REGKEY, "ReduzierteArbeitszeit")
-         Case eBundeslaender.Bremen, eBundeslaender.Niedersachsen, eBundeslaender.NordrheinWestfalen
-            mBemessungsgrenze = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYNRW, "Bemessungsgrenze"))
-            mMehrbetrag1 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYNRW, "Mehrbetrag1"))
-            mMehrbetrag2 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYNRW, "Mehrbetrag2"))
+            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Prozentsatz1"))
+            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Prozentsatz2"))
+            mProzentsatz3 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Prozentsatz3"))
+            mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Prozentsatz4"))
+            mTeilzeit = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Teilzeit")) <> 0
+            mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "ReduzierteArbeitszeit")
+         Case eBundeslaender.Bremen, eBundeslaender.Niedersachsen, eBundeslaender.NRW
+            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Bemessungsgrenze"))
+            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Mehrbetrag1"))
+            mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Mehrbetrag2"))
             mMehrbetrag3 = mMehrbetrag2
-            mProzentsatz1 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYNRW, "Prozentsatz1"))
-            mProzentsatz2 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYNRW, "Prozentsatz2"))
-            mProzentsatz3 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYNRW, "Prozentsatz3"))
-            mProzentsatz4 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYNRW, "Prozentsatz4"))
-            mTeilzeit = IntVal(RegLesen(HKeys.LOCALMACHINE, REGKEYNRW, "Teilzeit")) <> 0
-            mReduzierteArbeitszeit = RegLesen(HKeys.LOCALMACHINE, REGKEYNRW, "ReduzierteArbeitszeit")
+            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Prozentsatz1"))
+            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Prozentsatz2"))
+            mProzentsatz3 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Prozentsatz3"))
+            mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Prozentsatz4"))
+            mTeilzeit = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Teilzeit")) <> 0
+            mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "ReduzierteArbeitszeit")
             ' The limited-service values are read only for Lower Saxony and Bremen, from the same
             ' key as North Rhine-Westphalia.
             If Allgemein.Schalter.Bundesland = eBundeslaender.Niedersachsen Or Allgemein.Schalter.Bundesland = eBundeslaender.Bremen Then
                '-> Begrenzt dienstfähige Sonderdefinitionen:
-               mBegrenztDienstfaehig = IntVal(RegLesen(HKeys.LOCALMACHINE, REGKEYNRW, "BegrenztDienstfaehig")) <> 0
-               mReduzierteDienstzeit = RegLesen(HKeys.LOCALMACHINE, REGKEYNRW, "ReduzierteDienstzeit")
+               mBegrenztDienstfaehig = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "BegrenztDienstfaehig")) <> 0
+               mReduzierteDienstzeit = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "ReduzierteDienstzeit")
             End If
             ' mNRWNDS is set only in this branch.
             mNRWNDS = True
-         Case eBundeslaender.SchleswigHolstein
-            mBemessungsgrenze = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYSH, "Bemessungsgrenze"))
-            mMehrbetrag1 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYSH, "Mehrbetrag1"))
-            mMehrbetrag2 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYSH, "Mehrbetrag2"))
+         Case eBundeslaender.SCHLESWIG
+            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYSH, "Bemessungsgrenze"))
+            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYSH, "Mehrbetrag1"))
+            mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYSH, "Mehrbetrag2"))
             mMehrbetrag3 = mMehrbetrag2
-            mProzentsatz1 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYSH, "Prozentsatz1"))
-            mProzentsatz2 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYSH, "Prozentsatz2"))
-            mProzentsatz3 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYSH, "Prozentsatz3"))
-            mProzentsatz4 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYSH, "Prozentsatz4"))
-            mTeilzeit = IntVal(RegLesen(HKeys.LOCALMACHINE, REGKEYSH, "Teilzeit")) <> 0
-            mReduzierteArbeitszeit = RegLesen(HKeys.LOCALMACHINE, REGKEYSH, "ReduzierteArbeitszeit")
+            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYSH, "Prozentsatz1"))
+            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYSH, "Prozentsatz2"))
+            mProzentsatz3 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYSH, "Prozentsatz3"))
+            mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYSH, "Prozentsatz4"))
+            mTeilzeit = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYSH, "Teilzeit")) <> 0
+            mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYSH, "ReduzierteArbeitszeit")
          Case eBundeslaender.Brandenburg
-            mBemessungsgrenze = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYBR, "Bemessungsgrenze"))
-            mMehrbetrag1 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYBR, "Mehrbetrag1"))
-            mMehrbetrag2 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYBR, "Mehrbetrag2"))
+            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Bemessungsgrenze"))
+            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Mehrbetrag1"))
+            mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Mehrbetrag2"))
             mMehrbetrag3 = mMehrbetrag2
-            mProzentsatz1 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYBR, "Prozentsatz1"))
-            mProzentsatz2 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYBR, "Prozentsatz2"))
-            mProzentsatz3 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYBR, "Prozentsatz3"))
-            mProzentsatz4 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYBR, "Prozentsatz4"))
-            mTeilzeit = IntVal(RegLesen(HKeys.LOCALMACHINE, REGKEYBR, "Teilzeit")) <> 0
-            mReduzierteArbeitszeit = RegLesen(HKeys.LOCALMACHINE, REGKEYBR, "ReduzierteArbeitszeit")
+            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Prozentsatz1"))
+            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Prozentsatz2"))
+            mProzentsatz3 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Prozentsatz3"))
+            mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Prozentsatz4"))
+            mTeilzeit = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Teilzeit")) <> 0
+            mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "ReduzierteArbeitszeit")
          Case eBundeslaender.RheinlandPfalz
             ' Rhineland-Palatinate reads only four values. All other limits, amounts and rates
             ' keep whatever they held before.
-            mBemessungsgrenze = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYRLP, "Bemessungsgrenze"))
-            mMehrbetrag1 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYRLP, "Mehrbetrag1"))
-            mProzentsatz1 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYRLP, "Prozentsatz1"))
-            mProzentsatz2 = WSVal(RegLesen(HKeys.LOCALMACHINE, REGKEYRLP, "Prozentsatz2"))
+            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYRLP, "Bemessungsgrenze"))
+            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYRLP, "Mehrbetrag1"))
+            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYRLP, "Prozentsatz1"))
+            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYRLP, "Prozentsatz2"))
       End Select
    End Sub
 #Region " Monatsabschluss "
@@ -200,14 +200,14 @@ Partial Public Class clsAbschluss
       If mRestBetrag > 0 Then
          A = New Adresse
          With A
-            .Name1 = Allgemein.Abrechnung.Feld(39)
-            .Name2 = Allgemein.Abrechnung.Feld(40)
-            .Strasse = Allgemein.Abrechnung.Feld(41)
-            .PLZOrt = Allgemein.Abrechnung.Feld(42)
-            .IBAN = Allgemein.Abrechnung.Feld(43)
-            .Bank = Allgemein.Abrechnung.Feld(44)
-            .BIC = Allgemein.Abrechnung.Feld(45)
-            .Az = Allgemein.Abrechnung.Feld(38)
+            .Name1 = Allgemein.Abrechnung.Item(39)
+            .Name2 = Allgemein.Abrechnung.Item(40)
+            .Strasse = Allgemein.Abrechnung.Item(41)
+            .PLZOrt = Allgemein.Abrechnung.Item(42)
+            .IBAN = Allgemein.Abrechnung.Item(43)
+            .Bank = Allgemein.Abrechnung.Item(44)
+            .BIC = Allgemein.Abrechnung.Item(45)
+            .Az = Allgemein.Abrechnung.Item(38)
          End With
          If Allgemein.Schalter.Bundesland = eBundeslaender.Saarland Then
             'name, vorname mm/jjjj
@@ -230,11 +230,11 @@ Partial Public Class clsAbschluss
          End If
          '-> Die Überweisungsform öffnen
          'Mit Vorbelegung bestehender Monatsabschluss:
-         f = New frmUeberweisung(A, mRestBetrag, Nothing, sBetreff, Nothing, eSperren.None, True, False, Nothing)
+         f = New frmUeberweisung(A, mRestBetrag, Nothing, sBetreff, Nothing, eSperren.Undefined, True, False, Nothing)
          With f
             ' The discard button is hidden for the cash transfer but shown for the private one.
             .HideBtnVerwerfen = True
-            .Go(New GoParams(New ProgItem(1), Nothing, MDITypes.Form, Nothing, wsIcons.eIcons.ICO_BTN_UEBERWEISUNG, Nothing))
+            .Go(New GoParams(New ProgItem(1), Nothing, MDITypes.MDIChild, Nothing, wsIcons.eIcons.UEBERWEISUNG, Nothing))
             ' A return value of 1 logs the amount as submitted, and any other value logs it as not
             ' transferred.
             If .RueckGabe = 1 Then
@@ -243,14 +243,14 @@ Partial Public Class clsAbschluss
                'geändert wurde:
                If A.Adr1Zeile <> .EmpfaengerAdresse.Adr1Zeile Then
                   With .EmpfaengerAdresse
-                     Allgemein.Abrechnung.Feld(39) = .Name1
-                     Allgemein.Abrechnung.Feld(40) = .Name2
-                     Allgemein.Abrechnung.Feld(41) = .Strasse
-                     Allgemein.Abrechnung.Feld(42) = .PLZOrt
-                     Allgemein.Abrechnung.Feld(43) = .IBAN
-                     Allgemein.Abrechnung.Feld(44) = .Bank
-                     Allgemein.Abrechnung.Feld(45) = .BIC
-                     Allgemein.Abrechnung.Feld(38) = .Az
+                     Allgemein.Abrechnung.Item(39) = .Name1
+                     Allgemein.Abrechnung.Item(40) = .Name2
+                     Allgemein.Abrechnung.Item(41) = .Strasse
+                     Allgemein.Abrechnung.Item(42) = .PLZOrt
+                     Allgemein.Abrechnung.Item(43) = .IBAN
+                     Allgemein.Abrechnung.Item(44) = .Bank
+                     Allgemein.Abrechnung.Item(45) = .BIC
+                     Allgemein.Abrechnung.Item(38) = .Az
                   End With
                End If
                SchreibeLogBuch("Monatsabschluss, Betrag von " & WSStr(mRestBetrag, Curr_Digits, True, False) _
@@ -282,10 +282,10 @@ Partial Public Class clsAbschluss
             End With
             'Auf die Form des Anwenders
             '(mit Vorbelegung als Ziel die Abtretungsbank (Eigenkonto)):
-            f = New frmUeberweisung(A, iBetrag, Nothing, "Entnahme " & MonthName(mMonat, True) & " " & Right(Allgemein.GVDatum, 4), Nothing, eSperren.None, True, False, Nothing)
+            f = New frmUeberweisung(A, iBetrag, Nothing, "Entnahme " & MonthName(mMonat, True) & " " & Right(Allgemein.GVDatum, 4), Nothing, eSperren.Undefined, True, False, Nothing)
             With f
                .HideBtnVerwerfen = False
-               .Go(New GoParams(New ProgItem(1), Nothing, MDITypes.Form, Nothing, wsIcons.eIcons.ICO_BTN_UEBERWEISUNG, Nothing))
+               .Go(New GoParams(New ProgItem(1), Nothing, MDITypes.MDIChild, Nothing, wsIcons.eIcons.UEBERWEISUNG, Nothing))
                ' The same return value rule as for the cash transfer decides which log entry is
                ' written.
                If .RueckGabe = 1 Then

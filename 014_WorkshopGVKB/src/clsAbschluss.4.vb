@@ -58,11 +58,11 @@ Partial Public Class clsAbschluss
             Case eBundeslaender.Hessen
                 If mProzentsatz1 <= 0.0 Then mProzentsatz1 = 63.0
 
-            Case eBundeslaender.Mecklenburg_Vorpommern
+            Case eBundeslaender.MECKPOMM
                 ' Unlike the other states, this raises any rate below 65, not only a missing one.
                 If mProzentsatz1 < 65.0 Then mProzentsatz1 = 65.0
 
-            Case eBundeslaender.Nordrhein_Westfalen
+            Case eBundeslaender.NRW
                 Dim Anhebung As Boolean
                 ' Anhebung holds when the last four characters of GVDatum, read as a year, exceed
                 ' 2022, so from 2023 onward.
@@ -95,7 +95,7 @@ Partial Public Class clsAbschluss
                 If mProzentsatz3 <= 0.0 Then mProzentsatz3 = 70.0
                 If mProzentsatz4 <= 0.0 Then mProzentsatz4 = 50.0
 
-            Case eBundeslaender.Rheinland_Pfalz
+            Case eBundeslaender.RHEINLANDPFALZ
                 If mBemessungsgrenze <= 0.0 Then mBemessungsgrenze = 20000.0
                 If mMehrbetrag1 <= 0.0 Then mMehrbetrag1 = 30000.0
                 If mMehrbetrag2 <= 0.0 Then mMehrbetrag2 = 50000.0
@@ -106,7 +106,7 @@ Partial Public Class clsAbschluss
                 If mProzentsatz3 <= 0.0 Then mProzentsatz3 = 70.0
                 If mProzentsatz4 <= 0.0 Then mProzentsatz4 = 50.0
 
-            Case eBundeslaender.Bayern, eBundeslaender.Brandenburg, eBundeslaender.Sachsen_Anhalt
+            Case eBundeslaender.Bayern, eBundeslaender.Brandenburg, eBundeslaender.SACHSENANHALT
                 If mBemessungsgrenze <= 0.0 Then mBemessungsgrenze = 10000.0
                 If mMehrbetrag1 <= 0.0 Then mMehrbetrag1 = 30000.0
                 If mMehrbetrag2 <= 0.0 Then mMehrbetrag2 = 50000.0
@@ -117,7 +117,7 @@ Partial Public Class clsAbschluss
                 If mProzentsatz3 <= 0.0 Then mProzentsatz3 = 70.0
                 If mProzentsatz4 <= 0.0 Then mProzentsatz4 = 50.0
 
-            Case eBundeslaender.Baden_Württemberg
+            Case eBundeslaender.BADENW
                 If mBemessungsgrenze <= 0.0 Then mBemessungsgrenze = 30000.0
                 If mMehrbetrag1 <= 0.0 Then mMehrbetrag1 = 40000.0
                 If mMehrbetrag2 <= 0.0 Then mMehrbetrag2 = 50000.0
@@ -141,7 +141,7 @@ Partial Public Class clsAbschluss
 
             ' Only two thresholds and two rates are filled here. Mehrbetrag3, Prozentsatz3 and
             ' Prozentsatz4 keep whatever they held.
-            Case eBundeslaender.Schleswig_Holstein
+            Case eBundeslaender.SCHLESWIG
                 If mBemessungsgrenze <= 0.0 Then mBemessungsgrenze = 50000.0
                 If mMehrbetrag1 <= 0.0 Then mMehrbetrag1 = 50000.0
 
@@ -168,7 +168,7 @@ Partial Public Class clsAbschluss
             .Schritt(2) = "Einstellungen"
             .Schritt(3) = "Fertigstellen"
             .Symbol = GoParams.Icon
-            .Icon = wsIcons.GetIcon(GoParams.Icon, wsIcons.eIconSizes.Layer)
+            .Icon = wsIcons.GetIcon(GoParams.Icon, wsIcons.eIconSizes.SMALL)
         End With
     End Sub
 End Class

@@ -13,7 +13,7 @@ Partial Public Class clsAbschluss
 		With Assi
 			.MainTitleBackcolor = Color.White
 			.MainTitleForecolor = Color.Black
-			.Symbol = WSRtmNet.wsIcons.eIcons.Icon_Kassenbuch3
+			.Symbol = WSRtmNet.wsIcons.eIcons.ABSCHLUSS_MONAT
 
 			Select Case Page
 				Case 1
@@ -28,10 +28,10 @@ Partial Public Class clsAbschluss
 					' Data(29) is unused by default and is set before the state-specific
 					' block. For Bremen, CreateCheckbox(29) later overwrites it, so this line
 					' must stay ahead of that block.
-					.Data(29).TypeOfControl = WSRtmNet.assControlType.AssCrap
+					.Data(29).TypeOfControl = WSRtmNet.assControlType.eNothing
 
 					With .Data(1)
-						.TypeOfControl = assControlType.AssControl_Option
+						.TypeOfControl = assControlType.eOptionButton
 						' The caption holds the title before "~" and the options separated by
 						' "|". Twelve options in 4 columns give 3 rows. Result is the 1-based
 						' option number, matching "1"/"2" in the other option groups, so
@@ -51,8 +51,8 @@ Partial Public Class clsAbschluss
 							'Zeile 2
 							With .Data(4)
 								.FirstControl = True
-								.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-								.Typ = eEditfieldTypen.Prozentual
+								.TypeOfControl = WSRtmNet.assControlType.eEditField
+								.Typ = eEditfieldTypen.typWERT
 								.Caption = "Gebührenanteil in %"
 								.Max = 100
 								.MaxLength = 6
@@ -66,8 +66,8 @@ Partial Public Class clsAbschluss
 
 							If Schalter.Bundesland = eBundeslaender.Bremen Then
 								With .Data(21)
-									.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-									.Typ = eEditfieldTypen.Ganzzahl
+									.TypeOfControl = WSRtmNet.assControlType.eEditField
+									.Typ = eEditfieldTypen.typZIFFERN
 									.MaxLength = 9
 									.ShowUpDown = False
 									.Caption = "&Debitorenkontonr."
@@ -76,22 +76,22 @@ Partial Public Class clsAbschluss
 								End With
 
 								With .CreateEditfield(22, "&IBAN d. GV.", mIBANGV, "Geben Sie Ihre private IBAN ein", Nothing, -1, -1)
-									.Typ = eEditfieldTypen.Ganzzahl
+									.Typ = eEditfieldTypen.typZIFFERN
 									.Decimals = 1
 									.MaxLength = 35
 									.Extensions = "@0KI@620"
 								End With
 
 								With .Data(23)
-									.TypeOfControl = WSRtmNet.assControlType.AssInfoField
-									.IconID = WSRtmNet.wsIcons.eIcons.Icon_Info2
+									.TypeOfControl = WSRtmNet.assControlType.eLabel
+									.IconID = WSRtmNet.wsIcons.eIcons.INFORMATION
 									.Hilfe = Chr(13)
 									.Caption = "Die Abrechnung wird per EGVP an die entsprechenden Stellen übertragen." & Chr(13)
 								End With
 
 
 								With .Data(24) 'EGVP des Empfängers der Monatsabrechnung
-									.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
+									.TypeOfControl = WSRtmNet.assControlType.eEditField
 									.Hilfe = "EGVP-Adresse des Empfängers des Monatsabschlusses"
 									.Caption = "EGVP Poststelle"
 									.Extensions = "@0E@630"
@@ -100,7 +100,7 @@ Partial Public Class clsAbschluss
 								End With
 
 								With .Data(25) ' E-Mail des Empfängers der Quartalsabrechnung
-									.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
+									.TypeOfControl = WSRtmNet.assControlType.eEditField
 									.Hilfe = "E-Mail-Adresse des Empfängers des Quartalsabschlusses"
 									.Caption = "E-Mail GV-Abrechnung"
 									.Extensions = "@0M"
@@ -109,7 +109,7 @@ Partial Public Class clsAbschluss
 								End With
 
 								With .Data(28)
-									.TypeOfControl = WSRtmNet.assControlType.AssControl_List
+									.TypeOfControl = WSRtmNet.assControlType.eListBox
 									.Caption = "Kennung LG-Bezirk"
 									.Data = mLGKennungen
 									.Result = mLGKennung.ToString
@@ -122,15 +122,15 @@ Partial Public Class clsAbschluss
 						Case 1, 4, 7, 8, 9, 11, 12, 16
 							'Zeile 2
 							With .Data(2)
-								If Not (Schalter.Bundesland = eBundeslaender.Nordrhein_Westfalen) Or Not (Schalter.Bundesland = eBundeslaender.Rheinland_Pfalz) Then
+								If Not (Schalter.Bundesland = eBundeslaender.NRW) Or Not (Schalter.Bundesland = eBundeslaender.RHEINLANDPFALZ) Then
 									' The additional compensation field appears only when
 									' mMonat Mod 3 = 0, which is March, June, September and
 									' December. For example, 6 Mod 3 = 0 shows it, while 5 Mod
 									' 3 = 2 leaves Data(2) unset.
 									If mMonat Mod 3 = 0 Then
 										.FirstControl = True
-										.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-										.Typ = eEditfieldTypen.Prozentual
+										.TypeOfControl = WSRtmNet.assControlType.eEditField
+										.Typ = eEditfieldTypen.typWERT
 										.ShowUpDown = True
 										.MaxLength = 7
 										.Decimals = 2
@@ -155,8 +155,8 @@ Partial Public Class clsAbschluss
 								' instead. For May, 5 Mod 3 = 2 > 0, so the limit field
 								' becomes first.
 								If mMonat Mod 3 > 0 Then .FirstControl = True
-								.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-								.Typ = eEditfieldTypen.Prozentual
+								.TypeOfControl = WSRtmNet.assControlType.eEditField
+								.Typ = eEditfieldTypen.typWERT
 								.MaxLength = 8
 								.AutoSelect = True
 								.TooltipText = "Geben Sie hier die Bemessungsgrenze ein"
@@ -168,8 +168,8 @@ Partial Public Class clsAbschluss
 							With .Data(4)
 								.SameLine = True
 								.TitleWidth = 160
-								.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-								.Typ = eEditfieldTypen.Prozentual
+								.TypeOfControl = WSRtmNet.assControlType.eEditField
+								.Typ = eEditfieldTypen.typWERT
 								.Caption = "Anteil in %"
 								.Max = 100
 								.MaxLength = 6
@@ -181,8 +181,8 @@ Partial Public Class clsAbschluss
 
 							'Zeile 4 - Mehrbetrag1
 							With .Data(5)
-								.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-								.Typ = eEditfieldTypen.Prozentual
+								.TypeOfControl = WSRtmNet.assControlType.eEditField
+								.Typ = eEditfieldTypen.typWERT
 								.MaxLength = 8
 								.AutoSelect = True
 								.Result = WSStr(mMehrbetrag1, 2)
@@ -194,8 +194,8 @@ Partial Public Class clsAbschluss
 							With .Data(6)
 								.TitleWidth = 160
 								.SameLine = True
-								.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-								.Typ = eEditfieldTypen.Prozentual
+								.TypeOfControl = WSRtmNet.assControlType.eEditField
+								.Typ = eEditfieldTypen.typWERT
 								.Caption = "Anteil in %"
 								.MaxLength = 6
 								.Max = 100
@@ -211,8 +211,8 @@ Partial Public Class clsAbschluss
 							Else
 								'Zeile 5 - bis Betrag
 								With .Data(7)
-									.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-									.Typ = eEditfieldTypen.Prozentual
+									.TypeOfControl = WSRtmNet.assControlType.eEditField
+									.Typ = eEditfieldTypen.typWERT
 									.Caption = "bis Betrag"
 									.MaxLength = 8
 									.AutoSelect = True
@@ -224,8 +224,8 @@ Partial Public Class clsAbschluss
 								With .Data(8)
 									.TitleWidth = 160
 									.SameLine = True
-									.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-									.Typ = eEditfieldTypen.Prozentual
+									.TypeOfControl = WSRtmNet.assControlType.eEditField
+									.Typ = eEditfieldTypen.typWERT
 									.Caption = "Anteil in %"
 									.MaxLength = 6
 									.Max = 100
@@ -235,8 +235,8 @@ Partial Public Class clsAbschluss
 								End With
 								'Zeile 6 - Dritten Mehrbetrag anzeigen
 								With .Data(9)
-									.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-									.Typ = eEditfieldTypen.Prozentual
+									.TypeOfControl = WSRtmNet.assControlType.eEditField
+									.Typ = eEditfieldTypen.typWERT
 									.Caption = "über Betrag"
 									.MaxLength = 8
 									.AutoSelect = True
@@ -248,8 +248,8 @@ Partial Public Class clsAbschluss
 								With .Data(10)
 									.TitleWidth = 160
 									.SameLine = True
-									.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-									.Typ = eEditfieldTypen.Prozentual
+									.TypeOfControl = WSRtmNet.assControlType.eEditField
+									.Typ = eEditfieldTypen.typWERT
 									.Caption = "Anteil in %"
 									.MaxLength = 6
 									.Max = 100
@@ -263,7 +263,7 @@ Partial Public Class clsAbschluss
 							'Zeile 19 beschäftigungsgrad
 
 							With .Data(19)
-								.TypeOfControl = WSRtmNet.assControlType.AssControl_Option
+								.TypeOfControl = WSRtmNet.assControlType.eOptionButton
 								.Caption = "Beschäftigungsgrad~V&ollzeit beschäftigt|&Teilzeit beschäftigt"
 								.Columns = 2
 								' "2" selects the second option (Teilzeit) and "1" selects the
@@ -279,8 +279,8 @@ Partial Public Class clsAbschluss
 
 							With .Data(20)
 								.RaiseEvents = True
-								.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-								.Typ = eEditfieldTypen.Prozentual
+								.TypeOfControl = WSRtmNet.assControlType.eEditField
+								.Typ = eEditfieldTypen.typWERT
 								.Decimals = 2
 								.MaxLength = 5
 								.Min = 0.0
@@ -293,9 +293,9 @@ Partial Public Class clsAbschluss
 
 							'Zeilen 26 + 27 Dienstfähigkeit
 
-							If Schalter.Bundesland = eBundeslaender.Hessen Or Schalter.Bundesland = eBundeslaender.Mecklenburg_Vorpommern Then
+							If Schalter.Bundesland = eBundeslaender.Hessen Or Schalter.Bundesland = eBundeslaender.MECKPOMM Then
 								With .Data(26)
-									.TypeOfControl = WSRtmNet.assControlType.AssControl_Option
+									.TypeOfControl = WSRtmNet.assControlType.eOptionButton
 									.Columns = 2
 									.Caption = "Dienstfähigkeit~Voll dienstfähig|Begrenzt dienstfähig"
 									If mBegrenztDienstfaehig Then
@@ -307,8 +307,8 @@ Partial Public Class clsAbschluss
 
 								With .Data(27)
 
-									.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-									.Typ = eEditfieldTypen.Prozentual
+									.TypeOfControl = WSRtmNet.assControlType.eEditField
+									.Typ = eEditfieldTypen.typWERT
 									.Decimals = 2
 									.MaxLength = 5
 									.Min = 0.0
@@ -336,8 +336,8 @@ Partial Public Class clsAbschluss
 							' Only the first pair gets the section heading, so the heading
 							' appears once above all four rows.
 							If i = 11 Then .Hilfe = Chr(13) & "Vorablieferungen nach § 54 GVO"
-							.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-							.Typ = eEditfieldTypen.Datum
+							.TypeOfControl = WSRtmNet.assControlType.eEditField
+							.Typ = eEditfieldTypen.typDATUM
 							.MaxLength = 8
 							.Caption = "Datum Vorablieferung"
 
@@ -350,8 +350,8 @@ Partial Public Class clsAbschluss
 							If i = 11 Then .Hilfe = Chr(13) & "  "
 							.SameLine = True
 							.TitleWidth = 100
-							.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-							.Typ = eEditfieldTypen.Prozentual
+							.TypeOfControl = WSRtmNet.assControlType.eEditField
+							.Typ = eEditfieldTypen.typWERT
 							.MaxLength = 8
 							.Decimals = 2
 							.LeftDistance = 30
@@ -393,7 +393,7 @@ Partial Public Class clsAbschluss
 					''Row 1
 					With .Data(1)
 						.Hilfe = "Abrechnung vom"
-						.TypeOfControl = WSRtmNet.assControlType.AssControl_ComboBox
+						.TypeOfControl = WSRtmNet.assControlType.eComboBox
 						.AutoSelect = True
 						.TooltipText = "Wählen Sie den Abrechnungszeitraum"
 						.Result = mVonDatum
@@ -402,7 +402,7 @@ Partial Public Class clsAbschluss
 					With .Data(2)
 						.SameLine = True
 						.Hilfe = "bis zum"
-						.TypeOfControl = WSRtmNet.assControlType.AssControl_ComboBox
+						.TypeOfControl = WSRtmNet.assControlType.eComboBox
 						.AutoSelect = True
 						.TooltipText = "Wählen Sie den Abrechnungszeitraum"
 						.Result = mBisDatum
@@ -411,7 +411,7 @@ Partial Public Class clsAbschluss
 					.CreateWSPrinter(3, mDevName, mSchacht, mAnzahlDrucke, False, False, False, True, Nothing, "Wählen Sie einen Drucker aus", mSplitterDistance)
 
 					With .Data(4)
-						.TypeOfControl = WSRtmNet.assControlType.AssControl_CheckBox
+						.TypeOfControl = WSRtmNet.assControlType.eChkBox
 						.Caption = "&Unterschrift drucken"
 						If mMitUnterschrift Then
 							.Result = "1"
@@ -421,7 +421,7 @@ Partial Public Class clsAbschluss
 					End With
 
 					With .Data(5)
-						.TypeOfControl = WSRtmNet.assControlType.AssControl_CheckBox
+						.TypeOfControl = WSRtmNet.assControlType.eChkBox
 						If Schalter.Bundesland = eBundeslaender.Bremen Then
 							.Caption = "Ve&rgütung und Ihnen zustehende Entnahmen auf Privatkonto überweisen"
 						Else
@@ -436,12 +436,12 @@ Partial Public Class clsAbschluss
 
 					With .Data(6)
 						If Schalter.Bundesland = eBundeslaender.Bremen Then
-							.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-							.IconID = WSRtmNet.wsIcons.eIcons.Icon_Info2
+							.TypeOfControl = WSRtmNet.assControlType.eEditField
+							.IconID = WSRtmNet.wsIcons.eIcons.INFORMATION
 							.TooltipText = "Geben Sie hier die Kontoführungsgebühr für den abzuschließenden Monat an."
 							.Caption = "K&ontoführungsgebühr"
 							.MaxLength = 7
-							.Typ = eEditfieldTypen.Prozentual
+							.Typ = eEditfieldTypen.typWERT
 							.Decimals = 2
 							' The fee is filled in only when it is positive, so zero leaves
 							' the field empty instead of showing 0,00.
@@ -451,7 +451,7 @@ Partial Public Class clsAbschluss
 						Else
 							' For states other than Bremen, index 6 is unused while Elemente
 							' stays at 6.
-							.TypeOfControl = WSRtmNet.assControlType.AssCrap
+							.TypeOfControl = WSRtmNet.assControlType.eNothing
 						End If
 					End With
 
@@ -467,8 +467,8 @@ Partial Public Class clsAbschluss
 					With .Data(1)
 						Dim sZusammenfassung As String
 
-						.TypeOfControl = WSRtmNet.assControlType.AssInfoField
-						.IconID = WSRtmNet.wsIcons.eIcons.Icon_Info2
+						.TypeOfControl = WSRtmNet.assControlType.eLabel
+						.IconID = WSRtmNet.wsIcons.eIcons.INFORMATION
 						sZusammenfassung = "Zusammenfassung des Monatsabschlusses:" & vbNewLine & vbNewLine
 						sZusammenfassung = sZusammenfassung & "Für den Abrechnungszeitraum " & DateTo8(mVonDatum) & " bis " & DateTo8(mBisDatum) & " ergeben sich folgende Werte:" & vbNewLine & vbNewLine
 
@@ -486,7 +486,7 @@ Partial Public Class clsAbschluss
 						If mZusaetzlicheVerguetung > 0 Then
 							sZusammenfassung = sZusammenfassung & " - Zusätzl. Vergütung (§§ 4 Abs. 1 o. Abs. 3, § 5 GVVergVO): " & FormatCurrency(mZusaetzlicheVerguetung) & vbNewLine & vbNewLine & vbNewLine
 						Else
-							If Schalter.Bundesland = eBundeslaender.Bremen OrElse Schalter.Bundesland = eBundeslaender.Rheinland_Pfalz Then
+							If Schalter.Bundesland = eBundeslaender.Bremen OrElse Schalter.Bundesland = eBundeslaender.RHEINLANDPFALZ Then
 								sZusammenfassung = sZusammenfassung & " - Summe KB-II-Sp. 12 + 13: " & FormatCurrency(mSummePKH) & vbNewLine & vbNewLine
 							Else
 								sZusammenfassung = sZusammenfassung & vbNewLine & vbNewLine
@@ -500,13 +500,13 @@ Partial Public Class clsAbschluss
 
 						' These three states list columns 12 + 13 as PKHAuslagen +
 						' PKHWegegeld, taken directly from the KB2 totals.
-						If Schalter.Bundesland = eBundeslaender.Niedersachsen Or Schalter.Bundesland = eBundeslaender.Sachsen_Anhalt Or Schalter.Bundesland = eBundeslaender.Thueringen Then
+						If Schalter.Bundesland = eBundeslaender.Niedersachsen Or Schalter.Bundesland = eBundeslaender.SACHSENANHALT Or Schalter.Bundesland = eBundeslaender.Thueringen Then
 							sZusammenfassung = sZusammenfassung & " - Summe Sp. 12 + 13 KBII: " & FormatCurrency(Allgemein.KB2.Summen.PKHAuslagen + Allgemein.KB2.Summen.PKHWegegeld) & vbNewLine & vbNewLine
 						End If
 
 						sZusammenfassung = sZusammenfassung & vbNewLine & " - Abzuliefernder Restbetrag: " & FormatCurrency(mRestBetrag) & vbNewLine & vbNewLine
 
-						If Schalter.Bundesland = eBundeslaender.Hessen Or Schalter.Bundesland = eBundeslaender.Mecklenburg_Vorpommern Then
+						If Schalter.Bundesland = eBundeslaender.Hessen Or Schalter.Bundesland = eBundeslaender.MECKPOMM Then
 							' The warning shows only when part-time or limited capacity is
 							' set, because those settings reduce the limits.
 							If mTeilzeit Or mBegrenztDienstfaehig Then
@@ -516,7 +516,7 @@ Partial Public Class clsAbschluss
 
 						' The summary names the OK button's label as text rather than a fixed
 						' string.
-						sZusammenfassung = sZusammenfassung & "Klicken Sie nun auf den Button """ & OptText(StandardText(StringIDs.cmdOK)) & """ um die Abrechnung zu drucken und die Werte zu speichern."
+						sZusammenfassung = sZusammenfassung & "Klicken Sie nun auf den Button """ & OptText(StandardText(StringIDs.OK)) & """ um die Abrechnung zu drucken und die Werte zu speichern."
 						.Caption = sZusammenfassung
 					End With
 
@@ -529,8 +529,8 @@ Partial Public Class clsAbschluss
 							.Hilfe = "Vereinfachte IBAN-Eingabe: = " & Chr(34) & "DE + Leerz. + BLZ + Leerz. + Kto" & Chr(34) & "  dann ENTER"
 							.RaiseEvents = True
 							.Decimals = 1
-							.TypeOfControl = assControlType.AssControl_Edit
-							.Typ = eEditfieldTypen.Ganzzahl
+							.TypeOfControl = assControlType.eEditField
+							.Typ = eEditfieldTypen.typZIFFERN
 							.Extensions = "@620"
 							.Caption = "&IBAN"
 							.MaxLength = 35
@@ -540,8 +540,8 @@ Partial Public Class clsAbschluss
 
 						' private Empfänger-BIC
 						With .Data(3)
-							.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-							.Typ = eEditfieldTypen.Ganzzahl
+							.TypeOfControl = WSRtmNet.assControlType.eEditField
+							.Typ = eEditfieldTypen.typZIFFERN
 							.Decimals = 1
 							.ShowUpDown = False
 							.Extensions = "@0BIC@1" & DBs.BankenVerzeichnis.DBName & ":1:Banken:0=5 , 1=2"
@@ -552,8 +552,8 @@ Partial Public Class clsAbschluss
 
 						' private Empfänger-Bankname
 						With .Data(4)
-							.TypeOfControl = WSRtmNet.assControlType.AssControl_Edit
-							.Typ = eEditfieldTypen.Text
+							.TypeOfControl = WSRtmNet.assControlType.eEditField
+							.Typ = eEditfieldTypen.typALLES
 							.Extensions = "@0Banken@1" & DBs.BankenVerzeichnis.DBName & ":2:Banken:0=2,-1=5@620"
 							.Caption = "Ba&nk"
 							.MaxLength = 30

@@ -20,7 +20,7 @@ Partial Public Class clsAbschluss
 
                 If Index = 2 Then
 
-                    Call PerformIBANText(eValidResult.R, .Text(Index), .Text(Index), .Text(Index + 2), .Text(Index + 1))
+                    Call PerformIBANText(eValidResult.validOK, .Text(Index), .Text(Index), .Text(Index + 2), .Text(Index + 1))
 
                 End If
 
@@ -42,17 +42,17 @@ Partial Public Class clsAbschluss
             Case eBundeslaender.Hessen, eBundeslaender.SachsenAnhalt
 
                 ' wenn sowieso alle Eingaben gecheckt sind, in den Registerdaten speichern
-                Call RegSchreiben(HKeys.HKCU, REGKEY, "ProzentsatzSaar", mProzentsatz1)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "ProzentsatzSaar", mProzentsatz1)
 
                 ' Hessen and Sachsen-Anhalt share this branch, but only Hessen stores the mailbox,
                 ' IBAN and signing settings.
                 If Allgemein.Schalter.Bundesland = eBundeslaender.Hessen Then
 
-                    Call RegSchreiben(HKeys.HKCU, REGKEY, "Debitorenkonto", mDebitorenkonto)
-                    Call RegSchreiben(HKeys.HKCU, REGKEY, "IBANGV", mIBANGV)
-                    Call RegSchreiben(HKeys.HKCU, REGKEY, "eMailAbrSchein", mEMailAbrSchein)
-                    Call RegSchreiben(HKeys.HKCU, REGKEY, "eMailSchlusszusammenstellung", mEMailSchlusszusammenstellung)
-                    set_BoolOption(REGKEY, "SignierenHessen", mSignieren)
+                    Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Debitorenkonto", mDebitorenkonto)
+                    Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "IBANGV", mIBANGV)
+                    Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "eMailAbrSchein", mEMailAbrSchein)
+                    Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "eMailSchlusszusammenstellung", mEMailSchlusszusammenstellung)
+                    BoolOption(REGKEY, "SignierenHessen") = mSignieren
 
                 End If
 
@@ -61,100 +61,100 @@ Partial Public Class clsAbschluss
             ' REGKEYNRW.
             Case eBundeslaender.Thueringen
 
-                Call RegSchreiben(HKeys.HKCU, REGKEYTH, "Bemessungsgrenze", mBemessungsgrenze)
-                Call RegSchreiben(HKeys.HKCU, REGKEYTH, "Mehrbetrag1", mMehrbetrag1)
-                Call RegSchreiben(HKeys.HKCU, REGKEYTH, "Mehrbetrag2", mMehrbetrag2)
-                Call RegSchreiben(HKeys.HKCU, REGKEYTH, "Prozentsatz1", mProzentsatz1)
-                Call RegSchreiben(HKeys.HKCU, REGKEYTH, "Prozentsatz2", mProzentsatz2)
-                Call RegSchreiben(HKeys.HKCU, REGKEYTH, "Prozentsatz3", mProzentsatz3)
-                Call RegSchreiben(HKeys.HKCU, REGKEYTH, "Prozentsatz4", mProzentsatz4)
-                Call RegSchreiben(HKeys.HKCU, REGKEYTH, "Teilzeit", mTeilzeit)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Bemessungsgrenze", mBemessungsgrenze)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Mehrbetrag1", mMehrbetrag1)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Mehrbetrag2", mMehrbetrag2)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Prozentsatz1", mProzentsatz1)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Prozentsatz2", mProzentsatz2)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Prozentsatz3", mProzentsatz3)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Prozentsatz4", mProzentsatz4)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Teilzeit", mTeilzeit)
 
                 ' The reduced working time is written only while Teilzeit is set, so an earlier
                 ' value stays in the registry when it is switched off.
-                If mTeilzeit Then Call RegSchreiben(HKeys.HKCU, REGKEYTH, "ReduzierteArbeitszeit", mReduzierteArbeitszeit)
+                If mTeilzeit Then Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYTH, "ReduzierteArbeitszeit", mReduzierteArbeitszeit)
 
             Case eBundeslaender.Brandenburg
 
-                Call RegSchreiben(HKeys.HKCU, REGKEY, "Bemessungsgrenze", mBemessungsgrenze)
-                Call RegSchreiben(HKeys.HKCU, REGKEY, "Mehrbetrag1", mMehrbetrag1)
-                Call RegSchreiben(HKeys.HKCU, REGKEY, "Mehrbetrag2", mMehrbetrag2)
-                Call RegSchreiben(HKeys.HKCU, REGKEY, "Prozentsatz1", mProzentsatz1)
-                Call RegSchreiben(HKeys.HKCU, REGKEY, "Prozentsatz2", mProzentsatz2)
-                Call RegSchreiben(HKeys.HKCU, REGKEY, "Prozentsatz3", mProzentsatz3)
-                Call RegSchreiben(HKeys.HKCU, REGKEY, "Prozentsatz4", mProzentsatz4)
-                Call RegSchreiben(HKeys.HKCU, REGKEY, "Teilzeit", mTeilzeit)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Bemessungsgrenze", mBemessungsgrenze)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Mehrbetrag1", mMehrbetrag1)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Mehrbetrag2", mMehrbetrag2)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Prozentsatz1", mProzentsatz1)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Prozentsatz2", mProzentsatz2)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Prozentsatz3", mProzentsatz3)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Prozentsatz4", mProzentsatz4)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Teilzeit", mTeilzeit)
 
-                If mTeilzeit Then Call RegSchreiben(HKeys.HKCU, REGKEY, "ReduzierteArbeitszeit", mReduzierteArbeitszeit)
+                If mTeilzeit Then Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "ReduzierteArbeitszeit", mReduzierteArbeitszeit)
 
-            Case eBundeslaender.NordrheinWestfalen, eBundeslaender.Niedersachsen, eBundeslaender.RheinlandPfalz
+            Case eBundeslaender.NRW, eBundeslaender.Niedersachsen, eBundeslaender.RheinlandPfalz
 
-                Call RegSchreiben(HKeys.HKCU, REGKEYNRW, "Bemessungsgrenze", mBemessungsgrenze)
-                Call RegSchreiben(HKeys.HKCU, REGKEYNRW, "Mehrbetrag1", mMehrbetrag1)
-                Call RegSchreiben(HKeys.HKCU, REGKEYNRW, "Mehrbetrag2", mMehrbetrag2)
-                Call RegSchreiben(HKeys.HKCU, REGKEYNRW, "Prozentsatz1", mProzentsatz1)
-                Call RegSchreiben(HKeys.HKCU, REGKEYNRW, "Prozentsatz2", mProzentsatz2)
-                Call RegSchreiben(HKeys.HKCU, REGKEYNRW, "Prozentsatz3", mProzentsatz3)
-                Call RegSchreiben(HKeys.HKCU, REGKEYNRW, "Prozentsatz4", mProzentsatz4)
-                Call RegSchreiben(HKeys.HKCU, REGKEYNRW, "Teilzeit", mTeilzeit)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Bemessungsgrenze", mBemessungsgrenze)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Mehrbetrag1", mMehrbetrag1)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Mehrbetrag2", mMehrbetrag2)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz1", mProzentsatz1)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz2", mProzentsatz2)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz3", mProzentsatz3)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz4", mProzentsatz4)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Teilzeit", mTeilzeit)
 
-                If mTeilzeit Then Call RegSchreiben(HKeys.HKCU, REGKEYNRW, "ReduzierteArbeitszeit", mReduzierteArbeitszeit)
+                If mTeilzeit Then Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "ReduzierteArbeitszeit", mReduzierteArbeitszeit)
 
 
                 ' Niedersachsen shares REGKEYNRW but never stores the limited-fitness values.
                 If Allgemein.Schalter.Bundesland = eBundeslaender.RheinlandPfalz _
-                    Or Allgemein.Schalter.Bundesland = eBundeslaender.NordrheinWestfalen Then
+                    Or Allgemein.Schalter.Bundesland = eBundeslaender.NRW Then
 
-                    Call RegSchreiben(HKeys.HKCU, REGKEYNRW, "BegrenztDienstfaehig", mBegrenztDienstfaehig)
+                    Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "BegrenztDienstfaehig", mBegrenztDienstfaehig)
 
                     If mBegrenztDienstfaehig Then _
-                        Call RegSchreiben(HKeys.HKCU, REGKEYNRW, "ReduzierteDienstzeit", mReduzierteDienstzeit)
+                        Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "ReduzierteDienstzeit", mReduzierteDienstzeit)
 
                 End If
 
-            Case eBundeslaender.SchleswigHolstein
+            Case eBundeslaender.SCHLESWIG
 
-                Call RegSchreiben(HKeys.HKCU, REGKEYSH, "Bemessungsgrenze", mBemessungsgrenze)
-                Call RegSchreiben(HKeys.HKCU, REGKEYSH, "Mehrbetrag1", mMehrbetrag1)
-                Call RegSchreiben(HKeys.HKCU, REGKEYSH, "Mehrbetrag2", mMehrbetrag2)
-                Call RegSchreiben(HKeys.HKCU, REGKEYSH, "Prozentsatz1", mProzentsatz1)
-                Call RegSchreiben(HKeys.HKCU, REGKEYSH, "Prozentsatz2", mProzentsatz2)
-                Call RegSchreiben(HKeys.HKCU, REGKEYSH, "Prozentsatz3", mProzentsatz3)
-                Call RegSchreiben(HKeys.HKCU, REGKEYSH, "Prozentsatz4", mProzentsatz4)
-                Call RegSchreiben(HKeys.HKCU, REGKEYSH, "Teilzeit", mTeilzeit)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYSH, "Bemessungsgrenze", mBemessungsgrenze)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYSH, "Mehrbetrag1", mMehrbetrag1)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYSH, "Mehrbetrag2", mMehrbetrag2)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYSH, "Prozentsatz1", mProzentsatz1)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYSH, "Prozentsatz2", mProzentsatz2)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYSH, "Prozentsatz3", mProzentsatz3)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYSH, "Prozentsatz4", mProzentsatz4)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYSH, "Teilzeit", mTeilzeit)
 
-                If mTeilzeit Then Call RegSchreiben(HKeys.HKCU, REGKEYSH, "ReduzierteArbeitszeit", mReduzierteArbeitszeit)
+                If mTeilzeit Then Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYSH, "ReduzierteArbeitszeit", mReduzierteArbeitszeit)
 
             Case eBundeslaender.Bremen
 
-                Call RegSchreiben(HKeys.HKCU, REGKEYBR, "Bemessungsgrenze", mBemessungsgrenze)
-                Call RegSchreiben(HKeys.HKCU, REGKEYBR, "Mehrbetrag1", mMehrbetrag1)
-                Call RegSchreiben(HKeys.HKCU, REGKEYBR, "Mehrbetrag2", mMehrbetrag2)
-                Call RegSchreiben(HKeys.HKCU, REGKEYBR, "Prozentsatz1", mProzentsatz1)
-                Call RegSchreiben(HKeys.HKCU, REGKEYBR, "Prozentsatz2", mProzentsatz2)
-                Call RegSchreiben(HKeys.HKCU, REGKEYBR, "Prozentsatz3", mProzentsatz3)
-                Call RegSchreiben(HKeys.HKCU, REGKEYBR, "Prozentsatz4", mProzentsatz4)
-                Call RegSchreiben(HKeys.HKCU, REGKEYBR, "Teilzeit", mTeilzeit)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYBR, "Bemessungsgrenze", mBemessungsgrenze)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYBR, "Mehrbetrag1", mMehrbetrag1)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYBR, "Mehrbetrag2", mMehrbetrag2)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYBR, "Prozentsatz1", mProzentsatz1)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYBR, "Prozentsatz2", mProzentsatz2)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYBR, "Prozentsatz3", mProzentsatz3)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYBR, "Prozentsatz4", mProzentsatz4)
+                Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYBR, "Teilzeit", mTeilzeit)
 
-                If mTeilzeit Then Call RegSchreiben(HKeys.HKCU, REGKEYBR, "ReduzierteArbeitszeit", mReduzierteArbeitszeit)
+                If mTeilzeit Then Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYBR, "ReduzierteArbeitszeit", mReduzierteArbeitszeit)
 
         End Select
 
         ' Printer and transfer settings are stored for every state, after the state-specific
         ' values.
-        Call RegSchreiben(HKeys.HKCU, REGKEY, "Drucker", mDevName)
-        Call RegSchreiben(HKeys.HKCU, REGKEY, "Schacht", CStr(mSchacht))
-        Call RegSchreiben(HKeys.HKCU, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
-        Call RegSchreiben(HKeys.HKCU, REGKEY, "MitUnterschrift", mMitUnterschrift)
-        Call RegSchreiben(HKeys.HKCU, REGKEY, "PrivatUeberweisen", mPrivatUeberweisen)
-        Call RegSchreiben(HKeys.HKCU, REGKEY, "SplitterDistance", mSplitterDistance)
+        Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+        Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", CStr(mSchacht))
+        Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
+        Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "MitUnterschrift", mMitUnterschrift)
+        Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "PrivatUeberweisen", mPrivatUeberweisen)
+        Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
 
         ' Bank details are written only for private transfers; otherwise the stored ones are kept.
         If mPrivatUeberweisen Then
 
-            Call RegSchreiben(HKeys.HKCU, REGKEY, "Konto", mKonto)
-            Call RegSchreiben(HKeys.HKCU, REGKEY, "BLZ", mBLZ)
-            Call RegSchreiben(HKeys.HKCU, REGKEY, "Bank", mBank)
+            Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Konto", mKonto)
+            Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "BLZ", mBLZ)
+            Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Bank", mBank)
 
         End If
 
@@ -167,7 +167,7 @@ Partial Public Class clsAbschluss
         ' Everything after a Yes here changes data. The No branch only deletes files and logs the
         ' cancellation.
         If WSMsgBox("Ist die gedruckte Abrechnung OK?" & vbCr & vbCr _
-                    & "Wenn Sie jetzt auf den Button """ & OptText(StandardText(StringIDs.OKAbschliessen)) _
+                    & "Wenn Sie jetzt auf den Button """ & OptText(StandardText(StringIDs.Apply)) _
                     & """ klicken, werden die Daten in der Jahrestabelle gespeichert, der Monat wird anschließend abgeschlossen.", FRMCAPTION, WSMsgBoxButtons.YesNo) = TaskDialogResult.Yes Then
 
             If Allgemein.Schalter.Bundesland = eBundeslaender.Hessen Then
@@ -249,7 +249,7 @@ Partial Public Class clsAbschluss
                                         WSMsgBox("Der Abrechnungsschein konnte nicht per E-Mail versendet werden." _
                                                  & "@Bitte überprüfen Sie E-Mail-Adresse """ & mEMailSchlusszusammenstellung _
                                                  & """ auf korrekte Schreibweise und versenden die Datei aus dem Doku-Management manuell.",
-                                                 "Fehler beim E-Mail-Versand", WSMsgBoxButtons.OK, TDStandardIcon.tdiVBWarning)
+                                                 "Fehler beim E-Mail-Versand", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning)
 
                                     End If
 
@@ -281,7 +281,7 @@ Partial Public Class clsAbschluss
             WSStart.SchreibeLogBuch("Monatsabschluss für " & clsCommon.MonthName(mMonat, False) & " " & Right$(Allgemein.GVDatum, 4) & " abgebrochen")
 
             WSMsgBox("Der Monatsabschluss wurde NICHT durchgeführt." _
-                     & vbCr & "Die Daten wurden NICHT gelöscht, der Monat muss noch abgeschlossen werden.", FRMCAPTION, WSMsgBoxButtons.OK, TDStandardIcon.tdiVBInformation)
+                     & vbCr & "Die Daten wurden NICHT gelöscht, der Monat muss noch abgeschlossen werden.", FRMCAPTION, WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
 
         End If
 
@@ -346,7 +346,7 @@ Partial Public Class clsAbschluss
 
                     If Not Erfolg Then
 
-                        WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", WSMsgBoxButtons.OK, TDStandardIcon.tdiVBWarning)
+                        WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning)
 
                     End If
 
@@ -354,7 +354,7 @@ Partial Public Class clsAbschluss
 
             Else
 
-                WSMsgBox("EGVP scheint nicht sauber installiert zu sein.", "Hinweis", WSMsgBoxButtons.OK, TDStandardIcon.tdiVBWarning)
+                WSMsgBox("EGVP scheint nicht sauber installiert zu sein.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning)
 
             End If
 

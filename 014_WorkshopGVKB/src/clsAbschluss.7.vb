@@ -16,13 +16,13 @@ Partial Public Class clsAbschluss
                 Case 1
                     mMonat = WSR.IntVal(.Data(1).Result)
                     Select Case GVD.Allgemein.Schalter.Bundesland
-                        Case Declarations.eBundeslaender.Baden_Württemberg, Declarations.eBundeslaender.Thüringen
+                        Case Declarations.eBundeslaender.BADENW, Declarations.eBundeslaender.THUERINGEN
                             mProzentsatz1 = WSR.WSVal(.Data(4).Result)
                             mDebitorenkonto = .Data(21).Result
                             mIBANGV = .Data(22).Result
                             mEMailAbrSchein = .Data(24).Result
                             mEMailSchlusszusammenstellung = .Data(25).Result
-                            If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Baden_Württemberg Then
+                            If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.BADENW Then
                                 ' In Baden-Württemberg the account fee is preset from the stored
                                 ' value for this month and year. Page 2 overwrites it with the
                                 ' entered value.
@@ -31,10 +31,10 @@ Partial Public Class clsAbschluss
                                 ' kept.
                                 mLGBezirk = Left(.Data(28).Result2, 2)
                             End If
-                            If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Baden_Württemberg Then
+                            If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.BADENW Then
                                 mSignieren = .ResultBoolean(29)
                             End If
-                        Case Declarations.eBundeslaender.Bayern, Declarations.eBundeslaender.Niedersachsen, Declarations.eBundeslaender.Bremen, Declarations.eBundeslaender.Hamburg, Declarations.eBundeslaender.Nordrhein_Westfalen, Declarations.eBundeslaender.Schleswig_Holstein, Declarations.eBundeslaender.Sachsen
+                        Case Declarations.eBundeslaender.Bayern, Declarations.eBundeslaender.Niedersachsen, Declarations.eBundeslaender.Bremen, Declarations.eBundeslaender.Hamburg, Declarations.eBundeslaender.NRW, Declarations.eBundeslaender.SCHLESWIG, Declarations.eBundeslaender.Sachsen
                             mBemessungsgrenze = WSR.WSVal(.Data(3).Result)
                             mProzentsatz1 = WSR.WSVal(.Data(4).Result)
                             mMehrbetrag1 = WSR.WSVal(.Data(5).Result)
@@ -100,7 +100,7 @@ Partial Public Class clsAbschluss
                             End If
                         ' Sachsen-Anhalt reads only the limit and two tiers. Tiers 3 and 4 and the
                         ' reduced service time are not set here.
-                        Case Declarations.eBundeslaender.Sachsen_Anhalt
+                        Case Declarations.eBundeslaender.SACHSENANHALT
                             mBemessungsgrenze = WSR.WSVal(.Data(3).Result)
                             mProzentsatz1 = WSR.WSVal(.Data(4).Result)
                             mMehrbetrag1 = WSR.WSVal(.Data(5).Result)
@@ -132,7 +132,7 @@ Partial Public Class clsAbschluss
                     mSplitterDistance = .Data(3).SplitterDistance
                     mMitUnterschrift = WSR.IntVal(.Data(4).Result) <> 0
                     mPrivatUeberweisen = WSR.IntVal(.Data(5).Result) <> 0
-                    If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Baden_Württemberg Then
+                    If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.BADENW Then
                         mKontoFuehrung = WSR.WSVal(.Data(6).Result)
                     End If
                 Case 3
@@ -162,34 +162,34 @@ Partial Public Class clsAbschluss
                         ' Only a month after January checks the previous month. Cancel stays False
                         ' only when the user confirms with Yes, and only that case is written to
                         ' the log book.
-                        If GVD.Allgemein.KB2.Jahreswert(iTemp - 1, GVD.Enums.eJahreswert.JW_ABGERECHNETE_JAHRESMONATE) = 0 Then
+                        If GVD.Allgemein.KB2.Jahreswert(iTemp - 1, GVD.Enums.eJahreswert.KBNummer) = 0 Then
                             Cancel = Not (WSR.WSMsgBox("Achtung!" & vbCr &
                                                           "Im Vormonat wurde noch kein Abschluss durchgeführt." & vbCr & vbCr &
                                                           "Sind Sie sicher, dass Sie nun den Monat """ & WSC.MonthName(iTemp, False) & """ abschließen möchten?",
-                                                          "Monatsabschluß", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.ShieldWarning, Nothing) = TaskDialogResult.Yes)
+                                                          "Monatsabschluß", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Warning_Orange, Nothing) = TaskDialogResult.Yes)
                             If Not Cancel Then WSStart.SchreibeLogBuch("Monatsabschluss " & WSC.MonthName(iTemp, False) & "/" & Right(GVD.Allgemein.GVDatum, 4) & " durchgeführt, obwohl im Vormonat kein Abschluss existierte", Nothing, 0)
                             Msg = "Vormonat noch nicht abgeschlossen?"
                         End If
                     Else
                         ' January instead compares the booking year of the last lock with the year
                         ' in mVonDatum. A value of 0 means no such year and raises no question.
-                        i = GVD.Allgemein.BuchungsJahr(GVD.Enums.eSperren.letzterBonebild)
+                        i = GVD.Allgemein.BuchungsJahr(GVD.Enums.eSperren.KASSENBUCH2)
                         If i < WSR.IntVal(Right(mVonDatum, 4)) And i > 0 Then
                             Cancel = Not (WSR.WSMsgBox("Achtung!" & vbCr &
                                                           "Im Vorjahr wurde noch kein Abschluss durchgeführt." & vbCr & vbCr &
                                                           "Sind Sie sicher, dass Sie nun den Monat " & WSC.MonthName(iTemp, False) & " " & Right(mVonDatum, 4) & " abschließen möchten?",
-                                                          "Monatsabschluß", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.ShieldWarning, Nothing) = TaskDialogResult.Yes)
+                                                          "Monatsabschluß", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Warning_Orange, Nothing) = TaskDialogResult.Yes)
                             If Not Cancel Then WSStart.SchreibeLogBuch("Monatsabschluss " & WSC.MonthName(iTemp, False) & "/" & Right(GVD.Allgemein.GVDatum, 4) & " durchgeführt, obwohl im Vorjahr kein Abschluss existierte", Nothing, 0)
                             Msg = "Vorjahr noch nicht abgeschlossen?"
                         End If
                     End If
                     Select Case GVD.Allgemein.Schalter.Bundesland
-                        Case Declarations.eBundeslaender.Baden_Württemberg, Declarations.eBundeslaender.Thüringen
+                        Case Declarations.eBundeslaender.BADENW, Declarations.eBundeslaender.THUERINGEN
                             ' Baden-Württemberg and Thüringen use a single percentage, field 4,
                             ' limited to 1..100.
                             If WSR.IntVal(.Data(4).Result) <= 0 Or WSR.IntVal(.Data(4).Result) > 100 Then
                                 Cancel = True
-                                If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Thüringen Then
+                                If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.THUERINGEN Then
                                     Msg = "Sie müssen einen gültigen Prozentsatz angeben (Stand 01/2013: 65%)"
                                 Else
                                     Msg = "Sie müssen einen gültigen Prozentsatz angeben (Stand 01/2014: 63%)"
@@ -197,7 +197,7 @@ Partial Public Class clsAbschluss
                                 ErrObjNr = 4
                                 Exit Sub
                             End If
-                            If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Baden_Württemberg Then
+                            If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.BADENW Then
                                 ' The debtor number must have at least 9 characters and pass
                                 ' IsNumeric before the e-mail and court district checks run.
                                 If Len(.Data(21).Result) < 9 Then
@@ -237,7 +237,7 @@ Partial Public Class clsAbschluss
                                 End If
                             End If
 
-                        Case Declarations.eBundeslaender.Bayern, Declarations.eBundeslaender.Niedersachsen, Declarations.eBundeslaender.Bremen, Declarations.eBundeslaender.Hamburg, Declarations.eBundeslaender.Nordrhein_Westfalen, Declarations.eBundeslaender.Schleswig_Holstein, Declarations.eBundeslaender.Sachsen
+                        Case Declarations.eBundeslaender.Bayern, Declarations.eBundeslaender.Niedersachsen, Declarations.eBundeslaender.Bremen, Declarations.eBundeslaender.Hamburg, Declarations.eBundeslaender.NRW, Declarations.eBundeslaender.SCHLESWIG, Declarations.eBundeslaender.Sachsen
                             If Not WSR.IntVal(.Data(3).Result) > 0 Then
                                 Cancel = True
                                 Msg = "Sie müssen eine Bemessungsgrenze angeben"
@@ -283,7 +283,7 @@ Partial Public Class clsAbschluss
                                     Exit Sub
                                 End If
                             End If
-                            If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Nordrhein_Westfalen Then
+                            If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.NRW Then
                                 dTemp = WSR.WSVal(.Data(3).Result)
                                 ' The limit is rounded to currency digits before the comparison,
                                 ' and an NRW limit below 10000 is rejected as a part-time value.
@@ -305,7 +305,7 @@ Partial Public Class clsAbschluss
                                     End If
                                 End If
                             End If
-                        Case Declarations.eBundeslaender.Sachsen_Anhalt
+                        Case Declarations.eBundeslaender.SACHSENANHALT
                             If Not WSR.IntVal(.Data(3).Result) > 0 Then
                                 Cancel = True
                                 Msg = "Sie müssen eine Bemessungsgrenze angeben"
@@ -365,7 +365,7 @@ Partial Public Class clsAbschluss
                             ErrObjNr = 1
                             Exit Sub
                         End If
-                        If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Baden_Württemberg Then
+                        If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.BADENW Then
                             If Len(.Data(6).Result) = 0 Then
                                 ' Answering No cancels the page and points to field 6 so the fees
                                 ' can be entered. Answering Yes accepts an empty fee field.
@@ -419,19 +419,19 @@ Partial Public Class clsAbschluss
         ' The deduction is the sum of all four withdrawals, so it must be computed after
         ' GetEntnahmen has filled them.
         mAbzuziehen = mEntnahme1 + mEntnahme2 + mEntnahme3 + mEntnahme4
-        mDevName = WSR.RegLesen(WSR.HKeys.HKCU, REGKEY, "Drucker")
-        mSchacht = WSR.IntVal(WSR.RegLesen(WSR.HKeys.HKCU, REGKEY, "Schacht"))
+        mDevName = WSR.RegLesen(WSR.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+        mSchacht = WSR.IntVal(WSR.RegLesen(WSR.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
         ' If no printer is stored in the registry, the default printer is used.
         If Len(mDevName) = 0 Then mDevName = WSR.GetDefaultPrinter(mSchacht)
-        mAnzahlDrucke = WSR.IntVal(WSR.RegLesen(WSR.HKeys.HKCU, REGKEY, "AnzahlDrucke"))
+        mAnzahlDrucke = WSR.IntVal(WSR.RegLesen(WSR.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke"))
         ' A missing or invalid copy count falls back to one copy.
         If mAnzahlDrucke <= 0 Then mAnzahlDrucke = 1
-        mMitUnterschrift = WSR.IntVal(WSR.RegLesen(WSR.HKeys.HKCU, REGKEY, "MitUnterschrift")) <> 0
-        mPrivatUeberweisen = WSR.IntVal(WSR.RegLesen(WSR.HKeys.HKCU, REGKEY, "PrivatUeberweisen")) <> 0
-        mKonto = WSR.RegLesen(WSR.HKeys.HKCU, REGKEY, "Konto")
-        mBLZ = WSR.RegLesen(WSR.HKeys.HKCU, REGKEY, "BLZ")
-        mBank = WSR.RegLesen(WSR.HKeys.HKCU, REGKEY, "Bank")
-        mSplitterDistance = WSR.IntVal(WSR.RegLesen(WSR.HKeys.HKCU, REGKEY, "SplitterDistance"))
+        mMitUnterschrift = WSR.IntVal(WSR.RegLesen(WSR.HKeys.HKEY_CURRENT_USER, REGKEY, "MitUnterschrift")) <> 0
+        mPrivatUeberweisen = WSR.IntVal(WSR.RegLesen(WSR.HKeys.HKEY_CURRENT_USER, REGKEY, "PrivatUeberweisen")) <> 0
+        mKonto = WSR.RegLesen(WSR.HKeys.HKEY_CURRENT_USER, REGKEY, "Konto")
+        mBLZ = WSR.RegLesen(WSR.HKeys.HKEY_CURRENT_USER, REGKEY, "BLZ")
+        mBank = WSR.RegLesen(WSR.HKeys.HKEY_CURRENT_USER, REGKEY, "Bank")
+        mSplitterDistance = WSR.IntVal(WSR.RegLesen(WSR.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
         ' The document folder uses the last two characters of GVDatum.
         mDokuPfad = WSR.MakePath(WSStart.App_DataDir, "Dok", Right(GVD.Allgemein.GVDatum, 2), "Kassenbücher")
         mMonat = WSR.IntVal(Mid(WSC.DateTo6(GVD.Allgemein.GVDatum), 3, 2))
@@ -448,7 +448,7 @@ Partial Public Class clsAbschluss
             .RegistryName = "assMonatsabschluss"
             .MinimumSize = New Size(FRMWIDTH, 560)
             ' ID 30 is the preview command handled in Assi_CommandClick.
-            .AddCommand(30, WSR.StandardText(Declarations.StringIDs.WCMD_Preview), "Zeigt eine Seitenansicht an", True, True, Nothing, Nothing, 0, False)
+            .AddCommand(30, WSR.StandardText(Declarations.StringIDs.Preview), "Zeigt eine Seitenansicht an", True, True, Nothing, Nothing, 0, False)
             .Go(GoParams)
         End With
     End Sub

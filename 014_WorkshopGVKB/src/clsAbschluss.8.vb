@@ -6,6 +6,18 @@ Imports Workshop.WSRtmNet.Declarations
 Partial Public Class clsAbschluss
     Inherits WSClass
 
+    ''' <summary>
+    ''' Field numbers of a closing record in DBs.Abschluesse, as SaveData writes them.
+    ''' </summary>
+    Friend Enum eGV10
+        Monat = 1
+        GEBUEHREN = 4
+        KLEINBETRAEGE = 5
+        DOKUPAUSCHALE = 6
+        VERGUETUNG = 14
+        BEREITSABGELIEFERT = 15
+    End Enum
+
         ' Gutschrift aller Verguetungen
         ' Gutschrift aller Verguetungen 1. Quartal
         ' Gutschrift aller Verguetungen 2. Quartal
@@ -16,26 +28,26 @@ Partial Public Class clsAbschluss
         ' Coordinates differ by state. Baden-Württemberg gets two signatures, NW and RP share one
         ' position, and a state not listed gets none.
         Select Case Schalter.Bundesland
-            Case eBundeslaender.BE
+            Case eBundeslaender.BERLIN
                 DruckeUnterschrift(mDrucker, 202, 22)
-            Case eBundeslaender.BR
+            Case eBundeslaender.BRANDENBURG
                 DruckeUnterschrift(mDrucker, 196, 20)
-            Case eBundeslaender.HB
+            Case eBundeslaender.BREMEN
                 DruckeUnterschrift(mDrucker, 200, 20)
-            Case eBundeslaender.HH
+            Case eBundeslaender.HAMBURG
                 DruckeUnterschrift(mDrucker, 216, 115)
-            Case eBundeslaender.NW
+            Case eBundeslaender.NRW
                 DruckeUnterschrift(mDrucker, 224, 115)
-            Case eBundeslaender.RP
+            Case eBundeslaender.RHEINLANDPFALZ
                 DruckeUnterschrift(mDrucker, 224, 115)
-            Case eBundeslaender.BW
+            Case eBundeslaender.BADENW
                 DruckeUnterschrift(mDrucker, 191, 115)
                 DruckeUnterschrift(mDrucker, 229, 115)
-            Case eBundeslaender.SL
+            Case eBundeslaender.SAARLAND
                 DruckeUnterschrift(mDrucker, 214, 20)
-            Case eBundeslaender.HE
+            Case eBundeslaender.HESSEN
                 DruckeUnterschrift(mDrucker, 132, 35)
-            Case eBundeslaender.TH
+            Case eBundeslaender.THUERINGEN
                 DruckeUnterschrift(mDrucker, 236, 20)
         End Select
     End Sub
@@ -52,9 +64,9 @@ Partial Public Class clsAbschluss
         Dim lText As String
         ' Hessen uses its own summary layout. RP and every other state use the same layout ID.
         Select Case Schalter.Bundesland
-            Case eBundeslaender.HE
+            Case eBundeslaender.HESSEN
                 lID = IDZUSAMMENSTELLUNGHS.ToString
-            Case eBundeslaender.RP
+            Case eBundeslaender.RHEINLANDPFALZ
                 lID = IDZUSAMMENSTELLUNG.ToString
             Case Else
                 lID = IDZUSAMMENSTELLUNG.ToString
@@ -68,12 +80,12 @@ Partial Public Class clsAbschluss
                                        "FROM Textbausteine INNER JOIN Overlay ON Textbausteine.ID = Overlay.BausteinID " &
                                        "WHERE Overlay.ProtokollID = " & lID & "  ORDER BY Overlay.Seite;")
                 If Not lDB Is Nothing Then
-                    .AddPage(Druck.ePageOrientation.Querformat)
+                    .AddPage(Druck.ePageOrientation.Landscape)
                     .Duplex = Drawing.Printing.Duplex.Simplex
                     ' The month comes from mMonat and the year from the last four characters of
                     ' GVDatum, not from mVonDatum.
                     .JobName = lText & " " & MonthName(mMonat, False) & " " & Right(GVDatum, 4)
-                    .Copytype = Druck.eCopyTypes.Kasse
+                    .Copytype = Druck.eCopyTypes.CopyToPDF
                     .DocPath = mDokuPfad
                     If mMitUnterschrift Then
                         DruckeUnterschrift(mSchlussDrucker, 155, 215)
@@ -118,7 +130,7 @@ Partial Public Class clsAbschluss
                     ' For example, mVonDatum "15032024" gives the job name "Monatsabschluss
                     ' 03.2024".
                     .JobName = "Monatsabschluss " & Mid(mVonDatum, 3, 2) & "." & Right(mVonDatum, 4)
-                    .Copytype = Druck.eCopyTypes.Kasse
+                    .Copytype = Druck.eCopyTypes.CopyToPDF
                     .DocPath = mDokuPfad
                     If mMitUnterschrift Then
                         DruckeUnterschriftMonatsabschluss()
@@ -153,7 +165,7 @@ Partial Public Class clsAbschluss
             lResult = DruckeZusammenstellung(OwnerObject)
 
             Select Case Schalter.Bundesland
-                Case eBundeslaender.HE
+                Case eBundeslaender.HESSEN
                     ' The e-mail is sent only in Hessen, and only when an address is set, it
                     ' passes the format check, and the summary file exists. If any of these is
                     ' missing, nothing happens and no message is shown. A message appears only
@@ -172,7 +184,7 @@ Partial Public Class clsAbschluss
                             End If
                         End If
                     End If
-                Case eBundeslaender.BW
+                Case eBundeslaender.BADENW
                     lDB = OpenWorkshopMDB("SELECT * FROM Protokoll WHERE ID = " & GV5aBW)
                     If Not lDB Is Nothing Then
                         lText = lDB.Item("ProtokollName").ToString
@@ -187,7 +199,7 @@ Partial Public Class clsAbschluss
                                 .JobName = lText & " " & MonthName(mMonat, False) & " " & Right(GVDatum, 4)
                                 .Duplex = Drawing.Printing.Duplex.Simplex
                                 .AddPage()
-                                .Copytype = Druck.eCopyTypes.Kasse
+                                .Copytype = Druck.eCopyTypes.CopyToPDF
                                 .DocPath = mDokuPfad
                                 If mMitUnterschrift Then
                                     DruckeUnterschrift(mDrucker, 162, 215)
@@ -221,7 +233,7 @@ Partial Public Class clsAbschluss
             .Duplex = Drawing.Printing.Duplex.Simplex
             .JobName = "Deckblatt KB II " & MonthName(mMonat, False) & " " & Right(GVDatum, 4)
             .AddPage()
-            .Copytype = Druck.eCopyTypes.Kasse
+            .Copytype = Druck.eCopyTypes.CopyToPDF
             .DocPath = mDokuPfad
             DruckKBIIDeckblatt(mDrucker, KB2.Seite + 2, mMonat, IntVal(Right(GVDatum, 4)))
             .Print(mPreview)
@@ -240,12 +252,12 @@ Partial Public Class clsAbschluss
         With mSchlussDrucker
             .Duplex = Drawing.Printing.Duplex.Simplex
             .JobName = "Schlusssummenbuchung KB II " & MonthName(mMonat, False) & " " & Right(GVDatum, 4)
-            .Copytype = Druck.eCopyTypes.Kasse
+            .Copytype = Druck.eCopyTypes.CopyToPDF
             .DocPath = mDokuPfad
-            .PageOrientation = Druck.ePageOrientation.Querformat
+            .PageOrientation = Druck.ePageOrientation.Landscape
             ' Remuneration and account-keeping charges reach the closing-total posting only in
             ' Hessen. Every other state passes 0 for both.
-            Kassenbuch.DruckKBIISchlussSummenBuchung(mSchlussDrucker, mMonat, False, If(Schalter.Bundesland = eBundeslaender.HE, mVerguetung, 0), If(Schalter.Bundesland = eBundeslaender.HE, mKontoFuehrung, 0))
+            Kassenbuch.DruckKBIISchlussSummenBuchung(mSchlussDrucker, mMonat, False, If(Schalter.Bundesland = eBundeslaender.HESSEN, mVerguetung, 0), If(Schalter.Bundesland = eBundeslaender.HESSEN, mKontoFuehrung, 0))
             mDocFileSchlusssummenBuchung = .DocFile
             mListe.Add(mDocFileSchlusssummenBuchung)
             .Print(mPreview)
@@ -265,13 +277,13 @@ Partial Public Class clsAbschluss
         ' Only Saarland reads the closings here before calculating. A state not listed computes
         ' nothing, and its totals stay zero.
         Select Case Schalter.Bundesland
-            Case eBundeslaender.HE
+            Case eBundeslaender.HESSEN
                 RechneHessen()
-            Case eBundeslaender.SL
+            Case eBundeslaender.SAARLAND
                 LiesAbschluesse()
                 RechneSaar()
-            Case eBundeslaender.BW, eBundeslaender.BR, eBundeslaender.HB, eBundeslaender.RP,
-                 eBundeslaender.TH, eBundeslaender.HH, eBundeslaender.BE, eBundeslaender.NW
+            Case eBundeslaender.BADENW, eBundeslaender.BRANDENBURG, eBundeslaender.BREMEN, eBundeslaender.RHEINLANDPFALZ,
+                 eBundeslaender.THUERINGEN, eBundeslaender.HAMBURG, eBundeslaender.BERLIN, eBundeslaender.NRW
                 RechneBW()
         End Select
     End Sub
@@ -344,7 +356,7 @@ Partial Public Class clsAbschluss
                                     ' read since January. All other states add only the months of
                                     ' mDiesesQuartal, so mDiesesQuartal must be set before this
                                     ' runs.
-                                    If Schalter.Bundesland = eBundeslaender.TH Then
+                                    If Schalter.Bundesland = eBundeslaender.THUERINGEN Then
                                         mGebuehrenLfdQuartal += WSVal(lRecord.Fields(clsAbschluss.eGV10.GEBUEHREN))
                                         mDokuLfdQuartal += WSVal(lRecord.Fields(clsAbschluss.eGV10.DOKUPAUSCHALE))
                                     Else

@@ -173,7 +173,7 @@ Partial Public Class clsAbschluss
 	Private Shared Function GetGV5IDProtokoll() As Integer
 
 		Select Case Allgemein.Schalter.Bundesland
-			Case eBundeslaender.BadenWürttemberg
+			Case eBundeslaender.BADENW
 				Return GV5BW
 			Case eBundeslaender.Saarland
 				Return GV5SAARLAND
@@ -187,7 +187,7 @@ Partial Public Class clsAbschluss
 				Return GV5NRW
 			Case eBundeslaender.RheinlandPfalz
 				Return GV5RP
-			Case eBundeslaender.SchleswigHolstein
+			Case eBundeslaender.SCHLESWIG
 				Return GV5SCHLESWIG
 			Case eBundeslaender.Brandenburg
 				Return GV5BRANDENBURG
@@ -210,7 +210,7 @@ Partial Public Class clsAbschluss
 			If WSMsgBox("Bevor Sie einen Monatsabschluss durchführen, muss eine aktuelle Datensicherung vorhanden sein." & vbCr &
 						"Ohne diese Datensicherung kann der Monatsabschluss nicht durchgeführt werden." & vbCr & vbCr &
 						"Möchten Sie diese Datensicherung jetzt durchführen?",
-						"Monatsabschluss - Fehlende Datensicherung", YesNo, IconStop) = Yes Then
+						"Monatsabschluss - Fehlende Datensicherung", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.[Error]) = TaskDialogResult.Yes Then
 				WSStart.CallProgID(99010)
 			End If
 
@@ -225,7 +225,7 @@ Partial Public Class clsAbschluss
 			If WSMsgBox("Das Kassenbuch II muss noch ausgedruckt werden." & vbCr &
 						"Ohne diesen Ausdruck kann der Monatsabschluss nicht durchgeführt werden." & vbCr & vbCr &
 						"Möchten Sie den Ausdruck jetzt vornehmen?",
-						"Monatsabschluss - Kassenbuch drucken", YesNo, IconStop) = Yes Then
+						"Monatsabschluss - Kassenbuch drucken", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.[Error]) = TaskDialogResult.Yes Then
 				' X stays False after the print is started, so closing is not continued in this
 				' run.
 				WSStart.CallProgID(92220)
@@ -247,24 +247,24 @@ Partial Public Class clsAbschluss
 
 		With Allgemein.KB2
 			.Vorablieferungen.Clear(True)
-			.Jahreswert(Monat, eJahreswert.AnzahlFaelle) = IntVal(.Nummer)
-			.Jahreswert(Monat, eJahreswert.Einnahme) = .Summen.Eingezahlt
-			.Jahreswert(Monat, eJahreswert.GebuehrenProzent) = .Summen.Gebuehren
+			.Jahreswert(Monat, eJahreswert.KBNummer) = IntVal(.Nummer)
+			.Jahreswert(Monat, eJahreswert.Eingezahlt) = .Summen.Eingezahlt
+			.Jahreswert(Monat, eJahreswert.Gebuehren) = .Summen.Gebuehren
 			.Jahreswert(Monat, eJahreswert.Kleinbetraege) = .Summen.Kleinbetraege
 			.Jahreswert(Monat, eJahreswert.DokuPauschale) = .Summen.DokuPauschale
 			.Jahreswert(Monat, eJahreswert.Wegegeld) = .Summen.Wegegeld
 			.Jahreswert(Monat, eJahreswert.Reisekosten) = .Summen.Reisekosten
-			.Jahreswert(Monat, eJahreswert.Auslagen) = .Summen.AuslagenPauschale
-			.Jahreswert(Monat, eJahreswert.AuslagenSp10A) = .Summen.AuslagenSp10A
-			.Jahreswert(Monat, eJahreswert.Auszuzahlen) = .Summen.Auszuzahlen
-			.Jahreswert(Monat, eJahreswert.PKHWegegeld) = .Summen.PKHWegegeld
-			.Jahreswert(Monat, eJahreswert.PKHAuslagen) = .Summen.PKHAuslagen
-			.Jahreswert(Monat, eJahreswert.Entnahme) = 0
-			.Jahreswert(Monat, eJahreswert.Vergütung) = mVerguetung
-			.Jahreswert(Monat, eJahreswert.Abgeliefert) = mAbzuliefern
-			.Jahreswert(Monat, eJahreswert.Kostenpauschale) = .Summen.Kleinbetraege
-			.Jahreswert(Monat, eJahreswert.AuslagenSp10B) = .Summen.AuslagenSp10B
-			.Jahreswert(Monat, eJahreswert.EntnahmeSp10B) = .Summen.EntnahmeSp10B
+			.Jahreswert(Monat, eJahreswert.AuslagenPauschale) = .Summen.AuslagenPauschale
+			.Jahreswert(Monat, eJahreswert.SonstigeAuslagen) = .Summen.AuslagenSp10A
+			.Jahreswert(Monat, eJahreswert.Ausgezahlt) = .Summen.Auszuzahlen
+			.Jahreswert(Monat, eJahreswert.WegegeldPKH) = .Summen.PKHWegegeld
+			.Jahreswert(Monat, eJahreswert.AuslagenPKH) = .Summen.PKHAuslagen
+			.Jahreswert(Monat, eJahreswert.EinbehalteneEntschaedigung) = 0
+			.Jahreswert(Monat, eJahreswert.EinbehalteneVerguetung) = mVerguetung
+			.Jahreswert(Monat, eJahreswert.AbgelieferteGebuehrenanteile) = mAbzuliefern
+			.Jahreswert(Monat, eJahreswert.AbgelieferteKleinbetraege) = .Summen.Kleinbetraege
+			.Jahreswert(Monat, eJahreswert.Auslagen10B) = .Summen.AuslagenSp10B
+			.Jahreswert(Monat, eJahreswert.Auszahlen10B) = .Summen.EntnahmeSp10B
 
 			' The yearly values are committed before MonatsAbschluss runs, so they hold the
 			' month's sums as they stood before the month was closed.

@@ -183,14 +183,14 @@ Public Class clsCreateSEPA
     ''' caller then creates no file.
     ''' </summary>
     Private Function CheckThisFileAccess(ByVal A As String) As Boolean
-        CheckThisFileAccess = clsRtm.CheckFileAccess(clsRtm.PathName(A), clsRtm.AccessRights.arWrite)
+        CheckThisFileAccess = clsRtm.CheckFileAccess(clsRtm.PathName(A), clsRtm.AccessRights.FILE_WRITE_DATA)
         If Not CheckThisFileAccess Then
             clsRtm.WSMsgBox("Das Erstellen der XML-Datei """ & clsRtm.FileName(A, False) &
                    """ in """ & clsRtm.PathName(A) & """ ist fehlgeschlagen." & vbCr & vbCr &
                    "Bitte prüfen Sie, ob Sie die nötigen Berechtigungen besitzen.",
                    "Fehler beim Erstellen der XML-Datei",
-                   Declarations.WSMsgBoxButtons.OK,
-                   Declarations.TDStandardIcon.SecurityError,
+                   Declarations.WSMsgBoxButtons.OKOnly,
+                   Declarations.TDStandardIcon.Error_Red,
                    Nothing)
         End If
     End Function
@@ -276,7 +276,7 @@ Public Class clsCreateSEPA
 
                     ' This walks eSEPASequenceType from RCUR to FNAL. Only FNAL, OOFF and RCUR set
                     ' CreateSEPA in the Select below.
-                    For SeqTyp As eSEPASequenceType = eSEPASequenceType.RCUR To eSEPASequenceType.FNAL
+                    For SeqTyp As eSEPASequenceType = eSEPASequenceType.seqRCUR To eSEPASequenceType.seqFNAL
                         ' CreateLastsschriften moves mDatum forward by the group's lead time.
                         ' Resetting it here makes each group count from the caller's date, not
                         ' from the previous group's result.
@@ -291,21 +291,21 @@ Public Class clsCreateSEPA
                             clsRtm.InsertMsg(FileName, 3, vbNullString)
                         End If
                         Select Case SeqTyp
-                            Case eSEPASequenceType.FNAL
+                            Case eSEPASequenceType.seqFNAL
                                 SeqType = "FNAL"
                                 If i = 1 Then
                                     CreateSEPA = mCountFNAL > 0
                                 Else
                                     CreateSEPA = mCountFNAL_Express > 0
                                 End If
-                            Case eSEPASequenceType.OOFF
+                            Case eSEPASequenceType.seqOOFF
                                 SeqType = "OOFF"
                                 If i = 1 Then
                                     CreateSEPA = mCountOOFF > 0
                                 Else
                                     CreateSEPA = mCountOOFF_Express > 0
                                 End If
-                            Case eSEPASequenceType.RCUR
+                            Case eSEPASequenceType.seqRCUR
                                 SeqType = "RCUR"
                                 If i = 1 Then
                                     CreateSEPA = mCountRCUR > 0
@@ -342,7 +342,7 @@ Public Class clsCreateSEPA
                                     mResults(0, a) = FileName
 
                                     Select Case SeqTyp
-                                        Case eSEPASequenceType.FNAL
+                                        Case eSEPASequenceType.seqFNAL
                                             If mExpresslastschrift Then
                                                 mResults(2, a) = clsRtm.WSStr(mSummeFNAL_Express, 2, False, False)
                                                 mResults(1, a) = mCountFNAL_Express
@@ -350,7 +350,7 @@ Public Class clsCreateSEPA
                                                 mResults(2, a) = clsRtm.WSStr(mSummeFNAL, 2, False, False)
                                                 mResults(1, a) = mCountFNAL
                                             End If
-                                        Case eSEPASequenceType.OOFF
+                                        Case eSEPASequenceType.seqOOFF
                                             If mExpresslastschrift Then
                                                 mResults(2, a) = clsRtm.WSStr(mSummeOOFF_Express, 2, False, False)
                                                 mResults(1, a) = mCountOOFF_Express
@@ -359,7 +359,7 @@ Public Class clsCreateSEPA
                                                 mResults(2, a) = clsRtm.WSStr(mSummeOOFF, 2, False, False)
                                                 mResults(1, a) = mCountOOFF
                                             End If
-                                        Case eSEPASequenceType.FRST, eSEPASequenceType.RCUR
+                                        Case eSEPASequenceType.seqFRST, eSEPASequenceType.seqRCUR
                                             If mExpresslastschrift Then
                                                 mResults(2, a) = clsRtm.WSStr(mSummeRCUR_Express, 2, False, False)
                                                 mResults(1, a) = mCountRCUR_Express
@@ -581,20 +581,20 @@ Public Class clsCreateSEPA
                     If mBatchBooking Then
                         ' Batch booking is requested only for a group with more than one entry.
                         Select Case SeqTyp
-                            Case eSEPASequenceType.FNAL
+                            Case eSEPASequenceType.seqFNAL
                                 If mExpresslastschrift Then
                                     CreateLastsschriften = (mCountFNAL_Express > 1)
                                 Else
                                     CreateLastsschriften = (mCountFNAL > 1)
                                 End If
-                            Case eSEPASequenceType.OOFF
+                            Case eSEPASequenceType.seqOOFF
                                 If mExpresslastschrift Then
                                     CreateLastsschriften = (mCountOOFF_Express > 1)
                                 Else
                                     CreateLastsschriften = (mCountOOFF > 1)
 
                                 End If
-                            Case eSEPASequenceType.FRST, eSEPASequenceType.RCUR
+                            Case eSEPASequenceType.seqFRST, eSEPASequenceType.seqRCUR
                                 If mExpresslastschrift Then
                                     CreateLastsschriften = (mCountRCUR_Express > 1)
                                 Else
@@ -608,7 +608,7 @@ Public Class clsCreateSEPA
                     End If
 
                     Select Case SeqTyp
-                        Case eSEPASequenceType.FNAL
+                        Case eSEPASequenceType.seqFNAL
                             If mExpresslastschrift Then
                                 AnzahlInt = mCountFNAL_Express
                                 SummeBetrag = mSummeFNAL_Express
@@ -617,7 +617,7 @@ Public Class clsCreateSEPA
                                 SummeBetrag = mSummeFNAL
 
                             End If
-                        Case eSEPASequenceType.OOFF
+                        Case eSEPASequenceType.seqOOFF
                             If mExpresslastschrift Then
                                 AnzahlInt = mCountOOFF_Express
                                 SummeBetrag = mSummeOOFF_Express
@@ -627,7 +627,7 @@ Public Class clsCreateSEPA
                                 SummeBetrag = mSummeOOFF
 
                             End If
-                        Case eSEPASequenceType.FRST, eSEPASequenceType.RCUR
+                        Case eSEPASequenceType.seqFRST, eSEPASequenceType.seqRCUR
                             If mExpresslastschrift Then
                                 AnzahlInt = mCountRCUR_Express
                                 SummeBetrag = mSummeRCUR_Express
@@ -645,13 +645,13 @@ Public Class clsCreateSEPA
                         .SvcLvl.Cd = "SEPA"
                         .LclInstrm.Cd = "CORE"
                         Select Case SeqTyp
-                            Case eSEPASequenceType.FNAL
+                            Case eSEPASequenceType.seqFNAL
                                 ' Lead times in bank work days are 6 for FNAL and OOFF and 3 for
                                 ' FRST and RCUR, and express sets every type to 2. OffSetTage is
                                 ' always added, so RCUR with OffSetTage 1 gives 4.
                                 Frist = 6 + mOffsetTage
                                 .SeqTp = Lastschrift.SequenceType1Code.FNAL
-                            Case eSEPASequenceType.OOFF
+                            Case eSEPASequenceType.seqOOFF
                                 If mExpresslastschrift Then
                                     Frist = 2 + mOffsetTage
                                 Else
@@ -660,7 +660,7 @@ Public Class clsCreateSEPA
 
                                 .SeqTp = Lastschrift.SequenceType1Code.OOFF
 
-                            Case eSEPASequenceType.FRST, eSEPASequenceType.RCUR
+                            Case eSEPASequenceType.seqFRST, eSEPASequenceType.seqRCUR
                                 Frist = 3 + mOffsetTage
                                 .SeqTp = Lastschrift.SequenceType1Code.RCUR
                         End Select
@@ -868,7 +868,7 @@ Public Class clsCreateSEPA
             .InitgPty.Nm = mDebitor
 
             Select Case SeqTyp
-                Case eSEPASequenceType.FNAL
+                Case eSEPASequenceType.seqFNAL
                     If mExpresslastschrift Then
 
                         .NbOfTxs = mCountFNAL_Express
@@ -877,7 +877,7 @@ Public Class clsCreateSEPA
                         .NbOfTxs = mCountFNAL
                         .CtrlSum = mSummeFNAL
                     End If
-                Case eSEPASequenceType.OOFF
+                Case eSEPASequenceType.seqOOFF
                     If mExpresslastschrift Then
                         .NbOfTxs = mCountOOFF_Express
                         .CtrlSum = mSummeOOFF_Express
@@ -885,7 +885,7 @@ Public Class clsCreateSEPA
                         .NbOfTxs = mCountOOFF
                         .CtrlSum = mSummeOOFF
                     End If
-                Case eSEPASequenceType.FRST, eSEPASequenceType.RCUR
+                Case eSEPASequenceType.seqFRST, eSEPASequenceType.seqRCUR
                     If mExpresslastschrift Then
                         .NbOfTxs = mCountRCUR_Express
                         .CtrlSum = mSummeRCUR_Express
@@ -1152,7 +1152,7 @@ Public Class clsCreateSEPA
 
                     SeqTyp = .SequenceTyp
                     Select Case SeqTyp
-                        Case eSEPASequenceType.OOFF
+                        Case eSEPASequenceType.seqOOFF
                             If .Expresslastschrift Then
                                 mCountOOFF_Express += 1
                                 mSummeOOFF_Express += .Betrag
@@ -1160,7 +1160,7 @@ Public Class clsCreateSEPA
                                 mCountOOFF += 1
                                 mSummeOOFF += .Betrag
                             End If
-                        Case eSEPASequenceType.FNAL
+                        Case eSEPASequenceType.seqFNAL
                             If .Expresslastschrift Then
                                 mCountFNAL_Express += 1
                                 mSummeFNAL_Express += .Betrag
@@ -1170,7 +1170,7 @@ Public Class clsCreateSEPA
                             End If
 
                         ' FRST entries are counted and summed together with RCUR.
-                        Case eSEPASequenceType.FRST, eSEPASequenceType.RCUR
+                        Case eSEPASequenceType.seqFRST, eSEPASequenceType.seqRCUR
                             If .Expresslastschrift Then
                                 mCountRCUR_Express += 1
                                 mSummeRCUR_Express += .Betrag
@@ -1182,7 +1182,7 @@ Public Class clsCreateSEPA
                         Case Else
                             ' An unknown sequence type is written back into the record as RCUR,
                             ' and later code that reads SequenceTyp sees RCUR.
-                            .SequenceTyp = eSEPASequenceType.RCUR
+                            .SequenceTyp = eSEPASequenceType.seqRCUR
                             If .Expresslastschrift Then
                                 mCountRCUR_Express += 1
                                 mSummeRCUR_Express += .Betrag

@@ -273,12 +273,12 @@ Public Class clsDauerauftrag
 
     Private Sub InitAssi()
 
-        mDevName = RegLesen(HKeys.HKLM, REGKEY, "Drucker")
-        mSchacht = IntVal(RegLesen(HKeys.HKLM, REGKEY, "Schacht"))
-        mAnzahlDrucke = IntVal(RegLesen(HKeys.HKLM, REGKEY, "AnzahlDrucke"))
-        mAbtretungDrucken = (IntVal(RegLesen(HKeys.HKLM, REGKEY, "Abtretung")) <> 0)
-        mAbsenderDruck = CType(IntVal(RegLesen(HKeys.HKLM, REGKEY, "AbsenderDruck")), eAbsenderDruck)
-        mMitDienstbezeichnung = (IntVal(RegLesen(HKeys.HKLM, REGKEY, "MitDienstbezeichnung")) <> 0)
+        mDevName = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Drucker")
+        mSchacht = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Schacht"))
+        mAnzahlDrucke = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "AnzahlDrucke"))
+        mAbtretungDrucken = (IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Abtretung")) <> 0)
+        mAbsenderDruck = CType(IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "AbsenderDruck")), eAbsenderDruck)
+        mMitDienstbezeichnung = (IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "MitDienstbezeichnung")) <> 0)
         ' The recipient defaults to the bailiff, using the user's name and IBAN. ExtractArgs must
         ' run first so that mKontoIndex is already set.
         mEmpfaenger = 1 'GV
@@ -341,7 +341,7 @@ Public Class clsDauerauftrag
                                                         s = s & .DrittSchuldner(objNr).Name1 & ", " & .DrittSchuldner(objNr).PLZOrt & ("|")
                                                     Next
                                                     s = Left$(s, Len(s) - 1)
-                                                    SelectBox(SelectboxConvertTextToItemHelper(s), objNr, -1, eStartPosition.__Automatic)
+                                                    SelectBox(SelectboxConvertTextToItemHelper(s), objNr, -1, eStartPosition.keine)
                                             End Select
                                         End With
                                     End If
@@ -389,8 +389,8 @@ Public Class clsDauerauftrag
                     With .Data(eAssCtrls.ctBankName1)
                         .Hilfe = "Name der Bank (F3 = Adressen, F5 = Drittschuldner)"
                         .Extensions = "@F3 für Adress-Datenbank@1«AppDataDir»Adress:1:Adressen:0.3=Name1,@630"
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eString
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .UseWidth = -1
                         .Caption = "Bank Name &1"
                         .AutoSelect = True
@@ -398,8 +398,8 @@ Public Class clsDauerauftrag
                         .Result = mBankName1
                     End With
                     With .Data(eAssCtrls.ctBankName2)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eString
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .UseWidth = -1
                         .Caption = "Bank Name 2"
                         .AutoSelect = True
@@ -407,8 +407,8 @@ Public Class clsDauerauftrag
                         .Result = mBankName2
                     End With
                     With .Data(eAssCtrls.ctBankStrasse)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eString
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .UseWidth = -1
                         .Caption = "Bank Strasse"
                         .AutoSelect = True
@@ -416,8 +416,8 @@ Public Class clsDauerauftrag
                         .Result = mBankStrasse
                     End With
                     With .Data(eAssCtrls.ctBankPLZOrt)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eString
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .UseWidth = -1
                         .Caption = "Bank PLZ/Ort"
                         .AutoSelect = True
@@ -426,17 +426,17 @@ Public Class clsDauerauftrag
                     End With
                     With .Data(eAssCtrls.ctKontoinhaberName1)
                         .Hilfe = "Mit F3 greifen Sie auf die Adress-Datenbank zu"
-                        .TypeOfControl = assControlType.ctEdit
+                        .TypeOfControl = assControlType.eEditField
                         .Extensions = "@F3=Suche in Adressdatenbank@1«AppDataDir»Adress:1:Adressen:0.3=Name1,4=Geburtsdatum,5=IBAN,6=BIC,-4=Bank@630"
-                        .Typ = eEditfieldTypen.eString
+                        .Typ = eEditfieldTypen.typALLES
                         .UseWidth = -1
                         .Caption = "&Kontoinhaber Name 1"
                         .AutoSelect = True
                         .Result = mKontoinhaberName1
                     End With
                     With .Data(eAssCtrls.ctKontoinhaberName2)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eString
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .UseWidth = -1
                         .Caption = "Name 2"
                         .AutoSelect = True
@@ -444,8 +444,8 @@ Public Class clsDauerauftrag
                         .Result = mKontoinhaberName2
                     End With
                     With .Data(eAssCtrls.ctKontoinhaberStrasse)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eString
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .UseWidth = -1
                         .Caption = "Strasse"
                         .AutoSelect = True
@@ -453,8 +453,8 @@ Public Class clsDauerauftrag
                         .Result = mKontoinhaberStrasse
                     End With
                     With .Data(eAssCtrls.ctKontoinhaberPLZOrt)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eString
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .UseWidth = -1
                         .Caption = "PLZ/Ort"
                         .AutoSelect = True
@@ -463,8 +463,8 @@ Public Class clsDauerauftrag
                         .Result = mKontoinhaberPLZOrt
                     End With
                     With .Data(eAssCtrls.ctGebDatum)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eDate
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typDATUM
                         .Caption = "&Geb.-Datum"
                         .MaxLength = 8
                         .AutoSelect = True
@@ -473,10 +473,10 @@ Public Class clsDauerauftrag
                         .ShowUpDown = True
                     End With
                     With .Data(eAssCtrls.ctKontonummer)
-                        .TypeOfControl = assControlType.ctEdit
+                        .TypeOfControl = assControlType.eEditField
                         .Extensions = "@0KI@630"
                         .Decimals = 1
-                        .Typ = eEditfieldTypen.eKnr
+                        .Typ = eEditfieldTypen.typZIFFERN
 
                         .MaxLength = 35
                         .Caption = "IBAN"
@@ -486,8 +486,8 @@ Public Class clsDauerauftrag
                     End With
                     With .Data(eAssCtrls.ctBankleitzahl)
                         .Extensions = "@F3 für BLZ-Datenbank@0BIC@1«RtmDir»Banken:5:Auswahl BLZ:0=5:1@7BLZ:Adresse.BLZ"
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eKnr
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .Decimals = 1
                         .MaxLength = 11
                         .ShowUpDown = False
@@ -497,8 +497,8 @@ Public Class clsDauerauftrag
                         .Result = mKontoinhaberBIC
                     End With
                     With .Data(eAssCtrls.ctBetrag)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eCurr
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typWERT
                         .Caption = "&Betrag"
                         .MaxLength = 11
                         .Enabled = mLocked
@@ -508,8 +508,8 @@ Public Class clsDauerauftrag
                         If mBetrag > 0 Then .Result = WSStr(mBetrag, Curr_Digits)
                     End With
                     With .Data(eAssCtrls.ctVerwendungsZweck)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eString
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .UseWidth = -1
                         .Caption = "&Verwendungszweck"
                         .AutoSelect = True
@@ -517,8 +517,8 @@ Public Class clsDauerauftrag
                         .Result = mVerwendungszweck
                     End With
                     With .Data(eAssCtrls.ctErsteAusfuehrung)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eDate
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typDATUM
                         .Caption = "E&rste Ausführung"
                         .MaxLength = 8
                         .Enabled = mLocked
@@ -528,8 +528,8 @@ Public Class clsDauerauftrag
                         .ShowUpDown = True
                     End With
                     With .Data(eAssCtrls.ctLetzteAusfuehrung)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eDate
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typDATUM
                         .Caption = "Le&tzte Ausführung"
                         .MaxLength = 8
                         .Enabled = mLocked
@@ -539,8 +539,8 @@ Public Class clsDauerauftrag
                         .ShowUpDown = True
                     End With
                     With .Data(eAssCtrls.ctAusfuehrungstag)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eString
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .UseWidth = -1
                         .Caption = "Ausführungstag"
                         .AutoSelect = True
@@ -549,8 +549,8 @@ Public Class clsDauerauftrag
                         .Result = mAusfuehrungstag
                     End With
                     With .Data(eAssCtrls.ctTurnus)
-                        .TypeOfControl = assControlType.ctEdit
-                        .Typ = eEditfieldTypen.eString
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .UseWidth = -1
                         .Caption = "&Turnus"
                         .Result = mTurnus
@@ -559,7 +559,7 @@ Public Class clsDauerauftrag
                     Titel = "Wählen Sie hier den Drucker aus"
                     .Elemente = eAssCtrls.cfDruckauswahl
                     With .Data(eAssCtrls.ctDrucker)
-                        .TypeOfControl = assControlType.ctPrinterSelection
+                        .TypeOfControl = assControlType.ePrinter
                         .Caption = "Drucker"
                         ' This is a fixed height of 30 × 60 = 1800 for the printer selection
                         ' control.
@@ -568,7 +568,7 @@ Public Class clsDauerauftrag
                         .Result2 = CStr(mSchacht)
                     End With
                     With .Data(eAssCtrls.ctAbsender)
-                        .TypeOfControl = assControlType.ctOptionbutton
+                        .TypeOfControl = assControlType.eOptionButton
                         .Caption = "Absender~&1. GV als Absender drucken|&2. Kontoinhaber als Absender drucken|&3. Keinen Absender drucken"
                         .Hilfe = "Wählen Sie aus, ob der Auftrag zur Einrichtung eines Dauerauftrages einen Briefkopf haben soll."
                         .Result = CStr(mAbsenderDruck)
@@ -578,26 +578,26 @@ Public Class clsDauerauftrag
                     If Not mAkte Is Nothing Then
                         'Bei Pfändungen
                         With .Data(eAssCtrls.ctEmpfaenger)
-                            .TypeOfControl = assControlType.ctOptionbutton
+                            .TypeOfControl = assControlType.eOptionButton
                             .Caption = "Zahlungsempfänger~&1. Gerichtsvollzieher|&2. Zahlungsempfänger"
                             .Columns = 2
                             .Result = CStr(mEmpfaenger)
                             .RaiseEvents = True
                         End With
                         With .Data(eAssCtrls.ctEmpfName)
-                            .TypeOfControl = assControlType.ctEdit
+                            .TypeOfControl = assControlType.eEditField
                             .Extensions = "@630"
-                            .Typ = eEditfieldTypen.eString
+                            .Typ = eEditfieldTypen.typALLES
                             .UseWidth = -1
                             .Caption = "&Name des Empfängers"
                             .AutoSelect = True
                             .Result = mEmpfName
                         End With
                         With .Data(eAssCtrls.ctEmpfIBAN)
-                            .TypeOfControl = assControlType.ctEdit
+                            .TypeOfControl = assControlType.eEditField
                             .Extensions = "@0KI@630"
                             .Decimals = 1
-                            .Typ = eEditfieldTypen.eKnr
+                            .Typ = eEditfieldTypen.typZIFFERN
 
                             .MaxLength = 35
                             .Caption = "&IBAN"
@@ -629,23 +629,24 @@ Public Class clsDauerauftrag
                             "ORDER BY Overlay.Seite;"
 
         Dim CursorType As Integer
-        rs = OpenWorkshopMDB(sql, Assi, Nothing, CursorType:=CursorType)
+        rs = OpenWorkshopMDB(sql, Assi, Nothing)
         ' If the query returns nothing, nothing is printed and no log entry is written.
         If Not rs Is Nothing Then
             mDrucker = New Druck(OwnerObject, "Dauerauftrag einrichten vom " & DateTo8(GVDatum) & " zu " & mAkte.SchoenDRNr, mAnzahlDrucke, IstIde, mDevName, mSchacht)
             With mDrucker
                 .Duplex = Printing.Duplex.Vertical
                 .DocPath = mAkte.DocPath
-                .Copytype = eCopyTypes.Geschaeftsvorfall
+                .Copytype = eCopyTypes.CopyToPDF
                 .ApplicationName = App.Title
                 .Author = Anwender.Name
-                PrintOverlay(mDrucker, rs, mAkte, False, 0, Nothing, IntVal(eWSDruckKonstantenVB6.vbPRDefault), False, False,
+                PrintOverlay(mDrucker, rs, mAkte, False, 0, Nothing, IntVal(eWSDruckKonstantenVB6.wsNormal), False, False,
                              Filter, mAnzahlDrucke, Nothing, -1, False, False, Nothing)
-                ' The signature is added only when the reported cursor type is above 3 and the
-                ' repayment-plan option for printing the signature is on.
+                ' The signature is added only when CursorType is above 3 and the repayment-plan
+                ' option for printing the signature is on. The query reports no cursor type here,
+                ' so CursorType stays 0.
                 If CursorType > 3 Then
                     If Options.TilgungsPlan.UnterschriftDrucken Then
-                        DruckeUnterschrift(mDrucker)
+                        DruckeUnterschrift(mDrucker, 267, 170)
                     End If
                 End If
                 .Print()
@@ -917,12 +918,12 @@ Public Class clsDauerauftrag
     ''' </summary>
     Private Sub Assi_AssReady() Handles Assi.AssReady
 
-        Call RegSchreiben(HKeys.HKLM, REGKEY, "Drucker", mDevName)
-        Call RegSchreiben(HKeys.HKLM, REGKEY, "Schacht", CStr(mSchacht))
-        Call RegSchreiben(HKeys.HKLM, REGKEY, "AnzahlDrucke", CStr(mAnzahlDrucke))
-        Call RegSchreiben(HKeys.HKLM, REGKEY, "Abtretung", mAbtretungDrucken)
-        Call RegSchreiben(HKeys.HKLM, REGKEY, "MitDienstbezeichnung", mMitDienstbezeichnung)
-        Call RegSchreiben(HKeys.HKLM, REGKEY, "AbsenderDruck", CInt(mAbsenderDruck))
+        Call RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Drucker", mDevName)
+        Call RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Schacht", CStr(mSchacht))
+        Call RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "AnzahlDrucke", CStr(mAnzahlDrucke))
+        Call RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Abtretung", mAbtretungDrucken)
+        Call RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "MitDienstbezeichnung", mMitDienstbezeichnung)
+        Call RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "AbsenderDruck", CInt(mAbsenderDruck))
 
         CreateVars()
         PrintDauerauftrag(Assi)

@@ -62,7 +62,7 @@ Inherits WSClass
             End If
         Else
             ' Shown only when no data files exist; a cancelled year choice shows nothing.
-            If mCount = 0 Then WSMsgBox("Es sind keine Abrechnungsdaten gespeichert.", "Korrektur Abrechnungsdaten", MsgBoxStyle.OkOnly, TDStandardIcon.tdExclamationExclam, Nothing)
+            If mCount = 0 Then WSMsgBox("Es sind keine Abrechnungsdaten gespeichert.", "Korrektur Abrechnungsdaten", WSMsgBoxButtons.OKOnly, TDStandardIcon.Exclamation, Nothing)
         End If
 
         Return DialogResult.OK
@@ -102,13 +102,13 @@ Inherits WSClass
     Private Sub Init()
         ' -1 means no row is being edited.
         mActiveRow = -1
-        frmListe = New frmList(Me, FORMATSTRING, "Abrechnungen aus dem Jahr 20" & mJahr, False, False)
+        frmListe = New frmList(Me, FORMATSTRING, "Abrechnungen aus dem Jahr 20" & mJahr, False, False, True)
         With frmListe
             .RegistryName = "frmAbrechnungen"
-            .HideButton(WSFormUC.Buttons.btnOK)
-            .AddCommand(myButtons.btnVorschau, StandardText(StringIDs.Seitenansicht), "Seitenansicht des Ausdrucks")
-            .AddCommand(myButtons.btnDrucken, StandardText(StringIDs.Drucken), "Datensätze ausdrucken")
-            .AddCommand(myButtons.btnBearbeiten, StandardText(StringIDs.Bearbeiten), "Datensatz zum Bearbeiten öffnen")
+            .HideButton(WSFormUC.eButtons.btnOK)
+            .AddCommand(myButtons.btnVorschau, StandardText(StringIDs.Preview), "Seitenansicht des Ausdrucks")
+            .AddCommand(myButtons.btnDrucken, StandardText(StringIDs.[Print]), "Datensätze ausdrucken")
+            .AddCommand(myButtons.btnBearbeiten, StandardText(StringIDs.Edit), "Datensatz zum Bearbeiten öffnen")
             ' The last grid column is the shortfall flag, which the printout shows as Ja/Nein
             ' instead of an amount.
             mSpalten = .GridCols - 1
@@ -186,7 +186,7 @@ Inherits WSClass
                 With frmEdit
                     If .Create(ctls) Then
                         Call ShowData()
-                        .Go(New GoParams(GoParams.ProgID), "Abrechnungsdaten ändern", "frmAbrEditBayern")
+                        .Go(New GoParams(GoParams.ProgID), "Abrechnungsdaten ändern", "frmAbrEditBayern", False, True)
                     End If
                 End With
             End If
@@ -233,7 +233,7 @@ Inherits WSClass
             With mDrucker
                 ' PrintList uses this font size, so the header must print before the rows.
                 mSchriftgrad = 8
-                .mm(Zeile, 20, "Abrechnungsdaten Bayern für das Jahr 20" & mJahr, 14, Druck.eWSDruckKonstantenVB6.Fett)
+                .mm(Zeile, 20, "Abrechnungsdaten Bayern für das Jahr 20" & mJahr, 14, Druck.eWSDruckKonstantenVB6.wsFett)
                 Zeile = Zeile + 1
                 .LinieMM(Zeile, 20, Zeile, 195, False)
                 Zeile = Zeile + 6
@@ -288,7 +288,7 @@ Inherits WSClass
                 ' Each month takes a 5 mm line.
                 col = col + 5
             Next i
-            Allgemein.CopyRightDruck(mDrucker)
+            Allgemein.CopyRightDruck(mDrucker, False)
             .Print(preview)
         End With
     End Sub

@@ -177,11 +177,11 @@ Public Class clsFindeDokuPauschale
                         ' The range starts one past the last booking number recorded for the month
                         ' before aM. For quarter 2 that is the number stored for month 3, plus 1.
                         ' A range starting in January begins at 1.
-                        mAbNummer = CInt(.Jahreswert(aM - 1, eJahreswert.jwNummer) + 1)
+                        mAbNummer = CInt(.Jahreswert(aM - 1, eJahreswert.KBNummer) + 1)
                     Else
                         mAbNummer = 1
                     End If
-                    mBisNummer = CInt(.Jahreswert(bM, eJahreswert.jwNummer))
+                    mBisNummer = CInt(.Jahreswert(bM, eJahreswert.KBNummer))
                     ' When the end number is not above the start number, the end is left open so
                     ' that every booking from mAbNummer onwards matches.
                     If mBisNummer <= mAbNummer Then mBisNummer = Integer.MaxValue
@@ -216,10 +216,10 @@ Public Class clsFindeDokuPauschale
         ' The two-digit year at the end of the cash book name selects the info database.
         mInfoDB = KB2.InfoDB(IntVal(Right(mSearchKB, 2)))
         If mInfoDB IsNot Nothing Then
-            mDevName = RegLesen(HKEY_CURRENT_USER, REGKEY, "Drucker")
-            mSchacht = IntVal(RegLesen(HKEY_CURRENT_USER, REGKEY, "Schacht"))
-            mDuplex = IntVal(RegLesen(HKEY_CURRENT_USER, REGKEY, "Duplex")) <> 0
-            mSplitterDistance = IntVal(RegLesen(HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
+            mDevName = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+            mSchacht = IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+            mDuplex = IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex")) <> 0
+            mSplitterDistance = IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
             mAnzahlDrucke = 1
             ' Without a stored printer the default printer is used.
             If Len(mDevName) = 0 Then mDevName = GetDefaultPrinter(mSchacht)
@@ -235,8 +235,8 @@ Public Class clsFindeDokuPauschale
             End With
         Else
             WSMsgBox("Die KB-II-Info-Datenbank für " & Right(mSearchKB, 2) & " konnte nicht gefunden werden.",
-                     mCaption, WSMsgBoxButtons.wsOK,
-                     svbInformation, Nothing)
+                     mCaption, WSMsgBoxButtons.OKOnly,
+                     Declarations.TDStandardIcon.Information, Nothing)
         End If
     End Sub
 
@@ -326,7 +326,7 @@ Public Class clsFindeDokuPauschale
 
     Private Sub mIndex_ActionEnd(ByRef Zusatz As Object) Handles mIndex.ActionEnd
         ' In a silent run the empty result is not reported.
-        If mCount < 0 Then If Not mSilent Then WSMsgBox("Es wurden keine Daten gefunden.", mCaption, WSMsgBoxButtons.wsOK, svbInformation, Nothing)
+        If mCount < 0 Then If Not mSilent Then WSMsgBox("Es wurden keine Daten gefunden.", mCaption, WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
     End Sub
 
     Private Sub mIndex_ActionStart(ByRef Zusatz As Object) Handles mIndex.ActionStart
@@ -375,9 +375,9 @@ Public Class clsFindeDokuPauschale
                     Text = Text & "Sie bitte das Häkchen vor der DR-Nummer, drucken Sie anschließend die Liste nochmals aus, um eine genaue Aufstellung "
                     Text = Text & "nebst Summierung zu erhalten."
                     With .Data(eAssCtrls.ctHelp)
-                        .TypeOfControl = assControlType.assToolStripLabel
+                        .TypeOfControl = assControlType.eLabel
                         .UseHeight = 45
-                        .Result = Text
+                        .Caption = Text
                     End With
                     .CreateWSPrinter(eAssCtrls.ctPrinter, mDevName, mSchacht, mAnzahlDrucke, True, mDuplex, False, False, Nothing, "Wählen Sie einen Drucker", mSplitterDistance)
 
@@ -389,10 +389,10 @@ Public Class clsFindeDokuPauschale
     ''' Printer settings are saved before the search, so they persist even when nothing is found.
     ''' </summary>
     Private Sub Assi_AssReady() Handles Assi.AssReady
-        RegSchreiben(HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
-        RegSchreiben(HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
-        RegSchreiben(HKEY_CURRENT_USER, REGKEY, "Duplex", mDuplex)
-        RegSchreiben(HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex", mDuplex)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
         DoTheLoop()
     End Sub
 
@@ -427,8 +427,8 @@ Public Class clsFindeDokuPauschale
             .RegistryName = "lst" & mCaption
             .CheckBoxes = True
             .HideButton(0)
-            .AddCommand(myButtons.btnVorschau, StandardText(StringIDs.cstVorschau), "Seitenansicht des Ausdrucks", False, True, Nothing, Nothing, 0, False)
-            .AddCommand(myButtons.btnDrucken, StandardText(StringIDs.cstDrucken), "Liste ausdrucken", False, True, Nothing, Nothing, 0, False)
+            .AddCommand(myButtons.btnVorschau, StandardText(StringIDs.Preview), "Seitenansicht des Ausdrucks", False, True, Nothing, Nothing, 0, False)
+            .AddCommand(myButtons.btnDrucken, StandardText(StringIDs.[Print]), "Liste ausdrucken", False, True, Nothing, Nothing, 0, False)
 
             .AddCommand(myButtons.btnAuswaehlen, "&+ Alle wählen", "Versieht jeden Datensatz mit einem Häkchen", False, True, Nothing, Nothing, 0, False)
             .AddCommand(myButtons.btnAbwaehlen, "&- Alle abwählen", "Entfernt das Häkchen aus jedem Datensatz", False, True, Nothing, Nothing, 0, False)
@@ -461,22 +461,22 @@ Public Class clsFindeDokuPauschale
         With mDrucker
             Zeile = SP1
             mSeite += 1
-            .mm(Zeile, SP1, Text, 14, eWSDruckKonstantenVB6.DT_SINGLELINE)
-            .mm(Zeile, RR, "Seite " & mSeite, 10, eWSDruckKonstantenVB6.DT_RIGHT)
+            .mm(Zeile, SP1, Text, 14, eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, RR, "Seite " & mSeite, 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
             Zeile += 1
             Zeile += 5
-            .mm(Zeile, SP1, "DR-Nr.", 10, eWSDruckKonstantenVB6.DT_SINGLELINE)
-            .mm(Zeile, SP2, "KB-Nr.", 10, eWSDruckKonstantenVB6.DT_SINGLELINE)
-            .mm(Zeile, SP3, "Datum", 10, eWSDruckKonstantenVB6.DT_SINGLELINE)
-            .mm(Zeile, SP4, "Eingezahlt", 10, eWSDruckKonstantenVB6.DT_SINGLELINE)
-            .mm(Zeile, SP5, "Gebühren", 10, eWSDruckKonstantenVB6.DT_SINGLELINE)
-            .mm(Zeile, SP6, "Kleinbetr.", 10, eWSDruckKonstantenVB6.DT_SINGLELINE)
-            .mm(Zeile, SP7, "Doku-Pausch.", 10, eWSDruckKonstantenVB6.DT_SINGLELINE)
-            .mm(Zeile, SP8, "KV 711", 10, eWSDruckKonstantenVB6.DT_SINGLELINE)
-            .mm(Zeile, SP9, "KV 712", 10, eWSDruckKonstantenVB6.DT_SINGLELINE)
-            .mm(Zeile, SP10, "KV 716", 10, eWSDruckKonstantenVB6.DT_SINGLELINE)
-            .mm(Zeile, SP11, "KV 701-710,713", 10, eWSDruckKonstantenVB6.DT_SINGLELINE)
-            .mm(Zeile, RR, "Ausgezahlt", 10, eWSDruckKonstantenVB6.DT_SINGLELINE Or eWSDruckKonstantenVB6.DT_RIGHT)
+            .mm(Zeile, SP1, "DR-Nr.", 10, eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, SP2, "KB-Nr.", 10, eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, SP3, "Datum", 10, eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, SP4, "Eingezahlt", 10, eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, SP5, "Gebühren", 10, eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, SP6, "Kleinbetr.", 10, eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, SP7, "Doku-Pausch.", 10, eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, SP8, "KV 711", 10, eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, SP9, "KV 712", 10, eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, SP10, "KV 716", 10, eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, SP11, "KV 701-710,713", 10, eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, RR, "Ausgezahlt", 10, eWSDruckKonstantenVB6.wsNormal Or eWSDruckKonstantenVB6.wsRechtsbuendig)
             Zeile += 1
             Zeile += 5
         End With
@@ -502,7 +502,7 @@ Public Class clsFindeDokuPauschale
             With mDrucker
                 ' The refund claim is printed in portrait. The twelve-column table needs
                 ' landscape.
-                .PageOrientation = If(mFunktion = eFunktion.fktAlteBuchung, Druck.ePageOrientation.Protrait, Druck.ePageOrientation.Landscape)
+                .PageOrientation = If(mFunktion = eFunktion.fktAlteBuchung, Druck.ePageOrientation.Portrait, Druck.ePageOrientation.Landscape)
                 If mFunktion = eFunktion.fktAlteBuchung Then
                     PrintVorjahresBuchungen()
                 Else
@@ -511,7 +511,7 @@ Public Class clsFindeDokuPauschale
                 .Print(mPreview, -1)
             End With
         Else
-            WSMsgBox("Es muss mindestens ein Datensatz ausgewählt sein.", mCaption, WSMsgBoxButtons.wsOK, svbInformation, Nothing)
+            WSMsgBox("Es muss mindestens ein Datensatz ausgewählt sein.", mCaption, WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
         End If
         ' A new Druck is built for each printout and released afterwards, even when only the
         ' message was shown.
@@ -543,29 +543,29 @@ Public Class clsFindeDokuPauschale
                     PrintHeader(Zeile)
                 End If
                 Buchung = mBuchungen(i)
-                .mm(Zeile, SP1, MachDRNr6st(Buchung.DRNr, True), 10, eWSDruckKonstantenVB6.DT_LEFT)
-                .mm(Zeile, 46, Buchung.Nummer.ToString, 10, eWSDruckKonstantenVB6.DT_RIGHT)
-                .mm(Zeile, SP3, DateTo8(Buchung.Datum), 10, eWSDruckKonstantenVB6.DT_LEFT)
+                .mm(Zeile, SP1, MachDRNr6st(Buchung.DRNr, True), 10, eWSDruckKonstantenVB6.wsLinksbuendig)
+                .mm(Zeile, 46, Buchung.Nummer.ToString, 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(Zeile, SP3, DateTo8(Buchung.Datum), 10, eWSDruckKonstantenVB6.wsLinksbuendig)
 
                 ' Each amount is right-aligned 2 mm before the next column start, so the value for
                 ' column SP4 ends at 90 while SP5 starts at 92.
-                .mm(Zeile, 90, WSStr(Buchung.Eingezahlt, 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+                .mm(Zeile, 90, WSStr(Buchung.Eingezahlt, 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
                 mSummen(4) += Buchung.Eingezahlt
-                .mm(Zeile, 112, WSStr(Buchung.Gebuehren, 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+                .mm(Zeile, 112, WSStr(Buchung.Gebuehren, 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
                 mSummen(5) += Buchung.Gebuehren
-                .mm(Zeile, 134, WSStr(Buchung.Kleinbetraege, 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+                .mm(Zeile, 134, WSStr(Buchung.Kleinbetraege, 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
                 mSummen(6) += Buchung.Kleinbetraege
-                .mm(Zeile, 159, WSStr(Buchung.DokuPauschale, 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+                .mm(Zeile, 159, WSStr(Buchung.DokuPauschale, 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
                 mSummen(7) += Buchung.DokuPauschale
-                .mm(Zeile, 181, WSStr(Buchung.Wegegeld, 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+                .mm(Zeile, 181, WSStr(Buchung.Wegegeld, 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
                 mSummen(8) += Buchung.Wegegeld
-                .mm(Zeile, 203, WSStr(Buchung.Reisekosten, 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+                .mm(Zeile, 203, WSStr(Buchung.Reisekosten, 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
                 mSummen(9) += Buchung.Reisekosten
-                .mm(Zeile, 225, WSStr(Buchung.AuslagenPauschale, 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+                .mm(Zeile, 225, WSStr(Buchung.AuslagenPauschale, 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
                 mSummen(10) += Buchung.AuslagenPauschale
-                .mm(Zeile, 257, WSStr(Buchung.AuslagenSp10A, 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+                .mm(Zeile, 257, WSStr(Buchung.AuslagenSp10A, 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
                 mSummen(11) += Buchung.AuslagenSp10A
-                .mm(Zeile, RR, WSStr(Buchung.Auszuzahlen, 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+                .mm(Zeile, RR, WSStr(Buchung.Auszuzahlen, 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
                 mSummen(12) += Buchung.Auszuzahlen
                 Zeile += 4
             Next
@@ -586,12 +586,12 @@ Public Class clsFindeDokuPauschale
             Jahr = IntVal(Right(mSearchKB, 2))
             ' A two-digit suffix above 80 is read as 19xx, any other as 20xx, and the heading
             ' names the year before that.
-            .mm(Zeile, SP2, "Gebühren und Dokumentenpauschalen bis " & (If(Jahr > 80, Jahr + 1900, Jahr + 2000) - 1), 14, eWSDruckKonstantenVB6.DT_SINGLELINE)
-            .mm(Zeile, 195, "Seite " & Seite, 14, eWSDruckKonstantenVB6.DT_SINGLELINE Or eWSDruckKonstantenVB6.DT_RIGHT)
+            .mm(Zeile, SP2, "Gebühren und Dokumentenpauschalen bis " & (If(Jahr > 80, Jahr + 1900, Jahr + 2000) - 1), 14, eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, 195, "Seite " & Seite, 14, eWSDruckKonstantenVB6.wsNormal Or eWSDruckKonstantenVB6.wsRechtsbuendig)
             Zeile += 5
-            .mm(Zeile, SP2, CVars("ABRQUARTAL").ToString & " Vierteljahr " & Right(mSearchKB, 4), 10, eWSDruckKonstantenVB6.DT_LEFT)
+            .mm(Zeile, SP2, CVars("ABRQUARTAL").ToString & " Vierteljahr " & Right(mSearchKB, 4), 10, eWSDruckKonstantenVB6.wsLinksbuendig)
             Zeile += 7
-            .mm(Zeile, SP2, "Lfd Nr.", 10, eWSDruckKonstantenVB6.DT_LEFT)
+            .mm(Zeile, SP2, "Lfd Nr.", 10, eWSDruckKonstantenVB6.wsLinksbuendig)
             .mm(Zeile, 50, "KB II-Nr.", 10)
             .mm(Zeile, SP4, "DR-Nr.", 10)
             .mm(Zeile, 90, "Gebühren", 10)
@@ -623,14 +623,14 @@ Public Class clsFindeDokuPauschale
                     DruckeKopf(Zeile, Seite)
                 End If
                 Buchung = mBuchungen(i)
-                mDrucker.mm(Zeile, SP2, CStr(i + 1), 10, eWSDruckKonstantenVB6.DT_LEFT)
+                mDrucker.mm(Zeile, SP2, CStr(i + 1), 10, eWSDruckKonstantenVB6.wsLinksbuendig)
                 mDrucker.mm(Zeile, 50, Buchung.Nummer.ToString, 10)
                 mDrucker.mm(Zeile, SP4, MachDRNr6st(Buchung.DRNr, True), 10)
                 Betrag = Buchung.Gebuehren
-                mDrucker.mm(Zeile, 120, WSStr(Betrag, 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+                mDrucker.mm(Zeile, 120, WSStr(Betrag, 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
                 SGeb += Betrag
                 Betrag = Buchung.DokuPauschale
-                mDrucker.mm(Zeile, 150, WSStr(Betrag, 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+                mDrucker.mm(Zeile, 150, WSStr(Betrag, 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
                 SDok += Betrag
                 ' Each booking is released as soon as its row is printed. After the loop
                 ' mBuchungen is Nothing, so this printout uses up the collected bookings.
@@ -649,13 +649,13 @@ Public Class clsFindeDokuPauschale
                 DruckeKopf(Zeile, Seite)
             End If
             .mm(Zeile, SP2, "Summe Dokumentenpauschalen:", 10)
-            .mm(Zeile, 150, WSStr(SDok, 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+            .mm(Zeile, 150, WSStr(SDok, 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
             .mm(Zeile + 10, SP2, "Summen Gebühren:", 10)
-            .mm(Zeile + 10, 120, WSStr(SGeb, 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+            .mm(Zeile + 10, 120, WSStr(SGeb, 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
             ' For eBundeslaender.SN the percentage line and the refund sentence are left out.
-            If Not Allgemein.Schalter.Bundesland = eBundeslaender.SN Then
+            If Not Allgemein.Schalter.Bundesland = eBundeslaender.SACHSEN Then
                 .mm(Zeile + 16, SP2, "Davon _________ % =", 10)
-                .mm(Zeile + 16, 120, "_______________ " & clsCommon.CurrName, 10, eWSDruckKonstantenVB6.DT_RIGHT)
+                .mm(Zeile + 16, 120, "_______________ " & clsCommon.CurrName, 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
                 ' SPBREITE is 22 here, which places this line between the +16 and +26 rows.
                 .mm(Zeile + SPBREITE, SP2, "Der Gebührenanteil und die Dokumentenpauschalen sind dem GV aus der Landeskasse zu", 10)
                 .mm(Zeile + 26, SP2, "erstatten.", 10)
@@ -674,19 +674,19 @@ Public Class clsFindeDokuPauschale
             .LinieMM(Zeile, SP1, Zeile, RR, False, 10)
             Zeile += 4
             If IstUebertrag Then
-                .mm(Zeile, SP1, "Übertrag:", 10, eWSDruckKonstantenVB6.DT_LEFT)
+                .mm(Zeile, SP1, "Übertrag:", 10, eWSDruckKonstantenVB6.wsLinksbuendig)
             Else
-                .mm(Zeile, SP1, "Summe:", 10, eWSDruckKonstantenVB6.DT_LEFT)
+                .mm(Zeile, SP1, "Summe:", 10, eWSDruckKonstantenVB6.wsLinksbuendig)
             End If
-            .mm(Zeile, 90, WSStr(mSummen(4), 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
-            .mm(Zeile, 112, WSStr(mSummen(5), 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
-            .mm(Zeile, 134, WSStr(mSummen(6), 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
-            .mm(Zeile, 159, WSStr(mSummen(7), 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
-            .mm(Zeile, 181, WSStr(mSummen(8), 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
-            .mm(Zeile, 203, WSStr(mSummen(9), 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
-            .mm(Zeile, 225, WSStr(mSummen(10), 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
-            .mm(Zeile, 257, WSStr(mSummen(11), 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
-            .mm(Zeile, RR, WSStr(mSummen(12), 2, False, False), 10, eWSDruckKonstantenVB6.DT_RIGHT)
+            .mm(Zeile, 90, WSStr(mSummen(4), 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(Zeile, 112, WSStr(mSummen(5), 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(Zeile, 134, WSStr(mSummen(6), 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(Zeile, 159, WSStr(mSummen(7), 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(Zeile, 181, WSStr(mSummen(8), 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(Zeile, 203, WSStr(mSummen(9), 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(Zeile, 225, WSStr(mSummen(10), 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(Zeile, 257, WSStr(mSummen(11), 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(Zeile, RR, WSStr(mSummen(12), 2, False, False), 10, eWSDruckKonstantenVB6.wsRechtsbuendig)
         End With
 
     End Sub

@@ -67,10 +67,10 @@ Public Class clsKB1Abschluss
         Return DialogResult.OK
     End Function
     Private Sub InitAssiVars()
-        mDruckerName = RegLesen(HKeys.HKCU, REGKEY, "mDrucker")
-        mSchacht = IntVal(RegLesen(HKeys.HKCU, REGKEY, "Schacht"))
-        mDuplex = IntVal(RegLesen(HKeys.HKCU, REGKEY, "Duplex"))
-        mAnzahlDrucke = IntVal(RegLesen(HKeys.HKCU, REGKEY, "AnzahlDrucke"))
+        mDruckerName = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "mDrucker")
+        mSchacht = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+        mDuplex = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex"))
+        mAnzahlDrucke = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke"))
         ' Always print at least one copy.
         If mAnzahlDrucke < 1 Then mAnzahlDrucke = 1
         If Len(mDruckerName) = 0 Then
@@ -100,7 +100,7 @@ Public Class clsKB1Abschluss
 
     Private Sub Assi_AssValidate(ByVal Page As Integer, ByRef Cancel As Boolean, ByRef Msg As String, ByRef ErrObjNr As Integer) Handles Assi.AssValidate
         If Allgemein.LicenceUse > 1 Then
-            WSMsgBox("Für den Jahresabschluss darf nur ein Arbeitsplatz das Programm benutzen. Bitte beenden Sie das Programm auf den anderen Arbeitsplätzen.", "Fehler", eMessageType:=WSMessageType.Kritisch)
+            WSMsgBox("Für den Jahresabschluss darf nur ein Arbeitsplatz das Programm benutzen. Bitte beenden Sie das Programm auf den anderen Arbeitsplätzen.", "Fehler", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red)
             ' The message box has already explained the problem, so a blank but non-empty message
             ' is enough here.
             Msg = "  "
@@ -153,14 +153,14 @@ Public Class clsKB1Abschluss
                         "aus dem Jahr %2 werden in das neue Jahr übernommen." & vbCrLf & vbCrLf
                     mText += "Bitte überprüfen Sie, ob Sie die Daten tatsächlich" & vbCrLf & "übernehmen wollen." & vbCrLf & vbCrLf
                     InsertMsgNr(mText, 1, mLetzteNummer)
-                    mJahr = Allgemein.BuchungsJahr()
+                    mJahr = Allgemein.BuchungsJahr(Enums.eSperren.KASSENBUCH1)
                     ' In the first four weeks of a year the closing still belongs to the previous
                     ' booking year. If BuchungsJahr is Y and GVDatum falls in week 2, the book
                     ' closed is Y-1.
                     If WeekNr(Allgemein.GVDatum) <= 4 Then mJahr -= 1
                     InsertMsgNr(mText, 2, mJahr)
                     With .Data(eAssCtrls.ctHinweis)
-                        .TypeOfControl = ctrlWSNoControl
+                        .TypeOfControl = Declarations.assControlType.eNothing
                         .Caption = vbCrLf & mText
                         .FirstControl = True
                     End With
@@ -170,15 +170,15 @@ Public Class clsKB1Abschluss
                     .Elemente = 2
                     .CreateWSPrinter(eAssCtrls.ctPrinter, mDruckerName, mSchacht, mAnzahlDrucke, True, mDuplex, False, False, Nothing, Nothing, -1)
                     With .Data(eAssCtrls.ctTyp)
-                        .TypeOfControl = ctrlWSOptions
+                        .TypeOfControl = Declarations.assControlType.eOptionButton
                         .Caption = "Was soll gedruckt werden?~Nur noch nicht abgeschlossene Seiten|Kassenbuch komplett drucken"
                         .Result = If(mAllesDrucken, "2", "1")
                     End With
                 Case eAssCtrls.assPageFertigstellen
-                    Titel = OptText(StandardText(StringIDs.rtmStrOk))
+                    Titel = OptText(StandardText(StringIDs.OK))
                     .Elemente = 1
                     With .Data(eAssCtrls.ctHinweis)
-                        .TypeOfControl = ctrlWSNoControl
+                        .TypeOfControl = Declarations.assControlType.eNothing
                         If mNeueNummer > 0 Then
                             mText = "Es wurde%1 insgesamt %2 Buchung%3"
                             ' Singular and plural forms, for example "Es wurde insgesamt 1
@@ -189,7 +189,7 @@ Public Class clsKB1Abschluss
                         End If
                         mText += " in das neue Jahr übernommen!" & vbCrLf & vbCrLf
                         mText += "Bitte überprüfen Sie den Ausdruck des Kassenbuchs!" & vbCrLf & vbCrLf
-                        mText += "Wenn Sie jetzt auf """ & OptText(StandardText(StringIDs.rtmStrOk)) & """ klicken, wird das neue Kassenbuch erzeugt."
+                        mText += "Wenn Sie jetzt auf """ & OptText(StandardText(StringIDs.OK)) & """ klicken, wird das neue Kassenbuch erzeugt."
                         InsertMsgNr(mText, 2, mNeueNummer)
                         .Caption = mText
                     End With
@@ -198,10 +198,10 @@ Public Class clsKB1Abschluss
     End Sub
 
     Private Sub Assi_AssSaveResults(ByVal Page As Integer) Handles Assi.AssSaveResults
-        RegSchreiben(HKeys.HKCU, REGKEY, "mDrucker", mDruckerName)
-        RegSchreiben(HKeys.HKCU, REGKEY, "Schacht", mSchacht)
-        RegSchreiben(HKeys.HKCU, REGKEY, "Duplex", mDuplex)
-        RegSchreiben(HKeys.HKCU, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "mDrucker", mDruckerName)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex", mDuplex)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
     End Sub
 
     Private Sub Assi_AssReady() Handles Assi.AssReady
@@ -220,7 +220,7 @@ Public Class clsKB1Abschluss
         If Exist(mDateiname) Then
             WSMsgBox("Das KB-I für das neue Jahr konnte nicht vorbereitet werden." & vbCrLf & _
                      "Bitte beenden Sie auf allen anderen Computern im Netzwerk das GV-Programm und rufen den Jahresabschluss erneut auf.", _
-                     "KB-I Jahresabschluss", eMessageType:=WSMessageType.Kritisch)
+                     "KB-I Jahresabschluss", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red)
             RestoreKB1()
         Else
             Dim i As Integer
@@ -233,7 +233,7 @@ Public Class clsKB1Abschluss
                 Next
             End With
             ' The booking year advances only after all carried entries have been added.
-            Allgemein.BuchungsJahr() = mJahr + 1
+            Allgemein.BuchungsJahr(Enums.eSperren.KASSENBUCH1) = mJahr + 1
             On Error Resume Next
             ' After success the backup and every file sharing its base name are deleted.
             SecureKill(MakePath(WSStart.App_DataDir, BaseName(mDateiSik) & ".*"))
@@ -269,7 +269,7 @@ Public Class clsKB1Abschluss
         IO.File.Copy(mDateiname, mDateiSik, True)
         If Err.Number <> 0 Then
             WSMsgBox("Die Sicherungskopie der Datei kann nicht angelegt werden." & vbCrLf & ErrorMessage(Err, 0), "Jahresabschluss", _
-                     eMessageType:=WSMessageType.Kritisch)
+                     WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red)
             ret = False
         Else
             mNeueNummer = 0
@@ -325,9 +325,9 @@ Public Class clsKB1Abschluss
             .FormCaption = mCaption
             .Schritt(eAssCtrls.assPageHinweise) = "Hinweise"
             .Schritt(eAssCtrls.assPageEinstellungen) = "Einstellungen"
-            .Schritt(eAssCtrls.assPageFertigstellen) = StandardText(StringIDs.rtmStrOk)
+            .Schritt(eAssCtrls.assPageFertigstellen) = StandardText(StringIDs.OK)
             .Symbol = GoParams.Icon
-            .Icon = GetIcon(GoParams.Icon)
+            .Icon = wsIcons.GetIcon(GoParams.Icon, wsIcons.eIconSizes.SMALL)
         End With
     End Sub
 

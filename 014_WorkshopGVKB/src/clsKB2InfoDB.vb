@@ -77,10 +77,10 @@ Partial Public Class clsKB2InfoDB
                                 ' and without the "I"; otherwise only a six-character DRNr opens a
                                 ' case, any other length gives Nothing.
                                 If Left$(sFehl, 1) = "I" Then
-                                    [Object] = Register.Akte(eSperren.sperrenIndirekt, Mid(sFehl, 2), False)
+                                    [Object] = Register.Akte(eSperren.DR1, Mid(sFehl, 2), False)
                                 Else
                                     If Len(sFehl) = 6 Then
-                                        [Object] = Register.Akte(eSperren.sperrenDirekt, sFehl, False)
+                                        [Object] = Register.Akte(eSperren.DR2, sFehl, False)
                                     End If
                                 End If
                             End If
@@ -111,10 +111,10 @@ Partial Public Class clsKB2InfoDB
             Ergebnis = DialogResult.OK
             With GoParams
                 Select Case .ProgID.ID
-                    Case ProgIDs.KB_II_Info_Loeschen
+                    Case ProgIDs.KB2LoescheInfoDB
                         DeleteKB2Info()
 
-                    Case ProgIDs.KB_II_Informationsdatenbank
+                    Case ProgIDs.KB2InfoDB
                         If Not .Args Is Nothing Then
                             With .Args
                                 If .ContainsKey("KBNr") Then
@@ -144,7 +144,7 @@ Partial Public Class clsKB2InfoDB
                                 End If
                             End With
                         End If
-                        KBIIAnzeigen(Right$(BuchungsJahr(eSperren.sperrenNurlesen), 2))
+                        KBIIAnzeigen(Right$(BuchungsJahr(eSperren.KASSENBUCH2), 2))
                 End Select
             End With
         Else
@@ -173,8 +173,8 @@ Partial Public Class clsKB2InfoDB
             sFolder = Mid(Datenbank, Len(Datenbank) - 5, 2)
             If WSMsgBox("Möchten Sie die KBII-Info-Datenbank des Jahres " & sFolder & " jetzt löschen?" _
                         , "Löschen der Infodatenbank" _
-                        , vbYesNo _
-                        , 100 _
+                        , WSMsgBoxButtons.YesNo _
+                        , TDStandardIcon.Question _
                         , Nothing) = TaskDialogResult.Yes Then
 
                 ' Only the deletion steps below are covered by this handler.
@@ -309,7 +309,7 @@ ErrorHandler:
         Return Ergebnis
 
 ErrorHandler:
-        ShowErrorMessage()
+        Call (New WSErrPtnr(Err.GetException)).Show()
         ' An error is reported to the user and still yields OK, the same result as a booking that
         ' was found.
         Ergebnis = DialogResult.OK
@@ -340,6 +340,7 @@ ErrorHandler:
             ' The year is taken again from the folder actually chosen, which may differ from the
             ' one requested.
             Jahrgang = Right$(BaseName(sFolder), 2)
+            mJahrgang = Jahrgang
 
             ' If KBInfo returns Nothing, mIdx is Nothing and nothing is shown, without a message.
             mIdx = DBs.DBs.KBInfo(ToInteger(Jahrgang))?.Records.Index(0)
@@ -362,7 +363,7 @@ ErrorHandler:
                         ' The extra buttons are only added when mWechsel is False.
                         If Not mWechsel Then
                             .OnlyCloseButton = True
-                            .AddCommand(myButtons.btnShow, StandardText(StringIDs.btnAnzeigen), "Datensatz anzeigen")
+                            .AddCommand(myButtons.btnShow, StandardText(StringIDs.Show), "Datensatz anzeigen")
                             .DefaultButton = myButtons.btnShow
                             If mCount > 0 Then .AddCommand(myButtons.idJahrgang, "&Jahrgang", "Hier wechseln Sie den Jahrgang der KBII-Info-Datenbank")
                             .AddCommand(myButtons.idSuchen, CreateDefaultText("#104&u"), "Suche in der KB-II-Info-Datenbank")
@@ -376,7 +377,7 @@ ErrorHandler:
                         .Go(GoParams)
                     End With
                 Else
-                    frmGrid.InitGrid(mIdx)
+                    frmGrid.InitGrid(mIdx, vbNullString, vbNullString)
                 End If
             End If
         Else
@@ -406,6 +407,47 @@ ErrorHandler:
         If mHasData Then frmGrid_CommandClick(Nothing, New WSCommandClickEventArgs(myButtons.btnShow))
     End Sub
 
+    ''' <summary>
+    ''' Die Schaltflächen des Grids: Buchung anzeigen, Schließen, Jahrgang wechseln, Suche, Akte
+    ''' öffnen, die beiden Statistiken und die Doku-Pauschalen zum gezeigten Jahrgang.
+    ''' </summary>
+    Private Sub frmGrid_CommandClick(sender As Object, e As WSCommandClickEventArgs) Handles frmGrid.CommandClick
+        Dim sDRNr As String
+        Dim Args As New Dictionary(Of String, Object) From {{"KBName", "KB2" & mJahrgang}}
+
+        Select Case e.ID
+            Case myButtons.btnShow
+                If mHasData AndAlso frmGrid.Record IsNot Nothing Then
+                    Call New clsShowKBIIBuchung().Go(New GoParams(GoParams.ProgID, New Dictionary(Of String, Object) From {{"Buchung", New KB2Buchung(frmGrid.Record)}}))
+                End If
+            Case myButtons.btnSchliessen
+                frmGrid.Schliessen()
+            Case myButtons.idJahrgang
+                sDRNr = Jahrgangwechseln()
+                If Len(sDRNr) > 0 Then
+                    mWechsel = True
+                    KBIIAnzeigen(Right$(BaseName(sDRNr), 2))
+                End If
+            Case myButtons.idSuchen
+                WSStart.CallProgID(ProgIDs.KB2SucheInInfoDB, Args)
+            Case myButtons.idRegister
+                If frmGrid.Record IsNot Nothing Then
+                    ' Ein "I" vorn steht für das DR-I, sonst gilt die sechsstellige DR-II-Nummer.
+                    sDRNr = (New KB2Buchung(frmGrid.Record)).DRNr
+                    If Left$(sDRNr, 1) = "I" Then
+                        WSStart.CallProgID(ProgIDs.DR1BearbeitenAkte, "/Seite:Partei /DRNr:" & Mid(sDRNr, 2))
+                    ElseIf Len(sDRNr) = 6 Then
+                        WSStart.CallProgID(ProgIDs.DR2BearbeitenAkte, "/Seite:Partei /DRNr:" & sDRNr)
+                    End If
+                End If
+            Case myButtons.idStatistikJahre, myButtons.idStatistikSpalten
+                Args.Add("Typ", If(e.ID = myButtons.idStatistikJahre, "JAHRE", "SPALTEN"))
+                WSStart.CallProgID(ProgIDs.KB2InfoStatistik, Args)
+            Case myButtons.idDokuPauschale
+                WSStart.CallProgID(ProgIDs.KB2DokuPauschaleBayern, Args)
+        End Select
+    End Sub
+
     Private Sub frmGrid_RowChange() Handles frmGrid.RowChange
 
         Dim sKey As String
@@ -416,15 +458,15 @@ ErrorHandler:
 
         With frmGrid
             If Not .Record Is Nothing Then
-                sKey = .Record.Fields(KB2Buchung.eIndex.indDRNr)
+                sKey = (New KB2Buchung(.Record)).DRNr
                 ' A DRNr containing "S" has no case to look up; an "I" anywhere selects the
                 ' indirect lock and drops the first character.
                 If InStr(1, UCase$(sKey), "S") = 0 Then
                     If InStr(1, UCase$(sKey), "I") > 0 Then
-                        eOption = eSperren.sperrenIndirekt
+                        eOption = eSperren.DR1
                         sKey = Mid(sKey, 2)
                     Else
-                        eOption = eSperren.sperrenDirekt
+                        eOption = eSperren.DR2
                     End If
                     oAkte = Allgemein.Register.Akte(eOption, sKey, False)
                     ' If no case is found the status text is set to Nothing.

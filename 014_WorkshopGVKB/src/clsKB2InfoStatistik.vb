@@ -54,7 +54,7 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
         ctBisDatum = 2
     End Enum
 
-    Public WriteOnly Property Suchbegriff As Object
+    Public WriteOnly Property Suchbegriff As Object Implements iSortHelper.Suchbegriff
         Set(value As Object)
 
         End Set
@@ -127,7 +127,7 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
             frmTemp = Nothing
         ElseIf Not InitAssi() Then
             ' Only the year report can fail here; the column report always opens its wizard.
-            WSMsgBox("Es konnten keine KB-II-Infodatenbanken in """ & MakePath(WSStart.App_DataDir) & """ gefunden werden.", FRMCAPTION, , TDStandardIcon.Info)
+            WSMsgBox("Es konnten keine KB-II-Infodatenbanken in """ & MakePath(WSStart.App_DataDir) & """ gefunden werden.", FRMCAPTION, , TDStandardIcon.Information)
         End If
         Return DialogResult.OK
     End Function
@@ -143,7 +143,7 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
                     .AutoTitleWidth = True
                     .AnzahlSchritte = 1
                     .FormCaption = FRMCAPTION2
-                    .AddCommand(eAssCtrls.btnPreview, StandardText(StringIDs.eVorschau), "Zeigt eine Vorschau an", True, True)
+                    .AddCommand(eAssCtrls.btnPreview, StandardText(StringIDs.Preview), "Zeigt eine Vorschau an", True, True)
                     .Go(GoParams)
                 End With
                 Return True
@@ -163,17 +163,17 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
                         Exit For
                     End If
                 Next i
-                mDevName = RegLesen(HKeys.HKCU, REGKEY, "Drucker")
-                mSchacht = IntVal(RegLesen(HKeys.HKCU, REGKEY, "Schacht"))
+                mDevName = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+                mSchacht = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
                 ' A missing or invalid print count falls back to 1, and an empty printer name
                 ' to the default printer.
-                mAnzahlDrucke = IntVal(RegLesen(HKeys.HKCU, REGKEY, "AnzahlDrucke"))
-                mSplitterDistance = IntVal(RegLesen(HKeys.HKCU, REGKEY, "SplitterDistance"))
+                mAnzahlDrucke = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke"))
+                mSplitterDistance = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance"))
                 If Len(mDevName) = 0 Then mDevName = GetDefaultPrinter(mSchacht)
                 If mAnzahlDrucke < 1 Then mAnzahlDrucke = 1
                 StatistikAssi = New frmWSAssistent
                 With StatistikAssi
-                    .AddCommand(eAssCtrls.btnPreview, StandardText(StringIDs.eVorschau), "Zeigt eine Vorschau an", True, True)
+                    .AddCommand(eAssCtrls.btnPreview, StandardText(StringIDs.Preview), "Zeigt eine Vorschau an", True, True)
                     .MinimumSize = New Size(580, 440)
                     .Owner = Me
                     .RegistryName = "assStatistik der KB-II-Info-Datenbank"
@@ -329,14 +329,14 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
                     MsgBoxPrint(s, , , "Statistik der Wegegelder im " & mSearchKB)
             End Select
         Else
-            WSMsgBox("Keine Werte zur Auswertung in der Datenbank gefunden", "Statistik", , TDStandardIcon.Info)
+            WSMsgBox("Keine Werte zur Auswertung in der Datenbank gefunden", "Statistik", , TDStandardIcon.Information)
         End If
     End Sub
 
     Private Sub mIndex_ActionStart(ByRef Zusatz As Object) Handles mIndex.ActionStart
         mInfo = New clsProgress
         With mInfo
-            .Go(GoParams, clsProgress.ProgressDialogTyp.ProgressOnly, If(mTyp = tpStatistik.statJahre, FRMCAPTION, FRMCAPTION2), "Ich bearbeite...")
+            .Go(GoParams, clsProgress.ProgressDialogTyp.ProgressBar, If(mTyp = tpStatistik.statJahre, FRMCAPTION, FRMCAPTION2), "Ich bearbeite...")
         End With
         ' Both reports start with one empty column, so mCount counts the columns added after
         ' it.
@@ -397,14 +397,14 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
                     .Elemente = 2
                     With .Data(eAssCtrls.ctAbDatum)
                         .Hilfe = "Für den angegebenen Zeitraum werden die Häufigkeit und die Summen der verschiedenen Wegegelder ermittelt"
-                        .TypeOfControl = assControlType.ctNormalEdit
-                        .Typ = eEditfieldTypen.eEditDate
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typDATUM
                         .MaxLength = 8
                         .Caption = "&ab Datum"
                     End With
                     With .Data(eAssCtrls.ctBisDatum)
-                        .TypeOfControl = assControlType.ctNormalEdit
-                        .Typ = eEditfieldTypen.eEditDate
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typDATUM
                         .MaxLength = 8
                         .Caption = "&bis Datum"
                         .Result = DateTo6(DA8)
@@ -469,7 +469,7 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
                     .Elemente = 2
                     With .Data(1)
                         .Hilfe = "Verfüg&bare Datenbanken"
-                        .TypeOfControl = assControlType.ctList
+                        .TypeOfControl = assControlType.eListBox
                         .Data = mKBDBs
                         .Result = CStr(mSearchIndex)
                     End With
@@ -480,10 +480,10 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
 
     Private Sub StatistikAssi_AssReady() Handles StatistikAssi.AssReady
         ' The printer settings are stored before the run so the next start preselects them.
-        RegSchreiben(HKeys.HKCU, REGKEY, "Drucker", mDevName)
-        RegSchreiben(HKeys.HKCU, REGKEY, "Schacht", CStr(mSchacht))
-        RegSchreiben(HKeys.HKCU, REGKEY, "AnzahlDrucke", CStr(mAnzahlDrucke))
-        RegSchreiben(HKeys.HKCU, REGKEY, "Splitterdistance", mSplitterDistance)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", CStr(mSchacht))
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke", CStr(mAnzahlDrucke))
+        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Splitterdistance", mSplitterDistance)
         DoTheLoop()
     End Sub
 
@@ -508,7 +508,7 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
         ' index; ActionLoop drives the ActionStart, Action and ActionEnd handlers below.
         mIndex = OpenWSDB(MakePath(WSStart.App_DataDir, mSearchKB)).Records.Index(0)
         If Not mIndex Is Nothing Then
-            mIndex.ActionLoop(Nothing, Nothing)
+            mIndex.ActionLoop(Nothing, Nothing, False, Nothing)
             ' The index is disposed and cleared after each run so the next run, such as a
             ' preview followed by the real print, opens it again.
             mIndex.Dispose()
@@ -574,7 +574,7 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
             ub = UBound(mJahre)
             mDrucker = New Druck(Nothing, "Ausgewertete Daten", mAnzahlDrucke, mPreview, mDevName, mSchacht)
             With mDrucker
-                .PageOrientation = Druck.ePageOrientation.Quer
+                .PageOrientation = Druck.ePageOrientation.Landscape
                 PrintHeader(Zeile)
                 For i = 0 To ub
                     If i > 0 Then
@@ -582,7 +582,7 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
                         ' to the last printed row, a new page and a header that restarts at
                         ' the top and increments the page number.
                         If i Mod MAXZEILE = 0 Then
-                            CopyRightDruck(mDrucker)
+                            CopyRightDruck(mDrucker, True)
                             ' Zeile has already moved on by 4 after the last row, so Zeile - 4
                             ' ends the lines at that row.
                             PrintSLines(Zeile - 4)
@@ -599,7 +599,7 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
                     .mm(Zeile, 188, WSStr(mWerte(5, i), Curr_Digits, True, False), 8, &H80)
                     .mm(Zeile, 213, WSStr(mWerte(6, i), Curr_Digits, True, False), 8, &H80)
                     .mm(Zeile, 238, WSStr(mWerte(7, i), Curr_Digits, True, False), 8, &H80)
-                    .mm(Zeile, 280, WSStr(mWerte(8, i), Curr_Digits, True, False), 8, &H80)
+                    .mm(Zeile, 280, WSStr(mWerte(9, i), Curr_Digits, True, False), 8, &H80)
 
                     Zeile += 4
                 Next i
@@ -618,10 +618,10 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
                 .mm(Zeile, 188, WSStr(mSummen(5), Curr_Digits, True, False), 8, &H81)
                 .mm(Zeile, 213, WSStr(mSummen(6), Curr_Digits, True, False), 8, &H81)
                 .mm(Zeile, 238, WSStr(mSummen(7), Curr_Digits, True, False), 8, &H81)
-                .mm(Zeile, 280, WSStr(mSummen(8), Curr_Digits, True, False), 8, &H81)
+                .mm(Zeile, 280, WSStr(mSummen(9), Curr_Digits, True, False), 8, &H81)
 
                 PrintSLines(Zeile)
-                CopyRightDruck(mDrucker)
+                CopyRightDruck(mDrucker, True)
                 .Print(mPreview)
             End With
         End If

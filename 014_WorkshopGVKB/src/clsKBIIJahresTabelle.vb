@@ -264,7 +264,7 @@ Public Class clsKBIIJahresTabelle
              "Fehler: " & F & " beim Schreiben in " & Datei & vbCr &
              vbCr &
              "Die Daten können nicht gespeichert werden.",
-             "Fehler beim Schreiben", WSMsgBoxButtons.btnOK, TDStandardIcon.tIconError, Nothing)
+             "Fehler beim Schreiben", WSMsgBoxButtons.OKOnly, TDStandardIcon.[Error], Nothing)
   End Sub
 
   Private Sub ErasePage()
@@ -274,7 +274,7 @@ Public Class clsKBIIJahresTabelle
     Dim PosUeber As Int32
     If KorrIOM Is Nothing Then Exit Sub
     If WSMsgBox("Möchten Sie die Daten dieses Monates wirklich löschen?",
-                "Löschen dieses Monates", WSMsgBoxButtons.btnYesNo, TDStandardIcon.tIconQuestion, Nothing) <> TaskDialogResult.Yes Then Exit Sub
+                "Löschen dieses Monates", WSMsgBoxButtons.YesNo, TDStandardIcon.Question, Nothing) <> TaskDialogResult.Yes Then Exit Sub
     With KorrIOM
       If .Felder > 50 Then
         PosUeber = 22
@@ -314,7 +314,7 @@ Public Class clsKBIIJahresTabelle
       Case myButtons.btnLoeschen
         If WSMsgBox("Sollen alle Werte der abgerechneten Monate jetzt gelöscht werden?" & vbCr &
                     "(Das laufende Kassenbuch bleibt erhalten)",
-                    "Jahrestabelle", WSMsgBoxButtons.btnYesNo, TDStandardIcon.tIconQuestion, Nothing) <> TaskDialogResult.Yes Then
+                    "Jahrestabelle", WSMsgBoxButtons.YesNo, TDStandardIcon.Question, Nothing) <> TaskDialogResult.Yes Then
           Return
         End If
         ' This clears all twelve months in memory. The store changes only on OK or Cancel.

@@ -731,8 +731,8 @@ Public Class clsKassensturz
 				' remainder. A block is only read when its last file reads without error, is not
 				' yet booked and has no negative receipt.
 				For i = Von To Bis Step Schleife
-					Call .Lesen(eSperren.ReadOnly, i & Jahr)
-					If .Fehler = AktenFehler.NoError Then
+					Call .Lesen(eSperren.DR2, i & Jahr)
+					If .Fehler = AktenFehler.keinFehler Then
 						If Len(.SchonVerbucht) = 0 And .GeldeingangIst >= 0 Then 
 							Call LeseAkten(i, Jahr, RestlicheAkten)
 						End If	
@@ -765,7 +765,7 @@ Public Class clsKassensturz
 					' NoRecordSearch is switched on for each read and off again afterwards.
 					.NoRecordSearch = True
 
-					Call .Lesen(eSperren.ReadOnly, i & Jahr)
+					Call .Lesen(eSperren.DR2, i & Jahr)
 
 					If mMitSpalte7 Then
 						Gebuehr = .Kosten5a + .Kosten5b + .Kosten5c

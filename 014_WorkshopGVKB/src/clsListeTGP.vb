@@ -145,7 +145,7 @@ Public Class clsListeTGP
      ' Returns Nothing when the list is missing or empty. Otherwise the case file of the selected
      ' row's first column is opened read-only.
      If mListe IsNot Nothing Then
-      If mListe.AnzahlEintraege > 0 Then lAkte = Register.Akte(eSperren.NurLesen, MachDRNr6st(mListe.CellText(mListe.Row(Nothing), 0), False), False, Nothing, False)
+      If mListe.AnzahlEintraege > 0 Then lAkte = Register.Akte(eSperren.DR2, MachDRNr6st(mListe.CellText(mListe.Row(Nothing), 0), False), False, Nothing, False)
      End If
    End Select
    Return lAkte
@@ -219,7 +219,7 @@ Public Class clsListeTGP
   mInfo = New clsProgress
   With mInfo
    .InfoText = "Ich bearbeite Akte..."
-   .Go(GoParams, clsProgress.ProgressDialogTyp.ProgressDialog, "Bearbeitung", Nothing, 0, True, Nothing)
+   .Go(GoParams, clsProgress.ProgressDialogTyp.ProgressBar, "Bearbeitung", Nothing, 0, True, Nothing)
   End With
 
   ' The first dimension holds the 9 grid columns (0 to 8). The second holds rows, starting with
@@ -235,7 +235,7 @@ Public Class clsListeTGP
   ' years 2024 and 2025 are scanned. Case files of earlier years are never read, even when
   ' mVonJahr lies before them.
   For I = mBisJahr - mAnzahlJahre + 1 To mBisJahr
-   mAktAktenNr = DR(eSperren.NurLesen, I).Count
+   mAktAktenNr = DR(eSperren.DR2, I).Count
    '--- Für jede Datenbank ---
 
    For mJ = 1 To mAktAktenNr
@@ -244,7 +244,7 @@ Public Class clsListeTGP
     mNehmen = False
     ' The case number is the running number followed by the last two digits of the year, e.g. 17
     ' in 2024 gives "1724".
-    mDRAkte = Register.Akte(eSperren.NurLesen, CStr(mJ) & Right(CStr(I), 2), False, Nothing, True)
+    mDRAkte = Register.Akte(eSperren.DR2, CStr(mJ) & Right(CStr(I), 2), False, Nothing, True)
 
     If mDRAkte IsNot Nothing Then
      '--- Akte erfolgreich angelegt, also auswerten.
@@ -344,10 +344,10 @@ Public Class clsListeTGP
       mTreffer(eGridSpalten.spAnzahl - 1, mCount) = CStr(mTilgungsplan.Raten.Count)
       ' Unknown rhythm values leave the column empty.
       Select Case mTilgungsplan.Rhythmus
-       Case eRhythmus.monatlich : mSaldoHeute = "monatlich"
-       Case eRhythmus.alle_2Monate : mSaldoHeute = "alle zwei Monate"
-       Case eRhythmus.zweimal_im_Monat : mSaldoHeute = "zwei mal im Monat"
-       Case eRhythmus.woechentlich : mSaldoHeute = "wöchentlich"
+       Case eRhythmus.rhMonatlich : mSaldoHeute = "monatlich"
+       Case eRhythmus.rhZweiMonatlich : mSaldoHeute = "alle zwei Monate"
+       Case eRhythmus.rh14Taegig : mSaldoHeute = "zwei mal im Monat"
+       Case eRhythmus.rhWoechentlich : mSaldoHeute = "wöchentlich"
        Case Else : mSaldoHeute = String.Empty
       End Select
       mTreffer(eGridSpalten.spRhythmus - 1, mCount) = mSaldoHeute
@@ -383,7 +383,7 @@ Public Class clsListeTGP
   mInfo = Nothing
   ChangeMouse(False)
  End Sub
- Private Sub mInfo_Abbruch()
+ Private Sub mInfo_Abbruch() Handles mInfo.Abbruch
   mCancel = True
  End Sub
 
@@ -412,13 +412,13 @@ Public Class clsListeTGP
    .GridLines = True
    .FullRowSelect = True
    .ButtonsRight = True
-   .ChangeButton(eButtons.btnVorschau, StandardText(StringIDs.crVorschau), "Zeigt eine Seitenansicht des Ausdrucks")
-   .AddCommand(eButtons.btnDrucken, StandardText(StringIDs.crDrucken), "Ausdrucken der Liste auf " & mDevName, False, True, Nothing, Nothing, 0, False)
-   .AddCommand(eButtons.btnBearbeiten, StandardText(StringIDs.crBearbeiten), "Diesen Tilgungsplan bearbeiten", False, True, Nothing, Nothing, 0, False)
+   .ChangeButton(eButtons.btnVorschau, StandardText(StringIDs.Preview), "Zeigt eine Seitenansicht des Ausdrucks")
+   .AddCommand(eButtons.btnDrucken, StandardText(StringIDs.[Print]), "Ausdrucken der Liste auf " & mDevName, False, True, Nothing, Nothing, 0, False)
+   .AddCommand(eButtons.btnBearbeiten, StandardText(StringIDs.Edit), "Diesen Tilgungsplan bearbeiten", False, True, Nothing, Nothing, 0, False)
    ' Editing is offered only for open and newly created plans.
    If mSearchType = eListTyp.tgpErledigteTGP Then .ButtonEnabled(eButtons.btnBearbeiten) = False
    .AddCommand(eButtons.btnRegister, "&Register", "Öffnen dieser Akte im Dienstregister", False, True, Nothing, Nothing, 0, False)
-   .AddCommand(eButtons.btnLoeschen, StandardText(StringIDs.crLoeschen), "Diesen Tilgungsplan löschen", False, True, Nothing, Nothing, 0, False)
+   .AddCommand(eButtons.btnLoeschen, StandardText(StringIDs.[Delete]), "Diesen Tilgungsplan löschen", False, True, Nothing, Nothing, 0, False)
    .AddCommand(eButtons.btnNeueListe, "Neue L&iste", "Eine neue Liste der Tilgungspläne erstellen", False, True, Nothing, Nothing, 0, False)
    .HinweisText = "Klicken Sie auf die Spaltenbezeichnung um die Sortierung zu ändern"
    .Go(GoParams)
@@ -432,7 +432,7 @@ Public Class clsListeTGP
   If Row < 0 Then Row = mListe.Row(Nothing)
   mRow = mListe.GibDatensatz(Row)
   If IsBound(mRow) Then
-   Dim myDRAkte As DRAkte = Register.Akte(eSperren.NurLesen, mRow(0), False, Nothing, False)
+   Dim myDRAkte As DRAkte = Register.Akte(eSperren.DR2, mRow(0), False, Nothing, False)
   End If
  End Sub
 
@@ -494,22 +494,22 @@ Public Class clsListeTGP
     ' 26 where the first row starts. mStartZeile ends up at 17.
     Zeile = 15
 
-    .mm(Zeile, 15, Txt, 12, eWSDruckKonstantenVB6.core_bold)
+    .mm(Zeile, 15, Txt, 12, eWSDruckKonstantenVB6.wsFett)
     Zeile += 6
     mStartZeile = Zeile - 4
 
-    .mm(Zeile, LR, "DR-Nr.", 8, eWSDruckKonstantenVB6.core_left)
-    .mm(Zeile, S2, "Datum", 8, eWSDruckKonstantenVB6.core_left)
-    .mm(Zeile, S3, "Zeitraum", 8, eWSDruckKonstantenVB6.core_left)
-    .mm(Zeile, S4, "Raten", 8, eWSDruckKonstantenVB6.core_left)
-    .mm(Zeile, S5, "Parteien", 8, eWSDruckKonstantenVB6.core_left)
-    .mm(Zeile, RR, "Saldo " & CurrName, 8, eWSDruckKonstantenVB6.core_right)
+    .mm(Zeile, LR, "DR-Nr.", 8, eWSDruckKonstantenVB6.wsLinksbuendig)
+    .mm(Zeile, S2, "Datum", 8, eWSDruckKonstantenVB6.wsLinksbuendig)
+    .mm(Zeile, S3, "Zeitraum", 8, eWSDruckKonstantenVB6.wsLinksbuendig)
+    .mm(Zeile, S4, "Raten", 8, eWSDruckKonstantenVB6.wsLinksbuendig)
+    .mm(Zeile, S5, "Parteien", 8, eWSDruckKonstantenVB6.wsLinksbuendig)
+    .mm(Zeile, RR, "Saldo " & CurrName, 8, eWSDruckKonstantenVB6.wsRechtsbuendig)
     Zeile += 1
 
     .LinieMM(Zeile, 15, Zeile, 195, False, DashStyle.Solid, 30)
     CopyRightDruck(mDrucker, False, 285, Nothing, False, 13)
     Zeile += 4
-    .mm(286, RR, "Seite " & CStr(Seite) & " von " & CStr(AnzahlSeiten), 8, eWSDruckKonstantenVB6.core_right)
+    .mm(286, RR, "Seite " & CStr(Seite) & " von " & CStr(AnzahlSeiten), 8, eWSDruckKonstantenVB6.wsRechtsbuendig)
    End With
 
   End If
@@ -548,14 +548,14 @@ Public Class clsListeTGP
 
    For I = 1 To MaxZeilen
     TextZeile = mListe.GibDatensatz(I - 1)
-    .mm(Zeile, LR, SchoenDR(TextZeile(0)), 8, eWSDruckKonstantenVB6.core_left)
-    .mm(Zeile, S2, DateTo8(TextZeile(1)), 8, eWSDruckKonstantenVB6.core_left)
-    .mm(Zeile, S3, TextZeile(2), 8, eWSDruckKonstantenVB6.core_left)
+    .mm(Zeile, LR, SchoenDR(TextZeile(0)), 8, eWSDruckKonstantenVB6.wsLinksbuendig)
+    .mm(Zeile, S2, DateTo8(TextZeile(1)), 8, eWSDruckKonstantenVB6.wsLinksbuendig)
+    .mm(Zeile, S3, TextZeile(2), 8, eWSDruckKonstantenVB6.wsLinksbuendig)
     .mm(Zeile + 3, S4 - 17, "(" & TextZeile(4) & ")", 8, CType(256, eWSDruckKonstantenVB6))
-    .mm(Zeile, S5 - 2, TextZeile(3), 8, eWSDruckKonstantenVB6.core_right)
-    .mmExt(Zeile, S5, "GL.: " & TextZeile(5), 8, eWSDruckKonstantenVB6.core_left, 0, 81)
-    .mmExt(Zeile + 3, S5, "Sch.: " & TextZeile(6), 8, eWSDruckKonstantenVB6.core_left, 0, 81)
-    .mm(Zeile, RR, TextZeile(7), 8, eWSDruckKonstantenVB6.core_right)
+    .mm(Zeile, S5 - 2, TextZeile(3), 8, eWSDruckKonstantenVB6.wsRechtsbuendig)
+    .mmExt(Zeile, S5, "GL.: " & TextZeile(5), 8, eWSDruckKonstantenVB6.wsLinksbuendig, 0, 81)
+    .mmExt(Zeile + 3, S5, "Sch.: " & TextZeile(6), 8, eWSDruckKonstantenVB6.wsLinksbuendig, 0, 81)
+    .mm(Zeile, RR, TextZeile(7), 8, eWSDruckKonstantenVB6.wsRechtsbuendig)
 
     ' After every 35th row the page's column lines are closed and a new header resets Zeile to 26.
     ' At 7 per row (4 + 3), 35 rows reach about 271, above the footer at 285/286.
@@ -606,10 +606,19 @@ Public Class clsListeTGP
  End Function
 
 
- Public WriteOnly Property Suchbegriff As Object
+ Public WriteOnly Property Suchbegriff As Object Implements iSortHelper.Suchbegriff
   Set(value As Object)
   End Set
  End Property
+
+ ''' <summary>
+ ''' Swaps all columns of the two rows, so each plan stays together.
+ ''' </summary>
+ Public Sub Swap(v1 As Integer, v2 As Integer, ByRef Zusatz As Object) Implements iSortHelper.Swap
+  For ct As Integer = 0 To UBound(mTreffer, 1)
+   clsRtm.Swap(mTreffer(ct, v1), mTreffer(ct, v2))
+  Next
+ End Sub
 
  Private Sub clsListeTGP_DisposeWS(sender As Object, ByRef Cancel As Boolean) Handles Me.DisposeWS
   ' Read back in Assi_AssReady for the next list.
@@ -646,9 +655,9 @@ Public Class clsListeTGP
 
    With .Data(eAssi.ctAnzahlJahre)
     .Hilfe = "Am Anfang des Jahres sollten immer mindestens 2 Jahrgänge ausgewertet werden!"
-    .TypeOfControl = assControlType.acEditfield
+    .TypeOfControl = assControlType.eEditField
     .Caption = "Anzahl &Jahrgänge"
-    .Typ = eEditfieldTypen.efLaenge
+    .Typ = eEditfieldTypen.typZIFFERN
     ' One digit allows at most 9 years. Validation demands at least 1.
     .MaxLength = 1
     .ShowUpDown = True
@@ -656,7 +665,7 @@ Public Class clsListeTGP
    End With
 
    With .Data(eAssi.ctSearchType)
-    .TypeOfControl = assControlType.acOptionbutton
+    .TypeOfControl = assControlType.eOptionButton
     .Caption = "Liste der &offenen Tilgungspläne@Tilgungspläne, welche eine Rate im gewählten Zeitraum haben." &
                "|Liste der e&rledigten Tilgungspläne@Tilgungspläne, welche im gewählten Zeitraum erledigt werden." &
                "|Liste der neu angelegten &Tilgungspläne@Tilgungspläne, welche im gewählten Zeitraum neu angelegt wurden."
@@ -668,15 +677,15 @@ Public Class clsListeTGP
     .FirstControl = True
     .UseWidth = 200
     .Caption = "&Von"
-    .TypeOfControl = assControlType.acComboBox
+    .TypeOfControl = assControlType.eComboBox
     .Data = Monate
     .Result = CStr(mVonMonat)
    End With
 
    With .Data(eAssi.ctVonJahr)
     .SameLine = True
-    .TypeOfControl = assControlType.acEditfield
-    .Typ = eEditfieldTypen.efLaenge
+    .TypeOfControl = assControlType.eEditField
+    .Typ = eEditfieldTypen.typZIFFERN
     .MaxLength = 4
     .Caption = Nothing
     .TitleWidth = 0
@@ -686,15 +695,15 @@ Public Class clsListeTGP
    With .Data(eAssi.ctBisMonat)
     .UseWidth = 200
     .Caption = "&Bis"
-    .TypeOfControl = assControlType.acComboBox
+    .TypeOfControl = assControlType.eComboBox
     .Data = Monate
     .Result = CStr(mBisMonat)
    End With
 
    With .Data(eAssi.ctBisJahr)
     .SameLine = True
-    .TypeOfControl = assControlType.acEditfield
-    .Typ = eEditfieldTypen.efLaenge
+    .TypeOfControl = assControlType.eEditField
+    .Typ = eEditfieldTypen.typZIFFERN
     .MaxLength = 4
     .Caption = Nothing
     .TitleWidth = 0
@@ -703,8 +712,8 @@ Public Class clsListeTGP
 
    With .Data(eAssi.ctSchuldnerName)
     .Hilfe = vbCr & "Soll ein bestimmter Schuldnername enthalten sein?"
-    .TypeOfControl = assControlType.acEditfield
-    .Typ = eEditfieldTypen.efAlpha
+    .TypeOfControl = assControlType.eEditField
+    .Typ = eEditfieldTypen.typALLES
     .Caption = "S&chuldnername"
     .UseWidth = -1
     .MaxLength = 30
@@ -756,7 +765,7 @@ Public Class clsListeTGP
    FillData()
   Else
    WSMsgBox("Es wurden keine den Kriterien entsprechenden Tilgungspläne gefunden.", FRMCAPTION,
-            WSMsgBoxButtons.WSMsgBoxOK, 106, Nothing)
+            WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
    ' With no hits the wizard restarts at the selection page.
    Assi.RestartPage = eAssi.apgStart
   End If

@@ -119,19 +119,19 @@ Public Class clsRTZListe
 
     Private Sub InitAssi()
 
-        mVonJahr = clsRtm.RegLesen(hkCurrentUser, REGKEY, "VonJahr")
-        mBisJahr = clsRtm.RegLesen(hkCurrentUser, REGKEY, "BisJahr")
-        mSuch = clsRtm.RegLesen(hkCurrentUser, REGKEY, "Suchbegriff")
+        mVonJahr = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "VonJahr")
+        mBisJahr = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "BisJahr")
+        mSuch = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Suchbegriff")
 
-        mVonDatum = clsRtm.RegLesen(hkCurrentUser, REGKEY, "VonDatum")
-        mBisDatum = clsRtm.RegLesen(hkCurrentUser, REGKEY, "BisDatum")
+        mVonDatum = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "VonDatum")
+        mBisDatum = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "BisDatum")
 
         ' Defaults to the year in the last four characters of GVDatum, and VonJahr to one year
         ' earlier; e.g. 2024 gives 2023 to 2024.
         If Len(mBisJahr) = 0 Then mBisJahr = Right(Allgemein.GVDatum, 4)
         If Len(mVonJahr) = 0 Then mVonJahr = clsRtm.IntVal(mBisJahr) - 1
 
-        mTyp = clsRtm.IntVal(clsRtm.RegLesen(hkCurrentUser, REGKEY, "Typ"))
+        mTyp = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Typ"))
         ' A missing or zero value falls back to open agreements.
         If mTyp < eRTZTyp.rtzOffene Then mTyp = eRTZTyp.rtzOffene
 
@@ -167,7 +167,7 @@ Public Class clsRTZListe
 
                         With GVDaten.Register
 
-                            Return .Akte(eSperren.sperrKBModul,
+                            Return .Akte(eSperren.DR2,
                                                 Allgemein.MachDRNr6st(
                                                     frmRTZListe.cellText(frmRTZListe.Row(), 0)), False)
 
@@ -200,7 +200,7 @@ Public Class clsRTZListe
 
         ' Read from the installment module's own key, so both share this threshold; zero switches
         ' off the extra minimum check for open agreements.
-        minSaldo = clsRtm.WSVal(clsRtm.RegLesen(hkCurrentUser, clsCommon.PROG_ID & "\Ratenzahlung", "MinSaldo"))
+        minSaldo = clsRtm.WSVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID & "\Ratenzahlung", "MinSaldo"))
 
 
         mInfo = New clsProgress
@@ -210,7 +210,7 @@ Public Class clsRTZListe
             .InfoText = "Ich bearbeite Akte..."
             ' Endless progress because the number of files per year is only known while the year
             ' is being walked.
-            .Go(GoParams, clsProgress.ProgressDialogTyp.dlgAnzeigeUnendlich, "Bearbeitung")
+            .Go(GoParams, clsProgress.ProgressDialogTyp.ProgressBarMarquee, "Bearbeitung")
 
         End With
 
@@ -227,7 +227,7 @@ Public Class clsRTZListe
             ' 100 = 2124 gives "24", and 5 + 100 = 105 gives "05".
             temp = Right$(J + GRENZE, 2)
 
-            K = clsRtm.IntVal(Register.LetzteAkte(eSperren.sperrKBModul, clsRtm.IntVal(temp)))
+            K = clsRtm.IntVal(Register.LetzteAkte(eSperren.DR2, clsRtm.IntVal(temp)))
             If K > 0 Then
 
                 For I = K To 1 Step -1
@@ -237,16 +237,16 @@ Public Class clsRTZListe
                     ' The file key is the running number followed by the year suffix, e.g. 17 &
                     ' "24" gives "1724"; numbers are walked from the last one in that year down to
                     ' 1.
-                    Akte = Register.Akte(eSperren.sperrKBModul, I & temp, True, , True)
+                    Akte = Register.Akte(eSperren.DR2, I & temp, True, , True)
 
-                    If Not Akte Is Nothing AndAlso Akte.Register = eSperren.sperrKBModul Then
+                    If Not Akte Is Nothing AndAlso Akte.Register = eSperren.DR2 Then
 
 
                         With Akte
 
                             If Not mInfo Is Nothing Then mInfo.InfoText = "Ich bearbeite Akte " & .SchoenDRNr
 
-                            If .Fehler = AktenFehler.akteNone Then
+                            If .Fehler = AktenFehler.keinFehler Then
 
                                 ok = False
 
@@ -526,16 +526,16 @@ Public Class clsRTZListe
         RegName = "frmListe" & RegName
 
         frmRTZListe = New frmList(Me, FORMATSTRING,
-                                        "Liste " & TypName & "Ratenzahlungen", True, , True)
+                                        "Liste " & TypName & "Ratenzahlungen", True, False, True)
 
         With frmRTZListe
 
             .RegistryName = RegName
 
-            .ChangeButton(myButtons.btnVorschau, clsRtm.StandardText(StringIDs.stdVorschau), "Vorschau anzeigen")
-            .AddCommand(myButtons.btnDrucken, clsRtm.StandardText(StringIDs.stdDrucken), "Drucken der Liste")
-            .AddCommand(myButtons.btnBearbeiten, clsRtm.StandardText(StringIDs.stdBearbeiten), "Diese Akte mit dem Ratenzahlungsmodul bearbeiten")
-            .AddCommand(myButtons.btnLoeschen, clsRtm.StandardText(StringIDs.stdLoeschen), "Diese Ratenzahlung löschen")
+            .ChangeButton(myButtons.btnVorschau, clsRtm.StandardText(StringIDs.Preview), "Vorschau anzeigen")
+            .AddCommand(myButtons.btnDrucken, clsRtm.StandardText(StringIDs.[Print]), "Drucken der Liste")
+            .AddCommand(myButtons.btnBearbeiten, clsRtm.StandardText(StringIDs.Edit), "Diese Akte mit dem Ratenzahlungsmodul bearbeiten")
+            .AddCommand(myButtons.btnLoeschen, clsRtm.StandardText(StringIDs.[Delete]), "Diese Ratenzahlung löschen")
             .AddCommand(myButtons.btnRegister, "&Register", "Öffnen der Akte im Dienstregister")
             .AddCommand(myButtons.btnNeueListe, "Neue L&iste", "Eine neue Liste der Ratenzahlungen erstellen")
             .SortedExtern = False
@@ -559,15 +559,14 @@ Public Class clsRTZListe
 
         If clsRtm.IsBound(daten) Then
 
-            With clsRtm
 
                 ' The default button is No, so pressing Enter does not delete.
-                If .WSMsgBox("Möchten Sie die Ratenzahlung zu" & _
+                If clsRtm.WSMsgBox("Möchten Sie die Ratenzahlung zu" & _
                             " DR-Nr. " & Gemeinsam.SchoenDR(daten(0)) & _
-                            " wirklich löschen?", .OptText(.StandardText(StringIDs.stdLoeschen)), WSMsgBoxButtons.YesNo, TDStandardIcon.Question, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
+                            " wirklich löschen?", clsRtm.OptText(clsRtm.StandardText(StringIDs.[Delete])), WSMsgBoxButtons.YesNo, TDStandardIcon.Question, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
 
 
-                    akte = Register.Akte(eSperren.sperrKBModul, daten(0))
+                    akte = Register.Akte(eSperren.DR2, daten(0))
 
                     If Not akte Is Nothing Then
 
@@ -591,7 +590,6 @@ Public Class clsRTZListe
 
                 End If
 
-            End With
 
         End If
 
@@ -608,16 +606,16 @@ Public Class clsRTZListe
 
         mPreview = Preview
 
-        mDruckerName = clsRtm.RegLesen(hkCurrentUser, REGKEY, "Drucker")
-        mSchacht = clsRtm.IntVal(clsRtm.RegLesen(hkCurrentUser, REGKEY, "Schacht"))
-        mAnzahlDrucke = clsRtm.IntVal(clsRtm.RegLesen(hkCurrentUser, REGKEY, "Anzahldrucke"))
+        mDruckerName = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+        mSchacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+        mAnzahlDrucke = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahldrucke"))
         ' Any nonzero stored value turns duplex on.
-        mDuplex = clsRtm.IntVal(clsRtm.RegLesen(hkCurrentUser, REGKEY, "Duplexdruck"))
+        mDuplex = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplexdruck"))
 
         ' At least one copy is printed even when nothing is stored.
         If mAnzahlDrucke < 1 Then mAnzahlDrucke = 1
 
-        mPrinterAssi = New clsPrinterAssi("ListeRTZ", False, , , mDruckerName, mSchacht, mAnzahlDrucke, mDuplex)
+        mPrinterAssi = New clsPrinterAssi("ListeRTZ", False, False, False, mDruckerName, mSchacht, mAnzahlDrucke, mDuplex, eNachrichtenVersand.nvDrucken, Nothing)
 
         With mPrinterAssi
 
@@ -658,11 +656,11 @@ Public Class clsRTZListe
                 daten = frmRTZListe.GibDatensatz(j)
 
                 .mm(y, S1, Gemeinsam.SchoenDR(daten(0)))
-                .mmExt(y, S2, daten(1),,,, 50)
-                .mmExt(y, S3, daten(2),,,, 50)
-                .mm(y, S4, daten(3),, Druck.eWSDruckKonstantenVB6.AlignRight)
-                .mm(y, S5, daten(4),, Druck.eWSDruckKonstantenVB6.AlignRight)
-                .mm(y, S6, daten(5),, Druck.eWSDruckKonstantenVB6.AlignRight)
+                .mmExt(y, S2, daten(1), 0, 50)
+                .mmExt(y, S3, daten(2), 0, 50)
+                .mm(y, S4, daten(3), Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(y, S5, daten(4), Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(y, S6, daten(5), Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                 ' A new page starts after the row whose index is a multiple of MAXZEILEN, so the
                 ' first page holds rows 0 to 55. Later pages start at y 27 instead of 31 because
@@ -729,23 +727,23 @@ Public Class clsRTZListe
 
                 ' Page title at the top, two-line column headings at 22 and 25 mm, and the rule at
                 ' 26 mm just above the first row on later pages.
-                .mm(15, 15, kopfzeile, 10, Druck.eWSDruckKonstantenVB6.FontUnderline)
+                .mm(15, 15, kopfzeile, 10, Druck.eWSDruckKonstantenVB6.wsUnterstrichen)
                 .mm(25, S1, "DR-Nr.")
                 .mm(25, S2, "Gläubiger")
                 .mm(25, S3, "Schuldner")
-                .mm(22, S4, "Forderung", , Druck.eWSDruckKonstantenVB6.AlignRight)
-                .mm(25, S4, clsCommon.CurrName, , Druck.eWSDruckKonstantenVB6.AlignRight)
-                .mm(22, S5, "letzter", , Druck.eWSDruckKonstantenVB6.AlignRight)
-                .mm(25, S5, " Saldo am", , Druck.eWSDruckKonstantenVB6.AlignRight)
-                .mm(22, S6, "nächster Zahl-", , Druck.eWSDruckKonstantenVB6.AlignRight)
-                .mm(25, S6, "ungstermin", , Druck.eWSDruckKonstantenVB6.AlignRight)
+                .mm(22, S4, "Forderung", Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(25, S4, clsCommon.CurrName, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(22, S5, "letzter", Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(25, S5, " Saldo am", Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(22, S6, "nächster Zahl-", Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(25, S6, "ungstermin", Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 .LinieMM(26, S1, 26, S6)
 
                 text = "Seite " & Seite & " von " & mAnzahlSeiten
 
                 .mm(272, S1, text)
 
-                CopyRightDruck(mDrucker)
+                CopyRightDruck(mDrucker, False)
 
             End With
 
@@ -771,18 +769,27 @@ Public Class clsRTZListe
 
             With frmRTZListe
 
-                .Statustext(wsIcons.eIcons.wsiInfo) = text & " sortiert nach " & Chr$(34) _
-                    & .ColumnText(mSortColumn) & Chr$(34)
+                .Statustext(wsIcons.eIcons.INFORMATION) = text & " sortiert nach " & Chr(34) _
+                    & .ColumnText(mSortColumn) & Chr(34)
 
             End With
 
         End If
     End Sub
 
-    Public WriteOnly Property Suchbegriff As Object
+    Public WriteOnly Property Suchbegriff As Object Implements iSortHelper.Suchbegriff
         Set(value As Object)
         End Set
     End Property
+
+    ''' <summary>
+    ''' Swaps all six columns of the two rows, so each agreement stays together.
+    ''' </summary>
+    Public Sub Swap(v1 As Integer, v2 As Integer, ByRef Zusatz As Object) Implements iSortHelper.Swap
+        For ct As Integer = 0 To UBound(mDaten, 1)
+            clsRtm.Swap(mDaten(ct, v1), mDaten(ct, v2))
+        Next
+    End Sub
 
     ''' <summary>
     ''' Column 0 compares by OrdNummer, columns 1 and 2 as strings, column 3 as a number via WSVal,
@@ -904,7 +911,6 @@ Public Class clsRTZListe
 
                 Case myButtons.btnRegister
 
-                    With clsRtm
 
                         If frmRTZListe.Row() > 0 Then
 
@@ -915,7 +921,7 @@ Public Class clsRTZListe
 
                             ' The last two characters of the 6-digit number are cut off, and the
                             ' remaining number must be positive before the register is opened.
-                            If .IntVal(Left(drnr, Len(drnr) - 2)) > 0 Then
+                            If clsRtm.IntVal(Left(drnr, Len(drnr) - 2)) > 0 Then
 
                                 WSStart.CallProgID(91221, "/Seite:Ford /DRNr:" & drnr)
 
@@ -923,7 +929,6 @@ Public Class clsRTZListe
 
                         End If
 
-                    End With
 
                 Case myButtons.btnNeueListe
 
@@ -1008,7 +1013,7 @@ Public Class clsRTZListe
 
                     With .Data(1)
 
-                        .TypeOfControl = assControlType.assOptionButtons
+                        .TypeOfControl = assControlType.eOptionButton
                         .Caption = "Liste der &offenen Ratenzahlungen|" & _
                             "Liste der &erledigten Ratenzahlungen|" & _
                             "A&lle Ratenzahlungen"
@@ -1018,9 +1023,9 @@ Public Class clsRTZListe
 
                     With .Data(2)
 
-                        .TypeOfControl = assControlType.assEditField
+                        .TypeOfControl = assControlType.eEditField
                         .MaxLength = 4
-                        .Typ = eEditfieldTypen.editLong
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .ShowUpDown = True
                         .Decimals = 0
                         .Caption = "&Von Jahr"
@@ -1030,8 +1035,8 @@ Public Class clsRTZListe
 
                     With .Data(3)
 
-                        .TypeOfControl = assControlType.assEditField
-                        .Typ = eEditfieldTypen.editLong
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .ShowUpDown = True
                         .MaxLength = 4
                         .Decimals = 0
@@ -1043,9 +1048,9 @@ Public Class clsRTZListe
                     With .Data(4)
 
                         .Hilfe = vbCr & "In der Adresse d. Schuldn. muss folgender Begriff enthalten sein:"
-                        .TypeOfControl = assControlType.assEditField
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "S&uchbegriff"
-                        .Typ = eEditfieldTypen.editString
+                        .Typ = eEditfieldTypen.typALLES
                         .MaxLength = 30
                         .UseWidth = True
                         .Result = mSuch
@@ -1055,9 +1060,9 @@ Public Class clsRTZListe
                     With .Data(5)
 
                         .Hilfe = vbCr & "In welchem Bereich soll der nächste Zahlungstermin liegen?"
-                        .TypeOfControl = assControlType.assEditField
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "V&on Datum"
-                        .Typ = eEditfieldTypen.editDate
+                        .Typ = eEditfieldTypen.typDATUM
                         .MaxLength = 8
 
                         .Result = mVonDatum
@@ -1066,8 +1071,8 @@ Public Class clsRTZListe
 
                     With .Data(6)
 
-                        .TypeOfControl = assControlType.assEditField
-                        .Typ = eEditfieldTypen.editDate
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typDATUM
                         .MaxLength = 8
                         .Caption = "B&is Datum"
                         .Result = mBisDatum
@@ -1105,23 +1110,22 @@ Public Class clsRTZListe
 
     Private Sub Assi_AssReady() Handles Assi.AssReady
 
-        With clsRtm
 
             ' The criteria are stored before the search, so they are remembered even when the
             ' search is cancelled.
-            .RegSchreiben(hkCurrentUser, REGKEY, "Typ", CInt(mTyp))
-            .RegSchreiben(hkCurrentUser, REGKEY, "VonJahr", mVonJahr)
-            .RegSchreiben(hkCurrentUser, REGKEY, "BisJahr", mBisJahr)
-            .RegSchreiben(hkCurrentUser, REGKEY, "Suchbegriff", mSuch)
-            .RegSchreiben(hkCurrentUser, REGKEY, "VonDatum", mVonDatum)
-            .RegSchreiben(hkCurrentUser, REGKEY, "BisDatum", mBisDatum)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Typ", CInt(mTyp))
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "VonJahr", mVonJahr)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "BisJahr", mBisJahr)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Suchbegriff", mSuch)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "VonDatum", mVonDatum)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "BisDatum", mBisDatum)
 
             ' mBreak is reset before and after the search so that a cancel affects only the
             ' running pass.
             mBreak = False
 
-            mSortColumn = .IntVal(.RegLesen(hkCurrentUser, REGKEY, "SortColumn"))
-            mSortOrder = .IntVal(.RegLesen(hkCurrentUser, REGKEY, "SortOrder"))
+            mSortColumn = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SortColumn"))
+            mSortOrder = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SortOrder"))
             ' SortOrder.None (0), a missing value or anything out of range falls back to
             ' ascending.
             If mSortOrder < SortOrder.Ascending OrElse mSortOrder > SortOrder.Descending Then _
@@ -1133,7 +1137,6 @@ Public Class clsRTZListe
 
             mBreak = False
 
-        End With
 
     End Sub
 
@@ -1153,7 +1156,7 @@ Public Class clsRTZListe
     Private Sub mPrinterAssi_Preview(DevName As String, Schacht As Int32, Duplex As Boolean) Handles mPrinterAssi.Preview
 
         ' A preview always uses one copy and no recipient.
-        mPrinterAssi_Ready(DevName, Schacht, True, 1, Duplex, "", eNachrichtenVersand.nvNone)
+        mPrinterAssi_Ready(DevName, Schacht, True, 1, Duplex, "", eNachrichtenVersand.nvDrucken)
 
     End Sub
 
@@ -1165,7 +1168,6 @@ Public Class clsRTZListe
 
     Private Sub frmRTZListe_KeyDown(sender As Object, e As KeyEventArgs) Handles frmRTZListe.KeyDown
 
-        With clsRtm
 
             Select Case e.KeyCode
 
@@ -1176,7 +1178,6 @@ Public Class clsRTZListe
 
             End Select
 
-        End With
 
     End Sub
 

@@ -27,7 +27,7 @@ Public Class clsSEPALastschrift
    ''' <summary>
    ''' A new direct debit is Final until the sequence type is set otherwise.
    ''' </summary>
-   Private mSequenceTyp As GVDaten.Enums.eSEPASequenceType = GVDaten.Enums.eSEPASequenceType.Final
+   Private mSequenceTyp As GVDaten.Enums.eSEPASequenceType = GVDaten.Enums.eSEPASequenceType.seqFNAL
    Private mExpresslastschrift As Boolean
 
    ''' <summary>

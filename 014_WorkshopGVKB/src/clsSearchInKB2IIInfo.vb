@@ -241,7 +241,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                     ' False and mAkte keeps its previous value.
                     If InStr(1, S, "J") = 0 AndAlso InStr(1, S, "S") = 0 Then
                         Status = Tally(S, "I")
-                        If Status = eSperren.Nein Then Status = eSperren.Ja
+                        If Status = eSperren.Undefined Then Status = eSperren.DR2
                         ' Only the text after the first space is the number, which drops the
                         ' "DR-" and "I" prefix written by mSuchIndex_Action.
                         P = InStr(1, S, " ")
@@ -249,7 +249,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                         S = MachDRNr6st(S)
                         mAkte = Register.Akte(Status, S, False)
                         If mAkte IsNot Nothing Then
-                            GetObjectData = (mAkte.Fehler = eAktenFehler.Nein)
+                            GetObjectData = (mAkte.Fehler = Enums.AktenFehler.keinFehler)
                         End If
                     End If
 
@@ -281,7 +281,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
 
     Private Function InitAssi() As Boolean
         'Erstmal überprüfen, ob Kassenbücher da sind...
-        mTyp = CType(RegLesen(RegistryKeyTyp.Workshop, REGKEY, "Typ"), eSuchTyp)
+        mTyp = CType(IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Typ")), eSuchTyp)
         ' Clamps the stored value to the five search types, so a missing or zero registry
         ' entry starts with the DR-Nr search.
         If mTyp < eSuchTyp.sDRNr Then
@@ -289,12 +289,12 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
         ElseIf mTyp > eSuchTyp.sVermerk Then
             mTyp = eSuchTyp.sVermerk
         End If
-        mIndex = IntVal(RegLesen(RegistryKeyTyp.Workshop, REGKEY, "Index"))
+        mIndex = IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Index"))
         ' 0 means nothing was stored. Both this value and the database index below are 1-based
         ' wizard selections.
         If mIndex = 0 Then mIndex = 1
-        mSuchBegriff = RegLesen(RegistryKeyTyp.Workshop, REGKEY, "Suchbegriff")
-        mKBListIndex = IntVal(RegLesen(RegistryKeyTyp.Workshop, REGKEY, "KBIndex"))
+        mSuchBegriff = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Suchbegriff")
+        mKBListIndex = IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "KBIndex"))
         If mKBListIndex = 0 Then mKBListIndex = 1
         GetAllFolders(MakePath(App_DataDir), "KB2*.DBD", mKBDBs)
         InitAssi = IsBound(mKBDBs)
@@ -371,7 +371,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                     With .Data(eAssi.ctListe)
                         .Hilfe = "V&erfügbare Datenbanken"
                         .UseHeight = 85
-                        .TypeOfControl = assControlType.ctlList
+                        .TypeOfControl = assControlType.eListBox
                         .Data = mKBDBs
                         ' 1-based index of the preselected database, taken from the registry
                         ' or from KBNAME.
@@ -381,7 +381,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
 
                     With .Data(eAssi.ctSortierung)
                         .Hilfe = "Wählen Sie die Sortierung der Ausgabe"
-                        .TypeOfControl = assControlType.ctlOptionGroup
+                        .TypeOfControl = assControlType.eOptionButton
                         ' Option 1 sorts by KB number and option 2 by DR number.
                         ' AssSaveResults maps them to record indexes 0 and 3.
                         .Caption = "Sortiert nach &KB-Nummer|" &
@@ -392,7 +392,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
 
                     With .Data(eAssi.ctSuchOption)
                         .Hilfe = "Wählen Sie eine Suchoption aus"
-                        .TypeOfControl = assControlType.ctlOptionGroup
+                        .TypeOfControl = assControlType.eOptionButton
                         .Columns = 2
                         ' The option order must follow eSuchTyp from sDRNr to sVermerk,
                         ' because the selection is read back as the enum value.
@@ -408,8 +408,8 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                         .UseWidth = -1
                         .Hilfe = "Geben Sie einen Suchbegriff ein"
                         .Caption = "S&uchbegriff"
-                        .TypeOfControl = assControlType.ctlEdit
-                        .Typ = eEditfieldTypen.ET_STRING
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typALLES
                         .Result = mSuchBegriff
                         .FirstControl = True
                     End With
@@ -428,10 +428,10 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
         mIsReady = True
         ' Settings are saved before mSuchBegriff is normalised, so the registry keeps the term
         ' exactly as entered.
-        RegSchreiben(RegistryKeyTyp.Workshop, REGKEY, "Typ", CType(mTyp, Integer))
-        RegSchreiben(RegistryKeyTyp.Workshop, REGKEY, "Index", mIndex)
-        RegSchreiben(RegistryKeyTyp.Workshop, REGKEY, "Suchbegriff", mSuchBegriff)
-        RegSchreiben(RegistryKeyTyp.Workshop, REGKEY, "KBIndex", mKBListIndex)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Typ", CType(mTyp, Integer))
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Index", mIndex)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Suchbegriff", mSuchBegriff)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "KBIndex", mKBListIndex)
         Select Case mTyp
             Case eSuchTyp.sDRNr
                 ' Normalised the same way as the record numbers in mSuchIndex_Action, which
@@ -441,10 +441,10 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                 ' Only a DR-Nr search whose case file loads without error sets a document
                 ' path.
                 mDokuPfad = Nothing
-                mAkte = Register.Akte(eSperren.Ja, mSuchBegriff)
+                mAkte = Register.Akte(eSperren.DR2, mSuchBegriff)
                 If mAkte IsNot Nothing Then
                     With mAkte
-                        If .Fehler = eAktenFehler.Nein Then mDokuPfad = .DocPath
+                        If .Fehler = Enums.AktenFehler.keinFehler Then mDokuPfad = .DocPath
                     End With
                 End If
 
@@ -500,7 +500,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                 With mSuchIndex
                     mCounter = 0
                     mAnzahl = .Count
-                    .ActionLoop()
+                    .ActionLoop(Nothing, Nothing, False, Nothing)
 
                 End With
                 ' Setting the WithEvents field to Nothing detaches its handlers.
@@ -583,14 +583,14 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
 
     Private Sub DruckAssi_AssLoadPage(Page As Integer, ByRef Titel As String, ByRef Hilfe As String) Handles DruckAssi.AssLoadPage
         With DruckAssi
-            .Symbol = WSIcons.eIcons.Icon_7
+            .Symbol = WSIcons.eIcons.SUCHEN
             Select Case Page
                 Case eAssi.pgEinstellungen
                     Titel = "Wählen Sie einen Drucker aus"
                     .Elemente = 2
                     .CreateWSPrinter(eAssi.ctPrinter, mDevName, mSchacht, mAnzahlDrucke, True, mDuplex, True, mDokumentation, , "Drucker- und Schachtwahl")
                     With .Data(eAssi.ctSummierung)
-                        .TypeOfControl = assControlType.ctlCheckBox
+                        .TypeOfControl = assControlType.eChkBox
                         .Caption = "&Summierung der einzelnen Spalten drucken"
                         If mDruckSumme Then
                             .Result = "1"
@@ -603,9 +603,9 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
     End Sub
 
     Private Sub DruckAssi_AssReady() Handles DruckAssi.AssReady
-        RegSchreiben(RegistryKeyTyp.Workshop, REGKEY, "Drucker", mDevName)
-        RegSchreiben(RegistryKeyTyp.Workshop, REGKEY, "Schacht", mSchacht)
-        RegSchreiben(RegistryKeyTyp.Workshop, REGKEY, "Duplex", mDuplex)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex", mDuplex)
         BoolOption(REGKEY, "DruckSumme") = mDruckSumme
         BoolOption(REGKEY, "Dokumentation") = mDokumentation
         DruckeListe()
@@ -646,10 +646,10 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
             Dim P As Integer = InStr(1, DRNr, "I")
             Dim Status As eSperren
             If P > 0 Then
-                Status = eSperren.Ja
+                Status = eSperren.DR1
                 DRNr = Replace(Replace(DRNr, "I", Nothing), "-", Nothing)
             Else
-                Status = eSperren.Nein
+                Status = eSperren.Undefined
             End If
 
             DRNr = MachDRNr6st(DRNr)
@@ -665,7 +665,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                             .NoRecordSearch = True
                             .Lesen(Status, DRNr)
                             With mAkte
-                                If .Fehler = eAktenFehler.Nein Then
+                                If .Fehler = Enums.AktenFehler.keinFehler Then
                                     If mTyp = eSuchTyp.sSchuldner Then
                                         ' Debtors are 1-based. The first debtor whose "Name1,
                                         ' Name2" contains the term is the one shown.
@@ -714,7 +714,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                             ' shown without a status mark.
                             If Len(DRNr) = 0 Then
                                 DRNr = .Fields(3)
-                                Status = eSperren.Nein
+                                Status = eSperren.Undefined
                             End If
                             Exit For
                         End If
@@ -726,12 +726,12 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                     mDaten(0, mCounter) = Adr
                     mDaten(1, mCounter) = Glaeub
                 End If
-                If Status = eSperren.Ja Then
+                If Status = eSperren.DR1 Then
                     ' The result is "DR-", one "I" per unit of Status, a space, then the
                     ' formatted number. GetObjectData and ShowAkte parse this text back by
                     ' counting "I"s and stripping "DR-" and spaces.
                     DRNr = "DR-" & New String("I", Status) & " " & MachDRNr6st(DRNr, True)
-                ElseIf Status = eSperren.Nein Then
+                ElseIf Status = eSperren.Undefined Then
                     DRNr = MachDRNr6st(DRNr, True)
                 End If
 
@@ -785,7 +785,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
         WSStart.ChangeMouse(True)
         If mInfo Is Nothing Then
             mInfo = New clsProgress()
-            mInfo.Go(, clsProgress.ProgressDialogTyp.ktOnTopNonCancelable, , "Ich bearbeite...")
+            mInfo.Go(GoParams, clsProgress.ProgressDialogTyp.Info, , "Ich bearbeite...")
         End If
         mBreak = False
         If mTyp = eSuchTyp.sSchuldner OrElse mTyp = eSuchTyp.sGlaeubiger Then
@@ -836,7 +836,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                 Format = FORMATSTRINGSCH
                 mKorr = 2
         End Select
-        mListe = New frmList(Me, Format, FRMCAPTION & Titel, True, False)
+        mListe = New frmList(Me, Format, FRMCAPTION & Titel, True, False, True)
         With mListe
             ' The search type ends the registry name, so each column layout keeps its own
             ' stored list settings.
@@ -845,12 +845,12 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
             .FullRowSelect = True
             .CheckBoxes = True
             .HideButton(myButtons.btnOk)
-            .AddCommand(myButtons.btnVorschau, StandardText(StringIDs.MSG_0000101), "Liste in der Seitenansicht ansehen")
-            .AddCommand(myButtons.btnDrucken, StandardText(StringIDs.MSG_0000100), "Liste ausdrucken")
+            .AddCommand(myButtons.btnVorschau, StandardText(StringIDs.Preview), "Liste in der Seitenansicht ansehen")
+            .AddCommand(myButtons.btnDrucken, StandardText(StringIDs.[Print]), "Liste ausdrucken")
             .AddCommand(myButtons.btnAbwaehlen, "&- Alle abwählen", "Markierung bei allen Einträgen entfernen")
             .AddCommand(myButtons.btnAuswaehlen, "&+ Alle wählen", "Alle Einträge wählen")
             .AddCommand(myButtons.btnNeueSuche, "Neue Suche", "Startet den Assistenten erneut um eine neue Suche in der KB-II-Infodatenbank durchzuführen")
-            .AddCommand(myButtons.btnBuchungZeigen, StandardText(StringIDs.MSG_0000122), "Zeigt die Kassenbuch-II-Buchung in einem Fenster an")
+            .AddCommand(myButtons.btnBuchungZeigen, StandardText(StringIDs.Show), "Zeigt die Kassenbuch-II-Buchung in einem Fenster an")
             .AddCommand(myButtons.btnRegister, "&Register", "Zeigt die Akte im entsprechenden Eingabefenster an")
 
             .MitSuchen = True
@@ -903,10 +903,10 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
     End Sub
 
     Private Sub InitDruckAssi()
-        mDevName = RegLesen(RegistryKeyTyp.Workshop, REGKEY, "Drucker")
-        mSchacht = IntVal(RegLesen(RegistryKeyTyp.Workshop, REGKEY, "Schacht"))
-        mDuplex = (IntVal(RegLesen(RegistryKeyTyp.Workshop, REGKEY, "Duplex")) <> 0)
-        mAnzahlDrucke = IntVal(RegLesen(RegistryKeyTyp.Workshop, REGKEY, "Anzahl"))
+        mDevName = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+        mSchacht = IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+        mDuplex = (IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex")) <> 0)
+        mAnzahlDrucke = IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahl"))
         mDruckSumme = BoolOption(REGKEY, "DruckSumme")
         mDokumentation = BoolOption(REGKEY, "Dokumentation")
         ' A missing stored count becomes one copy.
@@ -989,7 +989,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                     .JobName = LISTCAPTION
                     .PageOrientation = ePageOrientation.Portrait
                     If Len(mDokuPfad) > 0 Then
-                        .Copytype = Druck.eCopyTypes.Dokumentation
+                        .Copytype = Druck.eCopyTypes.CopyToPDF
                         .DocPath = mDokuPfad
                     End If
                     PrintHeader(J0)
@@ -1034,25 +1034,25 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                                     For J = 0 To UBound(M)
                                         Select Case J
                                             Case 0
-                                                .mmExt(J0, mSpalten(J), M(J), 8, 0, , mSpalten(J + 1) - mSpalten(J) - 1)
+                                                .mmExt(J0, mSpalten(J), M(J), 8, 0, 0, mSpalten(J + 1) - mSpalten(J) - 1)
                                             Case 1
-                                                .mmExt(J0, mSpalten(J) + 1, M(J), 8, , , mSpalten(J + 1) - mSpalten(J) - 1)
+                                                .mmExt(J0, mSpalten(J) + 1, M(J), 8, Druck.eWSDruckKonstantenVB6.NotDefined, 0, mSpalten(J + 1) - mSpalten(J) - 1)
                                             ' 3 + LoopStart is 2 without name columns and 4 with
                                             ' them. So either Datum alone, or DR-Nr, KB-II-Nr
                                             ' and Datum, are right-aligned against the next
                                             ' column's left edge.
                                             Case 2 To 3 + LoopStart
-                                                .mm(J0, mSpalten(J + 1) - 1, M(J), 8, ePageAlignment.Right)
+                                                .mm(J0, mSpalten(J + 1) - 1, M(J), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                                             ' The last column (Vermerk) may run up to the right
                                             ' margin RR.
                                             Case UBound(M)
-                                                .mmExt(J0, mSpalten(J) + 1, M(J), 8, , , RR - mSpalten(J))
+                                                .mmExt(J0, mSpalten(J) + 1, M(J), 8, Druck.eWSDruckKonstantenVB6.NotDefined, 0, RR - mSpalten(J))
 
                                             Case Else
                                                 ' Amount columns are reparsed and formatted with
                                                 ' Curr_Digits before printing.
-                                                .mm(J0, mSpalten(J + 1) - 1, WSStr(WSVal(M(J)), Curr_Digits, True), 8, ePageAlignment.Right)
+                                                .mm(J0, mSpalten(J + 1) - 1, WSStr(WSVal(M(J)), Curr_Digits, True), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                         End Select
 
                                     Next
@@ -1101,12 +1101,12 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                             PrintHeader(Zeile)
 
                         End If
-                        .mm(Zeile, LR, "Summe", 8, ePageAlignment.Left)
+                        .mm(Zeile, LR, "Summe", 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                         ' mSpalten(4 + mKorr) is the right edge of the Eingezahlt column, so
                         ' each total is right-aligned under its own column.
-                        .mm(Zeile, mSpalten(4 + mKorr) - 1, WSStr(mSumEingezahlt, Curr_Digits, True), 8, 1 + ePageAlignment.Right)
-                        .mm(Zeile, mSpalten(5 + mKorr) - 1, WSStr(mSumKosten, Curr_Digits, True), 8, 1 + ePageAlignment.Right)
-                        .mm(Zeile, mSpalten(6 + mKorr) - 1, WSStr(mSumAusgezahlt, Curr_Digits, True), 8, 1 + ePageAlignment.Right)
+                        .mm(Zeile, mSpalten(4 + mKorr) - 1, WSStr(mSumEingezahlt, Curr_Digits, True), 8, 1 + Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(Zeile, mSpalten(5 + mKorr) - 1, WSStr(mSumKosten, Curr_Digits, True), 8, 1 + Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(Zeile, mSpalten(6 + mKorr) - 1, WSStr(mSumAusgezahlt, Curr_Digits, True), 8, 1 + Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                     End If
 
@@ -1116,7 +1116,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                 ' Each call prints one page footer and counts one page, so it must run exactly
                 ' once per page, including the last.
                 mSeite += 1
-                .mm(194, RR, "Seite " & mSeite, 8, ePageAlignment.Right)
+                .mm(194, RR, "Seite " & mSeite, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             End With
         End If
     End Sub
@@ -1128,8 +1128,8 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                 ' LR. So the title starts at 15 mm, the dashed rule sits at 17, headers at 21,
                 ' the second rule at 22, and the first row at 26.
                 Zeile = mSpalten(eSuchTyp.sKein)
-                .mm(Zeile, mSpalten(eSuchTyp.sKein), LISTCAPTION & " (alle Beträge in " & mWaehrungsText & ")", 12, ePageAlignment.Left)
-                .mm(Zeile, RR, "Suchbegriff: " & mSuchBegriff, 12, 1 + ePageAlignment.Right)
+                .mm(Zeile, mSpalten(eSuchTyp.sKein), LISTCAPTION & " (alle Beträge in " & mWaehrungsText & ")", 12, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+                .mm(Zeile, RR, "Suchbegriff: " & mSuchBegriff, 12, 1 + Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 Zeile += 2
                 .LinieMM(Zeile, LR, Zeile, RR, False, CType(-1, Drawing2D.DashStyle))
                 Zeile += 4

@@ -24,7 +24,7 @@ Public Class clsShowKBIIBuchung
    ''' <summary>
    ''' Returns Nothing for an unknown type, or for "AKTE" when no booking is set.
    ''' </summary>
-   Default Public ReadOnly Property [Object](ByVal ObjType As String) As Object
+   Default Public Overrides ReadOnly Property [Object](ByVal ObjType As String) As Object
       Get
          Dim ret As Object = Nothing
          Dim DRNr As String
@@ -42,14 +42,14 @@ Public Class clsShowKBIIBuchung
                      ret = Allgemein.Register.Akte(CType(1, eSperren),
                                                     DRNr,
                                                     False,
-                                                    AktenFehler.afKeinFehler,
+                                                    AktenFehler.keinFehler,
                                                     False
                                                     )
                   ElseIf Left(DRNr, 1) <> "S" Then
                      ret = Allgemein.Register.Akte(CType(2, eSperren),
                                                    DRNr,
                                                    False,
-                                                   AktenFehler.afKeinFehler,
+                                                   AktenFehler.keinFehler,
                                                    False
                                                    )
                   End If

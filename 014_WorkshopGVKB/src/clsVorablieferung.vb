@@ -87,26 +87,26 @@ Public Class clsVorablieferung
          .MussBank = True
 
          With .Adresse
-            .Name1 = Abrechnung(eAbrechnung.Auftraggeber_Name1)
-            .Name2 = Abrechnung(eAbrechnung.Auftraggeber_Name2)
-            .Strasse = Abrechnung(eAbrechnung.Auftraggeber_Strasse)
-            .PLZOrt = Abrechnung(eAbrechnung.Auftraggeber_PLZOrt)
-            ÜbergebenesKonto = Abrechnung(eAbrechnung.Auftraggeber_EigeneBankkontonummer)
-            .Bank = Abrechnung(eAbrechnung.Auftraggeber_EigeneBank)
-            ÜbergebeneBLZ = Abrechnung(eAbrechnung.Auftraggeber_EigeneBankleitzahl)
+            .Name1 = Abrechnung(eAbrechnung.abrADRESSEGKASSE)
+            .Name2 = Abrechnung(eAbrechnung.abrADRESSEGKASSEN2)
+            .Strasse = Abrechnung(eAbrechnung.abrADRESSEGKASSESTRASSE)
+            .PLZOrt = Abrechnung(eAbrechnung.abrADRESSEGKASSEPLZORT)
+            ÜbergebenesKonto = Abrechnung(eAbrechnung.abrADRESSEGKASSEKONTO)
+            .Bank = Abrechnung(eAbrechnung.abrADRESSEGKASSEBANK)
+            ÜbergebeneBLZ = Abrechnung(eAbrechnung.abrADRESSEGKASSEBLZ)
             ' IBAN and BIC are derived only when both account number and bank code are numeric.
             ' Otherwise the stored values are taken as IBAN and BIC directly.
             If IsNumeric(ÜbergebenesKonto) AndAlso IsNumeric(ÜbergebeneBLZ) Then
                .IBAN = Banken.IBAN(ÜbergebeneBLZ, ÜbergebenesKonto, False)
                .BIC = Banken.BIC(ÜbergebeneBLZ)
             Else
-               .IBAN = Abrechnung(eAbrechnung.Auftraggeber_EigeneBankkontonummer)
-               .BIC = Abrechnung(eAbrechnung.Auftraggeber_EigeneBankleitzahl)
+               .IBAN = Abrechnung(eAbrechnung.abrADRESSEGKASSEKONTO)
+               .BIC = Abrechnung(eAbrechnung.abrADRESSEGKASSEBLZ)
             End If
-            .Az = Abrechnung(eAbrechnung.Aktenzeichen_Intern)
+            .Az = Abrechnung(eAbrechnung.abrKASSENZEICHEN)
             ' The internal file number is preferred. The court file number is used only when it is
             ' empty.
-            If Len(.Az) = 0 Then .Az = Abrechnung(eAbrechnung.Vollstreckungsgericht_AZ)
+            If Len(.Az) = 0 Then .Az = Abrechnung(eAbrechnung.abrVOLLSTRBEZIRK)
          End With
 
       End With
@@ -137,7 +137,7 @@ Public Class clsVorablieferung
          WSMsgBox("Es sind nicht genügend Gebühren eingenommen worden," & vbCr &
                   "um eine Vorablieferung durchführen zu können.",
                   MYNAME,
-                  WSMsgBoxButtons.vbOKOnly,
+                  WSMsgBoxButtons.OKOnly,
                   CType(106, TDStandardIcon),
                   Nothing)
       End If
@@ -223,9 +223,9 @@ Public Class clsVorablieferung
                .Elemente = 4 + AdressHelper.Elemente
                With .Data(1)
                   .Hilfe = "Sie können den angezeigten Betrag manuell verändern!"
-                  .TypeOfControl = assControlType.EditField
+                  .TypeOfControl = assControlType.eEditField
                   .Caption = "Betrag"
-                  .Typ = eEditfieldTypen.Currency
+                  .Typ = eEditfieldTypen.typWERT
                   .MaxLength = 9
                   .Decimals = 2
                   If mGebuehrenanteil > 0 Then
@@ -236,15 +236,15 @@ Public Class clsVorablieferung
                End With
 
                With .Data(2 + AdressHelper.Elemente)
-                  .TypeOfControl = assControlType.EditField
+                  .TypeOfControl = assControlType.eEditField
                   .Caption = "&Vermerk"
-                  .Typ = eEditfieldTypen.Editfeld
+                  .Typ = eEditfieldTypen.typALLES
                   .MaxLength = 27
                   .Result = mVermerk
                End With
 
                With .Data(3 + AdressHelper.Elemente)
-                  .TypeOfControl = assControlType.CheckBox
+                  .TypeOfControl = assControlType.eChkBox
                   .Caption = "Ersatzbeleg drucken"
                   .UseLeft = Assi.EditTitleWidth
                   .Result = If(mErsatzBeleg, "1", "0")
@@ -319,7 +319,7 @@ Public Class clsVorablieferung
             ' The count is read after the new transfer was added, so it includes this entry.
             Allgemein.DruckeUeberweisung(DruckAuftrag,
                                          mAdresse,
-                                         eSperren.ssKeineAkte,
+                                         eSperren.Undefined,
                                          Nothing,
                                          30,
                                          20,
@@ -335,7 +335,7 @@ Public Class clsVorablieferung
 
             ' The user's name and job title are added in bold, size 12, before printing.
             .mm(20, 20, Allgemein.Anwender.Name & ", " & Allgemein.Anwender.Dienstbezeichnung,
-               12, Druck.eWSDruckKonstantenVB6.wsBold
+               12, Druck.eWSDruckKonstantenVB6.wsFett
                )
             .Print(WSStart.IstIde, -1)
          End With

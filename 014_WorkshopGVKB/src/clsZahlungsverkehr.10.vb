@@ -34,7 +34,7 @@ Partial Public Class clsZahlungsverkehr
                             .Elemente = 4
 
                             With .Data(1)
-                                .TypeOfControl = Declarations.assControlType.List
+                                .TypeOfControl = Declarations.assControlType.eListBox
                                 If AnzahlKonten = 1 Then
                                     .Caption = "Konto " & Anwender.Konto(1) & " bei " & Anwender.Bank(1)
                                 Else
@@ -50,14 +50,14 @@ Partial Public Class clsZahlungsverkehr
                             End With
 
                             With .Data(2)
-                                .TypeOfControl = Declarations.assControlType.Drucker
+                                .TypeOfControl = Declarations.assControlType.ePrinter
                                 .Hilfe = "Wählen Sie den Drucker und den Papiereinzug aus"
                                 .Result = Druckername
                                 .Result2 = Schacht
                             End With
 
                             With .Data(3)
-                                .TypeOfControl = Declarations.assControlType.Checkbox
+                                .TypeOfControl = Declarations.assControlType.eChkBox
                                 .Caption = "Duple&xdruck"
                                 ' Any positive Duplex value shows as checked, so "1" and "0"
                                 ' are the only values the checkbox receives.
@@ -69,13 +69,13 @@ Partial Public Class clsZahlungsverkehr
                             End With
 
                             With .Data(4)
-                                .TypeOfControl = Declarations.assControlType.Editfeld
+                                .TypeOfControl = Declarations.assControlType.eEditField
                                 .Caption = "An&zahl der Drucke"
                                 .Hilfe = "Geben Sie die Anzahl der Drucke ein"
                                 ' One character of digits limits the number of copies to 0
                                 ' through 9.
                                 .MaxLength = 1
-                                .Typ = Declarations.eEditfieldTypen._Zahlen
+                                .Typ = Declarations.eEditfieldTypen.typZIFFERN
                                 ' Cheque and courier lists each keep their own copy count, and
                                 ' the count shown matches the active list type.
                                 If mListenTyp = eZahlVerkTyp.zScheckEinreicher Then
@@ -99,7 +99,7 @@ Partial Public Class clsZahlungsverkehr
                             .Elemente = 1
 
                             With .Data(1)
-                                .TypeOfControl = Declarations.assControlType.Info
+                                .TypeOfControl = Declarations.assControlType.eLabel
                                 .Caption = "Überprüfen Sie bitte die Ausdrucke!" & vbCr & vbCr
                                 .Caption &= "Klicken Sie auf Fertigstellen um alle " & TextListentyp & " zu löschen. Die Listen werden zur weiteren Verbuchung im Kassenbuch umgewandelt und gespeichert." & vbCr & vbCr
                                 .Caption &= "Klicken Sie auf Abbrechen um den Vorgang ohne Löschung zu beenden (Die Ausdrucke dürfen dann nicht verwendet werden !)."
@@ -114,14 +114,14 @@ Partial Public Class clsZahlungsverkehr
                     .Elemente = 3
 
                     With .Data(1)
-                        .TypeOfControl = Declarations.assControlType.Drucker
+                        .TypeOfControl = Declarations.assControlType.ePrinter
                         .Hilfe = "Wählen Sie den Drucker und den Papiereinzug aus"
                         .Result = Druckername
                         .Result2 = Schacht
                     End With
 
                     With .Data(2)
-                        .TypeOfControl = Declarations.assControlType.Checkbox
+                        .TypeOfControl = Declarations.assControlType.eChkBox
                         .Caption = "Duple&xdruck"
                         If Duplex > 0 Then
                             .Result = "1"
@@ -131,11 +131,11 @@ Partial Public Class clsZahlungsverkehr
                     End With
 
                     With .Data(3)
-                        .TypeOfControl = Declarations.assControlType.Editfeld
+                        .TypeOfControl = Declarations.assControlType.eEditField
                         .Caption = "An&zahl der Drucke"
                         .Hilfe = "Geben Sie die Anzahl der Drucke ein"
                         .MaxLength = 1
-                        .Typ = Declarations.eEditfieldTypen._Zahlen
+                        .Typ = Declarations.eEditfieldTypen.typZIFFERN
                         .Result = AnzahlDruckeOffene.ToString
                     End With
 
@@ -149,7 +149,7 @@ Partial Public Class clsZahlungsverkehr
                             .Elemente = 2
 
                             With .Data(1)
-                                .TypeOfControl = Declarations.assControlType.List
+                                .TypeOfControl = Declarations.assControlType.eListBox
                                 If AnzahlKonten = 1 Then
                                     .Caption = "Konto " & Anwender.Konto(1) & " bei " & Anwender.Bank(1)
                                 Else
@@ -160,7 +160,7 @@ Partial Public Class clsZahlungsverkehr
                             End With
 
                             With .Data(2)
-                                .TypeOfControl = Declarations.assControlType.DropDown
+                                .TypeOfControl = Declarations.assControlType.eComboBox
                                 .Hilfe = "Wählen Sie ein Nachnahmeformular aus"
                                 ' The dropdown entries come from splitting on "|". Their order
                                 ' gives each form its position in the list.
@@ -176,7 +176,7 @@ Partial Public Class clsZahlungsverkehr
                             ' Schacht, prints the form and is the only one the offsets apply
                             ' to.
                             With .Data(1)
-                                .TypeOfControl = Declarations.assControlType.Drucker
+                                .TypeOfControl = Declarations.assControlType.ePrinter
                                 .Hilfe = "Wählen Sie Drucker und Papiereinzug für das Nachnahmeformular aus"
                                 .Result = Druckername
                                 .Result2 = Schacht
@@ -185,14 +185,14 @@ Partial Public Class clsZahlungsverkehr
                             ' This printer, with DruckerName2 and Schacht2, prints the
                             ' accompanying list.
                             With .Data(2)
-                                .TypeOfControl = Declarations.assControlType.Drucker
+                                .TypeOfControl = Declarations.assControlType.ePrinter
                                 .Hilfe = "Wählen Sie Drucker und Papierschacht für die Liste aus"
                                 .Result = DruckerName2
                                 .Result2 = Schacht2.ToString
                             End With
 
                             With .Data(3)
-                                .TypeOfControl = Declarations.assControlType.Checkbox
+                                .TypeOfControl = Declarations.assControlType.eChkBox
                                 ' Duplex applies only to the list, because the form is printed
                                 ' on single sheets.
                                 .Caption = "Duple&xdruck für die Liste"
@@ -208,10 +208,10 @@ Partial Public Class clsZahlungsverkehr
                                 .Caption = "Versatz in &X (mm)"
                                 ' The leading vbCr starts the help text on a new line.
                                 .Hilfe = vbCr & "Hier können Sie einen horizontalen Versatz (X) und einen vertikalen Versatz (Y) eingeben. Der Versatz betrifft nur den Drucker für den Vordruck!"
-                                .TypeOfControl = Declarations.assControlType.Editfeld
+                                .TypeOfControl = Declarations.assControlType.eEditField
                                 ' Offsets are in millimetres with one decimal. Five characters
                                 ' allow values such as "-12.5" or "123.4".
-                                .Typ = Declarations.eEditfieldTypen.DoubleZahl
+                                .Typ = Declarations.eEditfieldTypen.typWERT
                                 .Decimals = 1
                                 .MaxLength = 5
                                 .Result = mOffsetX
@@ -220,8 +220,8 @@ Partial Public Class clsZahlungsverkehr
                             With .Data(5)
                                 .AutoSelect = True
                                 .Caption = "Versatz in &Y (mm)"
-                                .TypeOfControl = Declarations.assControlType.Editfeld
-                                .Typ = Declarations.eEditfieldTypen.DoubleZahl
+                                .TypeOfControl = Declarations.assControlType.eEditField
+                                .Typ = Declarations.eEditfieldTypen.typWERT
                                 .Decimals = 1
                                 .MaxLength = 5
                                 .Result = mOffsetY
@@ -232,7 +232,7 @@ Partial Public Class clsZahlungsverkehr
                             .Elemente = 1
 
                             With .Data(1)
-                                .TypeOfControl = Declarations.assControlType.Info
+                                .TypeOfControl = Declarations.assControlType.eLabel
                                 .Caption = "Überprüfen Sie bitte die Ausdrucke!" & vbCr & vbCr
                                 .Caption &= "Klicken Sie auf Fertigstellen um die Nachnahmen zur weiteren Verbuchung" & vbCr
                                 .Caption &= "zu verarbeiten. Anschließend werden die Nachnahmen gelöscht." & vbCr & vbCr
@@ -248,7 +248,7 @@ Partial Public Class clsZahlungsverkehr
                             .Elemente = 2
 
                             With .Data(1)
-                                .TypeOfControl = Declarations.assControlType.List
+                                .TypeOfControl = Declarations.assControlType.eListBox
                                 If AnzahlKonten = 1 Then
                                     .Caption = "Konto " & Anwender.Konto(1) & " bei " & Anwender.Bank(1)
                                 Else
@@ -259,7 +259,7 @@ Partial Public Class clsZahlungsverkehr
                             End With
 
                             With .Data(2)
-                                .TypeOfControl = Declarations.assControlType.DropDown
+                                .TypeOfControl = Declarations.assControlType.eComboBox
                                 .Hilfe = "Wählen Sie einen Zahlschein aus"
                                 .Data = Split("Zahlschein Bank (Empfänger vorgedruckt)|Zahlschein Bank|Zahlschein Post (Empfänger vorgedruckt)|Zahlschein Post", "|")
                                 ' Zahlschein holds the preselected entry, so reordering these
@@ -276,7 +276,7 @@ Partial Public Class clsZahlungsverkehr
                             .Elemente = 3
 
                             With .Data(1)
-                                .TypeOfControl = Declarations.assControlType.Drucker
+                                .TypeOfControl = Declarations.assControlType.ePrinter
                                 .Hilfe = "Wählen Sie Drucker und Papiereinzug für den Zahlschein aus"
                                 .Result = Druckername
                                 .Result2 = Schacht.ToString
@@ -286,8 +286,8 @@ Partial Public Class clsZahlungsverkehr
                                 .AutoSelect = True
                                 .Caption = "Versatz in &X (mm)"
                                 .Hilfe = vbCr & "Hier können Sie einen horizontalen Versatz (X) und einen vertikalen Versatz (Y) eingeben. Der Versatz betrifft nur den Drucker für den Vordruck!"
-                                .TypeOfControl = Declarations.assControlType.Editfeld
-                                .Typ = Declarations.eEditfieldTypen.DoubleZahl
+                                .TypeOfControl = Declarations.assControlType.eEditField
+                                .Typ = Declarations.eEditfieldTypen.typWERT
                                 .Decimals = 1
                                 .MaxLength = 5
                                 .Result = mOffsetX
@@ -296,8 +296,8 @@ Partial Public Class clsZahlungsverkehr
                             With .Data(3)
                                 .AutoSelect = True
                                 .Caption = "Versatz in &Y (mm)"
-                                .TypeOfControl = Declarations.assControlType.Editfeld
-                                .Typ = Declarations.eEditfieldTypen.DoubleZahl
+                                .TypeOfControl = Declarations.assControlType.eEditField
+                                .Typ = Declarations.eEditfieldTypen.typWERT
                                 .Decimals = 1
                                 .MaxLength = 5
                                 .Result = mOffsetY
@@ -308,7 +308,7 @@ Partial Public Class clsZahlungsverkehr
                             .Elemente = 1
 
                             With .Data(1)
-                                .TypeOfControl = Declarations.assControlType.Info
+                                .TypeOfControl = Declarations.assControlType.eLabel
                                 .Caption = "Überprüfen Sie bitte die Ausdrucke!" & vbCr & vbCr
                                 .Caption &= "Klicken Sie auf Fertigstellen um die Zahscheine zur weiteren Verbuchung" & vbCr
                                 .Caption &= "zu verarbeiten. Anschließend werden die Zahlscheine gelöscht." & vbCr & vbCr

@@ -29,12 +29,12 @@ Partial Public Class clsZahlungsverkehr
         mNoInsDelEdit = False
         frmZahlVerk.NoTabChangeAllowed = mNoInsDelEdit
 
-        frmZahlVerk.ButtonEnabled(mbeNeu) = True
-        frmZahlVerk.ButtonEnabled(mbeSpeichern) = False
+        frmZahlVerk.ButtonEnabled(myButtons.btnNeu) = True
+        frmZahlVerk.ButtonEnabled(myButtons.btnSpeichern) = False
         ' The open-items list keeps its period and do-not-pay buttons after the wizard closes.
         If mListenTyp <> eZahlVerkTyp.zOffenePosten Then
-            frmZahlVerk.ButtonEnabled(mbeZeitraum) = False
-            frmZahlVerk.ButtonEnabled(mbeNichtBezahlen) = False
+            frmZahlVerk.ButtonEnabled(myButtons.btnGV9) = False
+            frmZahlVerk.ButtonEnabled(myButtons.btnGV10) = False
         End If
         ' Releasing the wizard also detaches its event handlers.
         Assi = Nothing
@@ -47,8 +47,8 @@ Partial Public Class clsZahlungsverkehr
         mNoInsDelEdit = True
         frmZahlVerk.NoTabChangeAllowed = mNoInsDelEdit
 
-        frmZahlVerk.ButtonEnabled(mbeNeu) = False
-        frmZahlVerk.ButtonEnabled(mbeSuchen) = True
+        frmZahlVerk.ButtonEnabled(myButtons.btnNeu) = False
+        frmZahlVerk.ButtonEnabled(myButtons.btnSuchen) = True
 
         Select Case mListenTyp
             Case eZahlVerkTyp.zScheckEinreicher
@@ -78,10 +78,10 @@ Partial Public Class clsZahlungsverkehr
                 Case 2, 3
                     .Schritt(1) = "Einstellungen"
                     .Schritt(2) = "Druckerwahl"
-                    .Schritt(3) = StandardText(StringIDs.stZeigeVorschau)
+                    .Schritt(3) = StandardText(StringIDs.Preview)
                 Case 4, 5
                     .Schritt(1) = "Druckerwahl"
-                    .Schritt(2) = StandardText(StringIDs.stZeigeVorschau)
+                    .Schritt(2) = StandardText(StringIDs.Preview)
             End Select
             .FormCaption = "Ausgabe von " & Text
             .HelpContextID = mProgID
@@ -91,7 +91,7 @@ Partial Public Class clsZahlungsverkehr
         mPDFKopie = True
         ' The last two characters of GVDatum form a folder level, so documents go to a different
         ' folder whenever those characters change.
-        mDocPath = clsRtm.MakePath(WSStart.App_DataDir, "Dok", Right(GVDatum, 2), "Kassenbücher")
+        mDocPath = clsRtm.MakePath(WSStart.App_DataDir, "Dok", Strings.Right(GVDatum, 2), "Kassenbücher")
     End Sub
 
     Private Sub Assi_AssValidate(ByVal Page As Integer, ByRef Cancel As Boolean,
@@ -171,11 +171,11 @@ Partial Public Class clsZahlungsverkehr
                                 Schacht = .Schacht
                                 If mListenTyp = eZahlVerkTyp.zScheckEinreicher Then
                                     'neu Aug. 09
-                                    RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "DruckerScheck", Druckername)
-                                    RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "SchachtScheck", CStr(Schacht))
+                                    RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DruckerScheck", Druckername)
+                                    RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "SchachtScheck", CStr(Schacht))
                                 Else
-                                    RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "DruckerBote", Druckername)
-                                    RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "SchachtBote", CStr(Schacht))
+                                    RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DruckerBote", Druckername)
+                                    RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "SchachtBote", CStr(Schacht))
                                 End If
                             End With
                             ' Duplex
@@ -186,9 +186,9 @@ Partial Public Class clsZahlungsverkehr
                                 Duplex = 0
                             End If
                             If mListenTyp = eZahlVerkTyp.zScheckEinreicher Then
-                                RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "DuplexScheck", CStr(Duplex))
+                                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DuplexScheck", CStr(Duplex))
                             Else
-                                RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "DuplexBote", CStr(Duplex))
+                                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DuplexBote", CStr(Duplex))
                             End If
                             ' Exemplaranzahl
                             If mListenTyp = eZahlVerkTyp.zScheckEinreicher Then
@@ -209,12 +209,12 @@ Partial Public Class clsZahlungsverkehr
                             With .Data(1)
                                 Druckername = .Druckername
                                 Schacht = .Schacht
-                                RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "DruckerOffene", Druckername)
-                                RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "SchachtOffene", CStr(Schacht))
+                                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DruckerOffene", Druckername)
+                                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "SchachtOffene", CStr(Schacht))
                             End With
                             'Auswahl Duplexdruck
                             If .ResultBoolean(2) Then Duplex = 512 Else Duplex = 0
-                            RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "DuplexOffene", CStr(Duplex))
+                            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DuplexOffene", CStr(Duplex))
                             'Anzahl Drucke 
                             AnzahlDruckeOffene = IntVal(.Data(3).Result)
                             'PDF
@@ -234,20 +234,20 @@ Partial Public Class clsZahlungsverkehr
                             With .Data(1)
                                 Druckername = .Druckername
                                 Schacht = .Schacht
-                                RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "DruckerNNZahlschein", Druckername)
-                                RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "SchachtNNZahlschein", CStr(Schacht))
+                                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DruckerNNZahlschein", Druckername)
+                                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "SchachtNNZahlschein", CStr(Schacht))
                             End With
                             With .Data(2)
                                 DruckerName2 = .Druckername
                                 Schacht2 = .Schacht
-                                RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "DruckerNNListe", DruckerName2)
+                                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DruckerNNListe", DruckerName2)
                                 ' The second printer's tray goes under SchachtNNZahlschein2 while
                                 ' its name goes under DruckerNNListe; whatever reads them must use
                                 ' these exact names.
-                                RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "SchachtNNZahlschein2", CStr(Schacht2))
+                                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "SchachtNNZahlschein2", CStr(Schacht2))
                             End With
                             If .ResultBoolean(3) Then Duplex = 512 Else Duplex = 0 'Datenausgabe DuplexDruck
-                            RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "DuplexNNListe", CStr(Duplex))
+                            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DuplexNNListe", CStr(Duplex))
 
                             mOffsetX = .ResultValue(4)
                             mOffsetY = .ResultValue(5)
@@ -268,24 +268,24 @@ Partial Public Class clsZahlungsverkehr
                                 ' Page 2 writes its offsets under the key of this form number, so
                                 ' page 1 must be saved first. For form 3 the offsets go to
                                 ' REGZAHLSCHEIN\3.
-                                RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "Zahlschein", Zahlschein)
+                                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Zahlschein", Zahlschein)
                             End With
                             ' Loads the offsets last stored for the chosen form. Nachnahme
                             ' offsets, by contrast, are kept for this run only and never written
                             ' to the registry.
-                            mOffsetX = WSVal(RegLesen(HKeys.LOC_MACHINE, REGZAHLSCHEIN & "\" & CStr(Zahlschein), "OffsetX"))
-                            mOffsetY = WSVal(RegLesen(HKeys.LOC_MACHINE, REGZAHLSCHEIN & "\" & CStr(Zahlschein), "OffsetY"))
+                            mOffsetX = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGZAHLSCHEIN & "\" & CStr(Zahlschein), "OffsetX"))
+                            mOffsetY = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGZAHLSCHEIN & "\" & CStr(Zahlschein), "OffsetY"))
                         Case 2
                             With .Data(1)
                                 Druckername = .Druckername
                                 Schacht = .Schacht
-                                RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "DruckerZahlschein", Druckername)
-                                RegSchreiben(HKeys.LOC_MACHINE, REGKEY, "SchachtZahlschein", CStr(Schacht))
+                                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DruckerZahlschein", Druckername)
+                                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "SchachtZahlschein", CStr(Schacht))
                             End With
                             mOffsetX = .ResultValue(2)
                             mOffsetY = .ResultValue(3)
-                            RegSchreiben(HKeys.LOC_MACHINE, REGZAHLSCHEIN & "\" & CStr(Zahlschein), "OffsetX", CStr(mOffsetX))
-                            RegSchreiben(HKeys.LOC_MACHINE, REGZAHLSCHEIN & "\" & CStr(Zahlschein), "OffsetY", CStr(mOffsetY))
+                            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGZAHLSCHEIN & "\" & CStr(Zahlschein), "OffsetX", CStr(mOffsetX))
+                            RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGZAHLSCHEIN & "\" & CStr(Zahlschein), "OffsetY", CStr(mOffsetY))
                             If Page < .NextPageNr Then
                             End If
                     End Select
@@ -344,14 +344,14 @@ Partial Public Class clsZahlungsverkehr
             MerkTab = .GetActiveTab.TabIndex
             ' On cancel nothing below runs, so the current list, its data and the dirty state are
             ' kept. MerkTab is read first so SetTab can use it.
-            If MsgText = TaskDialogResult.C Then
+            If MsgText = TaskDialogResult.Cancel Then
                 .SetTab(Index, True, MerkTab)
             Else
-                If MsgText = TaskDialogResult.Y Then
+                If MsgText = TaskDialogResult.Yes Then
                     SaveData()
                 Else
                     mDirty = False
-                    .ButtonEnabled(mbeSpeichern) = False
+                    .ButtonEnabled(myButtons.btnSpeichern) = False
                 End If
                 ' Tabelle zurücksetzen
                 BelegTabelle = Nothing
@@ -362,8 +362,8 @@ Partial Public Class clsZahlungsverkehr
                 .Clear(True)
                 CheckButtons()
                 ' Disabled for every list and re-enabled only for open items below.
-                .ButtonEnabled(mbeZeitraum) = False
-                .ButtonEnabled(mbeNichtBezahlen) = False
+                .ButtonEnabled(myButtons.btnGV9) = False
+                .ButtonEnabled(myButtons.btnGV10) = False
 
                 Select Case Index
                     Case 0
@@ -384,8 +384,8 @@ Partial Public Class clsZahlungsverkehr
                             .HideColumn(spalte)
                         Next spalte
                         ReadOffene(True)
-                        .ButtonEnabled(mbeZeitraum) = True
-                        .ButtonEnabled(mbeNichtBezahlen) = True
+                        .ButtonEnabled(myButtons.btnGV9) = True
+                        .ButtonEnabled(myButtons.btnGV10) = True
                         ZahlVerkHelper.Registerspalte = -1
                         ZahlVerkHelper.Aktenspalte = 0
                     Case 1
@@ -451,6 +451,31 @@ Partial Public Class clsZahlungsverkehr
                 End Using
                 WSStart.ChangeMouse(False)
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' The sort helpers for the open-items list: Quicksort's entries 1 to AnzahlEintraege are the
+    ''' list rows 0 to AnzahlEintraege - 1, ordered by DR number in the direction of mSortOrder.
+    ''' </summary>
+    Public WriteOnly Property Suchbegriff As Object Implements iSortHelper.Suchbegriff
+        Set(value As Object)
+        End Set
+    End Property
+
+    Public Function Compare(Vergleich As Integer, Pivot As Integer, PivotNeu As eCompareMethod, ByRef Zusatz As Object) As eCompareResults Implements iSortHelper.Compare
+        Dim Ergebnis As Integer = Math.Sign(OrdNummer(frmZahlVerk.LVItem(Vergleich - 1).Text) - OrdNummer(frmZahlVerk.LVItem(Pivot - 1).Text))
+        If mSortOrder = SortOrder.Descending Then Ergebnis = -Ergebnis
+        Return CType(Ergebnis, eCompareResults)
+    End Function
+
+    Public Sub Swap(v1 As Integer, v2 As Integer, ByRef Zusatz As Object) Implements iSortHelper.Swap
+        Dim A As ListViewItem = frmZahlVerk.LVItem(v1 - 1), B As ListViewItem = frmZahlVerk.LVItem(v2 - 1)
+        Dim Text As String
+        For i As Integer = 0 To A.SubItems.Count - 1
+            Text = A.SubItems(i).Text
+            A.SubItems(i).Text = B.SubItems(i).Text
+            B.SubItems(i).Text = Text
+        Next
     End Sub
 #End Region
 

@@ -44,7 +44,7 @@ Partial Public Class clsZahlungsverkehr
         If mBusy Then
             txt = "Sorry, die Ausgabe von Daten ist noch nicht beendet." + vbCr + vbCr +
                   "Die gewünschte Aktion im Zahlungsverkehr kann jetzt nicht durchgeführt werden, bitte beenden Sie zuerst die Ausgabe von Daten."
-            WSMsgBox(txt, OptText(StandardText(StringIDs.wsStr807)))
+            WSMsgBox(txt, OptText(StandardText(StringIDs.OK)))
             Exit Sub
         End If
 
@@ -55,7 +55,7 @@ Partial Public Class clsZahlungsverkehr
         iGrid = frmZahlVerk.Row()
 
         Select Case e.ID
-            Case CommandButtonConstants.cmdCancel
+            Case myButtons.btnSchliessen
                 Antw = FrageSpeichern()
                 If Antw = TaskDialogResult.Cancel Then
                     mInsideEvent = False
@@ -67,17 +67,17 @@ Partial Public Class clsZahlungsverkehr
                     SaveData()
                 Else
                     mDirty = False
-                    frmZahlVerk.ButtonEnabled(CommandButtonConstants.cmdSave) = False
+                    frmZahlVerk.ButtonEnabled(myButtons.btnSpeichern) = False
                 End If
                 ' Cleared before ClassEnd, so the guard does not depend on control coming back
                 ' to the end of this method.
                 mInsideEvent = False
                 ClassEnd()
-            Case CommandButtonConstants.cmdSave
+            Case myButtons.btnSpeichern
                 ' While Aussendienst.Lormeza reports Abbruch, transfers can't be saved,
                 ' printed, deleted or inserted. Editing an existing transfer is still allowed,
                 ' because the insert check below tests cmdInsert only.
-                If mListenTyp = eZahlVerkTyp.zUeberweisung AndAlso Aussendienst.Lormeza = Aussendienst.eAD.Abbruch Then
+                If mListenTyp = eZahlVerkTyp.zUeberweisung AndAlso Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
                     Meld = "Der Außendienst läuft noch oder wurde nicht korrekt beendet." + vbCr +
                     "Sollte das Außendienstprogramm noch laufen, beenden Sie es." +
                     " Sollte das Außendienst nicht laufen, wurde es nicht korrekt beendet. Starten Sie es und beenden Sie es durch mehrfaches Drücken der ESC-Taste." +
@@ -91,8 +91,8 @@ Partial Public Class clsZahlungsverkehr
                 SaveData()
 
 
-            Case CommandButtonConstants.cmdPrintDialogue
-                If mListenTyp = eZahlVerkTyp.zUeberweisung AndAlso Aussendienst.Lormeza = Aussendienst.eAD.Abbruch Then
+            Case myButtons.btnDrucken
+                If mListenTyp = eZahlVerkTyp.zUeberweisung AndAlso Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
                     Meld = "Der Außendienst läuft noch oder wurde nicht korrekt beendet." + vbCr +
                     "Sollte das Außendienstprogramm noch laufen, beenden Sie es." +
                     " Sollte das Außendienst nicht laufen, wurde es nicht korrekt beendet. Starten Sie es und beenden Sie es durch mehrfaches Drücken der ESC-Taste." +
@@ -108,8 +108,8 @@ Partial Public Class clsZahlungsverkehr
                     DruckeZahlVerk()
                 End If
 
-            Case CommandButtonConstants.cmdLV, CommandButtonConstants.cmdRV
-                If mListenTyp = eZahlVerkTyp.zUeberweisung AndAlso Aussendienst.Lormeza = Aussendienst.eAD.Abbruch Then
+            Case myButtons.btnLoeschen, myButtons.btnAlleLoeschen
+                If mListenTyp = eZahlVerkTyp.zUeberweisung AndAlso Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
                     Meld = "Der Außendienst läuft noch oder wurde nicht korrekt beendet." + vbCr +
                     "Sollte das Außendienstprogramm noch laufen, beenden Sie es." +
                     " Sollte das Außendienst nicht laufen, wurde es nicht korrekt beendet. Starten Sie es und beenden Sie es durch mehrfaches Drücken der ESC-Taste." +
@@ -122,17 +122,17 @@ Partial Public Class clsZahlungsverkehr
                 ' Deletion is refused with a beep while an entry is being edited. DeleteRS
                 ' gets True only for cmdRV.
                 If Not mEditActive Then
-                    If frmZahlVerk.GridRows > 0 Then DeleteRS(e.ID = CommandButtonConstants.cmdRV)
+                    If frmZahlVerk.GridRows > 0 Then DeleteRS(e.ID = myButtons.btnAlleLoeschen)
                     frmZahlVerk.SetFocusToListView()
 
                 Else
                     Beep()
                 End If
 
-            Case CommandButtonConstants.cmdInsert, CommandButtonConstants.cmdEdit
+            Case myButtons.btnNeu, myButtons.btnBearbeiten
                 ' wenn Überweisung und neuer Datensatz, dann Fehlermeldung und Ende
-                If mListenTyp = eZahlVerkTyp.zUeberweisung AndAlso e.ID = CommandButtonConstants.cmdInsert AndAlso
-                   Aussendienst.Lormeza = Aussendienst.eAD.Abbruch Then
+                If mListenTyp = eZahlVerkTyp.zUeberweisung AndAlso e.ID = myButtons.btnNeu AndAlso
+                   Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
                     Meld = "Der Außendienst läuft noch oder wurde nicht korrekt beendet." + vbCr +
                     "Sollte das Außendienstprogramm noch laufen, beenden Sie es." +
                     " Sollte das Außendienst nicht laufen, wurde es nicht korrekt beendet. Starten Sie es und beenden Sie es durch mehrfaches Drücken der ESC-Taste." +
@@ -146,10 +146,10 @@ Partial Public Class clsZahlungsverkehr
                 '' zuletzt aktueller Register holen
                 mRegister = 0
                 If mListenTyp = eZahlVerkTyp.zUeberweisung OrElse mListenTyp = eZahlVerkTyp.zOffenePosten Then
-                    mRegister = GVDaten.Enums.eSperren.Tot
+                    mRegister = GVDaten.Enums.eSperren.DR2
                 Else
-                    mRegister = GVDaten.Enums.eSperren.Tot
-                    If frmZahlVerk.GridRows > 0 AndAlso e.ID = CommandButtonConstants.cmdEdit Then
+                    mRegister = GVDaten.Enums.eSperren.DR2
+                    If frmZahlVerk.GridRows > 0 AndAlso e.ID = myButtons.btnBearbeiten Then
                         ' For lists other than transfers and open items, the register of an
                         ' existing row is the length of the text in its register cell, so an
                         ' empty cell gives 0. Inserts always start with Tot.
@@ -157,7 +157,7 @@ Partial Public Class clsZahlungsverkehr
                     End If
                 End If
 
-                If e.ID = CommandButtonConstants.cmdEdit Then
+                If e.ID = myButtons.btnBearbeiten Then
                     mActiveRow = iGrid
                 Else
                     ' Row 0 marks a new record. Edit keeps the grid row so the record can be
@@ -166,22 +166,22 @@ Partial Public Class clsZahlungsverkehr
                 End If
 
                 mEditActive = True
-                ShowMask(e.ID = CommandButtonConstants.cmdInsert, Nothing)
+                ShowMask(e.ID = myButtons.btnNeu, Nothing)
 
-            Case CommandButtonConstants.cmdFax
+            Case myButtons.btnExtras
 
-            Case CommandButtonConstants.cmdErledigung
+            Case myButtons.btnErledigung
                 If frmZahlVerk.GridRows > 0 Then ShowErledigung()
             Case -1
                 frmZahlVerk.Suchen(True, Nothing)
 
-            Case CommandButtonConstants.cmdGV9
+            Case myButtons.btnGV9
                 ShowGV9(iGrid)
 
-            Case CommandButtonConstants.cmdGV10
+            Case myButtons.btnGV10
                 ShowGV10(iGrid)
 
-            Case CommandButtonConstants.cmdCleanUp
+            Case myButtons.btnAufraeumen
                 If frmZahlVerk.GridRows > 0 Then
                     CleanUp()
                 Else
@@ -191,9 +191,9 @@ Partial Public Class clsZahlungsverkehr
                     Else
                         Meld = "Sorry, die Seite, auf der die Summen abgebildet sind, kann nicht aufgeräumt werden."
                     End If
-                    WSMsgBox(Meld, "Aufräumen des Zahlungsverkehrs", wsOKOnly, wsQuestion)
+                    WSMsgBox(Meld, "Aufräumen des Zahlungsverkehrs", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Question)
                 End If
-            Case CommandButtonConstants.cmdAnzeigen
+            Case myButtons.btnFilter
                 ' Toggles between the stored filter and no filter, then reloads the list
                 ' through the tab handler.
                 If Len(mLookingFor) > 0 Then
@@ -228,7 +228,7 @@ Partial Public Class clsZahlungsverkehr
                 Case eZahlVerkTyp.zSummen
                     Exit Sub
                 Case eZahlVerkTyp.zUeberweisung, eZahlVerkTyp.zOffenePosten
-                    mRegister = GVDaten.Enums.eSperren.Tot
+                    mRegister = GVDaten.Enums.eSperren.DR2
                     Akt = MachDRNr6st(Zeile(0), False)
                 Case Else
                     ' hierDRNr ist immer an 2. Stelle im Datensatz
@@ -255,7 +255,7 @@ Partial Public Class clsZahlungsverkehr
         ' A double click acts like Edit, but not while an output run blocks insert, delete and
         ' edit.
         If mNoInsDelEdit Then Exit Sub
-        frmZahlVerk_CommandClick(Nothing, New WSCommandClickEventArgs(CommandButtonConstants.cmdEdit))
+        frmZahlVerk_CommandClick(Nothing, New WSCommandClickEventArgs(myButtons.btnBearbeiten))
     End Sub
 
     Private Sub frmZahlVerk_ItemClick(Row As Integer) Handles frmZahlVerk.ItemClick
@@ -281,11 +281,11 @@ Partial Public Class clsZahlungsverkehr
                 ' never cmdRV.
                 e.Handled = True
                 If mNoInsDelEdit Then Exit Sub
-                frmZahlVerk_CommandClick(Nothing, New WSCommandClickEventArgs(CommandButtonConstants.cmdLV))
+                frmZahlVerk_CommandClick(Nothing, New WSCommandClickEventArgs(myButtons.btnLoeschen))
             Case System.Windows.Forms.Keys.Insert
                 e.Handled = True
                 If mNoInsDelEdit Then Exit Sub
-                frmZahlVerk_CommandClick(Nothing, New WSCommandClickEventArgs(CommandButtonConstants.cmdInsert))
+                frmZahlVerk_CommandClick(Nothing, New WSCommandClickEventArgs(myButtons.btnNeu))
                 ' Erledigung anzeigen, wenn F7 ohne Shift gedrückt wird
             Case System.Windows.Forms.Keys.F7
                 ' Only F7 without Shift is taken here. Shift+F7 is left to the form.
@@ -303,7 +303,7 @@ Partial Public Class clsZahlungsverkehr
                 e.Handled = True
                 ' wenn nicht NoInsDelEdit, dann Bearbeitung starten
                 If mNoInsDelEdit Then Exit Sub
-                frmZahlVerk_CommandClick(Nothing, New WSCommandClickEventArgs(CommandButtonConstants.cmdEdit))
+                frmZahlVerk_CommandClick(Nothing, New WSCommandClickEventArgs(myButtons.btnBearbeiten))
         End Select
     End Sub
 
@@ -345,8 +345,8 @@ Partial Public Class clsZahlungsverkehr
     ''' <remarks></remarks>
     Private Sub CleanUpAssi_AssReady() Handles CleanUpAssi.AssReady
         ' Einstellungen wieder in die Registry schreiben
-        RegSchreiben(HKeys.Loc_MachSW, REGKEY, "DRNr", mDRNr)
-        RegSchreiben(HKeys.Loc_MachSW, REGKEY, "Jahr", mJahr)
+        RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DRNr", mDRNr)
+        RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Jahr", mJahr)
 
         frmZahlVerk.Enabled = True
         Dim Max As Integer
@@ -374,10 +374,10 @@ Partial Public Class clsZahlungsverkehr
                         ' Transfers and open items skip this test, since their wizard page
                         ' offers a single option.
                         Reg = CType(Tally(UCase$(bStr(0)), "I", False), GVDaten.Enums.eSperren)
-                        If mWelchesRegister = GVDaten.Enums.eSperren.Tot Then
-                            bOk = (Reg = GVDaten.Enums.eSperren.Tot)
+                        If mWelchesRegister = GVDaten.Enums.eSperren.DR2 Then
+                            bOk = (Reg = GVDaten.Enums.eSperren.DR2)
                         Else
-                            bOk = (Reg = GVDaten.Enums.eSperren.Lebend)
+                            bOk = (Reg = GVDaten.Enums.eSperren.DR1)
                         End If
                     End If
 
@@ -399,7 +399,7 @@ Partial Public Class clsZahlungsverkehr
         ' appears only if something was removed.
         mDirty = Gel > 0
         If mDirty Then WSMsgBox("Es wurden " & CStr(Gel) & " Datensätze aus den " & OptText(frmZahlVerk.GetActiveTab.Text) & " gelöscht.",
-                                     "Aufräumen", wsOKOnly, wsQuestion)
+                                     "Aufräumen", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Question)
     End Sub
 
     ''' <summary>
@@ -439,14 +439,14 @@ Partial Public Class clsZahlungsverkehr
                             .Caption = "Nur Akten aus dem DR-&2|Nur Akten aus dem DR-&1"
                             .Columns = 2
                         End If
-                        .TypeOfControl = assControlType.assOptionButtons
+                        .TypeOfControl = assControlType.eOptionButton
                         .Result = CStr(mWelchesRegister - 1)
                     End With
 
                     With .Data(2)
                         .Hilfe = "Geben Sie eine DR-Nummer MIT dem Jahrgang an, z.B. ""1210"" für die Akte 12 aus 2010. Freilassen, wenn Datensätze aus bestimmten Jahrgängen gelöscht werden sollen."
                         .FirstControl = True
-                        .TypeOfControl = assControlType.assEditField
+                        .TypeOfControl = assControlType.eEditField
                         .Caption = "&DR-Nummer"
                         ' Two extra characters leave room for the year suffix, as in "1210"
                         ' for file 12 of 2010.
@@ -457,8 +457,8 @@ Partial Public Class clsZahlungsverkehr
                     With .Data(3)
                         .Hilfe = vbCr + "ODER" + vbCr + vbCr + "Wählen Sie hier einen Jahrgang aus, welchen Sie komplett löschen möchten"
                         .Caption = "&Jahrgang"
-                        .TypeOfControl = assControlType.assEditField
-                        .Typ = eEditfieldTypen.clsLong
+                        .TypeOfControl = assControlType.eEditField
+                        .Typ = eEditfieldTypen.typZIFFERN
                         .MaxLength = 4
                         .ShowUpDown = True
                         .Min = 1980
@@ -472,12 +472,12 @@ Partial Public Class clsZahlungsverkehr
                     Titel = "Aufräumen der gespeicherten Daten"
                     .Elemente = 1
                     With .Data(1)
-                        .TypeOfControl = assControlType.assLabel
-                        .Caption = "Wenn Sie nun auf den Button """ & OptText(StandardText(StringIDs.strFertigStellen)) &
+                        .TypeOfControl = assControlType.eLabel
+                        .Caption = "Wenn Sie nun auf den Button """ & OptText(StandardText(StringIDs.Apply)) &
                                     """ klicken, werden alle den gewählten Kriterien entsprechende Datensätze gelöscht. " +
                                     "Die Löschung kann NUR durch die Rückspeicherung einer Datensicherung rückgängig gemacht werden!" + vbCr +
                    "Sie sollten wissen, was Sie hier tun!"
-                        .IconID = wsIcons.eIcons.icoSpeichern
+                        .IconID = wsIcons.eIcons.SPEICHERN
                     End With
             End Select
 
@@ -511,7 +511,7 @@ Partial Public Class clsZahlungsverkehr
                 ' For transfers the DR number is field 1 and the register is fixed to Tot. For
                 ' the other lists field 1 holds the register number and field 2 the DR number.
                 Index2 = 1
-                mRegister = GVDaten.Enums.eSperren.Tot
+                mRegister = GVDaten.Enums.eSperren.DR2
             Case Else
                 Index2 = 2
                 mRegister = CType(IntVal(frmEingabe.Text(Index2 - 1)), GVDaten.Enums.eSperren)
@@ -621,7 +621,7 @@ Partial Public Class clsZahlungsverkehr
         ' Jetzt dafür sorgen, daß hier auch keine Änderung mehr möglich ist, sonst kommen wir hier mit ein paar Dateien durcheinander
 
         frmZahlVerk.NoTabChangeAllowed = mNoInsDelEdit
-        frmZahlVerk.ButtonEnabled(CommandButtonConstants.cmdCancel) = True
+        frmZahlVerk.ButtonEnabled(myButtons.btnSchliessen) = True
 
         mAnzahlSchritte = 4
 
@@ -648,7 +648,7 @@ Partial Public Class clsZahlungsverkehr
             .Schritt(1) = "Einstellungen"
             .Schritt(2) = "Druckerwahl"
             .Schritt(3) = "Datei erstellen"
-            .Schritt(4) = StandardText(StringIDs.strFertigStellen)
+            .Schritt(4) = StandardText(StringIDs.Apply)
 
             .FormCaption = "Ausgabe von " & txt
             ' Hilfekontext setzen
@@ -677,7 +677,7 @@ Partial Public Class clsZahlungsverkehr
 
         frmZahlVerk.NoTabChangeAllowed = mNoInsDelEdit
         frmZahlVerk.EnableButtons()
-        frmZahlVerk.ButtonEnabled(CommandButtonConstants.cmdSave) = True
+        frmZahlVerk.ButtonEnabled(myButtons.btnSpeichern) = True
 
         ' Releasing the wizard lets a new instance be created for the next output run.
         ULAssi = Nothing

@@ -43,7 +43,7 @@ Partial Public Class clsZahlungsverkehr
                 Msg = "Dies scheint kein gültiger Pfad / gültes Laufwerk zu sein!" & vbCr & _
                       "Ein """ & clsCommon.Sep_Drive & """ fehlt."
                 ErrObjNr = 3
-              ElseIf Not clsRtm.CheckFileAccess(.Result, clsRtm.AccessRights.arCreateFile) Then
+              ElseIf Not clsRtm.CheckFileAccess(.Result, clsRtm.AccessRights.FILE_ADD_FILE) Then
                 Msg = "Im Verzeichnis """ & .Result & """ fehlt das Recht, eine Datei zu erzeugen. Bitte wählen Sie einen anderen Speicherort."
                 ErrObjNr = 3
               End If
@@ -188,7 +188,7 @@ Partial Public Class clsZahlungsverkehr
                        "Format"
         End If
       End If
-      .Symbol = wsIcons.eIcons.symNoQuestion
+      .Symbol = wsIcons.eIcons.QUESTION
 
       Select Case Page
         Case 1
@@ -199,11 +199,11 @@ Partial Public Class clsZahlungsverkehr
           ' ein Konto auswählen
           With .Data(1)
             If AnzahlKonten = 0 Then
-              .TypeOfControl = assControlType.ctlText
-              .IconID = wsIcons.eIcons.symWarning
+              .TypeOfControl = assControlType.eLabel
+              .IconID = wsIcons.eIcons.WARNING
               .Caption = "Es wurden keine Konten mit IBAN und BIC gefunden!"
             Else
-              .TypeOfControl = assControlType.ctlRadioBox
+              .TypeOfControl = assControlType.eOptionButton
               If AnzahlKonten = 1 Then
                 ' The caption text before "~" is the title, and "|" separates the options. Options
                 ' are only built for one or two accounts.
@@ -220,9 +220,9 @@ Partial Public Class clsZahlungsverkehr
           ' Speicherort wählen
           With .Data(3)
             .Extensions = "@1PATH"
-            .TypeOfControl = assControlType.ctlEditfield
+            .TypeOfControl = assControlType.eEditField
             .Caption = "&Speicherort"
-            .Typ = eEditfieldTypen.eEdit
+            .Typ = eEditfieldTypen.typALLES
             .UseWidth = 300
             .Result = mSpeicherort
             .Hilfe = "Hier können Sie den Speicherort manuell ändern"
@@ -231,7 +231,7 @@ Partial Public Class clsZahlungsverkehr
           If mListenTyp = eZahlVerkTyp.zUeberweisung Then
             ' .Data(4) Info SEPA
             With .Data(4)
-              .TypeOfControl = assControlType.ctlText
+              .TypeOfControl = assControlType.eLabel
               .TopDistance = 10
               .Caption = "Überweisungen werden im SEPA-Verfahren ausgeführt."
               ' The procedure number is stored in the text control so that validation can read it
@@ -241,7 +241,7 @@ Partial Public Class clsZahlungsverkehr
           Else
             ' .Data(4) Info SEPA
             With .Data(4)
-              .TypeOfControl = assControlType.ctlText
+              .TypeOfControl = assControlType.eLabel
               .TopDistance = 10
               .Caption = "Lastschriften werden im SEPA-Verfahren ausgeführt."
               .Result = mDTAVerfahren & vbNullString
@@ -249,7 +249,7 @@ Partial Public Class clsZahlungsverkehr
 
             ' Referenz - nur für SEPA-Formular nötig!
             With .Data(6)
-              .TypeOfControl = assControlType.ctlEditfield
+              .TypeOfControl = assControlType.eEditField
               .Locked = True
               .TopDistance = 10
               .Hilfe = "Für eine SEPA-Lastschrift erforderlich"
@@ -260,7 +260,7 @@ Partial Public Class clsZahlungsverkehr
 
           If mHatIBAN Then
             With .Data(5)
-              .TypeOfControl = assControlType.ctlNone
+              .TypeOfControl = assControlType.eNothing
             End With
           End If
 
@@ -286,8 +286,8 @@ Partial Public Class clsZahlungsverkehr
               With .Data(8)
                 .Hilfe = "Tipp: Wenn die Überweisungen mit Starmoney übertragen werden, machen Sie hier den entsprechenden Haken."
 
-                .TypeOfControl = assControlType.ctlEditfield
-                .Typ = eEditfieldTypen.eDateTime
+                .TypeOfControl = assControlType.eEditField
+                .Typ = eEditfieldTypen.typDATUM
                 .TitleWidth = -2
                 .MaxLength = 8
                 .Caption = "Ausf&ührungsdatum"
@@ -311,10 +311,10 @@ Partial Public Class clsZahlungsverkehr
                 .Hilfe = "Wenn Sie beabsichtigen, die Lastschriften erst in einigen Tagen einzureichen, geben Sie hier die Anzahl der Tage ein, damit die Fälligkeit passend berechnet werden können."
                 .TooltipText = "Beispiel: Wenn Sie die Datei Freitags erzeugen, aber erst am kommenden Mittwoch einreichen wollen, müssen Sie hier 3 Tage eingeben, damit das Fälligkeitsdatum in der XML-Datei korrekt erzeugt wird. Andernfalls besteht die Möglichkeit, dass Ihre Bank die Ausführung des Auftrags ablehnen wird."
 
-                .TypeOfControl = assControlType.ctlEditfield
+                .TypeOfControl = assControlType.eEditField
                 .TitleWidth = -2
                 .Caption = "Anzahl Tage zusätzl. zur Fälligkeit"
-                .Typ = eEditfieldTypen.eInt
+                .Typ = eEditfieldTypen.typZIFFERN
                 .MaxLength = 2
                 .Min = 0
                 .Max = 14
@@ -326,7 +326,7 @@ Partial Public Class clsZahlungsverkehr
 
           ' Drucker auswählen
           With .Data(1)
-            .TypeOfControl = assControlType.ctlPrinter
+            .TypeOfControl = assControlType.ePrinter
             .Hilfe = "Wählen Sie den Drucker und den Papiereinzug aus"
             .Result = Druckername
             .Result2 = Schacht & vbNullString
@@ -334,7 +334,7 @@ Partial Public Class clsZahlungsverkehr
 
           ' .Data(2) - Duplexdruck
           With .Data(2)
-            .TypeOfControl = assControlType.ctlCheckbox
+            .TypeOfControl = assControlType.eChkBox
             .Caption = "Duple&xdruck"
             If Duplex > 0 Then
               .Result = "1"
@@ -345,17 +345,17 @@ Partial Public Class clsZahlungsverkehr
 
           ' .Data(3) - Listenzahl
           With .Data(3)
-            .TypeOfControl = assControlType.ctlEditfield
+            .TypeOfControl = assControlType.eEditField
             .Caption = "An&zahl der Listen"
             ' A single digit limits the list count to 1 to 9 together with the check on page 2.
             .MaxLength = 1
-            .Typ = eEditfieldTypen.eInt
+            .Typ = eEditfieldTypen.typZIFFERN
             .Result = UebListenZahl & vbNullString
           End With
 
           ' .Data(4) - Ersatzbelege drucken
           With .Data(4)
-            .TypeOfControl = assControlType.ctlCheckbox
+            .TypeOfControl = assControlType.eChkBox
             .Caption = "Ers&atzbelege drucken"
             If ErsatzBelegDrucken Then
               .Result = "1"
@@ -366,7 +366,7 @@ Partial Public Class clsZahlungsverkehr
 
           ' .Data(5) - Einzel-/Endlospapier
           With .Data(5)
-            .TypeOfControl = assControlType.ctlRadioBox
+            .TypeOfControl = assControlType.eOptionButton
             .Columns = 2
             ' Result "1" is single-sheet feed and "2" is continuous paper, following the order of
             ' the captions.
@@ -380,7 +380,7 @@ Partial Public Class clsZahlungsverkehr
 
           ' .Data(6) - Dreifach-Formular
           With .Data(6)
-            .TypeOfControl = assControlType.ctlCheckbox
+            .TypeOfControl = assControlType.eChkBox
             .Caption = "&3 Exemplare pro Seite"
             ' When DreiExemplare is off, Result is not written here.
             If DreiExemplare Then .Result = "1"
@@ -388,7 +388,7 @@ Partial Public Class clsZahlungsverkehr
 
           ' .Data(7) - Begleitzettel drucken
           With .Data(7)
-            .TypeOfControl = assControlType.ctlCheckbox
+            .TypeOfControl = assControlType.eChkBox
             .Caption = "Begleitzettel drucken"
             If BegleitZettelBeiSeparat Then
               .Result = "1"
@@ -410,7 +410,7 @@ Partial Public Class clsZahlungsverkehr
           Text = Text & "Der Ausdruck aller notwendigen Dokumente wird ebenfalls gestartet." & vbCrLf & vbCrLf
           Text = Text & "Beachten Sie bitte, dass dieser Vorgang ein wenig Zeit benötigen kann."
           With .Data(1)
-            .TypeOfControl = assControlType.ctlText
+            .TypeOfControl = assControlType.eLabel
             .Caption = Text
           End With
 
@@ -425,7 +425,7 @@ Partial Public Class clsZahlungsverkehr
           .Elemente = 3
 
           With .Data(1)
-            .TypeOfControl = assControlType.ctlText
+            .TypeOfControl = assControlType.eLabel
 
             Bemerkung = "Überprüfen Sie bitte die Ausdrucke sowie die DTA-Datei!" & vbCrLf & vbCrLf
             Bemerkung = Bemerkung & "Klicken Sie auf ""Fertigstellen"" um alle " & Text & " zu löschen," & vbCrLf
@@ -437,7 +437,7 @@ Partial Public Class clsZahlungsverkehr
 
           With .Data(2)
             If mDTAVerfahren = 3 Then
-              .TypeOfControl = assControlType.ctlText
+              .TypeOfControl = assControlType.eLabel
 
               ' %1, %2 and %3 are filled from the file count. With two files (y = 1) this gives
               ' "n", "2" and "en". With one file (y = 0) it gives nothing, "1" and nothing.
@@ -468,7 +468,7 @@ Partial Public Class clsZahlungsverkehr
 
           With .Data(3)
             If mDTAVerfahren = 3 Then
-              .TypeOfControl = assControlType.ctlNavigation
+              .TypeOfControl = assControlType.eLink
               .UseWidth = 200
               .Caption = "Datei im E&xplorer anzeigen"
             End If
@@ -502,7 +502,7 @@ Partial Public Class clsZahlungsverkehr
     End Select
 
     If tempBool Then
-      clsRtm.WSMsgBox(Text & "NICHT gültig sind und keinesfalls verwendet werden dürfen.", "Hinweis", WSMsgBoxButtons.wbOK, wsIcons.eIcons.symInformation, Nothing)
+      clsRtm.WSMsgBox(Text & "NICHT gültig sind und keinesfalls verwendet werden dürfen.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
 
       ' Result files are only deleted inside this block, so they are kept whenever mJobs holds no
       ' entries.

@@ -80,7 +80,7 @@ Partial Public Class clsZahlungsverkehr
                     ' unchanged.
                     If Len(mSpeicherort) > 0 Then Allgemein.Options.Zahlungsverkehr.Speicherort(mListenTyp = eZahlVerkTyp.zUeberweisung) = mSpeicherort
                     If mListenTyp = eZahlVerkTyp.zUeberweisung Then
-                        RegSchreiben(HKeys.CU, REGKEY, "DTAVerfahren", mDTAVerfahren)
+                        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "DTAVerfahren", mDTAVerfahren)
                     Else
                         ' mDTAVerfahren was set to 3 just above, so the reference ID is taken
                         ' for every non-transfer list.
@@ -106,7 +106,7 @@ Partial Public Class clsZahlungsverkehr
                         End If
                     End With
                     UebListenZahl = IntVal(.ResultValue(eAssiCtrls.ctDruckAnzahlListen))
-                    RegSchreiben(HKeys.CU, REGKEY, "UebListenZahl", UebListenZahl)
+                    RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "UebListenZahl", UebListenZahl)
                     ErsatzBelegDrucken = .ResultBoolean(eAssiCtrls.ctDruckErsatzbelege)
                     If mListenTyp = eZahlVerkTyp.zUeberweisung Then
                         Allgemein.Schalter.ErsatzBelegUeberweisung = ErsatzBelegDrucken
@@ -158,7 +158,7 @@ Partial Public Class clsZahlungsverkehr
     ''' Only write access to Folder decides the result; Extra and Message are not used.
     ''' </summary>
     Public Function Okay(Folder As String, Extra As IntPtr, ByRef Message As String) As Boolean Implements iFolderChecker.Okay
-        Return CheckFileAccess(Folder, AccessRights.Write)
+        Return CheckFileAccess(Folder, AccessRights.FILE_WRITE_DATA)
     End Function
 
 

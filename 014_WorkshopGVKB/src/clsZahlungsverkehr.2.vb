@@ -13,14 +13,6 @@ Imports Workshop.WSRtmNet.WSStart
 Partial Public Class clsZahlungsverkehr
     Inherits WSClass
 
-    Private Const FORMATTABSTRIP As String = "Üb&erweisungen@Überweisungslisten|" &
-                                             "&Lastschriften@Lastschriftenlisten zu DR-I und DR-II|" &
-                                             "Na&chnahmen@Nachnahmen zu DR-I und DR-II|" &
-                                             "&Zahlscheine@Zahlscheine zu DR-I und DR-II|" &
-                                             "Sc&heckeinreicher@Scheckeinreichungen zu DR-I und DR-II|" &
-                                             "B&otenliste@Botenliste zu DR-I und DR-II|" &
-                                             "Offene &Posten@Nachnahmespeicher|" &
-                                             "Su&mmen@Zeigt die Summen der einzelnen Rubriken an"
 
     Public Overrides Function Go(GoParams As GoParams) As DialogResult
         Dim Tooltip As String = String.Empty
@@ -82,9 +74,9 @@ Partial Public Class clsZahlungsverkehr
             .AddCommand(2, "Aus&gabe", "Ausgabe der Zahlungsbelege")
             .AddCommand(3, clsRtm.CreateDefaultText("#108&ö"), "Diesen Datensatz löschen")
             .AddCommand(4, "&Alle löschen", "Alle Datensätze löschen")
-            .AddCommand(5, clsRtm.StandardText(StringIDs.APP_TOOLBAR_NEW), "Neuen Datensatz erfassen")
-            .AddCommand(6, clsRtm.StandardText(StringIDs.APP_TOOLBAR_MODIFY), "Diesen Datensatz bearbeiten")
-            .AddCommand(7, clsRtm.StandardText(StringIDs.APP_TOOLBAR_MODIFYPLUS), "Ein weiteres Fenster mit zusätzlichen Funktionen anzeigen")
+            .AddCommand(5, clsRtm.StandardText(StringIDs.[New]), "Neuen Datensatz erfassen")
+            .AddCommand(6, clsRtm.StandardText(StringIDs.Edit), "Diesen Datensatz bearbeiten")
+            .AddCommand(7, clsRtm.StandardText(StringIDs.Extended), "Ein weiteres Fenster mit zusätzlichen Funktionen anzeigen")
             .AddCommand(8, "&Erledig. (F7)", "Hier können Erledigungsvermerke in der Akte gespeichert werden")
 
             .AddCommand(9, "GV&9", "Antrag auf Beitreibung rückständiger Kosten drucken")
@@ -458,7 +450,7 @@ Partial Public Class clsZahlungsverkehr
                                     ' same DR number and the same register.
                                     Altregister = Tally(.CellText(Zeile, 1), "I")
                                 Else
-                                    Altregister = eSperren.OP
+                                    Altregister = eSperren.DR2
                                 End If
                                 Gefunden = Altregister = mRegister
                                 If Gefunden Then Exit For
@@ -491,7 +483,7 @@ Partial Public Class clsZahlungsverkehr
                 End With
                 WSStart.CallProgID(93110, GoParams)
             Else
-                clsRtm.WSMsgBox("Die Summe der Buchungen ist ungültig.", "GV 9 drucken", WSMsgBoxButtons.OK, TDStandardIcon.SecurityWarning, Nothing)
+                clsRtm.WSMsgBox("Die Summe der Buchungen ist ungültig.", "GV 9 drucken", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning_Orange, Nothing)
             End If
         End If
     End Sub
@@ -510,7 +502,7 @@ Partial Public Class clsZahlungsverkehr
                 ' cannot be put through a cost notice a second time.
                 If Not Left$(UCase$(frmZahlVerk.CellText(Row, 12)), 5) = "KB-II" Then
                     Dim GoParams As New Dictionary(Of String, Object)
-                    GoParams.Add("AKTE", Register.Akte(eSperren.DR, frmZahlVerk.CellText(Row, 1)))
+                    GoParams.Add("AKTE", Register.Akte(eSperren.DR2, frmZahlVerk.CellText(Row, 1)))
                     GoParams.Add("USETHISOP", CStr(Row))
 
                     ' Columns 4 to 9 become GEBUEHR1 to GEBUEHR6. Each value is prefixed with the
@@ -522,7 +514,7 @@ Partial Public Class clsZahlungsverkehr
                     GoParams.Add("SUMME", CType(frmZahlVerk.CellText(Row, 3), Object))
                     WSStart.CallProgID(93101, GoParams)
                 Else
-                    clsRtm.WSMsgBox("Hinweis" & vbCr & "Dieser offene Posten wurde scheinbar bereits in das KB-II verbucht." & vbCr & vbCr & "Vermerk: " & frmZahlVerk.CellText(Row, 12), "Drucken GV 10", WSMsgBoxButtons.OK, TDStandardIcon.Hinweis, Nothing)
+                    clsRtm.WSMsgBox("Hinweis" & vbCr & "Dieser offene Posten wurde scheinbar bereits in das KB-II verbucht." & vbCr & vbCr & "Vermerk: " & frmZahlVerk.CellText(Row, 12), "Drucken GV 10", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
                 End If
             End If
         End If
@@ -531,7 +523,7 @@ Partial Public Class clsZahlungsverkehr
     Private Sub CheckButtons()
         With frmZahlVerk
             ' In online field-service mode, transfers cannot be saved, deleted, created or output.
-            If Aussendienst.Lormeza = Aussendienst.eAD.Online AndAlso mListenTyp = eZahlVerkTyp.zUeberweisung Then
+            If Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV AndAlso mListenTyp = eZahlVerkTyp.zUeberweisung Then
                 .ButtonEnabled(2) = False
                 .ButtonEnabled(5) = False
                 .ButtonEnabled(4) = False
@@ -559,7 +551,7 @@ Partial Public Class clsZahlungsverkehr
         Dim Daten() As String = Nothing
         Dim I, Z As Integer
 
-        If (mListenTyp = 0 AndAlso Aussendienst.Lormeza = Aussendienst.eAD.Online) AndAlso Erfassen Then
+        If (mListenTyp = 0 AndAlso Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV) AndAlso Erfassen Then
             Beep()
         ElseIf ((frmZahlVerk.Row() < 0 OrElse frmZahlVerk.Row() > frmZahlVerk.AnzahlEintraege) AndAlso Not Erfassen) Then
             Beep()
@@ -589,7 +581,7 @@ Partial Public Class clsZahlungsverkehr
                     If mActiveRow = 0 Then mActiveRow = CInt(.Row())
                 End With
             Else
-                Daten = frmZahlVerk.GibDatensatz()
+                Daten = frmZahlVerk.GibDatensatz(frmZahlVerk.Row())
 
                 ' Without a selected record, an empty record of the right size is built: 22 fields
                 ' for direct debits, 17 for open items and 12 for transfers.
@@ -680,7 +672,7 @@ Partial Public Class clsZahlungsverkehr
                             End Select
                         End With
                     End If
-                    frmEingabe.Go(GoParams, FormCaption, "frmZahlungsverkehr", False)
+                    frmEingabe.Go(GoParams, FormCaption, "frmZahlungsverkehr", False, True)
                     ShowData(Daten)
 
                     If Akte IsNot Nothing Then

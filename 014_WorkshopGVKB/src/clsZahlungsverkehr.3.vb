@@ -25,9 +25,9 @@ Partial Public Class clsZahlungsverkehr
 
     Private Sub DruckeZahlVerk()
 
-        If mListenTyp = eZahlVerkTyp.zUeberweisung AndAlso Aussendienst.Lormeza = Aussendienst.eAD.Valletor Then Beep() : Exit Sub
+        If mListenTyp = eZahlVerkTyp.zUeberweisung AndAlso Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then Beep() : Exit Sub
 
-        If mListenTyp < eZahlVerkTyp.zStandart Then
+        If mListenTyp < eZahlVerkTyp.zSummen Then
 
             ' mHatIBAN is set before any record is checked, so direct debits checked afterwards
             ' must carry mandate date and type.
@@ -145,11 +145,11 @@ Partial Public Class clsZahlungsverkehr
 
                     End If
 
-                    If .Typ <> eEditfieldTypen.Label Then
+                    If .Typ <> eEditfieldTypen.typNN Then
 
                         Select Case .Typ
 
-                            Case eEditfieldTypen.Datum
+                            Case eEditfieldTypen.typDATUM
 
                                 If Len(Satz(i)) > 0 Then Satz(i) = clsCommon.DateTo6(Satz(i))
 
@@ -299,7 +299,7 @@ Partial Public Class clsZahlungsverkehr
 
                     If mListenTyp = eZahlVerkTyp.zUeberweisung Then
 
-                        If WSMsgBox("Möchten Sie einen Ersatzbeleg für diese Überweisung drucken?", "Überweisung", WSMsgBoxButtons.WSYesNo, TDStandardIcon.EnvelopeGreen, Nothing) = TaskDialogResult.Yes Then
+                        If WSMsgBox("Möchten Sie einen Ersatzbeleg für diese Überweisung drucken?", "Überweisung", WSMsgBoxButtons.YesNo, TDStandardIcon.OK_Icon_Green, Nothing) = TaskDialogResult.Yes Then
 
                             PrintErsatz(Satz)
 
@@ -567,7 +567,7 @@ Partial Public Class clsZahlungsverkehr
 
         End If
 
-        If Not OK Then WSMsgBox(Msg, "Fehleingabe", WSMsgBoxButtons.WSOKOnly, TDStandardIcon.ExclamationWarningRed, Nothing)
+        If Not OK Then WSMsgBox(Msg, "Fehleingabe", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
 
         Return OK
 
@@ -1030,7 +1030,7 @@ Partial Public Class clsZahlungsverkehr
             If Start = 0 Then Start = 1
 
 
-            SelectBox(SelectboxConvertTextToItemHelper("Empfänger|" & EmpfString), Empfaenger, Start, eStartPosition.Standard, 0, False, eSelectboxStyle.Standard)
+            SelectBox(SelectboxConvertTextToItemHelper("Empfänger|" & EmpfString), Empfaenger, Start, eStartPosition.keine, 0, False, eSelectboxStyle.Liste)
 
             ScheckNr = vbNullString
 

@@ -15,11 +15,6 @@ Partial Public Class clsZahlungsverkehr
     Implements iSortHelper
     Implements iFolderChecker
 
-    ''' <summary>
-    ''' Inside FillKR the parameter named Start shadows this constant, so there Start means the
-    ''' first cost field index.
-    ''' </summary>
-    Private Const Start As Double = 57.0#
 
 
     ''' <summary>
@@ -60,7 +55,7 @@ Partial Public Class clsZahlungsverkehr
                             ' debits.
                             FillKR(10 + i)
                             If mListenTyp = eZahlVerkTyp.zLastSchrift Then
-                                Dim d As String = mAkte.Zahlungsweg(eZahlungsweg.zw_Datum_Lastschrift).DatumLastschriftEinzugsermaechtigung
+                                Dim d As String = mAkte.Zahlungsweg(eZahlungsweg.KSchuldner).Property("DatumEinzugsermaechtigung")
                                 ' The mandate date is copied only when numeric, so an empty or
                                 ' text value leaves field 19 untouched.
                                 If IsNumeric(d) Then
@@ -118,7 +113,7 @@ Partial Public Class clsZahlungsverkehr
     Private Sub FillKR(ByVal Start As Integer)
         Dim d As Double
         With frmEingabe
-            If mRegister = eSperren.AG_Antragsteller Then
+            If mRegister = eSperren.DR2 Then
                 d = mAkte.Kosten5a
                 If d > 0 Then
                     .Text(Start) = Format(d, "##0.00")
@@ -181,11 +176,11 @@ Partial Public Class clsZahlungsverkehr
             Return WSMsgBox("Die Daten wurden verändert." & vbCr &
                             vbCr &
                             "Änderungen jetzt speichern?",
-                            OptText(StandardText(StringIDs.iDs_Speichern)),
-                            WSMsgBoxButtons.zYesNoCancel,
-                            TDStandardIcon.zQuestion)
+                            OptText(StandardText(StringIDs.Save)),
+                            WSMsgBoxButtons.YesNoCancel,
+                            TDStandardIcon.Question)
         End If
-        Return TaskDialogResult.tdrNo
+        Return TaskDialogResult.No
     End Function
 
     Private Sub SaveData()
@@ -662,9 +657,9 @@ Fehler:
                 .mm(Zeile, 20, "SEPA Aufträge vom " & GVDatum)
                 ' Only transfers and direct debits get a list title on the right edge.
                 If mListenTyp = eZahlVerkTyp.zUeberweisung Then
-                    .mm(Zeile, 195, "Überweisungen", , Druck.AlignHorizontalRight)
+                    .mm(Zeile, 195, "Überweisungen", Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 ElseIf mListenTyp = eZahlVerkTyp.zLastSchrift Then
-                    .mm(Zeile, 195, "Lastschriften", , Druck.AlignHorizontalRight)
+                    .mm(Zeile, 195, "Lastschriften", Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 End If
                 Zeile += 1
                 .LinieMM(Zeile, 20, Zeile, 195, False, MAXDIFF)

@@ -13,66 +13,9 @@ Partial Public Class clsZahlungsverkehr
   Inherits WSClass
   Implements iSortHelper, iFolderChecker
 
-#Region "Konstante "
-  Private Const Spalte1 As Double = 28
-  Private Const SPALTE2 As Double = 41
-  Private Const SPALTE3 As Double = 61
-  Private Const SPALTE4 As Double = 106
-  Private Const SPALTE5 As Double = 150
-  Private Const SPALTE6 As Double = 166
-  Private Const SPALTE7 As Double = 183
-  Private Const MAXZEILE As Double = 275
-  Private Const MAXDS As Integer = 24
-  Private Const Start As Double = 57
-  Private Const MAXDIFF As Integer = 30
-#End Region 'Konstante
 
 
-#Region "Properties "
-  Private Property BelegTabelle As DatenTab
 
-  Private Property frmZahlVerk As frmList
-
-#End Region 'Properties
-
-#Region "Membervariable "
-
-  Private mListenTyp As eZahlVerkTyp
-  Private mDrucker As Druck
-
-  Private AuswahlBankName As String
-  Private AuswahlIBAN As String
-  Private mSpeicherort As String
-  Private ReadOnly SumBLZ As Double
-  Private SumBetrag As Double
-  Private ReadOnly SumKonto As Double
-  Private ListeNummer As Integer
-  Private ListeDruckNummer As Integer
-  Private SumBelege As Integer ' hier ist die Zahl der Datensätze nötig, die in Liste gedruckt werden
-  Private UebListenZahl As Integer
-  Private Druckername As String
-  Private Schacht As Integer
-  Private GewaehltesKonto As Integer
-  Private mAnzahlBegleitzettel As Integer
-  Private mSummen() As Double
-  Private mPDFKopie As Boolean
-  Private mJobs() As String
-  Private mDocPath As String
-
-  ' Mandantenfähigkeit
-  Private ReadOnly mSammelUeberweisung As Boolean
-  Private ReadOnly mVonNr As Integer
-
-  Private mDevListe As String
-  Private ReadOnly mSchachtListe As Integer
-  Private ReadOnly mAnzahlListen As Integer
-
-  Private mDTAVerfahren As Integer
-  Private mReferenzID As String ' SEPA-ReferenzID
-  Private mOffsetTage As Integer ' SEPA-Fälligkeitsdatum-Versatz
-  Private mResults(,) As String ' SEPA-Rückmeldungen im Formular zVerfahren
-  Private mSEPALastschriften() As clsSEPALastschrift
-#End Region 'Membervariable
 
 #Region "Methoden "
 
@@ -100,7 +43,7 @@ Partial Public Class clsZahlungsverkehr
 
     If mDrucker IsNot Nothing Then
       With Me.mDrucker
-        .Copytype = Druck.eCopyTypes.PfadEMail
+        .Copytype = Druck.eCopyTypes.CopyToPDF
 
         .DocPath = Me.mDocPath
 
@@ -131,11 +74,11 @@ Partial Public Class clsZahlungsverkehr
               End If
 
               Zeile += 5
-              .mm(Zeile, 20, "Dateiname:", Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
+              .mm(Zeile, 20, "Dateiname:", Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
               If clsRtm.Exist(mResults(0, lngI)) Then
-                .mm(Zeile, 55, clsRtm.FileName(mResults(0, lngI), False), Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
+                .mm(Zeile, 55, clsRtm.FileName(mResults(0, lngI), False), Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
               Else
-                .mm(Zeile, 55, "DATEI NICHT GEFUNDEN!", Fontgröße, Druck.eWSDruckKonstantenVB6.Fett)
+                .mm(Zeile, 55, "DATEI NICHT GEFUNDEN!", Fontgröße, Druck.eWSDruckKonstantenVB6.wsFett)
               End If
 
               If mListenTyp = eZahlVerkTyp.zLastSchrift Then
@@ -145,8 +88,8 @@ Partial Public Class clsZahlungsverkehr
               End If
 
               Zeile += SchriftSmall
-              .mm(Zeile, 20, "Datei-ID:", Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
-              .mm(Zeile, 55, mResults(3, lngI), Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
+              .mm(Zeile, 20, "Datei-ID:", Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
+              .mm(Zeile, 55, mResults(3, lngI), Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
 
               Zeile += SchriftSmall
               .mm(Zeile, 20, "Buchungen in Datei:", Fontgröße)
@@ -180,21 +123,21 @@ Partial Public Class clsZahlungsverkehr
               End If
 
               Zeile += SchriftSmall
-              .mm(Zeile, 20, "Datum/Uhrzeit:", Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
-              .mm(Zeile, 55, clsCommon.DA8 & " " & clsCommon.Time, Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
+              .mm(Zeile, 20, "Datum/Uhrzeit:", Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
+              .mm(Zeile, 55, clsCommon.DA8 & " " & clsCommon.Time, Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
 
               Zeile += 1
               .LinieMM(Zeile, 20, Zeile, 195, False, MAXDIFF)
             Next
 
             Zeile += SchriftSmall + 2
-            .mm(Zeile, 20, "Speicherort:", Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
+            .mm(Zeile, 20, "Speicherort:", Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
             ' The storage location is taken from the first file only, so mResults must hold at
             ' least one file.
             If clsRtm.Exist(mResults(0, 0)) Then
-              .SetzTextMM(clsRtm.PathName(mResults(0, 0)), Zeile, 55, 140, Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont, SchriftSmall)
+              .SetzTextMM(clsRtm.PathName(mResults(0, 0)), Zeile, 55, 140, Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal, SchriftSmall)
             Else
-              .mm(Zeile, 55, "DATEI NICHT GEFUNDEN!", Fontgröße, Druck.eWSDruckKonstantenVB6.Fett)
+              .mm(Zeile, 55, "DATEI NICHT GEFUNDEN!", Fontgröße, Druck.eWSDruckKonstantenVB6.wsFett)
             End If
 
             Zeile += SchriftSmall
@@ -202,36 +145,36 @@ Partial Public Class clsZahlungsverkehr
             .mm(Zeile, 55, Me.mReferenzID, Fontgröße)
 
             Zeile += SchriftSmall
-            .mm(Zeile, 20, "BIC:", Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
-            .mm(Zeile, 55, Allgemein.Anwender.BIC(Me.GewaehltesKonto), Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
+            .mm(Zeile, 20, "BIC:", Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, 55, Allgemein.Anwender.BIC(Me.GewaehltesKonto), Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
 
             Zeile += SchriftSmall
-            .mm(Zeile, 20, "IBAN:", Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
-            .mm(Zeile, 55, Allgemein.Anwender.IBAN_Printformat(Me.GewaehltesKonto), Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
+            .mm(Zeile, 20, "IBAN:", Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, 55, Allgemein.Anwender.IBAN_Printformat(Me.GewaehltesKonto), Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
 
             Zeile += SchriftSmall
-            .mm(Zeile, 20, "Auftraggeber:", Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
-            .mm(Zeile, 55, Allgemein.Anwender.DienstKurz & " " & Allgemein.Anwender.Name & ", " & Allgemein.Anwender.PLZOrt, Fontgröße, Druck.eWSDruckKonstantenVB6.Fett)
+            .mm(Zeile, 20, "Auftraggeber:", Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, 55, Allgemein.Anwender.DienstKurz & " " & Allgemein.Anwender.Name & ", " & Allgemein.Anwender.PLZOrt, Fontgröße, Druck.eWSDruckKonstantenVB6.wsFett)
 
             Zeile += SchriftSmall
-            .mm(Zeile, 20, "Anzahl der Datensätze:", Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
+            .mm(Zeile, 20, "Anzahl der Datensätze:", Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
             ' The amount is placed one line lower, beside the "Summe der Beträge" label printed
             ' next. Transfers use BelegTabelle and SumBetrag; debits use Lastschriften and
             ' mSummen(1).
             If mListenTyp = eZahlVerkTyp.zUeberweisung Then
-              .mm(Zeile, 55, CStr(Me.BelegTabelle.Count), Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
-              .mm(Zeile + SchriftSmall, 55, clsRtm.WSStr(CDbl(Me.SumBetrag), 2, False, False), Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
+              .mm(Zeile, 55, CStr(Me.BelegTabelle.Count), Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
+              .mm(Zeile + SchriftSmall, 55, clsRtm.WSStr(CDbl(Me.SumBetrag), 2, False, False), Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
             ElseIf mListenTyp = eZahlVerkTyp.zLastSchrift Then
-              .mm(Zeile, 55, CStr(Allgemein.Lastschriften.Count), Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
-              .mm(Zeile + SchriftSmall, 55, clsRtm.WSStr(mSummen(1), 2, False, False), Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
+              .mm(Zeile, 55, CStr(Allgemein.Lastschriften.Count), Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
+              .mm(Zeile + SchriftSmall, 55, clsRtm.WSStr(mSummen(1), 2, False, False), Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
             End If
 
             Zeile += SchriftSmall
-            .mm(Zeile, 20, "Summe der Beträge:", Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
+            .mm(Zeile, 20, "Summe der Beträge:", Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
 
             Zeile += SchriftSmall
-            .mm(Zeile, 20, "Ausführungstermin:", Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
-            .mm(Zeile, 55, Allgemein.GVDatum, Fontgröße, Druck.eWSDruckKonstantenVB6.DefaultFont)
+            .mm(Zeile, 20, "Ausführungstermin:", Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
+            .mm(Zeile, 55, Allgemein.GVDatum, Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
 
             Zeile += 1 : .LinieMM(Zeile, 20, Zeile, 195, False, MAXDIFF)
 
@@ -330,13 +273,13 @@ Partial Public Class clsZahlungsverkehr
                 ' On the DR-II pass or when merged, every row that is not DR-II counts as DR-I. On
                 ' the DR-I pass only DR-I rows are counted.
                 If FuerDRII OrElse Allgemein.Schalter.DR1imDR2 Then
-                  If SperrnisAkte = eSperren.DRII Then
+                  If SperrnisAkte = eSperren.DR2 Then
                     AnzahlDR2 += 1
                   Else
                     AnzahlDR1 += 1
                   End If
                 Else
-                  If SperrnisAkte = eSperren.DRI Then
+                  If SperrnisAkte = eSperren.DR1 Then
                     AnzahlDR1 += 1
                   End If
                 End If
@@ -412,7 +355,7 @@ Partial Public Class clsZahlungsverkehr
 
           With Me.mDrucker
             .JobName = Titel
-            .Copytype = Druck.eCopyTypes.PfadEMail
+            .Copytype = Druck.eCopyTypes.CopyToPDF
 
             .DocPath = Me.mDocPath
 
@@ -442,9 +385,9 @@ Partial Public Class clsZahlungsverkehr
                   Ueberweisung = True
                 Else
                   If FuerDRII Then
-                    Ueberweisung = SperrnisAkte = eSperren.DRII
+                    Ueberweisung = SperrnisAkte = eSperren.DR2
                   Else
-                    Ueberweisung = SperrnisAkte = eSperren.DRI
+                    Ueberweisung = SperrnisAkte = eSperren.DR1
                   End If
                 End If
 
@@ -502,19 +445,19 @@ Partial Public Class clsZahlungsverkehr
 
                 End If
 
-                .mmExt(Zeile, 63, BuchZeil(1 + LastZ), 6, Druck.eWSDruckKonstantenVB6.DefaultFont, 0, 42)
+                .mmExt(Zeile, 63, BuchZeil(1 + LastZ), 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, 42)
                 If mListenTyp = eZahlVerkTyp.zUeberweisung Then
                   If IsNumeric(BuchZeil(8)) Then
-                    .mmExt(Zeile, 108, "BIC: " & DBs.BankenVerzeichnis.BIC(BuchZeil(8)), 6, Druck.eWSDruckKonstantenVB6.DefaultFont, 0, SPALTE2)
+                    .mmExt(Zeile, 108, "BIC: " & DBs.BankenVerzeichnis.BIC(BuchZeil(8)), 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, SPALTE2)
                   Else
-                    .mmExt(Zeile, 108, "BIC: " & BuchZeil(8), 6, Druck.eWSDruckKonstantenVB6.DefaultFont, 0, SPALTE2)
+                    .mmExt(Zeile, 108, "BIC: " & BuchZeil(8), 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, SPALTE2)
                   End If
                 Else
                   If Me.mDTAVerfahren = 3 Then
                     If IsNumeric(BuchZeil(9)) Then
-                      .mmExt(Zeile, 108, "BIC: " & DBs.BankenVerzeichnis.BIC(BuchZeil(9)), 6, Druck.eWSDruckKonstantenVB6.DefaultFont, 0, SPALTE2)
+                      .mmExt(Zeile, 108, "BIC: " & DBs.BankenVerzeichnis.BIC(BuchZeil(9)), 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, SPALTE2)
                     Else
-                      .mmExt(Zeile, 108, "BIC: " & BuchZeil(9), 6, Druck.eWSDruckKonstantenVB6.DefaultFont, 0, SPALTE2)
+                      .mmExt(Zeile, 108, "BIC: " & BuchZeil(9), 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, SPALTE2)
                     End If
                   End If
                 End If
@@ -527,25 +470,25 @@ Partial Public Class clsZahlungsverkehr
                   LfdNr = CStr(Art + 1)
                 End If
 
-                .mm(Zeile, 26, LfdNr, 6, Druck.eWSDruckKonstantenVB6.Unterstrichen)
-                .mm(Zeile, 30, Allgemein.GVDatum, 6, Druck.eWSDruckKonstantenVB6.DefaultFont)
+                .mm(Zeile, 26, LfdNr, 6, Druck.eWSDruckKonstantenVB6.wsUnterstrichen)
+                .mm(Zeile, 30, Allgemein.GVDatum, 6, Druck.eWSDruckKonstantenVB6.wsNormal)
                 If mListenTyp = eZahlVerkTyp.zUeberweisung Then
                   Str = Format(clsRtm.WSVal(BuchZeil(10)), "#,##0.00")
-                  .mmExt(Zeile, 63, BuchZeil(2), 6, Druck.eWSDruckKonstantenVB6.DefaultFont, 0, 42)
+                  .mmExt(Zeile, 63, BuchZeil(2), 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, 42)
                   .mm(Zeile, 152, BuchZeil(0))
                   .mm(Zeile, 168, BuchZeil(9))
                 Else
-                  .mmExt(Zeile, 63, BuchZeil(3), 6, Druck.eWSDruckKonstantenVB6.DefaultFont, 0, 42)
+                  .mmExt(Zeile, 63, BuchZeil(3), 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, 42)
                   Str = Format(DRBetrag, "#,##0.00")
                   .mm(Zeile, 152, "DR-" & New String("I"c, CInt(SperrnisAkte)) & " " & BuchZeil(1))
                 End If
 
-                .mmExt(Zeile, 59, Str, 7, Druck.eWSDruckKonstantenVB6.Unterstrichen, 0, 19)
+                .mmExt(Zeile, 59, Str, 7, Druck.eWSDruckKonstantenVB6.wsUnterstrichen, 0, 19)
                 If Me.mDTAVerfahren = 3 Then
                   If IsNumeric(BuchZeil(6 + LastZ)) Then
-                    .mmExt(Zeile, 108, "IBAN: " & DBs.BankenVerzeichnis.IBAN(BuchZeil(8 + LastZ), BuchZeil(6 + LastZ), False), 6, Druck.eWSDruckKonstantenVB6.DefaultFont, 0, SPALTE2)
+                    .mmExt(Zeile, 108, "IBAN: " & DBs.BankenVerzeichnis.IBAN(BuchZeil(8 + LastZ), BuchZeil(6 + LastZ), False), 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, SPALTE2)
                   Else
-                    .mmExt(Zeile, 108, "IBAN: " & BuchZeil(6 + LastZ), 6, Druck.eWSDruckKonstantenVB6.DefaultFont, 0, SPALTE2)
+                    .mmExt(Zeile, 108, "IBAN: " & BuchZeil(6 + LastZ), 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, SPALTE2)
                   End If
                   If mListenTyp = eZahlVerkTyp.zLastSchrift Then
                     If Len(mReferenzID) > 0 Then
@@ -553,10 +496,10 @@ Partial Public Class clsZahlungsverkehr
                       ' Errors are suppressed, so a row with no matching entry at Art - 1 prints
                       ' no mandate ID.
                       On Error Resume Next
-                      .mmExt(Zeile, 63, "MandantID:" & mSEPALastschriften(Art - 1).MandantenID, 6, Druck.eWSDruckKonstantenVB6.DefaultFont, 0, 42)
+                      .mmExt(Zeile, 63, "MandantID:" & mSEPALastschriften(Art - 1).MandantenID, 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, 42)
                       On Error GoTo 0
                       ' The reference ID is suffixed with the row index to make it unique per row.
-                      .mmExt(Zeile, 108, "ID: " & mReferenzID & CStr(Art), 6, Druck.eWSDruckKonstantenVB6.DefaultFont, 0, SPALTE2)
+                      .mmExt(Zeile, 108, "ID: " & mReferenzID & CStr(Art), 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, SPALTE2)
                     End If
                   End If
                 End If
@@ -643,13 +586,13 @@ Partial Public Class clsZahlungsverkehr
     If Drucker IsNot Nothing Then
       With Drucker
         .mm(Zeile, 30, "Summe:")
-        .mm(Zeile, 59, clsRtm.WSStr(Summe, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.Unterstrichen)
+        .mm(Zeile, 59, clsRtm.WSStr(Summe, 2, False, False), 6, Druck.eWSDruckKonstantenVB6.wsUnterstrichen)
         If mListenTyp = eZahlVerkTyp.zUeberweisung Then
           Str = "Überweisungen: "
         Else
           Str = "Lastschriften: "
         End If
-        .mm(Zeile, 63, "Anzahl der  " & Str & AnzahlBuchungen, 5, Druck.eWSDruckKonstantenVB6.DefaultFont)
+        .mm(Zeile, 63, "Anzahl der  " & Str & AnzahlBuchungen, 5, Druck.eWSDruckKonstantenVB6.wsNormal)
         .LinieMM(Zeile + 1, Spalte1, Zeile + 1, SPALTE4, MAXDIFF)
       End With
     End If

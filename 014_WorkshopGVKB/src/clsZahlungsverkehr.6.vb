@@ -255,7 +255,7 @@ Partial Public Class clsZahlungsverkehr
         DR = ""
         ' For list type 0 with this Aussendienst value, deletion is refused with a beep.
         If mListenTyp = 0 Then
-            If Aussendienst.Lormeza = Aussendienst.eAD.Cymevex Then
+            If Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
                 Beep()
                 Exit Sub
             End If
@@ -276,7 +276,7 @@ Partial Public Class clsZahlungsverkehr
                     Nachricht = "Möchten Sie den Datensatz zu DR-Nr. " & DR & " wirklich löschen?"
                 End If
                 ' The second button, No, is the default, so Enter does not delete.
-                Result = clsRtm.WSMsgBox(Nachricht, "Löschen von Datensätzen", WSMsgBoxButtons.YesNo, TDStandardIcon.Success, MessageBoxDefaultButton.Button2, Nothing)
+                Result = clsRtm.WSMsgBox(Nachricht, "Löschen von Datensätzen", WSMsgBoxButtons.YesNo, TDStandardIcon.OK_Icon_Green, MessageBoxDefaultButton.Button2, Nothing)
 
                 If Result = TaskDialogResult.Yes Then
                     If Alle Then
@@ -288,7 +288,7 @@ Partial Public Class clsZahlungsverkehr
                         ' The list is only marked changed. Save-and-quit is enabled so the removal
                         ' can be saved.
                         mDirty = True
-                        .ButtonEnabled(frmList.eCmd.SaveQuit) = True
+                        .ButtonEnabled(myButtons.btnSpeichern) = True
                         If mListenTyp = eZahlVerkTyp.zUeberweisung Then
                             WSStart.SchreibeLogBuch("Überweisung", "Alle Datensätze wurden aus der Überweisungsliste Nr. " & Allgemein.KB2.ListNrUeberweisungen & " gelöscht!", 0)
                         Else
@@ -299,7 +299,7 @@ Partial Public Class clsZahlungsverkehr
                     Else
                         .RemoveItem(.Row(), False)
                         mDirty = True
-                        .ButtonEnabled(frmList.eCmd.SaveQuit) = True
+                        .ButtonEnabled(myButtons.btnSpeichern) = True
                         If mListenTyp = eZahlVerkTyp.zUeberweisung Then
                             WSStart.SchreibeLogBuch("Überweisung", "Überweisung zu DR-Nr. " & DR & " wurde gelöscht!", 0)
                         Else
@@ -323,7 +323,7 @@ Partial Public Class clsZahlungsverkehr
         Else
             mBusy = False
             If clsRtm.WSMsgBox("Es wurden keine Dienstkonten mit IBAN und BIC gefunden." & vbCr & vbCr &
-                  "Möchten Sie die fehlenden Informationen nun eingeben?", "Fehlende Kontoinformationen", WSMsgBoxButtons.YesNo, TDStandardIcon.Success) = TaskDialogResult.Yes Then
+                  "Möchten Sie die fehlenden Informationen nun eingeben?", "Fehlende Kontoinformationen", WSMsgBoxButtons.YesNo, TDStandardIcon.OK_Icon_Green) = TaskDialogResult.Yes Then
                 WSStart.CallProgID(98001)
             End If
         End If
@@ -352,7 +352,7 @@ Partial Public Class clsZahlungsverkehr
         ' Konfiguration
         Select Case mListenTyp
             Case eZahlVerkTyp.zUeberweisung, eZahlVerkTyp.zLastSchrift
-                UebListenZahl = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "UebListenZahl"))
+                UebListenZahl = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "UebListenZahl"))
                 ' A missing or non-positive registry value still yields at least one list.
                 If UebListenZahl <= 0 Then
                     UebListenZahl = 1
@@ -361,7 +361,7 @@ Partial Public Class clsZahlungsverkehr
                     DriveList = WSAllgemeinCode.FillDriveList(Nothing, DriveType.Removable, False)
                     DriveList = Split(z, "|")
                 End If
-                mDrive = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "LWDTA")
+                mDrive = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "LWDTA")
                 FindDriveInList()
 
                 ' Procedure 3 and the SEPA execution date are set only for users with IBAN.
@@ -402,16 +402,16 @@ Partial Public Class clsZahlungsverkehr
                 End If
                 ' For transfers, continuous paper is the inverse of the single-sheet switch. For
                 ' direct debits, any nonzero registry value turns it on.
-                If mListenTyp = eZahlVerkTyp.zUeberweisung Then Endlospapier = Not Allgemein.Schalter.ErsatzBelegEinzelblatt Else Endlospapier = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "EndlosLast")) <> 0
+                If mListenTyp = eZahlVerkTyp.zUeberweisung Then Endlospapier = Not Allgemein.Schalter.ErsatzBelegEinzelblatt Else Endlospapier = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "EndlosLast")) <> 0
                 DreiExemplare = Allgemein.Schalter.ErsatzBeleg3ProSeite
-                mAnzahlBegleitzettel = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "AnzahlBegleitzettel"))
+                mAnzahlBegleitzettel = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlBegleitzettel"))
                 ' A missing or zero count means one cover slip.
                 If mAnzahlBegleitzettel = 0 Then mAnzahlBegleitzettel = 1
 
-                BegleitZettelBeiSeparat = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "BegleitZettelSeparat")) <> 0
+                BegleitZettelBeiSeparat = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "BegleitZettelSeparat")) <> 0
             Case eZahlVerkTyp.zScheckEinreicher         'Scheck-Einreicher
                 AnzahlDruckeScheck = 2
-                z = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "DuplexScheck")
+                z = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DuplexScheck")
                 If Val(z) > 0 Then
                     ' Any positive registry value selects duplex 512, anything else 0. The same
                     ' rule applies to the other list types.
@@ -419,47 +419,47 @@ Partial Public Class clsZahlungsverkehr
                 Else
                     Duplex = 0
                 End If
-                Druckername = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "DruckerScheck")
-                Schacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "SchachtScheck"))
+                Druckername = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DruckerScheck")
+                Schacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SchachtScheck"))
             Case eZahlVerkTyp.zBotenListe             ' Boten
                 AnzahlDruckeBote = 1
-                z = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "DuplexBote")
+                z = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DuplexBote")
                 If Val(z) > 0 Then
                     Duplex = 512
                 Else
                     Duplex = 0
                 End If
-                Druckername = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "DruckerBote")
-                Schacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "SchachtBote"))
+                Druckername = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DruckerBote")
+                Schacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SchachtBote"))
             Case eZahlVerkTyp.zOffenePosten  ' Offene Posten
                 AnzahlDruckeOffene = 1
-                z = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "DuplexOffene")
+                z = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DuplexOffene")
                 If Val(z) > 0 Then
                     Duplex = 512
                 Else
                     Duplex = 0
                 End If
-                Druckername = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "DruckerOffene")
-                Schacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "SchachtOffene"))
+                Druckername = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DruckerOffene")
+                Schacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SchachtOffene"))
             Case eZahlVerkTyp.zNachNahmen                ' Nachnahmen
-                Druckername = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "DruckerNNZahlSchein")
-                DruckerName2 = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "DruckerNNListe")
-                z = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "DuplexNNListe")
+                Druckername = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DruckerNNZahlSchein")
+                DruckerName2 = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DruckerNNListe")
+                z = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DuplexNNListe")
                 If Val(z) > 0 Then
                     Duplex = 512
                 Else
                     Duplex = 0
                 End If
-                z = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "NNZahlschein")
+                z = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "NNZahlschein")
                 If Val(z) = 0 Then z = "1"
-                Schacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "SchachtNNZahlschein"))
-                Schacht2 = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "SchachtNNZahlschein2"))
+                Schacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SchachtNNZahlschein"))
+                Schacht2 = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SchachtNNZahlschein2"))
             Case eZahlVerkTyp.zZahlschein              ' Zahlschein
-                Druckername = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "DruckerZahlSchein")
-                z = clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "Zahlschein")
+                Druckername = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DruckerZahlSchein")
+                z = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Zahlschein")
                 If Val(z) = 0 Then z = "1"
                 Zahlschein = z
-                Schacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKCU, REGKEY, "SchachtZahlschein"))
+                Schacht = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SchachtZahlschein"))
         End Select
         ' Zahldaten (Konten)
         If InitAssiVars Then

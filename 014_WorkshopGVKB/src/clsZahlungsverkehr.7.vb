@@ -6,9 +6,6 @@ Imports Workshop.GVDaten.DBs
 
 Partial Public Class clsZahlungsverkehr
     Inherits WSClass
-#Region "Declarations Zahlungsverkehr"
-    Private Property frmZahlVerk As frmList
-#End Region
     ''' <summary>
     ''' Builds the SEPA transfer or direct-debit XML for the chosen principal account in two passes.
     ''' The first pass only checks, and the second writes. Returns True only when the file was
@@ -62,7 +59,7 @@ Partial Public Class clsZahlungsverkehr
                                 ' lOK becomes the user's answer. Yes writes the file despite the
                                 ' listed bookings; No leaves lOK False, so Cancel and Msg are set
                                 ' below.
-                                lOK = MsgBoxPrint(Meldung, Declarations.WSMsgBoxButtons.YesNo, wsIcons.eIcons.SandyYes, "Fehlerhafte Buchungen", False, False, True) = TaskDialogResult.wbSYes
+                                lOK = MsgBoxPrint(Meldung, Declarations.WSMsgBoxButtons.YesNo, wsIcons.eIcons.QUESTION, "Fehlerhafte Buchungen", False, False, True) = TaskDialogResult.Yes
                             End If
                             If lOK Then
                                 ' The result of this writing pass is not checked. Success rests
@@ -90,7 +87,7 @@ Partial Public Class clsZahlungsverkehr
                                     Next
                                     Meldung = "Folgende Buchungen sind unstimmig, bitte drucken Sie diese Daten aus und korrigieren Sie ggfls. die Lastschriften." & vbCr & vbCr &
                                           "Möchten Sie die XML-Datei trotzdem erzeugen?" & vbCr & vbCr & Meldung
-                                    lOK = MsgBoxPrint(Meldung, Declarations.WSMsgBoxButtons.YesNo, wsIcons.eIcons.SandyYes, "Fehlerhafte Buchungen", False, False, True) = TaskDialogResult.wbSYes
+                                    lOK = MsgBoxPrint(Meldung, Declarations.WSMsgBoxButtons.YesNo, wsIcons.eIcons.QUESTION, "Fehlerhafte Buchungen", False, False, True) = TaskDialogResult.Yes
                                 End If
                                 If lOK Then
                                     .GoSEPA_Lastschriften(mSEPALastschriften, mBatchBooking, mExpresslastschrift, Allgemein.GVDatum, mSpeicherort, VolNr, LogNr, AuftraggeberKontaktDaten, Allgemein.Anwender.GlaeubigerID, mReferenzID, False, mOffsetTage)
@@ -104,7 +101,7 @@ Partial Public Class clsZahlungsverkehr
                                 WSMsgBox("Sie haben noch keine Gläubiger-ID in den Stammdaten erfasst." & vbCr & vbCr &
                                          "Für den SEPA-Lastschrifteinzug ist eine Gläubiger-ID zwingend erforderlich." & vbCr & vbCr &
                                          "Wenn Sie noch keine Gläubiger-ID haben, müssen Sie diese online bei der Deutschen Bundesbank (www.bundesbank.de) beantragen.",
-                                         "Fehlende Gläubiger-ID", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.SecurityWarning, Nothing)
+                                         "Fehlende Gläubiger-ID", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange, Nothing)
                                 WSStart.CallProgID(98001)
                             End If
                         End If
@@ -112,11 +109,11 @@ Partial Public Class clsZahlungsverkehr
                         ' konnten nicht erzeugt werden, vermutlich weil die Bankangaben fehlen.
                         If Len(Meldung) > 0 Then
                             ' Rückmeldung
-                            WSMsgBox(Meldung, "Fehler beim Erstellen einer SEPA-Datei", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.SecurityError, Nothing)
+                            WSMsgBox(Meldung, "Fehler beim Erstellen einer SEPA-Datei", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, Nothing)
                         Else
                             WSMsgBox("Die Erstellung einer SEPA-Datei ist nicht möglich, da eine IBAN oder BIC fehlt." & vbCr &
                                      vbCr &
-                                     "Bitte prüfen Sie die Daten.", "Fehler beim Erstellen einer SEPA-Datei", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.SecurityError, Nothing)
+                                     "Bitte prüfen Sie die Daten.", "Fehler beim Erstellen einer SEPA-Datei", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, Nothing)
                         End If
 
                     End If
@@ -292,8 +289,8 @@ Partial Public Class clsZahlungsverkehr
                         ' GVDatum.
                         .DatumEinzugsermaechtigung = DateTo8(Buchung(18))   'kann leerer String sein
                         If Len(Buchung(18)) = 0 AndAlso (Not (DR) Is Nothing) AndAlso (Not (DR.KostenSchuldner) Is Nothing) Then
-                            If IntVal(DR.KostenSchuldner.DatumLastschriftEinzugsermaechtigung) > 0 Then
-                                .DatumEinzugsermaechtigung = DR.KostenSchuldner.DatumLastschriftEinzugsermaechtigung
+                            If IntVal(DR.KostenSchuldner.Property("DatumEinzugsermaechtigung")) > 0 Then
+                                .DatumEinzugsermaechtigung = DR.KostenSchuldner.Property("DatumEinzugsermaechtigung")
                             End If
                         End If
                         If Len(.DatumEinzugsermaechtigung) = 0 Then
@@ -308,7 +305,7 @@ Partial Public Class clsZahlungsverkehr
                         If IntVal(Buchung(19)) > 1 AndAlso IntVal(Buchung(19)) <= 4 Then
                             .SequenceTyp = CType(CInt(Buchung(19)), Global.Workshop.GVDaten.Enums.eSEPASequenceType)
                         Else
-                            .SequenceTyp = Global.Workshop.GVDaten.Enums.eSEPASequenceType.Recurring
+                            .SequenceTyp = Global.Workshop.GVDaten.Enums.eSEPASequenceType.seqRCUR
                         End If
                         ' The register number sets the count of "I" characters. Register 2 and
                         ' file 123 give "DRII123-", and booking field 6 is appended after it.
@@ -328,7 +325,7 @@ Partial Public Class clsZahlungsverkehr
                         End If
                         ' Ad-hoc debits get the file number appended, so each file has its own
                         ' mandate ID.
-                        If .SequenceTyp = Global.Workshop.GVDaten.Enums.eSEPASequenceType.AdHoc Then .MandantenID &= "-" & Buchung(1)
+                        If .SequenceTyp = Global.Workshop.GVDaten.Enums.eSEPASequenceType.seqOOFF Then .MandantenID &= "-" & Buchung(1)
                         ' evtl. Fehler in Buchung
                         If HatFehler = False Then
                             HatFehler = (Len(.IBAN) = 0) Or (Len(.BIC) = 0)
@@ -422,7 +419,7 @@ Partial Public Class clsZahlungsverkehr
                         WSStart.ChangeMouse(False)
                         WSMsgBox("Die Buchung in Zeile " & I & " ist fehlerhaft, die Ausgabe ist nicht möglich." & vbCr &
                                 "Bitte kontrollieren Sie diese Buchung, Fehlerhinweis:" & vbCr & vbCr &
-                                Msg, "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.SecurityWarning, Nothing)
+                                Msg, "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange, Nothing)
                         .SelectListItem(I)
                         WSSetFocus(.ListView)
                         wsSendKeys(Keys.Left)

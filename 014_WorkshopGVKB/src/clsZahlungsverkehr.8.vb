@@ -100,7 +100,7 @@ Partial Public Class clsZahlungsverkehr
                     Dim FileL As Long = FileLen(FileName)
                     DateiDa = FileL > 0
                     If Not DateiDa Then
-                        WSMsgBox(String.Concat("Die Datei ", Chr(34), FileName, Chr(34), " konnte nicht erstellt werden, Dateigröße 0 Byte.", vbCr, "Bitte verwenden Sie die Ausdrucke bzw. erzeugten DTA-Dateien NICHT, melden Sie sich bei unserer Hotline."), "Ausgabe Zahlungsverkehr", MsgBoxStyle.OkOnly, TDStandardIcon.Critical, Nothing)
+                        WSMsgBox(String.Concat("Die Datei ", Chr(34), FileName, Chr(34), " konnte nicht erstellt werden, Dateigröße 0 Byte.", vbCr, "Bitte verwenden Sie die Ausdrucke bzw. erzeugten DTA-Dateien NICHT, melden Sie sich bei unserer Hotline."), "Ausgabe Zahlungsverkehr", WSMsgBoxButtons.OKOnly, TDStandardIcon.Critical, Nothing)
                     End If
                 End If
             End If
@@ -238,7 +238,7 @@ Partial Public Class clsZahlungsverkehr
             WSStart.ChangeMouse(True)
             With mDrucker
                 .JobName = "Offene Posten vom " & DateTo6(GVDatum)
-                .Copytype = WSRtmNet.Druck.eCopyTypes.PrintAndSaveAsPDF
+                .Copytype = WSRtmNet.Druck.eCopyTypes.CopyToPrinterAndPDF
                 .DocPath = mDocPath
                 If mPDFKopie Then
                     .ApplicationName = WSStart.App.Title
@@ -445,7 +445,7 @@ Partial Public Class clsZahlungsverkehr
                                 NewSatz(12) = mAkte.KostenSchuldner.Kosteneinzug
                             End If
                         End If
-                        .Add(NewSatz, False)
+                        DirectCast(OffenePosten, DatenTab).Add(NewSatz, False)
                     End If
                 End If
             Next
@@ -544,15 +544,15 @@ Partial Public Class clsZahlungsverkehr
                 Satz(6) = DBs.DBs.BankenVerzeichnis.IBAN(Satz(8), Satz(6), True)
                 Satz(8) = DBs.DBs.BankenVerzeichnis.BIC(Satz(8))
             End If
-            Name = RegLesen(HKeys.LocalMachine, REGKEY, "DruckerErsatzbeleg")
+            Name = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DruckerErsatzbeleg")
             ' A printer name under the old value is moved into the Ersatzbeleg subkey and the
             ' old value is deleted. On this path the tray is not read, so idx stays 0.
             If Len(Name) > 0 Then
-                RegSchreiben(HKeys.LocalMachine, REGKEY & "\Ersatzbeleg", "Drucker", Name)
-                RegLoeschen(HKeys.LocalMachine, REGKEY, "DruckerErsatzbeleg")
+                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY & "\Ersatzbeleg", "Drucker", Name)
+                RegLoeschen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "DruckerErsatzbeleg")
             Else
-                Name = RegLesen(HKeys.LocalMachine, REGKEY & "\Ersatzbeleg", "Drucker")
-                idx = IntVal(RegLesen(HKeys.LocalMachine, REGKEY & "\Ersatzbeleg", "Schacht"))
+                Name = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY & "\Ersatzbeleg", "Drucker")
+                idx = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY & "\Ersatzbeleg", "Schacht"))
             End If
             'Jetzt den Ersatzbeleg drucken:
             Dim wsAdr As Adresse = New Adresse
@@ -575,8 +575,8 @@ Partial Public Class clsZahlungsverkehr
                 .Print(-1)
                 ' Printer and tray are stored after printing, so the next substitute slip uses
                 ' the same settings.
-                RegSchreiben(HKeys.LocalMachine, REGKEY & "\Ersatzbeleg", "Drucker", Name)
-                RegSchreiben(HKeys.LocalMachine, REGKEY & "\Ersatzbeleg", "Schacht", idx)
+                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY & "\Ersatzbeleg", "Drucker", Name)
+                RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGKEY & "\Ersatzbeleg", "Schacht", idx)
                 Drucker.Dispose()
                 Drucker = Nothing
             End With

@@ -13,10 +13,6 @@ Partial Public Class clsZahlungsverkehr
     Inherits WSClass
     Implements iFolderChecker, iSortHelper
 
-    Private Const FORMATTABSTRIP As String = "Üb&erweisungen@Überweisungslisten|&Lastschriften@Lastschriftenlisten zu DR-I und DR-II|" &
-        "Na&chnahmen@Nachnahmen zu DR-I und DR-II|&Zahlscheine@Zahlscheine zu DR-I und DR-II|" &
-        "Sc&heckeinreicher@Scheckeinreichungen zu DR-I und DR-II|B&otenliste@Botenliste zu DR-I und DR-II|" &
-            "Offene &Posten@Nachnahmespeicher|Su&mmen@Zeigt die Summen der einzelnen Rubriken an"
 
     'Nummer der besprochenen Akte
     'besprochenes Jahr
@@ -406,7 +402,7 @@ Partial Public Class clsZahlungsverkehr
         mBusy = False
     End Sub
 
-    Private Sub clsZahlungsverkehr_DisposeWS()
+    Private Sub clsZahlungsverkehr_DisposeWS() Handles Me.DisposeWS
         mLookingFor = Nothing
         mOldFilter = Nothing
         Lab = Nothing

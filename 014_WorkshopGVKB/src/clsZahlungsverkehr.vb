@@ -170,9 +170,9 @@ Partial Public Class clsZahlungsverkehr
     ''' </summary>
     Public ReadOnly Property FileCaps As WSStart.FileCapabilities
         Get
-            Dim Fc As WSStart.FileCapabilities = WSStart.FileCapabilities.NoSaveAs
+            Dim Fc As WSStart.FileCapabilities = WSStart.FileCapabilities.CanNothing
             If mDirty Then
-                Fc = FileCaps Or WSStart.FileCapabilities.Save
+                Fc = FileCaps Or WSStart.FileCapabilities.CanSave
             End If
             FileCaps = Fc
         End Get
@@ -188,7 +188,7 @@ Partial Public Class clsZahlungsverkehr
             Dim AktNr As Integer = -1
             ' Only list types ordered before zVolleAuflistung have a single selected row to
             ' resolve; for all others the property returns Nothing.
-            If mListenTyp < eZahlVerkTyp.zVolleAuflistung Then
+            If mListenTyp < eZahlVerkTyp.zSummen Then
                 ' Row returns -1 when no row is selected, and then nothing is looked up.
                 AktNr = frmZahlVerk.Row(Nothing)
                 If AktNr > -1 Then
@@ -197,7 +197,7 @@ Partial Public Class clsZahlungsverkehr
                     ' Transfer lists and open items start with the DR number and have no register
                     ' column. For these the number is read from cell 1 and the register length
                     ' passed on is fixed at 2.
-                    If mListenTyp = eZahlVerkTyp.zUebListen OrElse mListenTyp = eZahlVerkTyp.zOffenePosten Then
+                    If mListenTyp = eZahlVerkTyp.zUeberweisung OrElse mListenTyp = eZahlVerkTyp.zOffenePosten Then
                         AktSp = 1
                         AktLen = 2
                     Else
@@ -236,7 +236,7 @@ Partial Public Class clsZahlungsverkehr
                         Case "BELEG"
                         Case "GEBUEHR"
                         Case "AUSLAGEN"
-                            If mPauschale > 0 Then [Object] = frmEingabe.IOM.IO.Item(mPauschale)
+                            If mPauschale > 0 Then [Object] = frmEingabe.IOM.IO(mPauschale)
                     End Select
                 End If
             End If
@@ -246,12 +246,12 @@ Partial Public Class clsZahlungsverkehr
 
 #Region "IOMStatus"
     ''' <summary>
-    ''' A scan request from the file menu runs the same handler as the list's scan command.
+    ''' Save from the file menu (offered through FileCaps once mDirty is set) runs the same handler as the list's save command.
     ''' </summary>
     Public Sub FileOperation(ByVal Action As WSStart.FileOp)
         Select Case Action
-            Case WSStart.FileOp.Scandatei
-                frmZahlVerk_CommandClick(Nothing, New WSCommandClickEventArgs(eCommand.eScannen))
+            Case WSStart.FileOp.opSave
+                frmZahlVerk_CommandClick(Nothing, New WSCommandClickEventArgs(myButtons.btnSpeichern))
         End Select
     End Sub
 #End Region

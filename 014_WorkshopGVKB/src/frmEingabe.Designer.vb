@@ -83,7 +83,7 @@ Partial Class frmEingabe
         wsDRNr.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         wsDRNr.TitleWidth = 110
         wsDRNr.TooltipText = Nothing
-        wsDRNr.Typ = WSRtmNet.Declarations.eEditfieldTypen.numerisch
+        wsDRNr.Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
         '
         'wsBetrag
         '
@@ -119,7 +119,7 @@ Partial Class frmEingabe
         wsBetrag.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         wsBetrag.TitleWidth = 110
         wsBetrag.TooltipText = Nothing
-        wsBetrag.Typ = WSRtmNet.Declarations.eEditfieldTypen.waehrung
+        wsBetrag.Typ = WSRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'wsVermerk
         '
@@ -155,7 +155,7 @@ Partial Class frmEingabe
         wsVermerk.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         wsVermerk.TitleWidth = 110
         wsVermerk.TooltipText = Nothing
-        wsVermerk.Typ = WSRtmNet.Declarations.eEditfieldTypen.alpha
+        wsVermerk.Typ = WSRtmNet.Declarations.eEditfieldTypen.typALLES
         wsVermerk.Visible = False
         '
         'lblZuDRNr

@@ -208,7 +208,7 @@ Public Class frmEingabe
         If Len(DRNr) > 0 Then
             ' LeseKB1Dat fills RestKB1 and returns the entry count. One entry is taken directly,
             ' several go to a list, and none leaves no selection.
-            Select Case GVDaten.Allgemein.LeseKB1Dat(DRNr, RestKB1)
+            Select Case GVDaten.Allgemein.LeseKB1Dat(DRNr, RestKB1, Nothing)
                 Case 1
                     mKB1Index = 0
 
@@ -241,7 +241,7 @@ Public Class frmEingabe
             With frlKB1
                 .AddCommand(8, "#100", "Drucken einer Liste", False, False)
                 .AddCommand(9, "#104 (F3)", "Suchen in der Liste")
-                .Go(New GoParams(Nothing, Nothing, Declarations.MDITypes.Modal, Me, wsIcons.eIcons.Liste, Nothing))
+                .Go(New GoParams(Nothing, Nothing, Declarations.MDITypes.Modal, Me, wsIcons.eIcons.ANSICHT_LISTE, Nothing))
                 If .OKClicked Then
                     mKB1Index = .SelectedItem.Index - 1
                     mKB1Entnahme = True

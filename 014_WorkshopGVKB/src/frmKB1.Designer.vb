@@ -175,7 +175,7 @@ Partial Class frmKB1
         Me.txtVermerke.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtVermerke.TitleWidth = 125
         Me.txtVermerke.TooltipText = Nothing
-        Me.txtVermerke.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Normal
+        Me.txtVermerke.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'txtBetrag
         '
@@ -215,7 +215,7 @@ Partial Class frmKB1
         Me.txtBetrag.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtBetrag.TitleWidth = 93
         Me.txtBetrag.TooltipText = Nothing
-        Me.txtBetrag.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Waehrung
+        Me.txtBetrag.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txtDatum
         '
@@ -256,7 +256,7 @@ Partial Class frmKB1
         Me.txtDatum.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtDatum.TitleWidth = 125
         Me.txtDatum.TooltipText = Nothing
-        Me.txtDatum.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.DatumSort
+        Me.txtDatum.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typDATUM
         '
         'txtNr
         '
@@ -296,7 +296,7 @@ Partial Class frmKB1
         Me.txtNr.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtNr.TitleWidth = 125
         Me.txtNr.TooltipText = Nothing
-        Me.txtNr.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.NurZiffern
+        Me.txtNr.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
         '
         'grpEntnahmen
         '
@@ -389,7 +389,7 @@ Partial Class frmKB1
         Me.txtFortsetzung.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtFortsetzung.TitleWidth = 350
         Me.txtFortsetzung.TooltipText = Nothing
-        Me.txtFortsetzung.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Normal
+        Me.txtFortsetzung.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'txtNachNr
         '
@@ -431,7 +431,7 @@ Partial Class frmKB1
         Me.txtNachNr.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtNachNr.TitleWidth = 87
         Me.txtNachNr.TooltipText = Nothing
-        Me.txtNachNr.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Normal
+        Me.txtNachNr.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'txtNextYear
         '
@@ -473,7 +473,7 @@ Partial Class frmKB1
         Me.txtNextYear.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtNextYear.TitleWidth = 350
         Me.txtNextYear.TooltipText = Nothing
-        Me.txtNextYear.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.Waehrung
+        Me.txtNextYear.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'mDRNr
         '
@@ -487,7 +487,7 @@ Partial Class frmKB1
         Me.mDRNr.BtnSuchenVisible = True
         Me.mDRNr.Caption = "DR-&Nr."
         Me.mDRNr.DRNr = ""
-        Me.mDRNr.DRRegister = Workshop.GVDaten.Enums.eSperren.DRSchuldner
+        Me.mDRNr.DRRegister = Workshop.GVDaten.Enums.eSperren.DR1
         Me.mDRNr.DRVisible = False
         Me.mDRNr.EmptyMode = False
         Me.mDRNr.ForeColor = System.Drawing.SystemColors.ControlText

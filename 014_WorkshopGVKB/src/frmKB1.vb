@@ -162,7 +162,7 @@ Public Class frmKB1
             .FullRowSelect = True
             ' Stored as four widths joined by "|". A missing or short value falls back to four
             ' equal columns, e.g. a client width of 360 gives 90 each.
-            stl = Split(clsRtm.RegLesen(clsRtm.HKeys.CUBase, REGKEY, "Spaltenbreite"), "|", 4)
+            stl = Split(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Spaltenbreite"), "|", 4)
             If (IsBound(stl) = True AndAlso stl.Count < 4) Then
                 ReDim stl(3)
                 stl(0) = CStr(lstView.ClientRectangle.Width \ 4)
@@ -199,9 +199,9 @@ Public Class frmKB1
                     Dim Anzahl As Integer = DeleteVorgetragen()
 
                     If Anzahl > 0 Then
-                        WSMsgBox($"Es wurden insgesamt {Anzahl.ToString} Buchungen korrigiert.", "Vortrag löschen",, eTDIcon.Information)
+                        WSMsgBox($"Es wurden insgesamt {Anzahl.ToString} Buchungen korrigiert.", "Vortrag löschen",, TDStandardIcon.Information)
                     Else
-                        WSMsgBox($"Es wurden keine Buchungen korrigiert.", "Vortrag löschen",, eTDIcon.Information)
+                        WSMsgBox($"Es wurden keine Buchungen korrigiert.", "Vortrag löschen",, TDStandardIcon.Information)
                     End If
                 End If
         End Select
@@ -234,7 +234,7 @@ Public Class frmKB1
     End Function
 
     Private Sub Korrektur()
-        Dim KBNr As Integer = txtNr.Text.IntVal
+        Dim KBNr As Integer = IntVal(txtNr.Text)
 
         If KBNr > 0 AndAlso KBNr <= mKB1.Count Then
             Dim uv As KB1Verwendung
@@ -248,7 +248,7 @@ Public Class frmKB1
                 ' KB number 0 in the first use means no use was stored, so the wizard is not
                 ' opened.
                 If uv.KBNr = 0 Then
-                    WSMsgBox("Es wurde keine gespeicherte Verwendung für diese Buchung gefunden.", "Fehlende Verwendung",, eTDIcon.Information)
+                    WSMsgBox("Es wurde keine gespeicherte Verwendung für diese Buchung gefunden.", "Fehlende Verwendung",, TDStandardIcon.Information)
                 Else
                     mKBNummern(0) = uv
 
@@ -273,7 +273,7 @@ Public Class frmKB1
                 WSSetFocus(txtNr)
             End With
         Else
-            WSMsgBox("Die Buchung mit der Nummer " & KBNr.ToString & " existiert nicht!", "Fehler", , eTDIcon.Warnung)
+            WSMsgBox("Die Buchung mit der Nummer " & KBNr.ToString & " existiert nicht!", "Fehler", , TDStandardIcon.Warning)
         End If
     End Sub
 
@@ -284,7 +284,7 @@ Public Class frmKB1
         With Assi
             .AutoTitleWidth = True
             .RegistryName = "assKB1Korrektur"
-            .SymbolSize = eIconSizes.Icon_32
+            .SymbolSize = eIconSizes.X32
             .Symbol = eIcons.Geld
             .FormCaption = "WSKorrektur KB1-Buchung"
             .AnzahlSchritte = 1
@@ -294,19 +294,19 @@ Public Class frmKB1
     End Sub
 
     Private Sub DoBuchung()
-        Dim BuchungsNr As Integer = txtNr.Text.IntVal
+        Dim BuchungsNr As Integer = IntVal(txtNr.Text)
         Dim DRNummer As String = mDRNr.Text
 
         ' A DR number with a positive numeric value is brought to six characters; anything else is
         ' stored as Nothing. In Brandenburg and Berlin the user must first confirm saving without
         ' one, because it cannot be added later there.
-        If DRNummer.IntVal > 0 Then
+        If IntVal(DRNummer) > 0 Then
             If Len(DRNummer) > 0 Then DRNummer = Allgemein.MachDRNr6st(DRNummer)
         Else
             If Allgemein.Schalter.Bundesland = eBundeslaender.Brandenburg Or Allgemein.Schalter.Bundesland = eBundeslaender.Berlin Then
                 If WSMsgBox("Sie haben keine DR-Nummer eingegeben." & vbCr &
                             "Aufgrund der Zulassungsbestimmungen in Ihrem Bundesland darf die DR-Nummer nicht später nachgetragen werden. Möchten Sie die Buchung jetzt ohne DR-Nummer vornehmen?", "KB-I-Buchung", WSMsgBoxButtons.YesNo,
-                            eTDIcon.Fehler) = TaskDialogResult.No Then
+                            TDStandardIcon.[Error]) = TaskDialogResult.No Then
                     WSSetFocus(mDRNr)
                     Exit Sub
                 End If
@@ -316,14 +316,14 @@ Public Class frmKB1
 
         ' Zero or negative amounts are refused before anything is added or changed, and focus goes
         ' back to the amount.
-        If txtBetrag.Text.WSVal <= 0 Then
-            WSMsgBox("Es kann keine Buchung mit einem Betrag kleiner oder gleich Null vorgenommen werden.", "Fehleingabe",, eTDIcon.Warnung)
+        If WSVal(txtBetrag.Text) <= 0 Then
+            WSMsgBox("Es kann keine Buchung mit einem Betrag kleiner oder gleich Null vorgenommen werden.", "Fehleingabe",, TDStandardIcon.Warning)
             WSSetFocus(txtBetrag)
         Else
             Dim KB1 As KB1Buchung
 
             If mNeueBuchung = True Then
-                KB1 = mKB1.Add(txtDatum.Text.DateTo6, txtBetrag.Text.WSVal, DRNummer, txtVermerke.Text)
+                KB1 = mKB1.Add(clsCommon.DateTo6(txtDatum.Text), WSVal(txtBetrag.Text), DRNummer, txtVermerke.Text)
             Else
                 KB1 = mKB1.Buchung(BuchungsNr)
 
@@ -356,7 +356,7 @@ Public Class frmKB1
 
             ' History is only written when the DR fields may change; MakeHistory also skips an
             ' empty DR number or an unset mAkte.
-            If mNurTypAendern = False Then MakeHistory(eBuchungsTyp.eStandardBuchung, DRNummer, txtBetrag.Text.WSVal, CStr(KB1.Nummer))
+            If mNurTypAendern = False Then MakeHistory(eBuchungsTyp.eStandardBuchung, DRNummer, WSVal(txtBetrag.Text), CStr(KB1.Nummer))
             ' The booking book is only committed for a dirty booking; a reopened booking with no
             ' change is not written.
             If KB1.Dirty Then mKB1.Commit()
@@ -372,8 +372,8 @@ Public Class frmKB1
         If Len(DRNr) > 0 Then
             If mAkte IsNot Nothing Then
                 With mAkte
-                    .Lesen(eSperren.DRSchuldner, DRNr)
-                    If .Fehler = AktenFehler.kKein_Fehler Then
+                    .Lesen(eSperren.DR1, DRNr)
+                    If .Fehler = AktenFehler.keinFehler Then
                         Select Case Typ
                             Case eBuchungsTyp.eStandardBuchung
                                 HistVal = "Buchung"
@@ -413,14 +413,14 @@ Public Class frmKB1
         Next
 
         If Spalte.EndsWith("|") Then Spalte = Spalte.Remove(Spalte.Length - 1, 1)
-        clsRtm.RegSchreiben(clsRtm.HKeys.CUBase, REGKEY, "Spaltenbreite", Spalte)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Spaltenbreite", Spalte)
 
         If mKalenderHelper IsNot Nothing Then mKalenderHelper.Dispose()
         mKalenderHelper = Nothing
 
         ' Releases the KBI lock if the form is closed while a booking is open.
         If mIstGesperrt = True Then
-            Allgemein.Bereich_Freigeben(eSperren.KBI)
+            Allgemein.Bereich_Freigeben(eSperren.KASSENBUCH1)
             mIstGesperrt = False
         End If
 
@@ -470,7 +470,7 @@ Public Class frmKB1
         ' Releases the KBI lock taken in EditMask; cancel, save and a failed lookup all pass
         ' through here.
         If mIstGesperrt = True Then
-            Allgemein.Bereich_Freigeben(eSperren.KBI)
+            Allgemein.Bereich_Freigeben(eSperren.KASSENBUCH1)
             mIstGesperrt = False
         End If
         lblGlaeubiger.Text = Nothing
@@ -561,7 +561,7 @@ Public Class frmKB1
             ' If the returned entry does not carry the requested number, it is treated as not
             ' stored and the mask is reset.
             If .Nummer <> BuchungsNr Then
-                WSMsgBox("Die Kassenbuchnummer " & txtNr.Text & " ist nicht gespeichert.", "Buchungsnummer nicht vorhanden",, eTDIcon.Information)
+                WSMsgBox("Die Kassenbuchnummer " & txtNr.Text & " ist nicht gespeichert.", "Buchungsnummer nicht vorhanden",, TDStandardIcon.Information)
                 ClearMask()
                 Exit Sub
             End If
@@ -573,7 +573,7 @@ Public Class frmKB1
             ' missing. Outside Brandenburg and Berlin the DR field is reopened so it can be added,
             ' and mNurTypAendern is cleared so DoBuchung saves DR number and note, not only the
             ' type.
-            If Len(.DRNr) = 0 Or (Microsoft.VisualBasic.Left(.DRNr, 1) = "0" And .DRNr.IntVal = 0) Then
+            If Len(.DRNr) = 0 Or (Microsoft.VisualBasic.Left(.DRNr, 1) = "0" And IntVal(.DRNr) = 0) Then
                 If Not (Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Brandenburg Or Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Berlin) Then
                     mDRNr.ReadOnly = False
                     mDRNr.TabStop = True
@@ -599,7 +599,7 @@ Public Class frmKB1
                 End If
             End If
 
-            txtDatum.Text = .Datum.DateTo8
+            txtDatum.Text = clsCommon.DateTo8(.Datum)
 
             Registry_Val = .DRNr
             ' A stored number longer than six characters loses the four characters before its last
@@ -607,7 +607,7 @@ Public Class frmKB1
             ' "000145".
             If Len(Registry_Val) > 6 Then Registry_Val = Microsoft.VisualBasic.Left(Registry_Val, Len(Registry_Val) - 4) & Microsoft.VisualBasic.Right(Registry_Val, 2)
 
-            If Registry_Val.IntVal > 0 Then
+            If IntVal(Registry_Val) > 0 Then
                 mDRNr.DRNr = Registry_Val
             Else
                 mDRNr.DRNr = Nothing
@@ -620,7 +620,7 @@ Public Class frmKB1
                 End If
             End If
 
-            txtBetrag.Text = .Eingang.WSStr(clsCommon.Curr_Digits, False, False)
+            txtBetrag.Text = WSStr(.Eingang, clsCommon.Curr_Digits, False, False)
 
             txtVermerke.Text = .Vermerk
 
@@ -638,7 +638,7 @@ Public Class frmKB1
             ' Amount, KB-II number and remainder are added only for a positive amount, and a
             ' positive amount without a KB number shows "S".
             For Count = 0 To 4
-                Item = lstView.Items.Add(.Verwendung(Count + 1).Datum.DateTo8())
+                Item = lstView.Items.Add(clsCommon.DateTo8(.Verwendung(Count + 1).Datum))
                 If .Verwendung(Count + 1).Betrag > 0 Then
                     Item.SubItems.Add(Microsoft.VisualBasic.Format(.Verwendung(Count + 1).Betrag, "##0.00"))
                     If .Verwendung(Count + 1).KBNr > 0 Then
@@ -675,7 +675,7 @@ Public Class frmKB1
         ' With an editable DR field, Ready fills the party labels at once. If focus then sits on a
         ' control without a tab stop, such as one just locked, Tab moves it on.
         If Not mDRNr.ReadOnly Then
-            mDRNr_Ready(eSperren.DRSchuldner, mDRNr.DRNr, mDRNr.Jahr, True)
+            mDRNr_Ready(eSperren.DR1, mDRNr.DRNr, mDRNr.Jahr, True)
 
             If Me.ActiveControl IsNot Nothing Then
                 If Not Me.ActiveControl.TabStop Then wsSendKeys(System.Windows.Forms.Keys.Tab)
@@ -715,7 +715,7 @@ Public Class frmKB1
             ' afterwards.
             mAkte = Allgemein.Register.Akte(mDRNr.DRRegister, mDRNr.DRNr & mDRNr.Jahr)
             If mAkte IsNot Nothing Then
-                If mAkte.Register > 0 And mAkte.Register < 3 And mAkte.Fehler = AktenFehler.kKein_Fehler Then Return mAkte
+                If mAkte.Register > 0 And mAkte.Register < 3 And mAkte.Fehler = AktenFehler.keinFehler Then Return mAkte
             End If
             Return mAkte
         End Get
@@ -733,7 +733,7 @@ Public Class frmKB1
         ' puts focus back on the number.
         Buchung = Kassenbuch.GetKB1Buchungen(Nothing, Not Alle, False, Status)
         If Status = 0 Then
-            WSMsgBox("Es wurden keine KB-I-Buchungen gefunden.", "Übersicht Kassenbuch I",, eTDIcon.Information)
+            WSMsgBox("Es wurden keine KB-I-Buchungen gefunden.", "Übersicht Kassenbuch I",, TDStandardIcon.Information)
         ElseIf Buchung IsNot Nothing Then
             mInBuchung = False
             txtNr.Text = CStr(Buchung.Nummer)
@@ -787,7 +787,7 @@ Public Class frmKB1
     Private Sub CheckButtons()
         ' The date needs at least 8 characters and the amount must be positive before DR number
         ' and note are saved as well as the type.
-        If Len(txtNr.Text) > 0 And Len(txtDatum.Text) >= 8 And txtBetrag.Text.WSVal > 0 Then
+        If Len(txtNr.Text) > 0 And Len(txtDatum.Text) >= 8 And WSVal(txtBetrag.Text) > 0 Then
             'mNurTypeAendern = True sorgt dafür, dass nur noch die Art der Buchung geändert werden kann.
             'Ist also die resultat DRNr = vorhergehende DRNr, wird gar nicht erst gespeichert.
             mNurTypAendern = False
@@ -807,13 +807,13 @@ Public Class frmKB1
             ' When Bereich_Sperren returns True the number is not opened. Otherwise mIstGesperrt
             ' is set before anything else, so ClearMask and DisposeWS release the KBI area on
             ' every later path.
-            If Allgemein.Bereich_Sperren(eSperren.KBI) Then
+            If Allgemein.Bereich_Sperren(eSperren.KASSENBUCH1) Then
                 WSSetFocus(txtNr)
                 Exit Sub
             End If
 
             mIstGesperrt = True
-            Buchungsnummer = txtNr.Text.IntVal
+            Buchungsnummer = IntVal(txtNr.Text)
             mNaechsteKB1Nr = mKB1.Count + 1
 
             ' Valid input runs from 1 to Count + 1. Count + 1 starts a new booking and lower
@@ -830,7 +830,7 @@ Public Class frmKB1
                 ButtonEnabled(MyButtons.btnNichtBuchen) = True
                 txtNr.TabStop = False
                 txtNr.ReadOnly = True
-                txtDatum.Text = Allgemein.GVDatum.DateTo6
+                txtDatum.Text = clsCommon.DateTo6(Allgemein.GVDatum)
             Else
                 ZeigeBuchung(Buchungsnummer)
             End If
@@ -858,16 +858,16 @@ Public Class frmKB1
 
             If mAkte IsNot Nothing Then
                 With mAkte
-                    If .Fehler = AktenFehler.kKein_Fehler Then
+                    If .Fehler = AktenFehler.keinFehler Then
                         Infotext = "GL.: " & .Glaeubiger.Name1
                         If Len(.Glaeubiger.Name2) > 0 Then Infotext = Infotext & " " & .Glaeubiger.Name2
                         If Len(.Glaeubiger.PLZOrt) > 0 Then Infotext = Infotext & vbNewLine & .Glaeubiger.PLZOrt
-                        lblGlaeubiger.Text = Gemeinsam.UndInLabel(Infotext, eRichtung.Gruppe)
+                        lblGlaeubiger.Text = Gemeinsam.UndInLabel(Infotext, eRichtung.rInLabel)
 
                         Infotext = "Sch.: " & .Schuldner(1).Name1
                         If Len(.Schuldner(1).Name2) > 0 Then Infotext = Infotext & " " & .Schuldner(1).Name2
                         If Len(.Schuldner(1).PLZOrt) > 0 Then Infotext = Infotext & vbNewLine & .Schuldner(1).PLZOrt
-                        lblSchuldner.Text = Gemeinsam.UndInLabel(Infotext, eRichtung.Gruppe)
+                        lblSchuldner.Text = Gemeinsam.UndInLabel(Infotext, eRichtung.rInLabel)
                     Else
                         lblGlaeubiger.Text = Nothing
                         lblSchuldner.Text = Nothing
@@ -951,12 +951,12 @@ Public Class frmKB1
                     For Count = 1 To Elemente
                         With .Data(Count)
                             .AutoSelect = True
-                            .TypeOfControl = assControlType.acEditfield
-                            .Typ = eEditfieldTypen.NurZiffern
+                            .TypeOfControl = assControlType.eEditField
+                            .Typ = eEditfieldTypen.typZIFFERN
                             .MaxLength = 5
                             .Caption = "KB-Nr:"
                             .Result = mKBNummern(Count - 1).KBNr.ToString
-                            .Hilfe = Count & ". Entnahme von " & mKBNummern(Count - 1).Betrag.WSStr(clsCommon.Curr_Digits, True, True) & " vom " & mKBNummern(Count - 1).Datum.DateTo8
+                            .Hilfe = Count & ". Entnahme von " & WSStr(mKBNummern(Count - 1).Betrag, clsCommon.Curr_Digits, True, True) & " vom " & clsCommon.DateTo8(mKBNummern(Count - 1).Datum)
                         End With
                     Next Count
             End Select
@@ -992,7 +992,7 @@ Public Class frmKB1
             With mKorrekturBuchung
                 For i = 1 To Assi.Elemente
                     ' Field i maps to use slot i, the same order Korrektur read them in.
-                    .ChangeVerwendungKBNr(i, Assi.Data(i).Result.IntVal)
+                    .ChangeVerwendungKBNr(i, IntVal(Assi.Data(i).Result))
                 Next
                 .Commit()
             End With

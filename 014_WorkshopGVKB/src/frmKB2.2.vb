@@ -118,7 +118,7 @@ Partial Public Class frmKB2
         If Not mKB2.Okay Then
             WSMsgBox("Kassenbuch II ist fehlerhaft, Sie können jetzt nicht buchen." & vbCr & vbCr &
                      "Drucken Sie das Kassenbuch KEINESFALLS aus." & vbCr & vbCr &
-                     "Bitte melden Sie sich bei unserer Hotline (" & HOTLINENUMMER & ").", "Kassenbuch defekt", , TDStandardIcon.stopp)
+                     "Bitte melden Sie sich bei unserer Hotline (" & HOTLINENUMMER & ").", "Kassenbuch defekt", , TDStandardIcon.[Error])
             Go = DialogResult.No
             Exit Function
         End If
@@ -438,7 +438,7 @@ Partial Public Class frmKB2
             If Not IsNothing(mAkte) Then
                 ' Only files in register 1 or 2 with no file error are handed out. Anything
                 ' else reads as no file.
-                If mAkte.Register > 0 AndAlso mAkte.Register < 3 AndAlso mAkte.Fehler = AktenFehler.Okay Then Return mAkte
+                If mAkte.Register > 0 AndAlso mAkte.Register < 3 AndAlso mAkte.Fehler = AktenFehler.keinFehler Then Return mAkte
             End If
             Return Nothing
         End Get
@@ -461,8 +461,8 @@ Partial Public Class frmKB2
         VHelper = New clsValidationHelper
 
         ' Small amounts are checked against a range of -5 to +5.
-        With VHelper.Add(Me, txtKleinbetrag, eValidatorType.eDoppelt, -1, "Gemäß § 59 GVOdarf dieser Betrag nicht in Spalte 6 gebucht werden", "§ 59 GVO: Auszahlung von Kleinbeträgen" & vbCr & vbCr & "1. Kleinbeträge bis zu " & FormatCurrency(5.0) & " sind nicht auszuzahlen, sofern ....", "/Min:" & -5.0 & " /Max:" & 5.0, Nothing, -1)
-            .Alignment = eValidatorAlignment.eLeft
+        With VHelper.Add(Me, txtKleinbetrag, eValidatorType.IsLike, -1, "Gemäß § 59 GVOdarf dieser Betrag nicht in Spalte 6 gebucht werden", "§ 59 GVO: Auszahlung von Kleinbeträgen" & vbCr & vbCr & "1. Kleinbeträge bis zu " & FormatCurrency(5.0) & " sind nicht auszuzahlen, sofern ....", "/Min:" & -5.0 & " /Max:" & 5.0, Nothing, -1)
+            .Alignment = eValidatorAlignment.MiddleLeft
             .Padding = txtKleinbetrag.Right
         End With
 
@@ -472,22 +472,22 @@ Partial Public Class frmKB2
         NoChangeEvent = False
         ' Runs the click handler directly so the starting state of the checkbox takes effect
         ' before the layout is built.
-        chkInAkteBuchen_Click()
+        chkInAkteBuchen_Click(Nothing, Nothing)
         Adjust()
         ' The amount fields stay locked until a file is chosen, or until a pending split
         ' re-enables them below.
         grpBetraege.Enabled = False
         ' A negative result only produces a message. Loading goes on.
-        If mKB2.VerbucheSpoolDatei < 0 Then WSMsgBox("Fehler im KB2, bitte rufen Sie die Hotline an.", "Verbuchen Spooldatei", , TDStandardIcon.stopp)
+        If mKB2.VerbucheSpoolDatei < 0 Then WSMsgBox("Fehler im KB2, bitte rufen Sie die Hotline an.", "Verbuchen Spooldatei", , TDStandardIcon.[Error])
         DasErsteMal = True
         mVorschussOderOPGewaehlt = False
-        Kassenbuch.CheckKBInfoDB(BuchungsJahr(eSperren.DRII))
+        Kassenbuch.CheckKBInfoDB(BuchungsJahr(eSperren.DR2))
         ToRTZ = False
         AnzahlAufteilungen = 0
         mAufteil = False
 
         ' add 28.2.24
-        If PruefGruppenLand(eBundeslaender.Unbekannt) Then       ' NI oder SN ==> keine Bearbeitung im alten Jahr zulässig
+        If PruefGruppenLand(eBundeslaender.KEIN) Then       ' NI oder SN ==> keine Bearbeitung im alten Jahr zulässig
             txtDatum.ReadOnly = True
             KalenderHelper?.Remove(txtDatum)
             lblDatum.Visible = True
@@ -524,7 +524,7 @@ Partial Public Class frmKB2
 
                 Text = "(FEHLER: Letzte KB-Nr. +1 aus KBIIDruk.dat ungleich nächster KB-Nr.)"
             End If
-            WSMsgBox(erg, "Schwerwiegender Fehler", , TDStandardIcon.stopp)
+            WSMsgBox(erg, "Schwerwiegender Fehler", , TDStandardIcon.[Error])
             Text = "Kassenbuch II " & Text
             SchreibeLogBuch("Kassenbuch II", Text, 0)
         End If

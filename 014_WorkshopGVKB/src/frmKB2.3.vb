@@ -11,7 +11,7 @@ Partial Public Class frmKB2
 
 
 
-    Private Sub frmKB2_DisposeWS()
+    Private Sub frmKB2_DisposeWS() Handles Me.DisposeWS
         SofortAussteigen = False
         FehlerKB2Druk = False
         VHelper?.Dispose() : VHelper = Nothing
@@ -22,7 +22,7 @@ Partial Public Class frmKB2
         mBuchungen = Nothing
         KalenderHelper = Nothing
         ' Releases the cash-book lock taken for this form.
-        Allgemein.Bereich_Freigeben(Enums.eSperren.KB)
+        Allgemein.Bereich_Freigeben(Enums.eSperren.KASSENBUCH2)
         If clsRtm.IsBound(mlblLetzteBuchung) Then
             ' Labels are disposed in pairs, so mlblSummen must have at least as many entries as
             ' mlblLetzteBuchung.
@@ -68,9 +68,6 @@ Partial Public Class frmKB2
         End If
     End Sub
 
-    Private Sub chkInAkteBuchen_Click() Handles chkInAkteBuchen.Click
-        mInAkteBuchen = chkInAkteBuchen.Checked
-    End Sub
 
     Private Sub AuslagenBuchen()
         Dim mfrmUeberweisung As Workshop.GVDaten.frmUeberweisung = Nothing
@@ -78,7 +75,7 @@ Partial Public Class frmKB2
         ' Only a positive remainder opens the transfer. CheckAuslagen runs either way.
         If mRestAuslagen > 0 Then
             If mfrmUeberweisung Is Nothing Then
-                mfrmUeberweisung = New Workshop.GVDaten.frmUeberweisung(Nothing, mRestAuslagen, mlblLetzteBuchung(0).Text, "Überweisen der Auslagen", mlblLetzteBuchung(2).Text, Enums.eSperren.Keine, False, False, Nothing)
+                mfrmUeberweisung = New Workshop.GVDaten.frmUeberweisung(Nothing, mRestAuslagen, mlblLetzteBuchung(0).Text, "Überweisen der Auslagen", mlblLetzteBuchung(2).Text, Enums.eSperren.Undefined, False, False, Nothing)
             End If
 
             With mfrmUeberweisung
@@ -152,7 +149,7 @@ Partial Public Class frmKB2
 
         Select Case e.ID
             Case 0                          'verbuchen
-                If Aussendienst.Lormeza = Aussendienst.eAD.Windows Then
+                If Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
                     DisplayMessage(eDisplayMsg.eBuchen)
                 Else
                     ' Only the length is checked here, so anything shorter than 8 characters
@@ -169,7 +166,7 @@ Partial Public Class frmKB2
                             ' Dates are compared as Julian days, not as strings. When no earlier
                             ' booking date is known, nothing is checked.
                             If clsCommon.JulianDay(mLetztesBuchungsdatum) > clsCommon.JulianDay(txtDatum.Text) Then
-                                lReturn = clsRtm.WSMsgBox("Das Datum dieser Buchung liegt VOR der letzten gespeicherten Buchung (" & clsCommon.DateTo8(mLetztesBuchungsdatum) & " )!" & vbCr & vbCr & "Möchten Sie wirklich fortfahren?@Sie können diesen Warnhinweis auch abschalten und auch wieder einschalten im Menü Extras/Optionen im Abschnitt ""Ratenzahlung"".", "Datumsüberprüfung", WSMsgBoxButtons.YesNo + WSMsgBoxButtons.CheckBox, WSRtmNet.TDStandardIcon.Question, MessageBoxDefaultButton.Button1)
+                                lReturn = clsRtm.WSMsgBox("Das Datum dieser Buchung liegt VOR der letzten gespeicherten Buchung (" & clsCommon.DateTo8(mLetztesBuchungsdatum) & " )!" & vbCr & vbCr & "Möchten Sie wirklich fortfahren?@Sie können diesen Warnhinweis auch abschalten und auch wieder einschalten im Menü Extras/Optionen im Abschnitt ""Ratenzahlung"".", "Datumsüberprüfung", WSMsgBoxButtons.YesNo Or WSMsgBoxButtons.DontShowAgain, WSRtmNet.TDStandardIcon.Question, MessageBoxDefaultButton.Button1)
                                 ' Bit 2048 reports the "don't warn again" checkbox, and the
                                 ' setting is saved even when the user then answers No.
                                 If (lReturn And 2048) <> 0 Then
@@ -228,7 +225,7 @@ Partial Public Class frmKB2
                                 ' Return 0 means Escape, 1 means correcting the payout and 2 means
                                 ' splitting. The automatic setting skips the box and always
                                 ' splits.
-                                lReturn = clsRtm.SelectBox(lSelectboxItems, "Buchungsdifferenz", 1)
+                                lReturn = clsRtm.SelectBox(lSelectboxItems, "Buchungsdifferenz", 1, Nothing)
                             Else
                                 lReturn = 2
                             End If
@@ -383,7 +380,7 @@ Partial Public Class frmKB2
                     lAbbruch = True
                 End If
             Case 8								' Lastschriftenliste
-                If Aussendienst.Lormeza = Aussendienst.eAD.Windows Then
+                If Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
                     DisplayMessage(eDisplayMsg.eListen)
                 Else
                     lErg = False
@@ -436,7 +433,7 @@ Partial Public Class frmKB2
 
             Case 3
                 If mAkte IsNot Nothing Then
-                    If mAkte.Register = Enums.eSperren.Keine Then
+                    If mAkte.Register = Enums.eSperren.Undefined Then
                         ' Files without a register open the party page with the typed number,
                         ' others with the file's own number.
                         WSStart.CallProgID(91221, "/Seite:Partei /DRNr:" + Allgemein.MachDRNr6st(wsDRNr.Text, False))
@@ -453,7 +450,7 @@ Partial Public Class frmKB2
                 WSStart.CallProgID(92410)
 
             Case 4                          'Storno
-                If Aussendienst.Lormeza = Aussendienst.eAD.Windows Then
+                If Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
                     DisplayMessage(eDisplayMsg.eStorno)
                 Else
                     If mAufteil = False Then
@@ -552,17 +549,18 @@ Partial Public Class frmKB2
         ' entry.
         txtEingezahlt.ReadOnly = False
 
-        Statustext(wsIcons.eIcons.ekeiner) = Nothing
+        Statustext(wsIcons.eIcons.NOICON) = Nothing
 
     End Sub
     Private Function CheckStornoDaten() As Boolean
-        ' Field 4 holds the total and fields 5 to 12 hold its parts, all compared as absolute
-        ' values. For example, a total of 100.00 with parts of 60.00 and 40.00 gives 0 and passes,
-        ' while parts of 60.00 alone leave 40.00 and the reversal is refused.
+        ' Slot 4 holds the total and slots 5 to 13 hold its parts (fees to paid out, as
+        ' KB2Buchung.Saldo counts them), all compared as absolute values. For example, a total of
+        ' 100.00 with parts of 60.00 and 40.00 gives 0 and passes, while parts of 60.00 alone leave
+        ' 40.00 and the reversal is refused.
         Dim Gesamt As Double = Math.Abs(clsRtm.WSVal(mDatensatz(4)))
         Dim VB As Double
         Dim Fehler As Double
-        For I = 5 To 12
+        For I = 5 To 13
             VB = VB + Math.Abs(clsRtm.WSVal(mDatensatz(I)))
         Next
         Fehler = Gesamt - VB

@@ -87,7 +87,7 @@ Partial Public Class frmKB2
                 SchreibeKBNN()
                 ' Offenen Posten erledigen:
                 If mGewaehlteOPVorsch >= 0 Then
-                    DBs.DBs.Vorgaenge.MachVorgang(eVorgaenge.Zahlung_OP, mAkte)
+                    DBs.DBs.Vorgaenge.MachVorgang(eVorgaenge.KB2OffenerPosten, mAkte)
                 End If
             End If
             ' Bildung der Gesamtsummen:
@@ -97,11 +97,11 @@ Partial Public Class frmKB2
                 If mStorno Then
                     ' On a storno the case is reloaded from the register by the DR number in
                     ' column 3, so the totals apply to the case of the reversed booking.
-                    mAkte = Allgemein.Register.Akte(eSperren.KB2, mDatensatz(3))
+                    mAkte = Allgemein.Register.Akte(eSperren.DR2, mDatensatz(3))
                 End If
                 If Not mAkte Is Nothing Then
                     With mAkte
-                        If .Register = eSperren.DRI Then
+                        If .Register = eSperren.DR1 Then
                             If Not WSVal(mDatensatz(4)) = 0 Then
                                 ' Column 4 is added with its sign, so a negative booking lowers
                                 ' GeldeingangIst. Example: Soll 100, Ist 60, booking 40 gives Ist
@@ -130,7 +130,7 @@ Partial Public Class frmKB2
             ' 11.11.02 Erweiterung: Vorgemerkte Überweisung löschen, falls hier gewünscht
             If BuchBetrag < 0 Then
                 If Not mAkte Is Nothing Then
-                    If mAkte.Register = eSperren.KB2 Then
+                    If mAkte.Register = eSperren.DR2 Then
                         Dim Abschnitt As Integer = 0
                         Dim Zahlungen As Integer = 0
                         Dim Auswahl As Integer
@@ -187,7 +187,7 @@ Partial Public Class frmKB2
                                     .Add(New SelectboxItem("!Zahlung löschen"))
                                 End If
                             End With
-                            Auswahl = SelectBox(Liste, "Buchungsdifferenz", 1, , -1, , 0, False, eSelectboxStyle.no_WSB_GROUP)
+                            Auswahl = SelectBox(Liste, "Buchungsdifferenz", 1, Nothing, -1, , 0, False, eSelectboxStyle.Liste)
                             Liste.Clear()
                             '-- Dann eines der Objekte löschen (abschalten) 
                             If Auswahl > 0 Then
@@ -246,7 +246,7 @@ Partial Public Class frmKB2
         ' Each lock button carries its eKB2 value in Tag.
         Sparte = CType(Taste.Tag, eKB2)
         Select Case Sparte
-            Case eKB2.reGebuehren, eKB2.reKleinbetraege, eKB2.reDokuPausch, eKB2.reWegegeld, eKB2.reReisekosten, eKB2.Auslagen, eKB2.Entnahme10A, eKB2.Entnahme10B, eKB2.rePKHWegegeld, eKB2.rePKHAuslagen
+            Case eKB2.kb2Gebuehren, eKB2.kb2Kleinbetraege, eKB2.kb2DokuPauschale, eKB2.kb2Wegegeld, eKB2.kb2Reisekosten, eKB2.kb2AuslagenSp10A, eKB2.kb2AuslagenSp10B, eKB2.kb2EntnahmeSp10B, eKB2.kb2PKHWegegeld, eKB2.kb2PKHAuslagen
                 Leerzeichen = Taste.Text
                 If Len(Leerzeichen) > 0 Then Leerzeichen = " " Else Leerzeichen = "X"
                 ' The mask position is the enum value minus 3. LeseSperrDatei maps position Ct
@@ -254,10 +254,10 @@ Partial Public Class frmKB2
                 ' example, a value of 7 edits character 4 of mSperrMaske.
                 Mid$(mSperrMaske, Sparte - 3, 1) = Leerzeichen
                 Taste.Text = Leerzeichen
-            Case eKB2.reAuslagenPauschale, eKB2.ip_Auszubezahlen
+            Case eKB2.kb2AuslagenPauschale, eKB2.kb2Auszuzahlen
                 Leerzeichen = Taste.Text
                 If Len(Leerzeichen) > 0 Then Leerzeichen = " " Else Leerzeichen = "A"
-                If Sparte = eKB2.reAuslagenPauschale Then
+                If Sparte = eKB2.kb2AuslagenPauschale Then
                     ' Prüfen, ob automatische Auslagen stattfinden und Fall kommenden Änderungen zulassen oder sperren
                     If Allgemein.Schalter.AuslagenAutomatisch Then
                         ' Automatic expenses can only be switched on when the global switch allows
@@ -273,7 +273,7 @@ Partial Public Class frmKB2
                 Mid$(mSperrMaske, Sparte - 3, 1) = Leerzeichen
                 Taste.Text = Leerzeichen
 
-            Case eKB2.reEingezahlt
+            Case eKB2.kb2Eingezahlt
                 ' This guards against a second popup while one is open. The flag is restored as
                 ' soon as the menu returns.
                 If mPopupErlaubt Then
@@ -293,7 +293,7 @@ Partial Public Class frmKB2
                     Dim pSP = Taste.Parent.PointToScreen(Taste.Location)
                     Dim MenueWahl As Integer = WSStart.ShowPopupMenue(Taste, _
                                                             pSP.X + Taste.Width + clsCommon.ABSTAND, pSP.Y, 1, "x", _
-                                                            {clsRtm.StandardText(StringIDs.Kassenbuchschluss), _
+                                                            {clsRtm.StandardText(StringIDs.Close), _
                                                              Stornoeintrag, _
                                                              "&Offene Posten suchen", _
                                                              "&Vorschuss KB-I holen", _
@@ -310,13 +310,13 @@ Partial Public Class frmKB2
                         Case 4
                             NachnahmeVorschuss(False, mAufteil)
                         Case 5
-                            WSStart.CallProgID(eProgIDs.frmKassenbuch)
+                            WSStart.CallProgID(Enums.ProgIDs.KB2InfoDB)
                     End Select
                 End If
-            Case eKB2.SchalterEinAus
+            Case eKB2.kb2Vermerke
                 Dim xArgs As New Dictionary(Of String, Object)
                 xArgs.Add("Owner", Me)
-                WSStart.CallProgID(eProgIDs.frmVersteckteFunktionen, xArgs)
+                WSStart.CallProgID(Enums.ProgIDs.ExtrasOptionen, xArgs)
         End Select
         ' The mask is written back to mKB2 on every click, including the popup and switch cases.
         mKB2.SperrMaske = mSperrMaske
@@ -350,33 +350,33 @@ Partial Public Class frmKB2
             ' a space clears the lock.
             Dim Entsperrt As Boolean = Not Mid$(mSperrMaske, Ct, 1) = " "
             Select Case Ct + 3
-                Case eKB2.reGebuehren
+                Case eKB2.kb2Gebuehren
                     SperrText = txtGebuehren
-                Case eKB2.reKleinbetraege
+                Case eKB2.kb2Kleinbetraege
                     SperrText = txtKleinbetrag
-                Case eKB2.reDokuPausch
+                Case eKB2.kb2DokuPauschale
                     SperrText = txtDokuPausch
-                Case eKB2.reWegegeld
+                Case eKB2.kb2Wegegeld
                     SperrText = txt711
-                Case eKB2.reReisekosten
+                Case eKB2.kb2Reisekosten
                     SperrText = txt712
-                Case eKB2.reAuslagenPauschale
+                Case eKB2.kb2AuslagenPauschale
                     SperrText = txtAuslagenPauschale
                     If Entsperrt Then SperrLabel = "A"
                     mAutoAuslagen = Entsperrt
-                Case eKB2.Auslagen
+                Case eKB2.kb2AuslagenSp10A
                     SperrText = txt10A
-                Case eKB2.Entnahme10A
+                Case eKB2.kb2AuslagenSp10B
                     SperrText = txt10B
-                Case eKB2.ip_Auszubezahlen
+                Case eKB2.kb2Auszuzahlen
                     SperrText = txtAuszuzahlen
                     mAutoRechnen = Entsperrt
                     If Entsperrt Then SperrLabel = "A"
-                Case eKB2.Entnahme10B
+                Case eKB2.kb2EntnahmeSp10B
                     SperrText = txtEntnahme10B
-                Case eKB2.rePKHWegegeld
+                Case eKB2.kb2PKHWegegeld
                     SperrText = txtPKHWegegeld
-                Case eKB2.rePKHAuslagen
+                Case eKB2.kb2PKHAuslagen
                     SperrText = txtPKHAuslagen
                 Case Else
                     SperrText = Nothing
@@ -415,14 +415,14 @@ Partial Public Class frmKB2
         If Not OnlyEditfields Then
             wsDRNr.Clear(True)
             wsDRNr.ReadOnly = False
-            mRegister = eSperren.KB2
+            mRegister = eSperren.DR2
             ChangeDRCaption()
             grpBetraege.Enabled = False
         End If
     End Sub
 
     Private Sub ChangeDRCaption()
-        mchkDRI.Checked = (mRegister = eSperren.DRI)
+        mchkDRI.Checked = (mRegister = eSperren.DR1)
         ' The number of "I" characters equals the numeric value of mRegister. A value of 2, for
         ' example, gives "&DR-II-Nr.".
         wsDRNr.Caption = "&DR-" & New String("I"c, mRegister) & "-Nr."
@@ -489,7 +489,7 @@ Partial Public Class frmKB2
         End If
         mDatensatz(1) = CStr(mKB2.Nummer)
         mDatensatz(2) = DateTo6(txtDatum.Text)
-        If mRegister = eSperren.DRI Then
+        If mRegister = eSperren.DR1 Then
             mDatensatz(3) = "I-" & MachDRNr6st(mDRNr)
         Else
             mDatensatz(3) = MachDRNr6st(mDRNr)
@@ -557,7 +557,7 @@ Partial Public Class frmKB2
                     "Hinterlegungen und der Rückzahlung von Vorschüssen und Überschüssen darzustellen. " & _
                     "Auszahlungen, die im Zusammenhang mit Auslagen des GV stehen, sind jedoch hier nicht " & _
                     "darzustellen; insoweit bleibt es bei der Buchung in Sp. 10 und 10 A.", _
-                     "Buchungshinweis", icon:=InfoIcon)
+                     "Buchungshinweis", icon:=Declarations.TDStandardIcon.Information)
             WSSetFocus(wsDRNr)
             f = False
         End If

@@ -8,7 +8,6 @@ Partial Public Class frmKB2
 	Inherits WSRtmNet.WSFormUC
 	Implements WSRtmNet.iRecordChecker
 
-	Const ADAKTIVCAPTION As String = "Kassenbuch 2 Buchungen erfassen [AUßENDIENST AKTIV!]"
 
 
 	Private Sub Buchungslisten()
@@ -128,7 +127,7 @@ Partial Public Class frmKB2
 		'--- last |
 		If Strings.Right(vBx, 1) = "|" Then vBx = Strings.Left(vBx, Len(vBx) - 1)
 
-		clsRtm.SelectBox(clsRtm.SelectboxConvertTextToItemHelper(vBx), nB, -1, eStartPosition.Center, 0, False, eSelectboxStyle.Standard)
+		clsRtm.SelectBox(clsRtm.SelectboxConvertTextToItemHelper(vBx), nB, -1, eStartPosition.keine, 0, False, eSelectboxStyle.Liste)
 		SelBoxNNKB1 = nB
 
 	End Function
@@ -233,7 +232,7 @@ Partial Public Class frmKB2
 			' SelectBox numbers the choices from 1, so irg - 1 indexes mBuchungen, and 0 or less
 			' means nothing was chosen.
 			irg = clsRtm.SelectBox(clsRtm.SelectboxConvertTextToItemHelper(Wo),
-			  False, -1, eStartPosition.fromBottom, 0, False, eSelectboxStyle.Standard)
+			  False, -1, eStartPosition.Letzter, 0, False, eSelectboxStyle.Liste)
 		Else
 			irg = 1
 		End If
@@ -248,7 +247,7 @@ Partial Public Class frmKB2
 		clsCommon.CToD(wsBuch.Datum, Nothing, Nothing, Jahr)
 		' Bookings from another year get "/" and the last two digits of that year after their
 		' number.
-		If Jahr <> Allgemein.BuchungsJahr(GVDaten.Enums.eSperren.Laufend) Then
+		If Jahr <> Allgemein.BuchungsJahr(GVDaten.Enums.eSperren.KASSENBUCH2) Then
 			Wo &= "/" & Strings.Right(Jahr, 2)
 		End If
 		txtVermerke.Text = "KB-II-Nr. " & Wo
@@ -263,7 +262,7 @@ bye:
 		mAutoRechnen = Allgemein.Schalter.AuszuzahlenAutomatisch
 		mAutoAuslagen = Allgemein.Schalter.AuslagenAutomatisch
 		ButtonEnabled(4) = True
-		If Aussendienst.Lormeza = Aussendienst.eAD.RePhaseMin2 Then
+		If Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
 			Text = ADAKTIVCAPTION
 		Else
 			Text = DEFCAPTION
@@ -298,7 +297,7 @@ bye:
 		If mInfoSet Is Nothing Then
 			On Error Resume Next
 			mInfoSet = mKB2.InfoDB(0).Records
-			mInfoSet2 = mKB2.InfoDB(Allgemein.BuchungsJahr(GVDaten.Enums.eSperren.Laufend) - 1).Records
+			mInfoSet2 = mKB2.InfoDB(Allgemein.BuchungsJahr(GVDaten.Enums.eSperren.KASSENBUCH2) - 1).Records
 			On Error GoTo 0
 		End If
 

@@ -32,18 +32,18 @@ Partial Public Class frmKB2
         Else
             ' The list buttons need a DR number.
             If Len(wsDRNr.Text) > 0 Then
-                ButtonEnabled(eButtons.btnList) = True
-                ButtonEnabled(eButtons.btnOpList) = True
+                ButtonEnabled(myButtons.btnRegister) = True
+                ButtonEnabled(myButtons.btnErledigung) = True
             Else
-                ButtonEnabled(eButtons.btnList) = False
-                ButtonEnabled(eButtons.btnOpList) = False
+                ButtonEnabled(myButtons.btnRegister) = False
+                ButtonEnabled(myButtons.btnErledigung) = False
             End If
         End If
         ' When splitting, saving is allowed once a DR number is present.
         If mAufteil Then
             If Len(wsDRNr.Text) > 0 Then
-                ButtonEnabled(eButtons.btnSave) = True
-                ButtonEnabled(eButtons.btnList) = True
+                ButtonEnabled(myButtons.btnBuchen) = True
+                ButtonEnabled(myButtons.btnRegister) = True
             End If
         End If
     End Sub
@@ -64,7 +64,7 @@ Partial Public Class frmKB2
         Dim ZRList As clsZeigRubrum = Nothing
         Dim Header As String = String.Empty
 
-        If mRegister = GVDaten.Enums.eSperren.Offen Then
+        If mRegister = GVDaten.Enums.eSperren.DR2 Then
             If IstOP Then
                 Header = "DR-Nummer|Datum|>Summe|>Gebühren|>Dokumentenpauschale|>Wegegeld |>Reisekosten|>Ausl.-Pausch.|>Ausl. SP10 A"
                 Bez = "Offene Posten"
@@ -158,7 +158,7 @@ Partial Public Class frmKB2
                             .EintragHinzufuegen(Daten)
                         Next I
                     End If
-                    .Go()
+                    .Go(New GoParams(Nothing, Nothing, Declarations.MDITypes.Modal, Me))
                     Ok = .OKClicked
                     If Ok Then
                         If IstOP Then
@@ -289,7 +289,7 @@ Partial Public Class frmKB2
             frmEin.CaptionLblZuDRNR = "Zu DR-Nr.: " & Daten(2) 'Nr. ganz normal anzeigen
             frmEin.Restbetrag = WSVal(Daten(3))
 
-            frmEin.Go()
+            frmEin.Go(New GoParams(Nothing, Nothing, Declarations.MDITypes.Modal, Me))
             With frmEin
                 Rechnen = .OK
                 If Rechnen Then
@@ -466,7 +466,7 @@ Partial Public Class frmKB2
                         .Gebuehr90Prozent = False
 
                         If Len(Sparte10A(0)) > 0 Then
-                            mAkte = Register.Akte(GVDaten.Enums.eSperren.Offen, Sparte10A(0), False, GVDaten.Enums.AktenFehler.Keiner, False)
+                            mAkte = Register.Akte(GVDaten.Enums.eSperren.DR2, Sparte10A(0), False, GVDaten.Enums.AktenFehler.keinFehler, False)
                             If mAkte IsNot Nothing Then
                                 mAkte.NoRecordSearch = True
                                 If mAkte.Gebuehrenermaessigung Then
@@ -474,8 +474,8 @@ Partial Public Class frmKB2
                                 Else
                                     ' When the file reports Gesperrt, it is read again from the
                                     ' Erledigt register.
-                                    If mAkte.Fehler = GVDaten.Enums.AktenFehler.Gesperrt Then
-                                        mAkte.Lesen(eSperren.Erledigt, Sparte10A(0), False, True)
+                                    If mAkte.Fehler = GVDaten.Enums.AktenFehler.AkteGesperrt Then
+                                        mAkte.Lesen(eSperren.DR1, Sparte10A(0), False, True)
                                     End If
                                 End If
                                 mAkte.NoRecordSearch = False
@@ -587,9 +587,9 @@ L0:
         If mAkte IsNot Nothing Then
             ' Opens only for registers strictly between Buchung and Atraege, a file without error
             ' and an entered DR number.
-            If mAkte.Register > eSperren.Buchung Then
-                If mAkte.Register < eSperren.Atraege Then
-                    If mAkte.Fehler = AktenFehler.Keiner Then
+            If mAkte.Register > eSperren.Undefined Then
+                If mAkte.Register < eSperren.KASSENBUCH1 Then
+                    If mAkte.Fehler = AktenFehler.keinFehler Then
                         If Len(wsDRNr.Text) > 0 Then
                             WSStart.CallProgID(91110, "Object:Akte")
                         End If
@@ -623,12 +623,12 @@ L0:
 
             chkBuchungAlt.Checked = False
 
-            mAkte = Register.Akte(mRegister, mDRNr, False, AktenFehler.Keiner, True)
+            mAkte = Register.Akte(mRegister, mDRNr, False, AktenFehler.keinFehler, True)
             If mAkte IsNot Nothing Then
                 With mAkte
                     .NoRecordSearch = True
 
-                    If mRegister = eSperren.Erledigt Then
+                    If mRegister = eSperren.DR1 Then
                         txtVermerke.Text = "zu DR-I-Nr. " & mDRNr
                     Else
                         If .JustizAuftrag Then
@@ -653,13 +653,13 @@ L0:
 
     Private Sub CheckAuslagen()
         If mRestAuslagen > 0 Then
-            ButtonEnabled(eButtons.btnUeberweisung) = True
+            ButtonEnabled(myButtons.btnAuslagenBuchen) = True
             If mlblLetzteBuchung IsNot Nothing Then
                 ' The caption takes the DR number from the third label of the last booking.
-                ChangeButton(eButtons.btnUeberweisung, "Überw.&zu DR-Nr " & mlblLetzteBuchung(2).Text, Nothing, Nothing, 0, Color.LightGreen)
+                ChangeButton(myButtons.btnAuslagenBuchen, "Überw.&zu DR-Nr " & mlblLetzteBuchung(2).Text, Nothing, Nothing, 0, Color.LightGreen)
             End If
         Else
-            ButtonEnabled(eButtons.btnUeberweisung) = False
+            ButtonEnabled(myButtons.btnAuslagenBuchen) = False
         End If
 
     End Sub

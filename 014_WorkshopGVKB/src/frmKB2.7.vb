@@ -5,7 +5,6 @@ Imports Workshop.WSRtmNet
 Partial Public Class frmKB2
     Inherits WSRtmNet.WSFormUC
 
-    Private Property mKB2 As GVDaten.clsKB2
 
     Private Enum eDisplayMsg
         eBuchen
@@ -46,8 +45,9 @@ Partial Public Class frmKB2
         Dim anz As Integer
         Dim GebAuswahlKB1 As Double
 
-        ' While NoChangeEvent is set, edits change neither the buttons nor the totals.
-        If NoChangeEvent Then Exit Sub
+        ' While NoChangeEvent is set, edits change neither the buttons nor the totals; nor while
+        ' the designer still builds the form (the lock buttons come after InitializeComponent).
+        If NoChangeEvent OrElse mSperrButtons Is Nothing Then Exit Sub
 
         For Each ctl As Control In grpBetraege.Controls
             If TypeOf ctl Is WSRtmNet.Editfield Then
@@ -139,7 +139,7 @@ Partial Public Class frmKB2
                 If mGewaehlteOPVorsch >= 0 OrElse mVorbehalteneKostenVorhanden Then
                     ClearFields(False)
                     grpBetraege.Enabled = False
-                    mRegister = GVDaten.Enums.eSperren.Sperren
+                    mRegister = GVDaten.Enums.eSperren.DR2
                     ChangeDRCaption()
                     ' -1 means nothing chosen, which the check above relies on.
                     mGewaehlteOPVorsch = -1
@@ -436,11 +436,12 @@ Partial Public Class frmKB2
                 .RegistryName = "assStornieren einer KB-Nummer"
                 .AutoTitleWidth = True
                 .SymbolSize = 32
-                .Symbol = WSRtmNet.wsIcons.eIcons.icoExit
+                .Symbol = WSRtmNet.wsIcons.eIcons.ABBRECHEN
                 .FormCaption = FRMCAPTION
                 .AnzahlSchritte = 1
                 .MinimumSize = New System.Drawing.Size(600, 480)
-                .Go(New WSRtmNet.GoParams(Nothing, Nothing, WSRtmNet.Declarations.MDITypes.MDI_Parent))
+                ' Modal, as the caller reads OK and the record right after Go.
+                .Go(New WSRtmNet.GoParams(Nothing, Nothing, WSRtmNet.Declarations.MDITypes.Modal))
             End With
             MyBase.Go(GoParams)
             Return System.Windows.Forms.DialogResult.OK
@@ -486,29 +487,33 @@ Partial Public Class frmKB2
         End Sub
 
         ''' <summary>
-        ''' Builds the cancelling record. Field 3 is copied as it is. Non-zero amounts in fields 4
-        ''' to 15 are negated with two decimals, so 12.5 becomes -12.5 and a negative amount becomes
-        ''' positive. Zero amounts are not written.
+        ''' Builds the cancelling record in the layout the booking screen saves (slots 1 to 19, as
+        ''' frmKB2.BuildArray fills them) from the info-database record (fields as
+        ''' KB2Buchung.SaveToRec writes them: 12 paid out, 13 and 14 PKH, 16 note, 17 flags, 18
+        ''' column 10B, 19 withdrawal 10B). Slot 3 is copied as it is. Non-zero amounts in slots 4
+        ''' to 16 are negated with two decimals, so 12.5 becomes -12.5 and a negative amount
+        ''' becomes positive. Zero amounts are not written.
         ''' </summary>
         Private Sub BuildArray(ByRef Satz() As String)
-            Dim i As Integer
+            ' The database field for each slot of the booking layout.
+            Dim Quelle() As Integer = {0, 1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 18, 12, 19, 13, 14}
+            Dim Feld = Function(Nr As Integer) If(Nr <= UBound(mSatz), mSatz(Nr), String.Empty)
 
-            If clsRtm.IsBound(Satz) Then
-                For i = 3 To 15
+            If clsRtm.IsBound(mSatz) Then
+                ReDim Satz(19)
+                For i = 3 To 16
                     If i > 3 Then
-                        If clsRtm.WSVal(mSatz(i)) <> 0 Then Satz(i) = clsRtm.WSStr(-clsRtm.WSVal(mSatz(i)), 2, False, False)
-
+                        If clsRtm.WSVal(Feld(Quelle(i))) <> 0 Then Satz(i) = clsRtm.WSStr(-clsRtm.WSVal(Feld(Quelle(i))), 2, False, False)
                     Else
-                        Satz(i) = mSatz(i)
+                        Satz(i) = Feld(Quelle(i))
                     End If
                 Next i
                 ' The cancelling entry is dated with the current GV date, not the original one.
                 Satz(2) = clsCommon.DateTo6(GVDaten.Allgemein.GVDatum)
-                Satz(16) = "Storno zu KB-Nr. " & mLetzteNr
-                ' The first character of the original note decides the hand-over flags. Fields 17
-                ' and 18 are set to "1" or cleared, and they are never both "1".
-                If Left(mSatz(16), 1) = "®" Then Satz(17) = "1" Else Satz(17) = Nothing  ' Weitergabe Erstschuldner
-                If Left(mSatz(16), 1) = "ª" Then Satz(18) = "1" Else Satz(18) = Nothing  ' Weitergabe Zweitschuldner
+                Satz(18) = "Storno zu KB-Nr. " & mLetzteNr
+                ' "ª" in the flags (field 17, in the short layout in front of the note in field
+                ' 16) marks a booking of an old fee.
+                Satz(19) = If(Strings.Left(Feld(17), 1) = "ª" OrElse Strings.Left(Feld(16), 1) = "ª", "1", "0")
             End If
         End Sub
 
@@ -519,7 +524,7 @@ Partial Public Class frmKB2
                         .Elemente = 6
                         Titel = "Wichtige Hinweise!"
                         With .Data(eassCtrls.ctInfo1)
-                            .TypeOfControl = WSRtmNet.Declarations.assControlType.Info
+                            .TypeOfControl = WSRtmNet.Declarations.assControlType.eLabel
                             .Caption =
                                 "Sie haben die Funktion STORNO aufgerufen. Beachten Sie, dass evtl. " &
                                 "einige Funktionen der letzten Buchung schon durchgeführt wurden und mit der " &
@@ -527,31 +532,31 @@ Partial Public Class frmKB2
                                 "korrigieren."
                         End With
                         With .Data(eassCtrls.ctInfo2)
-                            .TypeOfControl = WSRtmNet.Declarations.assControlType.Info
+                            .TypeOfControl = WSRtmNet.Declarations.assControlType.eLabel
                             .Caption = "1. Überweisung der vorherigen Buchung."
                         End With
                         With .Data(eassCtrls.ctInfo3)
-                            .TypeOfControl = WSRtmNet.Declarations.assControlType.Info
+                            .TypeOfControl = WSRtmNet.Declarations.assControlType.eLabel
                             .Caption = "2. KB-I Verwendung der vorherigen Buchung."
                         End With
                         With .Data(eassCtrls.ctInfo4)
-                            .TypeOfControl = WSRtmNet.Declarations.assControlType.Info
+                            .TypeOfControl = WSRtmNet.Declarations.assControlType.eLabel
                             .Caption = "3. Offener Posten ist aus dem OP-Speicher bereits verbucht."
                         End With
                         With .Data(eassCtrls.ctInfo5)
-                            .TypeOfControl = WSRtmNet.Declarations.assControlType.Info
+                            .TypeOfControl = WSRtmNet.Declarations.assControlType.eLabel
                             .Caption = "4. Bei der Botenliste und beim Lastschrifteinzug wird nur die letzte " &
                                        "Buchung storniert."
                         End With
                         With .Data(eassCtrls.ctKBNr)
-                            .TypeOfControl = WSRtmNet.Declarations.assControlType.Editfeld
+                            .TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
                             .Caption = "Storno von KB-Nr."
-                            .Typ = WSRtmNet.Declarations.eEditfieldTypen.ValueTyp
+                            .Typ = WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
                             ' Five digits allow KB numbers up to 99999.
                             .MaxLength = 5
                             ' The file name uses the last two characters of GVDatum. A value
                             ' ending in "07" gives KB207.DBD.
-                            .Extensions = "@1" & clsRtm.MakePath({WSRtmNet.WSStart.App_DataDir, "KB2" & Right(GVDaten.Allgemein.GVDatum, 2) & ".DBD"}) &
+                            .Extensions = "@1" & clsRtm.MakePath({WSRtmNet.WSStart.App_DataDir, "KB2" & Strings.Right(GVDaten.Allgemein.GVDatum, 2) & ".DBD"}) &
                                           ":2::0=1"
                             ' The field is prefilled only with a positive number.
                             If clsRtm.IntVal(mLetzteNr) > 0 Then .Result = CStr(mLetzteNr)

@@ -136,7 +136,7 @@ Partial Class frmKB2
         Me.wsDRNr.BtnSuchenVisible = True
         Me.wsDRNr.Caption = "DR-&Nr."
         Me.wsDRNr.DRNr = ""
-        Me.wsDRNr.DRRegister = Workshop.GVDaten.Enums.eSperren.sEND
+        Me.wsDRNr.DRRegister = Workshop.GVDaten.Enums.eSperren.DR2
         Me.wsDRNr.DRVisible = True
         Me.wsDRNr.EmptyMode = False
         Me.wsDRNr.ForeColor = System.Drawing.SystemColors.ControlText
@@ -234,7 +234,7 @@ Partial Class frmKB2
         Me.txtEntnahme10B.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtEntnahme10B.TitleWidth = 140
         Me.txtEntnahme10B.TooltipText = Nothing
-        Me.txtEntnahme10B.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sZahl
+        Me.txtEntnahme10B.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txt10B
         '
@@ -274,7 +274,7 @@ Partial Class frmKB2
         Me.txt10B.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txt10B.TitleWidth = 140
         Me.txt10B.TooltipText = Nothing
-        Me.txt10B.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sZahl
+        Me.txt10B.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'btnRestInsKBI
         '
@@ -377,7 +377,7 @@ Partial Class frmKB2
         Me.txtEingezahlt.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtEingezahlt.TitleWidth = 140
         Me.txtEingezahlt.TooltipText = Nothing
-        Me.txtEingezahlt.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sZahl
+        Me.txtEingezahlt.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txtVermerke
         '
@@ -419,7 +419,7 @@ Partial Class frmKB2
         Me.txtVermerke.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtVermerke.TitleWidth = 140
         Me.txtVermerke.TooltipText = Nothing
-        Me.txtVermerke.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sString
+        Me.txtVermerke.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'txtGebuehren
         '
@@ -459,7 +459,7 @@ Partial Class frmKB2
         Me.txtGebuehren.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtGebuehren.TitleWidth = 140
         Me.txtGebuehren.TooltipText = Nothing
-        Me.txtGebuehren.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sZahl
+        Me.txtGebuehren.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txtPKHAuslagen
         '
@@ -499,7 +499,7 @@ Partial Class frmKB2
         Me.txtPKHAuslagen.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtPKHAuslagen.TitleWidth = 140
         Me.txtPKHAuslagen.TooltipText = Nothing
-        Me.txtPKHAuslagen.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sZahl
+        Me.txtPKHAuslagen.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txtKleinbetrag
         '
@@ -539,7 +539,7 @@ Partial Class frmKB2
         Me.txtKleinbetrag.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtKleinbetrag.TitleWidth = 140
         Me.txtKleinbetrag.TooltipText = Nothing
-        Me.txtKleinbetrag.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sZahl
+        Me.txtKleinbetrag.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txtPKHWegegeld
         '
@@ -579,7 +579,7 @@ Partial Class frmKB2
         Me.txtPKHWegegeld.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtPKHWegegeld.TitleWidth = 140
         Me.txtPKHWegegeld.TooltipText = Nothing
-        Me.txtPKHWegegeld.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sZahl
+        Me.txtPKHWegegeld.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txtDokuPausch
         '
@@ -619,7 +619,7 @@ Partial Class frmKB2
         Me.txtDokuPausch.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtDokuPausch.TitleWidth = 140
         Me.txtDokuPausch.TooltipText = Nothing
-        Me.txtDokuPausch.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sZahl
+        Me.txtDokuPausch.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txtAuszuzahlen
         '
@@ -659,7 +659,7 @@ Partial Class frmKB2
         Me.txtAuszuzahlen.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtAuszuzahlen.TitleWidth = 140
         Me.txtAuszuzahlen.TooltipText = Nothing
-        Me.txtAuszuzahlen.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sZahl
+        Me.txtAuszuzahlen.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txt711
         '
@@ -699,7 +699,7 @@ Partial Class frmKB2
         Me.txt711.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txt711.TitleWidth = 140
         Me.txt711.TooltipText = Nothing
-        Me.txt711.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sZahl
+        Me.txt711.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txt10A
         '
@@ -739,7 +739,7 @@ Partial Class frmKB2
         Me.txt10A.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txt10A.TitleWidth = 140
         Me.txt10A.TooltipText = Nothing
-        Me.txt10A.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sZahl
+        Me.txt10A.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txt712
         '
@@ -779,7 +779,7 @@ Partial Class frmKB2
         Me.txt712.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txt712.TitleWidth = 140
         Me.txt712.TooltipText = Nothing
-        Me.txt712.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sZahl
+        Me.txt712.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txtAuslagenPauschale
         '
@@ -819,7 +819,7 @@ Partial Class frmKB2
         Me.txtAuslagenPauschale.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtAuslagenPauschale.TitleWidth = 140
         Me.txtAuslagenPauschale.TooltipText = Nothing
-        Me.txtAuslagenPauschale.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sZahl
+        Me.txtAuslagenPauschale.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txtDatum
         '
@@ -859,7 +859,7 @@ Partial Class frmKB2
         Me.txtDatum.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtDatum.TitleWidth = 140
         Me.txtDatum.TooltipText = Nothing
-        Me.txtDatum.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.sDatum
+        Me.txtDatum.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typDATUM
         '
         'txtKBNr
         '
@@ -900,7 +900,7 @@ Partial Class frmKB2
         Me.txtKBNr.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtKBNr.TitleWidth = 140
         Me.txtKBNr.TooltipText = Nothing
-        Me.txtKBNr.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.lZahl
+        Me.txtKBNr.Typ = Workshop.wsRtmNet.Declarations.eEditfieldTypen.typZIFFERN
         '
         'lblUebListe
         '

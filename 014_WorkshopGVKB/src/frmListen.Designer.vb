@@ -158,7 +158,7 @@ Partial Class frmListen
         Me.txtDatum.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtDatum.TitleWidth = 100
         Me.txtDatum.TooltipText = Nothing
-        Me.txtDatum.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.eDatum
+        Me.txtDatum.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typDATUM
         '
         'txtAuszug
         '
@@ -198,7 +198,7 @@ Partial Class frmListen
         Me.txtAuszug.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtAuszug.TitleWidth = 100
         Me.txtAuszug.TooltipText = Nothing
-        Me.txtAuszug.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.eText
+        Me.txtAuszug.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typALLES
         '
         'chkStapel
         '

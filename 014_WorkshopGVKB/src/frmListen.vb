@@ -72,7 +72,7 @@ Public Class frmListen
 
         ChangeButton(CInt(myButtons.btnVerbuchen), "&Verbuchen", "Verbuchen der gewählten Datensätze")
         AddCommand(CInt(myButtons.btnAuswahl), "All&e abwählen", "Aus- oder Abwählen der Datensätze", False, True, Nothing, Nothing, 0, False)
-        AddCommand(CInt(myButtons.btnVorschau), clsRtm.StandardText(Declarations.StringIDs.cmdVorschau), "Vorschau", False, True, Nothing, Nothing, 0, False)
+        AddCommand(CInt(myButtons.btnVorschau), clsRtm.StandardText(Declarations.StringIDs.Preview), "Vorschau", False, True, Nothing, Nothing, 0, False)
 
         mKalenderHelper = New clsKalenderHelper
 
@@ -110,7 +110,7 @@ Public Class frmListen
                 clsRtm.WSMsgBox("Achtung: Sie möchten eine unzulässige Datei verbuchen." & vbCr & vbCr &
                                 "Dateiname: """ & mFullFileName & """" &
                                 vbCr & vbCr & "bitte wählen Sie eine andere aus.", "Listen verbuchen",
-                                Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.tdWarningIcon, Nothing)
+                                Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning, Nothing)
             End If
 
             If mOK Then
@@ -210,7 +210,7 @@ Public Class frmListen
                                                     "Möglicherweise versuchen Sie mit einer älteren Version des Programms," & vbCr &
                                                     "eine Datei, erstellt mit einer neueren Version, einzulesen." & vbCr & vbCr &
                                                     "Bitte installieren Sie immer die verfügbaren Updates!", "Fehler beim Einlesen",
-                                                    Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.tdErrorIcon, Nothing)
+                                                    Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.[Error], Nothing)
                                 End If
                             End If
 
@@ -257,7 +257,7 @@ Public Class frmListen
     ''' An empty registry value leaves mSpalten unset, and the columns keep their default widths.
     ''' </summary>
     Private Sub ReadColwidth()
-        Dim mHelp As String = clsRtm.RegLesen(clsRtm.HKeys.LocalMachine, REGKEY, "Spaltenbreiten")
+        Dim mHelp As String = clsRtm.RegLesen(clsRtm.HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Spaltenbreiten")
         If mHelp.Length > 0 Then mSpalten = Split(mHelp, "|")
     End Sub
 
@@ -309,9 +309,9 @@ Public Class frmListen
 
         Adjust()
 
-        chkListeDrucken.Checked = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.LocalMachine, clsCommon.PROG_ID & "\KB2", "LastschriftDrucken")) <> 0
-        chkErledigung.Checked = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.LocalMachine, clsCommon.PROG_ID & "\KB2", "Erledigung")) <> 0
-        chkStapel.Checked = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.LocalMachine, clsCommon.PROG_ID & "\KB2", "Stapel")) <> 0
+        chkListeDrucken.Checked = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_LOCAL_MACHINE, clsCommon.PROG_ID & "\KB2", "LastschriftDrucken")) <> 0
+        chkErledigung.Checked = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_LOCAL_MACHINE, clsCommon.PROG_ID & "\KB2", "Erledigung")) <> 0
+        chkStapel.Checked = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_LOCAL_MACHINE, clsCommon.PROG_ID & "\KB2", "Stapel")) <> 0
 
         mKalenderHelper.Add(Me, txtDatum, Nothing)
 
@@ -331,7 +331,7 @@ Public Class frmListen
         End With
         If Len(mHelp) > 0 Then
             If mHelp.EndsWith("|") Then mHelp = Strings.Left(mHelp, Len(mHelp) - 1)
-            clsRtm.RegSchreiben(clsRtm.HKeys.LocalMachine, REGKEY, "Spaltenbreiten", mHelp)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Spaltenbreiten", mHelp)
         End If
 
         mKalenderHelper?.Dispose()
@@ -365,7 +365,7 @@ Public Class frmListen
                         If clsRtm.WSMsgBox("Achtung!" & vbCr &
                                            "Die Lastschrift ist erst am " & mAusfuehrungsdatum & " fällig." &
                                            vbCr & vbCr & "Möchten Sie sie trotzdem jetzt schon verbuchen?", "Verbuchen vor der Fälligkeit",
-                                           Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.tdInformationIcon,
+                                           Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Information,
                                            MessageBoxDefaultButton.Button2, Nothing) = TaskDialogResult.Yes Then
                             WSStart.SchreibeLogBuch("Lastschriftliste mit Fälligkeit " & mAusfuehrungsdatum & " heute schon verbucht", Nothing, 0)
                         Else
@@ -409,9 +409,9 @@ Public Class frmListen
             ' OK follows the pressed button only.
             OK = e.ID = CInt(myButtons.btnVerbuchen)
             ' The options are saved after every button, including Abbruch and Vorschau.
-            clsRtm.RegSchreiben(clsRtm.HKeys.LocalMachine, clsCommon.PROG_ID & "\KB2", "LastschriftDrucken", chkListeDrucken.Checked)
-            clsRtm.RegSchreiben(clsRtm.HKeys.LocalMachine, clsCommon.PROG_ID & "\KB2", "Erledigung", chkErledigung.Checked)
-            clsRtm.RegSchreiben(clsRtm.HKeys.LocalMachine, clsCommon.PROG_ID & "\KB2", "Stapel", chkStapel.Checked)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_LOCAL_MACHINE, clsCommon.PROG_ID & "\KB2", "LastschriftDrucken", chkListeDrucken.Checked)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_LOCAL_MACHINE, clsCommon.PROG_ID & "\KB2", "Erledigung", chkErledigung.Checked)
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_LOCAL_MACHINE, clsCommon.PROG_ID & "\KB2", "Stapel", chkStapel.Checked)
 
             Running = False
 
@@ -479,14 +479,14 @@ Public Class frmListen
                     mHelp = "Erledigt, KB-II-Nr." & mItem.SubItems(2).Text
                     ' Only checked rows are touched. A file that cannot be opened is skipped
                     ' without a message.
-                    mAkte = GVData.Register.Akte(GVDaten.Enums.eSperren.Schreibend, mItem.Text, False, GVDaten.Enums.AktenFehler.Kein, False)
+                    mAkte = GVData.Register.Akte(GVDaten.Enums.eSperren.DR2, mItem.Text, False, GVDaten.Enums.AktenFehler.keinFehler, False)
                     If Not mAkte Is Nothing Then
                         With mAkte
-                            If .Fehler = GVDaten.Enums.AktenFehler.Kein Then
+                            If .Fehler = GVDaten.Enums.AktenFehler.keinFehler Then
                                 ' Four note slots are used when Register equals
                                 ' eSperren.Schreibend, otherwise two. The note goes into the first
                                 ' empty slot.
-                                Dim mCount As Integer = If(mAkte.Register = GVDaten.Enums.eSperren.Schreibend, 4, 2)
+                                Dim mCount As Integer = If(mAkte.Register = GVDaten.Enums.eSperren.DR2, 4, 2)
                                 For m = 1 To mCount
                                     If Len(.Vermerk(m)) = 0 Then
                                         .Vermerk(m) = mHelp
@@ -499,7 +499,7 @@ Public Class frmListen
                                 ' and cut to 32 characters. Example: "Erledigt, KB-II-Nr.1234" is
                                 ' 23 characters, so 8 characters of the old note survive after the
                                 ' space.
-                                If Not mOK And mAkte.Register = GVDaten.Enums.eSperren.Schreibend Then
+                                If Not mOK And mAkte.Register = GVDaten.Enums.eSperren.DR2 Then
                                     'da geht immer noch mehr, es stehen immer noch 12 Byte Restplatz da
                                     mHelp = mHelp & " " & .Vermerk(4)
 
@@ -512,7 +512,7 @@ Public Class frmListen
 
                             If mOK Then
                                 mAkte.Changed = True
-                                If mAkte.Register = GVDaten.Enums.eSperren.Schreibend Then
+                                If mAkte.Register = GVDaten.Enums.eSperren.DR2 Then
                                     .ErledigungsDatum = clsCommon.DateTo6(GVData.GVDatum)
                                 End If
                                 If mStapel Then .Stapel = 99
@@ -583,7 +583,7 @@ Public Class frmListen
             mDrucker = New Druck(Me, "Liste drucken", 1, WSStart.IstIde, mDruckername, mSchacht)
             With mDrucker
                 .Duplex = clsPrintFunctions.ConvertToDuplex(CType(mDuplex, Druck.eDruckAttribute))
-                .Copytype = Druck.eCopyTypes.eCopyMalBackground
+                .Copytype = Druck.eCopyTypes.CopyToPDF
                 .DocPath = clsRtm.MakePath(New String() {WSStart.App_DataDir, "Dok", "Kassenbücher"})
 
                 WSStart.ChangeMouse(True)
@@ -591,7 +591,7 @@ Public Class frmListen
                 Call PrintListData(mDrucker, mTitle)
                 .Print(WSStart.IstIde, -1)
 
-                clsRtm.RegSchreiben(clsRtm.HKeys.LocalMachine, REGKEY, "Drucker", mDruckername)
+                clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Drucker", mDruckername)
 
             End With
 
@@ -662,9 +662,9 @@ Public Class frmListen
 
                             mZeile += 4
                             mSpaltennummer += 1
-                            .mm(mZeile, mSpaltenPos(0) + 1, clsCommon.DateTo8(GVData.GVDatum), PP, Druck.eWSDruckKonstantenVB6.eKeinParameter)   ' Datum der Verbuchung
+                            .mm(mZeile, mSpaltenPos(0) + 1, clsCommon.DateTo8(GVData.GVDatum), PP, Druck.eWSDruckKonstantenVB6.wsNormal)   ' Datum der Verbuchung
 
-                            .mm(mZeile, mSpaltenPos(2) - 2, mItem.SubItems(3).Text, PP, Druck.eWSDruckKonstantenVB6.eRechtsbuendig)
+                            .mm(mZeile, mSpaltenPos(2) - 2, mItem.SubItems(3).Text, PP, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                             ' Ersetzung auf die Schnelle, sonst hagelt es Fehler
                             ' nett wäre natürlich, die Länge des Textes anzupassen, damit er reinpasst
@@ -698,7 +698,7 @@ Public Class frmListen
 
                             .mm(mZeile, mSpaltenPos(4) + 4, mItem.Text, PP) ' DR-Nr.
 
-                            .mm(mZeile, mSpaltenPos(5) + 10, mItem.SubItems(2).Text, PP, Druck.eWSDruckKonstantenVB6.eRechtsbuendig)
+                            .mm(mZeile, mSpaltenPos(5) + 10, mItem.SubItems(2).Text, PP, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                             mZeile += 1
                             .LinieMM(mZeile, LinieWaagerechtLinks, mZeile, LinieWaagerechtRechts, 10)
@@ -746,18 +746,18 @@ Public Class frmListen
                         Next
 
                         Zeile += 4
-                        .mm(Zeile, mSpaltenPos(1) - 1, "Summe:", 7, Druck.eWSDruckKonstantenVB6.eRechtsbuendig Or Druck.eWSDruckKonstantenVB6.eFett)
-                        .mm(Zeile, mSpaltenPos(2) - 2, clsRtm.WSStr(mSumme, 2, True, False), 7, Druck.eWSDruckKonstantenVB6.eRechtsbuendig Or Druck.eWSDruckKonstantenVB6.eFett)
+                        .mm(Zeile, mSpaltenPos(1) - 1, "Summe:", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
+                        .mm(Zeile, mSpaltenPos(2) - 2, clsRtm.WSStr(mSumme, 2, True, False), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
 
-                        .mm(Zeile, mSpaltenPos(2) + 1, "Anzahl der Lastschriften:", 7, Druck.eWSDruckKonstantenVB6.eFett)
-                        .mm(Zeile, mSpaltenPos(3) - 2, CStr(mAnzahlItems), 7, Druck.eWSDruckKonstantenVB6.eRechtsbuendig Or Druck.eWSDruckKonstantenVB6.eFett)
+                        .mm(Zeile, mSpaltenPos(2) + 1, "Anzahl der Lastschriften:", 7, Druck.eWSDruckKonstantenVB6.wsFett)
+                        .mm(Zeile, mSpaltenPos(3) - 2, CStr(mAnzahlItems), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
 
                         Zeile += 1
                         .LinieMM(Zeile, mSpaltenPos(0), Zeile + 1, mSpaltenPos(3), True, 10)
 
                         Zeile += 5
 
-                        .mm(Zeile, LinieWaagerechtLinks, clsCommon.Copyright, 7, Druck.eWSDruckKonstantenVB6.eKeinParameter)
+                        .mm(Zeile, LinieWaagerechtLinks, clsCommon.Copyright, 7, Druck.eWSDruckKonstantenVB6.wsNormal)
 
                     Case Else   'eListe.lstBoten, eListe.lstScheck
 
@@ -828,7 +828,7 @@ Public Class frmListen
 
         ' The page number is aligned to LinieWaagerechtRechts, so the tilde line must have been
         ' parsed before this.
-        drucker?.mm(35, LinieWaagerechtRechts, CInt(mAktuelleSeite) & " von " & CInt(maKt), 10, Druck.eWSDruckKonstantenVB6.eRechtsbuendig)
+        drucker?.mm(35, LinieWaagerechtRechts, CInt(mAktuelleSeite) & " von " & CInt(maKt), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
         If clsRtm.IsBound(mSpaltenPos) Then
             'Die untere Druckgrenze steht in der letzten Stelle der Spalten-Positionen

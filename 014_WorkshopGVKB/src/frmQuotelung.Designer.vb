@@ -109,7 +109,7 @@ Partial Class frmQuotelung
         Me.txtErloes.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtErloes.TitleWidth = 80
         Me.txtErloes.TooltipText = Nothing
-        Me.txtErloes.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.WS_CURR
+        Me.txtErloes.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'txtBerechnungsDatum
         '
@@ -151,7 +151,7 @@ Partial Class frmQuotelung
         Me.txtBerechnungsDatum.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.txtBerechnungsDatum.TitleWidth = 80
         Me.txtBerechnungsDatum.TooltipText = Nothing
-        Me.txtBerechnungsDatum.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.WS_DATUM
+        Me.txtBerechnungsDatum.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typDATUM
         '
         'flowDR
         '
@@ -186,7 +186,7 @@ Partial Class frmQuotelung
         Me.wsDR.BtnSuchenVisible = True
         Me.wsDR.Caption = "DR-&Nr."
         Me.wsDR.DRNr = Nothing
-        Me.wsDR.DRRegister = Workshop.GVDaten.Enums.eSperren.Register
+        Me.wsDR.DRRegister = Workshop.GVDaten.Enums.eSperren.DR2
         Me.wsDR.DRVisible = False
         Me.wsDR.EmptyMode = False
         Me.wsDR.ForeColor = System.Drawing.SystemColors.ControlText
@@ -253,7 +253,7 @@ Partial Class frmQuotelung
         Me.wsTxt0.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.wsTxt0.TitleWidth = 80
         Me.wsTxt0.TooltipText = Nothing
-        Me.wsTxt0.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.WS_DRNr
+        Me.wsTxt0.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typZIFFERN
         '
         'wsTxt1
         '
@@ -295,7 +295,7 @@ Partial Class frmQuotelung
         Me.wsTxt1.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.wsTxt1.TitleWidth = 80
         Me.wsTxt1.TooltipText = Nothing
-        Me.wsTxt1.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.WS_CURR
+        Me.wsTxt1.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'wsTxt2
         '
@@ -336,7 +336,7 @@ Partial Class frmQuotelung
         Me.wsTxt2.TitleAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.wsTxt2.TitleWidth = 80
         Me.wsTxt2.TooltipText = Nothing
-        Me.wsTxt2.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.WS_CURR
+        Me.wsTxt2.Typ = Workshop.WSRtmNet.Declarations.eEditfieldTypen.typWERT
         '
         'cmdUebernehmen
         '

@@ -120,11 +120,11 @@ Partial Public Class frmQuotelung
         InitializeComponent()
         ' Button 0 is btnOK in myButtons, and it is hidden.
         ButtonVisible(0) = False
-        AddCommand(myButtons.btnDrucken, clsRtm.StandardText(Declarations.StringIDs.IDS_PRINT), "Quotelung ausdrucken", False, True)
-        AddCommand(myButtons.btnVorschau, clsRtm.StandardText(Declarations.StringIDs.IDS_PREVIEW), "Quotelung in der Vorschau anzeigen", False, True)
-        AddCommand(myButtons.btnLoeschen, clsRtm.StandardText(Declarations.StringIDs.IDS_DELETEITEM), "Diesen Eintrag aus der Liste löschen", False, True)
+        AddCommand(myButtons.btnDrucken, clsRtm.StandardText(Declarations.StringIDs.[Print]), "Quotelung ausdrucken", False, True)
+        AddCommand(myButtons.btnVorschau, clsRtm.StandardText(Declarations.StringIDs.Preview), "Quotelung in der Vorschau anzeigen", False, True)
+        AddCommand(myButtons.btnLoeschen, clsRtm.StandardText(Declarations.StringIDs.[Delete]), "Diesen Eintrag aus der Liste löschen", False, True)
         AddCommand(myButtons.btnAlleLoeschen, "&Alle löschen", "Alle Einträge in der Liste löschen", False, True)
-        AddCommand(myButtons.btnNeu, clsRtm.StandardText(Declarations.StringIDs.IDS_NEUQUOTELUNG), "Eine neue Quotelung erstellen", False, True)
+        AddCommand(myButtons.btnNeu, clsRtm.StandardText(Declarations.StringIDs.[New]), "Eine neue Quotelung erstellen", False, True)
         AddCommand(myButtons.btnRegister, "Re&gister", "Öffnet die Akte im Dienstregister mit der Seite Forderungsaufstellung", False, True)
         AddCommand(myButtons.btnLink, "Verb&inden", "Alle aufgelisteten Akten miteinander verbinden", False, True)
         Me.MinimumSize = New Size(840, 480)
@@ -163,7 +163,7 @@ Partial Public Class frmQuotelung
         End With
         clsRtm.SizeEditfield(colEdits, Width)
         cmdUebernehmen.Size = New Size(txtBerechnungsDatum.Height, txtBerechnungsDatum.Height)
-        If Not WSDesignMode(Me) Then cmdUebernehmen.Image = wsIcons.GetImageIcon(wsIcons.eIcons.DownArrowGross)
+        If Not WSDesignMode(Me) Then cmdUebernehmen.Image = wsIcons.GetImageIcon(wsIcons.eIcons.AKTE_UEBERNEHMEN)
 
         ToolTipText(cmdSchuldnersuchen) = "Suche im Register nach weiteren Zwangsvollstreckungsaufträgen dieses Schuldners"
         ToolTipText(cmdUebernehmen) = "Die Forderungshöhe als Erlös einsetzen"
@@ -235,7 +235,7 @@ Partial Public Class frmQuotelung
                         If clsRtm.ReflectionValue(Form.ActiveForm, "Registryname").ToString = "frmListe der gefundenen Akten" Then
                             If Err.Number = 0 Then
                                 With frmList
-                                    Ergebnis = Register.Akte(eSperren.Register, Allgemein.MachDRNr6st(.CellText(.Row(), eSpalten.spGlaeubiger), False))
+                                    Ergebnis = Register.Akte(eSperren.DR2, Allgemein.MachDRNr6st(.CellText(.Row(), eSpalten.spGlaeubiger), False))
                                 End With
                             End If
                         End If
@@ -244,7 +244,7 @@ Partial Public Class frmQuotelung
                     With lstView
                         If .SelectedItems IsNot Nothing Then
                             If .SelectedItems.Count > 0 Then
-                                Ergebnis = Register.Akte(eSperren.Register, Allgemein.MachDRNr6st(.SelectedItems.Item(0).Text, False))
+                                Ergebnis = Register.Akte(eSperren.DR2, Allgemein.MachDRNr6st(.SelectedItems.Item(0).Text, False))
                             End If
                         End If
                     End With
@@ -253,7 +253,7 @@ Partial Public Class frmQuotelung
         End Get
     End Property
 
-    Public WriteOnly Property Suchbegriff As Object
+    Public WriteOnly Property Suchbegriff As Object Implements iSortHelper.Suchbegriff
         Set(ByVal value As Object)
 
         End Set
@@ -345,7 +345,7 @@ Partial Public Class frmQuotelung
         Dim EinTrag As ListViewItem = Nothing
         Dim Akt As DRAkte
 
-        Akt = Register.Akte(eSperren.Register, DRNr)
+        Akt = Register.Akte(eSperren.DR2, DRNr)
         If Akt IsNot Nothing Then
             With Akt
                 If Len(txtBerechnungsDatum.Text) = 0 Then
@@ -423,9 +423,9 @@ Partial Public Class frmQuotelung
     End Function
 
     Private Sub UpdateInfo(ByVal TxtPanel1 As String, ByVal TxtPanel2 As String, ByVal TxtPanel3 As String)
-        Statustext(wsIcons.eIcons.Euro, 0) = TxtPanel1
+        Statustext(wsIcons.eIcons.GELD, 0) = TxtPanel1
         Statustext(, 1) = TxtPanel2
-        Statustext(wsIcons.eIcons.SchwarzeNeunzig, 2) = TxtPanel3
+        Statustext(wsIcons.eIcons.KOSTENRECHNUNG, 2) = TxtPanel3
     End Sub
 
     ''' <summary>
@@ -445,7 +445,7 @@ Partial Public Class frmQuotelung
                 If .SelectedItems IsNot Nothing Then
                     If .SelectedItems.Count > 0 Then
                         DRNr = .SelectedItems.Item(0).Text
-                        Akt = Register.Akte(eSperren.Register, DRNr)
+                        Akt = Register.Akte(eSperren.DR2, DRNr)
                         If Akt IsNot Nothing Then
                             Akt.UnLinkDRNr()
                         End If
@@ -738,7 +738,7 @@ Partial Public Class frmQuotelung
         ' Each year from the Von year to the Bis year is read on its own, and the hits are
         ' collected in mTreffer.
         For Index = StartJahr To EndJahr
-            Anzahl = Allgemein.LeseGanzesRegister(eSperren.Register, Index, Daten, mSucheNach, If(mAlleSchuldner, eSearchIn.AlleSchuldner, eSearchIn.ErsterSchuldner))
+            Anzahl = Allgemein.LeseGanzesRegister(eSperren.DR2, Index, Daten, mSucheNach, If(mAlleSchuldner, eSearchIn.sAlleSchuldner, eSearchIn.sSchuldner))
             If Anzahl > 0 Then
                 BuildArray(Anzahl, Daten)
             End If
@@ -796,7 +796,7 @@ Partial Public Class frmQuotelung
                                 If Not DRVorhanden(Daten(0)) Then
                                     FuelleListe(Allgemein.MachDRNr6st(Daten(0), False))
                                     If IntVal(MasterDRNr) > 0 Then
-                                        Akt = Register.Akte(eSperren.Register, Allgemein.MachDRNr6st(Daten(0), False))
+                                        Akt = Register.Akte(eSperren.DR2, Allgemein.MachDRNr6st(Daten(0), False))
                                         Akt.LinkDRNr(MasterDRNr)
                                     Else
                                         MasterDRNr = Allgemein.MachDRNr6st(Daten(0), False)
@@ -831,9 +831,9 @@ Partial Public Class frmQuotelung
         mSeite = 1
         Dim DrcKnst As Druck.eWSDruckKonstantenVB6
         If Allgemein.Schalter.DuplexQuerLangeSeite Then
-            DrcKnst = Druck.eWSDruckKonstantenVB6.pdkConstLandscape
+            DrcKnst = Druck.eWSDruckKonstantenVB6.wsQuer
         Else
-            DrcKnst = Druck.eWSDruckKonstantenVB6.pdkConstPortrait
+            DrcKnst = Druck.eWSDruckKonstantenVB6.wsNormal
         End If
 
         mDrucker = New Druck(Owner, "Quotelung", mAnzahl, mPreview, mDruckerName, mSchacht)
@@ -860,7 +860,7 @@ Partial Public Class frmQuotelung
                 End If
                 .mm(Zeile, Spalte1, MachDRNr6st(lstView.Items(X).Text, True))
                 If mMitGlaeubiger Then
-                    .mmExt(Zeile, SPALTE2, "(Gl.) " & lstView.Items(X).SubItems(eSpalten.spGlaeubiger).Text, 10, Druck.eWSDruckKonstantenVB6.pdkNoWrap, 0, 125)
+                    .mmExt(Zeile, SPALTE2, "(Gl.) " & lstView.Items(X).SubItems(eSpalten.spGlaeubiger).Text, 10, Druck.eWSDruckKonstantenVB6.wsNormal, 0, 125)
                 End If
                 If mMitSchuldner Then
                     If mMitGlaeubiger Then
@@ -870,17 +870,17 @@ Partial Public Class frmQuotelung
                     End If
                     ' With both names printed, the debtor line sits 4 mm below the creditor line
                     ' in the same row.
-                    .mmExt(Zeile + Abstand, SPALTE2, "(Sch.) " & lstView.Items(X).SubItems(eSpalten.spSchuldner).Text, 10, Druck.eWSDruckKonstantenVB6.pdkNoWrap, 0, 125)
+                    .mmExt(Zeile + Abstand, SPALTE2, "(Sch.) " & lstView.Items(X).SubItems(eSpalten.spSchuldner).Text, 10, Druck.eWSDruckKonstantenVB6.wsNormal, 0, 125)
                 End If
                 Versatz = WSVal(lstView.Items(X).SubItems(eSpalten.spForderung).Text)
-                .mm(Zeile, SPALTE3, FormatCurrency(Versatz), , Druck.eWSDruckKonstantenVB6.pdkDismantle + Druck.eWSDruckKonstantenVB6.pdkAlignRight)
+                .mm(Zeile, SPALTE3, FormatCurrency(Versatz), Druck.eWSDruckKonstantenVB6.wsNormal Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 SumForderung += Versatz
                 Versatz = WSVal(lstView.Items(X).SubItems(eSpalten.spErloes).Text)
-                .mm(Zeile, SPALTE5, FormatCurrency(Versatz), , Druck.eWSDruckKonstantenVB6.pdkDismantle + Druck.eWSDruckKonstantenVB6.pdkAlignRight)
+                .mm(Zeile, SPALTE5, FormatCurrency(Versatz), Druck.eWSDruckKonstantenVB6.wsNormal Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 SumErloes += Versatz
                 ' The balance per row is its claim minus its share of the proceeds.
                 Versatz = WSVal(lstView.Items(X).SubItems(eSpalten.spForderung).Text) - WSVal(lstView.Items(X).SubItems(eSpalten.spErloes).Text)
-                .mm(Zeile, SPALTE6, FormatCurrency(Versatz), , Druck.eWSDruckKonstantenVB6.pdkDismantle + Druck.eWSDruckKonstantenVB6.pdkAlignRight)
+                .mm(Zeile, SPALTE6, FormatCurrency(Versatz), Druck.eWSDruckKonstantenVB6.wsNormal Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 SumSaldo += Versatz
                 If mMitLinien Then
                     Zeile += 6.0#
@@ -916,12 +916,12 @@ Partial Public Class frmQuotelung
                     TxtUebertrag = "Summen: "
                 End If
                 .LinieMM(Zeile - 4.0#, Spalte1, Zeile - 4.0#, SPALTE6, False, DashStyle.Solid)
-                .mm(Zeile, Spalte1, TxtUebertrag, , Druck.eWSDruckKonstantenVB6.pdkBoldFont)
-                .mm(Zeile, SPALTE3, FormatCurrency(SumFord), , Druck.eWSDruckKonstantenVB6.pdkDismantle + Druck.eWSDruckKonstantenVB6.pdkAlignRight + Druck.eWSDruckKonstantenVB6.pdkBoldFont)
-                .mm(Zeile, SPALTE5, FormatCurrency(SumErloes), , Druck.eWSDruckKonstantenVB6.pdkDismantle + Druck.eWSDruckKonstantenVB6.pdkAlignRight + Druck.eWSDruckKonstantenVB6.pdkBoldFont)
-                .mm(Zeile, SPALTE6, FormatCurrency(SumSaldo), , Druck.eWSDruckKonstantenVB6.pdkDismantle + Druck.eWSDruckKonstantenVB6.pdkAlignRight + Druck.eWSDruckKonstantenVB6.pdkBoldFont)
+                .mm(Zeile, Spalte1, TxtUebertrag, Druck.eWSDruckKonstantenVB6.wsFett)
+                .mm(Zeile, SPALTE3, FormatCurrency(SumFord), Druck.eWSDruckKonstantenVB6.wsNormal Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
+                .mm(Zeile, SPALTE5, FormatCurrency(SumErloes), Druck.eWSDruckKonstantenVB6.wsNormal Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
+                .mm(Zeile, SPALTE6, FormatCurrency(SumSaldo), Druck.eWSDruckKonstantenVB6.wsNormal Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
                 If Uebertrag = False Then
-                    .mm(Zeile + 4.0#, SPALTE5, "Rest: " & FormatCurrency(Rest), , Druck.eWSDruckKonstantenVB6.pdkDismantle + Druck.eWSDruckKonstantenVB6.pdkAlignRight + Druck.eWSDruckKonstantenVB6.pdkBoldFont)
+                    .mm(Zeile + 4.0#, SPALTE5, "Rest: " & FormatCurrency(Rest), Druck.eWSDruckKonstantenVB6.wsNormal Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
                 End If
             End With
         End If
@@ -940,8 +940,8 @@ Partial Public Class frmQuotelung
             With mDrucker
                 ' 148.5 and 105 are half the width of a landscape or portrait A4 page, so the
                 ' title is centred.
-                .mm(Zeile, If(.PageOrientation = Druck.ePageOrientation.Landscape, 148.5, 105), "Quotelung und Erlöse", 14, Druck.eWSDruckKonstantenVB6.pdkAlignCenter)
-                .mm(Zeile, SPALTE6, "Seite " & CStr(mSeite), , Druck.eWSDruckKonstantenVB6.pdkAlignRight)
+                .mm(Zeile, If(.PageOrientation = Druck.ePageOrientation.Landscape, 148.5, 105), "Quotelung und Erlöse", 14, Druck.eWSDruckKonstantenVB6.wsZentriert)
+                .mm(Zeile, SPALTE6, "Seite " & CStr(mSeite), Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 Zeile = 25.0#
                 Spalte = Spalte1
                 .mm(Zeile, Spalte, DateTo8(GVDatum))
@@ -949,11 +949,11 @@ Partial Public Class frmQuotelung
                 Zeile = 30.0#
                 .mm(Zeile, Spalte, "Erlös: " & FormatCurrency(mErloes))
                 Zeile = SPALTE2
-                .mm(Zeile, Spalte1, "DR-Nr.", , Druck.eWSDruckKonstantenVB6.pdkBoldFont)
-                .mm(Zeile, SPALTE2, "Gläubiger / Schuldner", , Druck.eWSDruckKonstantenVB6.pdkBoldFont)
-                .mm(Zeile, SPALTE3, "Forderung", , Druck.eWSDruckKonstantenVB6.pdkAlignRight + Druck.eWSDruckKonstantenVB6.pdkBoldFont)
-                .mm(Zeile, SPALTE5, "Erlös", , Druck.eWSDruckKonstantenVB6.pdkAlignRight + Druck.eWSDruckKonstantenVB6.pdkBoldFont)
-                .mm(Zeile, SPALTE6, "Saldo per " & DateTo8(GVDatum), , Druck.eWSDruckKonstantenVB6.pdkAlignRight + Druck.eWSDruckKonstantenVB6.pdkBoldFont)
+                .mm(Zeile, Spalte1, "DR-Nr.", Druck.eWSDruckKonstantenVB6.wsFett)
+                .mm(Zeile, SPALTE2, "Gläubiger / Schuldner", Druck.eWSDruckKonstantenVB6.wsFett)
+                .mm(Zeile, SPALTE3, "Forderung", Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
+                .mm(Zeile, SPALTE5, "Erlös", Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
+                .mm(Zeile, SPALTE6, "Saldo per " & DateTo8(GVDatum), Druck.eWSDruckKonstantenVB6.wsRechtsbuendig Or Druck.eWSDruckKonstantenVB6.wsFett)
 
                 Zeile = 36.0#
                 .LinieMM(Zeile, Spalte, Zeile, SPALTE6, False, DashStyle.Solid)
@@ -1011,10 +1011,10 @@ Partial Public Class frmQuotelung
             FoundItems = 0
             For RegIdx = 0 To UBound(mTreffer)
                 strData(0) = Allgemein.MachDRNr6st(mTreffer(RegIdx), True)
-                Akt = Register.Akte(eSperren.Register, mTreffer(RegIdx))
+                Akt = Register.Akte(eSperren.DR2, mTreffer(RegIdx))
                 If Akt IsNot Nothing Then
                     With Akt
-                        If eSperren.Register = .Register Then
+                        If eSperren.DR2 = .Register Then
                             ' Only files whose claim is above MinForderung are offered. With the
                             ' minimum-balance option off, files with a claim of exactly 0 are left
                             ' out as well.
@@ -1076,7 +1076,7 @@ Partial Public Class frmQuotelung
                 strDRNrMaster = Allgemein.MachDRNr6st(.Items.Item(0).Text)
                 For I = 1 To cnt
                     strTemp = Allgemein.MachDRNr6st(.Items.Item(I).Text)
-                    Akt = Register.Akte(eSperren.Register, strTemp)
+                    Akt = Register.Akte(eSperren.DR2, strTemp)
                     If Akt IsNot Nothing Then
                         Akt.LinkDRNr(strDRNrMaster)
                     End If
@@ -1116,18 +1116,18 @@ Partial Public Class frmQuotelung
 
     Private Sub Assi_AssLoadPage(ByVal Page As Int32, ByRef Titel As String, ByRef Hilfe As String) Handles Assi.AssLoadPage
         With Assi
-            .Symbol = wsIcons.eIcons.Assistent
+            .Symbol = wsIcons.eIcons.EXPRESSFUNKTIONEN
             Titel = "Stellen Sie hier die Druckoptionen ein"
             .Elemente = 4
             .CreateWSPrinter(eassCtrls.ctPrinter, mDruckerName, mSchacht, mAnzahl, True, mDuplex, False, False, , , mSplitterDistance)
             With .Data(eassCtrls.ctPrinter)
                 .Hilfe = "Wählen Sie einen Drucker aus"
-                .TypeOfControl = Declarations.assControlType.ctCombo
+                .TypeOfControl = Declarations.assControlType.eComboBox
                 .Result = mDruckerName
                 .Result2 = CStr(mSchacht)
             End With
             With .Data(eassCtrls.ctSchDrucken)
-                .TypeOfControl = Declarations.assControlType.ctMultiCheck
+                .TypeOfControl = Declarations.assControlType.eListChecked
                 .Caption = "&Schuldner ausdrucken"
                 If mMitSchuldner Then
                     .Result = "1"
@@ -1136,7 +1136,7 @@ Partial Public Class frmQuotelung
                 End If
             End With
             With .Data(eassCtrls.ctGlDrucken)
-                .TypeOfControl = Declarations.assControlType.ctMultiCheck
+                .TypeOfControl = Declarations.assControlType.eListChecked
                 .Caption = "&Gläubiger ausdrucken"
                 If mMitGlaeubiger Then
                     .Result = "1"
@@ -1145,7 +1145,7 @@ Partial Public Class frmQuotelung
                 End If
             End With
             With .Data(eassCtrls.ctLinienDrucken)
-                .TypeOfControl = Declarations.assControlType.ctMultiCheck
+                .TypeOfControl = Declarations.assControlType.eListChecked
                 .Caption = "Waagerechte &Linien drucken"
                 If mMitLinien Then
                     .Result = "1"
@@ -1236,7 +1236,7 @@ Partial Public Class frmQuotelung
                 With lstView
                     If .SelectedItems IsNot Nothing Then
                         If .SelectedItems.Count > 0 Then
-                            If WSMsgBox("Möchten Sie den Datensatz zu DR-Nr. " & Allgemein.MachDRNr6st(.SelectedItems.Item(0).Text, True) & " löschen?", "Diesen Datensatz löschen", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Delete, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
+                            If WSMsgBox("Möchten Sie den Datensatz zu DR-Nr. " & Allgemein.MachDRNr6st(.SelectedItems.Item(0).Text, True) & " löschen?", "Diesen Datensatz löschen", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Warning, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
                                 Call DeleteItem(False)
                             End If
                         End If
@@ -1245,7 +1245,7 @@ Partial Public Class frmQuotelung
             Case myButtons.btnAlleLoeschen
                 WSSetFocus(wsDR)
                 If lstView.Items.Count > 0 Then
-                    If WSMsgBox("Möchten Sie alle Datensätze löschen?", "Alle Datensätze löschen", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Delete, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
+                    If WSMsgBox("Möchten Sie alle Datensätze löschen?", "Alle Datensätze löschen", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Warning, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
                         DeleteItem(True, False)
                         If Not mAuto Then
                             chkEinstellungen.Checked = True
@@ -1253,7 +1253,7 @@ Partial Public Class frmQuotelung
                     End If
                 End If
             Case myButtons.btnNeu
-                If WSMsgBox("Möchten Sie alle eingegebenen Daten löschen und eine neue Quotelung durchführen?", "Neue Quotelung", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Delete, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
+                If WSMsgBox("Möchten Sie alle eingegebenen Daten löschen und eine neue Quotelung durchführen?", "Neue Quotelung", Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Warning, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
                     If lstView.Items.Count > 0 Then
                         DeleteItem(True, True)
                         If Not mAuto Then chkEinstellungen.Checked = True
@@ -1486,27 +1486,27 @@ Partial Public Class frmQuotelung
         Select Case vglTyp
             Case 5
                 If JulianDay(mFound(vglSpalte, Vergleich)) > JulianDay(mFound(vglSpalte, Pivot)) Then
-                    Compare = Declarations.eCompareResults.VglIstgroesser
+                    Compare = Declarations.eCompareResults.Groesser
                 ElseIf JulianDay(mFound(vglSpalte, Vergleich)) < JulianDay(mFound(vglSpalte, Pivot)) Then
-                    Compare = Declarations.eCompareResults.VglIstkleiner
+                    Compare = Declarations.eCompareResults.Kleiner
                 Else
-                    Compare = Declarations.eCompareResults.VglIstgleich
+                    Compare = Declarations.eCompareResults.Gleich
                 End If
             Case 6
                 If WSVal(mFound(vglSpalte, Vergleich)) > WSVal(mFound(vglSpalte, Pivot)) Then
-                    Compare = Declarations.eCompareResults.VglIstgroesser
+                    Compare = Declarations.eCompareResults.Groesser
                 ElseIf WSVal(mFound(vglSpalte, Vergleich)) < WSVal(mFound(vglSpalte, Pivot)) Then
-                    Compare = Declarations.eCompareResults.VglIstkleiner
+                    Compare = Declarations.eCompareResults.Kleiner
                 Else
-                    Compare = Declarations.eCompareResults.VglIstgleich
+                    Compare = Declarations.eCompareResults.Gleich
                 End If
             Case Else
                 If mFound(vglSpalte, Vergleich) > mFound(vglSpalte, Pivot) Then
-                    Compare = Declarations.eCompareResults.VglIstgroesser
+                    Compare = Declarations.eCompareResults.Groesser
                 ElseIf mFound(vglSpalte, Vergleich) < mFound(vglSpalte, Pivot) Then
-                    Compare = Declarations.eCompareResults.VglIstkleiner
+                    Compare = Declarations.eCompareResults.Kleiner
                 Else
-                    Compare = Declarations.eCompareResults.VglIstgleich
+                    Compare = Declarations.eCompareResults.Gleich
                 End If
         End Select
         ' Descending order negates the result, which relies on the greater and less results of
@@ -1563,14 +1563,14 @@ Partial Public Class frmQuotelung
 
     Private Sub SuchAssi_AssLoadPage(ByVal Page As Int32, ByRef Titel As String, ByRef Hilfe As String) Handles SuchAssi.AssLoadPage
         With SuchAssi
-            .Symbol = wsIcons.eIcons.Schuldnersuchen
+            .Symbol = wsIcons.eIcons.SCHULDNER_SUCHEN
             Titel = "Suche nach weiteren DR-II-Sachen für den Schuldn."
             Hilfe = "Suchbegriff: " & mSucheNach
             .AutoTitleWidth = True
             .Elemente = 5
             With .Data(eassCtrls.ctNurErsteAdr)
                 .Hilfe = "Wenn in allen Schuldn.-Adressen gesucht werden soll, deaktivieren Sie diese Option"
-                .TypeOfControl = Declarations.assControlType.ctMultiCheck
+                .TypeOfControl = Declarations.assControlType.eListChecked
                 .Caption = "&Nur in der ersten Schuldner-Adresse suchen (schneller)"
                 ' The check box means "first address only", so it is the inverse of
                 ' mAlleSchuldner. The same inversion is applied in SuchAssi_AssSaveResults.
@@ -1582,22 +1582,22 @@ Partial Public Class frmQuotelung
             End With
             With .Data(eassCtrls.ctAbJahr)
                 .Hilfe = "Ab welchem Jahrgang soll gesucht werden?"
-                .TypeOfControl = Declarations.assControlType.ctEdit
-                .Typ = Declarations.eEditfieldTypen.WS_DRNr
+                .TypeOfControl = Declarations.assControlType.eEditField
+                .Typ = Declarations.eEditfieldTypen.typZIFFERN
                 .MaxLength = 4
                 .Caption = "Suche &von Jahrgang"
                 .Result = mVonJahr
             End With
             With .Data(eassCtrls.ctBisJahr)
                 .Hilfe = "Bis welchem Jahrgang soll gesucht werden?"
-                .TypeOfControl = Declarations.assControlType.ctEdit
-                .Typ = Declarations.eEditfieldTypen.WS_DRNr
+                .TypeOfControl = Declarations.assControlType.eEditField
+                .Typ = Declarations.eEditfieldTypen.typZIFFERN
                 .MaxLength = 4
                 .Caption = "Suche bis &Jahrgang"
                 .Result = mBisJahr
             End With
             With .Data(eassCtrls.ctSuchbegriff)
-                .TypeOfControl = Declarations.assControlType.ctEdit
+                .TypeOfControl = Declarations.assControlType.eEditField
                 .Caption = "S&uchbegriff"
                 .MaxLength = 30
                 .UseWidth = -1
@@ -1605,7 +1605,7 @@ Partial Public Class frmQuotelung
                 .Result = mSucheNach
             End With
             With .Data(eassCtrls.ctSaldo)
-                .TypeOfControl = Declarations.assControlType.ctMultiCheck
+                .TypeOfControl = Declarations.assControlType.eListChecked
                 .Caption = "Sal&do, ab wann eine Akte erledigt ist (" & FormatCurrency(mMinSaldo) & ") berücksichtigen"
                 .TooltipText = "@Den Wert, ab welchem eine Akte als erledigt zu betrachten ist, können Sie im Menü EXTRAS - OPTIONEN auf der Registerkarte RATENZAHLUNG festlegen."
                 If mUseMinSaldo Then
@@ -1674,15 +1674,15 @@ Partial Public Class frmQuotelung
         Dim tmpMasterDRNr As String = String.Empty
         Dim EinTrag As ListViewItem = Nothing
 
-        If Register = eSperren.Register Then
+        If Register = eSperren.DR2 Then
             If AkteVorhanden Then
                 If Not DRVorhanden(DRNr) Then
-                    Akte = Allgemein.Register.Akte(eSperren.Register, DRNr)
+                    Akte = Allgemein.Register.Akte(eSperren.DR2, DRNr)
                     If Akte IsNot Nothing Then
                         MasterDRNr = Akte.MasterDRNr
                         If IntVal(MasterDRNr) > 0 Then
                             ' neue masternr aus existierendem eintrag!!
-                            Akte = Allgemein.Register.Akte(eSperren.Register, MasterDRNr)
+                            Akte = Allgemein.Register.Akte(eSperren.DR2, MasterDRNr)
                         Else
                             MasterDRNr = Akte.NextDRNr
                         End If
@@ -1706,9 +1706,9 @@ Partial Public Class frmQuotelung
                             ' without error. Files already in the list are skipped but still
                             ' passed through.
                             Do
-                                Akte = Allgemein.Register.Akte(eSperren.Register, MasterDRNr)
+                                Akte = Allgemein.Register.Akte(eSperren.DR2, MasterDRNr)
                                 If Akte IsNot Nothing Then
-                                    If Akte.Fehler = AktenFehler.Kein_Fehler Then
+                                    If Akte.Fehler = AktenFehler.keinFehler Then
                                         If Not DRVorhanden(Akte.DRNr) Then
                                             FuelleListe(Akte.DRNr)
                                         End If

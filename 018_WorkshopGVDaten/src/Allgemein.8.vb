@@ -618,12 +618,16 @@ L0:
                 If i = mLicenceSlot Then
                     LicenceUse = LicenceUse + 1
                 Else
-                    ' Reading a byte that another process has locked raises an error, so the error
-                    ' counts as a used seat. The own seat is counted directly without a read.
-                    FileGet(mLicenceHandle, b, i)
+                    ' A byte that another process holds locked cannot be locked here, so the error
+                    ' counts as a used seat; a free byte is unlocked again at once. The own seat is
+                    ' counted directly.
+                    Err.Clear()
+                    Lock(mLicenceHandle, i)
                     If Err.Number Then
                         LicenceUse = LicenceUse + 1
                         Err.Clear()
+                    Else
+                        Unlock(mLicenceHandle, i)
                     End If
                 End If
             Next i

@@ -223,10 +223,10 @@ Public Class KB1Buchung
       End If
 
       With mKB1
-        ' The record number is written as the first field. LSet pads or cuts the text to exactly
-        ' SatzLaenge.
+        ' The record number is written as the first field, then the fields 1 to Felder - 1 in the
+        ' places Lesen reads them from. LSet pads or cuts the text to exactly SatzLaenge.
         csb = New StringBuilder(CStr(Index), .SatzLaenge)
-        For SaetzeSchreiben = 2 To .Felder
+        For SaetzeSchreiben = 1 To .Felder - 1
           csb.Append(vbCr)
           csb.Append(Fields(SaetzeSchreiben))
         Next
@@ -425,6 +425,14 @@ Public Class KB1Buchung
     ' Pending changes are written before the file link is dropped.
     Me.Commit()
     Me.mKB1 = Nothing
+  End Sub
+
+  ''' <summary>
+  ''' Disposing runs DisposeWS first, so a disposed booking no longer answers clsKB1's Hallo.
+  ''' </summary>
+  Protected Overrides Sub Dispose(disposing As Boolean)
+    If disposing AndAlso mKB1 IsNot Nothing Then DisposeWS()
+    MyBase.Dispose(disposing)
   End Sub
 
   Private Sub mKB1_Hallo(Nummer As Integer, ByRef Buchung As KB1Buchung) Handles mKB1.Hallo

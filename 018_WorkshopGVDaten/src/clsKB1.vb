@@ -381,5 +381,8 @@ Public Class clsKB1
 
 	Private Sub KB1_DisposeWS() Handles MyBase.DisposeWS
 		CloseFile()
+		' The bookings read so far no longer stand for this book (after the year closing the
+		' file is a new one), so they stop answering Hallo.
+		HalloEvent = Nothing
 	End Sub
 End Class

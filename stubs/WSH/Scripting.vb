@@ -75,16 +75,18 @@ Namespace Scripting
             Return New Folder(FolderPath)
         End Function
 
-        ''' <summary>The last part of Spec may hold * and ?; no match at all is an error.</summary>
+        ''' <summary>The last part of Spec may hold * and ?; no match at all is an error. Names are
+        ''' matched without regard to case, as the library does on Windows.</summary>
         Private Shared Function Matches(Spec As String, Dirs As Boolean) As String()
             Dim Found As String()
             Dim Pattern As String = Path.GetFileName(Spec)
-            If Pattern.IndexOfAny({"*"c, "?"c}) < 0 Then
-                Found = If(If(Dirs, Directory.Exists(Spec), IO.File.Exists(Spec)), {Spec}, New String() {})
+            If Pattern.IndexOfAny({"*"c, "?"c}) < 0 AndAlso If(Dirs, Directory.Exists(Spec), IO.File.Exists(Spec)) Then
+                Found = {Spec}
             Else
                 Dim Parent As String = Path.GetDirectoryName(Spec)
                 If String.IsNullOrEmpty(Parent) Then Parent = "."
-                Found = If(Dirs, Directory.GetDirectories(Parent, Pattern), Directory.GetFiles(Parent, Pattern))
+                Found = If(Directory.Exists(Parent), If(Dirs, Directory.GetDirectories(Parent), Directory.GetFiles(Parent)), New String() {})
+                Found = Found.Where(Function(F) UCase(Path.GetFileName(F)) Like UCase(Pattern)).ToArray
             End If
             If Found.Length = 0 Then
                 If Dirs Then Throw New DirectoryNotFoundException("Path not found: " & Spec)

@@ -153,6 +153,18 @@ INSERT INTO Masken (ID, Name, IO) VALUES (1, 'AdrNeu', 'Adressen,82
 2,3,4
 5,2,0
 1,0,0');
+-- The chains of the address database: the EV and insolvency entries that 010 clsSearchEVInso reads.
+INSERT INTO Ketten (ID, MaskenID, Name, IO) VALUES (1, 1, 'KetteCtl.083', 'EV,4
+0,1,5,2,0,"Typ@@7TYP"
+0,2,5,8,7,"Datum@@7DATUM"
+0,3,5,30,0,"Aktenzeichen@@7AKTENZEICHEN"
+0,4,5,40,0,"Amtsgericht@@7AMTSGERICHT"
+1,999,0');
+INSERT INTO Ketten (ID, MaskenID, Name, IO) VALUES (2, 1, 'KetteCtl.084', 'Insolvenz,3
+0,1,5,8,7,"Datum@@7DATUM"
+0,2,5,30,0,"Aktenzeichen@@7AKTENZEICHEN"
+0,3,5,40,0,"Amtsgericht@@7AMTSGERICHT"
+1,999,0');
 INSERT INTO Masken (ID, Name, IO) VALUES (2, 'Abschluesse', 'Abschluesse,25
 0,1,5,6,0,"JahrMonat@@7JAHRMONAT"
 0,2,5,4,36,"LfdNr@@7LFDNR"
@@ -683,7 +695,7 @@ INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (
 
 -- 002 Seriendruck E-ZU (menu 96726): its wizard.
 INSERT INTO Assistenten (ID, Kennung, RegKey, FrmCaption, RegistryName, ZeigTitel, ZeigSchritte, SofortFertig, UseTabstrip, AutoTitleWidth, MinHeight, MinWidth, KeepColorSettings, Icon, Modal, TabsRightSized, IDTabstripPopupMenu) VALUES (1, 'Seriendruck E-ZU', 'SeriendruckEZU', 'Seriendruck für E-Zustellungsurkunden', 'clsSeriendruckEZU', 1, 0, 1, 0, 1, NULL, NULL, 0, NULL, 0, 0, 0);
-INSERT INTO AssiButtons (ID, AssiID, ClickID, Caption, ToolTip, EnablePage, Prozedur, Parameter, Reihenfolge) VALUES (1, 1, 1, '&Vorschau', 'Die E-Zustellungsurkunden in der Seitenansicht zeigen', 1, 'clsSeriendruckEZU:PrintZUs', 'PREVIEW1', 1);
+INSERT INTO AssiButtons (ID, AssiID, ClickID, Caption, ToolTip, EnablePage, Prozedur, Parameter, Reihenfolge) VALUES (1, 1, 100, '&Vorschau', 'Die E-Zustellungsurkunden in der Seitenansicht zeigen', 1, 'clsSeriendruckEZU:PrintZUs', 'PREVIEW1', 1);
 INSERT INTO AssiSchritte (ID, AssiID, Seite, SchrittName, Titel, Hilfe, MainTitle, MainTitleBackColor, MainTitleForeColor) VALUES (1, 1, 1, 'Auswahl', 'Seriendruck E-ZU', 'Jahrgang und DR-Nummern der Akten, deren E-Zustellungsurkunden gedruckt werden', 'Seriendruck E-ZU', NULL, NULL);
 INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, MaxLength, RaiseEvents, Target, ValidationRule, ValidationMsg, ToolTipText, Enabled) VALUES (1, 1, 1, 7, NULL, 'Drucker', 'Drucker|Schacht|Anzahl|PDF', NULL, 0, NULL, 1, 'Bitte wählen Sie einen Drucker aus.', NULL, 1);
 INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, MaxLength, RaiseEvents, Target, ValidationRule, ValidationMsg, ToolTipText, Enabled) VALUES (2, 1, 2, 0, 4, '&Jahrgang', 'Jahr', 4, 1, 4, 0, NULL, 'Jahrgang des Registers', 1);

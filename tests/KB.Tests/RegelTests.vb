@@ -1,0 +1,58 @@
+''' <summary>The rules of the cash books: a booking's effect on the balances, cancellation, year closing.</summary>
+<Collection("GV")>
+Public Class RegelTests
+    Private ReadOnly D As Datenbereich
+
+    Public Sub New(D As Datenbereich)
+        Me.D = D
+    End Sub
+
+    ''' <summary>Column totals of the KB-II bookings not yet printed: paid in (4), fees (5), to pay out (13).</summary>
+    Private Shared Function Spalten() As Double()
+        With Allgemein.KB2.DruckBuchungen
+            Return {.Summe(4), .Summe(5), .Summe(13)}
+        End With
+    End Function
+
+    <Fact>
+    Public Sub KB2_Buchung_ErhoehtDieSpaltenUndLaesstDenSaldo()
+        Dim Akte As DRAkte = D.NeueAkte("Deutsche Bahn AG", "Jan Vogel", "Komödienstraße 1", "50667 Köln")
+        Dim Vorher As Double() = Spalten(), Saldo As Double = Allgemein.KB2.Saldo
+        Dim Nummer As Integer = D.BucheKB2(Akte, 100, 20, 80)
+        Dim Nachher As Double() = Spalten()
+        Assert.Equal(Vorher(0) + 100, Nachher(0), 2)
+        Assert.Equal(Vorher(1) + 20, Nachher(1), 2)
+        Assert.Equal(Vorher(2) + 80, Nachher(2), 2)
+        ' Paid in = fees + paid out: the book stays balanced.
+        Assert.Equal(Saldo, Allgemein.KB2.Saldo, 2)
+        Assert.Equal(0.0, Allgemein.KB2.DruckBuchungen.Buchung(Allgemein.KB2.DruckBuchungen.Count).Saldo(), 2)
+    End Sub
+
+    <Fact>
+    Public Sub KB2_Storno_HebtDieBuchungAuf()
+        Dim Akte As DRAkte = D.NeueAkte("Ford-Werke GmbH", "Nina Roth", "Severinstraße 30", "50678 Köln")
+        Dim Nummer As Integer = D.BucheKB2(Akte, 90, 30, 60)
+        Dim Vorher As Double() = Spalten()
+        Bedienung.ImUI(
+            Sub(B)
+                ' The cancelling wizard offers the last KB-II number; it is confirmed as it stands.
+                B.Dialoge("frmWSAssistent") = Sub(A) CType(A, frmWSAssistent).Command(frmWSAssistent.WSButtons.ReadyButton).PerformClick()
+                B.Dialoge("frmUeberweisung") = Sub(U) CType(U, WSForm).CommandButton(2).PerformClick()
+                B.Starte(92210)
+                B.Befehl(B.Fenster(Of frmKB2)(), 4)
+                B.Warte(1000)
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        ' The reversal is a booking of its own with the amounts negated.
+        Assert.Equal(Nummer + 2, Allgemein.KB2.Nummer)
+        Dim Nachher As Double() = Spalten()
+        Assert.Equal(Vorher(0) - 90, Nachher(0), 2)
+        Assert.Equal(Vorher(1) - 30, Nachher(1), 2)
+        Assert.Equal(Vorher(2) - 60, Nachher(2), 2)
+        With Allgemein.KB2.DruckBuchungen.Buchung(Allgemein.KB2.DruckBuchungen.Count)
+            Assert.Equal(Nummer + 1, .Nummer)
+            Assert.Equal(-90.0, .Eingezahlt, 2)
+            Assert.Equal("Storno zu KB-Nr. " & Nummer, .Vermerk)
+        End With
+    End Sub
+End Class
