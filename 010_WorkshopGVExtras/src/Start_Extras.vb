@@ -34,6 +34,11 @@ Public Class Start_Extras
 
 		WSStart.AddMenuEntry(New MenuEntryParams(extras, 99299, "Test", "", -1, "", -1, "", Keys.None, False, Nothing, False, Nothing))
 
+		' Backup (99010) and restore (99011) have no menu entry; 014 and clsCleanUp start them with
+		' CallProgID, which finds this plug-in through their program items.
+		WSStart.AddProgItem(New ProgItemParams(99010, "Datensicherung"))
+		WSStart.AddProgItem(New ProgItemParams(99011, "Rückspeicherung"))
+
 	End Sub
 	''' <summary>
 	''' Maps a menu ID to a new component on every call. The IDs here must match those registered in

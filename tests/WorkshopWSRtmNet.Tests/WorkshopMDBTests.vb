@@ -50,11 +50,11 @@ Public Class WorkshopMDBTests
         Dim Felder() As WSIO = Nothing, AnzahlDS As Integer, Index As String = Nothing
         Dim DBName As String = Path.Combine(Ordner, "Daten", "Adressen")
         ' As 018 DBs.Adressen creates a missing address database from the mask "AdrNeu".
-        Assert.Equal(82, ReadCTLFromDB("AdrNeu", Felder, AnzahlDS, Index))
+        Assert.Equal(84, ReadCTLFromDB("AdrNeu", Felder, AnzahlDS, Index))
         Assert.True(clsRtm.DB_Create(DBName, Felder, AnzahlDS, Index))
         Dim DB As New clsWSDB(DBName)
         Try
-            Assert.Equal(82, DB.Control.Felder)
+            Assert.Equal(84, DB.Control.Felder)
             Assert.Equal(2, DB.Control.FeldNummer("Name1"))
             Assert.Equal(40, DB.Control.Feld(DB.Control.FeldNummer("PLZOrt")).Laenge)
             Dim Rec As clsWSRecord = DB.Add()

@@ -66,7 +66,7 @@ CREATE TABLE VvzJuristisch (ID INT PRIMARY KEY, Sortierung INT, Nummer TEXT, Cap
   Detail MEMO, Ankreuzfrage TEXT, Mindesthoehe INT);
 
 -- Masks: the databases that 018 DBs, 014 Kassenbuch, 011 clsTerminKalender create, and the input masks of 003 and 010.
-INSERT INTO Masken (ID, Name, IO) VALUES (1, 'AdrNeu', 'Adressen,82
+INSERT INTO Masken (ID, Name, IO) VALUES (1, 'AdrNeu', 'Adressen,84
 0,1,5,6,36,"Nummer@@7NUMMER"
 0,2,5,40,0,"Name1@@7NAME1"
 0,3,5,40,0,"Name2@@7NAME2"
@@ -149,6 +149,8 @@ INSERT INTO Masken (ID, Name, IO) VALUES (1, 'AdrNeu', 'Adressen,82
 0,80,5,1,0,"Auskunftssperre@@7AUSKUNFTSSPERRE"
 0,81,5,12,0,"Rentenversicherungsnr@@7RENTENVERSICHERUNGSNR"
 0,82,5,1,0,"ValidAdress@@7VALIDADRESS"
+0,83,5,8,255,"EV@@7EV"
+0,84,5,8,255,"Insolvenz@@7INSOLVENZ"
 1,999999,3
 2,3,4
 5,2,0
