@@ -1,0 +1,27 @@
+''' <summary>
+''' Interest at a margin over the base rate (Gemeinsam.RechneZinsen over the money-market table
+''' DBs.GeldmarktSaetze, a clsZinsen on Disk.dat), as claim statements compute it.
+''' </summary>
+<Collection("GV")>
+Public Class ZinsenTests
+    Private ReadOnly D As Datenbereich
+
+    Public Sub New(D As Datenbereich)
+        Me.D = D
+    End Sub
+
+    <Fact>
+    Public Sub Basiszins_ZeitraumWirdAmZinswechselGeteilt()
+        ' Disk.dat as the update server sends it (the layout clsZinsen writes): date, base rate, SRF rate.
+        ' The Bundesbank's base rates under § 247 BGB: 3.62 % from 1.1.2024, 3.37 % from 1.7.2024.
+        File.WriteAllLines(Path.Combine(clsCommon.RuntimeDataDir, "Disk.dat"), {
+            "01012024, 3.62, 4.75",
+            "01072024, 3.37, 4.5"})
+        Dim Von As String = "01032024", Bis As String = "30092024"
+        ' 1000 EUR at 5 points over the base rate (§ 288 BGB) from 1.3. to 30.9.2024: 122 days at 8.62 %
+        ' and 91 days at 8.37 %, each day a 366th of the leap year; 49.54 EUR.
+        Dim Zinsen As Double = Gemeinsam.RechneZinsen(New DRAkte, 1000, 5, eZinstypen.TypBasiszins, Von, Bis)
+        Assert.Equal(1000 * (122 * 8.62 + 91 * 8.37) / 366 / 100, Zinsen, 6)
+    End Sub
+
+End Class
