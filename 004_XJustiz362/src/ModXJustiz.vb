@@ -13,7 +13,7 @@ Imports Workshop
 Public Module ModXJustiz
 
 #Region "Declaration(s) XJustiz"
-    Friend Const XJUSTIZVERSION As String = "3.5.1"
+    Friend Const XJUSTIZVERSION As String = "3.6.2"
     ''' <summary>
     ''' Sachgebiet code written into every instance built by CreateInstanzdaten.
     ''' </summary>

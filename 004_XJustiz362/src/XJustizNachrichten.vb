@@ -52,7 +52,7 @@ Public Class XJustizNachrichten
     If CheckParams(Parameter, Ret, "N0005006") Then
       Nachr = New nachrichtgdsbasisnachricht0005006
       If (Not Nachr Is Nothing) Then
-        Kopf = CreateKopf("3.5.1", Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
+        Kopf = CreateKopf(XJUSTIZVERSION, Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
         ' The sender's own message ID from the header becomes the internal identifier returned to
         ' the caller.
         Ret.KennungIntern = Kopf.absender.eigeneNachrichtenID
@@ -171,7 +171,7 @@ Public Class XJustizNachrichten
     If CheckParams(Parameter, Ret, "N0900003") Then
       Nachr = New nachrichtvstrschuldnerverzeichniseintragungkorrektur0900003
       If (Not Nachr Is Nothing) Then
-        Kopf = CreateKopf("3.5.1", Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
+        Kopf = CreateKopf(XJUSTIZVERSION, Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
         Ret.KennungIntern = Kopf.absender.eigeneNachrichtenID
         Instanzen.Add(CreateInstanzdaten(Parameter.Betreff))
         Grund = New TypeGDSGrunddaten With {.verfahrensdaten = New TypeGDSGrunddatenVerfahrensdaten With {.instanzdaten = Instanzen.ToArray}}
@@ -199,7 +199,7 @@ Public Class XJustizNachrichten
     If CheckParams(Parameter, Ret, "N0900006") Then
       Nachr = New nachrichtvstrvermoegensverzeichnisuebermittlungkorrektur0900006
       If (Not Nachr Is Nothing) Then
-        Kopf = CreateKopf("3.5.1", Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
+        Kopf = CreateKopf(XJUSTIZVERSION, Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
         Ret.KennungIntern = Kopf.absender.eigeneNachrichtenID
         Instanzen.Add(CreateInstanzdaten(Parameter.Betreff))
         Grund = New TypeGDSGrunddaten With {.verfahrensdaten = New TypeGDSGrunddatenVerfahrensdaten With {.instanzdaten = Instanzen.ToArray}}
@@ -227,7 +227,7 @@ Public Class XJustizNachrichten
     If CheckParams(Parameter, Ret, "N1500004") Then
       Nachr = New nachrichtzpoauskunftsersuchen1500004
       If (Not Nachr Is Nothing) Then
-        Kopf = CreateKopf("3.5.1", Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
+        Kopf = CreateKopf(XJUSTIZVERSION, Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
         Ret.KennungIntern = Kopf.absender.eigeneNachrichtenID
         Instanzen.Add(CreateInstanzdaten(Parameter.Betreff))
         Grund = New TypeGDSGrunddaten With {.verfahrensdaten = New TypeGDSGrunddatenVerfahrensdaten With {.instanzdaten = Instanzen.ToArray}}
@@ -257,7 +257,7 @@ Public Class XJustizNachrichten
     If CheckParams(Parameter, Ret, "N2500001") Then
       Nachr = New nachrichtgvzdatenaustausch2500001
       If (Not Nachr Is Nothing) Then
-        Kopf = CreateKopf("3.5.1", Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
+        Kopf = CreateKopf(XJUSTIZVERSION, Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
         Ret.KennungIntern = Kopf.absender.eigeneNachrichtenID
         Instanzen.Add(CreateInstanzdaten(Parameter.Betreff))
         Grund = New TypeGDSGrunddaten With {.verfahrensdaten = New TypeGDSGrunddatenVerfahrensdaten With {.instanzdaten = Instanzen.ToArray}}
@@ -297,7 +297,7 @@ Public Class XJustizNachrichten
     If CheckParams(Parameter, Ret, "N2500002") Then
       Nachr = New nachrichtgvzuebernahmebestaetigung2500002
       If (Not Nachr Is Nothing) Then
-        Kopf = CreateKopf("3.5.1", Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
+        Kopf = CreateKopf(XJUSTIZVERSION, Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
         Ret.KennungIntern = Kopf.absender.eigeneNachrichtenID
         Instanzen.Add(CreateInstanzdaten(Parameter.Betreff))
         For i As Integer = 0 To Parameter.Bestaetigungen.UebernehmenderGV.Count - 1
@@ -348,7 +348,7 @@ Public Class XJustizNachrichten
     Ret.Okay = False
     If CheckParams(Parameter, Ret, "N2600003") Then
       Nachr = New nachrichtzvstrvollstreckungsauftrag2600003
-      Kopf = CreateKopf("3.5.1", Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
+      Kopf = CreateKopf(XJUSTIZVERSION, Nothing, CreateEmpfName(Parameter.Empfaenger), Nothing, Nothing)
       Ret.KennungIntern = Kopf.absender.eigeneNachrichtenID
       Instanzen.Add(CreateInstanzdaten(Parameter.Betreff))
       Nachr.nachrichtenkopf = Kopf

@@ -1,42 +1,49 @@
 Namespace Global.Workshop.GVDaten.XJustiz
 
   ''' <summary>
-  ''' Code values of the XJustiz code lists that the handover messages 2500001/2500002 carry as
-  ''' code strings ("001", "393" …). Each member's value is the code number its name holds, so a code
-  ''' string converts straight into the enum (CType("013", Code_GVZ_Buchungsart)).
+  ''' Code values of the XJustiz code lists that the handover message 2500001 carries as code strings
+  ''' ("001", "089" …); a code string converts straight into the enum (CType("001", Code_GVZ_Buchungsart)).
+  ''' The member names are those ModXN2500 reads by; their numbers are the older (2.4) lists'
+  ''' (gvz.buchungsart, gvz.rollenbezeichnung), which the 3.5.1 classes no longer have. The values are
+  ''' the 3.5.1 codes as XJustizNachrichten.CreateAkten/CreateBeteiligten/CreateForderung write them;
+  ''' where several old members stand for one kind, they share its code.
   ''' </summary>
   Public Module EnumsXJustiz
 
     ''' <summary>Code.GVZ.Auftragsart: kind of enforcement order of a handed-over case.</summary>
     Public Enum Code_GVZ_Auftragsart
-      _2___Pfändung = 2
-      _3___Pfändung = 3
-      _4___Pfändung = 4
-      _5___Pfändung = 5
-      _8___Pfändung = 8
-      _9___Pfändung = 9
-      _10___Pfändung = 10
-      _11___Pfändung = 11
-      _12___Pfändung = 12
-      _13___Pfändung = 13
-      _14___Pfändung = 14
-      _16___Pfändung = 16
-      _17___Pfändung = 17
-      _18___Pfändung = 18
-      _19___Pfändung = 19
-      _20___Pfändung = 20
-      _21___Pfändung = 21
-      _22___Pfändung = 22
-      _23___Pfändung = 23
-      _24___Pfändung = 24
-      _25___Pfändung = 25
-      _26___Pfändung = 26
-      _27___Pfändung = 27
+      _2___Pfändung = 1
+      _3___Pfändung = 2
+      _4___Pfändung = 3
+      _5___Pfändung = 3
+      _8___Pfändung = 5
+      _9___Pfändung = 5
+      _10___Pfändung = 5
+      _11___Pfändung = 8
+      _12___Pfändung = 8
+      _13___Pfändung = 8
+      _14___Pfändung = 11
+      _16___Pfändung = 13
+      _17___Pfändung = 14
+      _18___Pfändung = 15
+      _19___Pfändung = 15
+      _20___Pfändung = 15
+      _21___Pfändung = 19
+      _22___Pfändung = 19
+      _23___Pfändung = 22
+      _24___Pfändung = 22
+      _25___Pfändung = 22
+      _26___Pfändung = 24
+      _27___Pfändung = 24
     End Enum
 
-    ''' <summary>Code.GVZ.Buchungsart: kind of a booking of the claim; Sonstige follows the numbered codes.</summary>
+    ''' <summary>
+    ''' Kind of a booking of the claim, in 3.5.1 from Code.GDS.Forderungsteil: the writer books the whole
+    ''' claim as 001, which the principal members take. The costs and payments members keep their old
+    ''' numbers; _1 is moved off 1, the claim's code.
+    ''' </summary>
     Public Enum Code_GVZ_Buchungsart
-      _1___Pfändung = 1
+      _1___Pfändung = 1001
       _2___Pfändung = 2
       _3___Pfändung = 3
       _4___Pfändung = 4
@@ -48,12 +55,12 @@ Namespace Global.Workshop.GVDaten.XJustiz
       _10___Pfändung = 10
       _11___Pfändung = 11
       _12___Pfändung = 12
-      _13___Pfändung = 13
-      _14___Pfändung = 14
-      _15___Pfändung = 15
-      _16___Pfändung = 16
-      _17___Pfändung = 17
-      Sonstige = 18
+      _13___Pfändung = 1
+      _14___Pfändung = 1
+      _15___Pfändung = 1
+      _16___Pfändung = 1
+      _17___Pfändung = 1
+      Sonstige = 1
     End Enum
 
     ''' <summary>Code.GVZ.Zinsmethode: how the interest of a booking is reckoned.</summary>
@@ -62,18 +69,22 @@ Namespace Global.Workshop.GVDaten.XJustiz
       _2__Zinsmethode = 2
     End Enum
 
-    ''' <summary>Code.GDS.Rollenbezeichnung: the role of a party in the case.</summary>
+    ''' <summary>
+    ''' Code.GDS.Rollenbezeichnung (list version 3.5): the role of a party in the case. 089 creditor,
+    ''' 041 creditor's representative, 143 debtor, 088/152 debtor's representative (lawyer/other),
+    ''' 052 third-party debtor, 104 cost debtor, 201 payee.
+    ''' </summary>
     Public Enum Code_GDS_Rollenbezeichnung
-      _243 = 243
-      _244 = 244
-      _334 = 334
-      _393 = 393
-      _395 = 395
-      _903 = 903
-      _9000 = 9000
-      _9001 = 9001
-      _9002 = 9002
-      _9003 = 9003
+      _243 = 201
+      _244 = 201
+      _334 = 104
+      _393 = 143
+      _395 = 89
+      _903 = 89
+      _9000 = 52
+      _9001 = 152
+      _9002 = 88
+      _9003 = 41
     End Enum
 
     ''' <summary>Code.GDS.Anschriftstyp: kind of an address.</summary>

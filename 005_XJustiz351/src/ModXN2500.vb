@@ -34,7 +34,9 @@ Public Module ModXN2500
     NachrichtNeu = nachrichtgvzuebernahmebestaetigung2500002.LoadFromFile(Parameter.Speicherort)
     If NachrichtNeu IsNot Nothing Then
       With NachrichtNeu
-        If .nachrichtenkopf.auswahl_absender.Item IsNot Nothing Then Abs = .nachrichtenkopf.auswahl_absender.Item.ToString
+        If .nachrichtenkopf.auswahl_absender?.Item IsNot Nothing Then Abs = .nachrichtenkopf.auswahl_absender.Item.ToString
+        ' A 3.6.2 header (XJustiz362 reads its confirmations here) names the sender in its absender block.
+        If .nachrichtenkopf.absender IsNot Nothing Then Abs = CStr(.nachrichtenkopf.absender.informationen.auswahl_kommunikationspartner.Item)
         If WSRtmNet.clsRtm.IsBound(.fachdaten) Then
           Dim LastIndex As Integer = .fachdaten.Count - 1
 
@@ -469,9 +471,9 @@ Public Module ModXN2500
   Private Sub MachZinsen(Akte As GVDaten.DRAkte, Buchung As TypeGVZForderungBuchung, Optional Kosten As Boolean = False)
     If Akte IsNot Nothing AndAlso Buchung IsNot Nothing Then
       With Buchung
-        ' A method code of 0 creates no interest entry. Codes above 0 other than 1 and 2 also add
-        ' nothing.
-        If CInt(.zinsmethode.code) > 0 Then
+        ' A method code of 0, or none (a booking without interest, as CreateForderung writes it),
+        ' creates no interest entry. Codes above 0 other than 1 and 2 also add nothing.
+        If CInt(.zinsmethode?.code) > 0 Then
           Select Case CType(.zinsmethode.code, GVDaten.XJustiz.EnumsXJustiz.Code_GVZ_Zinsmethode)
             Case GVDaten.XJustiz.EnumsXJustiz.Code_GVZ_Zinsmethode._1__Zinsmethode
               Akte.Zinsen.Add(.zinssatz, "", .betrag.zahl, .zinsbeginndatum.ToString("d"), .zinsendedatum.ToString("d"), Kosten)
@@ -649,8 +651,8 @@ Public Module ModXN2500
             Akte.Schuldner(Akte.AnzahlSchuldner + 1) = Schuldnr
           Case GVDaten.XJustiz.EnumsXJustiz.Code_GDS_Rollenbezeichnung._9002,
                GVDaten.XJustiz.EnumsXJustiz.Code_GDS_Rollenbezeichnung._9001
-            ' True for code 9002 and False for 9001. Both codes write the same representative
-            ' address.
+            ' True for _9002 (code 088, lawyer) and False for _9001 (152). Both write the same
+            ' representative address.
             Akte.SchVertreterAnwalt = ThisCode = GVDaten.XJustiz.EnumsXJustiz.Code_GDS_Rollenbezeichnung._9002
             Akte.SchVertreter = AdrVonUnter
           Case GVDaten.XJustiz.EnumsXJustiz.Code_GDS_Rollenbezeichnung._9000

@@ -1,4 +1,4 @@
-''' <summary>
+﻿''' <summary>
 ''' The message jobs, each through XHelper as the program calls it: the XJustiz library that the
 ''' version setting names (XJustiz351, XJustiz362) and the XMeld library (XMeld2511), loaded by name.
 ''' The written XML is read and checked.
@@ -108,11 +108,20 @@ Public Class NachrichtenTests
         Assert.Single(Gelesen.Akten)
         Assert.Contains("OGV Meier", Gelesen.AktenInfo.AbsenderInfo)
         Assert.Equal(CStr(AltNr), Gelesen.AktenInfo.AltDR(0).DRNummer)
+        ' The case arrives with its parties, order type and claim.
+        Dim Neu As DRAkte = Gelesen.Akten(0)
+        Assert.Equal("Stadtwerke Düsseldorf AG", Neu.Glaeubiger.Name1)
+        Assert.Equal("Höherweg 100", Neu.Glaeubiger.Strasse)
+        Assert.Equal(1, Neu.AnzahlSchuldner)
+        Assert.Equal("Jürgen Müßig", Neu.Schuldner(1).Name1)
+        Assert.Equal("40212 Düsseldorf", Neu.Schuldner(1).PLZOrt)
+        Assert.Equal("P", Neu.ArtAuftrag)
+        Assert.Equal(1234.56, Neu.Forderung_Betrag)
+        Assert.Equal(0, Neu.FestgesetzteKosten)
 
         ' As the wizard's "Fertigstellen": each case gets the next number and becomes a new case file.
         Dim Jahr As String = Right(Allgemein.GVDatum, 2)
         Dim NeuNr As Integer = Allgemein.Register.LetzteAkte(eSperren.DR2, CInt(Jahr)) + 1
-        Dim Neu As DRAkte = Gelesen.Akten(0)
         Neu.DRNr = Format(NeuNr, "0000") & Jahr
         Assert.True(Neu.Uebernahme)
         Assert.True(Neu.Schreiben(False))
@@ -126,6 +135,8 @@ Public Class NachrichtenTests
         Assert.Equal(AktenFehler.keinFehler, Akte.Fehler)
         Assert.True(Akte.EingangElektronisch)
         Assert.StartsWith("Übern. v. OGV Meier", Akte.Vermerk(1))
+        Assert.Equal("Stadtwerke Düsseldorf AG", Akte.Glaeubiger.Name1)
+        Assert.Equal("Jürgen Müßig", Akte.Schuldner(1).Name1)
         Assert.Equal(1, Akte.Titel.Count)
         Assert.Equal("Vollstreckungsbescheid", Akte.Titel.Titel(1).Name)
         Assert.Equal("24-1234567-0-1", Akte.Titel.Titel(1).AZ)
@@ -154,6 +165,34 @@ Public Class NachrichtenTests
         Akte.Lesen(eSperren.DR2, Alt.DRNr)
         ' The sender as the header names it: Dienstkurz (empty here, as clsDatenTransfer passes none) and name.
         Assert.Equal("Überg. an  GV Schulz unter " & Allgemein.MachDRNr6st(NeuNr & Jahr, True), Akte.Vermerk(4))
+    End Sub
+
+    <Fact>
+    Public Sub Nachricht2500002_XJustiz362_BestaetigungVermerktUebergabe()
+        Dim Alt As DRAkte = NeueAkte("Erika Säumig")
+        Dim Jahr As String = Right(Allgemein.GVDatum, 2)
+        D.SetzeXJustizVersion("3.6.2")
+        ' The taking-over GV's confirmation (menu 911141) from the 3.6.2 library, in its own version ...
+        Dim B As New XJustizParameterGVZ With {
+            .AnwenderName = "GV Schulz",
+            .Absender = New Adresse With {.Name1 = "GV Schulz", .OSCI = "safe-gv-schulz"},
+            .Empfaenger = New Adresse With {.Name1 = "OGV Meier", .OSCI = "safe-gv-meier"},
+            .Speicherort = D.NeuerOrdner("Bestaetigung362"),
+            .Betreff = "Bestätigung Aktenübernahme",
+            .Bestaetigungen = New Bestaetigung With {
+                .AbgebenderGV = New List(Of Gemeinsam.tUebernahmeDR) From {New Gemeinsam.tUebernahmeDR With {.DRNummer = CStr(Alt.Nummer), .DRJahr = Jahr, .DRRegister = "2"}},
+                .UebernehmenderGV = New List(Of Gemeinsam.tUebernahmeDR) From {New Gemeinsam.tUebernahmeDR With {.DRNummer = "77", .DRJahr = Jahr, .DRRegister = "2"}}}}
+        Dim R As XJustizResult = XHelper.XJustizAktuell.CreateNachricht2500002(B, Nothing)
+        Assert.True(R.Okay)
+        Assert.Equal("3.6.2", XDocument.Load(R.XMLDateiName).Root.Element(XJ + "nachrichtenkopf").Attribute("xjustizVersion").Value)
+
+        ' ... read by the handing-over GV (menu 911151): the old case gets the handover note.
+        Dim Eingang As String = Posteingang("Nachricht_2500002_362", R.XMLDateiName, "safe-gv-schulz")
+        Assert.True(XHelper.XJustizAktuell.ReadNachricht2500002(New XJustizParameterGVZ With {.Speicherort = Path.Combine(Eingang, "attachments", "xjustiz_nachricht.xml")}, Nothing).Okay)
+        Allgemein.Register.CloseFiles()
+        Dim Akte As New DRAkte
+        Akte.Lesen(eSperren.DR2, Alt.DRNr)
+        Assert.Equal("Überg. an  GV Schulz unter " & Allgemein.MachDRNr6st("77" & Jahr, True), Akte.Vermerk(4))
     End Sub
 
     <Fact>
