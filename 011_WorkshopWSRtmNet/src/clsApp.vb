@@ -37,12 +37,12 @@ Public Class clsApp
         Else
             Dim AsseName As String = My.Application.Info.AssemblyName
             Try
-                ' A relative file name is resolved against the current directory. The .dll is
+                ' The file is looked for in the program's folder, whatever the current directory. The .dll is
                 ' only tried when the .exe fails. If neither loads, mAttributes stays Nothing.
-                ass = System.Reflection.Assembly.LoadFrom(AsseName & ".exe")
+                ass = System.Reflection.Assembly.LoadFrom(IO.Path.Combine(My.Application.Info.DirectoryPath, AsseName & ".exe"))
             Catch ex As Exception
                 Try
-                    ass = System.Reflection.Assembly.LoadFrom(AsseName & ".dll")
+                    ass = System.Reflection.Assembly.LoadFrom(IO.Path.Combine(My.Application.Info.DirectoryPath, AsseName & ".dll"))
                 Catch ex2 As Exception
                 End Try
             End Try

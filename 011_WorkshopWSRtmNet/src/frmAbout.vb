@@ -76,10 +76,8 @@ Public Class frmAbout
 #Region " Event "
 
     Private Sub lblHomepage_Clicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblLinkHomepage.LinkClicked
-        'Eventhandler für anklicken der Homepage-Adresse
-        Dim p0 As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\Internet Explorer\iexplore.exe"
-        p0.Trim()
-        Shell("""" & p0 & """ " & lblLinkHomepage.Text, AppWinStyle.MinimizedFocus)
+        'Eventhandler für anklicken der Homepage-Adresse: der Browser des Systems, wie bei ?-Homepage (85)
+        ShellExecute(lblLinkHomepage.Text)
     End Sub
 
     Private Sub Adresse_StrLabel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblAdresse_Str.Click

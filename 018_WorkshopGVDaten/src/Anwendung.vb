@@ -100,6 +100,11 @@ Public Class Anwendung
             Case ProgIDs.StammAnwender
                 Anwender.Go(New GoParams(ProgItem, Args))
                 Args("Handled") = True
+            Case ProgIDs.idCloseAll
+                ' Alle Fenster schließen und die Daten freigeben (010 Dokumentensicherung vor dem Sichern).
+                CallProgID(StdProgIDs.WinCloseAll)
+                CloseAll()
+                Args("Handled") = True
             Case ProgIDs.DRDokumente
                 If Args.ContainsKey("DRNR") Then Args("Akte") = Register.Akte(IntVal(Args(REGISTERDOKPATH)), CStr(Args("DRNR")), True, AktenFehler.keinFehler, False)
                 Call New clsShowDoku().Go(New GoParams(ProgItem, Args))
