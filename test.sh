@@ -10,6 +10,8 @@ fi
 if ! command -v lpadmin >/dev/null; then
   apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq cups printer-driver-cups-pdf >/dev/null
 fi
+# The printed pages are read back with pdfinfo/pdftotext.
+command -v pdftotext >/dev/null || { apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq poppler-utils >/dev/null; }
 pgrep -x cupsd >/dev/null || { /usr/sbin/cupsd; for i in 1 2 3 4 5; do lpstat -r >/dev/null 2>&1 && break; sleep 1; done; }
 lpstat -p CUPS-PDF >/dev/null 2>&1 || { lpadmin -p CUPS-PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null && lpadmin -d CUPS-PDF; }
 bash stubs/Win32Native/build.sh

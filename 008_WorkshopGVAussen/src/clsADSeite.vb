@@ -554,7 +554,8 @@ Public Class clsADSeite
 		EinSatz = New String(Chr(0), MaxTextLen)
 		PosText = 1
 
-		Do While Index < UBound(GanzeSeite)
+		' The page holds Count lines; the slots above it (Add grows the array ahead) are no text.
+		Do While Index < Count
 			Index += 1
 			Eine = GanzeSeite(Index)
 			' The block ends at the next line starting with "@". Index is left on that line, and

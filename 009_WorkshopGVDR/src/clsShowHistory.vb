@@ -207,7 +207,7 @@ Public Class clsShowHistory
 		txt = "History zu " + mAkte.SchoenDRNr(False)
 		With mDrucker
 			.mm(Zeile, Spalte, txt, 16, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett)
-			.mm(Zeile, 279, "Seite " + CStr(Seite) + " von " + CStr(AnzahlSeiten), 16, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett + WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+			.mm(Zeile, 279, "Seite " + CStr(Seite) + " von " + CStr(AnzahlSeiten), 16, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsFett Or WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 			Zeile = Zeile + 1
 			.LinieMM(Zeile, Spalte, Zeile, 279, 10)
 			Zeile = Zeile + 8

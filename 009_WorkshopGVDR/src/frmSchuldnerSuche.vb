@@ -1355,9 +1355,9 @@ Public Class frmSchuldnerSuche
 
         If Not Drucker Is Nothing Then
             With Drucker
-                .mm(Zeile, Spalte1, "Saldenauflistung, Zeitraum " & Von & " - " & Bis & ":", 14, 1)
+                .mm(Zeile, Spalte1, "Saldenauflistung, Zeitraum " & Von & " - " & Bis & ":", 14, Druck.eWSDruckKonstantenVB6.wsFett)
                 Zeile += 8
-                .mm(Zeile, Spalte1, Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.NameKurz, 14, 1)
+                .mm(Zeile, Spalte1, Allgemein.Anwender.Dienstbezeichnung & " " & Allgemein.Anwender.NameKurz, 14, Druck.eWSDruckKonstantenVB6.wsFett)
                 Zeile += 6
             End With
         End If
@@ -1390,7 +1390,7 @@ Public Class frmSchuldnerSuche
                     Adresse = Akte.GlVertreter
                 End If
                 With Drucker
-                    .mm(Zeile, Spalte1, Akte.SchoenDRNr, 10, 3)
+                    .mm(Zeile, Spalte1, Akte.SchoenDRNr, 10, Druck.eWSDruckKonstantenVB6.wsFett Or Druck.eWSDruckKonstantenVB6.wsUnterstrichen)
                     Zeile += 5
 
                     If Detailliert Then
@@ -1398,7 +1398,7 @@ Public Class frmSchuldnerSuche
                     Else
                         Size = 8
                     End If
-                    .mm(Zeile, Spalte1, Text, Size, 1)
+                    .mm(Zeile, Spalte1, Text, Size, Druck.eWSDruckKonstantenVB6.wsFett)
 
                     SizeD = Adresse.DruckenKompakt(Drucker, Zeile, SPALTE2, 0, Size, 195 - SPALTE2)
                     Zeile += (5 + SizeD)
@@ -1442,7 +1442,7 @@ Public Class frmSchuldnerSuche
                             Dim TVolltext As String
                             For iz As Integer = 1 To Akte.Titel.Count
                                 TVolltext = Akte.Titel.Titel(iz).Volltext(True)
-                                .mm(Zeile, SPALTEDET + 3, CStr(iz) & ".", Size, 128)
+                                .mm(Zeile, SPALTEDET + 3, CStr(iz) & ".", Size, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                 .SetzTextMM(TVolltext, Zeile, SPALTEDET + 4, 85, Size, 0, 5)
                             Next
                         End If
@@ -1484,7 +1484,7 @@ Public Class frmSchuldnerSuche
                         .LinieMM(Zeile, SPALTE2, Zeile, 190, , , 10)
                         Zeile += 4
                         If Akte.HatGlVertreter Then
-                            .mm(Zeile, Spalte1, "Gläubiger:", Size, 1)
+                            .mm(Zeile, Spalte1, "Gläubiger:", Size, Druck.eWSDruckKonstantenVB6.wsFett)
                             SizeD = Akte.Glaeubiger.DruckenKompakt(Drucker, Zeile, SPALTE2, 0, Size, 195 - SPALTE2)
                             Zeile += (1 + SizeD)
                             .LinieMM(Zeile, SPALTE2, Zeile, 190, , , 10)
@@ -1492,13 +1492,13 @@ Public Class frmSchuldnerSuche
                         Zeile += 5
                     Else
                         If Akte.HatGlVertreter Then
-                            .mm(Zeile, Spalte1, "Gläubiger:", Size, 1)
+                            .mm(Zeile, Spalte1, "Gläubiger:", Size, Druck.eWSDruckKonstantenVB6.wsFett)
                             SizeD = Akte.Glaeubiger.DruckenKompakt(Drucker, Zeile, SPALTE2, 0, Size, 195 - SPALTE2)
                             Zeile += (5 + SizeD)
 
                         End If
                     End If
-                    .mm(Zeile, Spalte1, "Schuldner:", Size, 1)
+                    .mm(Zeile, Spalte1, "Schuldner:", Size, Druck.eWSDruckKonstantenVB6.wsFett)
 
 
                     Dim Found As Boolean
@@ -1825,7 +1825,8 @@ Public Class frmSchuldnerSuche
                     ' mSeite = 1 gives "1 Seite", any higher count gives e.g. "3 Seiten".
                     clsRtm.InsertMsg(msgText, 1, mSeite.ToString & " Seite" & If(mSeite > 1, "n", Nothing))
                     SendText &= vbNewLine & vbNewLine & msgText & vbNewLine
-                    SendText &= vbNewLine & mText
+                    ' The addition comes from the wizard's RTF field; the letter here is plain text.
+                    SendText &= vbNewLine & clsRtm.ConvertRTFToText(mText)
 
                     Dim Duplex As Integer = Allgemein.Options.EinstellungenNachrichten.Duplex
                     Drucker = New Druck(Me, "Drucke Anfrage", mAnzahl, mPreview, mDruckerName, mSchacht)
@@ -2535,11 +2536,11 @@ Public Class frmSchuldnerSuche
 
                                     End If
                                     Zeile += 5
-                                    Drucker.mm(Zeile, Spalte1, "Saldo der " & .ForderungsartText & " per " & Allgemein.GVDatum & ":", 10, 1)
+                                    Drucker.mm(Zeile, Spalte1, "Saldo der " & .ForderungsartText & " per " & Allgemein.GVDatum & ":", 10, Druck.eWSDruckKonstantenVB6.wsFett)
                                     ' Size holds the running sum of balances here, not a height.
                                     Size += .GesamtForderung
                                     ' Amounts are placed at 105 + 16 = 121 mm.
-                                    Drucker.mm(Zeile, 105 + 16, clsRtm.WSStr(.GesamtForderung, clsCommon.Curr_Digits, True), 10, 128)
+                                    Drucker.mm(Zeile, 105 + 16, clsRtm.WSStr(.GesamtForderung, clsCommon.Curr_Digits, True), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                 End With
                             End If
                             Zeile += 1
@@ -2549,8 +2550,8 @@ Public Class frmSchuldnerSuche
                             ' case starts a new page with its header.
                             If Zeile >= MAXZEILE Then
                                 If mRegister = GVDaten.Enums.eSperren.DR2 Then
-                                    Drucker.mm(Zeile, Spalte1, "Zwischensumme:", 10, 1)
-                                    Drucker.mm(Zeile, 105 + 16, clsRtm.WSStr(Size, clsCommon.Curr_Digits, True), 10, 128)
+                                    Drucker.mm(Zeile, Spalte1, "Zwischensumme:", 10, Druck.eWSDruckKonstantenVB6.wsFett)
+                                    Drucker.mm(Zeile, 105 + 16, clsRtm.WSStr(Size, clsCommon.Curr_Digits, True), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                     Zeile += 5
                                 End If
                                 Allgemein.CopyRightDruck(Drucker, False, 285, , , 13)
@@ -2584,7 +2585,7 @@ Public Class frmSchuldnerSuche
             Next
             If mSchnellUebersicht Then
                 If mRegister = GVDaten.Enums.eSperren.DR2 Then
-                    Drucker.mm(Zeile, Spalte1, "Gesamtsumme:", 10, 1)
+                    Drucker.mm(Zeile, Spalte1, "Gesamtsumme:", 10, Druck.eWSDruckKonstantenVB6.wsFett)
                     Drucker.mm(Zeile, 105 + 16, clsRtm.WSStr(Size, clsCommon.Curr_Digits, True), 10, 128, 0)
                     Zeile += 5
                 End If

@@ -1238,16 +1238,16 @@ Public Class Druck
                 x = .PrintArea.X - mOffset.X
                 y = .PrintArea.Y - mOffset.Y
                 ' libgdiplus (Mono) takes the origin and the rectangle of a text in its own units,
-                ' whatever the PageUnit (k of them to the mm), and on a printer's page draws the
-                ' font 96/72 too large.
+                ' whatever the PageUnit (k of them to the mm), and on a printer's page (points)
+                ' draws the font 96/72 too large. There the text is laid out in 96 dpi units as it
+                ' was measured (MessText) and scaled by 72/96: a font made smaller by 72/96 has
+                ' other glyph widths and would break its lines elsewhere (words cut off).
                 Dim Schrift As Drawing.Font = GetBestFont(command)
                 Dim k As Single = 1
+                Dim Skala As Single = 1
                 If TextInPixeln Then
                     k = 96 / 25.4F
-                    If g Is mDruckerGrafik Then
-                        Schrift = New Drawing.Font(Schrift.FontFamily, Schrift.Size * 72 / 96, Schrift.Style, Schrift.Unit)
-                        k = 72 / 25.4F
-                    End If
+                    If g Is mDruckerGrafik Then Skala = 72 / 96
                 End If
                 ' Text is always drawn with the baseline at the given Y; this branch does the
                 ' same inside the rotated frame.
@@ -1261,6 +1261,7 @@ Public Class Druck
                     ' and is then moved to x/y. Save/Restore brings back the transform that
                     ' ResetTransform discarded.
                     g.TranslateTransform(x, y, Drawing2D.MatrixOrder.Append)
+                    g.ScaleTransform(Skala, Skala)
                     ' A width above 0 lays the text out in a rectangle, where it wraps or is
                     ' trimmed by the format. A width of 0 draws it from a point with no limit.
                     If .PrintArea.Width > 0 Then
@@ -1286,6 +1287,7 @@ Public Class Druck
                     ' The origin goes into the transform, which honours the PageUnit.
                     Save = g.Save
                     g.TranslateTransform(x, y - clsPrintFunctions.GetCellAscent(.Font))
+                    g.ScaleTransform(Skala, Skala)
                     If .PrintArea.Width > 0 Then
                         g.DrawString(.Text, Schrift, .FontBrush, New RectangleF(0, 0, .PrintArea.Width * k, .PrintArea.Height * k), .Format)
                     Else
@@ -2003,6 +2005,9 @@ Public Class Druck
             Try
                 ' PrintDocument.Print runs BeginPrint, QueryPageSettings, PrintPage and
                 ' EndPrint before it returns. The PDF copy is only made after the paper job.
+                ' Mono makes the printer's pages once for the whole job from DefaultPageSettings
+                ' and takes no orientation from QueryPageSettings: there the first page's counts.
+                WSPrintDocument.DefaultPageSettings.Landscape = GetBestPageOrientation(ThisPrintJob.PrintPages(0)) = ePageOrientation.Landscape
                 WSPrintDocument.Print()
                 Select Case Copytype
                     Case eCopyTypes.CopyToPDF, eCopyTypes.CopyToPrinterAndPDF
@@ -2500,6 +2505,17 @@ Public Class Druck
         Dim pagesize As Win32.RECT = GetPageRECT(PageBounds)
         PrintAreaRECT = GetPrintAreaRECT(command)
 
+        If TextInPixeln Then
+            ' Mono: the text is drawn as plain text (RTFAlsText), from the top of the area.
+            Dim Zeichen As Integer, Schrift As Drawing.Font = Nothing
+            RTFAlsText(command, Zeichen, Schrift)
+            Using T As New clsPrintCommand With {.CommandType = clsPrintCommand.ePrintCommandTypes.TEXT, .Text = Mid(mWsRTF.ExtendedRTFBox.Text, charFrom + 1, Zeichen),
+                                                 .Font = Schrift, .Format = GetNewStringFormat(), .PrintArea = New RectangleF(command.PrintArea.X, command.PrintArea.Y + clsPrintFunctions.GetCellAscent(Schrift), command.PrintArea.Width, command.PrintArea.Height)}
+                DrawString(g, T)
+            End Using
+            Return charFrom + Zeichen
+        End If
+
         'Ränder abziehen
         With PrintAreaRECT
             ' The print area is in twips, while mOffset is in mm. 56.69291338582678 is
@@ -2743,6 +2759,7 @@ Public Class Druck
         Dim mpapiersize As SizeF = clsPrintFunctions.GetPaperDimensions(GetBestPaperSize(ThisPrintJob).Kind)
 
         Dim tmpprtdoc As New Drawing.Printing.PrintDocument
+        If TextInPixeln AndAlso PrintCom.CommandType = clsPrintCommand.ePrintCommandTypes.RTF Then Return Size.Ceiling(RTFAlsText(PrintCom, 0, Nothing))
         If PrintCom.CommandType = clsPrintCommand.ePrintCommandTypes.RTF Then
             ' The measurement graphics are made once and kept for every later RTF measurement.
             If mGfx2 Is Nothing Then
@@ -2851,6 +2868,12 @@ Public Class Druck
 
         PrintAreaRECT = GetPrintAreaRECT(PrintCom)
 
+        If TextInPixeln Then
+            Dim Zeichen As Integer
+            RTFAlsText(PrintCom, Zeichen, Nothing)
+            Return PrintCom.RTFStart + Zeichen
+        End If
+
         With myCharRange
             .cpMin = PrintCom.RTFStart
             .cpMax = -1   'bis zum letzten Zeichen
@@ -2953,6 +2976,23 @@ Public Class Druck
         mWsRTF.Inhalt(wsRTF.eTextRueckgabe.RTFText) = command.Text
         command.RTFHandle = mWsRTF.ExtendedRTFBox.Handle
     End Sub
+
+    ''' <summary>
+    ''' Mono's RichTextBox knows no EM_FORMATRANGE (the Win32 rich edit's measuring and drawing into
+    ''' a device context). There the text of the command from RTFStart on is laid out as plain text
+    ''' in the font of its first character, in the command's print area: the size it takes (mm),
+    ''' the characters that fit and the font. Bold or italic runs inside the text are not kept.
+    ''' Mono's RTF reader makes "?" of characters above 127 that stand in the RTF as they are
+    ''' (ReplaceVar turns the \'hh escapes into them); written as \uN? it reads them.
+    ''' </summary>
+    Private Function RTFAlsText(command As clsPrintCommand, ByRef Zeichen As Integer, ByRef Schrift As Drawing.Font) As SizeF
+        mWsRTF.Inhalt(wsRTF.eTextRueckgabe.RTFText) = System.Text.RegularExpressions.Regex.Replace(command.Text, "[^\x00-\x7F]", Function(Z) "\u" & AscW(Z.Value) & "?")
+        With mWsRTF.ExtendedRTFBox
+            .Select(command.RTFStart, 0)
+            Schrift = If(.SelectionFont, command.Font)
+            Return MessText(Mid(.Text, command.RTFStart + 1), Schrift, command.PrintArea.Size, GetNewStringFormat(), Zeichen)
+        End With
+    End Function
 
     ''' <summary>
     ''' Konvertiert einen PaperKind-Enum-Wert in eine PaperSize

@@ -286,7 +286,7 @@ Public Module Nachrichten
             With Allgemein.Anwender.Adresse(True)
                 For Each Z As String In New String() {.Name2, .Name1, .Strasse, .PLZOrt}
                     If Len(Z) > 0 Then
-                        Drucker.mm(Zeile, X, Z, 10, If(Zeile = 12, Druck.eWSDruckKonstantenVB6.wsFett, 0) Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        Drucker.mm(Zeile, X, Z, 10, If(Zeile = 12, Druck.eWSDruckKonstantenVB6.wsFett, Druck.eWSDruckKonstantenVB6.wsNormal) Or Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         Zeile += 4.5
                     End If
                 Next
