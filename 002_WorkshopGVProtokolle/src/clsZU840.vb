@@ -146,7 +146,7 @@ Public Class clsZU840
         mUhrzeit = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Uhrzeit")
         mDatum = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Datum")
 
-        mDruckPZU = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "PostZU")
+        mDruckPZU = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "PostZU"))
         mGleicheDrittSchuldner = clsRtm.BoolOption(REGKEY, "GleicheDrittSchuldner")
         mOhneUnterschrift = clsRtm.BoolOption(REGKEY, "Unterschrift")
         mAntwortenDrucken = clsRtm.BoolOption(REGKEY, "AntwortenDrucken")
@@ -673,7 +673,7 @@ Public Class clsZU840
 
                     With .Data(eassCtrls.ctDrittschWie1Akte)
                         .Hilfe = vbCr & "Wenn diese Option gewählt wird, wird sichergestellt, dass alle Drittschuldner mit dem aus der ersten gewählten Sache identisch sind."
-                        .TypeOfControl = assControlType.ePicture
+                        .TypeOfControl = assControlType.eChkBox
                         .Caption = "&Drittschuldner wie in der ersten gewählten Akte"
                         If mGleicheDrittSchuldner Then
                             .Result = "1"
@@ -692,14 +692,14 @@ Public Class clsZU840
 
                     ' ButtonList
                     With .Data(eassCtrls.ctButtonListe)
-                        .TypeOfControl = assControlType.eOptionButton
+                        .TypeOfControl = assControlType.eCommandButton
                         .Caption = "&Übergabepersonen löschen"
                         .TitleWidth = -2
                     End With
 
                     ' TBFill
                     With .Data(eassCtrls.ctUebergabePerson)
-                        .TypeOfControl = assControlType.eLabel
+                        .TypeOfControl = assControlType.eComboEdit
                         .Caption = "Übergabeperson"
                         .Data = mListOfPersons
                         .Result = mPerson

@@ -171,9 +171,10 @@ Partial Public Class frmWSAssistent
 
 						Case assControlType.eComboBox, assControlType.eComboEdit
 							' SelectedIndex + 1 makes 0 mean "nothing selected" and 1 the
-							' first item.
+							' first item. An editable combo keeps its typed text in Result2, as
+							' SetResult shows it.
 							AssObj.Result = CType(Ctrl, ComboBox).SelectedIndex + 1
-							AssObj.Result2 = CType(Ctrl, ComboBox).SelectedItem?.ToString
+							AssObj.Result2 = If(CType(Ctrl, ComboBox).DropDownStyle = ComboBoxStyle.DropDown, Ctrl.Text, CType(Ctrl, ComboBox).SelectedItem?.ToString)
 
 						Case assControlType.eListBox
 							AssObj.Result = CType(Ctrl, ListBox).SelectedIndex + 1

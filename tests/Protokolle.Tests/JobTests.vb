@@ -251,4 +251,88 @@ Public Class JobTests
         Assert.Contains("Öffentliche Zustellung", Assert.Single(Seiten))
         Assert.Contains("öffentliche Zustellung erzeugt", Vorgaenge(A))
     End Sub
+    <Fact>
+    Public Sub Seriendruck840_93040_DrucktDieZUFuerDenDrittschuldner()
+        Dim A As DRAkte = D.NeueAkte("Finanzamt Bonn", "Sven Serie", eSperren.DR1)
+        Dim DS As New Adresse With {.Name1 = "Kreissparkasse Köln", .Strasse = "Neumarkt 18", .PLZOrt = "50667 Köln"}
+        DS.Property("ZU") = "3"                                 ' Zustellung nach § 840 ZPO
+        A.DrittSchuldner(1) = DS
+        Assert.True(A.Schreiben())
+        Dim Nr As String = CStr(CInt(Left(A.DRNr, 4)))
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93040)
+                Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                F.Text(5) = "Herr Pförtner"                     ' Übergabeperson
+                B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
+                F.Text(1) = Nr
+                F.Text(2) = Nr
+                F.Text(10) = Allgemein.GVDatum
+                F.Text(11) = "09:30"
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: druckt
+            End Sub)
+        Assert.Contains("Druck ZU 122 an Kreissparkasse Köln, 50667 Köln", Vorgaenge(A))
+    End Sub
+
+    <Fact>
+    Public Sub Haftbefehl_93080_DrucktDenAntragUndTraegtIhnEin()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Harald Haft")
+        Dim Seiten As List(Of String) = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                ' After the print the wizard asks for the next case file: none.
+                B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing, Sub() B.Fenster(Of GV.Funktionen.frmDRNr)().PerformButtonClick(1))
+                B.Starte(New Start_Protokolle, 93080, New Dictionary(Of String, Object) From {{"Akte", A}})
+                Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                F.Text(2) = "Amtsgericht Köln"
+                F.Text(3) = "Luxemburger Straße 101"
+                F.Text(4) = "50939 Köln"
+                F.Text(5) = Allgemein.GVDatum
+                F.Text(6) = "10:00"
+                B.Klick(100)                                    ' Vorschau
+                Seiten = B.Vorschauseiten()
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: druckt
+                B.Warte(1000)
+            End Sub)
+        Assert.Contains("Antrag auf Erlass eines Haftbefehls", Assert.Single(Seiten))
+        Assert.Contains("Haftbefehl beantragt", Vorgaenge(A))
+    End Sub
+    Private Shared Iterator Function Steuerelemente(C As Control) As IEnumerable(Of Control)
+        For Each K As Control In C.Controls
+            Yield K
+            For Each U As Control In Steuerelemente(K)
+                Yield U
+            Next
+        Next
+    End Function
+
+    <Fact>
+    Public Sub PostZU_93090_ZeigtUrkundeUndVorblattInDerVorschau()
+        Dim A As DRAkte = D.NeueAkte("Amtsgericht Bonn", "Paul Post", eSperren.DR1)
+        Dim Seiten As List(Of String) = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93090)
+                Dim F As frmPostZU = B.Fenster(Of frmPostZU)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                Dim DR As GV.wsGVControls.wsDR = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                DR.DRRegister = eSperren.DR1
+                DR.DRNr = A.DRNr
+                DR.ReadData()                                   ' F10: die Akte lesen
+                B.Warte()
+                Dim L As ListBox = Steuerelemente(F).OfType(Of ListBox).First(Function(x) x.Name = "lstFormulare")
+                L.SelectedIndex = 0                             ' Post-Zustellungsurkunde
+                For Each Seite As String In {"chkVorderseite", "chkRueckseite", "chkUebergabe", "chkVorblatt"}
+                    Steuerelemente(F).OfType(Of CheckBox).First(Function(x) x.Name = Seite).Checked = True
+                Next
+                F.PerformButtonClick(2)                         ' Vorschau
+                B.Warte()
+                Seiten = B.Vorschauseiten()
+            End Sub)
+        ' The cover sheet with the hand-over certificate, then front and back of the service form.
+        Assert.Equal({"Postübergabeurkunde + Vorblatt", "Post-Zustellungsurkunde", "Post-Zustellungsurkunde"}, Seiten)
+    End Sub
 End Class

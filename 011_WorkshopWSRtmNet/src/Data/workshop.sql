@@ -863,4 +863,28 @@ INSERT INTO Statistik2025 (ID, Nr, Titel, Reihenfolge, [Key]) VALUES (54, '560',
 INSERT INTO Statistik2025 (ID, Nr, Titel, Reihenfolge, [Key]) VALUES (55, '9000', 'Irriger Eintrag', 55, 9000);
 INSERT INTO Statistik2025 (ID, Nr, Titel, Reihenfolge, [Key]) VALUES (56, '9010', 'Abgegeben', 56, 9010);
 INSERT INTO Statistik2025 (ID, Nr, Titel, Reihenfolge, [Key]) VALUES (57, '9020', 'Vorgetragen', 57, 9020);
+
+-- 002 93080 Haftbefehl (003 clsDruckHaftbefehl): wizard «DruckHaftbefehl». InputFrom names the class's field that
+-- LiesVariable/SchreibVariable read and write; the printer item takes its registry values «Drucker|Schacht».
+INSERT INTO Assistenten (ID, Kennung, RegKey, FrmCaption, RegistryName, ZeigTitel, ZeigSchritte, SofortFertig, UseTabstrip, AutoTitleWidth, MinHeight, MinWidth, KeepColorSettings, Icon, Modal, TabsRightSized, IDTabstripPopupMenu) VALUES (20, 'DruckHaftbefehl', 'Haftbefehl', 'Beantragung Haftbefehl', 'assHaftbefehl', 1, 1, 0, 0, 1, NULL, NULL, 0, NULL, 0, 0, 0);
+INSERT INTO AssiButtons (ID, AssiID, ClickID, Caption, ToolTip, EnablePage, Prozedur, Parameter, Reihenfolge) VALUES (20, 20, 100, '&Vorschau', 'Den Antrag in der Seitenansicht zeigen', 1, NULL, NULL, 1);
+INSERT INTO AssiSchritte (ID, AssiID, Seite, SchrittName, Titel, Hilfe, MainTitle, MainTitleBackColor, MainTitleForeColor) VALUES (20, 20, 1, 'Angaben', 'Antrag auf Erlass eines Haftbefehls', 'Amtsgericht, Termin und Drucker', 'Haftbefehl', NULL, NULL);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, XMLProperty, MaxLength, SameLine, UseHeight, ValidationRule, ValidationMsg, Enabled) VALUES (200, 20, 1, 16, NULL, NULL, 'mInfo', NULL, NULL, 0, 3, 0, NULL, 1);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, XMLProperty, MaxLength, SameLine, UseHeight, ValidationRule, ValidationMsg, Enabled) VALUES (201, 20, 2, 0, 0, 'Amts&gericht', 'mAGName1', NULL, 100, 0, NULL, 1, 'Bitte geben Sie das Amtsgericht an.', 1);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, XMLProperty, MaxLength, SameLine, UseHeight, ValidationRule, ValidationMsg, Enabled) VALUES (202, 20, 3, 0, 0, '&Straße', 'mAGStrasse', NULL, 100, 0, NULL, 0, NULL, 1);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, XMLProperty, MaxLength, SameLine, UseHeight, ValidationRule, ValidationMsg, Enabled) VALUES (203, 20, 4, 0, 0, '&PLZ Ort', 'mAGPLZOrt', NULL, 100, 0, NULL, 0, NULL, 1);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, XMLProperty, MaxLength, SameLine, UseHeight, ValidationRule, ValidationMsg, Enabled) VALUES (204, 20, 5, 0, 7, 'Termin &am', 'mDatum', NULL, 8, 0, NULL, 1, 'Bitte geben Sie das Datum des Termins an.', 1);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, XMLProperty, MaxLength, SameLine, UseHeight, ValidationRule, ValidationMsg, Enabled) VALUES (205, 20, 6, 0, 0, '&um', 'mUhrzeit', NULL, 10, 1, NULL, 0, NULL, 1);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, XMLProperty, MaxLength, SameLine, UseHeight, ValidationRule, ValidationMsg, Enabled) VALUES (206, 20, 7, 7, NULL, 'Drucker', 'Drucker|Schacht', NULL, NULL, 0, NULL, 0, NULL, 1);
+
+-- 002 95111 Vermögensverzeichnis (clsVvzPrivat): wizard «VVzNeu»; XMLProperty names the property of clsDataVvzPrivat
+-- that ReadProp fills the item from and SaveData writes back.
+INSERT INTO Assistenten (ID, Kennung, RegKey, FrmCaption, RegistryName, ZeigTitel, ZeigSchritte, SofortFertig, UseTabstrip, AutoTitleWidth, MinHeight, MinWidth, KeepColorSettings, Icon, Modal, TabsRightSized, IDTabstripPopupMenu) VALUES (21, 'VVzNeu', 'VVzNeu', 'Vermögensverzeichnis', 'assVVzNeu', 1, 1, 0, 0, 1, NULL, NULL, 0, NULL, 0, 0, 0);
+INSERT INTO AssiSchritte (ID, AssiID, Seite, SchrittName, Titel, Hilfe, MainTitle, MainTitleBackColor, MainTitleForeColor) VALUES (21, 21, 1, 'Person', 'Angaben zur Person', 'Name, Geburt und Anschrift des Schuldners', 'Vermögensverzeichnis', NULL, NULL);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, XMLProperty, MaxLength, SameLine, UseHeight, ValidationRule, ValidationMsg, Enabled) VALUES (210, 21, 1, 0, 0, '&Nachname', NULL, 'Nachname', 100, 0, NULL, 1, 'Bitte geben Sie den Nachnamen an.', 1);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, XMLProperty, MaxLength, SameLine, UseHeight, ValidationRule, ValidationMsg, Enabled) VALUES (211, 21, 2, 0, 0, '&Vornamen', NULL, 'Vornamen', 100, 0, NULL, 0, NULL, 1);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, XMLProperty, MaxLength, SameLine, UseHeight, ValidationRule, ValidationMsg, Enabled) VALUES (212, 21, 3, 0, 7, '&Geburtsdatum', NULL, 'Geburtsdatum', 8, 0, NULL, 0, NULL, 1);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, XMLProperty, MaxLength, SameLine, UseHeight, ValidationRule, ValidationMsg, Enabled) VALUES (213, 21, 4, 0, 0, 'Geburts&ort', NULL, 'Geburtsort', 100, 1, NULL, 0, NULL, 1);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, XMLProperty, MaxLength, SameLine, UseHeight, ValidationRule, ValidationMsg, Enabled) VALUES (214, 21, 5, 0, 0, '&Straße', NULL, 'Strasse', 100, 0, NULL, 0, NULL, 1);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, XMLProperty, MaxLength, SameLine, UseHeight, ValidationRule, ValidationMsg, Enabled) VALUES (215, 21, 6, 0, 0, '&Ort', NULL, 'Ort', 100, 0, NULL, 0, NULL, 1);
 COMMIT;
