@@ -577,6 +577,8 @@ Public Class clsEZustellung
                         mNewFileName = WSZUSTDATEI
                         InsertMsg(mNewFileName, 1, New String("I"c, CInt(mAkte.Register)))
                         InsertMsg(mNewFileName, 2, MachDRNr6st(mAkte.DRNr))
+                        ' The notice PDF that ErzeugeNachricht prints is named after this file.
+                        mJobname = mNewFileName
                         mSpeicherort = mAkte.DocPath
                     End If
 

@@ -2419,7 +2419,7 @@ Public Class clsVvzBearbeiten
 
 		frm = New Funktionen.frmDRNr(True, True, eSperren.DR2, False)
 		With frm
-			.Go(New GoParams(GoParams.ProgID, data, MDITypes.MDIChild))
+			.Go(New GoParams(GoParams.ProgID, data, MDITypes.Modal))
 			data = Nothing
 
 			If .OK Then

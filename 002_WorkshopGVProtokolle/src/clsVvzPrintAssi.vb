@@ -167,7 +167,7 @@ Inherits WSClass
       .ZeigSchritte = False
       .ZeigTitel = True
       .MinimumSize = New System.Drawing.Size(700, 850)
-      GoParams.MDIChild = Declarations.MDITypes.NoMDICHild
+      GoParams.MDIChild = Declarations.MDITypes.Modal
       .Go(GoParams)
     End With
   End Sub

@@ -464,10 +464,11 @@ Partial Public Class frmWSAssistent
                         ' ---------------------------------------------------------------------------
                         If thisFont Is Nothing Then
                             ' CreateLabel adds the label to mControls itself. That is why the
-                            ' label is taken back as the last item below.
-                            lngLastLine = CreateLabel(aUnit.Caption, lngTop, intLeft, 0, Nothing, CustomFont(Me.Font, strFormatString), True, False, Nothing)
+                            ' label is taken back as the last item below. It makes none for an
+                            ' empty caption, so an empty label gets a blank one.
+                            lngLastLine = CreateLabel(If(Len(aUnit.Caption) > 0, aUnit.Caption, " "), lngTop, intLeft, 0, Nothing, CustomFont(Me.Font, strFormatString), True, False, Nothing)
                         Else
-                            lngLastLine = CreateLabel(aUnit.Caption, lngTop, intLeft, 0, Nothing, thisFont, True, False, Nothing)
+                            lngLastLine = CreateLabel(If(Len(aUnit.Caption) > 0, aUnit.Caption, " "), lngTop, intLeft, 0, Nothing, thisFont, True, False, Nothing)
                         End If
 
                         ' OptVon holds the label's position in mControls, and Tag holds

@@ -335,4 +335,193 @@ Public Class JobTests
         ' The cover sheet with the hand-over certificate, then front and back of the service form.
         Assert.Equal({"Postübergabeurkunde + Vorblatt", "Post-Zustellungsurkunde", "Post-Zustellungsurkunde"}, Seiten)
     End Sub
+
+    ''' <summary>Answers the case-number dialog (003 frmDRNr) with the case file and OK.</summary>
+    Private Shared Sub AkteWaehlen(B As Bedienung, A As DRAkte)
+        B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing,
+                 Sub()
+                     Dim F As GV.Funktionen.frmDRNr = B.Fenster(Of GV.Funktionen.frmDRNr)()
+                     Dim DR As GV.wsGVControls.wsDR = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                     DR.DRNr = A.DRNr
+                     F.PerformButtonClick(0)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub VvzPrivat_95111_SpeichertDasVerzeichnisUndDruckt()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Vera Vermögen")
+        Dim Seiten As List(Of String) = Nothing, Zeilen As Integer
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 95111)
+                Dim L As frmList = B.Fenster(Of frmList)()
+                Assert.True(L IsNot Nothing, String.Join(" | ", B.Meldungen))
+                AkteWaehlen(B, A)
+                L.PerformButtonClick(5)                         ' Neu: asks for the case file, then the wizard «VVzNeu»
+                Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                F.Text(3) = "01.02.1980"                        ' Geburtsdatum
+                F.Text(4) = "Bonn"                              ' Geburtsort
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: saves, the list shows it
+                Zeilen = L.ItemsCount
+                ' The print settings (clsVvzPrintAssi) wait for Fertigstellen.
+                B.Danach(Function() B.Fenster(Of frmWSAssistent)()?.FindForm.Text = "Druckeinstellungen",
+                         Sub() B.Fenster(Of frmWSAssistent)().PerformButtonClick(frmWSAssistent.WSButtons.ReadyButton))
+                L.SelectListItem(0)
+                L.PerformButtonClick(99)                        ' Vorschau of the saved draft
+                B.Warte(1000)
+                Seiten = B.Vorschauseiten()
+            End Sub)
+        Assert.Equal(1, Zeilen)
+        Dim Xml As String = File.ReadAllText(Path.Combine(WSStart.App_DataDir, "vvz" & A.Ordinal & ".xml"))
+        Assert.Contains("<Geburtsort>Bonn</Geburtsort>", Xml)
+        Assert.Contains("<DRNr>" & A.DRNr & "</DRNr>", Xml)
+        Dim Text As String = String.Join(vbLf, Seiten)
+        Assert.Contains("Vermögensverzeichnis", Text)
+        Assert.Contains("Verm\'F6gen", Text)                  ' the debtor's name in the RTF of its answer
+    End Sub
+
+    <Fact>
+    Public Sub VvzJuristisch_95300_SpeichertDenEntwurfUndZeigtIhn()
+        Dim A As DRAkte = D.NeueAkte("Finanzamt Köln", "Muster Bau GmbH")
+        Dim Seiten As List(Of String) = Nothing, Zeilen As Integer, Schritte As Integer
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 95300)
+                Dim L As frmList = B.Fenster(Of frmList)()
+                Assert.True(L IsNot Nothing, String.Join(" | ", B.Meldungen))
+                AkteWaehlen(B, A)
+                L.PerformButtonClick(5)                         ' Neu: the case file, then "mark as legal person?" Ja
+                Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                Schritte = F.AnzahlSchritte
+                F.Text(2) = "Köln"                              ' Sitz
+                Do While F.PageNr < Schritte                    ' the question pages from the table VvzJuristisch
+                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                Loop
+                B.Klick(103)                                    ' Vorschau
+                Seiten = B.Vorschauseiten()
+                Steuerelemente(F).OfType(Of Button).First(Function(x) x.Name = "2").PerformClick()    ' Entwurf speichern
+                B.Warte()
+                Zeilen = L.ItemsCount
+            End Sub)
+        Assert.Equal(19, Schritte)                              ' 3 pages, 15 of two questions, Drucken
+        Assert.True(Allgemein.Register.Akte(eSperren.DR2, A.DRNr, False).Juristisch)
+        Assert.Equal(1, Zeilen)
+        Assert.Contains("<Sitz>Köln</Sitz>", File.ReadAllText(Path.Combine(WSStart.App_DataDir, "vvj" & A.Ordinal & ".xml")))
+        Dim Text As String = String.Join(vbLf, Seiten)
+        Assert.Contains("Kraftfahrzeuge der Gesellschaft", Text)
+        Assert.Contains("23bb.", Text)
+        Assert.Contains("Die Vermögensauskunft wird seit 2013 elektronisch erfasst.", Text)
+    End Sub
+
+    <Fact>
+    Public Sub EZustellung_93116_SigniertUndLegtDieNachrichtInsEGVPPostfach()
+        Dim A As DRAkte = D.NeueAkte("Amtsgericht Köln", "Egon Zustell", eSperren.DR1)
+        A.DrittSchuldner(1) = New Adresse With {.Name1 = "Sparkasse KölnBonn", .Strasse = "Hahnenstraße 57", .PLZOrt = "50667 Köln"}
+        Assert.True(A.Schreiben())
+        ' The EGVP client's folders as clsEGVP finds them: the properties file in the user profile,
+        ' the mailbox with its preferences naming the import folder.
+        Dim Client As String = Path.Combine(D.Ordner, "EGVP")
+        Dim Import As String = Path.Combine(Client, "Import")
+        Dim Postfach As String = Path.Combine(Client, "eBO_justiz", "postfach_mailbox_1")
+        Directory.CreateDirectory(Import)
+        Directory.CreateDirectory(Postfach)
+        File.WriteAllText(Path.Combine(Postfach, "pobox.preferences"), "NAME=GV Muster" & vbCrLf & "IMPORT_OUTBOX_FOLDER=" & Import & vbCrLf)
+        Dim Properties As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties")
+        File.WriteAllText(Properties, "osci.folder=" & Client & vbCrLf)
+        ' The message text that the code names, in the text database.
+        Dim T As clsWSRecord = DBs.DBs.Texte.Add()
+        T.Fields(1) = "EZU"
+        T.Fields(2) = "Zustellung Drittschuldner"
+        T.Fields(3) = "anbei erhalten Sie das Schriftstück «ZUSCHRIFTSTUECK» zur Zustellung nach § 193a ZPO."
+        T.Update()
+        ' The document to serve, in the case's documents.
+        Directory.CreateDirectory(A.DocPath)
+        Dim Html As String = Path.Combine(A.DocPath, "Pfueb.html")
+        File.WriteAllText(Html, "<html><body><h1>Pfändungs- und Überweisungsbeschluss</h1></body></html>")
+        Dim Pdf As String = Path.Combine(A.DocPath, "Pfueb.pdf")
+        Assert.True(modPDFHelper.HtmlToPDF(Html, Pdf, True))
+        ' Signing over HTTP, as the options set it, with the service's stand-in.
+        Allgemein.Schalter.SignHTTP = True
+        Dim Port As Integer = StandIn.FreierPort()
+        ' The program's settings: the service's address and the XJustiz version of the messages.
+        File.WriteAllText(Path.Combine(clsCommon.RuntimeDataDir, "GV", "wssettings.ini"), "[URL]" & vbCrLf & "SignLifeCC=http://127.0.0.1:" & Port & vbCrLf &
+                          "[XJustiz]" & vbCrLf & "VersionVesuv=3.6.2" & vbCrLf & "VersionForumstar=3.6.2" & vbCrLf)
+        Try
+            Using Dienst As New StandIn("SignLifeCC", CStr(Port))
+                Bedienung.ImUI(
+                    Sub(B)
+                        B.Starte(New Start_Protokolle, 93116)
+                        Dim L As frmList = B.Fenster(Of frmList)()
+                        Assert.True(L IsNot Nothing, String.Join(" | ", B.Meldungen))
+                        AkteWaehlen(B, A)
+                        L.PerformButtonClick(100)                   ' Neu: the case file, then the wizard
+                        Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                        Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                        ' The file-open dialog: the document's path as file name, then Open.
+                        B.Danach(Function() Application.OpenForms.Cast(Of Form).Any(Function(x) x.Visible AndAlso x.Text = "Wählen Sie ein zuzustellendes Schriftstück aus"),
+                                 Sub()
+                                     Dim X As Form = Application.OpenForms.Cast(Of Form).First(Function(y) y.Text = "Wählen Sie ein zuzustellendes Schriftstück aus")
+                                     Steuerelemente(X).OfType(Of ComboBox).First(Function(c) c.Text <> "*.pdf").Text = Pdf
+                                     Steuerelemente(X).OfType(Of Button).First(Function(c) c.Text = "Open").PerformClick()
+                                 End Sub)
+                        Steuerelemente(F).OfType(Of Button).First(Function(x) x.Name = "6").PerformClick()    ' zuzustellendes Schriftstück
+                        B.Warte()
+                        Steuerelemente(F).OfType(Of CheckBox).First(Function(x) x.Name = "8").Checked = True   ' signieren
+                        F.Text(4) = "safe-sp-1234567890"                ' Safe-ID of the third-party debtor
+                        F.Text(9) = "EZU"                               ' Textkürzel
+                        ' "Schriftstück..." (once the page is complete): the document in 007's PDF view, without Signieren.
+                        Dim Ansicht As Func(Of WSFormUC) = Function() Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).SelectMany(Function(x) x.Controls.OfType(Of WSFormUC)).FirstOrDefault(Function(u) u.GetType.Name = "frmShowURL")
+                        Dim Vorschau As Boolean
+                        B.Danach(Function() Ansicht() IsNot Nothing, Sub()
+                                                                         Vorschau = Ansicht().CommandButton(102) Is Nothing
+                                                                         Ansicht().PerformButtonClick(1)
+                                                                     End Sub)
+                        B.Klick(101)
+                        Assert.True(Vorschau)
+                        B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                        Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
+                        ' Signieren in the PDF view (007 frmShowURL)
+                        B.Danach(Function() Ansicht() IsNot Nothing, Sub() Ansicht().PerformButtonClick(102))
+                        B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: signs, writes the notice, hands the message to EGVP
+                        B.Warte(1000)
+                        Assert.Contains(B.Meldungen, Function(M) M.StartsWith("Die elektronische Zustellung wurde für EGVP bereitgestellt."))
+                    End Sub)
+                Assert.Contains("Pfueb.pdf", Dienst.Protokoll)
+            End Using
+            ' One message folder in the client's import folder: the signed document, the notice and the XJustiz message.
+            Dim Nachricht As String = Assert.Single(Directory.GetDirectories(Path.Combine(Import, "Nachrichten")))
+            Dim Anlagen As String = Path.Combine(Nachricht, "attachments")
+            Assert.True(File.Exists(Path.Combine(Anlagen, "Pfueb-signed.pdf")))
+            Assert.True(File.Exists(Path.Combine(Anlagen, "DRI-" & A.DRNr & "_E-ZU.pdf")))
+            Dim XJustiz As String = File.ReadAllText(Path.Combine(Anlagen, "xjustiz_nachricht.xml"))
+            Assert.Contains("<nachricht.gds.uebermittlungSchriftgutobjekte.0005005", XJustiz)
+            Assert.Contains("<dateiname>Pfueb-signed.pdf</dateiname>", XJustiz)
+            Assert.Contains("<Empfaengerkennung>safe-sp-1234567890</Empfaengerkennung>", File.ReadAllText(Path.Combine(Nachricht, "nachricht.xml")))
+            Assert.Contains(Vorgaenge(A), Function(V) V.StartsWith("E-ZU ("))
+        Finally
+            File.Delete(Properties)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PersZU_93089_OeffnetImBereichsmodusUndBehaeltDieDruckeraufteilung()
+        Dim Modus As Boolean, Aufteilung As Integer
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93089)
+                Dim F As WSFormUC = B.Fenster(Of GV.Protokolle.frmPersZU)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                Modus = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single.VonBisMode
+                Dim Drucker As WsPrinter = Steuerelemente(F).OfType(Of WsPrinter).Single
+                Drucker.SplitterDistance += 25
+                Aufteilung = Drucker.SplitterDistance
+                F.Schliessen()                                  ' Unload keeps the printer panel's layout
+                B.Warte()
+            End Sub)
+        Assert.True(Modus)                                      ' the case number as a range (von - bis)
+        Assert.Equal(CStr(Aufteilung), clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, "GV\Pers.-ZU", "Splitterdistance"))
+    End Sub
+
 End Class
