@@ -251,4 +251,277 @@ Public Class JobTests
         Assert.Contains("Öffentliche Zustellung", Assert.Single(Seiten))
         Assert.Contains("öffentliche Zustellung erzeugt", Vorgaenge(A))
     End Sub
+    <Fact>
+    Public Sub Seriendruck840_93040_DrucktDieZUFuerDenDrittschuldner()
+        Dim A As DRAkte = D.NeueAkte("Finanzamt Bonn", "Sven Serie", eSperren.DR1)
+        Dim DS As New Adresse With {.Name1 = "Kreissparkasse Köln", .Strasse = "Neumarkt 18", .PLZOrt = "50667 Köln"}
+        DS.Property("ZU") = "3"                                 ' Zustellung nach § 840 ZPO
+        A.DrittSchuldner(1) = DS
+        Assert.True(A.Schreiben())
+        Dim Nr As String = CStr(CInt(Left(A.DRNr, 4)))
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93040)
+                Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                F.Text(5) = "Herr Pförtner"                     ' Übergabeperson
+                B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
+                F.Text(1) = Nr
+                F.Text(2) = Nr
+                F.Text(10) = Allgemein.GVDatum
+                F.Text(11) = "09:30"
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: druckt
+            End Sub)
+        Assert.Contains("Druck ZU 122 an Kreissparkasse Köln, 50667 Köln", Vorgaenge(A))
+    End Sub
+
+    <Fact>
+    Public Sub Haftbefehl_93080_DrucktDenAntragUndTraegtIhnEin()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Harald Haft")
+        Dim Seiten As List(Of String) = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                ' After the print the wizard asks for the next case file: none.
+                B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing, Sub() B.Fenster(Of GV.Funktionen.frmDRNr)().PerformButtonClick(1))
+                B.Starte(New Start_Protokolle, 93080, New Dictionary(Of String, Object) From {{"Akte", A}})
+                Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                F.Text(2) = "Amtsgericht Köln"
+                F.Text(3) = "Luxemburger Straße 101"
+                F.Text(4) = "50939 Köln"
+                F.Text(5) = Allgemein.GVDatum
+                F.Text(6) = "10:00"
+                B.Klick(100)                                    ' Vorschau
+                Seiten = B.Vorschauseiten()
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: druckt
+                B.Warte(1000)
+            End Sub)
+        Assert.Contains("Antrag auf Erlass eines Haftbefehls", Assert.Single(Seiten))
+        Assert.Contains("Haftbefehl beantragt", Vorgaenge(A))
+    End Sub
+    Private Shared Iterator Function Steuerelemente(C As Control) As IEnumerable(Of Control)
+        For Each K As Control In C.Controls
+            Yield K
+            For Each U As Control In Steuerelemente(K)
+                Yield U
+            Next
+        Next
+    End Function
+
+    <Fact>
+    Public Sub PostZU_93090_ZeigtUrkundeUndVorblattInDerVorschau()
+        Dim A As DRAkte = D.NeueAkte("Amtsgericht Bonn", "Paul Post", eSperren.DR1)
+        Dim Seiten As List(Of String) = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93090)
+                Dim F As frmPostZU = B.Fenster(Of frmPostZU)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                Dim DR As GV.wsGVControls.wsDR = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                DR.DRRegister = eSperren.DR1
+                DR.DRNr = A.DRNr
+                DR.ReadData()                                   ' F10: die Akte lesen
+                B.Warte()
+                Dim L As ListBox = Steuerelemente(F).OfType(Of ListBox).First(Function(x) x.Name = "lstFormulare")
+                L.SelectedIndex = 0                             ' Post-Zustellungsurkunde
+                For Each Seite As String In {"chkVorderseite", "chkRueckseite", "chkUebergabe", "chkVorblatt"}
+                    Steuerelemente(F).OfType(Of CheckBox).First(Function(x) x.Name = Seite).Checked = True
+                Next
+                F.PerformButtonClick(2)                         ' Vorschau
+                B.Warte()
+                Seiten = B.Vorschauseiten()
+            End Sub)
+        ' The cover sheet with the hand-over certificate, then front and back of the service form.
+        Assert.Equal({"Postübergabeurkunde + Vorblatt", "Post-Zustellungsurkunde", "Post-Zustellungsurkunde"}, Seiten)
+    End Sub
+
+    ''' <summary>Answers the case-number dialog (003 frmDRNr) with the case file and OK.</summary>
+    Private Shared Sub AkteWaehlen(B As Bedienung, A As DRAkte)
+        B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing,
+                 Sub()
+                     Dim F As GV.Funktionen.frmDRNr = B.Fenster(Of GV.Funktionen.frmDRNr)()
+                     Dim DR As GV.wsGVControls.wsDR = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                     DR.DRNr = A.DRNr
+                     F.PerformButtonClick(0)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub VvzPrivat_95111_SpeichertDasVerzeichnisUndDruckt()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Vera Vermögen")
+        Dim Seiten As List(Of String) = Nothing, Zeilen As Integer
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 95111)
+                Dim L As frmList = B.Fenster(Of frmList)()
+                Assert.True(L IsNot Nothing, String.Join(" | ", B.Meldungen))
+                AkteWaehlen(B, A)
+                L.PerformButtonClick(5)                         ' Neu: asks for the case file, then the wizard «VVzNeu»
+                Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                F.Text(3) = "01.02.1980"                        ' Geburtsdatum
+                F.Text(4) = "Bonn"                              ' Geburtsort
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: saves, the list shows it
+                Zeilen = L.ItemsCount
+                ' The print settings (clsVvzPrintAssi) wait for Fertigstellen.
+                B.Danach(Function() B.Fenster(Of frmWSAssistent)()?.FindForm.Text = "Druckeinstellungen",
+                         Sub() B.Fenster(Of frmWSAssistent)().PerformButtonClick(frmWSAssistent.WSButtons.ReadyButton))
+                L.SelectListItem(0)
+                L.PerformButtonClick(99)                        ' Vorschau of the saved draft
+                B.Warte(1000)
+                Seiten = B.Vorschauseiten()
+            End Sub)
+        Assert.Equal(1, Zeilen)
+        Dim Xml As String = File.ReadAllText(Path.Combine(WSStart.App_DataDir, "vvz" & A.Ordinal & ".xml"))
+        Assert.Contains("<Geburtsort>Bonn</Geburtsort>", Xml)
+        Assert.Contains("<DRNr>" & A.DRNr & "</DRNr>", Xml)
+        Dim Text As String = String.Join(vbLf, Seiten)
+        Assert.Contains("Vermögensverzeichnis", Text)
+        Assert.Contains("Verm\'F6gen", Text)                  ' the debtor's name in the RTF of its answer
+    End Sub
+
+    <Fact>
+    Public Sub VvzJuristisch_95300_SpeichertDenEntwurfUndZeigtIhn()
+        Dim A As DRAkte = D.NeueAkte("Finanzamt Köln", "Muster Bau GmbH")
+        Dim Seiten As List(Of String) = Nothing, Zeilen As Integer, Schritte As Integer
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 95300)
+                Dim L As frmList = B.Fenster(Of frmList)()
+                Assert.True(L IsNot Nothing, String.Join(" | ", B.Meldungen))
+                AkteWaehlen(B, A)
+                L.PerformButtonClick(5)                         ' Neu: the case file, then "mark as legal person?" Ja
+                Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                Schritte = F.AnzahlSchritte
+                F.Text(2) = "Köln"                              ' Sitz
+                Do While F.PageNr < Schritte                    ' the question pages from the table VvzJuristisch
+                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                Loop
+                B.Klick(103)                                    ' Vorschau
+                Seiten = B.Vorschauseiten()
+                Steuerelemente(F).OfType(Of Button).First(Function(x) x.Name = "2").PerformClick()    ' Entwurf speichern
+                B.Warte()
+                Zeilen = L.ItemsCount
+            End Sub)
+        Assert.Equal(19, Schritte)                              ' 3 pages, 15 of two questions, Drucken
+        Assert.True(Allgemein.Register.Akte(eSperren.DR2, A.DRNr, False).Juristisch)
+        Assert.Equal(1, Zeilen)
+        Assert.Contains("<Sitz>Köln</Sitz>", File.ReadAllText(Path.Combine(WSStart.App_DataDir, "vvj" & A.Ordinal & ".xml")))
+        Dim Text As String = String.Join(vbLf, Seiten)
+        Assert.Contains("Kraftfahrzeuge der Gesellschaft", Text)
+        Assert.Contains("23bb.", Text)
+        Assert.Contains("Die Vermögensauskunft wird seit 2013 elektronisch erfasst.", Text)
+    End Sub
+
+    <Fact>
+    Public Sub EZustellung_93116_SigniertUndLegtDieNachrichtInsEGVPPostfach()
+        Dim A As DRAkte = D.NeueAkte("Amtsgericht Köln", "Egon Zustell", eSperren.DR1)
+        A.DrittSchuldner(1) = New Adresse With {.Name1 = "Sparkasse KölnBonn", .Strasse = "Hahnenstraße 57", .PLZOrt = "50667 Köln"}
+        Assert.True(A.Schreiben())
+        ' The EGVP client's folders as clsEGVP finds them: the properties file in the user profile,
+        ' the mailbox with its preferences naming the import folder.
+        Dim Client As String = Path.Combine(D.Ordner, "EGVP")
+        Dim Import As String = Path.Combine(Client, "Import")
+        Dim Postfach As String = Path.Combine(Client, "eBO_justiz", "postfach_mailbox_1")
+        Directory.CreateDirectory(Import)
+        Directory.CreateDirectory(Postfach)
+        File.WriteAllText(Path.Combine(Postfach, "pobox.preferences"), "NAME=GV Muster" & vbCrLf & "IMPORT_OUTBOX_FOLDER=" & Import & vbCrLf)
+        Dim Properties As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties")
+        File.WriteAllText(Properties, "osci.folder=" & Client & vbCrLf)
+        ' The message text that the code names, in the text database.
+        Dim T As clsWSRecord = DBs.DBs.Texte.Add()
+        T.Fields(1) = "EZU"
+        T.Fields(2) = "Zustellung Drittschuldner"
+        T.Fields(3) = "anbei erhalten Sie das Schriftstück «ZUSCHRIFTSTUECK» zur Zustellung nach § 193a ZPO."
+        T.Update()
+        ' The document to serve, in the case's documents.
+        Directory.CreateDirectory(A.DocPath)
+        Dim Html As String = Path.Combine(A.DocPath, "Pfueb.html")
+        File.WriteAllText(Html, "<html><body><h1>Pfändungs- und Überweisungsbeschluss</h1></body></html>")
+        Dim Pdf As String = Path.Combine(A.DocPath, "Pfueb.pdf")
+        Assert.True(modPDFHelper.HtmlToPDF(Html, Pdf, True))
+        ' Signing over HTTP, as the options set it, with the service's stand-in.
+        Allgemein.Schalter.SignHTTP = True
+        Dim Port As Integer = StandIn.FreierPort()
+        ' The program's settings: the service's address and the XJustiz version of the messages.
+        File.WriteAllText(Path.Combine(clsCommon.RuntimeDataDir, "GV", "wssettings.ini"), "[URL]" & vbCrLf & "SignLifeCC=http://127.0.0.1:" & Port & vbCrLf &
+                          "[XJustiz]" & vbCrLf & "VersionVesuv=3.6.2" & vbCrLf & "VersionForumstar=3.6.2" & vbCrLf)
+        Try
+            Using Dienst As New StandIn("SignLifeCC", CStr(Port))
+                Bedienung.ImUI(
+                    Sub(B)
+                        B.Starte(New Start_Protokolle, 93116)
+                        Dim L As frmList = B.Fenster(Of frmList)()
+                        Assert.True(L IsNot Nothing, String.Join(" | ", B.Meldungen))
+                        AkteWaehlen(B, A)
+                        L.PerformButtonClick(100)                   ' Neu: the case file, then the wizard
+                        Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                        Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                        ' The file-open dialog: the document's path as file name, then Open.
+                        B.Danach(Function() Application.OpenForms.Cast(Of Form).Any(Function(x) x.Visible AndAlso x.Text = "Wählen Sie ein zuzustellendes Schriftstück aus"),
+                                 Sub()
+                                     Dim X As Form = Application.OpenForms.Cast(Of Form).First(Function(y) y.Text = "Wählen Sie ein zuzustellendes Schriftstück aus")
+                                     Steuerelemente(X).OfType(Of ComboBox).First(Function(c) c.Text <> "*.pdf").Text = Pdf
+                                     Steuerelemente(X).OfType(Of Button).First(Function(c) c.Text = "Open").PerformClick()
+                                 End Sub)
+                        Steuerelemente(F).OfType(Of Button).First(Function(x) x.Name = "6").PerformClick()    ' zuzustellendes Schriftstück
+                        B.Warte()
+                        Steuerelemente(F).OfType(Of CheckBox).First(Function(x) x.Name = "8").Checked = True   ' signieren
+                        F.Text(4) = "safe-sp-1234567890"                ' Safe-ID of the third-party debtor
+                        F.Text(9) = "EZU"                               ' Textkürzel
+                        ' "Schriftstück..." (once the page is complete): the document in 007's PDF view, without Signieren.
+                        Dim Ansicht As Func(Of WSFormUC) = Function() Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).SelectMany(Function(x) x.Controls.OfType(Of WSFormUC)).FirstOrDefault(Function(u) u.GetType.Name = "frmShowURL")
+                        Dim Vorschau As Boolean
+                        B.Danach(Function() Ansicht() IsNot Nothing, Sub()
+                                                                         Vorschau = Ansicht().CommandButton(102) Is Nothing
+                                                                         Ansicht().PerformButtonClick(1)
+                                                                     End Sub)
+                        B.Klick(101)
+                        Assert.True(Vorschau)
+                        B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                        Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
+                        ' Signieren in the PDF view (007 frmShowURL)
+                        B.Danach(Function() Ansicht() IsNot Nothing, Sub() Ansicht().PerformButtonClick(102))
+                        B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: signs, writes the notice, hands the message to EGVP
+                        B.Warte(1000)
+                        Assert.Contains(B.Meldungen, Function(M) M.StartsWith("Die elektronische Zustellung wurde für EGVP bereitgestellt."))
+                    End Sub)
+                Assert.Contains("Pfueb.pdf", Dienst.Protokoll)
+            End Using
+            ' One message folder in the client's import folder: the signed document, the notice and the XJustiz message.
+            Dim Nachricht As String = Assert.Single(Directory.GetDirectories(Path.Combine(Import, "Nachrichten")))
+            Dim Anlagen As String = Path.Combine(Nachricht, "attachments")
+            Assert.True(File.Exists(Path.Combine(Anlagen, "Pfueb-signed.pdf")))
+            Assert.True(File.Exists(Path.Combine(Anlagen, "DRI-" & A.DRNr & "_E-ZU.pdf")))
+            Dim XJustiz As String = File.ReadAllText(Path.Combine(Anlagen, "xjustiz_nachricht.xml"))
+            Assert.Contains("<nachricht.gds.uebermittlungSchriftgutobjekte.0005005", XJustiz)
+            Assert.Contains("<dateiname>Pfueb-signed.pdf</dateiname>", XJustiz)
+            Assert.Contains("<Empfaengerkennung>safe-sp-1234567890</Empfaengerkennung>", File.ReadAllText(Path.Combine(Nachricht, "nachricht.xml")))
+            Assert.Contains(Vorgaenge(A), Function(V) V.StartsWith("E-ZU ("))
+        Finally
+            File.Delete(Properties)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PersZU_93089_OeffnetImBereichsmodusUndBehaeltDieDruckeraufteilung()
+        Dim Modus As Boolean, Aufteilung As Integer
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93089)
+                Dim F As WSFormUC = B.Fenster(Of GV.Protokolle.frmPersZU)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                Modus = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single.VonBisMode
+                Dim Drucker As WsPrinter = Steuerelemente(F).OfType(Of WsPrinter).Single
+                Drucker.SplitterDistance += 25
+                Aufteilung = Drucker.SplitterDistance
+                F.Schliessen()                                  ' Unload keeps the printer panel's layout
+                B.Warte()
+            End Sub)
+        Assert.True(Modus)                                      ' the case number as a range (von - bis)
+        Assert.Equal(CStr(Aufteilung), clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, "GV\Pers.-ZU", "Splitterdistance"))
+    End Sub
+
 End Class
