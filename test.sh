@@ -14,6 +14,11 @@ fi
 if ! ldconfig -p | grep -q libsqlcipher.so.0; then
   apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq libsqlcipher0 >/dev/null
 fi
+# The README's start command runs the program in the German locale (dates, umlauts in the case data).
+if ! locale -a 2>/dev/null | grep -qi '^de_DE.utf-\?8$'; then
+  command -v locale-gen >/dev/null || { apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq locales >/dev/null; }
+  sed -i 's/^# *de_DE.UTF-8 UTF-8/de_DE.UTF-8 UTF-8/' /etc/locale.gen && locale-gen >/dev/null
+fi
 # The help, homepage and privacy entries hand their address to the desktop's browser through xdg-open.
 command -v xdg-open >/dev/null || { apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq xdg-utils >/dev/null; }
 # The printed pages are read back with pdfinfo/pdftotext.
@@ -28,5 +33,12 @@ cp -r "$packages/xunit.runner.console/2.9.3/tools/net48/." out/runner/
 export MONO_IOMAP=all
 # The tests get a home of their own: the program keeps its settings in ~/.mono/registry.
 rm -rf out/testhome && mkdir -p out/testhome
-HOME="$PWD/out/testhome" xvfb-run -a mono out/runner/xunit.console.exe \
-  tests/*/bin/*.Tests.dll -noshadow -parallel none -xml out/tests.xml
+# One runner a test project, each with a time limit: a window left open by a failed test can keep the
+# runner from ending, and must not cost the other projects their results (out/tests-<project>.xml).
+rm -f out/tests-*.xml
+rc=0
+for dll in tests/*/bin/*.Tests.dll; do
+  HOME="$PWD/out/testhome" timeout 1200 xvfb-run -a mono out/runner/xunit.console.exe \
+    "$dll" -noshadow -parallel none -xml "out/tests-$(basename "$dll" .dll).xml" || rc=1
+done
+exit $rc
