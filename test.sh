@@ -10,10 +10,6 @@ fi
 if ! command -v lpadmin >/dev/null; then
   apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq cups printer-driver-cups-pdf >/dev/null
 fi
-# wssql.db3 carries a password: Mono.Data.Sqlite is mapped to SQLCipher's libsqlite (libsqlcipher0).
-if ! ldconfig -p | grep -q libsqlcipher.so.0; then
-  apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq libsqlcipher0 >/dev/null
-fi
 # The README's start command runs the program in the German locale (dates, umlauts in the case data).
 if ! locale -a 2>/dev/null | grep -qi '^de_DE.utf-\?8$'; then
   command -v locale-gen >/dev/null || { apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq locales >/dev/null; }
@@ -26,6 +22,7 @@ command -v pdftotext >/dev/null || { apt-get update -qq && DEBIAN_FRONTEND=nonin
 pgrep -x cupsd >/dev/null || { /usr/sbin/cupsd; for i in 1 2 3 4 5; do lpstat -r >/dev/null 2>&1 && break; sleep 1; done; }
 lpstat -p CUPS-PDF >/dev/null 2>&1 || { lpadmin -p CUPS-PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null && lpadmin -d CUPS-PDF; }
 bash stubs/Win32Native/build.sh
+bash stubs/SQLiteKey/build.sh
 dotnet build Workshop.sln -nologo -v q
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 mkdir -p out/runner

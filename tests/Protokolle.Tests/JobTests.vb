@@ -325,15 +325,16 @@ Public Class JobTests
                 B.Warte()
                 Dim L As ListBox = Steuerelemente(F).OfType(Of ListBox).First(Function(x) x.Name = "lstFormulare")
                 L.SelectedIndex = 0                             ' Post-Zustellungsurkunde
-                For Each Seite As String In {"chkVorderseite", "chkRueckseite", "chkUebergabe", "chkVorblatt"}
+                For Each Seite As String In {"chkVorderseite", "chkRueckseite", "chkUebergabe", "chkVorblatt", "chk2Urkunden"}
                     Steuerelemente(F).OfType(Of CheckBox).First(Function(x) x.Name = Seite).Checked = True
                 Next
                 F.PerformButtonClick(2)                         ' Vorschau
                 B.Warte()
                 Seiten = B.Vorschauseiten()
             End Sub)
-        ' The cover sheet with the hand-over certificate, then front and back of the service form.
-        Assert.Equal({"Postübergabeurkunde + Vorblatt", "Post-Zustellungsurkunde", "Post-Zustellungsurkunde"}, Seiten)
+        ' Simplex (the printer's setting as new) with two certificates: the hand-over certificate and the cover
+        ' sheet each as a job of its own, then front and back of the service form.
+        Assert.Equal({"Postübergabeurkunden", "Vorblatt zur Post-ZU", "Post-Zustellungsurkunde", "Post-Zustellungsurkunde"}, Seiten)
     End Sub
 
     ''' <summary>Answers the case-number dialog (003 frmDRNr) with the case file and OK.</summary>

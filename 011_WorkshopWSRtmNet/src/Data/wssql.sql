@@ -2,9 +2,6 @@
 -- this script where the program fetches or creates it (011 WSAllgemeinCode.CreateDBFromScript).
 -- Tables and columns as the program's queries and readers use them; rows only where a job needs them.
 
--- FordGemeinsam opens the file with its password: the new file gets it as its key (SQLCipher).
-PRAGMA key = '<DB_PASSWORD>';
-
 BEGIN;
 
 -- wssql.db3 (018 FordGemeinsam.OpenFordDB): claim-statement overlays, label strings, and the database files
