@@ -136,8 +136,8 @@ Public Class Bedienung
             SchrittFehler = ex
         End Try
         For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
-            ' A progress dialog (with its bar) is left alone: it closes itself.
-            If (F.GetType.FullName.Contains("TaskDialog") OrElse F.GetType.Name.Contains("MessageBox")) AndAlso F.Visible AndAlso Not Alle(F).OfType(Of ProgressBar).Any Then
+            ' A progress dialog (with its bar shown) is left alone: it closes itself.
+            If (F.GetType.FullName.Contains("TaskDialog") OrElse F.GetType.Name.Contains("MessageBox")) AndAlso F.Visible AndAlso Not Alle(F).OfType(Of ProgressBar).Any(Function(P) P.Visible) Then
                 Meldungen.Add(String.Join(" ", Texte(F)))
                 If Len(Environment.GetEnvironmentVariable("DR_TESTS_TEXT")) > 0 Then Console.WriteLine("Meldung: " & Meldungen.Last)
                 Dim Knoepfe = F.Controls.OfType(Of Button).ToList

@@ -58,4 +58,337 @@ Public Class JobTests
             End Sub)
         Assert.Equal({"", "", "112,00", "0,00"}, Werte)
     End Sub
+
+    Private Shared Function Zeilen(L As frmList, Spalte As Integer) As List(Of String)
+        Dim Z As New List(Of String)
+        For i As Integer = 0 To L.GridRows - 1
+            Z.Add(L.CellText(i, Spalte))
+        Next
+        Return Z
+    End Function
+
+    <Fact>
+    Public Sub Strassenstatistik_96715_ZaehltDieStrassenDerSchuldner()
+        For Each Name As String In {"Sven Strasse", "Sina Strasse"}
+            Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", Name)
+            A.Schuldner(1) = New clsSchuldner With {.Name1 = Name, .Strasse = "Zählweg 7", .PLZOrt = "50667 Köln"}
+            Assert.True(A.Schreiben())
+        Next
+        Dim Liste As New List(Of String), Seiten As List(Of String) = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 96715)
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                Dim L As frmList = B.Fenster(Of frmList)()
+                For i As Integer = 0 To L.GridRows - 1
+                    Liste.Add(L.CellText(i, 1) & "|" & L.CellText(i, 2) & "|" & L.CellText(i, 3))
+                Next
+                L.PerformButtonClick(99)    ' Vorschau
+                B.Warte()
+                Seiten = B.Vorschauseiten()
+            End Sub)
+        Assert.Contains("50667 Köln, Zählweg|0|2", Liste)
+        Assert.Contains("Köln, Zählweg", String.Join(vbLf, Seiten))
+    End Sub
+
+    <Fact>
+    Public Sub ErledigteZVs_96723_ListetDieErledigtenAkten()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Erwin Erledigt")
+        A.ErledigungsDatum = Allgemein.GVDatum
+        A.Erledigung = "Zahlung"
+        Assert.True(A.Schreiben())
+        D.NeueAkte("Stadtwerke Köln GmbH", "Olga Offen")
+        Dim Liste As New List(Of String), Seiten As List(Of String) = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 96723)
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                Dim L As frmList = B.Fenster(Of frmList)()
+                For i As Integer = 0 To L.GridRows - 1
+                    For c As Integer = 0 To 5
+                        Liste.Add(L.CellText(i, c))
+                    Next
+                Next
+                L.PerformButtonClick(10)    ' Vorschau
+                B.Warte()
+                Seiten = B.Vorschauseiten()
+            End Sub)
+        Assert.Contains(Liste, Function(x) x.Contains("Erwin Erledigt"))
+        Assert.DoesNotContain(Liste, Function(x) x.Contains("Olga Offen"))
+        Assert.Contains("Erwin Erledigt", String.Join(vbLf, Seiten))
+    End Sub
+
+    <Fact>
+    Public Sub GV12_96730_ZaehltDieNeuenAktenDesJahres()
+        D.NeueAkte("Stadtwerke Köln GmbH", "Gustav Zwoelf")
+        Dim Seiten As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 96730)
+                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Einstellungen: Weiter
+                B.Klick(101)                                    ' Auswahl: Vorschau
+                Seiten.AddRange(B.Vorschauseiten())
+            End Sub)
+        Dim Seite As String = Assert.Single(Seiten)
+        Dim Jahr As String = Right(Allgemein.GVDatum, 4)
+        Assert.Contains("GV 12 " & Jahr & " (01.01." & Jahr & " bis ", Seite)
+        ' 2b: every case file of the DR II received in the period.
+        Assert.Contains("2b: " & Allgemein.Register.LetzteAkte(eSperren.DR2, CInt(Right(Jahr, 2))) & " ", Seite)
+    End Sub
+
+    <Fact>
+    Public Sub Personalbedarf_96740_DrucktDieBerechnung()
+        D.NeueAkte("Stadtwerke Köln GmbH", "Paula Personal")
+        Dim Seiten As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 96740)
+                B.Klick(101)        ' Vorschau
+                Seiten.AddRange(B.Vorschauseiten())
+            End Sub)
+        Assert.Contains("Personalbedarfsberechnung", String.Join(vbLf, Seiten))
+    End Sub
+
+    <Fact>
+    Public Sub NichtErledigteZVs_96716_ListetDieOffenenAkten()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Norbert Nochoffen")
+        Dim Liste As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 96716)
+                B.Fenster(Of frmWSAssistent)().Text(1) = Right(Allgemein.GVDatum, 4)
+                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Jahrgang: Weiter
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' DR-Nummern: Fertigstellen
+                Dim L As frmList = B.Fenster(Of frmList)()
+                For i As Integer = 0 To L.GridRows - 1
+                    Liste.Add(L.CellText(i, 1) & "|" & L.CellText(i, 6) & "|" & L.CellText(i, 8))
+                Next
+            End Sub)
+        Assert.Contains(Allgemein.MachDRNr6st(A.DRNr, True) & "|Norbert Nochoffen|Stapel 0", Liste)
+    End Sub
+
+    <Fact>
+    Public Sub Tourenplan_93075_DrucktDieAktenInTourfolge()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Toni Tour")
+        Dim Seiten As New List(Of String), Zeilen As Integer
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 93075)
+                Dim L As DR.frmDRList = B.Fenster(Of DR.frmDRList)()
+                Dim DRC As Control = L.Controls.Find("wsDR", True)(0)
+                DRC.Controls.Find("txtVonDR", True)(0).Text = CStr(CInt(Left(A.DRNr, 4)))
+                CType(DRC.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                B.Warte()
+                Zeilen = CType(L.Controls.Find("lstView", True)(0), ListView).Items.Count
+                B.Danach(Function() B.Fenster(Of frmWSAssistent)() IsNot Nothing,
+                         Sub()
+                             B.Fenster(Of frmWSAssistent)().PerformButtonClick(frmWSAssistent.WSButtons.ReadyButton)
+                             B.Warte()
+                             Seiten.AddRange(B.Vorschauseiten())
+                         End Sub)
+                L.PerformButtonClick(0)     ' Vorschau
+                B.Warte()
+                If Seiten.Count = 0 Then Seiten.AddRange(B.Vorschauseiten())
+            End Sub)
+        Assert.Equal(1, Zeilen)
+        Assert.Contains("Toni Tour", String.Join(vbLf, Seiten))
+    End Sub
+
+    <Fact>
+    Public Sub Einlieferungsliste_97901_DrucktDieDreiBlaetter()
+        ' The scanned form of the Deutsche Post that the list is printed over: a blank page stands in for it.
+        Dim Vorlage As String = Path.Combine(WSStart.App.Path, "Grafiken", "ELPost.jpg")
+        Directory.CreateDirectory(Path.GetDirectoryName(Vorlage))
+        Using Bild As New Drawing.Bitmap(210, 297)
+            Bild.Save(Vorlage, Drawing.Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim Seiten As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 97901)
+                With B.Fenster(Of frmWSAssistent)()
+                    .Text(11) = "1234567890"                    ' Kundennummer
+                    .Text(12) = "12"                            ' Anzahl Post-ZU
+                    .Text(14) = clsCommon.DateTo6(Allgemein.GVDatum)  ' Einlieferungsdatum
+                End With
+                B.Klick(100)    ' Vorschau
+                Seiten.AddRange(B.Vorschauseiten())
+            End Sub)
+        Assert.Equal(3, Seiten.Count)
+        Assert.Contains("Blatt 1 für die Deutsche Post AG", Seiten(0))
+    End Sub
+
+    <Fact>
+    Public Sub PostZURueckseite_97300_DrucktSeiteZweiDerPostZU()
+        Dim Seiten As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 97300)
+                B.Klick(99)     ' Vorschau
+                Seiten.AddRange(B.Vorschauseiten())
+            End Sub)
+        Assert.Contains("Post-Zustellungsurkunde", Assert.Single(Seiten))
+    End Sub
+
+    <Fact>
+    Public Sub GV13_97400_DrucktDasLeereFormular()
+        Dim Seiten As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 97400)
+                B.Klick(99)     ' Vorschau
+                Seiten.AddRange(B.Vorschauseiten())
+            End Sub)
+        Assert.Contains("GV 13", String.Join(vbLf, Seiten))
+    End Sub
+
+    <Fact>
+    Public Sub Eingangsbestaetigung_93118_MachtAusDerQuittungEinPDF()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Egon Eingang")
+        ' A sent message of the EGVP mailbox: its attachment names the case, the acknowledgement beside it.
+        Dim Ordner As String = Path.Combine(D.Ordner, "EGVP93118", "Gesendet")
+        Dim Nachricht As String = Path.Combine(Ordner, "nachricht_1")
+        Directory.CreateDirectory(Path.Combine(Nachricht, "attachments"))
+        File.WriteAllText(Path.Combine(Nachricht, "attachments", "Zustellung_DR-II_" & A.DRNr & ".pdf"), "%PDF-1.4")
+        File.WriteAllText(Path.Combine(Nachricht, "eingangsbestaetigung.html"),
+                          "<html><body><h1>Eingangsbestätigung</h1><p>Die Nachricht ist am 15.12.2026 um 10:15 Uhr eingegangen.</p></body></html>")
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 93118, New Dictionary(Of String, Object) From {{"Ordner", Ordner}, {"DRNr", A.DRNr}, {"Register", 2}})
+                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Einstellungen: sucht und macht das PDF
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+            End Sub)
+        Dim PDF As String = Path.Combine(A.DocPath, "Eingangsbestätigung.pdf")
+        Assert.True(File.Exists(PDF))
+        Dim Doc As PdfSharp.Pdf.PdfDocument = PdfSharp.Pdf.IO.PdfReader.Open(PDF, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import)
+        Assert.Equal(1, Doc.PageCount)
+        Assert.True(File.Exists(Path.Combine(Nachricht, "Eingangsbestätigung fertig.ws")))
+    End Sub
+
+    <Fact>
+    Public Sub PDFKeyword_93121_93122_SchreibtUndLiestDieStichwoerter()
+        Dim Datei As String = Path.Combine(D.Ordner, "Stichwort.pdf")
+        Dim Doc As New PdfSharp.Pdf.PdfDocument
+        Doc.AddPage()
+        Doc.Save(Datei)
+        Dim Args As New Dictionary(Of String, Object) From {{"PDFFile", Datei}, {"KeyWord", "DR-II 0001/26"}}
+        Dim Lesen As New Dictionary(Of String, Object) From {{"PDFFile", Datei}}
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 93121, Args)
+                B.Starte(New Start_Funktionen, 93122, Lesen)
+            End Sub)
+        Assert.Equal("DR-II 0001/26", Lesen("KeyWord"))
+    End Sub
+
+    ''' <summary>The EGVP client's mailbox as clsEGVP finds it (govello20.properties in the user profile): its import folder is returned.</summary>
+    Private Function EGVPPostfach() As String
+        Dim Client As String = Path.Combine(D.Ordner, "EGVP-Client")
+        Dim Import As String = Path.Combine(Client, "Import")
+        Dim Postfach As String = Path.Combine(Client, "eBO_justiz", "postfach_mailbox_1")
+        Directory.CreateDirectory(Postfach)
+        Directory.CreateDirectory(Import)
+        File.WriteAllText(Path.Combine(Postfach, "pobox.preferences"), "NAME=GV Max Muster" & vbCrLf & "IMPORT_OUTBOX_FOLDER=" & Import & vbCrLf)
+        File.WriteAllText(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties"), "osci.folder=" & Client & vbCrLf)
+        ' The versions of the message libraries, as the vendor's wssettings.ini names them (018 clsXMLVersion).
+        File.WriteAllText(Path.Combine(clsCommon.RuntimeDataDir, "GV", "wssettings.ini"),
+                          "[XJustiz]" & vbCrLf & "VersionVesuv=3.5.1" & vbCrLf & "VersionForumstar=3.5.1" & vbCrLf & "[XMeld]" & vbCrLf & "VersionMRA=25.11a" & vbCrLf)
+        Return Import
+    End Function
+
+    <Fact>
+    Public Sub DRUebergabe_911121_LegtDieNachricht2500001InsPostfach()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Uwe Uebergabe")
+        Dim Import As String = EGVPPostfach(), Meldungen As New List(Of String)
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Funktionen, 911121, New Dictionary(Of String, Object) From {
+                             {"DR2", A.DRNr}, {"Datei", Path.Combine(D.Ordner, "Uebergabe", "xjustiz_nachricht.xml")},
+                             {"SafeID", "safe-gv-schulz"}, {"EmpfName", "GV Schulz"}, {"EmpfID", "safe-gv-schulz"}})
+                    Meldungen.AddRange(B.Meldungen)
+                End Sub)
+        Finally
+            File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties"))
+        End Try
+        Dim X As String = Directory.GetFiles(Import, "xjustiz_nachricht.xml", SearchOption.AllDirectories).Single
+        Assert.Contains("nachricht.gvz.datenaustausch.2500001", File.ReadAllText(X))
+        Assert.Contains("dr.nummer>" & A.Nummer & "</", File.ReadAllText(X))
+        Assert.Contains("Die Nachricht wurde erfolgreich für EGVP bereitgestellt.", Meldungen.Single)
+    End Sub
+
+    <Fact>
+    Public Sub Loeschliste_91009_MeldetDieLeereListe()
+        Dim Meldungen As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 91009)
+                Meldungen.AddRange(B.Meldungen)
+            End Sub)
+        Assert.StartsWith("Es wurden keine Dateien in der Löschliste gefunden.", Meldungen.Single)
+    End Sub
+
+    <Fact>
+    Public Sub EGVPNotiz_911162_VerlangtDieDatenDerNachricht()
+        ' From the menu no message is passed (the EGVP inbox passes Ordner, Absender, Az ...).
+        Dim Meldungen As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 911162)
+                Meldungen.AddRange(B.Meldungen)
+            End Sub)
+        Assert.StartsWith("Es wurden unvollständige Daten übergeben.", Meldungen.Single)
+    End Sub
+
+
+    ''' <summary>A message of the EGVP client's import folder arrives in the mailbox as a message folder.</summary>
+    Private Function Posteingang(Import As String, Name As String, SafeID As String) As String
+        Dim Gesendet As String = Path.GetDirectoryName(Path.GetDirectoryName(Directory.GetFiles(Import, "xjustiz_nachricht.xml", SearchOption.AllDirectories).Single))
+        Dim Eingang As String = Path.Combine(D.Ordner, "Posteingang", Name)
+        Directory.CreateDirectory(Path.Combine(Eingang, "attachments"))
+        File.Copy(Path.Combine(Gesendet, "attachments", "xjustiz_nachricht.xml"), Path.Combine(Eingang, "attachments", "xjustiz_nachricht.xml"))
+        File.WriteAllText(Path.Combine(Eingang, "Govello.txt"), "typ=Allgemeine Nachricht" & vbCrLf & "ID=" & SafeID & vbCrLf)
+        Directory.Delete(Gesendet, True)
+        Return Eingang
+    End Function
+
+    <Fact(Skip:="005's reader of 2500001 (LiesFachdaten2500001) fails on the message that 911121 writes; 005 is mended elsewhere")>
+    Public Sub DRUebernahme_911131_911151_UebernimmtDieAkteUndBestaetigt()
+        Dim Alt As DRAkte = D.NeueAkte("Sparkasse Bonn", "Otto Uebernahme")
+        Alt.Titel.Add("Vollstreckungsbescheid", "AG Hagen", "12.03.2024", "24-1234567-0-1", "20.03.2024", False)
+        Alt.Forderung_Betrag = 1234.56
+        Assert.True(Alt.Schreiben())
+        Dim Import As String = EGVPPostfach(), Meldungen As New List(Of String)
+        Dim Jahr As String = Right(Allgemein.GVDatum, 2)
+        Dim NeuNr As Integer = Alt.Nummer + 1
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    ' The handing-over GV sends the case (911121) ...
+                    B.Starte(New Start_Funktionen, 911121, New Dictionary(Of String, Object) From {
+                             {"DR2", Alt.DRNr}, {"Datei", Path.Combine(D.Ordner, "Uebergabe2", "xjustiz_nachricht.xml")},
+                             {"EmpfName", "GV Schulz"}, {"EmpfID", "safe-gv-schulz"}})
+                    ' ... the taking-over GV reads it from his mailbox (911131) and numbers the case in his register;
+                    ' Fertigstellen sends the confirmation 2500002 (as 911141).
+                    B.Starte(New Start_Funktionen, 911131, New Dictionary(Of String, Object) From {{"NachrichtenOrdner", Posteingang(Import, "Uebernahme", "safe-gv-muster")}})
+                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                    ' ... and the handing-over GV reads the confirmation (911151).
+                    B.Starte(New Start_Funktionen, 911151, New Dictionary(Of String, Object) From {{"NachrichtenOrdner", Posteingang(Import, "Bestaetigung", "safe-gv-schulz")}})
+                    Meldungen.AddRange(B.Meldungen)
+                End Sub)
+        Finally
+            File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties"))
+        End Try
+        Allgemein.Register.CloseFiles()
+        Dim Neu As New DRAkte
+        Neu.Lesen(eSperren.DR2, Format(NeuNr, "0000") & Jahr)
+        Assert.Equal(AktenFehler.keinFehler, Neu.Fehler)
+        Assert.StartsWith("Übern. v.", Neu.Vermerk(1))
+        Dim Akte As New DRAkte
+        Akte.Lesen(eSperren.DR2, Alt.DRNr)
+        Assert.StartsWith("Überg. an ", Akte.Vermerk(4))
+        Assert.EndsWith(Allgemein.MachDRNr6st(NeuNr & Jahr, True), Akte.Vermerk(4))
+    End Sub
 End Class

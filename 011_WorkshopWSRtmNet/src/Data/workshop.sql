@@ -863,4 +863,25 @@ INSERT INTO Statistik2025 (ID, Nr, Titel, Reihenfolge, [Key]) VALUES (54, '560',
 INSERT INTO Statistik2025 (ID, Nr, Titel, Reihenfolge, [Key]) VALUES (55, '9000', 'Irriger Eintrag', 55, 9000);
 INSERT INTO Statistik2025 (ID, Nr, Titel, Reihenfolge, [Key]) VALUES (56, '9010', 'Abgegeben', 56, 9010);
 INSERT INTO Statistik2025 (ID, Nr, Titel, Reihenfolge, [Key]) VALUES (57, '9020', 'Vorgetragen', 57, 9020);
+-- 003 96730 GV 12 (2025): the counts of the indicators that clsGV12 sets as variables, one line a group.
+INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (4330, 'GV 12 (2025)', '+000+000014001GV 12 «JAHRGANG» («ZEITRAUM»)
++012+000010000Kennziffern 2a: «2A»  2b: «2B»  2c: «2C»  2d: «2D»
++018+000010000Kennziffern 3a: «3A»  3b: «3B»  3c: «3C»  3d: «3D»  3e: «3E»  3f: «3F»  3g: «3G»  3h: «3H»  3i: «3I»
++024+000010000Kennziffern 4a: «4A»  4b: «4B»  4c: «4C»
++030+000010000Kennziffern 5a: «5A»  5b: «5B»  5c: «5C»  5d: «5D»  5e: «5E»
++036+000010000Kennziffern 6a: «6A»  6b: «6B»  7a: «7A»  7b: «7B»  7c: «7C»  7d: «7D»
++042+000010000Kennziffern 8a: «8A»  8b: «8B»  9a: «9A»  9b: «9B»
++054+000010000Gedruckt am «DRUCKDATUM»');
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (4330, 433, 4330, 1, 20, 20);
+-- 003 96716 nicht erledigte ZVs: the names of the case file stacks (018 Allgemein.StapelNamen writes them to Stapel.dat; stack n is line n + 1).
+INSERT INTO Setup (ID, Dateiname, Inhalt) VALUES (9716, 'Stapel.dat', 'Stapel 0
+Stapel 1
+Stapel 2
+Stapel 3
+Stapel 4
+Stapel 5
+Stapel 6
+Stapel 7
+Stapel 8
+Stapel 9');
 COMMIT;
