@@ -474,8 +474,9 @@ Partial Public Class clsZahlungsverkehr
                 InitAssiVars = False
             End If
         End If
-        ' A storage path that does not exist is cleared so later steps see no path.
-        If Not clsRtm.PathExists(UCase(mSpeicherort), False, Nothing) Then mSpeicherort = Nothing
+        ' A storage path that does not exist is cleared so later steps see no path. It is looked
+        ' up in its own case, as paths may be case-sensitive.
+        If Not clsRtm.PathExists(mSpeicherort, False, Nothing) Then mSpeicherort = Nothing
     End Function
 
     ''' <summary>

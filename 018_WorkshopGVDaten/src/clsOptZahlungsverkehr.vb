@@ -109,9 +109,10 @@ Public Class clsOptZahlungsverkehr : Inherits WSDispose
     End Property
     Public Property Speicherort(Ueberweisungen As Boolean) As String
         Get
-            ' Returned in upper case and trimmed. Migration stores it in upper case without
+            ' Returned trimmed, in the case it is stored in: where paths are case-sensitive an
+            ' upper-cased folder is another one. Migration stores it in upper case without
             ' trimming, and the setter stores the value exactly as passed.
-            Dim tmp As String = UCase(RegLesen(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Speicherort"))
+            Dim tmp As String = RegLesen(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Speicherort")
             If Len(tmp) = 0 Then
                 If Ueberweisungen Then
                     tmp = UCase(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "UESpeicherort"))
@@ -122,7 +123,7 @@ Public Class clsOptZahlungsverkehr : Inherits WSDispose
                 End If
                 RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Speicherort", UCase(tmp))
             End If
-            Return UCase(Trim(tmp))
+            Return Trim(tmp)
         End Get
         Set(value As String)
             RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, GibRegKey(Ueberweisungen), "Speicherort", value)

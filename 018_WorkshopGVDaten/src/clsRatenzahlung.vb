@@ -11,8 +11,11 @@ Public Class clsRatenzahlung
     Friend Sub New(ByVal Parent As clsAlleErweiterungen)
         MyBase.New(Parent, Enums.AkteErweiterung.erwRATENZAHLUNG)
         ' Uses the stored balance if there is one. Otherwise it builds one from the stored
-        ' content, so Saldo is never Nothing after construction.
-        Dim mvarZahlung As BasisErwSatz = If(FindItem(1), New clsRTZSaldo(Me, 1, Inhalt))
+        ' content, or from eight empty fields where the file has none yet, so Saldo is never
+        ' Nothing after construction.
+        Dim mvarZahlung As BasisErwSatz = FindItem(1)
+        If mvarZahlung Is Nothing AndAlso Inhalt Is Nothing Then ReDim Inhalt(7)
+        If mvarZahlung Is Nothing Then mvarZahlung = New clsRTZSaldo(Me, 1, Inhalt)
         mRTZSaldo = CType(mvarZahlung, clsRTZSaldo)
     End Sub
 

@@ -44,10 +44,10 @@ Public Class Bedienung
         If Fehler IsNot Nothing Then Throw New Exception(Fehler.Message, Fehler)
     End Sub
 
-    Public Function Starte(ID As Integer, Optional Args As Dictionary(Of String, Object) = Nothing) As iWSComponent
+    Public Function Starte(ID As Integer, Optional Args As Dictionary(Of String, Object) = Nothing, Optional Plugin As Plugins.iWSApplicationPlugin = Nothing) As iWSComponent
         Dim Item As New ProgItem(ID)
         If Args Is Nothing Then Args = New Dictionary(Of String, Object)
-        Dim K As iWSComponent = New Start_KB().GetMenuComponent(Item, Args)
+        Dim K As iWSComponent = If(Plugin, New Start_KB()).GetMenuComponent(Item, Args)
         Assert.NotNull(K)
         K.Go(New GoParams(Item, Args, Item.MDIChild, Item.Owner, Item.Icon, Nothing))
         Warte()
@@ -122,8 +122,8 @@ Public Class Bedienung
     Private Sub Beantworte(sender As Object, e As EventArgs)
         For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
             ' A progress display (clsProgress) is left alone: it closes itself when the work is done.
-            If F.GetType.FullName.Contains("TaskDialog") AndAlso F.Visible AndAlso Not Texte(F).Any(Function(T) T.StartsWith("Ich bearbeite")) Then
-                Meldungen.Add(String.Join(" ", Texte(F)))
+            If (F.GetType.FullName.Contains("TaskDialog") OrElse F.GetType.Name = "MessageBoxForm") AndAlso F.Visible AndAlso Not Texte(F).Any(Function(T) T.StartsWith("Ich bearbeite")) Then
+                Meldungen.Add(String.Join(" ", Texte(F)) & If(F.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(F), ""))
                 Dim Knoepfe = F.Controls.OfType(Of Button).ToList
                 Dim K As Button = If(Knoepfe.FirstOrDefault(Function(x) x.Text = Antwort), If(Knoepfe.FirstOrDefault(Function(x) x.Text = "OK"), Knoepfe.FirstOrDefault))
                 If K IsNot Nothing Then F.BeginInvoke(New MethodInvoker(AddressOf K.PerformClick))

@@ -95,6 +95,34 @@ Public Class Datenbereich
         End Get
     End Property
 
+    ''' <summary>The court's cash office with its bank account, as the settlement settings (Abrechnung) hold it.</summary>
+    Public Sub GerichtskasseEintragen()
+        With Allgemein.Abrechnung
+            .Item(eAbrechnung.abrADRESSEGKASSE) = "Landeshauptkasse NRW"
+            .Item(eAbrechnung.abrADRESSEGKASSESTRASSE) = "Lindenstraße 2"
+            .Item(eAbrechnung.abrADRESSEGKASSEPLZORT) = "40233 Düsseldorf"
+            .Item(eAbrechnung.abrADRESSEGKASSEBANK) = "Deutsche Bundesbank"
+            .Item(eAbrechnung.abrADRESSEGKASSEKONTO) = "DE86300000000030001500"
+            .Item(eAbrechnung.abrADRESSEGKASSEBLZ) = "MARKDEF1300"
+            .Item(eAbrechnung.abrKASSENZEICHEN) = "4711"
+            .Commit()
+        End With
+    End Sub
+
+    ''' <summary>The GV's office account in the user master and a folder for the SEPA files, as the settings hold them; returns the folder.</summary>
+    Public Function SEPAEinrichten() As String
+        Allgemein.Anwender(1) = "Hans Vollstrecker"
+        Allgemein.Anwender(13) = "Sparkasse KölnBonn"
+        Allgemein.Anwender(15) = "DE37370501980001234567"
+        Allgemein.Anwender(16) = "COLSDE33XXX"
+        Allgemein.Anwender.Commit()
+        Allgemein.Schalter.DTASeparat = True
+        Dim Ziel As String = Path.Combine(Ordner, "SEPA")
+        Directory.CreateDirectory(Ziel)
+        Allgemein.Options.Zahlungsverkehr.Speicherort(True) = Ziel
+        Return Ziel
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Allgemein.CloseAll()
         If Directory.Exists(Ordner) Then Directory.Delete(Ordner, True)

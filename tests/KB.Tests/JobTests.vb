@@ -82,7 +82,7 @@ Public Class JobTests
                 B.Fenster(Of frmWSAssistent)().Text(4) = Akte.DRNr        ' Suche nach DR-Nummer
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)
                 Dim Liste As frmList = B.Fenster(Of frmList)()
-                Assert.NotNull(Liste)
+                Assert.True(Liste IsNot Nothing, String.Join(" / ", B.Meldungen))
                 For Z As Integer = 0 To Liste.AnzahlEintraege - 1
                     Treffer.Add(String.Join(";", Liste.GibDatensatz(Z)))
                 Next
@@ -217,6 +217,311 @@ Public Class JobTests
         Assert.Equal(Offen, Neu.Count)
         Assert.Equal(80.0, Neu.Buchung(Offen).Eingang)
         Assert.Equal("aus Nr. " & Alt & " Vorjahr", Neu.Buchung(Offen).Vermerk)
+    End Sub
+
+    <Fact>
+    Public Sub Vorablieferung_92104()
+        Dim Akte As DRAkte = D.NeueAkte("Landeskasse NRW", "Olaf Kern", "Zeughausstraße 2", "50667 Köln")
+        D.BucheKB2(Akte, 120, 40, 80)
+        D.GerichtskasseEintragen()
+        Dim Vorschlag As Double = Allgemein.KB2.Abzuliefern
+        Dim Ueberweisungen As Integer = Allgemein.Ueberweisungen.Count
+        Dim Vorab As Double = Allgemein.KB2.Vorablieferungen.Summe(2)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92104)
+                Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.Equal(Vorschlag, clsRtm.WSVal(A.Result(1)), 2)
+                A.Text(Element(A, "Ersatzbeleg drucken")) = "0"
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        ' One transfer to the court's cash office and one advance delivery of the amount proposed.
+        Assert.Equal(Ueberweisungen + 1, Allgemein.Ueberweisungen.Count)
+        Assert.Equal(Vorab + Vorschlag, Allgemein.KB2.Vorablieferungen.Summe(2), 2)
+        Assert.Equal(0.0, Allgemein.KB2.Abzuliefern, 2)
+    End Sub
+
+    <Fact>
+    Public Sub KorrekturJahrestabelle_92103()
+        Allgemein.KB2.Jahreswert(eMonat.Februar, eJahreswert.Gebuehren) = 77.5
+        Allgemein.KB2.Commit()
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92103)
+                Dim F As frmIOM = B.Fenster(Of frmIOM)()
+                Assert.NotNull(F)
+                ' January is shown first; a value typed there is kept when February is chosen.
+                F.IO(3).Text = clsRtm.WSStr(250, 2)
+                Alle(Of RadioButton)(F).First(Function(R) R.Text = clsCommon.MonthName(2, False)).PerformClick()
+                B.Warte()
+                Assert.Equal(Betrag(77.5), F.IO(3).Text)
+                F.CommandButton(0).PerformClick()
+                B.Warte()
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        Assert.Equal(250.0, Allgemein.KB2.Jahreswert(eMonat.Januar, eJahreswert.Gebuehren), 2)
+        Assert.Equal(77.5, Allgemein.KB2.Jahreswert(eMonat.Februar, eJahreswert.Gebuehren), 2)
+    End Sub
+
+    <Fact>
+    Public Sub LoeschenInfoDatenbank_92235()
+        ' The info database of an old year, as the bookings of that year left it.
+        Dim Akte As DRAkte = D.NeueAkte("Stadt Köln", "Rita Stern", "Gürzenichstraße 1", "50667 Köln")
+        D.BucheKB2(Akte, 10, 10, 0)
+        Dim Alt As String = Path.Combine(WSStart.App_DataDir, "KB209.DBD")
+        Directory.CreateDirectory(Alt)
+        For Each Datei As String In Directory.GetFiles(Path.Combine(WSStart.App_DataDir, "KB2" & Right(Allgemein.GVDatum, 2) & ".DBD"))
+            File.Copy(Datei, Path.Combine(Alt, Path.GetFileName(Datei)))
+        Next
+        Bedienung.ImUI(
+            Sub(B)
+                B.Dialoge("frmSelectBox") = Sub(S) Waehle(CType(S, frmSelectBox), "KB209.DBD")
+                B.Starte(92235)
+                B.Warte(500)
+                Assert.Contains(B.Meldungen, Function(M) M.Contains("des Jahres 09 jetzt löschen"))
+            End Sub)
+        Assert.False(Directory.Exists(Alt))
+        Assert.True(Directory.Exists(Path.Combine(WSStart.App_DataDir, "KB2" & Right(Allgemein.GVDatum, 2) & ".DBD")))
+    End Sub
+
+    <Fact>
+    Public Sub MeldelisteUmsatzsteuer_92238()
+        ' A taxable sale of this month in the VAT database, as the billing writes it.
+        Dim Heute As String = clsCommon.DateTo8(Allgemein.GVDatum)
+        Dim Satz As clsWSRecord = DBs.DBs.Umsatzsteuer.Records.Add(False)
+        Satz.Fields(1) = Right(Heute, 4) & Mid(Heute, 4, 2) & Left(Heute, 2)
+        Satz.Fields(2) = "R-2024-17"
+        Satz.Fields(3) = clsRtm.WSStr(200, 2)
+        Satz.Fields(4) = clsRtm.WSStr(38, 2)
+        Satz.Update()
+        Dim Seiten As List(Of String) = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92238)
+                Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Waehle(A, 2, 3)                                 ' nur drucken
+                B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                Assert.Contains("Es wurden 1 passende", A.Data(1).Caption)
+                B.KlickID(99)                                   ' Vorschau
+                Seiten = B.Vorschauseiten()
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        Dim Alles As String = String.Join("|", Seiten)
+        Assert.Contains("R-2024-17", Alles)
+        Assert.Contains(Betrag(200), Alles)
+        Assert.Contains(Betrag(38), Alles)
+    End Sub
+
+    <Fact>
+    Public Sub ListeTilgungsplaene_92416()
+        Dim Akte As DRAkte = D.NeueAkte("Santander Bank", "Heinz Tilger", "Venloer Straße 9", "50672 Köln")
+        With Akte.TilgungsPlan
+            .Datum = Allgemein.GVDatum
+            .Add(Allgemein.GVDatum, 50, 0, False)
+            .Add(clsCommon.DateTo8(clsCommon.Kalenderday(clsCommon.JulianDay(Allgemein.GVDatum) + 31)), 50, 0, False)
+        End With
+        Assert.True(Akte.Schreiben())
+        Dim Zeilen As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92416)
+                Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                A.Text(2) = "1"                                 ' Jahrgänge
+                Waehle(A, 3, 3)                                 ' neu angelegte Tilgungspläne
+                A.Text(4) = clsCommon.MonthName(1, False)
+                A.Text(5) = Right(Allgemein.GVDatum, 4)
+                A.Text(6) = clsCommon.MonthName(12, False)
+                A.Text(7) = Right(Allgemein.GVDatum, 4)
+                A.Text(8) = "Tilger"
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                B.Warte(1000)
+                Dim Liste As frmList = B.Fenster(Of frmList)()
+                Assert.True(Liste IsNot Nothing, String.Join(" / ", B.Meldungen))
+                For Z As Integer = 0 To Liste.AnzahlEintraege - 1
+                    Zeilen.Add(String.Join(";", Liste.GibDatensatz(Z)))
+                Next
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        Dim Zeile As String = Assert.Single(Zeilen)
+        Assert.StartsWith(Allgemein.MachDRNr6st(Akte.DRNr, True), Zeile)
+        Assert.Contains("Tilger", Zeile)
+    End Sub
+
+    <Fact>
+    Public Sub ListeRatenzahlungen_92420()
+        Dim Akte As DRAkte = D.NeueAkte("Commerzbank AG", "Rosa Rate", "Ringstraße 3", "50996 Köln")
+        With Akte.Ratenzahlung
+            .ZahlungsDatum = Allgemein.GVDatum
+            .SummeHF = 600
+        End With
+        Assert.True(Akte.Schreiben())
+        Dim Zeilen As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92420)
+                Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Waehle(A, 1, 3)                                 ' alle Ratenzahlungen
+                A.Text(2) = Right(Allgemein.GVDatum, 4)
+                A.Text(3) = Right(Allgemein.GVDatum, 4)
+                A.Text(4) = "Rate"
+                A.Text(5) = ""
+                A.Text(6) = ""
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                B.Warte(1000)
+                Dim Liste As frmList = B.Fenster(Of frmList)()
+                Assert.True(Liste IsNot Nothing, String.Join(" / ", B.Meldungen))
+                For Z As Integer = 0 To Liste.AnzahlEintraege - 1
+                    Zeilen.Add(String.Join(";", Liste.GibDatensatz(Z)))
+                Next
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        Dim Zeile As String = Assert.Single(Zeilen)
+        Assert.Contains(Allgemein.MachDRNr6st(Akte.DRNr, True), Zeile)
+        Assert.Contains("Rate", Zeile)
+    End Sub
+
+    <Fact>
+    Public Sub Zahlungsverkehr_SEPAUeberweisung_92500()
+        Dim Ziel As String = D.SEPAEinrichten()
+        Dim Vorher As Integer = Allgemein.Ueberweisungen.Count
+        Allgemein.Ueberweisungen.Add({Nothing, "Erika Musterfrau", "", "Hohe Straße 12", "50667 Köln", "DR II 12/26", "AT611904300234573201", "Bank Austria", "BKAUATWWXXX", Nothing, "80,00", "Auszahlung 12/26"}, True)
+        Allgemein.Ueberweisungen.Add({Nothing, "Max Mustermann", "", "Schildergasse 5", "50667 Köln", "DR II 13/26", "NL91ABNA0417164300", "ABN AMRO", "ABNANL2AXXX", Nothing, "40,50", "Auszahlung 13/26"}, True)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92500)
+                Dim L As frmList = B.Fenster(Of frmList)()
+                Assert.Equal(Vorher + 2, L.AnzahlEintraege)
+                L.PerformButtonClick(2)                         ' Ausgabe
+                B.Warte(800)
+                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Konto und Speicherort
+                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Drucker
+                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Datei erstellen, Liste drucken
+                B.Warte(1000)
+                Assert.Contains("Löschen", B.Fenster(Of frmWSAssistent)().Titeltext)
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' die ausgegebenen Überweisungen löschen
+                B.Warte(500)
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        Assert.Equal(0, Allgemein.Ueberweisungen.Count)
+        Dim Datei As String = Directory.GetFiles(Ziel, "SEPA_U_*.xml").Single
+        Dim X As XDocument = XDocument.Load(Datei)
+        Dim Posten = X.Descendants.Where(Function(E) E.Name.LocalName = "CdtTrfTxInf").ToList
+        Assert.Equal(2 + Vorher, Posten.Count)
+        Assert.Contains(Posten, Function(P) P.Descendants.Any(Function(E) E.Name.LocalName = "IBAN" AndAlso E.Value = "NL91ABNA0417164300") AndAlso P.Descendants.Any(Function(E) E.Name.LocalName = "InstdAmt" AndAlso Decimal.Parse(E.Value, Globalization.CultureInfo.InvariantCulture) = 40.5D))
+    End Sub
+
+    <Fact>
+    Public Sub Quotelung_92105()
+        Dim Erste As DRAkte = D.NeueAkte("Autohaus Rhein GmbH", "Bernd Quote", "Deutzer Freiheit 3", "50679 Köln")
+        Dim Zweite As DRAkte = D.NeueAkte("Möbel Hansen KG", "Bernd Quote", "Deutzer Freiheit 3", "50679 Köln")
+        Dim Erloese As New List(Of Double)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92105)
+                Dim F As frmQuotelung = B.Fenster(Of frmQuotelung)()
+                Dim Liste As ListView = B.Feld(Of ListView)(F, "lstView")
+                For Each Akte As DRAkte In {Erste, Zweite}
+                    Dim DR = B.Feld(Of wsGVControls.wsDR)(F, "wsDR")
+                    DR.DRNr = Akte.DRNr
+                    DR.ReadData()
+                    B.Warte()
+                Next
+                Assert.Equal(2, Liste.Items.Count)
+                ' Proceeds of 200 on claims typed in by hand: 300 and 100.
+                Dim Erloes As Editfield = B.Feld(Of Editfield)(F, "txtErloes")
+                Erloes.Text = clsRtm.WSStr(200, 2)
+                Verlasse(Erloes)
+                Klicke(B.Feld(Of CheckBox)(F, "chkEinstellungen"))  ' manuell
+                Dim Forderung As Editfield = B.Feld(Of Editfield)(F, "wsTxt1")
+                For Each Zeile In {(0, 300), (1, 100)}
+                    Liste.Items(Zeile.Item1).Selected = True
+                    B.Warte()
+                    Forderung.Text = clsRtm.WSStr(Zeile.Item2, 2)
+                    Verlasse(Forderung)
+                Next
+                B.Warte()
+                For Each Z As ListViewItem In Liste.Items
+                    Erloese.Add(clsRtm.WSVal(Z.SubItems(5).Text))
+                Next
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        ' The proceeds are shared in proportion to the claims.
+        Assert.Equal({150.0, 50.0}, Erloese)
+    End Sub
+
+    <Fact>
+    Public Sub Kassensturz_92600()
+        Dim Akte As DRAkte = D.NeueAkte("Gas AG", "Ina Sturz", "Ebertplatz 2", "50668 Köln")
+        D.BucheKB2(Akte, 90, 30, 60)
+        Dim BKE As Boolean = Allgemein.Schalter.AbrechnungBKE
+        Allgemein.Schalter.AbrechnungBKE = True
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(92600)
+                    Dim F As frmIOM = B.Fenster(Of frmIOM)()
+                    Assert.NotNull(F)
+                    Assert.Contains(F.IO, Function(E) E IsNot Nothing AndAlso clsRtm.WSVal(E.Text) <> 0)
+                    Assert.Empty(B.Meldungen)
+                End Sub)
+        Finally
+            Allgemein.Schalter.AbrechnungBKE = BKE
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub KorrekturAbrechnungsdaten_92106_OhneDaten()
+        Bedienung.ImUI(
+            Sub(B)
+                Dim K As iWSComponent = New Start_KB().GetMenuComponent(New ProgItem(92106), New Dictionary(Of String, Object))
+                K.Go(New GoParams(New ProgItem(92106), New Dictionary(Of String, Object), Declarations.MDITypes.MDIChild, Nothing, wsIcons.eIcons.KORREKTUR, Nothing))
+                B.Warte()
+                Assert.Contains(B.Meldungen, Function(M) M.Contains("keine Abrechnungsdaten gespeichert"))
+            End Sub)
+    End Sub
+
+    ''' <summary>Leaves a field, as the focus moving on does (its Leave handler).</summary>
+    Private Shared Sub Verlasse(C As Control)
+        GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Clicks a control (its Click event).</summary>
+    Private Shared Sub Klicke(C As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>The element of the wizard's page with this caption.</summary>
+    Private Shared Function Element(A As frmWSAssistent, Caption As String) As Integer
+        For i As Integer = 1 To A.Elemente
+            If A.Data(i).Caption = Caption Then Return i
+        Next
+        Throw New Exception(Caption & " fehlt")
+    End Function
+
+    ''' <summary>Chooses option Nr (from 1) of the option group that is element Index of the wizard's page.</summary>
+    Private Shared Sub Waehle(A As frmWSAssistent, Index As Integer, Nr As Integer)
+        CType(A.Controls.Find(Index & "-" & (Nr - 1), True).Single, RadioButton).Checked = True
+    End Sub
+
+    ''' <summary>All controls of type T in C.</summary>
+    Private Shared Iterator Function Alle(Of T As Control)(C As Control) As IEnumerable(Of T)
+        For Each K As Control In C.Controls
+            If TypeOf K Is T Then Yield CType(K, T)
+            For Each U As T In Alle(Of T)(K)
+                Yield U
+            Next
+        Next
+    End Function
+
+    ''' <summary>Chooses the entry with this text in a list box and confirms it.</summary>
+    Private Shared Sub Waehle(S As frmSelectBox, Eintrag As String)
+        Try
+            S.ListBox.SelectedIndex = S.ListBox.Items.IndexOf(Eintrag)
+        Catch ex As ArgumentOutOfRangeException
+            ' Mono's ListBox fails to redraw the entry here; the choice is made.
+        End Try
+        S.PerformButtonClick(0)
     End Sub
 
     Private Shared Function Betrag(Wert As Double) As String

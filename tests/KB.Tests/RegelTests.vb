@@ -55,4 +55,22 @@ Public Class RegelTests
             Assert.Equal("Storno zu KB-Nr. " & Nummer, .Vermerk)
         End With
     End Sub
+
+    <Fact>
+    Public Sub Ratenzahlung_EinerAkteOhneRatenzahlung_IstNichtAktivUndWirdAngelegt()
+        ' The instalment list (92420) asks every case file; one without an agreement answers.
+        Dim Akte As DRAkte = D.NeueAkte("Hansa Inkasso", "Olga Ohnerate", "Aachener Straße 5", "50674 Köln")
+        Assert.False(Akte.Ratenzahlung.Aktiv)
+        Akte.Ratenzahlung.ZahlungsDatum = Allgemein.GVDatum
+        Assert.True(Akte.Schreiben())
+        Assert.True(Allgemein.Register.Akte(Enums.eSperren.DR2, Akte.DRNr, False, Nothing, True).Ratenzahlung.Aktiv)
+    End Sub
+
+    <Fact>
+    Public Sub SEPASpeicherort_BleibtInSeinerSchreibweise()
+        ' Paths are case-sensitive here: the folder of the SEPA files is read back as stored.
+        Dim Ordner As String = Path.Combine(D.Ordner, "Sepa-Dateien")
+        Allgemein.Options.Zahlungsverkehr.Speicherort(True) = Ordner & " "
+        Assert.Equal(Ordner, Allgemein.Options.Zahlungsverkehr.Speicherort(True))
+    End Sub
 End Class
