@@ -945,7 +945,6 @@ Stapel 6
 Stapel 7
 Stapel 8
 Stapel 9');
-COMMIT;
 
 -- 014 92103 Korrektur Jahrestabelle: the mask of clsKBIIJahresTabelle (fields as its LoadValues/SaveValues map the year values and overrun entries)
 INSERT INTO Masken (ID, Name, IO) VALUES (1401, 'JahreswerteN', 'JahreswerteN,41
@@ -991,3 +990,5 @@ INSERT INTO Masken (ID, Name, IO) VALUES (1401, 'JahreswerteN', 'JahreswerteN,41
 2,19,5,12,37,"Überschreitung 5 Betrag 2@@7ÜBERSCHREITUNG5BETRAG2"
 2,20,5,12,37,"Überschreitung 5 Betrag 3@@7ÜBERSCHREITUNG5BETRAG3"
 1,1,0');
+
+COMMIT;
