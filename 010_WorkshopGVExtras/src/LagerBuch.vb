@@ -37,7 +37,7 @@ Public Class clsLagerbuch
         tErledigung = 4
         tBemerkung = 5
     End Enum
-    Private Const DBName As String = "Labu"
+    Private Const DBName As String = "LABU"
     '
     Private REGKEY As String = clsCommon.PROG_ID & "\" & DBName
     '
@@ -103,7 +103,7 @@ Public Class clsLagerbuch
     Public Overrides Function Go(GoParams As WSRtmNet.GoParams) As DialogResult
         MyBase.Go(GoParams)
         ' Keeps the last two digits of the year, so "2025" gives "25". This suffix names the
-        ' default ledger "Labu25.DBD".
+        ' default ledger "LABU25.DBD".
         mJahr = Right(Gemeinsam.GVJahr, 2)
         ' CheckDB runs first while mPfad is still empty. It creates the current year's ledger
         ' if needed, so the selection list below is not empty.

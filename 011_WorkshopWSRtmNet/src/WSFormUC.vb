@@ -1276,8 +1276,9 @@ Partial Public Class WSFormUC
                         End If
                     End If
                     If mWegMitMir Then bSchliessen = True
-                    ' Both standard buttons close after their handlers unless one set Cancel.
-                    If Action.Cancel = False Then CloseMe()
+                    ' The cancel button (also OK where it is the cancel button) and WegMitMir close
+                    ' after the handlers unless one set Cancel.
+                    If bSchliessen AndAlso Action.Cancel = False Then CloseMe()
                 Case Else
                     ' Extra buttons pass ImmerAusfuehren, so they run even while another
                     ' click's handlers are still active. They never close from here.

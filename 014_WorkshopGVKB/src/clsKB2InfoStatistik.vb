@@ -527,21 +527,21 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
             ' first data row at 29.
             Zeile = 18
             mSeite += 1
-            .mm(Zeile, SP1, "Statistik der KB-II-Info-Datenbank " & mSearchKB & ", ausgedruckt am " & DateTo8(DA8), 14, 1)
-            .mm(Zeile, RR, "Seite " & mSeite, 8, 128)
+            .mm(Zeile, SP1, "Statistik der KB-II-Info-Datenbank " & mSearchKB & ", ausgedruckt am " & DateTo8(DA8), 14, CType(1, Druck.eWSDruckKonstantenVB6))
+            .mm(Zeile, RR, "Seite " & mSeite, 8, CType(128, Druck.eWSDruckKonstantenVB6))
             Zeile += 1
             .LinieMM(Zeile, SP1, Zeile, RR, False, System.Drawing.Drawing2D.DashStyle.Solid, 10)
             Zeile += 5
-            .mm(Zeile, 16, "aus Jahr / DR", 8, 1)
-            .mm(Zeile, 41, "Eingezahlt", 8, 1)
-            .mm(Zeile, 66, "Gebühren", 8, 1)
-            .mm(Zeile, 91, "Kleinbetr.", 8, 1)
-            .mm(Zeile, 116, "Doku.-P. KV 700", 8, 1)
-            .mm(Zeile, 141, "Wg. KV 711", 8, 1)
-            .mm(Zeile, 166, "Wg. KV 712", 8, 1)
-            .mm(Zeile, 191, "Ausl. KV 716", 8, 1)
-            .mm(Zeile, 216, "KV 701-710,713", 8, 1)
-            .mm(Zeile, 280, "Ausgezahlt", 8, 129)
+            .mm(Zeile, 16, "aus Jahr / DR", 8, CType(1, Druck.eWSDruckKonstantenVB6))
+            .mm(Zeile, 41, "Eingezahlt", 8, CType(1, Druck.eWSDruckKonstantenVB6))
+            .mm(Zeile, 66, "Gebühren", 8, CType(1, Druck.eWSDruckKonstantenVB6))
+            .mm(Zeile, 91, "Kleinbetr.", 8, CType(1, Druck.eWSDruckKonstantenVB6))
+            .mm(Zeile, 116, "Doku.-P. KV 700", 8, CType(1, Druck.eWSDruckKonstantenVB6))
+            .mm(Zeile, 141, "Wg. KV 711", 8, CType(1, Druck.eWSDruckKonstantenVB6))
+            .mm(Zeile, 166, "Wg. KV 712", 8, CType(1, Druck.eWSDruckKonstantenVB6))
+            .mm(Zeile, 191, "Ausl. KV 716", 8, CType(1, Druck.eWSDruckKonstantenVB6))
+            .mm(Zeile, 216, "KV 701-710,713", 8, CType(1, Druck.eWSDruckKonstantenVB6))
+            .mm(Zeile, 280, "Ausgezahlt", 8, CType(129, Druck.eWSDruckKonstantenVB6))
             Zeile += 1
             .LinieMM(Zeile, SP1, Zeile, RR, False, , 10)
             Zeile += 4
@@ -591,15 +591,15 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
                         End If
                     End If
                     .mm(Zeile, 16, mJahre(i))
-                    .mm(Zeile, 63, WSStr(mWerte(0, i), Curr_Digits, True, False), 8, &H80)
-                    .mm(Zeile, 88, WSStr(mWerte(1, i), Curr_Digits, True, False), 8, &H80)
-                    .mm(Zeile, 113, WSStr(mWerte(2, i), Curr_Digits, True, False), 8, &H80)
-                    .mm(Zeile, 138, WSStr(mWerte(3, i), Curr_Digits, True, False), 8, &H80)
-                    .mm(Zeile, 163, WSStr(mWerte(4, i), Curr_Digits, True, False), 8, &H80)
-                    .mm(Zeile, 188, WSStr(mWerte(5, i), Curr_Digits, True, False), 8, &H80)
-                    .mm(Zeile, 213, WSStr(mWerte(6, i), Curr_Digits, True, False), 8, &H80)
-                    .mm(Zeile, 238, WSStr(mWerte(7, i), Curr_Digits, True, False), 8, &H80)
-                    .mm(Zeile, 280, WSStr(mWerte(9, i), Curr_Digits, True, False), 8, &H80)
+                    .mm(Zeile, 63, WSStr(mWerte(0, i), Curr_Digits, True, False), 8, CType(&H80, Druck.eWSDruckKonstantenVB6))
+                    .mm(Zeile, 88, WSStr(mWerte(1, i), Curr_Digits, True, False), 8, CType(&H80, Druck.eWSDruckKonstantenVB6))
+                    .mm(Zeile, 113, WSStr(mWerte(2, i), Curr_Digits, True, False), 8, CType(&H80, Druck.eWSDruckKonstantenVB6))
+                    .mm(Zeile, 138, WSStr(mWerte(3, i), Curr_Digits, True, False), 8, CType(&H80, Druck.eWSDruckKonstantenVB6))
+                    .mm(Zeile, 163, WSStr(mWerte(4, i), Curr_Digits, True, False), 8, CType(&H80, Druck.eWSDruckKonstantenVB6))
+                    .mm(Zeile, 188, WSStr(mWerte(5, i), Curr_Digits, True, False), 8, CType(&H80, Druck.eWSDruckKonstantenVB6))
+                    .mm(Zeile, 213, WSStr(mWerte(6, i), Curr_Digits, True, False), 8, CType(&H80, Druck.eWSDruckKonstantenVB6))
+                    .mm(Zeile, 238, WSStr(mWerte(7, i), Curr_Digits, True, False), 8, CType(&H80, Druck.eWSDruckKonstantenVB6))
+                    .mm(Zeile, 280, WSStr(mWerte(9, i), Curr_Digits, True, False), 8, CType(&H80, Druck.eWSDruckKonstantenVB6))
 
                     Zeile += 4
                 Next i
@@ -609,16 +609,16 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
                 Zeile -= 3
                 .LinieMM(Zeile, SP1, Zeile, RR, False, System.Drawing.Drawing2D.DashStyle.Solid, 10)
                 Zeile += 4
-                .mm(Zeile, 16, "Summen", 8, 1)
-                .mm(Zeile, 63, WSStr(mSummen(0), Curr_Digits, True, False), 8, &H81)
-                .mm(Zeile, 88, WSStr(mSummen(1), Curr_Digits, True, False), 8, &H81)
-                .mm(Zeile, 113, WSStr(mSummen(2), Curr_Digits, True, False), 8, &H81)
-                .mm(Zeile, 138, WSStr(mSummen(3), Curr_Digits, True, False), 8, &H81)
-                .mm(Zeile, 163, WSStr(mSummen(4), Curr_Digits, True, False), 8, &H81)
-                .mm(Zeile, 188, WSStr(mSummen(5), Curr_Digits, True, False), 8, &H81)
-                .mm(Zeile, 213, WSStr(mSummen(6), Curr_Digits, True, False), 8, &H81)
-                .mm(Zeile, 238, WSStr(mSummen(7), Curr_Digits, True, False), 8, &H81)
-                .mm(Zeile, 280, WSStr(mSummen(9), Curr_Digits, True, False), 8, &H81)
+                .mm(Zeile, 16, "Summen", 8, CType(1, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 63, WSStr(mSummen(0), Curr_Digits, True, False), 8, CType(&H81, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 88, WSStr(mSummen(1), Curr_Digits, True, False), 8, CType(&H81, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 113, WSStr(mSummen(2), Curr_Digits, True, False), 8, CType(&H81, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 138, WSStr(mSummen(3), Curr_Digits, True, False), 8, CType(&H81, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 163, WSStr(mSummen(4), Curr_Digits, True, False), 8, CType(&H81, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 188, WSStr(mSummen(5), Curr_Digits, True, False), 8, CType(&H81, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 213, WSStr(mSummen(6), Curr_Digits, True, False), 8, CType(&H81, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 238, WSStr(mSummen(7), Curr_Digits, True, False), 8, CType(&H81, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 280, WSStr(mSummen(9), Curr_Digits, True, False), 8, CType(&H81, Druck.eWSDruckKonstantenVB6))
 
                 PrintSLines(Zeile)
                 CopyRightDruck(mDrucker, True)

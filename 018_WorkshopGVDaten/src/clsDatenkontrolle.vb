@@ -160,7 +160,7 @@ Public Class clsDatenkontrolle
         Else
             Anzahl = 16
         End If
-        File = MakePath(WSStart.App_DataDir, "KBIIDruk.dat")
+        File = MakePath(WSStart.App_DataDir, "KBIIDruk.DAT")
         Schritt = "Read KBIIDruk.dat"
         If Exist(File) Then
             ReadELogDat = OpenRead(File)
@@ -303,9 +303,9 @@ Public Class clsDatenkontrolle
         If Not Stopped Then
             WSStart.MyApplication.SplashMessage = "Prüfe KB-II Spooldatei"
             Schritt = "KBIIDruk.spl"
-            If Exist(MakePath(WSStart.App_DataDir, "KBIIDruk.spl")) Then
+            If Exist(MakePath(WSStart.App_DataDir, "KBIIDruk.SPL")) Then
                 Schritt = "Read KBIIDruk.spl"
-                ReadELogDat = OpenRead(MakePath(WSStart.App_DataDir, "KBIIDruk.spl"))
+                ReadELogDat = OpenRead(MakePath(WSStart.App_DataDir, "KBIIDruk.SPL"))
                 If ReadELogDat IsNot Nothing Then
 
                     ZeilenZaehler = 0
@@ -383,7 +383,7 @@ Public Class clsDatenkontrolle
 
                             If WriteELogDat IsNot Nothing Then
 
-                                ReadELogDat = OpenRead(MakePath(WSStart.App_DataDir, "KBIIDruk.spl"))
+                                ReadELogDat = OpenRead(MakePath(WSStart.App_DataDir, "KBIIDruk.SPL"))
                                 If ReadELogDat IsNot Nothing Then
 
                                     For Reihe = 1 To ZeilenZaehler
@@ -411,9 +411,9 @@ Public Class clsDatenkontrolle
                             End If
                             'kbiidru.spl umbenennen 
                             Schritt = "Name KBIIDruk.spl"
-                            Rename(MakePath(WSStart.App_DataDir, "KBIIDruk.spl"), MakePath(WSStart.App_DataDir, "KBIIDruk.sik"))
+                            Rename(MakePath(WSStart.App_DataDir, "KBIIDruk.SPL"), MakePath(WSStart.App_DataDir, "KBIIDruk.sik"))
                             ' temp.dat umbenennen 
-                            Rename(MakePath(WSStart.App_DataDir, "Temp.dat"), MakePath(WSStart.App_DataDir, "KBIIDruk.spl"))
+                            Rename(MakePath(WSStart.App_DataDir, "Temp.dat"), MakePath(WSStart.App_DataDir, "KBIIDruk.SPL"))
                             ErrorHandler(-1)
                         End If
 

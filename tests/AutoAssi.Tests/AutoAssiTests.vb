@@ -43,6 +43,35 @@ Public Class AutoAssiTests
     End Sub
 
     <Fact>
+    Public Sub SeriendruckEZU_DerDruckerLaesstDieEingabefelderFrei()
+        Dim Def As New clsAssiDefinition("Seriendruck E-ZU")
+        Dim Drucker As Control = Nothing, Jahrgang As Control = Nothing
+        ImUIThread(
+            Sub()
+                Dim Uhr As New Windows.Forms.Timer With {.Interval = 200}
+                AddHandler Uhr.Tick,
+                    Sub()
+                        For Each F As Form In Application.OpenForms
+                            For Each A As frmWSAssistent In F.Controls.OfType(Of frmWSAssistent)()
+                                Uhr.Stop()
+                                ' The wizard's elements are named by their index: 1 the printer, 2 the year.
+                                Drucker = A.Controls.Find("1", True).First
+                                Jahrgang = A.Controls.Find("2", True).First
+                                A.Text(3) = "3"
+                                A.Text(4) = "17"
+                                A.Command(0).PerformClick()
+                                Exit Sub
+                            Next
+                        Next
+                    End Sub
+                Uhr.Start()
+                Call New AutoSubs().ShowAutoAssi(New GoParams(New ProgItem(96726), Nothing), Def, "clsSeriendruckEZU")
+                Uhr.Dispose()
+            End Sub)
+        Assert.True(Drucker.Bottom <= Jahrgang.Top, "Der Drucker verdeckt die Eingabefelder.")
+    End Sub
+
+    <Fact>
     Public Sub Definition_LiestAssistentSchritteUndElementeAusDenTabellen()
         Dim Def As New clsAssiDefinition("SERIENDRUCK E-ZU")
         Assert.Equal("SeriendruckEZU", Def.RegKey)

@@ -55,4 +55,38 @@ Public Class RegelTests
             Assert.Equal("Storno zu KB-Nr. " & Nummer, .Vermerk)
         End With
     End Sub
+    <Fact>
+    Public Sub KB2InfoDB_FeldnamenFolgenDerBuchung()
+        Dim Akte As DRAkte = D.NeueAkte("Kreissparkasse Köln", "Lena Lang", "Neumarkt 3", "50667 Köln")
+        D.BucheKB2(Akte, 75, 25, 50)
+        ' The fields KB2Buchung.SaveToRec writes: 12 paid out, 16 note, 18 column 10B.
+        With Allgemein.KB2.InfoDB(0).Control
+            Assert.Equal({"AUSZUZAHLEN", "VERMERKE", "AUSLAGENSP10B"}, {12, 16, 18}.Select(Function(i) .Feld(i).Name))
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub Startkontrolle_LiestDieKB2DruckdateiOhneFehler()
+        Dim Akte As DRAkte = D.NeueAkte("Volksbank Köln", "Olaf Ost", "Ringstraße 9", "50667 Köln")
+        D.BucheKB2(Akte, 30, 10, 20)
+        Bedienung.ImUI(
+            Sub(B)
+                Call New clsDatenkontrolle().Go(New GoParams(New ProgItem(Enums.ProgIDs.ExtrasStartkontrolle)))
+                Assert.Empty(B.Meldungen)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub KB1_Druck_SchreibtDieZeilenWaagerecht()
+        Dim Akte As DRAkte = D.NeueAkte("Provinzial AG", "Pia Quer", "Hohe Straße 4", "50667 Köln")
+        D.BucheKB1(Akte.DRNr, 35, "Vorschuss")
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92120)
+                B.KlickID(9)                                    ' Vorschau
+                Dim Texte = B.Fenster(Of frmPreview)().ThisDruck.PrintJob.PrintPages.SelectMany(Function(P) P.PrintCommands).Where(Function(C) C.CommandType = clsPrintCommand.ePrintCommandTypes.TEXT)
+                Assert.NotEmpty(Texte)
+                Assert.All(Texte, Sub(C) Assert.Equal(0.0F, C.Angle))
+            End Sub)
+    End Sub
 End Class

@@ -304,14 +304,14 @@ INSERT INTO Masken (ID, Name, IO) VALUES (9, 'KB2', 'KB2,21
 2,9,5,12,37,"Reisekosten@@7REISEKOSTEN"
 2,10,5,12,37,"AuslagenPauschale@@7AUSLAGENPAUSCHALE"
 2,11,5,12,37,"AuslagenSp10A@@7AUSLAGENSP10A"
-2,12,5,12,37,"AuslagenSp10B@@7AUSLAGENSP10B"
-2,13,5,12,37,"Auszuzahlen@@7AUSZUZAHLEN"
-2,14,5,12,37,"EntnahmeSp10B@@7ENTNAHMESP10B"
-2,15,5,12,37,"PKHWegegeld@@7PKHWEGEGELD"
-2,16,5,12,37,"PKHAuslagen@@7PKHAUSLAGEN"
-2,17,5,12,37,"PKHDokuPauschale@@7PKHDOKUPAUSCHALE"
-0,18,5,78,0,"Vermerke@@7VERMERKE"
-0,19,5,20,0,"Merkmale@@7MERKMALE"
+2,12,5,12,37,"Auszuzahlen@@7AUSZUZAHLEN"
+2,13,5,12,37,"PKHWegegeld@@7PKHWEGEGELD"
+2,14,5,12,37,"PKHAuslagen@@7PKHAUSLAGEN"
+2,15,5,12,37,"PKHDokuPauschale@@7PKHDOKUPAUSCHALE"
+0,16,5,78,0,"Vermerke@@7VERMERKE"
+0,17,5,20,0,"Merkmale@@7MERKMALE"
+2,18,5,12,37,"AuslagenSp10B@@7AUSLAGENSP10B"
+2,19,5,12,37,"EntnahmeSp10B@@7ENTNAHMESP10B"
 0,20,5,20,0,"Reserve1@@7RESERVE1"
 0,21,5,20,0,"Reserve2@@7RESERVE2"
 1,32760,0');
@@ -699,7 +699,7 @@ INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (
 INSERT INTO Assistenten (ID, Kennung, RegKey, FrmCaption, RegistryName, ZeigTitel, ZeigSchritte, SofortFertig, UseTabstrip, AutoTitleWidth, MinHeight, MinWidth, KeepColorSettings, Icon, Modal, TabsRightSized, IDTabstripPopupMenu) VALUES (1, 'Seriendruck E-ZU', 'SeriendruckEZU', 'Seriendruck für E-Zustellungsurkunden', 'clsSeriendruckEZU', 1, 0, 1, 0, 1, NULL, NULL, 0, NULL, 0, 0, 0);
 INSERT INTO AssiButtons (ID, AssiID, ClickID, Caption, ToolTip, EnablePage, Prozedur, Parameter, Reihenfolge) VALUES (1, 1, 100, '&Vorschau', 'Die E-Zustellungsurkunden in der Seitenansicht zeigen', 1, 'clsSeriendruckEZU:PrintZUs', 'PREVIEW1', 1);
 INSERT INTO AssiSchritte (ID, AssiID, Seite, SchrittName, Titel, Hilfe, MainTitle, MainTitleBackColor, MainTitleForeColor) VALUES (1, 1, 1, 'Auswahl', 'Seriendruck E-ZU', 'Jahrgang und DR-Nummern der Akten, deren E-Zustellungsurkunden gedruckt werden', 'Seriendruck E-ZU', NULL, NULL);
-INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, MaxLength, RaiseEvents, Target, ValidationRule, ValidationMsg, ToolTipText, Enabled) VALUES (1, 1, 1, 7, NULL, 'Drucker', 'Drucker|Schacht|Anzahl|PDF', NULL, 0, NULL, 1, 'Bitte wählen Sie einen Drucker aus.', NULL, 1);
+INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, MaxLength, RaiseEvents, Target, ValidationRule, ValidationMsg, ToolTipText, Enabled, UseHeight) VALUES (1, 1, 1, 7, NULL, 'Drucker', 'Drucker|Schacht|Anzahl|PDF', NULL, 0, NULL, 1, 'Bitte wählen Sie einen Drucker aus.', NULL, 1, 10);
 INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, MaxLength, RaiseEvents, Target, ValidationRule, ValidationMsg, ToolTipText, Enabled) VALUES (2, 1, 2, 0, 4, '&Jahrgang', 'Jahr', 4, 1, 4, 0, NULL, 'Jahrgang des Registers', 1);
 INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, MaxLength, RaiseEvents, Target, ValidationRule, ValidationMsg, ToolTipText, Enabled) VALUES (3, 1, 3, 0, 4, '&Von DR-Nr.', 'VonDRNr', 6, 0, 4, 3, 'Die erste DR-Nummer darf nicht größer als die letzte sein.', 'Erste DR-Nummer', 1);
 INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFrom, MaxLength, RaiseEvents, Target, ValidationRule, ValidationMsg, ToolTipText, Enabled) VALUES (4, 1, 4, 0, 4, '&Bis DR-Nr.', 'BisDRNr', 6, 0, NULL, 1, 'Bitte geben Sie die letzte DR-Nummer an.', 'Letzte DR-Nummer', 1);
@@ -709,8 +709,26 @@ INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFr
 -- Header forms looked up by Kennung (014 Kassenbuch, frmListen; 009 clsDRII): one comment line each,
 -- which the code takes as "no header form lines" (it prints headers only from two lines on).
 -- KopfDR2 is the DR page of 009 clsDRII: columns (mm), first row, sum row, then header text and lines.
+-- KopfKB2A (DruckForm, lines CR LF) gives 014 Kassenbuch.Druck_KopfKB2 the KB-II columns (P, mm) and the first booking row (S).
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (1, 'KopfKB1A', ''' Kopf Kassenbuch I');
-INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (2, 'KopfKB2A', ''' Kopf Kassenbuch II');
+INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (2, 'KopfKB2A', replace(''' Kopf Kassenbuch II: die Spalten (mm ab der Startspalte; Beträge enden dort), dann die erste Buchungszeile
+P+010
+P+027
+P+043
+P+063
+P+081
+P+097
+P+113
+P+131
+P+131
+P+147
+P+163
+P+181
+P+197
+P+213
+P+217
+P+217
+S+024', char(10), char(13) || char(10)));
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (3, 'KopfKB2NRW', ''' Kopf Kassenbuch II Nordrhein-Westfalen');
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (4, 'KopfKB2HS', ''' Kopf Kassenbuch II Hessen');
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (5, 'KopfLa', ''' Kopf Lastschriftenliste');
