@@ -234,7 +234,7 @@ Partial Public Class clsAbschluss
          With f
             ' The discard button is hidden for the cash transfer but shown for the private one.
             .HideBtnVerwerfen = True
-            .Go(New GoParams(New ProgItem(1), Nothing, MDITypes.MDIChild, Nothing, wsIcons.eIcons.UEBERWEISUNG, Nothing))
+            .Go(New GoParams(New ProgItem(1), Nothing, MDITypes.Modal, Nothing, wsIcons.eIcons.UEBERWEISUNG, Nothing))
             ' A return value of 1 logs the amount as submitted, and any other value logs it as not
             ' transferred.
             If .RueckGabe = 1 Then
@@ -285,7 +285,7 @@ Partial Public Class clsAbschluss
             f = New frmUeberweisung(A, iBetrag, Nothing, "Entnahme " & MonthName(mMonat, True) & " " & Right(Allgemein.GVDatum, 4), Nothing, eSperren.Undefined, True, False, Nothing)
             With f
                .HideBtnVerwerfen = False
-               .Go(New GoParams(New ProgItem(1), Nothing, MDITypes.MDIChild, Nothing, wsIcons.eIcons.UEBERWEISUNG, Nothing))
+               .Go(New GoParams(New ProgItem(1), Nothing, MDITypes.Modal, Nothing, wsIcons.eIcons.UEBERWEISUNG, Nothing))
                ' The same return value rule as for the cash transfer decides which log entry is
                ' written.
                If .RueckGabe = 1 Then

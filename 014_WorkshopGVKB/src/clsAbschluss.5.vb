@@ -393,7 +393,7 @@ Partial Public Class clsAbschluss
 					''Row 1
 					With .Data(1)
 						.Hilfe = "Abrechnung vom"
-						.TypeOfControl = WSRtmNet.assControlType.eComboBox
+						.TypeOfControl = WSRtmNet.assControlType.eEditField
 						.AutoSelect = True
 						.TooltipText = "Wählen Sie den Abrechnungszeitraum"
 						.Result = mVonDatum
@@ -402,7 +402,7 @@ Partial Public Class clsAbschluss
 					With .Data(2)
 						.SameLine = True
 						.Hilfe = "bis zum"
-						.TypeOfControl = WSRtmNet.assControlType.eComboBox
+						.TypeOfControl = WSRtmNet.assControlType.eEditField
 						.AutoSelect = True
 						.TooltipText = "Wählen Sie den Abrechnungszeitraum"
 						.Result = mBisDatum

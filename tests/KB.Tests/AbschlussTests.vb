@@ -1,4 +1,7 @@
-''' <summary>The KB-II closing (82101): refused without a backup of today; after the book is printed and a backup made, its figures.</summary>
+''' <summary>
+''' The KB-II closing (82101 month, 82102 year): refused without a backup of today; after the book is
+''' printed and a backup made, its period, figures, transfer and, in December, the year-end summary.
+''' </summary>
 <Collection("GV")>
 Public Class AbschlussTests
     Private ReadOnly D As Datenbereich
@@ -9,53 +12,94 @@ Public Class AbschlussTests
 
     <Fact>
     Public Sub Monatsabschluss_82101()
+        Dim Datum As String = Allgemein.GVDatum
+        Allgemein.GVDatum = "15.11." & Right(Datum, 4)
+        Try
+            Dim Gebuehren As Double, Ueberweisung As String() = Nothing
+            Dim Zusammenfassung As String = Abschluss(82101, 11, Gebuehren, Ueberweisung)
+            ' The period is the month chosen; 61 % of the month's fees stay as the bailiff's share,
+            ' 39 % go to the court's cash office as one transfer; the month's sums start again.
+            Assert.Contains("Abrechnungszeitraum 01.11." & Right(Datum, 4) & " bis 30.11." & Right(Datum, 4) & " ergeben", Zusammenfassung)
+            Assert.Contains("Eingegangene Gebühren lfd. Monat: " & clsRtm.WSStr(Gebuehren, 2) & " €", Zusammenfassung)
+            Assert.Contains("Errechnete Vergütung: " & clsRtm.WSStr(Gebuehren * 0.61, 2) & " €", Zusammenfassung)
+            Assert.Contains("Abzuliefernder Restbetrag: " & clsRtm.WSStr(Gebuehren * 0.39, 2) & " €", Zusammenfassung)
+            Assert.Equal({"Landeshauptkasse NRW", clsRtm.WSStr(Gebuehren * 0.39, 2), "Abrechnung Nov " & Right(Datum, 4)}, {Ueberweisung(1), Ueberweisung(10), Ueberweisung(11)})
+            Assert.Equal(0.0, Allgemein.KB2.Summen.Gebuehren)
+        Finally
+            Allgemein.GVDatum = Datum
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Jahresabschluss_82102()
+        Dim Datum As String = Allgemein.GVDatum, Jahr As Integer = CInt(Right(Datum, 4))
+        Allgemein.GVDatum = "15.12." & Jahr
+        Try
+            Dim Gebuehren As Double, Ueberweisung As String() = Nothing
+            Dim Zusammenfassung As String = Abschluss(82102, 12, Gebuehren, Ueberweisung)
+            Assert.Contains("Abrechnungszeitraum 01.12." & Jahr & " bis 31.12." & Jahr & " ergeben", Zusammenfassung)
+            ' December closes the year: the year-end summary is printed, the numbering restarts
+            ' and the book goes on in the next year.
+            Assert.NotEmpty(Directory.GetFiles(Path.Combine(WSStart.App_DataDir, "Dok", Right(Datum, 2), "Kassenbücher"), "*Schlusszusammenstellung*Dezember*"))
+            Assert.Equal(1, Allgemein.KB2.Nummer)
+            Assert.Equal(Jahr + 1, Allgemein.BuchungsJahr(Enums.eSperren.KASSENBUCH2))
+        Finally
+            Allgemein.BuchungsJahr(Enums.eSperren.KASSENBUCH2) = Jahr
+            Allgemein.GVDatum = Datum
+        End Try
+    End Sub
+
+    ''' <summary>Books a case, checks the refusal without a backup of today and makes one, prints the book, and runs the closing ID (NRW) for Monat; returns the summary page's text and the transfer it queued (taken out of the queue again).</summary>
+    Private Function Abschluss(ID As Integer, Monat As Integer, ByRef Gebuehren As Double, ByRef Ueberweisung As String()) As String
         Dim Land As Declarations.eBundeslaender = Allgemein.Schalter.Bundesland
         Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.NRW
         Try
             Dim Akte As DRAkte = D.NeueAkte("Stadtwerke Bonn", "Karl Abschluss", "Markt 1", "53111 Bonn")
             D.BucheKB2(Akte, 300, 100, 200)
             D.GerichtskasseEintragen()
-            Dim Gebuehren As Double, Zusammenfassung As String = Nothing
+            Dim Zusammenfassung As String = Nothing, G As Double, Ueberweisungen As Integer = Allgemein.Ueberweisungen.Count
             Bedienung.ImUI(
                 Sub(B)
-                    ' Without a backup of today the closing is refused.
-                    B.Antwort = "&Nein"
-                    B.Starte(82101)
-                    Assert.Null(B.Fenster(Of frmWSAssistent)())
-                    Assert.Contains(B.Meldungen, Function(M) M.Contains("muss eine aktuelle Datensicherung vorhanden sein"))
-                    B.Meldungen.Clear()
-                    B.Antwort = "&Ja"
-                    ' The book is printed (92220) and a backup made (99010), as the closing asks.
+                    If Not Allgemein.SicherungOK Then
+                        ' Without a backup of today the closing is refused; a backup is made (99010), as the closing asks.
+                        B.Antwort = "&Nein"
+                        B.Starte(ID)
+                        Assert.Null(B.Fenster(Of frmWSAssistent)())
+                        Assert.Contains(B.Meldungen, Function(M) M.Contains("muss eine aktuelle Datensicherung vorhanden sein"))
+                        B.Antwort = "&Ja"
+                        B.Starte(99010, Plugin:=New Workshop.GV.Extras.Start_Extras)
+                        B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Modus
+                        B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Hinweis
+                        B.Fenster(Of frmWSAssistent)().Text(4) = Path.Combine(D.Ordner, "Sicherung")
+                        B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                        B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' Einpacken
+                        Assert.True(Allgemein.SicherungOK)
+                        B.Fenster(Of frmWSAssistent)().ParentForm.Close()
+                        B.Warte()
+                    End If
+                    ' The book is printed (92220), as the closing asks.
                     B.Starte(92220)
                     B.Klick(frmWSAssistent.WSButtons.ReadyButton)
                     Assert.Equal(0, Allgemein.KB2.DruckBuchungen.Count)
-                    B.Starte(99010, Plugin:=New Workshop.GV.Extras.Start_Extras)
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Modus
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Hinweis
-                    B.Fenster(Of frmWSAssistent)().Text(4) = Path.Combine(D.Ordner, "Sicherung")
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
-                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' Einpacken
-                    Assert.True(Allgemein.SicherungOK)
-                    B.Fenster(Of frmWSAssistent)().ParentForm.Close()
-                    B.Warte()
                     B.Meldungen.Clear()
-                    Gebuehren = Allgemein.KB2.Summen.Gebuehren
-                    B.Starte(82101)
-                    Dim Monat As Integer = CInt(Mid(clsCommon.DateTo8(Allgemein.GVDatum), 4, 2))
+                    G = Allgemein.KB2.Summen.Gebuehren
+                    B.Dialoge("frmUeberweisung") = Sub(U) CType(U, WSForm).CommandButton(0).PerformClick() ' Überweisen
+                    B.Starte(ID)
                     CType(B.Fenster(Of frmWSAssistent)().Controls.Find("1-" & (Monat - 1), True).Single, RadioButton).Checked = True ' Abrechnungsmonat
                     B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Grunddaten (NRW: 61 % bis 15.000 €)
                     B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Einstellungen; "im Vormonat kein Abschluss": Ja
                     Zusammenfassung = B.Fenster(Of frmWSAssistent)().Text(1)
-                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' drucken, "Abrechnung OK?": Ja
+                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' drucken, "Abrechnung OK?" (December: "Schlusszusammenstellung OK?"): Ja
                     B.Warte(1500)
                 End Sub)
-            ' The month's fees: 61 % stay as the bailiff's share, 39 % are delivered; the month's sums start again.
-            Assert.Contains("Eingegangene Gebühren lfd. Monat: " & clsRtm.WSStr(Gebuehren, 2) & " €", Zusammenfassung)
-            Assert.Contains("Errechnete Vergütung: " & clsRtm.WSStr(Gebuehren * 0.61, 2) & " €", Zusammenfassung)
-            Assert.Contains("Abzuliefernder Restbetrag: " & clsRtm.WSStr(Gebuehren * 0.39, 2) & " €", Zusammenfassung)
-            Assert.Equal(0.0, Allgemein.KB2.Summen.Gebuehren)
+            Gebuehren = G
+            ' The transfer to the court's cash office leaves the queue again, as the other jobs' tests expect it.
+            Assert.Equal(Ueberweisungen + 1, Allgemein.Ueberweisungen.Count)
+            Ueberweisung = Allgemein.Ueberweisungen.Record(Allgemein.Ueberweisungen.Count)
+            Allgemein.Ueberweisungen.Remove(Allgemein.Ueberweisungen.Count)
+            Return Zusammenfassung
         Finally
             Allgemein.Schalter.Bundesland = Land
         End Try
-    End Sub
+    End Function
 End Class

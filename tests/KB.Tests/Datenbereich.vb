@@ -8,6 +8,8 @@ Public Class Datenbereich
     Public ReadOnly Ordner As String = Path.Combine(Path.GetTempPath(), "KB" & Guid.NewGuid.ToString("N"))
 
     Public Sub New()
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("de-DE")
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
         clsCommon.PROG_ID = "GV"
         clsCommon.RuntimeDataDir = Path.Combine(Ordner, "Runtime")
         WSStart.App_DataDir = Path.Combine(Ordner, "GVDat")
