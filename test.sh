@@ -28,6 +28,8 @@ packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //'
 mkdir -p out/runner
 cp -r "$packages/xunit.runner.console/2.9.3/tools/net48/." out/runner/
 export MONO_IOMAP=all
+# The program reads the German date order and number format from the locale, as on the machines it is made for.
+export LANG=de_DE.UTF-8
 # The tests get a home of their own: the program keeps its settings in ~/.mono/registry.
 rm -rf out/testhome && mkdir -p out/testhome
 # One runner a test project, each with a time limit: a window left open by a failed test can keep the
