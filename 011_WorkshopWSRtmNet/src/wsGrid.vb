@@ -1246,8 +1246,9 @@ Public Class wsGrid
     End Sub
 
     Private Sub NormOptik(ByVal Ziel As Int32)
-        ' Targets of 0 or below are ignored, so row 0 is never selected from here.
-        If Ziel <= 0 Then Exit Sub
+        ' Targets of 0 or below are ignored, so row 0 is never selected from here, and so is every
+        ' target in a grid without rows (an empty database).
+        If Ziel <= 0 OrElse Grid.Rows.Count = 0 Then Exit Sub
         ' A target past the last row (a grid of one row) goes to the last row.
         If Ziel >= Grid.Rows.Count Then Ziel = Grid.Rows.Count - 1
         CurrentRow = Ziel

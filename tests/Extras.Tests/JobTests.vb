@@ -103,6 +103,25 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Lagerbuch_99016_LegtDasLagerbuchDesJahresAnUndZeigtEsLeer()
+        Dim Name As String = Path.Combine(WSStart.App_DataDir, "LABU" & Right(Allgemein.GVDatum, 2) & ".DBD")
+        If Directory.Exists(Name) Then Directory.Delete(Name, True)
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(99016)
+                    Dim Grid As frmDatengrid = B.Fenster(Of frmDatengrid)()
+                    Assert.True(Grid IsNot Nothing, String.Join(" / ", B.Meldungen))
+                    Assert.Empty(B.Meldungen)
+                    Grid.PerformButtonClick(1)
+                End Sub)
+            Assert.True(Directory.Exists(Name))
+        Finally
+            If Directory.Exists(Name) Then Directory.Delete(Name, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GerichtsAZ_99202_SortiertDieAktenzeichen()
         With Allgemein.GerichtsAZ
             .Clear(True)
