@@ -300,20 +300,20 @@ Public Class clsEinlieferungsliste
 
                     Left = 147
                     Top = 39
-                    Call .mm(Left, Top, clsRtm.WSStr(xNetto, clsCommon.Curr_Digits, True, False), 8, 129)
+                    Call .mm(Left, Top, clsRtm.WSStr(xNetto, clsCommon.Curr_Digits, True, False), 8, CType(129, Druck.eWSDruckKonstantenVB6))
                     Top = 98
-                    Call .mm(Left, Top, clsRtm.WSStr(xNetto + Puffer, clsCommon.Curr_Digits, True, False), 8, 129)
+                    Call .mm(Left, Top, clsRtm.WSStr(xNetto + Puffer, clsCommon.Curr_Digits, True, False), 8, CType(129, Druck.eWSDruckKonstantenVB6))
                     Top = 129
                     Call clsRtm.Runden(clsCommon.Curr_Digits, xBrutto, Nothing)
-                    Call .mm(Left, Top, clsRtm.WSStr(xBrutto, clsCommon.Curr_Digits, True, False), 8, 129)
+                    Call .mm(Left, Top, clsRtm.WSStr(xBrutto, clsCommon.Curr_Digits, True, False), 8, CType(129, Druck.eWSDruckKonstantenVB6))
                     Top = 199
                     ' Total = net + surcharge + VAT - discount. With 23.20 + 0 + 4.41 - 0.04,
                     ' it prints 27.57.
                     xEndBetrag = xNetto + Puffer + xBrutto - xRabatt
                     Call clsRtm.Runden(clsCommon.Curr_Digits, xEndBetrag, Nothing)
-                    Call .mm(Left, 69, clsRtm.WSStr(Puffer, clsCommon.Curr_Digits, True, False), 8, 129)
-                    Call .mm(Left, 159, clsRtm.WSStr(xRabatt, clsCommon.Curr_Digits, True, False), 8, 129)
-                    Call .mm(Left, Top, clsRtm.WSStr(xEndBetrag, clsCommon.Curr_Digits, True, False), 8, 129)
+                    Call .mm(Left, 69, clsRtm.WSStr(Puffer, clsCommon.Curr_Digits, True, False), 8, CType(129, Druck.eWSDruckKonstantenVB6))
+                    Call .mm(Left, 159, clsRtm.WSStr(xRabatt, clsCommon.Curr_Digits, True, False), 8, CType(129, Druck.eWSDruckKonstantenVB6))
+                    Call .mm(Left, Top, clsRtm.WSStr(xEndBetrag, clsCommon.Curr_Digits, True, False), 8, CType(129, Druck.eWSDruckKonstantenVB6))
 
                     ' The two amount fields at 158 and 169.5 mm depend on the franking. With
                     ' no franking or franking service, the first shows 0,00 and the second the
@@ -321,22 +321,22 @@ Public Class clsEinlieferungsliste
                     ' full VAT.
                     Select Case mFrankierungsArt
                         Case eFrankierungsArt.frKeineFrankierung
-                            Call .mm(158, 199, "0,00", 8, 129)
-                            Call .mm(169.5, 199, clsRtm.WSStr(xEndBetrag, clsCommon.Curr_Digits, True, False), 8, 129)
+                            Call .mm(158, 199, "0,00", 8, CType(129, Druck.eWSDruckKonstantenVB6))
+                            Call .mm(169.5, 199, clsRtm.WSStr(xEndBetrag, clsCommon.Curr_Digits, True, False), 8, CType(129, Druck.eWSDruckKonstantenVB6))
                         Case Else
                             Select Case mFrankierungsArt
                                 Case eFrankierungsArt.frFRANKIT
                                     Left = 187.25
-                                    Call .mm(158, 199, clsRtm.WSStr(xNetto, clsCommon.Curr_Digits, True, False), 8, 129)
-                                    Call .mm(169.5, 199, clsRtm.WSStr(xBrutto - xRabatt, clsCommon.Curr_Digits, True, False), 8, 129)
+                                    Call .mm(158, 199, clsRtm.WSStr(xNetto, clsCommon.Curr_Digits, True, False), 8, CType(129, Druck.eWSDruckKonstantenVB6))
+                                    Call .mm(169.5, 199, clsRtm.WSStr(xBrutto - xRabatt, clsCommon.Curr_Digits, True, False), 8, CType(129, Druck.eWSDruckKonstantenVB6))
                                 Case eFrankierungsArt.frPostwertzeichen
                                     Left = 197
-                                    Call .mm(158, 199, clsRtm.WSStr(xNetto, clsCommon.Curr_Digits, True, False), 8, 129)
-                                    Call .mm(169.5, 199, clsRtm.WSStr(xBrutto, clsCommon.Curr_Digits, True, False), 8, 129)
+                                    Call .mm(158, 199, clsRtm.WSStr(xNetto, clsCommon.Curr_Digits, True, False), 8, CType(129, Druck.eWSDruckKonstantenVB6))
+                                    Call .mm(169.5, 199, clsRtm.WSStr(xBrutto, clsCommon.Curr_Digits, True, False), 8, CType(129, Druck.eWSDruckKonstantenVB6))
                                 Case eFrankierungsArt.frFrankierService
                                     Left = 201.75
-                                    Call .mm(158, 199, "0,00", 8, 129)
-                                    Call .mm(169.5, 199, clsRtm.WSStr(xEndBetrag, clsCommon.Curr_Digits, True, False), 8, 129)
+                                    Call .mm(158, 199, "0,00", 8, CType(129, Druck.eWSDruckKonstantenVB6))
+                                    Call .mm(169.5, 199, clsRtm.WSStr(xEndBetrag, clsCommon.Curr_Digits, True, False), 8, CType(129, Druck.eWSDruckKonstantenVB6))
                             End Select
 
                             ' The franking cross goes at the Left chosen above. With no
@@ -356,9 +356,9 @@ Public Class clsEinlieferungsliste
                     Call .mm(Left, Top, clsRtm.WSStr(xNetto, clsCommon.Curr_Digits, True, False), 8, 128)
                     Left = 134.5
                     Top = 115
-                    Call .mm(Left, Top, CStr(mAnzahlPostZU), 8, 129)
+                    Call .mm(Left, Top, CStr(mAnzahlPostZU), 8, CType(129, Druck.eWSDruckKonstantenVB6))
                     Top = 199
-                    Call .mm(Left, Top, clsRtm.WSStr(xNetto, clsCommon.Curr_Digits, True, False), 8, 129)
+                    Call .mm(Left, Top, clsRtm.WSStr(xNetto, clsCommon.Curr_Digits, True, False), 8, CType(129, Druck.eWSDruckKonstantenVB6))
 
                     Select Case mZahlungsweise
                         Case eZahlweise.ezBar_Elektronisch
