@@ -60,7 +60,9 @@ Public Module Subclass
 
 			'--- Bei WSLaden wird die Form direkt angezeigt (ohne Show) und muß bei Back disposed werden 
 			Dim bHideCalled As Boolean = CBool(clsRtm.ReflectionValue(Form, "HideCalled"))
-			If bHideCalled = False Then
+			' A modal form is hidden by its Close before ShowDialog returns (Mono): disposing it here would
+			' leave ShowDialog waiting; ShowDialog's caller disposes it.
+			If bHideCalled = False AndAlso Not Form.Modal Then
 				Form.Dispose()
 			End If
 		End If

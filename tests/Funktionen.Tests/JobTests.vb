@@ -34,11 +34,13 @@ Public Class JobTests
 
     ''' <summary>
     ''' The mask sums the fees (field 11) and the allowances (field 12) that GebuehrNeu finds for KV 716 in the fee
-    ''' schedule KV2022.DBD. That schedule comes from the update server only and is not on this machine: without it
-    ''' GebuehrNeu finds no record, so each allowance stays blank and their sum is 0.
+    ''' schedule KV2022.DBD, which the update brings from the update server as KV2022.zip into RuntimeDataDir\GV:
+    ''' 20 % of each fee, at least 6,00 EUR, at most 12,00 EUR.
     ''' </summary>
     <Fact>
-    Public Sub Auslagenpauschale_96600_SummiertGebuehrenOhneKVVerzeichnis()
+    Public Sub Auslagenpauschale_96600_BerechnetKV716AusDemKostenverzeichnis()
+        Dim KV As String = Path.Combine(clsCommon.RuntimeDataDir, "GV", "KV2022.DBD")
+        If Not Directory.Exists(KV) Then IO.Compression.ZipFile.ExtractToDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "KV2022.zip"), KV)
         Dim Werte As New List(Of String)
         Bedienung.ImUI(
             Sub(B)
@@ -50,13 +52,14 @@ Public Class JobTests
                              Dim M As IOM = Feld(Of IOM)(K, "_mIOM")
                              M.Text(1) = "100"
                              M.Text(3) = "12"
-                             Werte.AddRange({M.Text(2), M.Text(4), M.Text(11), M.Text(12)})
+                             M.Text(5) = "45,50"
+                             Werte.AddRange({M.Text(2), M.Text(4), M.Text(6), M.Text(11), M.Text(12)})
                              B.Fenster(Of frmIOM)().Close()
                          End Sub)
                 K.Go(New GoParams(Item, New Dictionary(Of String, Object), Item.MDIChild, Item.Owner, Item.Icon, Nothing))
                 B.Warte()
             End Sub)
-        Assert.Equal({"", "", "112,00", "0,00"}, Werte)
+        Assert.Equal({"12,00", "6,00", "9,10", "157,50", "27,10"}, Werte)
     End Sub
 
     Private Shared Function Zeilen(L As frmList, Spalte As Integer) As List(Of String)
@@ -103,6 +106,11 @@ Public Class JobTests
             Sub(B)
                 B.Starte(New Start_Funktionen, 96723)
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                ' The list opens once the year's case files are read: on a busy machine that takes a moment.
+                Dim Ende As Date = Now.AddSeconds(10)
+                Do While B.Fenster(Of frmList)() Is Nothing AndAlso Now < Ende
+                    B.Warte()
+                Loop
                 Dim L As frmList = B.Fenster(Of frmList)()
                 For i As Integer = 0 To L.GridRows - 1
                     For c As Integer = 0 To 5
@@ -152,7 +160,7 @@ Public Class JobTests
     <Fact>
     Public Sub NichtErledigteZVs_96716_ListetDieOffenenAkten()
         Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Norbert Nochoffen")
-        Dim Liste As New List(Of String)
+        Dim Liste As New List(Of String), Seiten As List(Of String) = Nothing, Drucker As String = Nothing
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(New Start_Funktionen, 96716)
@@ -163,8 +171,21 @@ Public Class JobTests
                 For i As Integer = 0 To L.GridRows - 1
                     Liste.Add(L.CellText(i, 1) & "|" & L.CellText(i, 6) & "|" & L.CellText(i, 8))
                 Next
+                ' Vorschau: the modal printer choice comes first, with the default printer (CUPS-PDF) filled in.
+                B.Danach(Function() B.Fenster(Of frmWSAssistent)() IsNot Nothing,
+                         Sub()
+                             Drucker = B.Fenster(Of frmWSAssistent)().Data(1).Druckername
+                             B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                         End Sub)
+                L.PerformButtonClick(12)
+                B.Warte()
+                Seiten = B.Vorschauseiten()
             End Sub)
         Assert.Contains(Allgemein.MachDRNr6st(A.DRNr, True) & "|Norbert Nochoffen|Stapel 0", Liste)
+        Assert.Equal(New Drawing.Printing.PrinterSettings().PrinterName, Drucker)
+        Assert.Contains("Norbert Nochoffen", String.Join(vbLf, Seiten))
+        ' The footer counts the listed cases by age: all were received on the working date, none is older than 6 months.
+        Assert.Contains("Gesamtanzahl: " & Liste.Count & " (<6 Monate: " & Liste.Count & " | >6 Monate: 0 | >14 Monate: 0)", String.Join(vbLf, Seiten))
     End Sub
 
     <Fact>
@@ -352,13 +373,16 @@ Public Class JobTests
         Return Eingang
     End Function
 
-    <Fact(Skip:="005's reader of 2500001 (LiesFachdaten2500001) fails on the message that 911121 writes; 005 is mended elsewhere")>
+    <Fact>
     Public Sub DRUebernahme_911131_911151_UebernimmtDieAkteUndBestaetigt()
         Dim Alt As DRAkte = D.NeueAkte("Sparkasse Bonn", "Otto Uebernahme")
         Alt.Titel.Add("Vollstreckungsbescheid", "AG Hagen", "12.03.2024", "24-1234567-0-1", "20.03.2024", False)
         Alt.Forderung_Betrag = 1234.56
+        Alt.ArtAuftrag = "Z"
         Assert.True(Alt.Schreiben())
         Dim Import As String = EGVPPostfach(), Meldungen As New List(Of String)
+        ' Messages of earlier tests leave the client's import folder.
+        Array.ForEach(Directory.GetDirectories(Import), Sub(x) Directory.Delete(x, True))
         Dim Jahr As String = Right(Allgemein.GVDatum, 2)
         Dim NeuNr As Integer = Alt.Nummer + 1
         Try
@@ -386,6 +410,10 @@ Public Class JobTests
         Neu.Lesen(eSperren.DR2, Format(NeuNr, "0000") & Jahr)
         Assert.Equal(AktenFehler.keinFehler, Neu.Fehler)
         Assert.StartsWith("Übern. v.", Neu.Vermerk(1))
+        Assert.Equal("Sparkasse Bonn", Neu.Glaeubiger.Name1)
+        Assert.Equal("Otto Uebernahme", Neu.Schuldner(1).Name1)
+        Assert.Equal(1234.56, Neu.Forderung_Betrag)
+        Assert.Equal("Z", Neu.ArtAuftrag)
         Dim Akte As New DRAkte
         Akte.Lesen(eSperren.DR2, Alt.DRNr)
         Assert.StartsWith("Überg. an ", Akte.Vermerk(4))
