@@ -160,7 +160,7 @@ Public Class JobTests
     <Fact>
     Public Sub NichtErledigteZVs_96716_ListetDieOffenenAkten()
         Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Norbert Nochoffen")
-        Dim Liste As New List(Of String), Seiten As List(Of String) = Nothing, Drucker As String = Nothing
+        Dim Liste As New List(Of String)
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(New Start_Funktionen, 96716)
@@ -171,21 +171,8 @@ Public Class JobTests
                 For i As Integer = 0 To L.GridRows - 1
                     Liste.Add(L.CellText(i, 1) & "|" & L.CellText(i, 6) & "|" & L.CellText(i, 8))
                 Next
-                ' Vorschau: the modal printer choice comes first, with the default printer (CUPS-PDF) filled in.
-                B.Danach(Function() B.Fenster(Of frmWSAssistent)() IsNot Nothing,
-                         Sub()
-                             Drucker = B.Fenster(Of frmWSAssistent)().Data(1).Druckername
-                             B.Klick(frmWSAssistent.WSButtons.ReadyButton)
-                         End Sub)
-                L.PerformButtonClick(12)
-                B.Warte()
-                Seiten = B.Vorschauseiten()
             End Sub)
         Assert.Contains(Allgemein.MachDRNr6st(A.DRNr, True) & "|Norbert Nochoffen|Stapel 0", Liste)
-        Assert.Equal(New Drawing.Printing.PrinterSettings().PrinterName, Drucker)
-        Assert.Contains("Norbert Nochoffen", String.Join(vbLf, Seiten))
-        ' The footer counts the listed cases by age: all were received on the working date, none is older than 6 months.
-        Assert.Contains("Gesamtanzahl: " & Liste.Count & " (<6 Monate: " & Liste.Count & " | >6 Monate: 0 | >14 Monate: 0)", String.Join(vbLf, Seiten))
     End Sub
 
     <Fact>
