@@ -34,10 +34,17 @@ export LANG=de_DE.UTF-8
 rm -rf out/testhome && mkdir -p out/testhome
 # One runner a test project, each with a time limit: a window left open by a failed test can keep the
 # runner from ending, and must not cost the other projects their results (out/tests-<project>.xml).
+# Where Mono's Windows Forms fails while the test domain is unloaded (a finalizer), the runner ends
+# before it writes the results: that project runs once more in the runner's own domain.
 rm -f out/tests-*.xml
 rc=0
 for dll in tests/*/bin/*.Tests.dll; do
-  HOME="$PWD/out/testhome" timeout 1200 xvfb-run -a mono out/runner/xunit.console.exe \
-    "$dll" -noshadow -parallel none -xml "out/tests-$(basename "$dll" .dll).xml" || rc=1
+  xml="out/tests-$(basename "$dll" .dll).xml"
+  for domains in ifavailable denied; do
+    HOME="$PWD/out/testhome" timeout 1200 xvfb-run -a mono out/runner/xunit.console.exe \
+      "$dll" -noshadow -parallel none -appdomains $domains -xml "$xml" || true
+    [ -f "$xml" ] && break
+  done
+  if [ ! -f "$xml" ] || grep -q '<assembly [^>]* failed="[1-9]' "$xml" || grep -q '<assembly [^>]* errors="[1-9]' "$xml"; then rc=1; fi
 done
 exit $rc
