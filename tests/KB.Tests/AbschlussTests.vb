@@ -90,7 +90,11 @@ Public Class AbschlussTests
                     B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Einstellungen; "im Vormonat kein Abschluss": Ja
                     Zusammenfassung = B.Fenster(Of frmWSAssistent)().Text(1)
                     B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' drucken, "Abrechnung OK?" (December: "Schlusszusammenstellung OK?"): Ja
-                    B.Warte(1500)
+                    ' The year closing prints more pages before its transfer is queued.
+                    Dim Bis As Date = Now.AddSeconds(15)
+                    Do
+                        B.Warte(100)
+                    Loop While Allgemein.Ueberweisungen.Count = Ueberweisungen AndAlso Now < Bis
                 End Sub)
             Gebuehren = G
             ' The transfer to the court's cash office leaves the queue again, as the other jobs' tests expect it.
