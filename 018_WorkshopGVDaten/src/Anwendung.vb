@@ -67,6 +67,8 @@ Public Class Anwendung
 
         If Not DatenVersionOK AndAlso Not New clsUpdate().DoDatenUpgrade() Then Return False
         If Not New clsUpdate().DoUpdate() OrElse Restart Then Return False
+        ' Außendienstordner des Datenbereichs (GV mit GKSD und GKAD) beim ersten Start aus DefAd einrichten.
+        Aussendienst.CheckAussendienst()
         Call New clsDatenkontrolle().Go(New GoParams(New ProgItem(ProgIDs.ExtrasStartkontrolle)))
         Return True
     End Function

@@ -100,7 +100,7 @@ Fehler:
         If Directory.Exists(clsRtm.MakePath(WSStart.App.Path, "DefAd")) Then
             With My.Computer.FileSystem
                 .CopyDirectory(clsRtm.MakePath(WSStart.App.Path, "DefAd"), ADDir, True)
-                .DeleteFile(clsRtm.MakePath(ADDir, DIR_VORDRUCKEWIN, "*.*"))
+                For Each Datei As String In .GetFiles(clsRtm.MakePath(ADDir, DIR_VORDRUCKEWIN)) : .DeleteFile(Datei) : Next
             End With
             CopyDefaultADFiles = (Err.Number = 0)
         End If
