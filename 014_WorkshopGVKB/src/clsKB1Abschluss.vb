@@ -160,7 +160,7 @@ Public Class clsKB1Abschluss
                     If WeekNr(Allgemein.GVDatum) <= 4 Then mJahr -= 1
                     InsertMsgNr(mText, 2, mJahr)
                     With .Data(eAssCtrls.ctHinweis)
-                        .TypeOfControl = Declarations.assControlType.eNothing
+                        .TypeOfControl = Declarations.assControlType.eLabel
                         .Caption = vbCrLf & mText
                         .FirstControl = True
                     End With
@@ -178,7 +178,7 @@ Public Class clsKB1Abschluss
                     Titel = OptText(StandardText(StringIDs.OK))
                     .Elemente = 1
                     With .Data(eAssCtrls.ctHinweis)
-                        .TypeOfControl = Declarations.assControlType.eNothing
+                        .TypeOfControl = Declarations.assControlType.eLabel
                         If mNeueNummer > 0 Then
                             mText = "Es wurde%1 insgesamt %2 Buchung%3"
                             ' Singular and plural forms, for example "Es wurde insgesamt 1

@@ -197,6 +197,7 @@ Public Class JobTests
                 ' This workstation's seat, as the logon takes it (VB file numbers belong to the thread).
                 Allgemein.InitLicence()
                 B.Starte(92130)
+                Assert.Contains(Bedienung.Texte(B.Fenster(Of frmWSAssistent)()), Function(T) T.Contains("in das neue Jahr übernommen"))
                 B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Hinweise
                 ' A second workstation holds a seat: the closing is refused.
                 Using Platz As Process = D.ZweiterArbeitsplatz()
