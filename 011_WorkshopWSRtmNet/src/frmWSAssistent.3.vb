@@ -648,7 +648,8 @@ Partial Public Class frmWSAssistent
                 .Parent.Controls.Add(lbl)
                 .Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
                 .Name = "wsLabel"
-                .AutoSize = False
+                .WordWrap = True
+                .AutoSize = True
                 .TabStop = False
                 .Visible = True
                 .Width = .Parent.Width

@@ -134,7 +134,7 @@ Public Class Bedienung
         Next
     End Sub
 
-    Friend Shared Iterator Function Texte(C As Control) As IEnumerable(Of String)
+    Private Shared Iterator Function Texte(C As Control) As IEnumerable(Of String)
         For Each K As Control In C.Controls
             If TypeOf K Is Label AndAlso Len(K.Text) > 0 Then Yield K.Text
             For Each T As String In Texte(K)

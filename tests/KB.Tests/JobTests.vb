@@ -197,7 +197,9 @@ Public Class JobTests
                 ' This workstation's seat, as the logon takes it (VB file numbers belong to the thread).
                 Allgemein.InitLicence()
                 B.Starte(92130)
-                Assert.Contains(Bedienung.Texte(B.Fenster(Of frmWSAssistent)()), Function(T) T.Contains("in das neue Jahr übernommen"))
+                ' The notice shows all its lines.
+                Dim Hinweis As Control = B.Fenster(Of frmWSAssistent)().Controls.Find("wsLabel", True).First(Function(L) L.Text.Contains("in das neue Jahr übernommen"))
+                Assert.True(Hinweis.Height >= TextRenderer.MeasureText(Hinweis.Text, Hinweis.Font, New Drawing.Size(Hinweis.Width, Integer.MaxValue), TextFormatFlags.WordBreak).Height)
                 B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Hinweise
                 ' A second workstation holds a seat: the closing is refused.
                 Using Platz As Process = D.ZweiterArbeitsplatz()
