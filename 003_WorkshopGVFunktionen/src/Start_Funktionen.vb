@@ -111,7 +111,8 @@ Public Class Start_Funktionen
                 End If
                 Return New clsAnfrageEMA(Args)
             Case 911161
-                ' Nothing is passed instead of Args, so menu arguments never reach this component.
+                ' Nothing is passed instead of Args: the calling screen's arguments (Verzeichnis, SafeID,
+                ' Betreff) reach the component through GoParams.Args.
                 Return New clsEGVPWeiterleiten(Nothing)
 
             Case 93121, 93122

@@ -299,7 +299,7 @@ Public Class clsNichtErledigteZV
                 ' Example: 100 cases, 25 over 6 and 10 over 14 months give "<6 Monate: 65".
                 .mm(zD, zS, MakeString("Gesamtanzahl: ", GesamtAnzahl.ToString, " (", "<6 Monate: ", (GesamtAnzahl - AnzahlGroesser14Monate - AnzahlGroesser6Monate).ToString, " | ", ">6 Monate: ", AnzahlGroesser6Monate.ToString, " | ", ">14 Monate: ", AnzahlGroesser14Monate.ToString, ")"), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                 zD += 4
-                .mm(zD, zS, "Druckdatum: " & GVDaten.Allgemein.GVDatum, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(zD, BREITMM, "Druckdatum: " & GVDaten.Allgemein.GVDatum, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
 
                 GVDaten.Allgemein.CopyRightDruck(Drucker, False, , , , PLATZDRNR)

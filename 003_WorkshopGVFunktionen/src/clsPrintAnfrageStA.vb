@@ -555,7 +555,7 @@ Public Class clsPrintAnfrageStA
             .CreateCheckbox(CInt(eAssiCtrls.ctKeineUnterschrift), "Keine Unterschrift unter die Nachricht drucken", mKeineUnterschrift)
 
             With .Data(CInt(eAssiCtrls.ctErgaenzung))
-                .TypeOfControl = assControlType.eComboBox
+                .TypeOfControl = assControlType.eEditField
 
                 If mKeineVerfahrenAnhaengig Then
                     .Hilfe = "Mitteilung an die Staatsanwaltschaft"
@@ -791,8 +791,8 @@ Public Class clsPrintAnfrageStA
     ''' <summary>
     ''' Prints the attachment pages, one block per file in mToPrint, either to the printer or to a
     ''' PDF under the data directory. Sets mSeite to the number of attachment pages and, for EGVP,
-    ''' mFileAnlage to the PDF file. Nothing is produced unless the upper bound of mToPrint is above
-    ''' 0, that is, unless it has at least two entries.
+    ''' mFileAnlage to the PDF file. Entry 0 of mToPrint is empty (TOPRINT starts with "|"), as
+    ''' DruckeAnfrage reads it: nothing is produced unless a case follows it.
     ''' </summary>
     Private Sub DruckeAnlagen()
         Dim Akte As DRAkte
@@ -812,17 +812,17 @@ Public Class clsPrintAnfrageStA
 
             If akt > 0 Then
                 mSeite = 1
-                For i = 0 To akt
+                For i = 1 To akt
                     With Allgemein.Register
                         Akte = .Akte(mRegister, mToPrint(i))
                     End With
                     If Akte IsNot Nothing Then
                         With Akte
                             If .Fehler = Enums.AktenFehler.keinFehler Then
-                                ' The Druck object is created only while handling index 0, and all
+                                ' The Druck object is created only while handling index 1, and all
                                 ' later files write into it. The first file therefore has to load
                                 ' with Fehler = Kein.
-                                If i = 0 Then
+                                If i = 1 Then
                                     If Drucker Is Nothing Then
                                         If mAusgabeTyp = eAusgabe.ausDrucken Then
                                             ' In separate-page mode the attachment job is printed
@@ -850,7 +850,7 @@ Public Class clsPrintAnfrageStA
                                     Seiten += 5
                                     Call PrintAnfrageDetail(Drucker, Akte, Seiten, SchAdr)
                                 Else
-                                    If i = 0 Then
+                                    If i = 1 Then
                                         Call PrintHeaderAnfrage(Drucker, Seiten)
                                     End If
                                     ' Dry run first. If the block would end past MAXZEILE, the

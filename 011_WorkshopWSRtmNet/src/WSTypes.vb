@@ -60,9 +60,7 @@ Public Module Subclass
 
 			'--- Bei WSLaden wird die Form direkt angezeigt (ohne Show) und muß bei Back disposed werden 
 			Dim bHideCalled As Boolean = CBool(clsRtm.ReflectionValue(Form, "HideCalled"))
-			' A modal form is hidden by its Close before ShowDialog returns (Mono): disposing it here would
-			' leave ShowDialog waiting; ShowDialog's caller disposes it.
-			If bHideCalled = False AndAlso Not Form.Modal Then
+			If bHideCalled = False Then
 				Form.Dispose()
 			End If
 		End If

@@ -160,7 +160,7 @@ Public Class JobTests
     <Fact>
     Public Sub NichtErledigteZVs_96716_ListetDieOffenenAkten()
         Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Norbert Nochoffen")
-        Dim Liste As New List(Of String)
+        Dim Liste As New List(Of String), Seiten As List(Of String) = Nothing
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(New Start_Funktionen, 96716)
@@ -171,8 +171,14 @@ Public Class JobTests
                 For i As Integer = 0 To L.GridRows - 1
                     Liste.Add(L.CellText(i, 1) & "|" & L.CellText(i, 6) & "|" & L.CellText(i, 8))
                 Next
+                ' Vorschau: the printer choice opens modal and is answered from the timer.
+                B.Danach(Function() B.Fenster(Of frmWSAssistent)() IsNot Nothing, Sub() B.Fenster(Of frmWSAssistent)().PerformButtonClick(frmWSAssistent.WSButtons.ReadyButton))
+                L.PerformButtonClick(12)
+                B.Warte()
+                Seiten = B.Vorschauseiten()
             End Sub)
         Assert.Contains(Allgemein.MachDRNr6st(A.DRNr, True) & "|Norbert Nochoffen|Stapel 0", Liste)
+        Assert.Contains("Norbert Nochoffen", String.Join(vbLf, Seiten))
     End Sub
 
     <Fact>
@@ -405,5 +411,157 @@ Public Class JobTests
         Akte.Lesen(eSperren.DR2, Alt.DRNr)
         Assert.StartsWith("Überg. an ", Akte.Vermerk(4))
         Assert.EndsWith(Allgemein.MachDRNr6st(NeuNr & Jahr, True), Akte.Vermerk(4))
+    End Sub
+
+    ''' <summary>Mono's open file dialog: the file name is typed in and Open is clicked.</summary>
+    Private Shared Sub DateiWaehlen(Titel As String, Datei As String)
+        Dim F As Form = Application.OpenForms.Cast(Of Form).Last(Function(x) x.Visible AndAlso x.Text = Titel)
+        Alle(F).OfType(Of ComboBox).First(Function(x) x.DropDownStyle = ComboBoxStyle.DropDown).Text = Datei
+        Alle(F).OfType(Of Button).First(Function(x) x.Text.Replace("&", "") = "Open").PerformClick()
+    End Sub
+
+    Private Shared Iterator Function Alle(C As Control) As IEnumerable(Of Control)
+        For Each K As Control In C.Controls
+            Yield K
+            For Each U As Control In Alle(K)
+                Yield U
+            Next
+        Next
+    End Function
+
+    <Fact>
+    Public Sub EGVPWeiterleiten_911161_LegtDieWeitergeleiteteNachrichtInsPostfach()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Willi Weiter")
+        Dim Import As String = EGVPPostfach(), Meldungen As New List(Of String)
+        Array.ForEach(Directory.GetDirectories(Import), Sub(x) Directory.Delete(x, True))
+        ' The original attachments are offered for forwarding where the settings allow it.
+        File.AppendAllText(Path.Combine(clsCommon.RuntimeDataDir, "GV", "wssettings.ini"), "[EGVP]" & vbCrLf & "ForwardDetailed=1" & vbCrLf)
+        ' A message of the EGVP inbox, which passes its folder, the sender's SafeID and the subject.
+        Dim Nachricht As String = Path.Combine(D.Ordner, "Posteingang", "Weiterleiten")
+        Directory.CreateDirectory(Path.Combine(Nachricht, "attachments"))
+        Dim Auftrag As String = Path.Combine(Nachricht, "attachments", "Zustellungsauftrag.pdf")
+        File.WriteAllText(Auftrag, "%PDF-1.4")
+        File.WriteAllText(Path.Combine(Nachricht, "attachments", "xjustiz_nachricht.xml"),
+                          "<nachricht xmlns=""http://www.xjustiz.de""><eigeneNachrichtenID>4711-ab</eigeneNachrichtenID></nachricht>")
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Funktionen, 911161, New Dictionary(Of String, Object) From {
+                             {"Verzeichnis", Nachricht}, {"SafeID", "safe-gv-schulz"}, {"Betreff", "DR II " & A.SchoenDRNr(False) & ": Zustellungsauftrag"}})
+                    Dim W As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    W.Text(3) = "GV Schulz"
+                    W.Text(10) = "Bitte stellen Sie zu."
+                    B.Danach(Function() Application.OpenForms.Cast(Of Form).Any(Function(x) x.Visible AndAlso x.Text = "Wählen Sie Anhänge aus"),
+                             Sub() DateiWaehlen("Wählen Sie Anhänge aus", """Zustellungsauftrag.pdf"" ""xjustiz_nachricht.xml"""))
+                    Alle(W).OfType(Of Button).Single(Function(x) x.Text = "Attach&ments aus der Originalnachricht").PerformClick()
+                    B.Warte()
+                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                    Meldungen.AddRange(B.Meldungen)
+                End Sub)
+        Finally
+            File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties"))
+        End Try
+        ' Messages in the client's import folder would be read by the other EGVP tests.
+        Try
+            Assert.StartsWith("Die Nachricht wurde für EGVP bereitgestellt.", Meldungen.Single)
+            Dim Ordner As String = Directory.GetFiles(Import, "nachricht.xml", SearchOption.AllDirectories).Single
+            Dim Inhalt As String = File.ReadAllText(Ordner)
+            Assert.Contains("<Empfaengerkennung>safe-gv-schulz</Empfaengerkennung>", Inhalt)
+            Assert.Contains("<Betreff>Weiterleitung einer EGVP-Nachricht</Betreff>", Inhalt)
+            Dim Anlagen As String() = Directory.GetFiles(Path.Combine(Path.GetDirectoryName(Ordner), "attachments")).Select(Function(x) Path.GetFileName(x)).ToArray
+            Assert.Contains("Zustellungsauftrag-4711-ab.pdf", Anlagen)
+            Assert.StartsWith("weitergeleitet am ", File.ReadAllText(Path.Combine(Nachricht, "WSStatus.Inbox")))
+        Finally
+            Array.ForEach(Directory.GetDirectories(Import), Sub(x) Directory.Delete(x, True))
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The postcode database (Orte under SupportDBPath) as PLZOrt reads it: one town, and Index.wsd with the
+    ''' record number at the postcode's place.
+    ''' </summary>
+    Private Shared Function OrteDatenbank(PLZ As String, Ort As String, Gemeindeschluessel As String) As String
+        Dim Name As String = Path.Combine(clsRtm.SupportDBPath, "Orte")
+        Dim Felder As WSIO() = {Nothing, New WSIO With {.Laenge = 8, .Typ = 1, .Titel = "ALORT"}, New WSIO With {.Laenge = 40, .Typ = 1, .Titel = "Ort"},
+                                New WSIO With {.Laenge = 8, .Typ = 1, .Titel = "Gemeindeschlüssel"}, New WSIO With {.Laenge = 5, .Typ = 1, .Titel = "PLZ"},
+                                New WSIO With {.Laenge = 5, .Typ = 1, .Titel = "Postfach-PLZ"}}
+        Assert.True(clsRtm.DB_Create(Name, Felder, 99999, "001000000002000000003000000004000000"))
+        Using DB As clsWSDB = clsRtm.OpenWSDB(Name, False, False)
+            Dim R As clsWSRecord = DB.Append()
+            R(1) = "1" : R(2) = Ort : R(3) = Gemeindeschluessel : R(4) = PLZ
+            R.Update()
+            Dim Index(CInt(PLZ) * 4 - 1) As Byte
+            BitConverter.GetBytes(CShort(R.Satznummer)).CopyTo(Index, CInt(PLZ) * 4 - 4)
+            File.WriteAllBytes(Path.Combine(Name & ".DBD", "Index.wsd"), Index)
+        End Using
+        Return Name & ".DBD"
+    End Function
+
+    <Fact>
+    Public Sub AnfrageEMA_91218_LegtDieXMeld1330InsPostfach()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Müßig, Else")
+        Dim Import As String = EGVPPostfach(), Meldungen As New List(Of String)
+        Array.ForEach(Directory.GetDirectories(Import), Sub(x) Directory.Delete(x, True))
+        ' The SafeID of the population register, as the vendor's settings name it.
+        File.AppendAllText(Path.Combine(clsCommon.RuntimeDataDir, "GV", "wssettings.ini"), "[SAFEID]" & vbCrLf & "MRA=safe-meldebehoerde-koeln" & vbCrLf)
+        ' The sender's own SafeID, from the business card of his mailbox.
+        File.WriteAllText(Path.Combine(D.Ordner, "EGVP-Client", "eBO_justiz", "postfach_mailbox_1", "visitenkarte_businesscard"), "USER_ID=safe-gv-muster" & vbCrLf)
+        Dim Orte As String = OrteDatenbank("50667", "Köln", "05315000")
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    ' A case screen passes the case number.
+                    B.Starte(New Start_Funktionen, 91218, New Dictionary(Of String, Object) From {{"DRNR", A.DRNr}})
+                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Allgemein: Schuldner 1, § 755 ZPO
+                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' Name: aus der Akte
+                    Meldungen.AddRange(B.Meldungen)
+                End Sub)
+        Finally
+            File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties"))
+            Directory.Delete(Orte, True)
+        End Try
+        ' Messages in the client's import folder would be read by the other EGVP tests.
+        Try
+            Assert.StartsWith("EGVP-Nachricht wurde erfolgreich bereitgestellt.", Meldungen.Single)
+            Dim Nachricht As String = Directory.GetFiles(Import, "nachricht.xml", SearchOption.AllDirectories).Single
+            Dim Inhalt As String = File.ReadAllText(Nachricht)
+            Assert.Contains("<Empfaengerkennung>safe-meldebehoerde-koeln</Empfaengerkennung>", Inhalt)
+            Assert.Contains("<Betreff>Anfrage Melderegister ", Inhalt)
+            Dim Meld As XDocument = XDocument.Load(Path.Combine(Path.GetDirectoryName(Nachricht), "attachments", "xmeld_anfrage.xml"))
+            Assert.Equal("datenabruf.personensuche.suchanfrage.1330", Meld.Root.Name.LocalName)
+            Dim Texte As List(Of String) = Meld.Descendants.Where(Function(e) Not e.HasElements).Select(Function(e) e.Value).ToList
+            Assert.Contains("ags:05315000", Texte)
+            Assert.Contains("Müßig", Texte)
+            Assert.Contains("Else", Texte)
+            Assert.Contains("50667", Texte)
+        Finally
+            Array.ForEach(Directory.GetDirectories(Import), Sub(x) Directory.Delete(x, True))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnfrageStA_910080_DrucktDenBriefMitDenAnlagen()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Sigrid Strafe")
+        Dim Jahr As String = Right(Allgemein.GVDatum, 4)
+        ' As the debtor search passes its ticked cases: DR numbers and debtor numbers from 1 on, the recipient.
+        Dim Args As New Dictionary(Of String, Object) From {
+            {"TOPRINT", "|" & A.DRNr}, {"SCHNUMMERN", "|1"}, {"SCHULDNERNAME", "Strafe"},
+            {"VONDATUM", "01.01." & Jahr}, {"BISDATUM", Allgemein.GVDatum},
+            {"EMPFAENGER", "Staatsanwaltschaft Köln||Am Justizzentrum 13|50939 Köln|123 Js 456/" & Right(Jahr, 2)}}
+        Dim Seiten As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 910080, Args)
+                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Parteien / Titel
+                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Forderung / Vermerke
+                B.Fenster(Of frmWSAssistent)().Text(5) = "Ich bitte um Mitteilung des Aktenzeichens."
+                B.Klick(101)                                    ' Fertigstellen: Vorschau
+                Seiten.AddRange(B.Vorschauseiten())
+            End Sub)
+        Dim Alles As String = String.Join(vbLf, Seiten)
+        Assert.Contains("Staatsanwaltschaft Köln", Alles)
+        Assert.Contains("Sigrid Strafe", Alles)
+        Assert.Contains(A.SchoenDRNr, Alles)
+        Assert.Contains("Ich bitte um Mitteilung des Aktenzeichens.", Alles)
     End Sub
 End Class

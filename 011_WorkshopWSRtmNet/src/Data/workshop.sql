@@ -1009,4 +1009,18 @@ INSERT INTO Masken (ID, Name, IO) VALUES (1401, 'JahreswerteN', 'JahreswerteN,41
 2,20,5,12,37,"Überschreitung 5 Betrag 3@@7ÜBERSCHREITUNG5BETRAG3"
 1,1,0');
 
+-- 003 91218 Anfrage EMA: the XJustiz code lists that 018 clsAnaylsiereSchuldner reads for the debtor (address types 3.0,
+-- genders 2.1 in their order, salutations 1.0, states 2.0).
+ALTER TABLE CodeListen_XJustiz ADD COLUMN Reihenfolge INT;
+INSERT INTO CodeListen_XJustiz (ID, Codeliste, Version, Schluessel, SchluesselAlternativ, Wert, Reihenfolge) VALUES
+(9121801, 10, '3.0', '1', '1', 'Privatanschrift', 1),
+(9121802, 10, '3.0', '2', '2', 'Geschäftsanschrift', 2),
+(9121803, 10, '3.0', '3', '3', 'keine Adresse', 3),
+(9121804, 7, '2.1', '1', '1', 'männlich', 1),
+(9121805, 7, '2.1', '2', '2', 'weiblich', 2),
+(9121806, 7, '2.1', '3', '3', 'unbekannt', 3),
+(9121807, 5, '1.0', '1', '1', 'Herr', 1),
+(9121808, 5, '1.0', '2', '2', 'Frau', 2),
+(9121809, 6, '2.0', '000', 'DEU', 'Deutschland', 1);
+
 COMMIT;
