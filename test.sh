@@ -32,7 +32,7 @@ export MONO_IOMAP=all
 export LANG=de_DE.UTF-8
 # The tests get a home of their own: the program keeps its settings in ~/.mono/registry.
 rm -rf out/testhome && mkdir -p out/testhome
-# One runner a test project, each with a time limit: a window left open by a failed test can keep the
+# One runner a test project, each with a time limit (20 minutes): a window left open by a failed test can keep the
 # runner from ending, and must not cost the other projects their results (out/tests-<project>.xml).
 # Where Mono's Windows Forms fails while the test domain is unloaded (a finalizer), the runner ends
 # before it writes the results: that project runs once more in the runner's own domain.
@@ -41,8 +41,15 @@ rc=0
 for dll in tests/*/bin/*.Tests.dll; do
   xml="out/tests-$(basename "$dll" .dll).xml"
   for domains in ifavailable denied; do
-    HOME="$PWD/out/testhome" timeout 1200 xvfb-run -a mono out/runner/xunit.console.exe \
-      "$dll" -noshadow -parallel none -appdomains $domains -xml "$xml" || true
+    # A runner that hangs after writing its results (Mono's Windows Forms threads) is ended a minute later,
+    # with its X server and all its processes.
+    HOME="$PWD/out/testhome" setsid xvfb-run -a mono out/runner/xunit.console.exe \
+      "$dll" -noshadow -parallel none -appdomains $domains -xml "$xml" &
+    pid=$!; s=0; t=0
+    while kill -0 $pid 2>/dev/null && [ $s -lt 1200 ] && [ $t -lt 60 ]; do
+      sleep 1; s=$((s+1)); [ -f "$xml" ] && t=$((t+1))
+    done
+    kill -9 -- -$pid 2>/dev/null; wait $pid 2>/dev/null
     [ -f "$xml" ] && break
   done
   if [ ! -f "$xml" ] || grep -q '<assembly [^>]* failed="[1-9]' "$xml" || grep -q '<assembly [^>]* errors="[1-9]' "$xml"; then rc=1; fi
