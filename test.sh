@@ -49,7 +49,7 @@ for dll in tests/*/bin/*.Tests.dll; do
     while kill -0 $pid 2>/dev/null && [ $s -lt 1200 ] && [ $t -lt 60 ]; do
       sleep 1; s=$((s+1)); [ -f "$xml" ] && t=$((t+1))
     done
-    kill -9 -- -$pid 2>/dev/null; wait $pid 2>/dev/null
+    kill -9 -- -$pid 2>/dev/null || true; wait $pid 2>/dev/null || true
     [ -f "$xml" ] && break
   done
   if [ ! -f "$xml" ] || grep -q '<assembly [^>]* failed="[1-9]' "$xml" || grep -q '<assembly [^>]* errors="[1-9]' "$xml"; then rc=1; fi
