@@ -361,7 +361,7 @@ Partial Public Class clsZahlungsverkehr
                 Max = .GridRows
                 Gel = 0
                 ' Alle Zeilen löschen, auf die der Querschnitt zutrifft
-                For i = Max To 1 Step -1
+                For i = Max - 1 To 0 Step -1
                     bStr = .GibDatensatz(i)
                     ' in Spalte 0 2 Stellen Jahr, 1 Stelle Register, in Spalte 1 DRNr
                     If mListenTyp = eZahlVerkTyp.zUeberweisung OrElse mListenTyp = eZahlVerkTyp.zOffenePosten Then

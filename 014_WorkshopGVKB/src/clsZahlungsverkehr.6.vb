@@ -280,10 +280,10 @@ Partial Public Class clsZahlungsverkehr
 
                 If Result = TaskDialogResult.Yes Then
                     If Alle Then
-                        ' Row 1 is removed repeatedly because the remaining rows move up after
+                        ' The first row (0) is removed repeatedly because the remaining rows move up after
                         ' each removal.
                         Do Until .GridRows = 0
-                            .RemoveItem(1, False)
+                            .RemoveItem(0, False)
                         Loop
                         ' The list is only marked changed. Save-and-quit is enabled so the removal
                         ' can be saved.

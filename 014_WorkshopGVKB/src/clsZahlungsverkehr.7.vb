@@ -381,11 +381,11 @@ Partial Public Class clsZahlungsverkehr
         DS = False
         PruefeAnzahlBuchungen()
         With frmZahlVerk
-            ' Stellen is the last row index. With fewer than two grid rows nothing is checked and
-            ' DS stays False.
+            ' Stellen is the last row index. With an empty grid nothing is checked and DS stays
+            ' False.
             Stellen = .GridRows - 1
             AnzeigeFelder = .GridCols - 1
-            If Stellen > 0 Then
+            If Stellen >= 0 Then
                 WSErase(Daten)
                 ' Each Satz must have no more fields than the grid has columns, or the copy below
                 ' runs past Daten.

@@ -33,7 +33,7 @@ Partial Public Class clsZahlungsverkehr
             If Zeilen > 0 Then
                 Dim NeuerBlock, AlterBlock As eSperren
                 AlterBlock = 0
-                For i = 1 To Zeilen
+                For i = 0 To Zeilen - 1
                     Satz = .GibDatensatz(i)
                     ' Only these three list types produce output; other rows are skipped.
                     If mListenTyp = eZahlVerkTyp.zLastSchrift OrElse mListenTyp = eZahlVerkTyp.zScheckEinreicher OrElse mListenTyp = eZahlVerkTyp.zBotenListe Then
@@ -125,7 +125,7 @@ Partial Public Class clsZahlungsverkehr
             WS_Print(File, CStr(ListeNummer))
             With frmZahlVerk
                 Dim Zeilen As Integer = .GridRows
-                For i As Integer = 1 To Zeilen
+                For i As Integer = 0 To Zeilen - 1
                     Satz = .GibDatensatz(i)
                     If IsBound(Satz) Then
                         ' Rows with fewer than ten columns are skipped. Each line is columns 1
@@ -253,16 +253,16 @@ Partial Public Class clsZahlungsverkehr
             ' A file object is created if none exists and is released at the end, so mAkte is
             ' Nothing afterwards for MakeNNFiles and ShowErledigung.
             If mAkte Is Nothing Then mAkte = New DRAkte
-            For i = 1 To Zeilen
+            For i = 0 To Zeilen - 1
                 Satz = .GibDatensatz(i)
                 If IsBound(Satz) Then
                     With mDrucker
-                        Gebühr = WSVal(Satz(2))
-                        Dokumentenpauschale = WSVal(Satz(3))
-                        KV711 = WSVal(Satz(4))
-                        KV712 = WSVal(Satz(5))
-                        Auslagen = WSVal(Satz(6))
-                        Pfand = WSVal(Satz(7))
+                        Gebühr = WSVal(Satz(3))
+                        Dokumentenpauschale = WSVal(Satz(4))
+                        KV711 = WSVal(Satz(5))
+                        KV712 = WSVal(Satz(6))
+                        Auslagen = WSVal(Satz(7))
+                        Pfand = WSVal(Satz(8))
 
                         'Zwischensummen führen
                         SumGeb += Gebühr
@@ -278,7 +278,7 @@ Partial Public Class clsZahlungsverkehr
                             'Neue Seite
                             PrintLinesOffene(mDrucker, Zeile, RunningZeile)
                             RunningZeile = RunningZeile + 4
-                            .mm(RunningZeile, 73, "Zwischensummen:", 8, 128)
+                            .mm(RunningZeile, 73, "Zwischensummen:", 8, CType(128, Druck.eWSDruckKonstantenVB6))
                             PrintSummeOffene(mDrucker, RunningZeile)
                             CopyRightDruck(mDrucker, False, RunningZeile - RandLinks, Nothing, False, 13)
                             .AddPage()
@@ -298,13 +298,13 @@ Partial Public Class clsZahlungsverkehr
                         End With
                         .mm(RunningZeile, RandLinks, Satz(0), 8, 0)
                         .mmExt(RunningZeile, 27, KString, 8, 0, 47)
-                        .mm(RunningZeile, 91, Format$(Gebühr, "#,##0.00"), 8, 128)
-                        .mm(RunningZeile, 108, Format$(Dokumentenpauschale, "#,##0.00"), 8, 128)
-                        .mm(RunningZeile, 125, Format$(KV711, "#,##0.00"), 8, 128)
-                        .mm(RunningZeile, 142, Format$(KV712, "#,##0.00"), 8, 128)
-                        .mm(RunningZeile, 159, Format$(Auslagen, "#,##0.00"), 8, 128)
-                        .mm(RunningZeile, 176, Format$(Pfand, "#,##0.00"), 8, 128)
-                        .mm(RunningZeile, 194, Format$(Summe, "#,##0.00"), 8, 128)
+                        .mm(RunningZeile, 91, Format$(Gebühr, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                        .mm(RunningZeile, 108, Format$(Dokumentenpauschale, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                        .mm(RunningZeile, 125, Format$(KV711, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                        .mm(RunningZeile, 142, Format$(KV712, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                        .mm(RunningZeile, 159, Format$(Auslagen, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                        .mm(RunningZeile, 176, Format$(Pfand, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                        .mm(RunningZeile, 194, Format$(Summe, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
                         RunningZeile += 1
 
                         .LinieMM(RunningZeile, RandLinks, RunningZeile, RandRechts, 10)
@@ -314,7 +314,7 @@ Partial Public Class clsZahlungsverkehr
             Next
             PrintLinesOffene(mDrucker, Zeile, RunningZeile)
             RunningZeile += 4
-            mDrucker.mm(RunningZeile, 73, "Gesamtsummen:", 8, 128)
+            mDrucker.mm(RunningZeile, 73, "Gesamtsummen:", 8, CType(128, Druck.eWSDruckKonstantenVB6))
             PrintSummeOffene(mDrucker, RunningZeile)
             CopyRightDruck(mDrucker, False, RunningZeile, Nothing, False, 13)
             mDrucker.Print(-1)
@@ -328,13 +328,13 @@ Partial Public Class clsZahlungsverkehr
     Private Sub PrintSummeOffene(Drucker As WSRtmNet.Druck, Zeile As Double)
         If Not Drucker Is Nothing Then
             With Drucker
-                .mm(Zeile, 91, Format$(SumGeb, "#,##0.00"), 8, 128)
-                .mm(Zeile, 108, Format$(SumDoku, "#,##0.00"), 8, 128)
-                .mm(Zeile, 125, Format$(Sum711, "#,##0.00"), 8, 128)
-                .mm(Zeile, 142, Format$(Sum712, "#,##0.00"), 8, 128)
-                .mm(Zeile, 159, Format$(SumAusl, "#,##0.00"), 8, 128)
-                .mm(Zeile, 176, Format$(SumPfand, "#,##0.00"), 8, 128)
-                .mm(Zeile, 195, Format$(SumGeb + SumDoku + Sum711 + Sum712 + SumAusl + SumPfand, "#,##0.00"), 8, 128)
+                .mm(Zeile, 91, Format$(SumGeb, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 108, Format$(SumDoku, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 125, Format$(Sum711, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 142, Format$(Sum712, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 159, Format$(SumAusl, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 176, Format$(SumPfand, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 195, Format$(SumGeb + SumDoku + Sum711 + Sum712 + SumAusl + SumPfand, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
             End With
         End If
     End Sub
@@ -374,7 +374,7 @@ Partial Public Class clsZahlungsverkehr
                 .mm(Zeile, RandLinks, Anwender.Strasse & " * " & Anwender.PLZOrt, 10)
                 Zeile = Zeile + 6
                 .mm(Zeile, RandLinks, "Offene Posten vom " & GVDatum, 12)
-                .mm(Zeile, RandRechts, "Seite " & Seite, 12, 128)
+                .mm(Zeile, RandRechts, "Seite " & Seite, 12, CType(128, Druck.eWSDruckKonstantenVB6))
                 Zeile = Zeile + 1
                 .LinieMM(Zeile, RandLinks, Zeile, RandRechts, 10)
                 Start = Zeile
@@ -395,7 +395,7 @@ Partial Public Class clsZahlungsverkehr
                 ' column titles.
                 If Seite > 1 Then
                     Zeile = Zeile + 5
-                    .mm(Zeile, 73, "Übertrag:", 8, 128)
+                    .mm(Zeile, 73, "Übertrag:", 8, CType(128, Druck.eWSDruckKonstantenVB6))
                     PrintSummeOffene(Drucker, Zeile)
                     Zeile = Zeile + 1
                     .LinieMM(Zeile, RandLinks, Zeile, RandRechts, 10)
@@ -417,7 +417,7 @@ Partial Public Class clsZahlungsverkehr
 
         With OffenePosten
             Zeilen = frmZahlVerk.GridRows
-            For i As Integer = 1 To Zeilen
+            For i As Integer = 0 To Zeilen - 1
                 Summe = 0
                 Satz = frmZahlVerk.GibDatensatz(i)
                 If IsBound(Satz) Then

@@ -165,7 +165,7 @@ Partial Public Class clsZahlungsverkehr
                 y += 1
                 .LinieMM(y, x, y, x + 80, 10)
                 y += 5
-                For i = 1 To frmZahlVerk.GridRows
+                For i = 0 To frmZahlVerk.GridRows - 1
                     Datensatz = frmZahlVerk.GibDatensatz(i)
                     If clsRtm.IsBound(Datensatz) Then
                         .mm(y, x, Datensatz(0), 10, CType(0, Druck.eWSDruckKonstantenVB6))

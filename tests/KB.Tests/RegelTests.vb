@@ -108,4 +108,72 @@ Public Class RegelTests
                 Assert.All(Texte, Sub(C) Assert.Equal(0.0F, C.Angle))
             End Sub)
     End Sub
+    <Fact>
+    Public Sub OffenePosten_Druck_SchreibtDieBetraegeWaagerecht()
+        ' One open item of 42.75 (a list of one row, which the output takes too), printed from the list's
+        ' tab "Offene Posten" (92500) on the default printer CUPS-PDF, which writes to ~/PDF of the user in
+        ' /etc/passwd.
+        Dim Marke As String = "Posten" & Format(Now, "HHmmssfff"), Seit As Date = Now
+        Dim Akte As DRAkte = D.NeueAkte("Rhenag AG", "Otto " & Marke, "Venloer Straße 7", "50672 Köln")
+        ' The list names the file's cost debtor, which a case file of the program has.
+        Akte.KostenSchuldner = New ZahlungswegAdresse With {.Name1 = "Rhenag AG", .Strasse = "Bayenthalgürtel 9", .PLZOrt = "50968 Köln"}
+        Assert.True(Akte.Schreiben())
+        DirectCast(Allgemein.OffenePosten, DatenTab).Add({Akte.DRNr, clsCommon.DateTo6(Allgemein.GVDatum), "42.75", "42.75", "0.00", "0.00", "0.00", "0.00", "0.00", "0.00", "", "", "", "", "", "", "", ""}, False)
+        Allgemein.OffenePosten.Commit()
+        ' Mono's libgdiplus can free a font twice when the finalizer deletes it (GdipDeleteFont) while
+        ' windows draw: the fonts left over are finalized before and after the print, with no window open.
+        GC.Collect() : GC.WaitForPendingFinalizers()
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92500)
+                Dim L As frmList = B.Fenster(Of frmList)()
+                L.SetTab(6)                                     ' Offene Posten
+                B.Warte()
+                L.PerformButtonClick(2)                         ' Ausgabe
+                B.Warte(800)
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' Drucker, Anzahl: drucken
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        GC.Collect() : GC.WaitForPendingFinalizers()
+        Dim Ordner As String = Path.Combine(File.ReadAllLines("/etc/passwd").Select(Function(Z) Z.Split(":"c)).First(Function(F) F(0) = Environment.UserName)(5), "PDF")
+        Dim Text As String = Nothing, Ende As Date = Now.AddSeconds(60)
+        Do
+            Threading.Thread.Sleep(500)
+            For Each Datei As String In Directory.GetFiles(Ordner, "*.pdf").Where(Function(F) File.GetLastWriteTime(F) >= Seit.AddSeconds(-1))
+                Using P As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Datei & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                    Dim T As String = P.StandardOutput.ReadToEnd
+                    If T.Contains(Marke) Then Text = T
+                End Using
+            Next
+        Loop Until Text IsNot Nothing OrElse Now > Ende
+        Assert.NotNull(Text)
+        ' The column titles and the totals line stand on their lines as the list sets them, not turned; the
+        ' item's parts (fees 42.75, the rest 0) fill the columns, and their sum is the item's total.
+        Dim Zeilen As String() = Text.Split(ChrW(10))
+        Assert.Contains(Zeilen, Function(Z) Z.Contains("Kostenschuldner / Schuldner") AndAlso Z.Contains("Summe"))
+        Assert.Contains(Zeilen, Function(Z) System.Text.RegularExpressions.Regex.IsMatch(Z, "Gesamtsummen:\s+42,75(\s+0,00){5}\s+42,75\s*$"))
+    End Sub
+    <Fact>
+    Public Sub OffenePosten_AlleLoeschen_LeertDieListe()
+        ' "Alle löschen" on the tab "Offene Posten" (92500) takes every row off the list; saving empties the table.
+        Dim Akte As DRAkte = D.NeueAkte("Rhenag AG", "Lea Loesch", "Venloer Straße 11", "50672 Köln")
+        For Each Betrag As String In {"5.00", "6.00"}
+            DirectCast(Allgemein.OffenePosten, DatenTab).Add({Akte.DRNr, clsCommon.DateTo6(Allgemein.GVDatum), Betrag, Betrag, "0.00", "0.00", "0.00", "0.00", "0.00", "", "", "", "", "", "", "", "", ""}, False)
+        Next
+        Allgemein.OffenePosten.Commit()
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92500)
+                Dim L As frmList = B.Fenster(Of frmList)()
+                L.SetTab(6)                                     ' Offene Posten
+                B.Warte()
+                Assert.True(L.GridRows >= 2)
+                L.PerformButtonClick(4)                         ' Alle löschen (confirmed with Ja)
+                B.Warte()
+                Assert.Equal(0, L.GridRows)
+                L.PerformButtonClick(0)                         ' Speichern
+                B.Warte()
+            End Sub)
+        Assert.Equal(0, Allgemein.OffenePosten.Count)
+    End Sub
 End Class
