@@ -35,12 +35,13 @@ rm -rf out/testhome && mkdir -p out/testhome
 # One runner a test project, each with a time limit (20 minutes): a window left open by a failed test can keep the
 # runner from ending, and must not cost the other projects their results (out/tests-<project>.xml).
 # Where Mono's Windows Forms fails while the test domain is unloaded (a finalizer), the runner ends
-# before it writes the results: that project runs once more in the runner's own domain.
+# before it writes the results: that project runs again in the runner's own domain (twice at most, as
+# libgdiplus can also crash such a run: a font freed twice by the finalizer).
 rm -f out/tests-*.xml
 rc=0
 for dll in tests/*/bin/*.Tests.dll; do
   xml="out/tests-$(basename "$dll" .dll).xml"
-  for domains in ifavailable denied; do
+  for domains in ifavailable denied denied; do
     # A runner that hangs after writing its results (Mono's Windows Forms threads) or in Mono's crash report
     # after a native crash is ended a minute later, with its X server and all its processes.
     log="${xml%.xml}.log"
