@@ -42,15 +42,15 @@ rc=0
 for dll in tests/*/bin/*.Tests.dll; do
   xml="out/tests-$(basename "$dll" .dll).xml"
   for domains in ifavailable denied denied; do
-    # A runner that hangs after writing its results (Mono's Windows Forms threads) or in Mono's crash report
-    # after a native crash is ended a minute later, with its X server and all its processes.
+    # A runner that hangs after its tests (Mono's Windows Forms threads, the test domain's unload) or in Mono's
+    # crash report after a native crash is ended a minute later, with its X server and all its processes.
     log="${xml%.xml}.log"
     HOME="$PWD/out/testhome" setsid xvfb-run -a mono out/runner/xunit.console.exe \
       "$dll" -noshadow -parallel none -appdomains $domains -xml "$xml" >"$log" 2>&1 &
     pid=$!; s=0; t=0
     while kill -0 $pid 2>/dev/null && [ $s -lt 1200 ] && [ $t -lt 60 ]; do
       sleep 1; s=$((s+1))
-      if [ -f "$xml" ] || grep -q "Native Crash Reporting" "$log"; then t=$((t+1)); fi
+      if [ -f "$xml" ] || grep -q "Native Crash Reporting\|Finished: " "$log"; then t=$((t+1)); fi
     done
     kill -9 -- -$pid 2>/dev/null || true; wait $pid 2>/dev/null || true
     cat "$log"
