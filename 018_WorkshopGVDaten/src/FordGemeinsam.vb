@@ -43,10 +43,10 @@ Public Module FordGemeinsam
         With Drucker
             KopfSchrift = 12
             If Len(Ueberschrift) > 0 Then
-                .mm(Zeile, Spalte(1).Spalte, Ueberschrift, KopfSchrift, 1)
+                .mm(Zeile, Spalte(1).Spalte, Ueberschrift, KopfSchrift, CType(1, Druck.eWSDruckKonstantenVB6))
                 Zeile = Zeile + 4.233333333333333
             End If
-            .mm(Zeile, Spalte(LastSpalte).Spalte, "Seite " & FordSeite, KopfSchrift, 129)
+            .mm(Zeile, Spalte(LastSpalte).Spalte, "Seite " & FordSeite, KopfSchrift, CType(129, Druck.eWSDruckKonstantenVB6))
             Zeile = Zeile + 8.466666666666667
             ' The frame starts one line above the header row, plus 1 mm.
             FirstY = Zeile - 4.233333333333333 + 1
