@@ -9,6 +9,7 @@
 #include <strings.h>
 #include <stdio.h>
 #include <time.h>
+#include <locale.h>
 #include <unistd.h>
 #include <fcntl.h>
 #include <poll.h>
@@ -162,7 +163,10 @@ EXPORT REQUEST *InternetOpenUrlW(SESSION *s, const WCHAR *url, const WCHAR *head
 static int parse_date(const char *v, SYSTEMTIME *st)
 {
     struct tm tm = {0};
-    if (!strptime(v, "%a, %d %b %Y %H:%M:%S", &tm)) return 0;
+    locale_t c = newlocale(LC_ALL_MASK, "C", (locale_t)0), old = uselocale(c); /* HTTP dates are English */
+    const char *end = strptime(v, "%a, %d %b %Y %H:%M:%S", &tm);
+    uselocale(old); freelocale(c);
+    if (!end) return 0;
     time_t t = timegm(&tm);
     gmtime_r(&t, &tm);
     st->wYear = (uint16_t)(tm.tm_year + 1900); st->wMonth = (uint16_t)(tm.tm_mon + 1); st->wDayOfWeek = (uint16_t)tm.tm_wday;
