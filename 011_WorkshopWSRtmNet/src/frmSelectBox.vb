@@ -199,9 +199,8 @@ Public Class frmSelectBox
 
             mMinWidth = Zeile
             Width = MinWidth()
-            ' Uses the first item's text height as the row height, so the list must hold at least
-            ' one item before Load.
-            YSchaltflaechen = Index * clsRtm.WSMeasureText(.Items(0).ToString, .Font, False).Height + BUTTONABSTAND + RestHoehe
+            ' Uses the list's row height and its frame, so the shown rows fit whole.
+            YSchaltflaechen = Index * .ItemHeight + .Height - .ClientSize.Height + BUTTONABSTAND + RestHoehe
             mMinHeight = YSchaltflaechen + If(StatusbarVisible, Statusbar.Height, 0)
             If Len(lblHinweis.Text) > 0 Then
                 mMinHeight = mMinHeight + lblHinweis.Height + lblHinweis.Top + rtmMain.gABSTAND
