@@ -3568,8 +3568,8 @@ Public Class Druck
 
             ' PageSettings.PaperSize is in hundredths of an inch. 210 / 0.254 gives 827 and
             ' 297 / 0.254 gives 1169.
-            .PaperSize.Width = CInt(clsPrintFunctions.GetPaperDimensions(WSPrintDocument).Width / 0.254)    'Toleranzfehler bereinigen
-            .PaperSize.Height = CInt(clsPrintFunctions.GetPaperDimensions(WSPrintDocument).Height / 0.254)  'Toleranzfehler bereinigen
+            .PaperSize.Width = CInt(clsPrintFunctions.GetPaperDimensions(.PaperSize.Kind).Width / 0.254)    'Toleranzfehler bereinigen
+            .PaperSize.Height = CInt(clsPrintFunctions.GetPaperDimensions(.PaperSize.Kind).Height / 0.254)  'Toleranzfehler bereinigen
 
             Dim pa As RectangleF = .PrintableArea
 
