@@ -418,6 +418,9 @@ Public Class clsRTZListe
 
         mSearching = False
 
+        mInfo?.Dispose()
+        mInfo = Nothing
+
         If mCount > 0 Then
 
             ' From here on mCount is the last used row index rather than the number of hits; both
