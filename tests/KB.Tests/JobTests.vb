@@ -378,6 +378,7 @@ Public Class JobTests
                     Zeilen.Add(String.Join(";", Liste.GibDatensatz(Z)))
                 Next
                 Assert.Empty(B.Meldungen)
+                Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(F) F.Text = "Bearbeitung")     ' its progress dialog is closed
             End Sub)
         Dim Zeile As String = Assert.Single(Zeilen)
         Assert.Contains(Allgemein.MachDRNr6st(Akte.DRNr, True), Zeile)
