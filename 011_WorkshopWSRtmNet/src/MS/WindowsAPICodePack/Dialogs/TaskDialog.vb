@@ -552,7 +552,8 @@ Namespace MS.WindowsAPICodePack.Dialogs
                 Closed = True
                 TickTimer.Stop()
                 Dlg.mResult = E.TaskDialogResult
-                Close()
+                ' Ends ShowDialog also while another modal form is the active one, where Mono ignores Close.
+                DialogResult = DialogResult.Cancel
             End Sub
 
             Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
