@@ -17,6 +17,8 @@ if ! locale -a 2>/dev/null | grep -qi '^de_DE.utf-\?8$'; then
 fi
 # The help, homepage and privacy entries hand their address to the desktop's browser through xdg-open.
 command -v xdg-open >/dev/null || { apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq xdg-utils >/dev/null; }
+# The progress dialog's test gives a window the focus as a click does.
+command -v xdotool >/dev/null || { apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq xdotool >/dev/null; }
 # The printed pages are read back with pdfinfo/pdftotext.
 command -v pdftotext >/dev/null || { apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq poppler-utils >/dev/null; }
 pgrep -x cupsd >/dev/null || { /usr/sbin/cupsd; for i in 1 2 3 4 5; do lpstat -r >/dev/null 2>&1 && break; sleep 1; done; }
