@@ -129,7 +129,7 @@ Public Class frmDRList
     Return DialogResult.OK
   End Function
 
-  Default Public ReadOnly Property [Object](ObjType As String) As Object
+  Default Public Overrides ReadOnly Property [Object](ObjType As String) As Object
     Get
       Dim RetVal As Object = Nothing
 

@@ -126,7 +126,7 @@ Public Class frmGerichtsAdresse
     ''' Property: Object
     ''' </summary>
     ''' <param name="ObjType">(Typbezeichnung)</param>
-    Default Public ReadOnly Property [Object](ObjType As String) As Object
+    Default Public Overrides ReadOnly Property [Object](ObjType As String) As Object
         Get
 
             Dim Result As Object

@@ -1510,13 +1510,13 @@ ErrHandlerEvent:
 NoControlsOnForm:
     End Sub
 
-    Public ReadOnly Property ActiveForm() As WSForm
+    Public ReadOnly Property ActiveForm() As WSFormBase
         Get
             If WSStart.MainForm IsNot Nothing Then
                 Dim tchild As System.Windows.Forms.Form = WSStart.MainForm.ActiveMdiChild
                 If tchild IsNot Nothing Then
-                    ' Children that are not WSForm give Nothing.
-                    If TypeOf tchild Is WSForm Then Return CType(tchild, WSForm)
+                    ' Children that are not WSForm or WSFormForUC give Nothing.
+                    If TypeOf tchild Is WSFormBase Then Return CType(tchild, WSFormBase)
                 End If
             End If
             Return Nothing

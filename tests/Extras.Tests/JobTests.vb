@@ -271,7 +271,7 @@ Public Class JobTests
     End Sub
 
     ''' <summary>A database as the court data update brings it (Control.wsd and records), with the fields the job reads.</summary>
-    Private Shared Sub Datenbank(Name As String, Felder As Integer, Indizes As Integer(), ParamArray Saetze As Dictionary(Of Integer, String)())
+    Friend Shared Sub Datenbank(Name As String, Felder As Integer, Indizes As Integer(), ParamArray Saetze As Dictionary(Of Integer, String)())
         Dim Zeilen As New List(Of String) From {Path.GetFileName(Name) & "," & Felder}
         For i As Integer = 1 To Felder
             Zeilen.Add("0," & i & ",1,40,1,""F" & i & "@@7F" & i & """")
