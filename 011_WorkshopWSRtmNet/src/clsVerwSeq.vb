@@ -16,13 +16,28 @@ Public Class clsVerwSeq : Inherits WSClass
     Public Event Drucken(ByVal Preview As Boolean, ByRef Done As Boolean, ByVal Maske As IOM)
 
     Public Overloads Function Go(ByVal GoParams As GoParams, ByVal Caption As String, ByVal Daten As DatenSeq) As DialogResult
-        Return MyBase.Go(GoParams)
+        MyBase.Go(GoParams)
+        mDaten = Daten
+        ' The mask of the DatenSeq gives the fields; field i of the mask edits field i of the data.
+        If ReadCTLFromDB(mDaten.Maske, Felder) > 0 Then
+            For i As Integer = 1 To UBound(Felder)
+                Felder(i).DBFeld = i
+                Felder(i).Inhalt = mDaten(i)
+            Next
+            IOM = New IOM(Me, "frm" & mDaten.Maske)
+            If IOM.Create(Felder) Then
+                RaiseEvent Created(IOM)
+                GoParams.Owner = Me
+                Return IOM.Go(GoParams, Caption, "frm" & mDaten.Maske, False, True)
+            End If
+        End If
+        Return DialogResult.Cancel
     End Function
     Private Sub clsProgDaten_DisposeWS() Handles MyBase.DisposeWS
         IOM?.Dispose()
         IOM = Nothing
         mOwner = Nothing
-        mDaten?.Dispose()
+        ' The DatenSeq belongs to the caller (the user master stays in use), so it is only let go.
         mDaten = Nothing
     End Sub
     Private Sub IOM_CommandClick(ByVal sender As Object, ByVal e As WSCommandClickEventArgs) Handles IOM.CommandClick

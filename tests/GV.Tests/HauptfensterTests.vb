@@ -2,7 +2,7 @@
 Public Class HauptfensterTests
 
     ''' <summary>Runs Aktion on an STA thread with the main window of the GV program (frmMain.Init with Anwendung).</summary>
-    Private Shared Sub ImHauptfenster(Aktion As Action)
+    Friend Shared Sub ImHauptfenster(Aktion As Action)
         Dim Fehler As Exception = Nothing
         Dim UI As New Thread(
             Sub()

@@ -1,0 +1,76 @@
+''' <summary>Stammdaten - Anwenderstamm (98001) and ? - Menüsuche (80), run from the main window as after the logon.</summary>
+Public Class StammdatenTests
+
+    Private Shared Function Maske() As frmIOM
+        Return Application.OpenForms.Cast(Of Form).SelectMany(Function(F) F.Controls.OfType(Of frmIOM)).LastOrDefault
+    End Function
+
+    ''' <summary>The user master AWStammNeu: changed fields are kept on OK (also for a new read of the file), "IBAN holen" fills the IBAN.</summary>
+    <Fact>
+    Public Sub Anwenderstamm_98001_BehaeltDieFelderUndHoltDieIBAN()
+        Dim Alt As String = WSStart.App_DataDir
+        WSStart.App_DataDir = Path.Combine(Path.GetTempPath(), "GVAnwender" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(WSStart.App_DataDir)
+        clsCommon.RuntimeDataDir = Path.GetDirectoryName(GetType(StammdatenTests).Assembly.Location)
+        Dim Wieder As String() = Nothing, IBAN As String = Nothing
+        Try
+            HauptfensterTests.ImHauptfenster(
+                Sub()
+                    WSStart.CallProgID(Enums.ProgIDs.StammAnwender)
+                    Application.DoEvents()
+                    Dim F As frmIOM = Maske()
+                    Assert.NotNull(F)
+                    F.IO(1).Text = "Erika Musterfrau"
+                    F.IO(3).Text = "Obergerichtsvollzieherin"
+                    F.IO(6).Text = "50667 Köln"
+                    F.IO(12).Text = "532013000"
+                    F.IO(14).Text = "37040044"
+                    F.PerformButtonClick(4)     ' IBAN holen
+                    IBAN = F.IO(15).Text
+                    F.PerformButtonClick(0)     ' OK
+                    Application.DoEvents()
+                    WSStart.CallProgID(Enums.ProgIDs.StammAnwender)
+                    Application.DoEvents()
+                    F = Maske()
+                    Wieder = {F.IO(1).Text, F.IO(3).Text, F.IO(6).Text, F.IO(15).Text}
+                End Sub)
+            Assert.Equal("DE89370400440532013000", IBAN)
+            Assert.Equal({"Erika Musterfrau", "Obergerichtsvollzieherin", "50667 Köln", IBAN}, Wieder)
+            Dim Neu As New clsAnwender
+            Assert.Equal({"Erika Musterfrau", "Obergerichtsvollzieherin", "50667 Köln"}, {Neu.Name, Neu.Dienstbezeichnung, Neu.PLZOrt})
+        Finally
+            WSStart.App_DataDir = Alt
+        End Try
+    End Sub
+
+    ''' <summary>The menu search: a word lists the matching menu entries, the chosen one starts.</summary>
+    <Fact>
+    Public Sub Menuesuche_80_FindetUndStartetDenMenueeintrag()
+        Dim Alt As String = WSStart.App_DataDir
+        WSStart.App_DataDir = Path.Combine(Path.GetTempPath(), "GVSuche" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(WSStart.App_DataDir)
+        clsCommon.RuntimeDataDir = Path.GetDirectoryName(GetType(StammdatenTests).Assembly.Location)
+        Dim Treffer As String() = Nothing, Gestartet As Boolean
+        Try
+            HauptfensterTests.ImHauptfenster(
+                Sub()
+                    WSStart.CallProgID(WSStart.StdProgIDs.HelpMenueSuche)
+                    Application.DoEvents()
+                    Dim A As frmWSAssistent = Application.OpenForms.Cast(Of Form).SelectMany(Function(F) F.Controls.OfType(Of frmWSAssistent)).LastOrDefault
+                    Assert.NotNull(A)
+                    A.Text(1) = "anwender"
+                    Application.DoEvents()
+                    Dim Liste As ListBox = A.Controls.Find("2", True).OfType(Of ListBox).Single
+                    Treffer = Liste.Items.Cast(Of String).ToArray
+                    Liste.SelectedIndex = 0
+                    A.PerformButtonClick(0)     ' Aufrufen
+                    Application.DoEvents()
+                    Gestartet = Maske() IsNot Nothing
+                End Sub)
+            Assert.Equal({"Anwenderstamm"}, Treffer)
+            Assert.True(Gestartet)
+        Finally
+            WSStart.App_DataDir = Alt
+        End Try
+    End Sub
+End Class
