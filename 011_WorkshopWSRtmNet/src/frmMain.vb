@@ -1224,8 +1224,9 @@ ErrHandlerEvent:
                 ShellExecute(S)
 
             Case StdProgIDs.HelpMenueSuche
-                Dim s1 As String = "Die Menüsuche ist noch nicht implementiert"
-                NotAktiv(s1)
+                ' The menu search is a component of the application (the GV program's wizard with ID 80).
+                Dim Suche As iWSComponent = MyApplication.GetMenuComponent(New ProgItem(e.ProgID), New Dictionary(Of String, Object))
+                If Suche IsNot Nothing Then MainVerteiler = CInt(Suche.Go(New GoParams(New ProgItem(e.ProgID), Nothing, MDITypes.MDIChild, Nothing, wsIcons.eIcons.NOICON, Nothing)))
             Case StdProgIDs.HelpDocumentation
                 ' The URL is read from the settings once and kept in a Static variable for later
                 ' calls.

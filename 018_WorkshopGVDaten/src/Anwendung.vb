@@ -97,6 +97,8 @@ Public Class Anwendung
                 Return New clsLizenz
             Case ProgIDs.idUserEdit
                 Return New clsUserEdit
+            Case StdProgIDs.HelpMenueSuche
+                Return New clsExpressConfig
             Case ProgIDs.AddDocFile
                 Return New clsAddFiles
             Case ProgIDs.StammAnwender

@@ -112,7 +112,7 @@ Public Class clsExpressConfig
 
   Private WithEvents Assi As frmWSAssistent
   Private mIDs() As ProgIDs
-  Private ReadOnly mPrograms() As String
+  Private mPrograms() As String
 
 #End Region
 
@@ -170,7 +170,23 @@ Public Class clsExpressConfig
   End Property
 
   Private Function FindItems(Optional ByVal Filter As String = Nothing) As String()
-    Return Nothing
+    ' The program items of the main window whose texts hold every word of the filter, sorted by
+    ' name; mIDs keeps each row's program ID.
+    Dim Namen As New List(Of String), IDs As New List(Of ProgIDs)
+    For Each Item As ProgItem In WSStart.MainForm.ProgItems.Values
+      Dim Name As String = Replace(If(Len(Item.MenuCaption) > 0, Item.MenuCaption, Item.Caption), "&", "")
+      Dim Text As String = UCase(Name & " " & Item.Caption & " " & Item.ToolTipText & " " & Item.KeyWords)
+      If Len(Name) > 0 AndAlso Split(UCase(Trim(Filter)), " ").All(Function(Wort) InStr(Text, Wort) > 0) Then
+        Namen.Add(Name)
+        IDs.Add(CType(Item.ID, ProgIDs))
+      End If
+    Next
+    mPrograms = Namen.ToArray
+    mIDs = IDs.ToArray
+    Using Sortierung As New clsQuicksort
+      Sortierung.Quicksort(0, UBound(mPrograms), Me)
+    End Using
+    Return mPrograms
   End Function
 
   Private Sub CreateDefinitions(ByRef Definition As Dictionary(Of String, Object))
@@ -821,7 +837,7 @@ Public Class clsExpressConfig
           End With
 
           With .Data(2)
-            .TypeOfControl = assControlType.eDatengrid
+            .TypeOfControl = assControlType.eListBox
             .UseWidth = -1
             .UseHeight = -1
             If mMyID <> 80 Then
@@ -939,7 +955,8 @@ Public Class clsExpressConfig
               End If
 
               .Data(2).Data = Data
-              .Text(2) = CStr(Index)
+              .RefreshListControl(2)
+              If Index > 0 Then .Text(2) = Data(Index - 1)
           End Select
       End Select
     End With
