@@ -176,7 +176,7 @@ Public Class clsExpressConfig
     For Each Item As ProgItem In WSStart.MainForm.ProgItems.Values
       Dim Name As String = Replace(If(Len(Item.MenuCaption) > 0, Item.MenuCaption, Item.Caption), "&", "")
       Dim Text As String = UCase(Name & " " & Item.Caption & " " & Item.ToolTipText & " " & Item.KeyWords)
-      If Len(Name) > 0 AndAlso Split(UCase(Trim(Filter)), " ").All(Function(Wort) InStr(Text, Wort) > 0) Then
+      If Len(Name) > 0 AndAlso Name <> "-" AndAlso Split(UCase(Trim(Filter)), " ").All(Function(Wort) InStr(Text, Wort) > 0) Then
         Namen.Add(Name)
         IDs.Add(CType(Item.ID, ProgIDs))
       End If
