@@ -1224,8 +1224,9 @@ ErrHandlerEvent:
                 ShellExecute(S)
 
             Case StdProgIDs.HelpMenueSuche
-                Dim s1 As String = "Die Menüsuche ist noch nicht implementiert"
-                NotAktiv(s1)
+                ' The menu search is a component of the application (the GV program's wizard with ID 80).
+                Dim Suche As iWSComponent = MyApplication.GetMenuComponent(New ProgItem(e.ProgID), New Dictionary(Of String, Object))
+                If Suche IsNot Nothing Then MainVerteiler = CInt(Suche.Go(New GoParams(New ProgItem(e.ProgID), Nothing, MDITypes.MDIChild, Nothing, wsIcons.eIcons.NOICON, Nothing)))
             Case StdProgIDs.HelpDocumentation
                 ' The URL is read from the settings once and kept in a Static variable for later
                 ' calls.
@@ -1510,13 +1511,13 @@ ErrHandlerEvent:
 NoControlsOnForm:
     End Sub
 
-    Public ReadOnly Property ActiveForm() As WSForm
+    Public ReadOnly Property ActiveForm() As WSFormBase
         Get
             If WSStart.MainForm IsNot Nothing Then
                 Dim tchild As System.Windows.Forms.Form = WSStart.MainForm.ActiveMdiChild
                 If tchild IsNot Nothing Then
-                    ' Children that are not WSForm give Nothing.
-                    If TypeOf tchild Is WSForm Then Return CType(tchild, WSForm)
+                    ' Children that are not WSForm or WSFormForUC give Nothing.
+                    If TypeOf tchild Is WSFormBase Then Return CType(tchild, WSFormBase)
                 End If
             End If
             Return Nothing
