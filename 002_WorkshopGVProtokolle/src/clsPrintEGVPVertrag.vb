@@ -338,6 +338,7 @@ Public Class clsPrintEGVPVertrag
          .Add(Allgemein.GVDatum, "DATUM")
          .Add(mBarCode, "BARCODE")
          .Add(PrintFriendlyIBAN(mIBAN), "IBAN")
+         .Add(mAnwenderEMail, "EMAIL")
          .Add(mBIC, "BIC")
          .Add(mInstitut, "INSTITUT")
          ' Drops the first two IBAN characters and frames the rest in asterisks, like BARCODE.

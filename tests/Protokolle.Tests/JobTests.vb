@@ -334,7 +334,8 @@ Public Class JobTests
             End Sub)
         ' Simplex (the printer's setting as new) with two certificates: the hand-over certificate and the cover
         ' sheet each as a job of its own, then front and back of the service form.
-        Assert.Equal({"Postübergabeurkunden", "Vorblatt zur Post-ZU", "Post-Zustellungsurkunde", "Post-Zustellungsurkunde"}, Seiten)
+        Assert.Equal({"Postübergabeurkunden", "Vorblatt zur Post-ZU", "Post-Zustellungsurkunde", "Post-Zustellungsurkunde"}, Seiten.Select(Function(S) S.Split(CChar(vbLf))(0)))
+        Assert.Contains("Zustellung an: Paul Post", Seiten(2))
     End Sub
 
     ''' <summary>Answers the case-number dialog (003 frmDRNr) with the case file and OK.</summary>
