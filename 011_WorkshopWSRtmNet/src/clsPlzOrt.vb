@@ -20,6 +20,7 @@ Public Module clsPlzOrt
 	Public Function OrtsSatzAusGeschl(ByVal Geschl As String) As clsWSRecordSet
 		Dim Ausg As clsWSRecordSet = Nothing
 
+		MachOrte(MakePath(SupportDBPath, "Orte"))
 		Dim AktDB As clsWSDB = OpenWSDB(MakePath(SupportDBPath, "Orte"), True, False)
 		If AktDB IsNot Nothing Then
 
@@ -115,6 +116,7 @@ Public Module clsPlzOrt
 
 			'... Datenbankname bestimmen
 			DateiName = MakePath(SupportDBPath, DatenBank)
+			MachOrte(DateiName)
 
 			' The Orte database counts as present only with Index.wsd in its .DBD folder.
 			' HolInd reads that file directly.
@@ -734,6 +736,34 @@ Public Module clsPlzOrt
 	End Function
 
 
+
+	''' <summary>
+	''' Makes the Orte database where it is missing: from its mask and the rows of table Orte in
+	''' workshop.mdb, with Index.wsd holding each postal code's record number as HolInd reads it.
+	''' </summary>
+	Private Sub MachOrte(ByVal DateiName As String)
+		If Exist(MakePath(DateiName & ".DBD", "Index.wsd")) OrElse Not CreateWSDB("Orte", DateiName) Then Exit Sub
+		Dim Zeilen As New List(Of String())
+		Dim Rs As WSDatareader = WSAllgemeinCode.OpenWorkshopMDB("SELECT * FROM Orte ORDER BY ZustellPLZ", Nothing, Nothing, Nothing, False, 0)
+		If Rs IsNot Nothing AndAlso Rs.HasRows Then
+			Do
+				Zeilen.Add({Rs.StringItem(0), Rs.StringItem(1), Rs.StringItem(2), Rs.StringItem(3), Rs.StringItem(4)})
+			Loop While Rs.Read
+		End If
+		Dim DB As clsWSDB = OpenWSDB(DateiName)
+		If DB Is Nothing Then Exit Sub
+		Dim Ind(99999 * 4 - 1) As Byte
+		For Nr As Integer = 1 To Zeilen.Count
+			Dim Rec As clsWSRecord = DB.Add()
+			For i As Integer = 1 To 5
+				Rec.Fields(i) = Zeilen(Nr - 1)(i - 1)
+			Next
+			Rec.Update()
+			BitConverter.GetBytes(CShort(Nr)).CopyTo(Ind, IntVal(Zeilen(Nr - 1)(eOrteFelder.fOrteZustellPLZ - 1)) * 4 - 4)
+		Next
+		DB.Dispose()
+		IO.File.WriteAllBytes(MakePath(DateiName & ".DBD", "Index.wsd"), Ind)
+	End Sub
 
 	'... Bestehen einer Postleitzahl prüfen
 	'... hole Datensatznummer

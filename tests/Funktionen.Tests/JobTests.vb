@@ -480,23 +480,6 @@ Public Class JobTests
     ''' The postcode database (Orte under SupportDBPath) as PLZOrt reads it: one town, and Index.wsd with the
     ''' record number at the postcode's place.
     ''' </summary>
-    Private Shared Function OrteDatenbank(PLZ As String, Ort As String, Gemeindeschluessel As String) As String
-        Dim Name As String = Path.Combine(clsRtm.SupportDBPath, "Orte")
-        Dim Felder As WSIO() = {Nothing, New WSIO With {.Laenge = 8, .Typ = 1, .Titel = "ALORT"}, New WSIO With {.Laenge = 40, .Typ = 1, .Titel = "Ort"},
-                                New WSIO With {.Laenge = 8, .Typ = 1, .Titel = "Gemeindeschlüssel"}, New WSIO With {.Laenge = 5, .Typ = 1, .Titel = "PLZ"},
-                                New WSIO With {.Laenge = 5, .Typ = 1, .Titel = "Postfach-PLZ"}}
-        Assert.True(clsRtm.DB_Create(Name, Felder, 99999, "001000000002000000003000000004000000"))
-        Using DB As clsWSDB = clsRtm.OpenWSDB(Name, False, False)
-            Dim R As clsWSRecord = DB.Append()
-            R(1) = "1" : R(2) = Ort : R(3) = Gemeindeschluessel : R(4) = PLZ
-            R.Update()
-            Dim Index(CInt(PLZ) * 4 - 1) As Byte
-            BitConverter.GetBytes(CShort(R.Satznummer)).CopyTo(Index, CInt(PLZ) * 4 - 4)
-            File.WriteAllBytes(Path.Combine(Name & ".DBD", "Index.wsd"), Index)
-        End Using
-        Return Name & ".DBD"
-    End Function
-
     <Fact>
     Public Sub AnfrageEMA_91218_LegtDieXMeld1330InsPostfach()
         Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Müßig, Else")
@@ -506,7 +489,6 @@ Public Class JobTests
         File.AppendAllText(Path.Combine(clsCommon.RuntimeDataDir, "GV", "wssettings.ini"), "[SAFEID]" & vbCrLf & "MRA=safe-meldebehoerde-koeln" & vbCrLf)
         ' The sender's own SafeID, from the business card of his mailbox.
         File.WriteAllText(Path.Combine(D.Ordner, "EGVP-Client", "eBO_justiz", "postfach_mailbox_1", "visitenkarte_businesscard"), "USER_ID=safe-gv-muster" & vbCrLf)
-        Dim Orte As String = OrteDatenbank("50667", "Köln", "05315000")
         Try
             Bedienung.ImUI(
                 Sub(B)
@@ -518,7 +500,6 @@ Public Class JobTests
                 End Sub)
         Finally
             File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties"))
-            Directory.Delete(Orte, True)
         End Try
         ' Messages in the client's import folder would be read by the other EGVP tests.
         Try

@@ -377,6 +377,7 @@ Public Class JobTests
         Assert.Equal(1, Zeilen)
         Dim Xml As String = File.ReadAllText(Path.Combine(WSStart.App_DataDir, "vvz" & A.Ordinal & ".xml"))
         Assert.Contains("<Geburtsort>Bonn</Geburtsort>", Xml)
+        Assert.Contains("<Ort>Köln</Ort>", Xml)                 ' from the postcode, in the Orte database
         Assert.Contains("<DRNr>" & A.DRNr & "</DRNr>", Xml)
         Dim Text As String = String.Join(vbLf, Seiten)
         Assert.Contains("Vermögensverzeichnis", Text)

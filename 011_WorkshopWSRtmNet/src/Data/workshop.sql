@@ -1745,6 +1745,41 @@ INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2219, 375, 2214, 1, 30, 15);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2220, 226, 2215, 1, 30, 15);
 
+-- The postal-code database Orte under SupportDBPath (011 clsPlzOrt.MachOrte makes it where it is missing):
+-- its mask (fields as eOrteFelder) and its towns, those of the VALVINEX stand-in's PLZDaten.csv.
+CREATE TABLE Orte (ALORT INT PRIMARY KEY, Ort TEXT, Gemeindeschluessel TEXT, ZustellPLZ TEXT, PostfachPLZ TEXT);
+INSERT INTO Masken (ID, Name, IO) VALUES (2201, 'Orte', 'Orte,5
+0,1,5,6,36,"ALORT@@7ALORT"
+0,2,5,40,0,"Ort@@7ORT"
+0,3,5,8,0,"Gemeindeschlüssel@@7GEMEINDESCHLUESSEL"
+0,4,5,5,0,"Zustell-PLZ@@7ZUSTELLPLZ"
+0,5,5,5,0,"Postfach-PLZ@@7POSTFACHPLZ"
+1,99999,4
+1,0,0
+2,0,0
+3,0,0
+4,0,0');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (1, 'Bielefeld', '05711000', '33647', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (2, 'Düsseldorf', '05111000', '40212', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (3, 'Düsseldorf', '05111000', '40223', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (4, 'Monheim am Rhein', '05158020', '40789', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (5, 'Mönchengladbach', '05116000', '41236', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (6, 'Leichlingen', '05378020', '42799', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (7, 'Herne', '05916000', '44651', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (8, 'Münster', '05515000', '48143', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (9, 'Köln', '05315000', '50667', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (10, 'Köln', '05315000', '50674', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (11, 'Köln', '05315000', '50931', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (12, 'Köln', '05315000', '50933', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (13, 'Köln', '05315000', '51143', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (14, 'Bergisch Gladbach', '05378004', '51465', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (15, 'Langerwehe', '05358024', '52379', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (16, 'Bonn', '05314000', '53115', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (17, 'Bad Honnef', '05382008', '53604', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (18, 'Sankt Augustin', '05382056', '53757', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (19, 'Siegen', '05970040', '57072', '');
+INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (20, 'Lippstadt', '05974028', '59555', '');
+
 -- 002 Seriendruck E-ZU (menu 96726): its wizard.
 INSERT INTO Assistenten (ID, Kennung, RegKey, FrmCaption, RegistryName, ZeigTitel, ZeigSchritte, SofortFertig, UseTabstrip, AutoTitleWidth, MinHeight, MinWidth, KeepColorSettings, Icon, Modal, TabsRightSized, IDTabstripPopupMenu) VALUES (1, 'Seriendruck E-ZU', 'SeriendruckEZU', 'Seriendruck für E-Zustellungsurkunden', 'clsSeriendruckEZU', 1, 0, 1, 0, 1, NULL, NULL, 0, NULL, 0, 0, 0);
 INSERT INTO AssiButtons (ID, AssiID, ClickID, Caption, ToolTip, EnablePage, Prozedur, Parameter, Reihenfolge) VALUES (1, 1, 100, '&Vorschau', 'Die E-Zustellungsurkunden in der Seitenansicht zeigen', 1, 'clsSeriendruckEZU:PrintZUs', 'PREVIEW1', 1);
