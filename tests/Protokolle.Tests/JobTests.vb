@@ -334,7 +334,8 @@ Public Class JobTests
             End Sub)
         ' Simplex (the printer's setting as new) with two certificates: the hand-over certificate and the cover
         ' sheet each as a job of its own, then front and back of the service form.
-        Assert.Equal({"Postübergabeurkunden", "Vorblatt zur Post-ZU", "Post-Zustellungsurkunde", "Post-Zustellungsurkunde"}, Seiten)
+        Assert.Equal({"Postübergabeurkunden", "Vorblatt zur Post-ZU", "Post-Zustellungsurkunde", "Post-Zustellungsurkunde"}, Seiten.Select(Function(S) S.Split(CChar(vbLf))(0)))
+        Assert.Contains("Zustellung an: Paul Post", Seiten(2))
     End Sub
 
     ''' <summary>Answers the case-number dialog (003 frmDRNr) with the case file and OK.</summary>
@@ -376,6 +377,7 @@ Public Class JobTests
         Assert.Equal(1, Zeilen)
         Dim Xml As String = File.ReadAllText(Path.Combine(WSStart.App_DataDir, "vvz" & A.Ordinal & ".xml"))
         Assert.Contains("<Geburtsort>Bonn</Geburtsort>", Xml)
+        Assert.Contains("<Ort>Köln</Ort>", Xml)                 ' from the postcode, in the Orte database
         Assert.Contains("<DRNr>" & A.DRNr & "</DRNr>", Xml)
         Dim Text As String = String.Join(vbLf, Seiten)
         Assert.Contains("Vermögensverzeichnis", Text)
