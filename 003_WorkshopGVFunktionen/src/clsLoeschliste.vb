@@ -422,7 +422,7 @@ Public Class clsLoeschliste
                     If iListe >= 0 Then
                         ' The second button is the default, so pressing Enter does not remove the
                         ' entry.
-                        If WSMsgBox(String.Format(MSG_DEL1, FileName(frmList.CellText(iListe, 2), False)), "Entfernen eines Listeneintrages",,, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
+                        If WSMsgBox(String.Format(MSG_DEL1, FileName(frmList.CellText(iListe, 2), False)), "Entfernen eines Listeneintrages", WSMsgBoxButtons.YesNo,, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
                             With LoeschListe
                                 ' Converts the 0-based list row to the 1-based LoeschListe
                                 ' position.
@@ -443,7 +443,7 @@ Public Class clsLoeschliste
                 ' Acts only while a row is selected, but deletes every checked row, not just the
                 ' selected one.
                 If frmList.SelectedCount > 0 Then
-                    If WSMsgBox(MSG_DEL3, "Löschen von Dateien",,, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
+                    If WSMsgBox(MSG_DEL3, "Löschen von Dateien", WSMsgBoxButtons.YesNo,, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
                         Call DeleteMarkedFiles()
                         If mAutomatik Then frmList_CommandClick(Nothing, New WSCommandClickEventArgs(eButtons.btnSchliessen))
                     End If
@@ -456,7 +456,7 @@ Public Class clsLoeschliste
                 If PruefGruppenLand(eBundeslaender.KEIN) And mAutomatik Then
                     If AnzahlSatz > 0 Then
                         If Not IstIde Then
-                            BeendeVolkommen = WSMsgBox(MSG_DEL2, "Löschen von Dateien",,, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes
+                            BeendeVolkommen = WSMsgBox(MSG_DEL2, "Löschen von Dateien", WSMsgBoxButtons.YesNo,, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes
 
                             If Not BeendeVolkommen Then
                                 Exit Sub
