@@ -285,9 +285,9 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
           With .CreateEditfield(eAssi.ctGeburtsOrt, "Gebu&rtsort&", mGeburtsort, Nothing, Nothing, -1, -1)
             .UseWidth = -1
           End With
-          ' Option indices start at 1 while the stored gender ID starts at 0, so 0 selects
-          ' option 1. The save step subtracts the 1 again.
-          .CreateOptions(eAssi.ctGeschlecht, "Geschlecht", Join(mWLGeschlecht, "|"), 3, mGeschlecht + 1, Nothing)
+          ' The options follow the gender list (männlich, weiblich, unbekannt), so the option
+          ' index is the gender ID (eGeschlecht), as the save step takes it.
+          .CreateOptions(eAssi.ctGeschlecht, "Geschlecht", Join(mWLGeschlecht, "|"), 3, mGeschlecht, Nothing)
 
       End Select
 
@@ -436,7 +436,7 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
           mGeburtsort = .Result(eAssi.ctGeburtsOrt)
           mKuenstlername = .Result(eAssi.ctKuenstlerName)
           mPhonetisch = .ResultBoolean(eAssi.ctPhonetisch)
-          mGeschlecht = .ResultInteger(eAssi.ctGeschlecht) - 1
+          mGeschlecht = .ResultInteger(eAssi.ctGeschlecht)
 
       End Select
 
