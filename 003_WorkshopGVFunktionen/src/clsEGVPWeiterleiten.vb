@@ -69,7 +69,7 @@ Public Class clsEGVPWeiterleiten
     Private mPath As String
     Private mForwardDetailed As Boolean
     Private WithEvents Assi As frmWSAssistent
-    Private mOldMsgID As String
+    Private mOldMsgID As String = String.Empty
 
 #End Region
 
@@ -97,7 +97,8 @@ Public Class clsEGVPWeiterleiten
         'Liste der Adressen
         Dim Adressen As String() = Split("Neuer Eintrag@|" & clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Adressen"), "|")
         If clsRtm.IsBound(Adressen) Then
-            mAdressen = Adressen.ToList
+            ' An empty saved list splits into one empty entry, which is not taken.
+            mAdressen = Adressen.Where(Function(a) Len(a) > 0).ToList
         End If
         mGewaehlterIndex = 0
 
@@ -522,7 +523,8 @@ Public Class clsEGVPWeiterleiten
 
                 ' mOldMsgID is set only by the attachments button. A copy gets "-<ID>" added
                 ' before its extension unless its path already contains the ID. For example,
-                ' Antrag.pdf with ID "ws" becomes Temp\Antrag-ws.pdf.
+                ' Antrag.pdf with ID "ws" becomes Temp\Antrag-ws.pdf. Without that button the ID
+                ' is empty and a copy keeps its name.
                 If filePath.IndexOf(mOldMsgID, StringComparison.OrdinalIgnoreCase) < 0 Then
                     newFileName = clsRtm.MakePath({tempDir, $"{clsRtm.BaseName(filePath)}-{mOldMsgID}.{clsRtm.ExtName(filePath)}"})
                 Else

@@ -458,7 +458,8 @@ Public Class clsEGVP
                 If GeaendertAnStelle Then
 
                     Buffer = Join(Cols, vbCrLf)
-                    Line = OpenWrite(Datei)
+                    ' Written in the code page it was read in, without a byte-order mark in front.
+                    Line = OpenWrite(Datei, System.Text.Encoding.GetEncoding(1252))
                     If Line IsNot Nothing Then
                         WS_Print(Line, Buffer)
                         WS_Close(Line)
