@@ -504,9 +504,7 @@ Public Class clsEinlieferungsliste
                         .Caption = "&Nachname"
                         .Result = mNachname
                     End With
-                    With .CreateData(eAssi.ctL1, assControlType.eLabel, Nothing, 0, Nothing, Nothing, Nothing)
-                        .UseTop = clsCommon.ABSTAND
-                    End With
+                    Call .CreateData(eAssi.ctL1, assControlType.eLabel, Nothing, 0, Nothing, Nothing, Nothing)
 
                     Dim MwSt As Double
                     With .Data(eAssi.ctWert)
@@ -532,9 +530,7 @@ Public Class clsEinlieferungsliste
                         .Result = CStr(mTypZustellung)
                     End With
 
-                    With .CreateData(eAssi.ctL2, assControlType.eLabel, Nothing, 0, Nothing, Nothing, Nothing)
-                        .UseTop = clsCommon.ABSTAND
-                    End With
+                    Call .CreateData(eAssi.ctL2, assControlType.eLabel, Nothing, 0, Nothing, Nothing, Nothing)
 
                     With .Data(eAssi.ctZahlweise)
                         .TypeOfControl = assControlType.eOptionButton
