@@ -546,7 +546,7 @@ Public Class clsGV13
                     .CreateCheckbox(eFelder.fZentralePruefgruppe, "&Prüfung durch zentrale Prüfgruppe", mIstZentralePruefGruppe, , "Wenn das Prüfung der GV 13 durch eine zentrale Prüfgruppe erfolgt, ist beim Ausdruck die Textfläche für die Unterschrift des Rechtspflegers zu großen Teilen frei zu lassen.")
                     With .Data(eFelder.fAmtsgericht)
                         .TypeOfControl = assControlType.eEditField
-                        .Typ = eEditfieldTypen.typWERT
+                        .Typ = eEditfieldTypen.typALLES
                         .Caption = "&Beim AG / LG"
                         .MaxLength = 60
                         .UseWidth = True
