@@ -30,7 +30,7 @@ Public Class clsPDFKeyword
                 If Uebergeben Then
                     If GoParams.Args.WSContainsKey("KeyWord") Then OK = modPDFHelper.AddPDFKeywords(PDFFile, CStr(GoParams.Args("KeyWord")))
                 Else
-                    KeyWord = clsRtm.WSInputBox(Declarations.eEditfieldTypen.typALLES, "PDFKeyword erstellen", "Stichwort für die Datei """ & clsRtm.FileName(PDFFile) & """")
+                    KeyWord = clsRtm.WSInputBox(Declarations.eEditfieldTypen.typALLES, "Stichwort", "Stichwort für die Datei """ & clsRtm.FileName(PDFFile) & """")
                     If Len(KeyWord) > 0 Then OK = modPDFHelper.AddPDFKeywords(PDFFile, KeyWord)
                 End If
             ElseIf Uebergeben Then
