@@ -80,7 +80,7 @@ Public Class clsLoeschliste
                              If(mBisZuDatum, ", die zum " & DateTo8(Kalenderday(mThisDate)) & " zur Löschung vorgesehen sind.", "."),
                              FRMCAPTION, WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
 
-                    LoeschListe.Close
+                    CloseDataobject(wsDataObjects.LoeschListe)
                 End If
             Else
                 If LoeschListe.Count > 0 Then
