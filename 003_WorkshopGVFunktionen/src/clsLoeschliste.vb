@@ -163,13 +163,13 @@ Public Class clsLoeschliste
 
         With LoeschListe
             ListCount = .Count
+            'Liste leeren
+            If Not CheckOnly Then
+                frmList.Clear(True)
+            End If
             If ListCount > 0 Then
                 ReDim InsertData(1)
                 ListIndex = 0
-                'Liste leeren
-                If Not CheckOnly Then
-                    frmList.Clear(True)
-                End If
 
                 For I = 1 To ListCount
                     LoeschenfaelligBis = False

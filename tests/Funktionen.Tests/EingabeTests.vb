@@ -14,6 +14,7 @@ Partial Public Class JobTests
         File.WriteAllText(Weg, "2")
         Allgemein.LoeschListe.Add(MakeArrayStr(Bleibt, Allgemein.GVDatum), True)
         Allgemein.LoeschListe.Add(MakeArrayStr(Weg, Allgemein.GVDatum), True)
+        Dim Zeilen As Integer = -1
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(New Start_Funktionen, 91009)
@@ -24,7 +25,9 @@ Partial Public Class JobTests
                 L.LVItem(0).Selected = True
                 L.PerformButtonClick(5)     ' Löschen: the checked entry's file is deleted
                 B.Warte()
+                Zeilen = L.AnzahlEintraege
             End Sub)
+        Assert.Equal(0, Zeilen)
         Assert.Equal(0, Allgemein.LoeschListe.Count)
         Assert.True(File.Exists(Bleibt))
         Assert.False(File.Exists(Weg))
