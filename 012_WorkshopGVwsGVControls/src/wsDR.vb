@@ -627,6 +627,7 @@ Public Class wsDR
             ' A number above the count for the current year is taken as belonging to the previous
             ' year. Changing the year text fires txtVonJahr_TextChanged, which recounts mLetzte
             ' for that year.
+            sJahr = txtVonJahr.Text
             If iNr > mLetzte Then txtVonJahr.Text = IntVal(txtVonJahr.Text) - 1
             ' The 100 + year form pads the year to two digits, for example "5" gives "105" and
             ' then "05", and -1 gives "99".
@@ -639,8 +640,6 @@ Public Class wsDR
                     mBisDRNr = mDRNr
                 End If
             End If
-
-            sJahr = txtVonJahr.Text
 
             ' At most two passes: the year as entered, then the previous year after AkteNEX. Any
             ' other outcome exits inside the loop.

@@ -44,7 +44,7 @@ Public Class wsDRTests
     End Sub
 
     ''' <summary>A form with the control, shown on a UI thread of its own, and the user's actions on it.</summary>
-    Private Shared Sub ImFormular(Aktion As Action(Of wsDR))
+    Friend Shared Sub ImFormular(Aktion As Action(Of wsDR))
         Dim Fehler As ExceptionDispatchInfo = Nothing
         Dim UI As New Thread(
             Sub()
