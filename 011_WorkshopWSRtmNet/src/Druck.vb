@@ -2982,11 +2982,9 @@ Public Class Druck
     ''' a device context). There the text of the command from RTFStart on is laid out as plain text
     ''' in the font of its first character, in the command's print area: the size it takes (mm),
     ''' the characters that fit and the font. Bold or italic runs inside the text are not kept.
-    ''' Mono's RTF reader makes "?" of characters above 127 that stand in the RTF as they are
-    ''' (ReplaceVar turns the \'hh escapes into them); written as \uN? it reads them.
     ''' </summary>
     Private Function RTFAlsText(command As clsPrintCommand, ByRef Zeichen As Integer, ByRef Schrift As Drawing.Font) As SizeF
-        mWsRTF.Inhalt(wsRTF.eTextRueckgabe.RTFText) = System.Text.RegularExpressions.Regex.Replace(command.Text, "[^\x00-\x7F]", Function(Z) "\u" & AscW(Z.Value) & "?")
+        mWsRTF.Inhalt(wsRTF.eTextRueckgabe.RTFText) = command.Text
         With mWsRTF.ExtendedRTFBox
             .Select(command.RTFStart, 0)
             Schrift = If(.SelectionFont, command.Font)

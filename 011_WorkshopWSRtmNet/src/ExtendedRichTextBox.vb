@@ -154,6 +154,20 @@ Public Class ExtendedRichTextBox
 
 #End Region
 
+  ''' <summary>
+  ''' Mono's RichTextBox reads the RTF as ASCII, so characters above 127 that stand in it as they are
+  ''' (the RTF that ConvertToRTF builds, for example) become "?"; written as \uN? they are read.
+  ''' </summary>
+  <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
+  Public Shadows Property Rtf As String
+    Get
+      Return MyBase.Rtf
+    End Get
+    Set(value As String)
+      MyBase.Rtf = If(value Is Nothing, Nothing, Regex.Replace(value, "[^\x00-\x7F]", Function(Z) "\u" & AscW(Z.Value) & "?"))
+    End Set
+  End Property
+
   <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
   Public Shadows Property SelectionAlignment As RichTextAlign
     Get
