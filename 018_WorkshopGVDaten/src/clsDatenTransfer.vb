@@ -458,15 +458,15 @@ Public Class clsDatenTransfer
                     .Elemente = 2
 
                     With .Data(eAssCtrls.ctInfoAbsender)
-                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
+                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eRTFLabel
                         .UseWidth = -1
                         .UseHeight = 50
                         .Result = WSRtmNet.clsRtm.ConvertTextToRTF(mAbsenderInfo, Assi.Font)
                     End With
                     With .Data(eAssCtrls.ctInfoAkten)
-                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
+                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eRTFLabel
                         .UseWidth = -1
-                        .Result = mAktenInfo
+                        .Result = WSRtmNet.clsRtm.ConvertTextToRTF(mAktenInfo, Assi.Font)
                     End With
 
                 Case eAssCtrls.pgAkten
@@ -510,7 +510,7 @@ Public Class clsDatenTransfer
 
                     With .Data(eAssCtrls.ctHinweis)
                         .IconID = WSRtmNet.wsIcons.eIcons.INFORMATION
-                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
+                        .TypeOfControl = WSRtmNet.Declarations.assControlType.eRTFLabel
                         .UseWidth = -1
                         .UseHeight = -1
                         .Result = assm
