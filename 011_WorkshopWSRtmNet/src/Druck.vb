@@ -2506,13 +2506,23 @@ Public Class Druck
         PrintAreaRECT = GetPrintAreaRECT(command)
 
         If TextInPixeln Then
-            ' Mono: the text is drawn as plain text (RTFAlsText), from the top of the area.
-            Dim Zeichen As Integer, Schrift As Drawing.Font = Nothing
+            ' Mono: the text is drawn as plain text (RTFAlsText), from the top of the area, line by line
+            ' as MessText breaks and counts the lines: one DrawString of them all spaces the lines on a
+            ' printer's page (libgdiplus, scaled) wider than measured, into the text that follows.
+            Dim Zeichen As Integer, Schrift As Drawing.Font = Nothing, n As Integer
             RTFAlsText(command, Zeichen, Schrift)
-            Using T As New clsPrintCommand With {.CommandType = clsPrintCommand.ePrintCommandTypes.TEXT, .Text = Mid(mWsRTF.ExtendedRTFBox.Text, charFrom + 1, Zeichen),
-                                                 .Font = Schrift, .Format = GetNewStringFormat(), .PrintArea = New RectangleF(command.PrintArea.X, command.PrintArea.Y + clsPrintFunctions.GetCellAscent(Schrift), command.PrintArea.Width, command.PrintArea.Height)}
-                DrawString(g, T)
-            End Using
+            Dim Rest As String = Mid(mWsRTF.ExtendedRTFBox.Text, charFrom + 1, Zeichen)
+            Dim Y As Single = command.PrintArea.Y, Zeile As Single = MessText("X", Schrift).Height
+            Do While Len(Rest) > 0
+                MessText(Rest, Schrift, New SizeF(command.PrintArea.Width, Zeile * 1.5F), GetNewStringFormat(), n)
+                n = Math.Max(n, 1)
+                Using T As New clsPrintCommand With {.CommandType = clsPrintCommand.ePrintCommandTypes.TEXT, .Text = Left(Rest, n).TrimEnd(CChar(vbLf)),
+                                                     .Font = Schrift, .Format = GetNewStringFormat(), .PrintArea = New RectangleF(command.PrintArea.X, Y + clsPrintFunctions.GetCellAscent(Schrift), 0, 0)}
+                    DrawString(g, T)
+                End Using
+                Rest = Mid(Rest, n + 1)
+                Y += Zeile
+            Loop
             Return charFrom + Zeichen
         End If
 
