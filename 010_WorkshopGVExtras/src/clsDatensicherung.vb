@@ -617,6 +617,8 @@ Fehler:
         On Error GoTo Fehler
         If Mode = RueckspeicherungMode.rmUnpack Then
             mZipTool.Init(MakePath(mTemp, "Backup.zip"), Nothing)
+            ' The own licence seat holds Licence.dat open; it is given back before the files are put back.
+            CloseLicence()
             mZipTool.UnZipAll(App_DataDir, True)
         End If
         Return True
@@ -733,8 +735,6 @@ Fehler:
 
         If mMode = DatensicherungMode.dmSicherung Then
             KillRegFiles()
-            ' The backup is over, other jobs may start again; a restore wants the restart.
-            MyApplication.NoStart = False
         Else
             ' Stores the choice so the restore option is preselected the next time.
             RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "SaveRegistry", CInt(mSaveRegistry))
@@ -745,7 +745,10 @@ Fehler:
             End If
         End If
 
+        ' Other jobs may start again; a restore that put the data back restarts the program.
+        MyApplication.NoStart = False
         MyApplication.StartDesktop()
+        If DoRestart Then CallProgID(StdProgIDs.FileRestart)
     End Sub
 
     Private Sub KillRegFiles()
@@ -1499,7 +1502,7 @@ HINWEIS2FEHLER:
                                         ' Cleared first, so a failed query leaves 0 instead of a
                                         ' value from an earlier pass.
                                         mFree = 0
-                                        mFree = IntVal(mFileSystem.GetFolder(mTemp).Drive.AvailableSpace)
+                                        mFree = CLng(mFileSystem.GetFolder(mTemp).Drive.AvailableSpace)
                                         On Error GoTo 0
 
                                 End Select
