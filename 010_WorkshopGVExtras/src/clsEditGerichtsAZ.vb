@@ -196,9 +196,11 @@ Public Class clsEditGerichtsAZ
         Select case e.ID
         Case eButtons.btnBearbeiten
             With frmEingabe
-                ' The court name is passed in upper case and the file number with " 1" appended.
-                ' The grid is then refilled so it shows the data after this call.
-                MerkVollstreckungsAZ(UCase(.Text(1)), .Text(2) & " 1")
+                ' The chosen row (GridRow is zero-based, GerichtsAZ counts from 1) takes the court
+                ' in upper case and the file number. The grid is then refilled with the data.
+                Allgemein.GerichtsAZ.Item(frmGrid.GridRow + 1, 1) = UCase(.Text(1))
+                Allgemein.GerichtsAZ.Item(frmGrid.GridRow + 1, 2) = .Text(2)
+                Allgemein.GerichtsAZ.Commit()
             End With
             FuelleGrid()
             frmEingabe.Schliessen
