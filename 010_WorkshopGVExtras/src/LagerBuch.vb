@@ -213,8 +213,9 @@ Public Class clsLagerbuch
         frmEingabe = Nothing
         If Not frmGrid Is Nothing Then
             With frmGrid
-                ' Edit and reorganise are enabled only while the grid holds at least one
-                ' record.
+                ' The grid reads the ledger again, so a new or changed record shows at once. Edit
+                ' and reorganise are enabled only while the grid holds at least one record.
+                .DatenGrid.Show()
                 .ButtonEnabled(CInt(eButtons.btnBearbeiten)) = (.DatenGrid.RecordSet.Count > 0)
                 .ButtonEnabled(CInt(eButtons.btnReorganisation)) = (.DatenGrid.RecordSet.Count > 0)
             End With
@@ -293,16 +294,18 @@ Public Class clsLagerbuch
 
     ''' <summary>
     ''' One record in the nine columns; long texts wrap within their column, and a record that
-    ''' does not fit on the page starts the next one.
+    ''' does not fit on the page starts the next one. A text stands on its base line at z, so its
+    ''' first line is set one line (Zeile) below mZeile, under the line above it.
     ''' </summary>
     Private Sub DruckeSatz(Rec As WSRtmNet.clsWSRecord)
         Dim Spalten() As Double = {Spalte1, SPALTE2, SPALTE3, SPALTE4, SPALTE5, SPALTE6, SPALTE7, SPALTE8, SPALTE9, RR}
         Dim Hoehe As Double, z As Double
         Dim i As Integer, Messen As Integer
         Dim Inhalt As String
+        Dim Zeile As Double = mDrucker.SetzTextMM("X", z, Spalte1, RR - Spalte1, 8, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsNormal, 0, True, False, Drawing.Color.Black)
         For Messen = 1 To 0 Step -1
             For i = 0 To 8
-                z = mZeile
+                z = mZeile + Zeile
                 Inhalt = ClearMemo(Rec.Fields(i + 1))
                 If i + 1 = eLagerBuch.fLBEingelagertAm OrElse i + 1 = eLagerBuch.fLBAusgelagertAm Then Inhalt = clsCommon.DateTo8(Inhalt)
                 If Len(Inhalt) > 0 Then Hoehe = Math.Max(Hoehe, mDrucker.SetzTextMM(Inhalt, z, Spalten(i), Spalten(i + 1) - Spalten(i) - 1, 8,
