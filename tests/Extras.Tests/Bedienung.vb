@@ -36,6 +36,9 @@ Public Class Bedienung
                     F.Dispose()
                 Next
                 WSStart.MainForm = Nothing
+                ' A job that restarted the program (the restore) leaves it ending; the next run starts anew.
+                WSStart.MyApplication.AppEnding = False
+                WSStart.MyApplication.Restarting = False
             End Sub)
         UI.IsBackground = True
         UI.SetApartmentState(ApartmentState.STA)
