@@ -745,10 +745,14 @@ Fehler:
             End If
         End If
 
-        ' Other jobs may start again; a restore that put the data back restarts the program.
+        ' Other jobs may start again; a restore that put the data back restarts the program, once
+        ' (the restart unloads the wizard, which ends it a second time).
         MyApplication.NoStart = False
         MyApplication.StartDesktop()
-        If DoRestart Then CallProgID(StdProgIDs.FileRestart)
+        If DoRestart Then
+            DoRestart = False
+            CallProgID(StdProgIDs.FileRestart)
+        End If
     End Sub
 
     Private Sub KillRegFiles()
