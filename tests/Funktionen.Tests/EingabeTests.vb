@@ -40,7 +40,6 @@ Partial Public Class JobTests
         Array.ForEach(Directory.GetDirectories(Import), Sub(x) Directory.Delete(x, True))
         File.AppendAllText(Path.Combine(clsCommon.RuntimeDataDir, "GV", "wssettings.ini"), "[SAFEID]" & vbCrLf & "MRA=safe-meldebehoerde-koeln" & vbCrLf)
         File.WriteAllText(Path.Combine(D.Ordner, "EGVP-Client", "eBO_justiz", "postfach_mailbox_1", "visitenkarte_businesscard"), "USER_ID=safe-gv-muster" & vbCrLf)
-        Dim Orte As String = OrteDatenbank("50667", "Köln", "05315000")
         Try
             Bedienung.ImUI(
                 Sub(B)
@@ -51,7 +50,6 @@ Partial Public Class JobTests
                 End Sub)
         Finally
             File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties"))
-            Directory.Delete(Orte, True)
         End Try
         Try
             Dim Nachricht As String = Directory.GetFiles(Import, "nachricht.xml", SearchOption.AllDirectories).Single

@@ -476,10 +476,6 @@ Public Class JobTests
         End Try
     End Sub
 
-    ''' <summary>
-    ''' The postcode database (Orte under SupportDBPath) as PLZOrt reads it: one town, and Index.wsd with the
-    ''' record number at the postcode's place.
-    ''' </summary>
     <Fact>
     Public Sub AnfrageEMA_91218_LegtDieXMeld1330InsPostfach()
         Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Müßig, Else")
