@@ -33,7 +33,7 @@ Public Class WorkshopMDBTests
         R = OpenWorkshopMDB("SELECT Overlay.ID, Overlay.Seite, Overlay.Zeile, Overlay.Spalte, Overlay.ProtokollID, Textbausteine.Textbaustein " &
                             "FROM Textbausteine INNER JOIN Overlay ON Textbausteine.ID = Overlay.BausteinID " &
                             "WHERE (((Overlay.ProtokollID) = 411)) ORDER BY Overlay.Seite, Overlay.Zeile, Overlay.Spalte", Nothing, Nothing, Nothing, False, Anzahl)
-        Assert.Equal(1, Anzahl)
+        Assert.Equal(2, Anzahl)
         Assert.Equal("1", R.StringItem("Seite"))
         Assert.Contains("«PRTNAME»", R.Item("Textbaustein").ToString)
         ' 013 clsAssiDefinition: the wizard of the job, found by its Kennung in any case.
