@@ -324,6 +324,8 @@ Partial Public Class frmPostZU
 
         'Seiten
         If Len(mSeiten) = 0 Then mSeiten = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Seiten")
+        ' Never stored yet: the form's front and back, so the first Drucken prints the default form.
+        If Len(mSeiten) = 0 Then mSeiten = "12"
 
         'Mit Übergabe
         If Len(mMitUebergabe) > 0 Then

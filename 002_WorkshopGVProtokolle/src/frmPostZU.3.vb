@@ -494,10 +494,10 @@ Partial Public Class frmPostZU
                 ' The value passed in is discarded, and the page list is rebuilt from mSeiten.
                 Sql = vbNullString
                 ' Only pages 1 and 2 are printed here. Pages 3 and 4 are the handover and cover
-                ' sheets, which PrintZU prints. Example: mSeiten "1234" gives "1|2|", and "1|2"
-                ' after the trailing bar is cut.
+                ' sheets, which PrintZU prints, and "0" is no page. Example: mSeiten "1234" gives
+                ' "1|2|", and "1|2" after the trailing bar is cut.
                 For Zaehler = 1 To Len(mSeiten)
-                    If IntVal(Mid$(mSeiten, Zaehler, 1)) < 3 Then Sql = Sql & Mid$(mSeiten, Zaehler, 1) & "|"
+                    If IntVal(Mid$(mSeiten, Zaehler, 1)) > 0 And IntVal(Mid$(mSeiten, Zaehler, 1)) < 3 Then Sql = Sql & Mid$(mSeiten, Zaehler, 1) & "|"
                 Next Zaehler
                 If mPrtID = IDPOSTZUBLANKO Then
                     ' Duplex is used only for the blank form and only with at least two pages.

@@ -20,9 +20,9 @@ Partial Public Class frmPostZU
     End Structure
 
     Private Enum eMyButtons
-        btnAbbrechen = 1
+        btnAbbrechen = 2
         btnDrucken = 0
-        btnVorschau = 2
+        btnSpeichern = 1
         btnRueckseiten = 3
     End Enum
 
@@ -46,8 +46,8 @@ Partial Public Class frmPostZU
         Dim cnt As Integer
         Dim isAll As Boolean = False
         Select Case e.ID
-            Case eMyButtons.btnDrucken, eMyButtons.btnVorschau
-                mPreview = (e.ID = eMyButtons.btnVorschau)
+            Case eMyButtons.btnDrucken
+                mPreview = False
 
                 ' The VAR15 box takes effect only in Bavaria. Elsewhere it is forced off whatever
                 ' the checkbox shows.
@@ -107,6 +107,10 @@ Partial Public Class frmPostZU
                     txtBarcode.Clear()
                     WSSetFocus(wsDR)
                 End If
+            Case eMyButtons.btnSpeichern
+                BuildResult()
+            Case eMyButtons.btnAbbrechen
+                Schliessen()
             Case eMyButtons.btnRueckseiten
                 Call WSStart.CallProgID(97300)
         End Select
