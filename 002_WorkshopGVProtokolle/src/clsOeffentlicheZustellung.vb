@@ -96,7 +96,7 @@ Public Class clsOeffentlicheZustellung
         Dim LiesAkte As Boolean
         Dim DRNr As New Funktionen.frmDRNr(True, True, mDRRegister)
         With DRNr
-            .Go(New GoParams(MyBase.GoParams.ProgID, Nothing, MDITypes.MDIChild, Nothing, MyBase.GoParams.Icon))
+            .Go(New GoParams(MyBase.GoParams.ProgID, Nothing, MDITypes.Modal, Nothing, MyBase.GoParams.Icon))
             LiesAkte = .OK
             If LiesAkte Then
                 ' The last two characters of the entered number are the year. For example, "12324"
