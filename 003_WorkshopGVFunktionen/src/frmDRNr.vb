@@ -9,6 +9,7 @@ Public Class frmDRNr
     Private mDRRegister As Enums.eSperren
     Private ReadOnly mAllowRegisterChange As Boolean
     Private mAkte As DRAkte
+    Private mLiestSchuldner As Boolean
 
     Public DRNr As String
     Public SchuldnerNr As Integer
@@ -50,6 +51,9 @@ Public Class frmDRNr
         Dim AktenNr As Integer
         Dim sName As String
 
+        ' Setting wsDR.Jahr below raises Change, which calls this again: the year steps back once only.
+        If mLiestSchuldner Then Exit Sub
+        mLiestSchuldner = True
         DRNr = wsDR.DRNr
         Jahr = wsDR.Jahr
         If Len(DRNr) > 0 Then
@@ -88,6 +92,7 @@ Public Class frmDRNr
         Else
             lstSchuldner.Items.Clear()
         End If
+        mLiestSchuldner = False
     End Sub
 
     Private Sub frmDRNr_CommandClick(ByVal sender As Object, ByVal e As WSCommandClickEventArgs) Handles MyBase.CommandClick
