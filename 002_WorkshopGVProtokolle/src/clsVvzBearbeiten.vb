@@ -597,12 +597,12 @@ Public Class clsVvzBearbeiten
 				.Duplex = If(mDuplex, Drawing.Printing.Duplex.Vertical, Drawing.Printing.Duplex.Simplex)
 
 				' A PDF is produced as one Prüfexemplar. Paper output uses Auftragsexemplar
-				' and the stored copy count.
+				' and the stored copy count, with the PDF copy that is checked after printing.
 				If AlsPDF Then
 					.Copytype = Druck.eCopyTypes.CopyToPrinter
 					Anzahl = 1
 				Else
-					.Copytype = Druck.eCopyTypes.NoCopy
+					.Copytype = Druck.eCopyTypes.CopyToPDF
 					Anzahl = mAnzahlDrucke
 				End If
 
@@ -893,7 +893,7 @@ Public Class clsVvzBearbeiten
 						mDrucker = New Druck(AssiJuristisch, "Bescheinigung", mAnzahlDrucke, mPreview, mDevName, mSchacht) With {.Copytype = Druck.eCopyTypes.NoCopy}
 
 						If Not mAkte Is Nothing Then
-							p = mAkte.SchoenDRNr(False)
+							p = mAkte.DRNr
 						Else
 							p = Nothing
 						End If
