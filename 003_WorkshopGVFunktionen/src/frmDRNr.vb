@@ -105,6 +105,8 @@ Public Class frmDRNr
                     ' The result is the number followed by the two-digit year, the same layout
                     ' that Load splits apart.
                     DRNr = wsDR.DRNr & wsDR.Jahr
+                    ' The register chosen in the control, which the caller reads back through DRRegister.
+                    mDRRegister = wsDR.DRRegister
                     If mMitListBox Then
                         ' Debtors are numbered from 1, matching Schuldner(1..n); with no selection
                         ' SelectedIndex is -1, so SchuldnerNr becomes 0.
