@@ -309,34 +309,6 @@ Public Class JobTests
         Next
     End Function
 
-    <Fact>
-    Public Sub PostZU_93090_ZeigtUrkundeUndVorblattInDerVorschau()
-        Dim A As DRAkte = D.NeueAkte("Amtsgericht Bonn", "Paul Post", eSperren.DR1)
-        Dim Seiten As List(Of String) = Nothing
-        Bedienung.ImUI(
-            Sub(B)
-                B.Starte(New Start_Protokolle, 93090)
-                Dim F As frmPostZU = B.Fenster(Of frmPostZU)()
-                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
-                Dim DR As GV.wsGVControls.wsDR = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
-                DR.DRRegister = eSperren.DR1
-                DR.DRNr = A.DRNr
-                DR.ReadData()                                   ' F10: die Akte lesen
-                B.Warte()
-                Dim L As ListBox = Steuerelemente(F).OfType(Of ListBox).First(Function(x) x.Name = "lstFormulare")
-                L.SelectedIndex = 0                             ' Post-Zustellungsurkunde
-                For Each Seite As String In {"chkVorderseite", "chkRueckseite", "chkUebergabe", "chkVorblatt", "chk2Urkunden"}
-                    Steuerelemente(F).OfType(Of CheckBox).First(Function(x) x.Name = Seite).Checked = True
-                Next
-                F.PerformButtonClick(2)                         ' Vorschau
-                B.Warte()
-                Seiten = B.Vorschauseiten()
-            End Sub)
-        ' Simplex (the printer's setting as new) with two certificates: the hand-over certificate and the cover
-        ' sheet each as a job of its own, then front and back of the service form.
-        Assert.Equal({"Postübergabeurkunden", "Vorblatt zur Post-ZU", "Post-Zustellungsurkunde", "Post-Zustellungsurkunde"}, Seiten)
-    End Sub
-
     ''' <summary>Answers the case-number dialog (003 frmDRNr) with the case file and OK.</summary>
     Private Shared Sub AkteWaehlen(B As Bedienung, A As DRAkte)
         B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing,

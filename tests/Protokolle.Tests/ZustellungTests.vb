@@ -1,0 +1,149 @@
+Imports Workshop.GV.Protokolle
+
+''' <summary>
+''' The service jobs of the menu "EV" (Persönliche Zustellung, Post-ZU, Öffentliche Zustellung), the layout editor
+''' (Protokolle erstellen) and the case-number dialog, run as the main window runs them.
+''' </summary>
+<Collection("GV")>
+Public Class ZustellungTests
+    Private ReadOnly D As Datenbereich
+
+    Public Sub New(D As Datenbereich)
+        Me.D = D
+    End Sub
+
+    Private Shared Iterator Function Steuerelemente(C As Control) As IEnumerable(Of Control)
+        For Each K As Control In C.Controls
+            Yield K
+            For Each U As Control In Steuerelemente(K)
+                Yield U
+            Next
+        Next
+    End Function
+
+    Private Shared Function Vorgaenge(A As DRAkte) As List(Of String)
+        Dim Neu As DRAkte = Allgemein.Register.Akte(A.Register, A.DRNr, False)
+        Return Enumerable.Range(1, Neu.History.Count).Select(Function(i) Neu.History.Eintrag(i).Vorgang).ToList
+    End Function
+
+    <Fact>
+    Public Sub PersZU_93089_DrucktDieUrkundeJederAkteDesBereichs()
+        Dim A1 As DRAkte = D.NeueAkte("Amtsgericht Köln", "Petra Persönlich", eSperren.DR1)
+        Dim A2 As DRAkte = D.NeueAkte("Amtsgericht Köln", "Paul Persönlich", eSperren.DR1)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93089)
+                Dim F As WSFormUC = B.Fenster(Of frmPersZU)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                Dim DR As GV.wsGVControls.wsDR = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                DR.DRRegister = eSperren.DR1
+                DR.DRNr = A1.DRNr
+                DR.BisDRNr = CStr(CInt(Left(A2.DRNr, 4)))
+                F.PerformButtonClick(0)                         ' OK: druckt
+                B.Warte()
+            End Sub)
+        Assert.Contains("Druck Pers.-ZU an Petra Persönlich, Hohe Straße 12, 50667 Köln", Vorgaenge(A1))
+        Assert.Contains("Druck Pers.-ZU an Paul Persönlich, Hohe Straße 12, 50667 Köln", Vorgaenge(A2))
+    End Sub
+
+    <Fact>
+    Public Sub PostZU_93090_DrucktBeimErstenDruckenUndSchliesst()
+        Dim A As DRAkte = D.NeueAkte("Amtsgericht Bonn", "Paula Post", eSperren.DR1)
+        Dim Offen As Boolean = True
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93090)
+                Dim F As frmPostZU = B.Fenster(Of frmPostZU)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                Dim DR As GV.wsGVControls.wsDR = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                DR.DRRegister = eSperren.DR1
+                DR.DRNr = A.DRNr
+                DR.ReadData()                                   ' F10: die Akte lesen
+                B.Warte()
+                F.PerformButtonClick(0)                         ' Drucken, the options never opened
+                B.Warte()
+                Assert.True(F.Enabled, String.Join(" | ", B.Meldungen))
+                F.PerformButtonClick(2)                         ' Schließen
+                B.Warte()
+                Offen = B.Fenster(Of frmPostZU)() IsNot Nothing
+            End Sub)
+        Assert.Contains(Vorgaenge(A), Function(V) V.StartsWith("Post-ZU"))
+        Assert.False(Offen)
+    End Sub
+
+    <Fact>
+    Public Sub OeffentlicheZustellung_93115_FragtDieAkteAbUndOeffnetDenAssistenten()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Olga Unbekannt", eSperren.DR2)
+        Dim Titel As String = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing,
+                         Sub()
+                             Dim F As GV.Funktionen.frmDRNr = B.Fenster(Of GV.Funktionen.frmDRNr)()
+                             Dim DR As GV.wsGVControls.wsDR = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                             DR.DRNr = A.DRNr
+                             F.PerformButtonClick(0)
+                         End Sub)
+                B.Starte(New Start_Protokolle, 93115)
+                Titel = B.Fenster(Of frmWSAssistent)()?.FindForm.Text
+            End Sub)
+        Assert.Equal("Öffentliche Zustellung zu " & A.SchoenDRNr, Titel)
+    End Sub
+
+    <Fact>
+    Public Sub DRNr_EineNummerUeberDerLetztenAkteWirdAbgewiesen()
+        D.NeueAkte("Stadtwerke Köln GmbH", "Lars Letzter", eSperren.DR2)
+        Dim Angenommen As Boolean = True, Offen As Boolean
+        Bedienung.ImUI(
+            Sub(B)
+                ' Above the last case of the year: the dialog steps back one year only and keeps the number from OK.
+                B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing,
+                         Sub()
+                             Dim F As GV.Funktionen.frmDRNr = B.Fenster(Of GV.Funktionen.frmDRNr)()
+                             Dim DR As GV.wsGVControls.wsDR = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                             DR.DRNr = "9999" & Right(Allgemein.GVDatum, 2)
+                             DR.ReadData()                      ' F10, as Enter checks it
+                             Angenommen = F.OK
+                             Offen = F.Visible
+                             F.PerformButtonClick(1)            ' Abbrechen
+                         End Sub)
+                B.Starte(New Start_Protokolle, 93115)
+            End Sub)
+        Assert.False(Angenommen)
+        Assert.True(Offen)
+    End Sub
+
+    <Fact>
+    Public Sub ProtokollErstellen_93010_SpeichertDasProtokollMitSeinemTextbaustein()
+        Dim Baustein As String = Nothing, Gruppe As String = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93010)
+                Dim F As frmProtokollErstellen = B.Fenster(Of frmProtokollErstellen)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                Dim C As List(Of Control) = Steuerelemente(F).ToList
+                Dim P As ComboBox = C.OfType(Of ComboBox).First(Function(x) x.Name = "cmbProtokoll")
+                Dim T As ComboBox = C.OfType(Of ComboBox).First(Function(x) x.Name = "cmbTextbaustein")
+                P.SelectedIndex = P.Items.IndexOf("Zustellungsurkunde")
+                C.OfType(Of Editfield).First(Function(x) x.Name = "txtPrtID").Text = "901"   ' new, under an ID of its own
+                C.OfType(Of Editfield).First(Function(x) x.Name = "txtGruppe").Text = "10"
+                T.SelectedIndex = T.Items.IndexOf("Deckblatt DR")
+                F.PerformButtonClick(0)                         ' OK: speichert
+                B.Warte()
+                ' Reopened: the new layout is listed with its group and text block.
+                B.Starte(New Start_Protokolle, 93010)
+                F = B.Fenster(Of frmProtokollErstellen)()
+                C = Steuerelemente(F).ToList
+                P = C.OfType(Of ComboBox).First(Function(x) x.Name = "cmbProtokoll")
+                For i As Integer = 0 To P.Items.Count - 1
+                    P.SelectedIndex = i
+                    If C.OfType(Of Editfield).First(Function(x) x.Name = "txtPrtID").Text = "901" Then Exit For
+                Next
+                Gruppe = C.OfType(Of Editfield).First(Function(x) x.Name = "txtGruppe").Text
+                Baustein = C.OfType(Of ComboBox).First(Function(x) x.Name = "cmbTextbaustein").Text
+            End Sub)
+        Assert.Equal("10", Gruppe)
+        Assert.Equal("Deckblatt DR", Baustein)
+    End Sub
+
+End Class
