@@ -146,4 +146,34 @@ Public Class ZustellungTests
         Assert.Equal("Deckblatt DR", Baustein)
     End Sub
 
+    <Fact>
+    Public Sub VvzJuristisch_95300_DrucktAufPapierMitDerPDFKopie()
+        Dim A As DRAkte = D.NeueAkte("Finanzamt Köln", "Papier Bau GmbH")
+        Dim Meldungen As List(Of String) = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 95300)
+                Dim L As frmList = B.Fenster(Of frmList)()
+                Assert.True(L IsNot Nothing, String.Join(" | ", B.Meldungen))
+                B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing,
+                         Sub()
+                             Dim F As GV.Funktionen.frmDRNr = B.Fenster(Of GV.Funktionen.frmDRNr)()
+                             Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single.DRNr = A.DRNr
+                             F.PerformButtonClick(0)
+                         End Sub)
+                L.PerformButtonClick(5)                         ' Neu: the case file, then "mark as legal person?" Ja
+                Dim W As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.True(W IsNot Nothing, String.Join(" | ", B.Meldungen))
+                W.Text(2) = "Köln"                              ' Sitz
+                Do While W.PageNr < W.AnzahlSchritte
+                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                Loop
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: prints on paper, then saves
+                B.Warte(1000)
+                Meldungen = B.Meldungen
+            End Sub)
+        Assert.DoesNotContain(Meldungen, Function(M) M.StartsWith("Die Erstellung der PDF-Datei ist fehlgeschlagen."))
+        Assert.NotEmpty(Directory.GetFiles(A.DocPath, "Vermögensverzeichnis*.pdf"))
+    End Sub
+
 End Class
