@@ -149,7 +149,8 @@ Public Class ZustellungTests
     <Fact>
     Public Sub VvzJuristisch_95300_DrucktAufPapierMitDerPDFKopie()
         Dim A As DRAkte = D.NeueAkte("Finanzamt Köln", "Papier Bau GmbH")
-        Dim Meldungen As List(Of String) = Nothing
+        Dim Meldungen As List(Of String) = Nothing, Seiten As List(Of String) = Nothing
+        clsRtm.BoolOption(clsCommon.PROG_ID & "\Vvz juristisch", "Bescheinigung") = True    ' with the certificate
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(New Start_Protokolle, 95300)
@@ -168,12 +169,17 @@ Public Class ZustellungTests
                 Do While W.PageNr < W.AnzahlSchritte
                     B.Klick(frmWSAssistent.WSButtons.WegKnopf)
                 Loop
+                B.Klick(103)                                    ' Vorschau, with the certificate
+                Seiten = B.Vorschauseiten()
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: prints on paper, then saves
                 B.Warte(1000)
                 Meldungen = B.Meldungen
             End Sub)
         Assert.DoesNotContain(Meldungen, Function(M) M.StartsWith("Die Erstellung der PDF-Datei ist fehlgeschlagen."))
         Assert.NotEmpty(Directory.GetFiles(A.DocPath, "Vermögensverzeichnis*.pdf"))
+        Dim Bescheinigung As String = Seiten.Last
+        Assert.Contains("DR-II " & Allgemein.MachDRNr6st(A.DRNr), Bescheinigung)
+        Assert.DoesNotContain("DR-II DR-II", Bescheinigung)
     End Sub
 
 End Class
