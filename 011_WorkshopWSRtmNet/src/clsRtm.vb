@@ -762,7 +762,8 @@ Public Sub wsSendKeys(ByVal Keys As System.Windows.Forms.Keys)
             RtmErrorhandler(70, "DB_Lock")
             ' Success comes from clsCommon.F as left by RtmErrorhandler, not from Lock itself.
             If clsCommon.F = 0 Then
-                Return True
+                DB_Lock = True
+                Exit Do
             End If
             If clsCommon.Stopped Then
                 clsCommon.F = 70
