@@ -1261,7 +1261,6 @@ Partial Public Class frmIOM
                End If
 
                myTabPage = tabIO.TabPages(MySiteCounter - 1)
-               myTabPage.BringToFront()
                myTabPage.BorderStyle = BorderStyle.None
                myTabPage.TabStop = False
                myTabPage.BackColor = Color.Transparent
