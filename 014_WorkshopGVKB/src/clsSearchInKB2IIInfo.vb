@@ -663,7 +663,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                     If mAkte IsNot Nothing Then
                         With mAkte
                             .NoRecordSearch = True
-                            .Lesen(Status, DRNr)
+                            .Lesen(If(Status = eSperren.Undefined, eSperren.DR2, Status), DRNr)
                             With mAkte
                                 If .Fehler = Enums.AktenFehler.keinFehler Then
                                     If mTyp = eSuchTyp.sSchuldner Then

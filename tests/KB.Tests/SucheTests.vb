@@ -1,0 +1,35 @@
+''' <summary>The search in the KB-II info database (92245) by the names of a case and by an amount.</summary>
+<Collection("GV")>
+Public Class SucheTests
+    Private ReadOnly D As Datenbereich
+
+    Public Sub New(D As Datenbereich)
+        Me.D = D
+    End Sub
+
+    <Fact>
+    Public Sub KB2Suche_NameUndBetrag_92245()
+        Dim Akte As DRAkte = D.NeueAkte("Volksbank Köln", "Greta Sucher", "Ringstraße 9", "50674 Köln")
+        D.BucheKB2(Akte, 47.11, 17, 30.11)
+        Dim Treffer As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92245, New Dictionary(Of String, Object) From {{"KBNAME", D.KBInfoName}})
+                ' A debtor's name, then an amount in the same wizard.
+                For Each Suche In {(2, "sucher"), (4, "47,11")}
+                    Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    CType(A.Controls.Find("3-" & (Suche.Item1 - 1), True).Single, RadioButton).Checked = True
+                    A.Text(4) = Suche.Item2
+                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                    Dim Liste As frmList = B.Fenster(Of frmList)()
+                    Assert.True(Liste IsNot Nothing, String.Join(" / ", B.Meldungen))
+                    Treffer.Add(String.Join(";", Liste.GibDatensatz(0)))
+                Next
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        Dim DRNr As String = Allgemein.MachDRNr6st(Akte.DRNr, True)
+        Assert.StartsWith("GRETA SUCHER;VOLKSBANK KÖLN;" & DRNr & ";", UCase(Treffer(0)))
+        Assert.StartsWith(DRNr & ";", Treffer(1))
+        Assert.Contains(clsRtm.WSStr(47.11, 2, False, False), Treffer(1))
+    End Sub
+End Class
