@@ -20,7 +20,7 @@ Public Class frmBetrag
         Text = "Kassenbestand zählen"
         For i As Integer = 0 To Werte.Length - 1
             panContent.Controls.Add(New Label With {.Text = Format(Werte(i), "0.00") & " " & clsCommon.CurrName, .Location = New Point(clsCommon.ABSTAND, Zeile + 3), .AutoSize = True})
-            Anzahl(i) = New Editfield With {.Typ = Declarations.eEditfieldTypen.typZIFFERN, .MaxLength = 5, .Location = New Point(120, Zeile), .Width = 60}
+            Anzahl(i) = New Editfield With {.Typ = Declarations.eEditfieldTypen.typZIFFERN, .MaxLength = 5, .Location = New Point(120, Zeile), .Width = 60, .TitleWidth = 0}
             AddHandler Anzahl(i).TextChanged, AddressOf Rechnen
             panContent.Controls.Add(Anzahl(i))
             Zeile += 26
