@@ -458,8 +458,9 @@ Partial Public Class clsZahlungsverkehr
                   Text = Text & clsRtm.FileName(mResults(0, x), False) & vbCr
                 Next
               Else
-                clsRtm.InsertMsg(Text, 1, "k")
-                clsRtm.InsertMsg(Text, 2, Nothing)
+                clsRtm.InsertMsg(Text, 1, Nothing)
+                clsRtm.InsertMsg(Text, 2, "keine")
+                clsRtm.InsertMsg(Text, 3, Nothing)
               End If
 
               .Caption = Text
