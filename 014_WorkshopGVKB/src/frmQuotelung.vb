@@ -319,7 +319,7 @@ Partial Public Class frmQuotelung
         End If
         ' At least one copy is printed.
         If mAnzahl <= 0 Then mAnzahl = 1
-        mDuplex = CType(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex"), Boolean)
+        mDuplex = BoolOption(REGKEY, "Duplex")
         Assi = New frmWSAssistent()
         With Assi
             .MinimumSize = New Size(560, 390)
@@ -1122,12 +1122,12 @@ Partial Public Class frmQuotelung
             .CreateWSPrinter(eassCtrls.ctPrinter, mDruckerName, mSchacht, mAnzahl, True, mDuplex, False, False, , , mSplitterDistance)
             With .Data(eassCtrls.ctPrinter)
                 .Hilfe = "Wählen Sie einen Drucker aus"
-                .TypeOfControl = Declarations.assControlType.eComboBox
+                .TypeOfControl = Declarations.assControlType.ePrinter
                 .Result = mDruckerName
                 .Result2 = CStr(mSchacht)
             End With
             With .Data(eassCtrls.ctSchDrucken)
-                .TypeOfControl = Declarations.assControlType.eListChecked
+                .TypeOfControl = Declarations.assControlType.eChkBox
                 .Caption = "&Schuldner ausdrucken"
                 If mMitSchuldner Then
                     .Result = "1"
@@ -1136,7 +1136,7 @@ Partial Public Class frmQuotelung
                 End If
             End With
             With .Data(eassCtrls.ctGlDrucken)
-                .TypeOfControl = Declarations.assControlType.eListChecked
+                .TypeOfControl = Declarations.assControlType.eChkBox
                 .Caption = "&Gläubiger ausdrucken"
                 If mMitGlaeubiger Then
                     .Result = "1"
@@ -1145,7 +1145,7 @@ Partial Public Class frmQuotelung
                 End If
             End With
             With .Data(eassCtrls.ctLinienDrucken)
-                .TypeOfControl = Declarations.assControlType.eListChecked
+                .TypeOfControl = Declarations.assControlType.eChkBox
                 .Caption = "Waagerechte &Linien drucken"
                 If mMitLinien Then
                     .Result = "1"
@@ -1161,7 +1161,7 @@ Partial Public Class frmQuotelung
         RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDruckerName)
         RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
         RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahldrucke", mAnzahl)
-        RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Duplex", mDuplex)
+        BoolOption(REGKEY, "Duplex") = mDuplex
         BoolOption(REGKEY, "MitGlaeubiger") = mMitGlaeubiger
         BoolOption(REGKEY, "MitSchuldner") = mMitSchuldner
         BoolOption(REGKEY, "Linien") = mMitLinien
