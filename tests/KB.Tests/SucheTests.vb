@@ -27,6 +27,8 @@ Public Class SucheTests
                 Next
                 Assert.Empty(B.Meldungen)
             End Sub)
+        ' The wizard starts with the DR-Nr search again, as on first use.
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID & "\Suche in der KB-II-Info-Datenbank", "Typ", 1)
         Dim DRNr As String = Allgemein.MachDRNr6st(Akte.DRNr, True)
         Assert.StartsWith("GRETA SUCHER;VOLKSBANK KÖLN;" & DRNr & ";", UCase(Treffer(0)))
         Assert.StartsWith(DRNr & ";", Treffer(1))
