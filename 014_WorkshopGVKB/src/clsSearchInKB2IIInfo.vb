@@ -1193,17 +1193,17 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
     End Sub
 
     ''' <summary>
-    ''' Closing the wizard disposes the class only while no list exists. Once a list exists,
-    ''' closing the list does that.
+    ''' The class is disposed by whichever of wizard and list is closed last, as the wizard stays
+    ''' open for further searches after a list is shown.
     ''' </summary>
     Private Sub SuchAssi_DisposeWS(sender As Object, ByRef Cancel As Boolean) Handles Assi.DisposeWS
-        If mListe Is Nothing Then
+        If mListe Is Nothing OrElse mListe.IsDisposed Then
             Dispose()
         End If
     End Sub
 
     Private Sub mListe_DisposeWS(sender As Object, ByRef Cancel As Boolean) Handles mListe.DisposeWS
-        Dispose()
+        If Assi Is Nothing OrElse Assi.IsDisposed Then Dispose()
     End Sub
 
     Private Sub mInfo_Abbruch(ByRef Cancel As Boolean, ProgressID As Integer) Handles mInfo.Abbruch

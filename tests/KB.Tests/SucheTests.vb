@@ -15,7 +15,7 @@ Public Class SucheTests
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(92245, New Dictionary(Of String, Object) From {{"KBNAME", D.KBInfoName}})
-                ' A debtor's name, then an amount in the same wizard.
+                ' A debtor's name, then an amount in the same wizard after the first list is closed.
                 For Each Suche In {(2, "sucher"), (4, "47,11")}
                     Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                     CType(A.Controls.Find("3-" & (Suche.Item1 - 1), True).Single, RadioButton).Checked = True
@@ -24,6 +24,8 @@ Public Class SucheTests
                     Dim Liste As frmList = B.Fenster(Of frmList)()
                     Assert.True(Liste IsNot Nothing, String.Join(" / ", B.Meldungen))
                     Treffer.Add(String.Join(";", Liste.GibDatensatz(0)))
+                    Liste.Close()                               ' the wizard stays for the next search
+                    B.Warte()
                 Next
                 Assert.Empty(B.Meldungen)
             End Sub)
