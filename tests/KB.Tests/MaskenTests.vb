@@ -28,6 +28,7 @@ Public Class MaskenTests
         Dim Akte As DRAkte = D.NeueAkte("Kaufhof AG", "Vera Vorschau", "Hohe Straße 41", "50667 Köln")
         Dim Seiten As List(Of String) = Nothing
         clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID & "\Quotelung", "Duplex", "")    ' first use
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID & "\Quotelung", "Drucker", "CUPS-PDF")  ' the printer chosen before
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(92105)
@@ -44,7 +45,7 @@ Public Class MaskenTests
                 Seiten = B.Vorschauseiten()
                 Assert.True(B.Meldungen.Count = 0, String.Join(" / ", B.Meldungen))
             End Sub)
-        Assert.Contains("Vera Vorschau", String.Join("|", Seiten))
+        Assert.Contains(Allgemein.MachDRNr6st(Akte.DRNr, True), String.Join("|", Seiten))
     End Sub
 
     <Fact>
