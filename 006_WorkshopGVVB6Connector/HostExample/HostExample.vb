@@ -1,12 +1,14 @@
 ' Plays the VB6 host: the VB6 main program (not in this repo) that drives the GV plug-ins through the COM class
 ' GVVB6. It does what that program does and no more: HelperClassVB6 with VB6AppPath, the logon, GVVB6 with the GV
-' state, its events printed, and one plug-in job started with StartProgItem.
+' state, its events printed, and one plug-in job started with StartProgItem;
+' a form the job hands over (OpenVB6Form) in a window of its own, until that form is closed.
 ' It stands in out/GV beside the GV program, so its Plugins folder is out/GV/Plugins:
 '   MONO_IOMAP=all mono out/GV/HostExample.exe [ID [/Key:Value ...]]   (on a display: the logon asks)
 
 ''' <summary>The VB6 host of GVVB6.</summary>
 Module HostExample
     Private WithEvents GV As GVVB6
+    Private HostForm As Form
 
     ''' <summary>Starts the plug-in job ID (first argument; else 92105, Quotelung) with the switches that follow.</summary>
     <STAThread>
@@ -47,6 +49,8 @@ Module HostExample
         Next
         Console.WriteLine("HasProgID(" & ID & "): " & GV.HasProgID(ID))
         Console.WriteLine("StartProgItem(" & ID & "): " & GV.StartProgItem(ID, -1, -1, -1, -1, If(Args.Length > 1, String.Join(" ", Args.Skip(1)), Nothing)))
+        ' A form the job handed over (OpenVB6Form) keeps the host running until it is closed.
+        If HostForm IsNot Nothing AndAlso Not HostForm.IsDisposed Then Application.Run(HostForm)
 
         GV.DatenCloseAll()
         GV.ReleaseSperrFile()
@@ -62,8 +66,20 @@ Module HostExample
         Console.WriteLine("VB6AkteChangeEvent: Register " & Register & ", DRNr " & DRNr & ", ChangeEvent " & ChangeEvent & ", Zusatz " & Zusatz)
     End Sub
 
+    ''' <summary>As the VB6 program does with the form: in a container on a window of its own, loaded and shown; it
+    ''' closes the window when the form closes itself (CloseForm) and asks the form when the window is closed.</summary>
     Private Sub GV_OpenVB6Form(Modal As Boolean) Handles GV.OpenVB6Form
         Console.WriteLine("OpenVB6Form: " & GV.GetFormUC.GetType.Name & " """ & GV.GetFormUC.Text & """, Modal " & Modal)
+        Dim Container As New VB6WSFormContainerUC With {.SetWSFormUC = GV.GetFormUC, .Dock = DockStyle.Fill}
+        HostForm = New Form With {.Text = GV.GetFormUC.Text, .MinimumSize = GV.GetFormUC.MinimumSize}
+        HostForm.Controls.Add(Container)
+        ' Tag "0": its font stays (ChangeFormFontSize), as Mono can't make the VB6 StdFont of WSFormUC.Font (AxHost).
+        GV.GetFormUC.Tag = "0"
+        AddHandler GV.GetFormUC.SetFormValue, Sub(Name, Value) If Name = "Text" Then HostForm.Text = CStr(Value)
+        AddHandler HostForm.Load, AddressOf GV.GetFormUC.OnLoad
+        AddHandler HostForm.FormClosing, Sub(s, e) Container.FormClosing(e.Cancel, VB6WSFormContainerUC.eUnloadmode.FormControlMenu)
+        AddHandler Container.CloseForm, AddressOf HostForm.Close
+        HostForm.Show()
     End Sub
 
     Private Sub GV_GibVB6FormContainerUC(ThisForm As String, Caption As String, ByRef FormUC As WSFormUC) Handles GV.GibVB6FormContainerUC
