@@ -34,7 +34,7 @@ Public Class clsVerwSeq : Inherits WSClass
         Return DialogResult.Cancel
     End Function
     Private Sub clsProgDaten_DisposeWS() Handles MyBase.DisposeWS
-        IOM?.Dispose()
+        IOM?.Schliessen()
         IOM = Nothing
         mOwner = Nothing
         ' The DatenSeq belongs to the caller (the user master stays in use), so it is only let go.
@@ -53,10 +53,8 @@ Public Class clsVerwSeq : Inherits WSClass
                     Feld = Nothing
                 Next
 
-                ' Commit comes before Dispose. The DisposeWS handler releases mDaten and IOM.
+                ' The screen is disposed in AfterButtonClick, once the click has not been cancelled.
                 mDaten.Commit()
-
-                Dispose()
 
             Case eButtons.btnPRINT, eButtons.btnPREVIEW
                 WSMsgBox("Drucken in IOM?")
@@ -66,5 +64,8 @@ Public Class clsVerwSeq : Inherits WSClass
                 RaiseEvent ExtraButtonClick(e.ID, IOM)
 
         End Select
+    End Sub
+    Private Sub IOM_AfterButtonClick(sender As Object, e As WSCommandClickEventArgs) Handles IOM.AfterButtonClick
+        If e.ID = eButtons.btnOK Then Dispose()
     End Sub
 End Class

@@ -12,7 +12,7 @@ Public Class StammdatenTests
         WSStart.App_DataDir = Path.Combine(Path.GetTempPath(), "GVAnwender" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(WSStart.App_DataDir)
         clsCommon.RuntimeDataDir = Path.GetDirectoryName(GetType(StammdatenTests).Assembly.Location)
-        Dim Wieder As String() = Nothing, IBAN As String = Nothing
+        Dim Wieder As String() = Nothing, IBAN As String = Nothing, Offen As Boolean = True
         Try
             HauptfensterTests.ImHauptfenster(
                 Sub()
@@ -29,12 +29,14 @@ Public Class StammdatenTests
                     IBAN = F.IO(15).Text
                     F.PerformButtonClick(0)     ' OK
                     Application.DoEvents()
+                    Offen = Maske() IsNot Nothing
                     WSStart.CallProgID(Enums.ProgIDs.StammAnwender)
                     Application.DoEvents()
                     F = Maske()
                     Wieder = {F.IO(1).Text, F.IO(3).Text, F.IO(6).Text, F.IO(15).Text}
                 End Sub)
             Assert.Equal("DE89370400440532013000", IBAN)
+            Assert.False(Offen)     ' OK closes the screen
             Assert.Equal({"Erika Musterfrau", "Obergerichtsvollzieherin", "50667 Köln", IBAN}, Wieder)
             Dim Neu As New clsAnwender
             Assert.Equal({"Erika Musterfrau", "Obergerichtsvollzieherin", "50667 Köln"}, {Neu.Name, Neu.Dienstbezeichnung, Neu.PLZOrt})
