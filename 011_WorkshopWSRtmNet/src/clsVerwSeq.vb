@@ -34,6 +34,7 @@ Public Class clsVerwSeq : Inherits WSClass
         Return DialogResult.Cancel
     End Function
     Private Sub clsProgDaten_DisposeWS() Handles MyBase.DisposeWS
+        ' Schliessen disposes the form and so closes the screen (IOM.Dispose alone leaves it open).
         IOM?.Schliessen()
         IOM = Nothing
         mOwner = Nothing
@@ -53,8 +54,10 @@ Public Class clsVerwSeq : Inherits WSClass
                     Feld = Nothing
                 Next
 
-                ' The screen is disposed in AfterButtonClick, once the click has not been cancelled.
+                ' Commit comes before Dispose. The DisposeWS handler releases mDaten and IOM.
                 mDaten.Commit()
+
+                Dispose()
 
             Case eButtons.btnPRINT, eButtons.btnPREVIEW
                 WSMsgBox("Drucken in IOM?")
@@ -64,8 +67,5 @@ Public Class clsVerwSeq : Inherits WSClass
                 RaiseEvent ExtraButtonClick(e.ID, IOM)
 
         End Select
-    End Sub
-    Private Sub IOM_AfterButtonClick(sender As Object, e As WSCommandClickEventArgs) Handles IOM.AfterButtonClick
-        If e.ID = eButtons.btnOK Then Dispose()
     End Sub
 End Class
