@@ -34,7 +34,8 @@ Public Class clsVerwSeq : Inherits WSClass
         Return DialogResult.Cancel
     End Function
     Private Sub clsProgDaten_DisposeWS() Handles MyBase.DisposeWS
-        IOM?.Dispose()
+        ' Schliessen disposes the form and so closes the screen (IOM.Dispose alone leaves it open).
+        IOM?.Schliessen()
         IOM = Nothing
         mOwner = Nothing
         ' The DatenSeq belongs to the caller (the user master stays in use), so it is only let go.
