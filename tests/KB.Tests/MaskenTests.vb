@@ -28,7 +28,6 @@ Public Class MaskenTests
         Dim Akte As DRAkte = D.NeueAkte("Kaufhof AG", "Vera Vorschau", "Hohe Straße 41", "50667 Köln")
         Dim Seiten As List(Of String) = Nothing
         clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID & "\Quotelung", "Duplex", "")    ' first use
-        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID & "\Quotelung", "Drucker", "CUPS-PDF")  ' the printer chosen before
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(92105)
