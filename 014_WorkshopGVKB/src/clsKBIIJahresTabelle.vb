@@ -31,7 +31,8 @@ Public Class clsKBIIJahresTabelle
   Private ReadOnly mEinzel(12, 4, 3) As Double
 
   Private Sub clsKBIIJahresTabelle_DisposeWS() Handles Me.DisposeWS
-    KB2?.Dispose()
+    ' KB2 is Allgemein's, which the other cash-book jobs go on using (a disposed one has no files left):
+    ' the table only commits its values (SaveValues) and leaves it open.
 
   End Sub
   Private mMonat As Int32
