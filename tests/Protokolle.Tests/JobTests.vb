@@ -98,7 +98,7 @@ Public Class JobTests
         Assert.Contains("GV 10", Assert.Single(Seiten))
     End Sub
 
-    Private Shared Function Vorgaenge(A As DRAkte) As List(Of String)
+    Friend Shared Function Vorgaenge(A As DRAkte) As List(Of String)
         Dim Neu As DRAkte = Allgemein.Register.Akte(A.Register, A.DRNr, False)
         Return Enumerable.Range(1, Neu.History.Count).Select(Function(i) Neu.History.Eintrag(i).Vorgang).ToList
     End Function
@@ -300,7 +300,7 @@ Public Class JobTests
         Assert.Contains("Antrag auf Erlass eines Haftbefehls", Assert.Single(Seiten))
         Assert.Contains("Haftbefehl beantragt", Vorgaenge(A))
     End Sub
-    Private Shared Iterator Function Steuerelemente(C As Control) As IEnumerable(Of Control)
+    Friend Shared Iterator Function Steuerelemente(C As Control) As IEnumerable(Of Control)
         For Each K As Control In C.Controls
             Yield K
             For Each U As Control In Steuerelemente(K)

@@ -12,20 +12,6 @@ Public Class ZustellungTests
         Me.D = D
     End Sub
 
-    Private Shared Iterator Function Steuerelemente(C As Control) As IEnumerable(Of Control)
-        For Each K As Control In C.Controls
-            Yield K
-            For Each U As Control In Steuerelemente(K)
-                Yield U
-            Next
-        Next
-    End Function
-
-    Private Shared Function Vorgaenge(A As DRAkte) As List(Of String)
-        Dim Neu As DRAkte = Allgemein.Register.Akte(A.Register, A.DRNr, False)
-        Return Enumerable.Range(1, Neu.History.Count).Select(Function(i) Neu.History.Eintrag(i).Vorgang).ToList
-    End Function
-
     <Fact>
     Public Sub PersZU_93089_DrucktDieUrkundeJederAkteDesBereichs()
         Dim A1 As DRAkte = D.NeueAkte("Amtsgericht Köln", "Petra Persönlich", eSperren.DR1)
@@ -35,15 +21,15 @@ Public Class ZustellungTests
                 B.Starte(New Start_Protokolle, 93089)
                 Dim F As WSFormUC = B.Fenster(Of frmPersZU)()
                 Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
-                Dim DR As GV.wsGVControls.wsDR = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                Dim DR As GV.wsGVControls.wsDR = JobTests.Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
                 DR.DRRegister = eSperren.DR1
                 DR.DRNr = A1.DRNr
                 DR.BisDRNr = CStr(CInt(Left(A2.DRNr, 4)))
                 F.PerformButtonClick(0)                         ' OK: druckt
                 B.Warte()
             End Sub)
-        Assert.Contains("Druck Pers.-ZU an Petra Persönlich, Hohe Straße 12, 50667 Köln", Vorgaenge(A1))
-        Assert.Contains("Druck Pers.-ZU an Paul Persönlich, Hohe Straße 12, 50667 Köln", Vorgaenge(A2))
+        Assert.Contains("Druck Pers.-ZU an Petra Persönlich, Hohe Straße 12, 50667 Köln", JobTests.Vorgaenge(A1))
+        Assert.Contains("Druck Pers.-ZU an Paul Persönlich, Hohe Straße 12, 50667 Köln", JobTests.Vorgaenge(A2))
     End Sub
 
     <Fact>
@@ -55,7 +41,7 @@ Public Class ZustellungTests
                 B.Starte(New Start_Protokolle, 93090)
                 Dim F As frmPostZU = B.Fenster(Of frmPostZU)()
                 Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
-                Dim DR As GV.wsGVControls.wsDR = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                Dim DR As GV.wsGVControls.wsDR = JobTests.Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
                 DR.DRRegister = eSperren.DR1
                 DR.DRNr = A.DRNr
                 DR.ReadData()                                   ' F10: die Akte lesen
@@ -67,7 +53,7 @@ Public Class ZustellungTests
                 B.Warte()
                 Offen = B.Fenster(Of frmPostZU)() IsNot Nothing
             End Sub)
-        Assert.Contains(Vorgaenge(A), Function(V) V.StartsWith("Post-ZU"))
+        Assert.Contains(JobTests.Vorgaenge(A), Function(V) V.StartsWith("Post-ZU"))
         Assert.False(Offen)
     End Sub
 
@@ -80,7 +66,7 @@ Public Class ZustellungTests
                 B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing,
                          Sub()
                              Dim F As GV.Funktionen.frmDRNr = B.Fenster(Of GV.Funktionen.frmDRNr)()
-                             Dim DR As GV.wsGVControls.wsDR = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                             Dim DR As GV.wsGVControls.wsDR = JobTests.Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
                              DR.DRNr = A.DRNr
                              F.PerformButtonClick(0)
                          End Sub)
@@ -100,7 +86,7 @@ Public Class ZustellungTests
                 B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing,
                          Sub()
                              Dim F As GV.Funktionen.frmDRNr = B.Fenster(Of GV.Funktionen.frmDRNr)()
-                             Dim DR As GV.wsGVControls.wsDR = Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                             Dim DR As GV.wsGVControls.wsDR = JobTests.Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
                              DR.DRNr = "9999" & Right(Allgemein.GVDatum, 2)
                              DR.ReadData()                      ' F10, as Enter checks it
                              Angenommen = F.OK
@@ -121,7 +107,7 @@ Public Class ZustellungTests
                 B.Starte(New Start_Protokolle, 93010)
                 Dim F As frmProtokollErstellen = B.Fenster(Of frmProtokollErstellen)()
                 Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
-                Dim C As List(Of Control) = Steuerelemente(F).ToList
+                Dim C As List(Of Control) = JobTests.Steuerelemente(F).ToList
                 Dim P As ComboBox = C.OfType(Of ComboBox).First(Function(x) x.Name = "cmbProtokoll")
                 Dim T As ComboBox = C.OfType(Of ComboBox).First(Function(x) x.Name = "cmbTextbaustein")
                 P.SelectedIndex = P.Items.IndexOf("Zustellungsurkunde")
@@ -133,7 +119,7 @@ Public Class ZustellungTests
                 ' Reopened: the new layout is listed with its group and text block.
                 B.Starte(New Start_Protokolle, 93010)
                 F = B.Fenster(Of frmProtokollErstellen)()
-                C = Steuerelemente(F).ToList
+                C = JobTests.Steuerelemente(F).ToList
                 P = C.OfType(Of ComboBox).First(Function(x) x.Name = "cmbProtokoll")
                 For i As Integer = 0 To P.Items.Count - 1
                     P.SelectedIndex = i
@@ -159,7 +145,7 @@ Public Class ZustellungTests
                 B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing,
                          Sub()
                              Dim F As GV.Funktionen.frmDRNr = B.Fenster(Of GV.Funktionen.frmDRNr)()
-                             Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single.DRNr = A.DRNr
+                             JobTests.Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single.DRNr = A.DRNr
                              F.PerformButtonClick(0)
                          End Sub)
                 L.PerformButtonClick(5)                         ' Neu: the case file, then "mark as legal person?" Ja
