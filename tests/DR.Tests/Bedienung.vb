@@ -136,8 +136,9 @@ Public Class Bedienung
             SchrittFehler = ex
         End Try
         For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
-            ' A progress dialog (its bar shown) is left alone: it closes itself. Every task dialog holds a hidden bar.
-            If (F.GetType.FullName.Contains("TaskDialog") OrElse F.GetType.Name.Contains("MessageBox")) AndAlso F.Visible AndAlso Not Alle(F).OfType(Of ProgressBar).Any(Function(x) x.Visible) Then
+            ' A progress dialog (clsProgress shows it on a thread of its own) is left alone: it closes itself when the
+            ' work is done, and its Abbrechen would stop the job.
+            If (F.GetType.FullName.Contains("TaskDialog") OrElse F.GetType.Name.Contains("MessageBox")) AndAlso F.Visible AndAlso F.IsHandleCreated AndAlso Not F.InvokeRequired Then
                 Meldungen.Add(String.Join(" ", Texte(F)))
                 If Len(Environment.GetEnvironmentVariable("DR_TESTS_TEXT")) > 0 Then Console.WriteLine("Meldung: " & Meldungen.Last)
                 Dim Knoepfe = F.Controls.OfType(Of Button).ToList
@@ -146,15 +147,6 @@ Public Class Bedienung
             End If
         Next
     End Sub
-
-    Private Shared Iterator Function Alle(C As Control) As IEnumerable(Of Control)
-        For Each K As Control In C.Controls
-            Yield K
-            For Each U As Control In Alle(K)
-                Yield U
-            Next
-        Next
-    End Function
 
     Private Shared Iterator Function Texte(C As Control) As IEnumerable(Of String)
         For Each K As Control In C.Controls

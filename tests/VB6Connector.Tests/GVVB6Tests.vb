@@ -54,6 +54,15 @@ Public Class Host
                     Fehler = ex
                 End Try
                 Uhr.Dispose()
+                ' A progress dialog closes itself on its own thread; the host's forms (this thread's) are closed here, not
+                ' by the next test's CallProgID from another thread.
+                Dim Ende As Date = Now.AddSeconds(10)
+                Do While Application.OpenForms.Cast(Of Form).Any(Function(F) F.InvokeRequired) AndAlso Now < Ende
+                    Thread.Sleep(50)
+                Loop
+                For Each F As Form In Application.OpenForms.Cast(Of Form).Reverse.Where(Function(x) Not x.InvokeRequired).ToList
+                    F.Dispose()
+                Next
             End Sub)
         UI.IsBackground = True
         UI.SetApartmentState(ApartmentState.STA)
