@@ -41,13 +41,19 @@ rm -rf out/testhome && mkdir -p out/testhome
 # libgdiplus can also crash such a run: a font freed twice by the finalizer).
 rm -f out/tests-*.xml
 rc=0
+# Each runner gets an X display number above the last one's, with neither lock file nor socket: a server that is still
+# shutting down can remove the socket of a new server on its number (xvfb-run -a only looks for the lock file), and the
+# runner then has no display.
+display=99
 for dll in tests/*/bin/*.Tests.dll; do
   xml="out/tests-$(basename "$dll" .dll).xml"
   for domains in ifavailable denied denied; do
     # A runner that hangs after its tests (Mono's Windows Forms threads, the test domain's unload) or in Mono's
     # crash report after a native crash is ended a minute later, with its X server and all its processes.
     log="${xml%.xml}.log"
-    HOME="$PWD/out/testhome" setsid xvfb-run -a mono out/runner/xunit.console.exe \
+    display=$((display + 1))
+    while [ -e /tmp/.X$display-lock ] || [ -e /tmp/.X11-unix/X$display ]; do display=$((display + 1)); done
+    HOME="$PWD/out/testhome" setsid xvfb-run -n $display -a mono out/runner/xunit.console.exe \
       "$dll" -noshadow -parallel none -appdomains $domains -xml "$xml" >"$log" 2>&1 &
     pid=$!; s=0; t=0
     while kill -0 $pid 2>/dev/null && [ $s -lt 1200 ] && [ $t -lt 60 ]; do
