@@ -106,11 +106,6 @@ Public Class JobTests
             Sub(B)
                 B.Starte(New Start_Funktionen, 96723)
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)
-                ' The list opens once the year's case files are read: on a busy machine that takes a moment.
-                Dim Ende As Date = Now.AddSeconds(10)
-                Do While B.Fenster(Of frmList)() Is Nothing AndAlso Now < Ende
-                    B.Warte()
-                Loop
                 Dim L As frmList = B.Fenster(Of frmList)()
                 For i As Integer = 0 To L.GridRows - 1
                     For c As Integer = 0 To 5
