@@ -566,8 +566,8 @@ Partial Public Class frmWSAssistent
 		If IsArray(NewStrings) AndAlso IsBound(NewStrings) Then
 			i = UBound(NewStrings)
 
-			' A trailing empty entry is ignored, e.g. "A|B|" gives A and B.
-			If Len(NewStrings(i)) = 0 Then i -= 1
+			' A trailing empty entry is ignored, e.g. "A|B|" gives A and B; an empty array clears the box.
+			If i >= 0 AndAlso Len(NewStrings(i)) = 0 Then i -= 1
 
 			If TypeOf (Ctrl) Is ComboBox Then
 				With CType(Ctrl, ComboBox)

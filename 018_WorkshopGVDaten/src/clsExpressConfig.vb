@@ -951,7 +951,7 @@ Public Class clsExpressConfig
 
                 ' If the previous entry is not among the new results, the first result is
                 ' selected. With no results, the index stays 0.
-                If Index <= 0 Then Index = 1
+                If Index <= 0 AndAlso Data.Length > 0 Then Index = 1
               End If
 
               .Data(2).Data = Data

@@ -45,14 +45,14 @@ Public Class StammdatenTests
         End Try
     End Sub
 
-    ''' <summary>The menu search: a word lists the matching menu entries, the chosen one starts.</summary>
+    ''' <summary>The menu search: a word without a hit empties the list, a word lists the matching menu entries, the chosen one starts.</summary>
     <Fact>
     Public Sub Menuesuche_80_FindetUndStartetDenMenueeintrag()
         Dim Alt As String = WSStart.App_DataDir
         WSStart.App_DataDir = Path.Combine(Path.GetTempPath(), "GVSuche" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(WSStart.App_DataDir)
         clsCommon.RuntimeDataDir = Path.GetDirectoryName(GetType(StammdatenTests).Assembly.Location)
-        Dim Treffer As String() = Nothing, Gestartet As Boolean
+        Dim Treffer As String() = Nothing, Gestartet As Boolean, OhneTreffer As Integer = -1
         Try
             HauptfensterTests.ImHauptfenster(
                 Sub()
@@ -60,15 +60,19 @@ Public Class StammdatenTests
                     Application.DoEvents()
                     Dim A As frmWSAssistent = Application.OpenForms.Cast(Of Form).SelectMany(Function(F) F.Controls.OfType(Of frmWSAssistent)).LastOrDefault
                     Assert.NotNull(A)
+                    Dim Liste As ListBox = A.Controls.Find("2", True).OfType(Of ListBox).Single
+                    A.Text(1) = "xyzzy"
+                    Application.DoEvents()
+                    OhneTreffer = Liste.Items.Count
                     A.Text(1) = "anwender"
                     Application.DoEvents()
-                    Dim Liste As ListBox = A.Controls.Find("2", True).OfType(Of ListBox).Single
                     Treffer = Liste.Items.Cast(Of String).ToArray
                     Liste.SelectedIndex = 0
                     A.PerformButtonClick(0)     ' Aufrufen
                     Application.DoEvents()
                     Gestartet = Maske() IsNot Nothing
                 End Sub)
+            Assert.Equal(0, OhneTreffer)
             Assert.Equal({"Anwenderstamm"}, Treffer)
             Assert.True(Gestartet)
         Finally
