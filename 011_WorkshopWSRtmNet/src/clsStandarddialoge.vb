@@ -72,10 +72,9 @@ Imports System.Runtime.InteropServices
         Dim dial As OpenFileDialog
 
         ' The Filter property rejects text without "|" because it expects description/pattern
-        ' pairs. Appending one turns "*.txt" into "*.txt|", which is accepted as a single entry
-        ' described as "*.txt".
+        ' pairs. A lone pattern is both: "*.txt" becomes "*.txt|*.txt".
         If Len(Pattern) > 0 Then
-            If Pattern.Contains("|") = False Then Pattern = Pattern & "|"
+            If Pattern.Contains("|") = False Then Pattern = Pattern & "|" & Pattern
         End If
 
         dial = New OpenFileDialog
@@ -117,10 +116,9 @@ Imports System.Runtime.InteropServices
         Dim ret As String = String.Empty
         Dim dial As SaveFileDialog
 
-        ' Same filter rule as in ShowOpen: a lone description gets a "|" appended so the Filter
-        ' property accepts it.
+        ' Same filter rule as in ShowOpen: a lone pattern is its own description.
         If Len(Pattern) > 0 Then
-            If Pattern.Contains("|") = False Then Pattern = Pattern & "|"
+            If Pattern.Contains("|") = False Then Pattern = Pattern & "|" & Pattern
         End If
 
         dial = New SaveFileDialog
