@@ -113,7 +113,7 @@ Public Class wsRTF
     End Get
     Set(value As Boolean)
       Me.mReadonly = value
-      Me.Options = Me.Options Or eBigEdit.ReadOnly
+      Me.Options = If(value, Me.Options Or eBigEdit.ReadOnly, Me.Options And Not eBigEdit.ReadOnly)
       Me.ExtendedRTFBox.ReadOnly = Me.mReadonly
       Me.ShowRuler = False
       Me.ShowStatusBar = False

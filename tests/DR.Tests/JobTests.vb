@@ -128,6 +128,13 @@ Public Class JobTests
                 B.Danach(Function() Assi().PageNr = 2, Sub() Assi().PerformButtonClick(2))
                 B.Danach(Function() Assi().PageNr = 3,
                          Sub()
+                             ' Ergänzung zum Anschreiben: clicked into, then typed key by key (WM_CHAR).
+                             Dim Ergaenzung As Control = Knopf(Knopf(Assi(), "5"), "ExtendedRTFBox")
+                             Ergaenzung.Focus()
+                             B.Warte()
+                             For Each Zeichen As Char In "Bitte um Mitteilung des Aktenzeichens."
+                                 GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ergaenzung, {Message.Create(Ergaenzung.Handle, &H102, New IntPtr(AscW(Zeichen)), IntPtr.Zero)})
+                             Next
                              Assi().PerformButtonClick(100)     ' Vorschau
                              B.Warte()
                              Seiten.AddRange(B.Vorschauseiten())
@@ -141,6 +148,7 @@ Public Class JobTests
         ' The letter with the list of the cases, besides the annex.
         Assert.Contains("anbei eine Aufstellung der bei mir zwischen dem 01.01." & Right(Allgemein.GVDatum, 4), Alles)
         Assert.Contains("Stadtwerke Köln GmbH", Alles)
+        Assert.Contains("Bitte um Mitteilung des Aktenzeichens.", Alles)
     End Sub
 
     <Fact>
