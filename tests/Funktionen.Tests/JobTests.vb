@@ -274,6 +274,39 @@ Public Class JobTests
         Assert.True(File.Exists(Path.Combine(Nachricht, "Eingangsbestätigung fertig.ws")))
     End Sub
 
+    ''' <summary>93116's run over the stored e-ZUs (SerialUse): the notice on the case without a third-party debtor keeps its lines.</summary>
+    <Fact>
+    Public Sub Eingangsbestaetigung_93118_DerHinweisBehaeltSeineZeilen()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Egon Reihe")
+        ' A sent e-ZU as 93116 stores it, its message in the sent folder with the acknowledgement.
+        Dim Ordner As String = Path.Combine(D.Ordner, "EGVP93118Serie", "Gesendet")
+        Dim Nachricht As String = Path.Combine(Ordner, "nachricht_1")
+        Directory.CreateDirectory(Path.Combine(Nachricht, "attachments"))
+        File.WriteAllText(Path.Combine(Nachricht, "attachments", "Zustellung_DR-II_" & A.DRNr & ".pdf"), "%PDF-1.4")
+        File.WriteAllText(Path.Combine(Nachricht, "attachments", "xjustiz_nachricht.xml"), "<nachricht><eigeneNachrichtenID>ezu-4711</eigeneNachrichtenID></nachricht>")
+        File.WriteAllText(Path.Combine(Nachricht, "eingangsbestaetigung.html"), "<html><body><h1>Eingangsbestätigung</h1></body></html>")
+        EZUDaten.Add(Allgemein.GVDatum, "10:15", A.SchoenDRNr, Nothing, "Egon Reihe", "safe-ds", "Pfueb.pdf", Nachricht, "ezu-4711", "nein", eZUStatus.stVersendet, "Pfueb.pdf")
+        EZUDaten.Save()
+        Dim Zeilen As String() = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                Dim Hinweis As Func(Of Form) = Function() Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.Text = "Akten ohne Post-ZU")
+                B.Danach(Function() Hinweis() IsNot Nothing,
+                         Sub()
+                             Zeilen = Alle(Hinweis()).OfType(Of ExtendedRichTextBox).Single.Lines
+                             Hinweis().Controls.OfType(Of frmWSAssistent).Single.PerformButtonClick(frmWSAssistent.WSButtons.ReadyButton)
+                         End Sub)
+                B.Danach(Function() Application.OpenForms.Cast(Of Form).Any(Function(x) x.Visible AndAlso x.Text = "Ergebnis"),
+                         Sub() Application.OpenForms.Cast(Of Form).Last(Function(x) x.Visible AndAlso x.Text = "Ergebnis").Controls.OfType(Of frmWSAssistent).Single.PerformButtonClick(frmWSAssistent.WSButtons.ReadyButton))
+                B.Starte(New Start_Funktionen, 93118, New Dictionary(Of String, Object) From {{"SerialUse", True}, {"Ordner", Ordner}})
+                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Einstellungen: sucht und macht das PDF
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+            End Sub)
+        Assert.NotNull(Zeilen)
+        Assert.Contains("Für die folgenden Akten wurde keine Post-ZU gespeichert:", Zeilen)
+        Assert.Equal(A.SchoenDRNr(False), Zeilen.Last)
+    End Sub
+
     <Fact>
     Public Sub PDFKeyword_93121_93122_SchreibtUndLiestDieStichwoerter()
         Dim Datei As String = Path.Combine(D.Ordner, "Stichwort.pdf")
@@ -427,7 +460,7 @@ Public Class JobTests
     <Fact>
     Public Sub EGVPWeiterleiten_911161_LegtDieWeitergeleiteteNachrichtInsPostfach()
         Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Willi Weiter")
-        Dim Import As String = EGVPPostfach(), Meldungen As New List(Of String)
+        Dim Import As String = EGVPPostfach(), Meldungen As New List(Of String), Gelistet As New List(Of String)
         Array.ForEach(Directory.GetDirectories(Import), Sub(x) Directory.Delete(x, True))
         ' The original attachments are offered for forwarding where the settings allow it.
         File.AppendAllText(Path.Combine(clsCommon.RuntimeDataDir, "GV", "wssettings.ini"), "[EGVP]" & vbCrLf & "ForwardDetailed=1" & vbCrLf)
@@ -446,8 +479,12 @@ Public Class JobTests
                     Dim W As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                     W.Text(3) = "GV Schulz"
                     W.Text(10) = "Bitte stellen Sie zu."
+                    ' The dialog lists the attachments (its pattern is "*.*"), then they are chosen by name.
                     B.Danach(Function() Application.OpenForms.Cast(Of Form).Any(Function(x) x.Visible AndAlso x.Text = "Wählen Sie Anhänge aus"),
-                             Sub() DateiWaehlen("Wählen Sie Anhänge aus", """Zustellungsauftrag.pdf"" ""xjustiz_nachricht.xml"""))
+                             Sub()
+                                 Gelistet.AddRange(Alle(Application.OpenForms.Cast(Of Form).Last(Function(x) x.Text = "Wählen Sie Anhänge aus")).OfType(Of ListView).SelectMany(Function(L) L.Items.Cast(Of ListViewItem)).Select(Function(I) I.Text))
+                                 DateiWaehlen("Wählen Sie Anhänge aus", """Zustellungsauftrag.pdf"" ""xjustiz_nachricht.xml""")
+                             End Sub)
                     Alle(W).OfType(Of Button).Single(Function(x) x.Text = "Attach&ments aus der Originalnachricht").PerformClick()
                     B.Warte()
                     B.Klick(frmWSAssistent.WSButtons.ReadyButton)
@@ -458,6 +495,7 @@ Public Class JobTests
         End Try
         ' Messages in the client's import folder would be read by the other EGVP tests.
         Try
+            Assert.Contains("Zustellungsauftrag.pdf", Gelistet)
             Assert.StartsWith("Die Nachricht wurde für EGVP bereitgestellt.", Meldungen.Single)
             Dim Ordner As String = Directory.GetFiles(Import, "nachricht.xml", SearchOption.AllDirectories).Single
             Dim Inhalt As String = File.ReadAllText(Ordner)
