@@ -338,8 +338,8 @@ Public Class clsLoeschliste
     End Sub
 
     ''' <summary>
-    ''' Printer and tray come from HKCU under REGKEY. Nothing is printed when the device name is
-    ''' empty; otherwise both values are stored again.
+    ''' Printer and tray come from HKCU under REGKEY, else the default printer is used. Nothing is
+    ''' printed when the device name is empty; otherwise both values are stored again.
     ''' </summary>
     Public Sub PrintList(ByVal Preview As Boolean)
         Dim i As Integer, LastIdx As Integer
@@ -350,6 +350,8 @@ Public Class clsLoeschliste
 
         mDevName = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
         mSchacht = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+        ' No stored printer means the default printer is used.
+        If Len(mDevName) = 0 Then mDevName = GetDefaultPrinter(mSchacht)
 
         'Struktur für den Ausdruck initialisieren
         Report = New Druck(frmList, FRMCAPTION, 1, Preview, mDevName, mSchacht)

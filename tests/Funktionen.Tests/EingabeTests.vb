@@ -33,6 +33,27 @@ Partial Public Class JobTests
         Assert.False(File.Exists(Weg))
     End Sub
 
+    ''' <summary>Nothing stores a printer under the job's key: the preview takes the default printer.</summary>
+    <Fact>
+    Public Sub Loeschliste_91009_VorschauOhneGespeichertenDrucker()
+        Dim Datei As String = Path.Combine(D.Ordner, "Vorgemerkt.txt")
+        Allgemein.LoeschListe.Add(MakeArrayStr(Datei, Allgemein.GVDatum), True)
+        Dim Seiten As New List(Of String)
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Funktionen, 91009)
+                    B.Fenster(Of frmList)().PerformButtonClick(2)     ' Vorschau
+                    B.Warte()
+                    Seiten.AddRange(B.Vorschauseiten())
+                End Sub)
+        Finally
+            Allgemein.LoeschListe.Remove(1)
+            Allgemein.LoeschListe.Commit()
+        End Try
+        Assert.Contains("Vorgemerkt.txt", String.Join(vbLf, Seiten))
+    End Sub
+
     <Fact>
     Public Sub AnfrageEMA_91218_SendetDasGewaehlteGeschlecht()
         Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Müller, Erna")
