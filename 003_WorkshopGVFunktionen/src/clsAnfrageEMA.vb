@@ -229,7 +229,7 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
           .Elemente = 3
 
           With .Data(eAssi.ctInfo)
-            .TypeOfControl = WSRtmNet.Declarations.assControlType.eEditField
+            .TypeOfControl = WSRtmNet.Declarations.assControlType.eMehrzeiligesTextfeld
             .UseHeight = 10
             .Result = mInfoText
           End With

@@ -55,6 +55,26 @@ Partial Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub AnfrageEMA_91218_ZeigtDieAngabenZeilenweise()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Emma Zeile")
+        EGVPPostfach()
+        Dim Feld As TextBoxBase = Nothing, Zeilen As String() = Nothing
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Funktionen, 91218, New Dictionary(Of String, Object) From {{"DRNR", A.DRNr}})
+                    Feld = Alle(B.Fenster(Of frmWSAssistent)()).OfType(Of TextBoxBase).Single(Function(x) x.Text.StartsWith("DR-Nr. "))
+                    Zeilen = Feld.Lines
+                End Sub)
+        Finally
+            File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties"))
+        End Try
+        Assert.True(Feld.Multiline)
+        Assert.Equal("Gläubiger: Stadtwerke Köln GmbH", Zeilen(1))
+        Assert.Equal("Anzahl Schuldner: 1", Zeilen(2))
+    End Sub
+
+    <Fact>
     Public Sub AnfrageEMA_91218_SendetDasGewaehlteGeschlecht()
         Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Müller, Erna")
         Dim Import As String = EGVPPostfach()
