@@ -107,6 +107,12 @@ Public Class frmDRNr
                     DRNr = wsDR.DRNr & wsDR.Jahr
                     ' The register chosen in the control, which the caller reads back through DRRegister.
                     mDRRegister = wsDR.DRRegister
+                    ' A number with no case is refused with a message; the dialog stays for another number.
+                    If Register.Akte(mDRRegister, DRNr) Is Nothing Then
+                        clsRtm.WSMsgBox("Die Akte " & MachDRNr6st(DRNr, True) & " ist nicht vorhanden.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
+                        OK = False
+                        e.Cancel = True
+                    End If
                     If mMitListBox Then
                         ' Debtors are numbered from 1, matching Schuldner(1..n); with no selection
                         ' SelectedIndex is -1, so SchuldnerNr becomes 0.

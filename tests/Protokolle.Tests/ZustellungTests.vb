@@ -99,6 +99,32 @@ Public Class ZustellungTests
         Assert.True(Offen)
     End Sub
 
+    <Theory>
+    <InlineData(93080)>
+    <InlineData(93115)>
+    Public Sub DRNr_EineNummerOhneAkteWirdBeimOKMitMeldungAbgewiesen(ID As Integer)
+        D.NeueAkte("Stadtwerke Köln GmbH", "Nora Nummer", eSperren.DR2)
+        Dim Offen As Boolean, Assistent As Boolean = True, Meldungen As List(Of String) = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing,
+                         Sub()
+                             Dim F As GV.Funktionen.frmDRNr = B.Fenster(Of GV.Funktionen.frmDRNr)()
+                             JobTests.Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single.DRNr = "9999" & Right(Allgemein.GVDatum, 2)
+                             F.PerformButtonClick(0)            ' OK, no case under the number
+                             B.Warte()
+                             Offen = F.Visible AndAlso Not F.OK
+                             F.PerformButtonClick(1)            ' Abbrechen
+                         End Sub)
+                B.Starte(New Start_Protokolle, ID)
+                Assistent = B.Fenster(Of frmWSAssistent)() IsNot Nothing
+                Meldungen = B.Meldungen
+            End Sub)
+        Assert.True(Offen, "Der Dialog ist nicht offen geblieben.")
+        Assert.Contains(Meldungen, Function(M) M.Contains("ist nicht vorhanden"))
+        Assert.False(Assistent)
+    End Sub
+
     <Fact>
     Public Sub ProtokollErstellen_93010_SpeichertDasProtokollMitSeinemTextbaustein()
         Dim Baustein As String = Nothing, Gruppe As String = Nothing
