@@ -33,6 +33,36 @@ Public Class ZustellungTests
     End Sub
 
     <Fact>
+    Public Sub PersZU_93089_DieUrkundeTraegtKeinenPlatzhalter()
+        Dim A As DRAkte = D.NeueAkte("Amtsgericht Köln", "Dora Datumlos", eSperren.DR1)
+        Dim Seit As Date = Now
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93089)
+                Dim F As WSFormUC = B.Fenster(Of frmPersZU)()
+                Dim DR As GV.wsGVControls.wsDR = JobTests.Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                DR.DRRegister = eSperren.DR1
+                DR.DRNr = A.DRNr
+                F.PerformButtonClick(0)                         ' OK: druckt auf den Standarddrucker (CUPS-PDF)
+                B.Warte()
+            End Sub)
+        ' cups-pdf writes to ~/PDF of the user in /etc/passwd.
+        Dim Ordner As String = Path.Combine(File.ReadAllLines("/etc/passwd").Select(Function(Z) Z.Split(":"c)).First(Function(F) F(0) = Environment.UserName)(5), "PDF")
+        Dim Text As String = Nothing, Ende As Date = Now.AddSeconds(60)
+        Do
+            Threading.Thread.Sleep(500)
+            For Each Datei As String In Directory.GetFiles(Ordner, "*.pdf").Where(Function(F) File.GetLastWriteTime(F) >= Seit.AddSeconds(-1))
+                Using P As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Datei & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                    Dim T As String = P.StandardOutput.ReadToEnd
+                    If T.Contains("Dora Datumlos") Then Text = T
+                End Using
+            Next
+        Loop Until Text IsNot Nothing OrElse Now > Ende
+        Assert.NotNull(Text)
+        Assert.DoesNotContain("«", Text)
+    End Sub
+
+    <Fact>
     Public Sub PostZU_93090_DrucktBeimErstenDruckenUndSchliesst()
         Dim A As DRAkte = D.NeueAkte("Amtsgericht Bonn", "Paula Post", eSperren.DR1)
         Dim Offen As Boolean = True

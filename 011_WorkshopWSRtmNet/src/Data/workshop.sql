@@ -785,7 +785,9 @@ INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2201, 'Zustel
 IF «PERSON» <> "" THEN
 +030+000009000Übergeben an: «PERSON»
 ENDIF
+IF «DATUM» <> "" THEN
 +035+000009000Datum: «DATUM»
+ENDIF
 +040+000009000Uhrzeit: «UHRZEIT»
 IF «SCHRIFTSTUECK1» <> "" THEN
 +045+000009000Schriftstück: «SCHRIFTSTUECK1»
