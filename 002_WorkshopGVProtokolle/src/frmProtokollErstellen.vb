@@ -68,8 +68,8 @@ Public Class frmProtokollErstellen
     End Sub
 
     ''' <summary>
-    ''' The layout under its ID (changed, or new with the chosen layout's name), then its text block: the overlay rows
-    ''' of the layout take it, a new layout gets one row on page 1 as the other layouts have it.
+    ''' The layout under its ID (changed, or new with the chosen layout's name), then its text block: the overlay row
+    ''' the form shows (the layout's first) takes it, a new layout gets one row on page 1 as the other layouts have it.
     ''' </summary>
     Private Sub Speichern()
         Dim Name As String = If(cmbProtokoll.SelectedIndex >= 0, cmbProtokoll.Text, cmbTextbaustein.Text)
@@ -87,7 +87,7 @@ Public Class frmProtokollErstellen
                     Cmd.ExecuteNonQuery()
                 End If
                 If cmbTextbaustein.SelectedIndex >= 0 Then
-                    Cmd.CommandText = "UPDATE Overlay SET BausteinID = @Text WHERE ProtokollID = @ID"
+                    Cmd.CommandText = "UPDATE Overlay SET BausteinID = @Text WHERE ID = (SELECT ID FROM Overlay WHERE ProtokollID = @ID ORDER BY Seite, ID LIMIT 1)"
                     If Cmd.ExecuteNonQuery() = 0 Then
                         Cmd.CommandText = "INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) SELECT IFNULL(MAX(ID), 0) + 1, @ID, @Text, 1, 20, 20 FROM Overlay"
                         Cmd.ExecuteNonQuery()

@@ -189,6 +189,26 @@ Public Class ZustellungTests
     End Sub
 
     <Fact>
+    Public Sub ProtokollErstellen_93010_AendertNurDieGezeigteZeileDesLayouts()
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93010)
+                Dim F As frmProtokollErstellen = B.Fenster(Of frmProtokollErstellen)()
+                Dim P As ComboBox = JobTests.Steuerelemente(F).OfType(Of ComboBox).First(Function(x) x.Name = "cmbProtokoll")
+                P.SelectedIndex = P.Items.IndexOf("Seriendruck E-ZU")   ' 411: a name row and a data row; the form shows the name's
+                F.PerformButtonClick(0)                         ' OK: speichert
+                B.Warte()
+            End Sub)
+        Dim Bausteine As New List(Of Integer), Anzahl As Integer
+        Dim RS As WSDatareader = WSAllgemeinCode.OpenWorkshopMDB("SELECT BausteinID FROM Overlay WHERE ProtokollID = 411 ORDER BY Seite, ID", Nothing, Nothing, Nothing, False, Anzahl)
+        For i As Integer = 1 To Anzahl
+            Bausteine.Add(clsRtm.IntVal(RS.Item("BausteinID")))
+            RS.Read()
+        Next
+        Assert.Equal({1, 2206}, Bausteine)
+    End Sub
+
+    <Fact>
     Public Sub VvzJuristisch_95300_DrucktAufPapierMitDerPDFKopie()
         Dim A As DRAkte = D.NeueAkte("Finanzamt Köln", "Papier Bau GmbH")
         Dim Meldungen As List(Of String) = Nothing, Seiten As List(Of String) = Nothing
