@@ -33,6 +33,36 @@ Public Class ZustellungTests
     End Sub
 
     <Fact>
+    Public Sub PersZU_93089_DieUrkundeTraegtKeinenPlatzhalter()
+        Dim A As DRAkte = D.NeueAkte("Amtsgericht Köln", "Dora Datumlos", eSperren.DR1)
+        Dim Seit As Date = Now
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93089)
+                Dim F As WSFormUC = B.Fenster(Of frmPersZU)()
+                Dim DR As GV.wsGVControls.wsDR = JobTests.Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single
+                DR.DRRegister = eSperren.DR1
+                DR.DRNr = A.DRNr
+                F.PerformButtonClick(0)                         ' OK: druckt auf den Standarddrucker (CUPS-PDF)
+                B.Warte()
+            End Sub)
+        ' cups-pdf writes to ~/PDF of the user in /etc/passwd.
+        Dim Ordner As String = Path.Combine(File.ReadAllLines("/etc/passwd").Select(Function(Z) Z.Split(":"c)).First(Function(F) F(0) = Environment.UserName)(5), "PDF")
+        Dim Text As String = Nothing, Ende As Date = Now.AddSeconds(60)
+        Do
+            Threading.Thread.Sleep(500)
+            For Each Datei As String In Directory.GetFiles(Ordner, "*.pdf").Where(Function(F) File.GetLastWriteTime(F) >= Seit.AddSeconds(-1))
+                Using P As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Datei & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                    Dim T As String = P.StandardOutput.ReadToEnd
+                    If T.Contains("Dora Datumlos") Then Text = T
+                End Using
+            Next
+        Loop Until Text IsNot Nothing OrElse Now > Ende
+        Assert.NotNull(Text)
+        Assert.DoesNotContain("«", Text)
+    End Sub
+
+    <Fact>
     Public Sub PostZU_93090_DrucktBeimErstenDruckenUndSchliesst()
         Dim A As DRAkte = D.NeueAkte("Amtsgericht Bonn", "Paula Post", eSperren.DR1)
         Dim Offen As Boolean = True
@@ -99,6 +129,32 @@ Public Class ZustellungTests
         Assert.True(Offen)
     End Sub
 
+    <Theory>
+    <InlineData(93080)>
+    <InlineData(93115)>
+    Public Sub DRNr_EineNummerOhneAkteWirdBeimOKMitMeldungAbgewiesen(ID As Integer)
+        D.NeueAkte("Stadtwerke Köln GmbH", "Nora Nummer", eSperren.DR2)
+        Dim Offen As Boolean, Assistent As Boolean = True, Meldungen As List(Of String) = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing,
+                         Sub()
+                             Dim F As GV.Funktionen.frmDRNr = B.Fenster(Of GV.Funktionen.frmDRNr)()
+                             JobTests.Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single.DRNr = "9999" & Right(Allgemein.GVDatum, 2)
+                             F.PerformButtonClick(0)            ' OK, no case under the number
+                             B.Warte()
+                             Offen = F.Visible AndAlso Not F.OK
+                             F.PerformButtonClick(1)            ' Abbrechen
+                         End Sub)
+                B.Starte(New Start_Protokolle, ID)
+                Assistent = B.Fenster(Of frmWSAssistent)() IsNot Nothing
+                Meldungen = B.Meldungen
+            End Sub)
+        Assert.True(Offen, "Der Dialog ist nicht offen geblieben.")
+        Assert.Contains(Meldungen, Function(M) M.Contains("ist nicht vorhanden"))
+        Assert.False(Assistent)
+    End Sub
+
     <Fact>
     Public Sub ProtokollErstellen_93010_SpeichertDasProtokollMitSeinemTextbaustein()
         Dim Baustein As String = Nothing, Gruppe As String = Nothing
@@ -130,6 +186,26 @@ Public Class ZustellungTests
             End Sub)
         Assert.Equal("10", Gruppe)
         Assert.Equal("Deckblatt DR", Baustein)
+    End Sub
+
+    <Fact>
+    Public Sub ProtokollErstellen_93010_AendertNurDieGezeigteZeileDesLayouts()
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93010)
+                Dim F As frmProtokollErstellen = B.Fenster(Of frmProtokollErstellen)()
+                Dim P As ComboBox = JobTests.Steuerelemente(F).OfType(Of ComboBox).First(Function(x) x.Name = "cmbProtokoll")
+                P.SelectedIndex = P.Items.IndexOf("Seriendruck E-ZU")   ' 411: a name row and a data row; the form shows the name's
+                F.PerformButtonClick(0)                         ' OK: speichert
+                B.Warte()
+            End Sub)
+        Dim Bausteine As New List(Of Integer), Anzahl As Integer
+        Dim RS As WSDatareader = WSAllgemeinCode.OpenWorkshopMDB("SELECT BausteinID FROM Overlay WHERE ProtokollID = 411 ORDER BY Seite, ID", Nothing, Nothing, Nothing, False, Anzahl)
+        For i As Integer = 1 To Anzahl
+            Bausteine.Add(clsRtm.IntVal(RS.Item("BausteinID")))
+            RS.Read()
+        Next
+        Assert.Equal({1, 2206}, Bausteine)
     End Sub
 
     <Fact>
