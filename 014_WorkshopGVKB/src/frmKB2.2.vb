@@ -481,7 +481,7 @@ Partial Public Class frmKB2
         If mKB2.VerbucheSpoolDatei < 0 Then WSMsgBox("Fehler im KB2, bitte rufen Sie die Hotline an.", "Verbuchen Spooldatei", , TDStandardIcon.[Error])
         DasErsteMal = True
         mVorschussOderOPGewaehlt = False
-        Kassenbuch.CheckKBInfoDB(BuchungsJahr(eSperren.DR2))
+        Kassenbuch.CheckKBInfoDB(BuchungsJahr(eSperren.KASSENBUCH2))
         ToRTZ = False
         AnzahlAufteilungen = 0
         mAufteil = False

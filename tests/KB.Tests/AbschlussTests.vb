@@ -49,6 +49,25 @@ Public Class AbschlussTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Buchung_nach_Jahresabschluss_92210()
+        Dim Datum As String = Allgemein.GVDatum, Jahr As Integer = CInt(Right(Datum, 4))
+        Dim Neu As String = Path.Combine(WSStart.App_DataDir, "KB2" & Right(CStr(Jahr + 1), 2) & ".DBD")
+        Allgemein.GVDatum = "15.12." & Jahr
+        Try
+            Abschluss(82101, 12, 0, Nothing)
+            ' The December closing opened the next year, the date is still December: the booking
+            ' goes without a message into the new year's info database.
+            D.BucheKB2(D.NeueAkte("Stadtwerke Bonn", "Jan Neujahr", "Markt 2", "53111 Bonn"), 100, 40, 60)
+            Assert.Equal(1, Allgemein.KB2.InfoDB(Jahr + 1).AnzahlDSaetze)
+        Finally
+            Allgemein.BuchungsJahr(Enums.eSperren.KASSENBUCH2) = Jahr
+            Allgemein.GVDatum = Datum
+            ' The other tests find one info database, that of this year.
+            If Directory.Exists(Neu) Then Directory.Delete(Neu, True)
+        End Try
+    End Sub
+
     ''' <summary>Books a case, checks the refusal without a backup of today and makes one, prints the book, and runs the closing ID (NRW) for Monat; returns the summary page's text and the transfer it queued (taken out of the queue again).</summary>
     Private Function Abschluss(ID As Integer, Monat As Integer, ByRef Gebuehren As Double, ByRef Ueberweisung As String()) As String
         Dim Land As Declarations.eBundeslaender = Allgemein.Schalter.Bundesland
