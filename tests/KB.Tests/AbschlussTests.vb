@@ -35,9 +35,13 @@ Public Class AbschlussTests
         Dim Datum As String = Allgemein.GVDatum, Jahr As Integer = CInt(Right(Datum, 4))
         Allgemein.GVDatum = "15.12." & Jahr
         Try
-            Dim Gebuehren As Double, Ueberweisung As String() = Nothing
-            Dim Zusammenfassung As String = Abschluss(82102, 12, Gebuehren, Ueberweisung)
+            Dim Gebuehren As Double, Ueberweisung As String() = Nothing, Deckblatt As New List(Of String)
+            Dim Zusammenfassung As String = Abschluss(82102, 12, Gebuehren, Ueberweisung, Deckblatt)
             Assert.Contains("Abrechnungszeitraum 01.12." & Jahr & " bis 31.12." & Jahr & " ergeben", Zusammenfassung)
+            ' The quarter's cover page of the book (NRW) carries its year, quarter and pages.
+            Assert.Contains("Jahr: " & Jahr, Deckblatt)
+            Assert.Contains("Quartal: 4", Deckblatt)
+            Assert.Contains(Deckblatt, Function(Z) Z.StartsWith("Seiten: "))
             ' December closes the year: the year-end summary is printed, the numbering restarts
             ' and the book goes on in the next year.
             Assert.NotEmpty(Directory.GetFiles(Path.Combine(WSStart.App_DataDir, "Dok", Right(Datum, 2), "Kassenbücher"), "*Schlusszusammenstellung*Dezember*"))
@@ -49,8 +53,8 @@ Public Class AbschlussTests
         End Try
     End Sub
 
-    ''' <summary>Books a case, checks the refusal without a backup of today and makes one, prints the book, and runs the closing ID (NRW) for Monat; returns the summary page's text and the transfer it queued (taken out of the queue again).</summary>
-    Private Function Abschluss(ID As Integer, Monat As Integer, ByRef Gebuehren As Double, ByRef Ueberweisung As String()) As String
+    ''' <summary>Books a case, checks the refusal without a backup of today and makes one, prints the book, and runs the closing ID (NRW) for Monat; returns the summary page's text and the transfer it queued (taken out of the queue again); with Deckblatt, first the preview's last page job, the cover page, into Deckblatt.</summary>
+    Private Function Abschluss(ID As Integer, Monat As Integer, ByRef Gebuehren As Double, ByRef Ueberweisung As String(), Optional Deckblatt As List(Of String) = Nothing) As String
         Dim Land As Declarations.eBundeslaender = Allgemein.Schalter.Bundesland
         Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.NRW
         Try
@@ -89,6 +93,11 @@ Public Class AbschlussTests
                     B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Grunddaten (NRW: 61 % bis 15.000 €)
                     B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Einstellungen; "im Vormonat kein Abschluss": Ja
                     Zusammenfassung = B.Fenster(Of frmWSAssistent)().Text(1)
+                    If Deckblatt IsNot Nothing Then
+                        B.KlickID(30)                               ' Vorschau: each page job in a preview, the cover page last
+                        Assert.StartsWith("Deckblatt KB II", B.Fenster(Of frmPreview)().ThisDruck.JobName)
+                        Deckblatt.AddRange(String.Join("|", B.Vorschauseiten()).Split("|"c))
+                    End If
                     B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' drucken, "Abrechnung OK?" (December: "Schlusszusammenstellung OK?"): Ja
                     ' The year closing prints more pages before its transfer is queued.
                     Dim Bis As Date = Now.AddSeconds(15)

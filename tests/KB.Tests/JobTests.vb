@@ -50,6 +50,35 @@ Public Class JobTests
         Assert.True(New FileInfo(PDF).Length > 1000)
     End Sub
 
+    <Theory>
+    <InlineData(Declarations.eBundeslaender.NRW)>
+    <InlineData(Declarations.eBundeslaender.HESSEN)>
+    Public Sub KB2_Drucken_92220_NRWHessen(Land As Declarations.eBundeslaender)
+        ' NRW and Hessen have header layouts of their own (KopfKB2NRW, KopfKB2HS) that give the columns.
+        Dim Vorher As Declarations.eBundeslaender = Allgemein.Schalter.Bundesland
+        Allgemein.Schalter.Bundesland = Land
+        Try
+            Dim Akte As DRAkte = D.NeueAkte("Stadtwerke Essen AG", "Lena Land", "Rüttenscheider Str. 2", "45128 Essen")
+            D.BucheKB2(Akte, 77, 17, 60)
+            Dim Befehle As List(Of clsPrintCommand) = Nothing
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(92220)
+                    B.KlickID(9)                                ' Vorschau
+                    Befehle = B.Fenster(Of frmPreview)().ThisDruck.PrintJob.PrintPages.SelectMany(Function(S) S.PrintCommands).ToList
+                    Assert.Empty(B.Meldungen)
+                End Sub)
+            ' The booking stands on its row below the title: case number, paid in, fees and paid out, left to right in their columns.
+            Dim Titel As Drawing.RectangleF = Befehle.First(Function(C) C.Text = "KASSENBUCH II").PrintArea
+            Dim Nr As Drawing.RectangleF = Befehle.Single(Function(C) C.Text = Allgemein.MachDRNr6st(Akte.DRNr, True)).PrintArea
+            Assert.True(Nr.Y > Titel.Y + 5, "Buchungszeile bei " & Nr.Y & " mm")
+            Dim Spalten As List(Of Single) = {Nr.X}.Concat({Betrag(77), Betrag(17), Betrag(60)}.Select(Function(T) Befehle.Single(Function(C) C.Text = T AndAlso C.PrintArea.Y = Nr.Y).PrintArea.X)).ToList
+            Assert.Equal(Spalten.Distinct.OrderBy(Function(X) X), Spalten)
+        Finally
+            Allgemein.Schalter.Bundesland = Vorher
+        End Try
+    End Sub
+
     <Fact>
     Public Sub KB2InfoDatenbank_92240()
         Dim Akte As DRAkte = D.NeueAkte("Rheinenergie AG", "Anna Schmitz", "Domkloster 4", "50667 Köln")

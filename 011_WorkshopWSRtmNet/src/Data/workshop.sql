@@ -1806,6 +1806,11 @@ IF «NOCHABZULIEFERN» <> "" THEN
 ENDIF
 +080+180008000Umsatzsteuer: «UMSATZSTEUER»
 +084+180008000NRW/NDS: «NRWNDS»');
+-- 018 DruckKBIIDeckblatt: the KB-II cover page (layout 15) with the values it sets (year, quarter, pages).
+INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2216, 'Deckblatt Kassenbuch II: Daten', '+000+000012001Deckblatt Kassenbuch II
++008+000010000Jahr: «J»
++013+000010000Quartal: «Q»
++018+000010000Seiten: «KB2.Seiten»');
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2201, 39, 2201, 1, 30, 20);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2202, 291, 2201, 1, 30, 20);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2203, 45, 2202, 1, 30, 20);
@@ -1826,6 +1831,7 @@ INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2218, 431, 2213, 1, 0, 0);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2219, 375, 2214, 1, 30, 15);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2220, 226, 2215, 1, 30, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2221, 15, 2216, 1, 30, 20);
 
 -- The postal-code database Orte under SupportDBPath (011 clsPlzOrt.MachOrte makes it where it is missing):
 -- its mask (fields as eOrteFelder) and its towns, those of the VALVINEX stand-in's PLZDaten.csv.
@@ -1876,7 +1882,7 @@ INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Typ, Caption, InputFr
 -- Header forms looked up by Kennung (014 Kassenbuch, frmListen; 009 clsDRII): one comment line each,
 -- which the code takes as "no header form lines" (it prints headers only from two lines on).
 -- KopfDR2 is the DR page of 009 clsDRII: columns (mm), first row, sum row, then header text and lines.
--- KopfKB2A (DruckForm, lines CR LF) gives 014 Kassenbuch.Druck_KopfKB2 the KB-II columns (P, mm) and the first booking row (S).
+-- KopfKB2A, KopfKB2NRW and KopfKB2HS (DruckForm, lines CR LF) give 014 Kassenbuch.Druck_KopfKB2 the KB-II columns (P, mm) and the first booking row (S).
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (1, 'KopfKB1A', ''' Kopf Kassenbuch I');
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (2, 'KopfKB2A', replace(''' Kopf Kassenbuch II: die Spalten (mm ab der Startspalte; Beträge enden dort), dann die erste Buchungszeile
 P+010
@@ -1896,8 +1902,42 @@ P+213
 P+217
 P+217
 S+024', char(10), char(13) || char(10)));
-INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (3, 'KopfKB2NRW', ''' Kopf Kassenbuch II Nordrhein-Westfalen');
-INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (4, 'KopfKB2HS', ''' Kopf Kassenbuch II Hessen');
+INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (3, 'KopfKB2NRW', replace(''' Kopf Kassenbuch II Nordrhein-Westfalen: die Spalten wie KopfKB2A, dann die erste Buchungszeile
+P+010
+P+027
+P+043
+P+063
+P+081
+P+097
+P+113
+P+131
+P+131
+P+147
+P+163
+P+181
+P+197
+P+213
+P+217
+P+217
+S+024', char(10), char(13) || char(10)));
+INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (4, 'KopfKB2HS', replace(''' Kopf Kassenbuch II Hessen: die Spalten mit Sp. 10b an 12. Stelle (die folgenden eine weiter, die 16. für die Hessen-Summen), dann die erste Buchungszeile
+P+010
+P+027
+P+043
+P+063
+P+081
+P+097
+P+113
+P+131
+P+131
+P+147
+P+163
+P+179
+P+195
+P+211
+P+227
+P+247
+S+024', char(10), char(13) || char(10)));
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (5, 'KopfLa', ''' Kopf Lastschriftenliste');
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (6, 'KopfBo', ''' Kopf Botenliste');
 INSERT INTO TabFiles (ID, Kennung, Inhalt) VALUES (7, 'KopfSc', ''' Kopf Scheckliste');
