@@ -700,13 +700,9 @@ Partial Public Module clsRtm
         If Not WSKill Then
             If Exist(Pfad) Then
                 Try
-                    ' Mono's DeleteFile with a UIOption takes the file for a folder and fails, so
-                    ' a permanent delete goes through System.IO.
-                    If InPapierkorb Then
-                        My.Computer.FileSystem.DeleteFile(Pfad, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
-                    Else
-                        IO.File.Delete(Pfad)
-                    End If
+                    ' Mono's DeleteFile with a UIOption takes the file for a folder and fails, and
+                    ' there is no recycle bin here, so the file is deleted through System.IO.
+                    IO.File.Delete(Pfad)
                     WSKill = True
                 Catch ex As Exception
                     WSKill = False

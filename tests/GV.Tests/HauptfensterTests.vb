@@ -43,6 +43,32 @@ Public Class HauptfensterTests
             End Sub)
     End Sub
 
+    ''' <summary>The start finds the error report of the last run (WSError.txt): "Nein" deletes it, so the next start does not ask.</summary>
+    <Fact>
+    Public Sub Start_FehlerprotokollWirdMitNeinGeloescht()
+        Dim Bericht As String = Path.GetFullPath(CStr(GetType(ErrPtnr).GetField("ErrorReportFile", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)))
+        Directory.CreateDirectory(Path.GetDirectoryName(Bericht))
+        File.WriteAllText(Bericht, "Fehler-Nr.: 91")
+        Dim Gefragt As Boolean
+        ' "Nein" is clicked once the question is open, as a user would.
+        Dim Uhr As New Threading.Timer(
+            Sub()
+                For Each F As Form In Application.OpenForms.Cast(Of Form).ToList.Where(Function(W) W.Text = "Fehlerprotokoll gefunden")
+                    Dim Nein As Button = F.Controls.OfType(Of Button).FirstOrDefault(Function(B) B.Text = "&Nein")
+                    If Nein Is Nothing Then Continue For
+                    Gefragt = True
+                    F.BeginInvoke(New MethodInvoker(AddressOf Nein.PerformClick))
+                Next
+            End Sub, Nothing, 500, 500)
+        Try
+            ImHauptfenster(Sub() Application.DoEvents())
+        Finally
+            Uhr.Dispose()
+        End Try
+        Assert.True(Gefragt)
+        Assert.False(File.Exists(Bericht))
+    End Sub
+
     ''' <summary>?-Info, the homepage link: the address goes to the host's browser (xdg-open, $BROWSER).</summary>
     <Fact>
     Public Sub Info_HomepageGehtAnDenBrowser()
