@@ -3578,6 +3578,9 @@ Public Class Druck
             ' 297 / 0.254 gives 1169.
             .PaperSize.Width = CInt(clsPrintFunctions.GetPaperDimensions(.PaperSize.Kind).Width / 0.254)    'Toleranzfehler bereinigen
             .PaperSize.Height = CInt(clsPrintFunctions.GetPaperDimensions(.PaperSize.Kind).Height / 0.254)  'Toleranzfehler bereinigen
+            ' Mono's preview makes the page image from the paper's width and height and ignores
+            ' Landscape, so a landscape page gets a paper size with the two swapped there.
+            If GetBestIsPreview(Me) AndAlso .Landscape Then .PaperSize = New Drawing.Printing.PaperSize(.PaperSize.PaperName, .PaperSize.Height, .PaperSize.Width)
 
             Dim pa As RectangleF = .PrintableArea
 

@@ -102,6 +102,22 @@ Public Class JobTests
             End Sub)
     End Sub
 
+    ''' <summary>The Lagerbuch is printed in landscape: its preview makes the page image wider than high (Mono's preview takes the paper's width and height).</summary>
+    <Fact>
+    Public Sub Lagerbuch_99016_VorschauZeigtDieSeiteQuer()
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(99016)
+                B.Fenster(Of frmDatengrid)().PerformButtonClick(3)     ' Vorschau
+                B.Warte()
+                Dim Vorschau As PrintPreviewControl = CType(GetType(frmPreview).GetProperty("ppcPreview", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(B.Fenster(Of frmPreview)()), PrintPreviewControl)
+                Dim Seiten As Reflection.FieldInfo = GetType(PrintPreviewControl).GetField("page_infos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                If Seiten.GetValue(Vorschau) Is Nothing Then GetType(PrintPreviewControl).GetMethod("GeneratePreview", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Vorschau, Nothing)
+                Dim Seite As Drawing.Size = CType(Seiten.GetValue(Vorschau), Drawing.Printing.PreviewPageInfo())(0).PhysicalSize
+                Assert.True(Seite.Width > Seite.Height, Seite.ToString)
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub Lagerbuch_99016_LegtDasLagerbuchDesJahresAnUndZeigtEsLeer()
         Dim Name As String = Path.Combine(WSStart.App_DataDir, "LABU" & Right(Allgemein.GVDatum, 2) & ".DBD")
