@@ -2645,6 +2645,17 @@ Err_Handler:
                End Select
                If (.Typ <> 254) AndAlso (.Typ <> 255) AndAlso (.Typ <> 8) AndAlso (.Typ <> 253) AndAlso (.Typ <> 245) Then
                   If (.Zeile > 0) Then
+                     ' A section longer than the page goes on on a new page from the row that no
+                     ' longer fits.
+                     If ((.Zeile - MinZeile) * 4 + Zeile) - 4 > 260 Then
+                        If AktSeite = 1 Then DruckObjekt.mm(20, 190, "Seite 1", 12, Druck.eWSDruckKonstantenVB6.wsFett Or Druck.eWSDruckKonstantenVB6.wsRechts)
+                        DruckObjekt.mm(278, 13, clsCommon.Copyright, 6, Druck.eWSDruckKonstantenVB6.wsKursiv)
+                        DruckObjekt.AddPage()
+                        AktSeite += 1
+                        DruckObjekt.mm(20, 13, Text, 16, Druck.eWSDruckKonstantenVB6.wsFett)
+                        DruckObjekt.mm(20, 190, "Seite " & AktSeite, 12, Druck.eWSDruckKonstantenVB6.wsFett Or Druck.eWSDruckKonstantenVB6.wsRechts)
+                        Zeile = 28 - (.Zeile - MinZeile) * 4
+                     End If
                      Befehle = .Titel
                      If Len(Befehle) > 0 Then
                         ' The printed caption is the part before "@", with the first "&" removed.

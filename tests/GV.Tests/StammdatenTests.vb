@@ -45,6 +45,45 @@ Public Class StammdatenTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Datei - Vorschau (the same print as Drucken) of the user master: the mask is one section of 77 rows, the rows
+    ''' that no longer fit above the footer go on on page 2, the last field among them.
+    ''' </summary>
+    <Fact>
+    Public Sub Anwenderstamm_98001_DruckBringtAlleFelderUeberDerFusszeile()
+        Dim Alt As String = WSStart.App_DataDir
+        WSStart.App_DataDir = Path.Combine(Path.GetTempPath(), "GVAnwender" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(WSStart.App_DataDir)
+        clsCommon.RuntimeDataDir = Path.GetDirectoryName(GetType(StammdatenTests).Assembly.Location)
+        Dim Seiten As List(Of clsPrintPage) = Nothing
+        ' The printer choice (modal) is answered with OK once it is open.
+        Dim Uhr As New Threading.Timer(
+            Sub()
+                For Each W As Form In Application.OpenForms.Cast(Of Form).ToList.Where(Function(F) F.Text = "Druckerauswahl")
+                    Dim A As frmWSAssistent = W.Controls.OfType(Of frmWSAssistent).FirstOrDefault
+                    If A IsNot Nothing Then W.BeginInvoke(New MethodInvoker(Sub() A.PerformButtonClick(frmWSAssistent.WSButtons.ReadyButton)))
+                Next
+            End Sub, Nothing, 500, 500)
+        Try
+            HauptfensterTests.ImHauptfenster(
+                Sub()
+                    WSStart.CallProgID(Enums.ProgIDs.StammAnwender)
+                    Application.DoEvents()
+                    Maske().IO(77).Text = "DE123456789"        ' Wirtschafts-ID
+                    WSStart.CallProgID(WSStart.StdProgIDs.FilePreview)
+                    Application.DoEvents()
+                    Seiten = Application.OpenForms.OfType(Of frmPreview).Last.ThisDruck.PrintJob.PrintPages.ToList
+                End Sub)
+        Finally
+            Uhr.Dispose()
+            WSStart.App_DataDir = Alt
+        End Try
+        Dim Felder As List(Of clsPrintCommand) = Seiten.SelectMany(Function(P) P.PrintCommands).Where(Function(C) C.CommandType = clsPrintCommand.ePrintCommandTypes.TEXT AndAlso C.Text <> clsCommon.Copyright).ToList
+        Assert.Equal(2, Seiten.Count)
+        Assert.Contains(Seiten(1).PrintCommands, Function(C) C.Text = "DE123456789")
+        Assert.DoesNotContain(Felder, Function(C) C.PrintArea.Y > 264)
+    End Sub
+
     ''' <summary>The menu search: a word lists the matching menu entries, the chosen one starts.</summary>
     <Fact>
     Public Sub Menuesuche_80_FindetUndStartetDenMenueeintrag()
