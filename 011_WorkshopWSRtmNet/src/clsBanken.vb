@@ -287,8 +287,29 @@ Public Class clsBanken
 
 
     Public Sub New()
-        MyBase.New(clsRtm.MakePath(clsCommon.RuntimeDataDir, "Banken"), True, False)
+        MyBase.New(MachBanken(clsRtm.MakePath(clsCommon.RuntimeDataDir, "Banken")), True, False)
         Valid = True
     End Sub
+
+    ''' <summary>
+    ''' Makes the bank directory where it is missing, from its mask and the rows of table Banken in
+    ''' workshop.mdb; returns its name.
+    ''' </summary>
+    Private Shared Function MachBanken(ByVal DateiName As String) As String
+        If clsRtm.Exist(clsRtm.MakePath(DateiName & ".DBD", "Control.wsd")) OrElse Not clsRtm.CreateWSDB("Banken", DateiName) Then Return DateiName
+        Dim DB As clsWSDB = clsRtm.OpenWSDB(DateiName)
+        Dim Rs As WSDatareader = WSAllgemeinCode.OpenWorkshopMDB("SELECT BLZ, Name, PLZ, Ort, BIC FROM Banken", Nothing, Nothing, Nothing, False, 0)
+        If DB IsNot Nothing AndAlso Rs IsNot Nothing AndAlso Rs.HasRows Then
+            Do
+                Dim Rec As clsWSRecord = DB.Add()
+                For i As Integer = 1 To 5
+                    Rec.Fields(i) = Rs.StringItem(i - 1)
+                Next
+                Rec.Update()
+            Loop While Rs.Read
+        End If
+        DB?.Dispose()
+        Return DateiName
+    End Function
 
 End Class

@@ -391,11 +391,13 @@ Public Class JobTests
         Dim Vorher As Integer = Allgemein.Ueberweisungen.Count
         Allgemein.Ueberweisungen.Add({Nothing, "Erika Musterfrau", "", "Hohe Straße 12", "50667 Köln", "DR II 12/26", "AT611904300234573201", "Bank Austria", "BKAUATWWXXX", Nothing, "80,00", "Auszahlung 12/26"}, True)
         Allgemein.Ueberweisungen.Add({Nothing, "Max Mustermann", "", "Schildergasse 5", "50667 Köln", "DR II 13/26", "NL91ABNA0417164300", "ABN AMRO", "ABNANL2AXXX", Nothing, "40,50", "Auszahlung 13/26"}, True)
+        ' A German IBAN with the BIC of its bank (bank directory): not flagged, so no question stops the run.
+        Allgemein.Ueberweisungen.Add({Nothing, "Karl Konto", "", "Ringstraße 9", "50667 Köln", "DR II 15/26", "DE89370400440532013000", "Commerzbank", "COBADEFFXXX", Nothing, "20,00", "Auszahlung 15/26"}, True)
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(92500)
                 Dim L As frmList = B.Fenster(Of frmList)()
-                Assert.Equal(Vorher + 2, L.AnzahlEintraege)
+                Assert.Equal(Vorher + 3, L.AnzahlEintraege)
                 L.PerformButtonClick(2)                         ' Ausgabe
                 B.Warte(800)
                 B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Konto und Speicherort
@@ -408,10 +410,10 @@ Public Class JobTests
                 Assert.Empty(B.Meldungen)
             End Sub)
         Assert.Equal(0, Allgemein.Ueberweisungen.Count)
-        Dim Datei As String = Directory.GetFiles(Ziel, "SEPA_U_*.xml").Single
+        Dim Datei As String = Directory.GetFiles(Ziel, "SEPA_U_*.xml").OrderBy(Function(F) File.GetLastWriteTime(F)).Last     ' the payment wizard's page test writes one too
         Dim X As XDocument = XDocument.Load(Datei)
         Dim Posten = X.Descendants.Where(Function(E) E.Name.LocalName = "CdtTrfTxInf").ToList
-        Assert.Equal(2 + Vorher, Posten.Count)
+        Assert.Equal(3 + Vorher, Posten.Count)
         Assert.Contains(Posten, Function(P) P.Descendants.Any(Function(E) E.Name.LocalName = "IBAN" AndAlso E.Value = "NL91ABNA0417164300") AndAlso P.Descendants.Any(Function(E) E.Name.LocalName = "InstdAmt" AndAlso Decimal.Parse(E.Value, Globalization.CultureInfo.InvariantCulture) = 40.5D))
     End Sub
 

@@ -90,9 +90,38 @@ Public Class MaskenTests
             End Sub)
     End Sub
     <Fact>
+    Public Sub KB2_Ueberweisung_Bankverzeichnis_92210()
+        Dim Akte As DRAkte = D.NeueAkte("Hansa Leasing GmbH", "Paul Bankwahl", "Breite Straße 7", "50667 Köln")
+        Dim Banken As Integer
+        Bedienung.ImUI(
+            Sub(B)
+                ' The Bank button of the transfer form lists the banks of the directory.
+                B.Dialoge("frmDatengrid") = Sub(L)
+                                                Banken = CType(L, frmDatengrid).IndexObj.Count
+                                                CType(L, frmDatengrid).PerformButtonClick(1)
+                                            End Sub
+                B.Dialoge("frmUeberweisung") = Sub(U)
+                                                   B.Feld(Of Button)(U, "btnBank").PerformClick()
+                                                   CType(U, WSForm).CommandButton(2).PerformClick()     ' nicht überweisen
+                                               End Sub
+                B.Starte(92210)
+                Dim F As frmKB2 = B.Fenster(Of frmKB2)()
+                Dim DR = B.Feld(Of wsGVControls.wsDR)(F, "wsDRNr")
+                DR.DRNr = Akte.DRNr
+                DR.ReadData()
+                B.Warte()
+                B.Feld(Of Editfield)(F, "txtEingezahlt").Text = clsRtm.WSStr(50, 2)
+                B.Feld(Of Editfield)(F, "txtAuszuzahlen").Text = clsRtm.WSStr(50, 2)
+                B.Befehl(F, 0)
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        Assert.True(Banken > 0)
+    End Sub
+
+    <Fact>
     Public Sub Zahlungsverkehr_LetzteSeite_92500()
         D.SEPAEinrichten()
-        Allgemein.Ueberweisungen.Add({Nothing, "Karl Letzter", "", "Zeppelinstraße 1", "50667 Köln", "DR II 14/26", "DE02120300000000202051", "DKB", "BYLADEM1001", Nothing, "12,00", "Auszahlung 14/26"}, True)
+        Allgemein.Ueberweisungen.Add({Nothing, "Karl Letzter", "", "Zeppelinstraße 1", "50667 Köln", "DR II 14/26", "DE02120300000000202051", "DKB", "COLSDE33XXX", Nothing, "12,00", "Auszahlung 14/26"}, True)
         Dim Seite As String = Nothing
         Bedienung.ImUI(
             Sub(B)

@@ -1860,6 +1860,29 @@ INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUE
 INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (19, 'Siegen', '05970040', '57072', '');
 INSERT INTO Orte (ALORT, Ort, Gemeindeschluessel, ZustellPLZ, PostfachPLZ) VALUES (20, 'Lippstadt', '05974028', '59555', '');
 
+-- The bank directory Banken under RuntimeDataDir (011 clsBanken makes it where it is missing): its mask (fields as
+-- FelderBanken, those its readers use; indexes on bank code, name and BIC) and a few banks.
+CREATE TABLE Banken (BLZ TEXT PRIMARY KEY, Name TEXT, PLZ TEXT, Ort TEXT, BIC TEXT);
+INSERT INTO Masken (ID, Name, IO) VALUES (2202, 'Banken', 'Banken,5
+0,1,5,8,0,"BLZ@@7BLZ"
+0,2,5,40,0,"Name@@7NAME"
+0,3,5,5,0,"PLZ@@7PLZ"
+0,4,5,30,0,"Ort@@7ORT"
+0,5,5,11,0,"BIC@@7BIC"
+1,99999,3
+1,0,0
+2,0,0
+5,0,0');
+INSERT INTO Banken (BLZ, Name, PLZ, Ort, BIC) VALUES ('10010010', 'Postbank Ndl der Deutsche Bank', '10916', 'Berlin', 'PBNKDEFFXXX');
+INSERT INTO Banken (BLZ, Name, PLZ, Ort, BIC) VALUES ('12030000', 'Deutsche Kreditbank Berlin', '10117', 'Berlin', 'BYLADEM1001');
+INSERT INTO Banken (BLZ, Name, PLZ, Ort, BIC) VALUES ('20050550', 'Hamburger Sparkasse', '20454', 'Hamburg', 'HASPDEHHXXX');
+INSERT INTO Banken (BLZ, Name, PLZ, Ort, BIC) VALUES ('30000000', 'Deutsche Bundesbank', '40212', 'Düsseldorf', 'MARKDEF1300');
+INSERT INTO Banken (BLZ, Name, PLZ, Ort, BIC) VALUES ('30020900', 'TARGOBANK', '40212', 'Düsseldorf', 'CMCIDEDDXXX');
+INSERT INTO Banken (BLZ, Name, PLZ, Ort, BIC) VALUES ('30050110', 'Stadtsparkasse Düsseldorf', '40213', 'Düsseldorf', 'DUSSDEDDXXX');
+INSERT INTO Banken (BLZ, Name, PLZ, Ort, BIC) VALUES ('37040044', 'Commerzbank', '50667', 'Köln', 'COBADEFFXXX');
+INSERT INTO Banken (BLZ, Name, PLZ, Ort, BIC) VALUES ('37050198', 'Sparkasse KölnBonn', '50667', 'Köln', 'COLSDE33XXX');
+INSERT INTO Banken (BLZ, Name, PLZ, Ort, BIC) VALUES ('37070060', 'Deutsche Bank', '50667', 'Köln', 'DEUTDEDKXXX');
+
 -- 002 Seriendruck E-ZU (menu 96726): its wizard.
 INSERT INTO Assistenten (ID, Kennung, RegKey, FrmCaption, RegistryName, ZeigTitel, ZeigSchritte, SofortFertig, UseTabstrip, AutoTitleWidth, MinHeight, MinWidth, KeepColorSettings, Icon, Modal, TabsRightSized, IDTabstripPopupMenu) VALUES (1, 'Seriendruck E-ZU', 'SeriendruckEZU', 'Seriendruck für E-Zustellungsurkunden', 'clsSeriendruckEZU', 1, 0, 1, 0, 1, NULL, NULL, 0, NULL, 0, 0, 0);
 INSERT INTO AssiButtons (ID, AssiID, ClickID, Caption, ToolTip, EnablePage, Prozedur, Parameter, Reihenfolge) VALUES (1, 1, 100, '&Vorschau', 'Die E-Zustellungsurkunden in der Seitenansicht zeigen', 1, 'clsSeriendruckEZU:PrintZUs', 'PREVIEW1', 1);
