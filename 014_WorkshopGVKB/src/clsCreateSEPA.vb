@@ -1057,9 +1057,8 @@ Public Class clsCreateSEPA
             End If
 
         End If
-        ' When errors exist, the file has already been written. A False result only keeps
-        ' CreateSEPA from listing it in Results.
-        Return mNumberOfErrors = 0
+        ' The checking pass reports errors; a file written despite them is listed in Results.
+        Return mNumberOfErrors = 0 OrElse Not mTestLauf
     End Function
 
     Private Function NormiereDTA(ByVal A As String, ByVal MaxLaenge As Integer) As String

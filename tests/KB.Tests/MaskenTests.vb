@@ -139,7 +139,7 @@ Public Class MaskenTests
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)
                 B.Warte(500)
             End Sub)
-        Assert.Contains("Es wurde keine SEPA-Datei erzeugt", Seite)
+        Assert.Contains("SEPA_U_", Seite)                   ' the file written, though the pair was flagged
         Assert.DoesNotContain("%", Seite)
     End Sub
 
