@@ -3172,7 +3172,7 @@ Err_Handler:
       ctrlTag = e.ID
 
 
-      If bInFormCommandClick Then Exit Sub
+      If bInFormCommandClick OrElse IsDisposed Then Exit Sub
       bInFormCommandClick = True
 
       clsRtm.WSSetFocus(IO(LastCtrl(Currframe)))
