@@ -3183,7 +3183,7 @@ Err_Handler:
       ctrlTag = e.ID
 
 
-      If bInFormCommandClick Then Exit Sub
+      If bInFormCommandClick OrElse IsDisposed Then Exit Sub
       bInFormCommandClick = True
 
       clsRtm.WSSetFocus(IO(LastCtrl(Currframe)))
