@@ -119,6 +119,39 @@ Public Class MaskenTests
     End Sub
 
     <Fact>
+    Public Sub KB2_Ueberweisung_BankAnzeigenEscape_92210()
+        Dim Akte As DRAkte = D.NeueAkte("Ruhr Logistik AG", "Greta Anzeige", "Neumarkt 2", "50667 Köln")
+        Dim Offen As New List(Of Boolean)
+        Bedienung.ImUI(
+            Sub(B)
+                ' The bank's record screen closes with a real Escape key (xdotool; Xvfb has no window manager), and the list goes on working: the next Anzeigen opens it again.
+                B.Dialoge("frmIOM") = Sub(M) Process.Start("xdotool", "windowfocus --sync " & M.FindForm.Handle.ToInt64 & " key Escape").WaitForExit()
+                B.Dialoge("frmDatengrid") = Sub(L)
+                                                For i As Integer = 1 To 2
+                                                    B.Befehl(CType(L, frmDatengrid), 0)     ' Anzeigen
+                                                    Offen.Add(Application.OpenForms.Cast(Of Form).Any(Function(H) H.Visible AndAlso H.Controls.OfType(Of frmIOM).Any))
+                                                Next
+                                                CType(L, frmDatengrid).PerformButtonClick(1)
+                                            End Sub
+                B.Dialoge("frmUeberweisung") = Sub(U)
+                                                   B.Feld(Of Button)(U, "btnBank").PerformClick()
+                                                   CType(U, WSForm).CommandButton(2).PerformClick()     ' nicht überweisen
+                                               End Sub
+                B.Starte(92210)
+                Dim F As frmKB2 = B.Fenster(Of frmKB2)()
+                Dim DR = B.Feld(Of wsGVControls.wsDR)(F, "wsDRNr")
+                DR.DRNr = Akte.DRNr
+                DR.ReadData()
+                B.Warte()
+                B.Feld(Of Editfield)(F, "txtEingezahlt").Text = clsRtm.WSStr(30, 2)
+                B.Feld(Of Editfield)(F, "txtAuszuzahlen").Text = clsRtm.WSStr(30, 2)
+                B.Befehl(F, 0)
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        Assert.Equal({False, False}, Offen)
+    End Sub
+
+    <Fact>
     Public Sub Zahlungsverkehr_LetzteSeite_92500()
         D.SEPAEinrichten()
         Allgemein.Ueberweisungen.Add({Nothing, "Karl Letzter", "", "Zeppelinstraße 1", "50667 Köln", "DR II 14/26", "DE02120300000000202051", "DKB", "COLSDE33XXX", Nothing, "12,00", "Auszahlung 14/26"}, True)
