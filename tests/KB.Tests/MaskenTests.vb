@@ -91,42 +91,14 @@ Public Class MaskenTests
     End Sub
     <Fact>
     Public Sub KB2_Ueberweisung_Bankverzeichnis_92210()
-        Dim Akte As DRAkte = D.NeueAkte("Hansa Leasing GmbH", "Paul Bankwahl", "Breite Straße 7", "50667 Köln")
-        Dim Banken As Integer
-        Bedienung.ImUI(
-            Sub(B)
-                ' The Bank button of the transfer form lists the banks of the directory.
-                B.Dialoge("frmDatengrid") = Sub(L)
-                                                Banken = CType(L, frmDatengrid).IndexObj.Count
-                                                CType(L, frmDatengrid).PerformButtonClick(1)
-                                            End Sub
-                B.Dialoge("frmUeberweisung") = Sub(U)
-                                                   B.Feld(Of Button)(U, "btnBank").PerformClick()
-                                                   CType(U, WSForm).CommandButton(2).PerformClick()     ' nicht überweisen
-                                               End Sub
-                B.Starte(92210)
-                Dim F As frmKB2 = B.Fenster(Of frmKB2)()
-                Dim DR = B.Feld(Of wsGVControls.wsDR)(F, "wsDRNr")
-                DR.DRNr = Akte.DRNr
-                DR.ReadData()
-                B.Warte()
-                B.Feld(Of Editfield)(F, "txtEingezahlt").Text = clsRtm.WSStr(50, 2)
-                B.Feld(Of Editfield)(F, "txtAuszuzahlen").Text = clsRtm.WSStr(50, 2)
-                B.Befehl(F, 0)
-                Assert.Empty(B.Meldungen)
-            End Sub)
-        Assert.True(Banken > 0)
-    End Sub
-
-    <Fact>
-    Public Sub KB2_Ueberweisung_BankAnzeigenEscape_92210()
         Dim Akte As DRAkte = D.NeueAkte("Ruhr Logistik AG", "Greta Anzeige", "Neumarkt 2", "50667 Köln")
-        Dim Offen As New List(Of Boolean)
+        Dim Offen As New List(Of Boolean), Banken As Integer
         Bedienung.ImUI(
             Sub(B)
-                ' The bank's record screen closes with a real Escape key (xdotool; Xvfb has no window manager), and the list goes on working: the next Anzeigen opens it again.
+                ' The Bank button of the transfer form lists the banks of the directory. The bank's record screen closes with a real Escape key (xdotool; Xvfb has no window manager), and the list goes on working: the next Anzeigen opens it again.
                 B.Dialoge("frmIOM") = Sub(M) Process.Start("xdotool", "windowfocus --sync " & M.FindForm.Handle.ToInt64 & " key Escape").WaitForExit()
                 B.Dialoge("frmDatengrid") = Sub(L)
+                                                Banken = CType(L, frmDatengrid).IndexObj.Count
                                                 For i As Integer = 1 To 2
                                                     B.Befehl(CType(L, frmDatengrid), 0)     ' Anzeigen
                                                     Offen.Add(Application.OpenForms.Cast(Of Form).Any(Function(H) H.Visible AndAlso H.Controls.OfType(Of frmIOM).Any))
@@ -148,6 +120,7 @@ Public Class MaskenTests
                 B.Befehl(F, 0)
                 Assert.Empty(B.Meldungen)
             End Sub)
+        Assert.True(Banken > 0)
         Assert.Equal({False, False}, Offen)
     End Sub
 
