@@ -55,6 +55,8 @@ Public Class StammdatenTests
         WSStart.App_DataDir = Path.Combine(Path.GetTempPath(), "GVAnwender" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(WSStart.App_DataDir)
         clsCommon.RuntimeDataDir = Path.GetDirectoryName(GetType(StammdatenTests).Assembly.Location)
+        ' The footer prints the program's version, from the assembly that the program's start names (in a test domain there is no entry assembly).
+        GetType(Plugins.PluginModule).GetField("mProgrammAssembly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, GetType(StammdatenTests).Assembly)
         Dim Seiten As List(Of clsPrintPage) = Nothing
         ' The printer choice (modal) is answered with OK once it is open.
         Dim Uhr As New Threading.Timer(
