@@ -40,7 +40,7 @@ Public Class JobTests
     <Fact>
     Public Sub Auslagenpauschale_96600_BerechnetKV716AusDemKostenverzeichnis()
         Dim KV As String = Path.Combine(clsCommon.RuntimeDataDir, "GV", "KV2022.DBD")
-        If Not Directory.Exists(KV) Then IO.Compression.ZipFile.ExtractToDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "KV2022.zip"), KV)
+        If Not Directory.Exists(KV) Then IO.Compression.ZipFile.ExtractToDirectory(Path.Combine(Path.GetDirectoryName(GetType(JobTests).Assembly.Location), "KV2022.zip"), KV)
         Dim Werte As New List(Of String)
         Bedienung.ImUI(
             Sub(B)
