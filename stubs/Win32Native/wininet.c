@@ -1,7 +1,8 @@
 /* Stands in for wininet.dll: InternetOpenW, InternetOpenUrlW, HttpQueryInfoW, InternetReadFile,
  * InternetCloseHandle, InternetCheckConnectionW and InternetGetConnectedState. An HTTP GET over
  * a plain socket (http:// only; redirects followed, a proxy "host:port" used as wininet does):
- * InternetOpenUrlW reads the status line and headers, InternetReadFile the body as it comes. */
+ * InternetOpenUrlW reads the status line and headers, InternetReadFile the body as it comes. A call that a
+ * signal interrupts (Mono's garbage collector stops its threads by signals) is made again. */
 #define _GNU_SOURCE
 #include "w32.h"
 #include <stdlib.h>
@@ -30,6 +31,13 @@
 typedef struct { int kind; char *agent, *proxy; } SESSION;
 typedef struct { int kind; int fd; int status; char *headers; char *buf; size_t have, pos; } REQUEST;
 
+static ssize_t recv_again(int fd, void *buf, size_t len)
+{
+    ssize_t k;
+    while ((k = recv(fd, buf, len, 0)) < 0 && errno == EINTR);
+    return k;
+}
+
 /* Splits http://host[:port]/path; 0 for another scheme. */
 static int split_url(const char *url, char *host, size_t hl, char *port, const char **path, int *https)
 {
@@ -47,6 +55,13 @@ static int split_url(const char *url, char *host, size_t hl, char *port, const c
     return 1;
 }
 
+static int poll_again(struct pollfd *pf, int ms)
+{
+    int r;
+    while ((r = poll(pf, 1, ms)) < 0 && errno == EINTR);
+    return r;
+}
+
 /* A TCP connection within the given seconds; -1 with the wininet error in errno. */
 static int connect_to(const char *host, const char *port, int seconds)
 {
@@ -62,7 +77,7 @@ static int connect_to(const char *host, const char *port, int seconds)
         int so = 0, ready = 1;
         socklen_t sl = sizeof so;
         if (connect(fd, a->ai_addr, a->ai_addrlen) == 0 ||
-            (errno == EINPROGRESS && (ready = poll(&pf, 1, seconds * 1000)) == 1 && !getsockopt(fd, SOL_SOCKET, SO_ERROR, &so, &sl) && !so)) {
+            (errno == EINPROGRESS && (ready = poll_again(&pf, seconds * 1000)) == 1 && !getsockopt(fd, SOL_SOCKET, SO_ERROR, &so, &sl) && !so)) {
             fcntl(fd, F_SETFL, 0);
             struct timeval tv = {30, 0};
             setsockopt(fd, SOL_SOCKET, SO_RCVTIMEO, &tv, sizeof tv);
@@ -113,7 +128,8 @@ static REQUEST *get(SESSION *s, const char *url, int hops)
     char *req;
     int n = asprintf(&req, "GET %s HTTP/1.0\r\nHost: %s%s%s\r\nUser-Agent: %s\r\nAccept: */*\r\nCache-Control: no-cache\r\n\r\n",
                      viaproxy ? url : path, host, strcmp(port, "80") ? ":" : "", strcmp(port, "80") ? port : "", s->agent);
-    ssize_t w = n > 0 ? send(fd, req, (size_t)n, MSG_NOSIGNAL) : -1;
+    ssize_t w = -1;
+    while (n > 0 && (w = send(fd, req, (size_t)n, MSG_NOSIGNAL)) < 0 && errno == EINTR);
     free(req);
     REQUEST *r = calloc(1, sizeof *r);
     r->kind = 2;
@@ -122,7 +138,7 @@ static REQUEST *get(SESSION *s, const char *url, int hops)
     r->buf = malloc(cap + 1);
     char *end = NULL;
     while (w == n && !end) {
-        ssize_t k = recv(fd, r->buf + r->have, cap - r->have, 0);
+        ssize_t k = recv_again(fd, r->buf + r->have, cap - r->have);
         if (k <= 0) break;
         r->have += (size_t)k;
         r->buf[r->have] = 0;
@@ -215,7 +231,7 @@ EXPORT BOOL InternetReadFile(REQUEST *r, unsigned char *buf, DWORD want, DWORD *
         *got = (DWORD)n;
         return 1;
     }
-    ssize_t k = want ? recv(r->fd, buf, want, 0) : 0;
+    ssize_t k = want ? recv_again(r->fd, buf, want) : 0;
     if (k < 0) { SET_LAST_ERROR(ERROR_INTERNET_TIMEOUT); return 0; }
     *got = (DWORD)k; /* 0: the whole body has been read */
     return 1;
