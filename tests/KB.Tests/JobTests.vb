@@ -215,7 +215,8 @@ Public Class JobTests
     <Fact>
     Public Sub KB1_Jahresabschluss_92130()
         Dim Akte As DRAkte = D.NeueAkte("Allianz AG", "Ute Wolf", "Apostelnstraße 7", "50667 Köln")
-        D.BucheKB1(Akte.DRNr, 80, "Vorschuss Zustellung")
+        Dim Marke As String = "Zustellung " & Format(Now, "HHmmssfff"), Seit As Date = Now
+        D.BucheKB1(Akte.DRNr, 80, "Vorschuss " & Marke)
         Dim Alt As Integer = Allgemein.KB1.Count
         Dim Offen As Integer = Enumerable.Range(1, Alt).Count(Function(N) Allgemein.KB1.Buchung(N).Rest > 0)
         Dim Jahr As Integer = Allgemein.BuchungsJahr(Enums.eSperren.KASSENBUCH1)
@@ -249,6 +250,8 @@ Public Class JobTests
         Assert.Equal(Offen, Neu.Count)
         Assert.Equal(80.0, Neu.Buchung(Offen).Eingang)
         Assert.Equal("aus Nr. " & Alt & " Vorjahr", Neu.Buchung(Offen).Vermerk)
+        ' The old book goes to the default printer with its cover (layout 500) and the value that the closing sets.
+        Assert.Contains("Kassenbuch: 1", RegelTests.Gedruckt(Marke, Seit))
     End Sub
 
     <Fact>

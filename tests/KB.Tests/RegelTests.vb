@@ -135,6 +135,15 @@ Public Class RegelTests
                 Assert.Empty(B.Meldungen)
             End Sub)
         GC.Collect() : GC.WaitForPendingFinalizers()
+        Dim Text As String = Gedruckt(Marke, Seit)
+        ' The column titles and the totals line stand on their lines as the list sets them, not turned; the
+        ' item's parts (fees 42.75, the rest 0) fill the columns, and their sum is the item's total.
+        Dim Zeilen As String() = Text.Split(ChrW(10))
+        Assert.Contains(Zeilen, Function(Z) Z.Contains("Kostenschuldner / Schuldner") AndAlso Z.Contains("Summe"))
+        Assert.Contains(Zeilen, Function(Z) System.Text.RegularExpressions.Regex.IsMatch(Z, "Gesamtsummen:\s+42,75(\s+0,00){5}\s+42,75\s*$"))
+    End Sub
+    ''' <summary>The text of the file with Marke that the default printer CUPS-PDF wrote since Seit to ~/PDF of the user in /etc/passwd (within a minute).</summary>
+    Friend Shared Function Gedruckt(Marke As String, Seit As Date) As String
         Dim Ordner As String = Path.Combine(File.ReadAllLines("/etc/passwd").Select(Function(Z) Z.Split(":"c)).First(Function(F) F(0) = Environment.UserName)(5), "PDF")
         Dim Text As String = Nothing, Ende As Date = Now.AddSeconds(60)
         Do
@@ -147,12 +156,8 @@ Public Class RegelTests
             Next
         Loop Until Text IsNot Nothing OrElse Now > Ende
         Assert.NotNull(Text)
-        ' The column titles and the totals line stand on their lines as the list sets them, not turned; the
-        ' item's parts (fees 42.75, the rest 0) fill the columns, and their sum is the item's total.
-        Dim Zeilen As String() = Text.Split(ChrW(10))
-        Assert.Contains(Zeilen, Function(Z) Z.Contains("Kostenschuldner / Schuldner") AndAlso Z.Contains("Summe"))
-        Assert.Contains(Zeilen, Function(Z) System.Text.RegularExpressions.Regex.IsMatch(Z, "Gesamtsummen:\s+42,75(\s+0,00){5}\s+42,75\s*$"))
-    End Sub
+        Return Text
+    End Function
     <Fact>
     Public Sub OffenePosten_AlleLoeschen_LeertDieListe()
         ' "Alle löschen" on the tab "Offene Posten" (92500) takes every row off the list; saving empties the table.

@@ -373,6 +373,7 @@ Public Class JobTests
                 Do While F.PageNr < Schritte                    ' the question pages from the table VvzJuristisch
                     B.Klick(frmWSAssistent.WSButtons.WegKnopf)
                 Loop
+                Steuerelemente(F).OfType(Of CheckBox).First(Function(x) x.Name = "9").Checked = True   ' Belehrung drucken
                 B.Klick(103)                                    ' Vorschau
                 Seiten = B.Vorschauseiten()
                 Steuerelemente(F).OfType(Of Button).First(Function(x) x.Name = "2").PerformClick()    ' Entwurf speichern
@@ -387,6 +388,7 @@ Public Class JobTests
         Assert.Contains("Kraftfahrzeuge der Gesellschaft", Text)
         Assert.Contains("23bb.", Text)
         Assert.Contains("Die Vermögensauskunft wird seit 2013 elektronisch erfasst.", Text)
+        Assert.Contains("Schuldner: Muster Bau GmbH", Seiten.Last)   ' the instruction (layout 221) with the values the job sets
     End Sub
 
     <Fact>

@@ -1813,6 +1813,15 @@ INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2216, 'Deckbl
 +008+000010000Jahr: «J»
 +013+000010000Quartal: «Q»
 +018+000010000Seiten: «KB2.Seiten»');
+-- 002 clsVvzBearbeiten: the instruction (layout 221) with the values it sets for the legal person's declaration.
+INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2250, 'Belehrung zum Vermögensverzeichnis: Daten', '+000+000009000«DRNR»
++005+000009000Schuldner: «SCHULDNERNAME»
++010+000009000Aktenzeichen: «AZ»
++015+000009000Datum: «DATUM»
++020+000009000Ort, Datum: «ORTDATUM»
++025+000009000Mit ADV: «MITADV»');
+-- 014 Kassenbuch.KB1Druck: the KB-I cover (layout 500) of the year closing with the value it sets.
+INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2251, 'Deckblatt Kassenbuch I: Daten', '+000+000010000Kassenbuch: «KBBUCH»');
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2201, 39, 2201, 1, 30, 20);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2202, 291, 2201, 1, 30, 20);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2203, 45, 2202, 1, 30, 20);
@@ -2184,6 +2193,9 @@ INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (4330, 'GV 12 
 +042+000010000Kennziffern 8a: «8A»  8b: «8B»  9a: «9A»  9b: «9B»
 +054+000010000Gedruckt am «DRUCKDATUM»');
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (4330, 433, 4330, 1, 20, 20);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2250, 221, 2250, 1, 30, 20);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2251, 427, 2216, 1, 30, 20);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2252, 500, 2251, 1, 30, 20);
 -- 003 96716 nicht erledigte ZVs: the names of the case file stacks (018 Allgemein.StapelNamen writes them to Stapel.dat; stack n is line n + 1).
 INSERT INTO Setup (ID, Dateiname, Inhalt) VALUES (9716, 'Stapel.dat', 'Stapel 0
 Stapel 1
