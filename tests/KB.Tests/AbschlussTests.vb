@@ -35,8 +35,9 @@ Public Class AbschlussTests
         Dim Datum As String = Allgemein.GVDatum, Jahr As Integer = CInt(Right(Datum, 4))
         Allgemein.GVDatum = "15.12." & Jahr
         Try
-            Dim Gebuehren As Double, Ueberweisung As String() = Nothing, Deckblatt As New List(Of String)
-            Dim Zusammenfassung As String = Abschluss(82102, 12, Gebuehren, Ueberweisung, Deckblatt)
+            Dim Gebuehren As Double, Ueberweisung As String() = Nothing, Vorschau As New Dictionary(Of String, List(Of String))
+            Dim Zusammenfassung As String = Abschluss(82102, 12, Gebuehren, Ueberweisung, Vorschau)
+            Dim Deckblatt As List(Of String) = Vorschau("Deckblatt KB II Dezember " & Jahr)
             Assert.Contains("Abrechnungszeitraum 01.12." & Jahr & " bis 31.12." & Jahr & " ergeben", Zusammenfassung)
             ' The quarter's cover page of the book (NRW) carries its year, quarter and pages.
             Assert.Contains("Jahr: " & Jahr, Deckblatt)
@@ -49,6 +50,21 @@ Public Class AbschlussTests
             Assert.Equal(Jahr + 1, Allgemein.BuchungsJahr(Enums.eSperren.KASSENBUCH2))
         Finally
             Allgemein.BuchungsJahr(Enums.eSperren.KASSENBUCH2) = Jahr
+            Allgemein.GVDatum = Datum
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Monatsabschluss_Hessen_82101()
+        Dim Datum As String = Allgemein.GVDatum, Jahr As String = Right(Datum, 4)
+        Allgemein.GVDatum = "15.09." & Jahr
+        Try
+            Dim Gebuehren As Double, Vorschau As New Dictionary(Of String, List(Of String))
+            Abschluss(82101, 9, Gebuehren, Nothing, Vorschau, Declarations.eBundeslaender.HESSEN)
+            ' GV 5 Hessen and, at the quarter's end, the Schlusszusammenstellung Hessen print the month's figures.
+            Assert.Contains("Gebühren + Doku (Sp. 1-2): " & clsRtm.WSStr(Gebuehren, 2), Vorschau("Monatsabschluss 09." & Jahr))
+            Assert.Contains("Summe Gebühren: " & clsRtm.WSStr(Gebuehren, 2), Vorschau("Schlusszusammenstellung Hessen September " & Jahr))
+        Finally
             Allgemein.GVDatum = Datum
         End Try
     End Sub
@@ -72,10 +88,10 @@ Public Class AbschlussTests
         End Try
     End Sub
 
-    ''' <summary>Books a case, checks the refusal without a backup of today and makes one, prints the book, and runs the closing ID (NRW) for Monat; returns the summary page's text and the transfer it queued (taken out of the queue again); with Deckblatt, first the preview's last page job, the cover page, into Deckblatt.</summary>
-    Private Function Abschluss(ID As Integer, Monat As Integer, ByRef Gebuehren As Double, ByRef Ueberweisung As String(), Optional Deckblatt As List(Of String) = Nothing) As String
-        Dim Land As Declarations.eBundeslaender = Allgemein.Schalter.Bundesland
-        Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.NRW
+    ''' <summary>Books a case, checks the refusal without a backup of today and makes one, prints the book, and runs the closing ID (in Land, NRW unless given) for Monat; returns the summary page's text and the transfer it queued (taken out of the queue again); with Vorschau, first the preview's page jobs, each job's lines under its name.</summary>
+    Private Function Abschluss(ID As Integer, Monat As Integer, ByRef Gebuehren As Double, ByRef Ueberweisung As String(), Optional Vorschau As Dictionary(Of String, List(Of String)) = Nothing, Optional Land As Declarations.eBundeslaender = Declarations.eBundeslaender.NRW) As String
+        Dim Vorher As Declarations.eBundeslaender = Allgemein.Schalter.Bundesland
+        Allgemein.Schalter.Bundesland = Land
         Try
             Dim Akte As DRAkte = D.NeueAkte("Stadtwerke Bonn", "Karl Abschluss", "Markt 1", "53111 Bonn")
             D.BucheKB2(Akte, 300, 100, 200)
@@ -112,10 +128,11 @@ Public Class AbschlussTests
                     B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Grunddaten (NRW: 61 % bis 15.000 €)
                     B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Einstellungen; "im Vormonat kein Abschluss": Ja
                     Zusammenfassung = B.Fenster(Of frmWSAssistent)().Text(1)
-                    If Deckblatt IsNot Nothing Then
-                        B.KlickID(30)                               ' Vorschau: each page job in a preview, the cover page last
-                        Assert.StartsWith("Deckblatt KB II", B.Fenster(Of frmPreview)().ThisDruck.JobName)
-                        Deckblatt.AddRange(String.Join("|", B.Vorschauseiten()).Split("|"c))
+                    If Vorschau IsNot Nothing Then
+                        B.KlickID(30)                               ' Vorschau: each page job in a preview of its own
+                        For Each V As frmPreview In Application.OpenForms.OfType(Of frmPreview)
+                            Vorschau(V.ThisDruck.JobName) = V.ThisDruck.PrintJob.PrintPages.SelectMany(Function(P) P.PrintCommands.Select(Function(C) C.Text)).ToList
+                        Next
                     End If
                     B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' drucken, "Abrechnung OK?" (December: "Schlusszusammenstellung OK?"): Ja
                     ' The year closing prints more pages before its transfer is queued.
@@ -131,7 +148,7 @@ Public Class AbschlussTests
             Allgemein.Ueberweisungen.Remove(Allgemein.Ueberweisungen.Count)
             Return Zusammenfassung
         Finally
-            Allgemein.Schalter.Bundesland = Land
+            Allgemein.Schalter.Bundesland = Vorher
         End Try
     End Function
 End Class

@@ -1808,6 +1808,81 @@ IF «NOCHABZULIEFERN» <> "" THEN
 ENDIF
 +080+180008000Umsatzsteuer: «UMSATZSTEUER»
 +084+180008000NRW/NDS: «NRWNDS»');
+-- 014 clsAbschluss CreateVars (GV 5 of each state, GV 5a Baden-Württemberg) and clsKassensturzBKE CreateVars
+-- (GV 15a Hessen): the values each sets; GV 5 of NRW, Lower Saxony and Thuringia is 2214 with the state's own values.
+INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2230, 'GV 5: Daten', '+000+000008000Abrechnung Quartal: «ABRQUARTAL»
++004+000008000Jahr: «ABRJAHR»
++008+000008000vom: «ABRVOM»
++012+000008000bis: «ABRBIS»
++016+000008000Gebühren + Doku (Sp. 1-2): «SUMMESP1_2»
++020+000008000Jahressumme Sp. 3: «JAHRESSUMMESP3»
++024+000008000Vergütung: «VERGUETUNG»
++028+000008000Abzuliefern: «ABZULIEFERN»
++032+000008000Restbetrag: «RESTBETRAG»
++036+000008000Abzuziehen: «ABZUZIEHEN»
++040+000008000Abgeliefert 1: «DATUMABGEL1» «ABGELIEFERT1»
++044+000008000Abgeliefert 2: «DATUMABGEL2» «ABGELIEFERT2»
++048+000008000Abgeliefert 3: «DATUMABGEL3» «ABGELIEFERT3»
++052+000008000Abgeliefert 4: «DATUMABGEL4» «ABGELIEFERT4»
++056+000008000Umsatzsteuer: «UMSATZSTEUER»
++060+000008000NRW/NDS: «NRWNDS»');
+INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2231, 'GV 5 Saarland: Daten', '+000+000008000Dezember: «ISTDEZEMBER»
++004+000008000Abrechnungssumme: «ABRSUMME»
++008+000008000Referenznummer: «REFERENZNR»
++012+000008000Debitorenkonto: «DEBITORENKONTO»
++016+000008000IBAN: «IBANGV»
++020+000008000Zu viel PKH: «ZUVIELPKH»
++024+000008000Summe Sp. 1-3: «SUMMESP1_3»
++028+000008000Prozentsatz: «PROZENTSAARLAND»');
+INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2232, 'GV 5 Rheinland-Pfalz: Daten', '+000+000008000Prozentsatz: «PROZENTSAARLAND»
++004+000008000Summe abzuliefern: «SUMMEABZULIEFERN»
++008+000008000Vollzeit: «VOLLZEIT»
++012+000008000Teilzeit: «TEILZEIT»
++016+000008000Arbeitszeit reduziert um: «ARBEITSZEITREDUZIERTUM»');
+INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2233, 'GV 5 Niedersachsen: Daten', '+000+000008000Begrenzt dienstfähig: «BEGRENZT»
++004+000008000Dienstzeit reduziert um: «BEGRENZTDIENSTFAEHIG»');
+INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2234, 'GV 5 Thüringen: Daten', '+000+000008000Summe PKH: «SUMMEPKH»');
+INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2235, 'GV 5a Baden-Württemberg: Quartal', '+000+000008000Gebühren lfd. Quartal: «GEBUEHRENLFDQUARTAL»
++004+000008000Doku lfd. Quartal: «DOKULFDQUARTAL»
++008+000008000Summe Gebühren lfd. Quartal: «SUMMEGEBUEHRENLFDQUARTAL»
++012+000008000Zusätzliche Vergütung: «ZUSAETZLICHEVERGUETUNG»
++016+000008000Summe lfd. Quartal: «SUMMELFDQUARTAL»
++020+000008000Vergütung Q1: «VERGUETUNGQ1»
++024+000008000Vergütung Q2: «VERGUETUNGQ2»
++028+000008000Vergütung Q3: «VERGUETUNGQ3»
++032+000008000Vergütung Q4: «VERGUETUNGQ4»
++036+000008000Summe Vergütung: «SUMMEVERGUETUNG»
++040+000008000Summe einbehalten: «SUMMEEINBEHALTEN»
++044+000008000Abgeliefert Q1: «ABGELIEFERTQ1»
++048+000008000Abgeliefert Q2: «ABGELIEFERTQ2»
++052+000008000Abgeliefert Q3: «ABGELIEFERTQ3»
++056+000008000Abgeliefert Q4: «ABGELIEFERTQ4»
++060+000008000Summe abgeliefert: «SUMMEABGELIEFERT»
++064+000008000Insgesamt abzuliefern: «INSGESAMTABZULIEFERN»
++068+000008000Noch abzuliefern: «NOCHABZULIEFERN»');
+INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2236, 'GV 15a Hessen: Daten', '+000+000008000Kassensturz vom: «DATUMKASSENSTURZ»
++004+000008000Abrechnung Gebühren: «ABRGEBUEHRENANTEIL»
++008+000008000Abrechnung Dokumentenpauschale: «ABRDOKUPAUSCHALE»
++012+000008000Abrechnung Wegegeld: «ABRWEGEGELD»
++016+000008000Abrechnung Reisekosten: «ABRREISEKOSTEN»
++020+000008000Abrechnung Auslagenpauschale: «ABRAUSLAGENPAUSCHALE»
++024+000008000Abrechnung Auslagen 10A: «ABRAUSLAGEN10A»
++028+000008000Abrechnung Spalte 12: «ABRSPALTE12»
++032+000008000Abrechnung Spalte 13: «ABRSPALTE13»
++036+000008000Abrechnung Getätigte Entnahmen: «ABRSPALTE14»
++040+000008000Abrechnung Kontoführung: «ABRKONTOFUEHRUNG»
++044+000008000Abrechnung Summe entnehmbar: «ABRSUMMEENTNEHMBAR»
++048+000008000Abrechnung Überschuss: «ABRUEBERSCHUSS»
++052+000008000Abrechnung Ergebnis: «ABRERGEBNISNULLPRUEFUNG»
++056+000008000Monatsabrechnung Wegegelder: «LFDWEGEGELD»
++060+000008000Monatsabrechnung Reisekosten: «LFDREISEKOSTEN»
++064+000008000Monatsabrechnung Auslagenpauschale: «LFDAUSLAGENPAUSCHALE»
++068+000008000Monatsabrechnung Auslagen 10A: «LFDAUSLAGEN10A»
++072+000008000Monatsabrechnung Getätigte Entnahmen: «LFDENTNAHMEN»
++076+000008000Monatsabrechnung Kontoführung: «LFDKONTOFUEHRUNG»
++080+000008000Monatsabrechnung Summe entnehmbar: «LFDSUMMEENTNEHMBAR»
++084+000008000Monatsabrechnung Überschuss: «LFDUEBERSCHUSS»
++088+000008000Monatsabrechnung Ergebnis: «LFDERGEBNISNULLPRUEFUNG»');
 -- 018 DruckKBIIDeckblatt: the KB-II cover page (layout 15) with the values it sets (year, quarter, pages).
 INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2216, 'Deckblatt Kassenbuch II: Daten', '+000+000012001Deckblatt Kassenbuch II
 +008+000010000Jahr: «J»
@@ -1834,6 +1909,23 @@ INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2219, 375, 2214, 1, 30, 15);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2220, 226, 2215, 1, 30, 15);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2221, 15, 2216, 1, 30, 20);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2230, 413, 2230, 1, 30, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2231, 416, 2230, 1, 30, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2232, 415, 2230, 1, 30, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2233, 414, 2230, 1, 30, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2234, 388, 2230, 1, 30, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2235, 425, 2230, 1, 30, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2236, 425, 2231, 1, 30, 105);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2237, 378, 2230, 1, 30, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2238, 378, 2232, 1, 30, 105);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2239, 417, 2214, 1, 30, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2240, 417, 2233, 1, 138, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2241, 407, 2214, 1, 30, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2242, 407, 2234, 1, 138, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2243, 318, 2230, 1, 30, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2244, 318, 2235, 1, 30, 105);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2245, 394, 2215, 1, 30, 15);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2246, 395, 2236, 1, 30, 15);
 
 -- The postal-code database Orte under SupportDBPath (011 clsPlzOrt.MachOrte makes it where it is missing):
 -- its mask (fields as eOrteFelder) and its towns, those of the VALVINEX stand-in's PLZDaten.csv.
