@@ -10,7 +10,7 @@ Public Class frmProtokollErstellen
     ' Per list entry: ID, group and parameter of the layout, and the ID of the text blocks.
     Private ReadOnly mProtokolle As New List(Of Object())
     Private ReadOnly mTextIDs As New List(Of Integer)
-    ' The text block of each layout (its first overlay row).
+    ' The text block of each layout (its first overlay row but the name row, text block 1; the name row where it is the only one).
     Private ReadOnly mBausteine As New Dictionary(Of Integer, Integer)
 
     Private Sub frmProtokollErstellen_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -31,7 +31,7 @@ Public Class frmProtokollErstellen
         Dim Anzahl As Integer
 
         mBausteine.Clear()
-        RS = WSAllgemeinCode.OpenWorkshopMDB("SELECT ProtokollID, BausteinID FROM Overlay ORDER BY Seite, ID", Me, Nothing, Nothing, False, Anzahl)
+        RS = WSAllgemeinCode.OpenWorkshopMDB("SELECT ProtokollID, BausteinID FROM Overlay ORDER BY BausteinID = 1, Seite, ID", Me, Nothing, Nothing, False, Anzahl)
         For i As Integer = 1 To Anzahl
             If Not mBausteine.ContainsKey(IntVal(RS.Item("ProtokollID"))) Then mBausteine.Add(IntVal(RS.Item("ProtokollID")), IntVal(RS.Item("BausteinID")))
             RS.Read()
@@ -69,7 +69,7 @@ Public Class frmProtokollErstellen
 
     ''' <summary>
     ''' The layout under its ID (changed, or new with the chosen layout's name), then its text block: the overlay row
-    ''' the form shows (the layout's first) takes it, a new layout gets one row on page 1 as the other layouts have it.
+    ''' the form shows takes it, a new layout gets one row on page 1 as the other layouts have it.
     ''' </summary>
     Private Sub Speichern()
         Dim Name As String = If(cmbProtokoll.SelectedIndex >= 0, cmbProtokoll.Text, cmbTextbaustein.Text)
@@ -87,7 +87,7 @@ Public Class frmProtokollErstellen
                     Cmd.ExecuteNonQuery()
                 End If
                 If cmbTextbaustein.SelectedIndex >= 0 Then
-                    Cmd.CommandText = "UPDATE Overlay SET BausteinID = @Text WHERE ID = (SELECT ID FROM Overlay WHERE ProtokollID = @ID ORDER BY Seite, ID LIMIT 1)"
+                    Cmd.CommandText = "UPDATE Overlay SET BausteinID = @Text WHERE ID = (SELECT ID FROM Overlay WHERE ProtokollID = @ID ORDER BY BausteinID = 1, Seite, ID LIMIT 1)"
                     If Cmd.ExecuteNonQuery() = 0 Then
                         Cmd.CommandText = "INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) SELECT IFNULL(MAX(ID), 0) + 1, @ID, @Text, 1, 20, 20 FROM Overlay"
                         Cmd.ExecuteNonQuery()

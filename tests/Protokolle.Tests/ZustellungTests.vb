@@ -189,13 +189,17 @@ Public Class ZustellungTests
     End Sub
 
     <Fact>
-    Public Sub ProtokollErstellen_93010_AendertNurDieGezeigteZeileDesLayouts()
+    Public Sub ProtokollErstellen_93010_ZeigtUndAendertDenDatenbausteinDesLayouts()
+        Dim Gezeigt As String = Nothing
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(New Start_Protokolle, 93010)
                 Dim F As frmProtokollErstellen = B.Fenster(Of frmProtokollErstellen)()
-                Dim P As ComboBox = JobTests.Steuerelemente(F).OfType(Of ComboBox).First(Function(x) x.Name = "cmbProtokoll")
-                P.SelectedIndex = P.Items.IndexOf("Seriendruck E-ZU")   ' 411: a name row and a data row; the form shows the name's
+                Dim C As List(Of ComboBox) = JobTests.Steuerelemente(F).OfType(Of ComboBox).ToList
+                Dim P As ComboBox = C.First(Function(x) x.Name = "cmbProtokoll"), T As ComboBox = C.First(Function(x) x.Name = "cmbTextbaustein")
+                P.SelectedIndex = P.Items.IndexOf("Seriendruck E-ZU")   ' 411: the name row (text block 1) and a data row
+                Gezeigt = T.Text
+                T.SelectedIndex = T.Items.IndexOf("Zustellungsurkunde: Daten")
                 F.PerformButtonClick(0)                         ' OK: speichert
                 B.Warte()
             End Sub)
@@ -205,7 +209,8 @@ Public Class ZustellungTests
             Bausteine.Add(clsRtm.IntVal(RS.Item("BausteinID")))
             RS.Read()
         Next
-        Assert.Equal({1, 2206}, Bausteine)
+        Assert.Equal("Seriendruck E-ZU: Daten", Gezeigt)
+        Assert.Equal({1, 2201}, Bausteine)
     End Sub
 
     <Fact>
