@@ -319,10 +319,10 @@ Public Class clsEGVPWeiterleiten
 
                     With .Data(eAssi.ctText)
                         .RaiseEvents = True
-                        .TypeOfControl = AssControlType.eEditField
+                        .TypeOfControl = AssControlType.eMehrzeiligesTextfeld
                         .UseWidth = -1
                         .UseHeight = -1
-                        .Hilfe = "Mitteilung an den Empfänger" 'Hilfe wird im Modus acEdType als Feldname verwendet
+                        .Hilfe = "Mitteilung an den Empfänger" 'Hilfe steht als Feldname über dem mehrzeiligen Textfeld
                         .Result = mNachricht
                     End With
             End Select

@@ -157,7 +157,7 @@ Public Class ExtendedRichTextBox
   ''' <summary>
   ''' Mono's RichTextBox reads the RTF as ASCII, so characters above 127 that stand in it as they are
   ''' (the RTF that ConvertToRTF builds, for example) become "?"; written as \uN? they are read.
-  ''' Text that is no RTF (not starting with "{\rtf") is set as plain text, as the Windows control does.
+  ''' Text that is no RTF (Nothing, or not starting with "{\rtf") is set as plain text, as the Windows control does.
   ''' </summary>
   <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
   Public Shadows Property Rtf As String
@@ -165,8 +165,8 @@ Public Class ExtendedRichTextBox
       Return MyBase.Rtf
     End Get
     Set(value As String)
-      If value IsNot Nothing AndAlso Not value.StartsWith("{\rtf", StringComparison.Ordinal) Then Text = value : Return
-      MyBase.Rtf = If(value Is Nothing, Nothing, Regex.Replace(value, "[^\x00-\x7F]", Function(Z) "\u" & AscW(Z.Value) & "?"))
+      If value Is Nothing OrElse Not value.StartsWith("{\rtf", StringComparison.Ordinal) Then Text = value : Return
+      MyBase.Rtf = Regex.Replace(value, "[^\x00-\x7F]", Function(Z) "\u" & AscW(Z.Value) & "?")
     End Set
   End Property
 

@@ -143,6 +143,37 @@ Partial Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub EGVPWeiterleiten_911161_ZeigtUndSendetDieMitteilungZeilenweise()
+        Dim Import As String = EGVPPostfach(), Nachricht As String = Path.Combine(D.Ordner, "Posteingang", "Zeilen")
+        Directory.CreateDirectory(Nachricht)
+        Array.ForEach(Directory.GetDirectories(Import), Sub(x) Directory.Delete(x, True))
+        Dim Feld As TextBoxBase = Nothing, Zeilen As String() = Nothing
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Funktionen, 911161, New Dictionary(Of String, Object) From {
+                             {"Verzeichnis", Nachricht}, {"SafeID", "safe-gv-schulz"}, {"Betreff", "Zustellungsauftrag"}})
+                    Dim W As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    W.Text(3) = "GV Schulz"
+                    Alle(W).OfType(Of RadioButton).Single(Function(x) x.Text = "&Freier Text").PerformClick()
+                    W.Text(10) = "Sehr geehrter Empfänger," & vbCrLf & vbCrLf & "bitte stellen Sie zu."
+                    Feld = Alle(W).OfType(Of TextBoxBase).Single(Function(x) x.Text.StartsWith("Sehr geehrter "))
+                    Zeilen = Feld.Lines
+                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                End Sub)
+        Finally
+            File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties"))
+        End Try
+        Try
+            Assert.True(Feld.Multiline)
+            Assert.Equal({"Sehr geehrter Empfänger,", ""}, Zeilen.Take(2))
+            Assert.Equal(Zeilen, File.ReadAllLines(Directory.GetFiles(Import, "Mitteilung_an_Empfaenger.txt", SearchOption.AllDirectories).Single))
+        Finally
+            Array.ForEach(Directory.GetDirectories(Import), Sub(x) Directory.Delete(x, True))
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Einlieferungsliste_97901_FelderUeberdeckenSichNicht()
         ' The scanned form of the Deutsche Post, without which the list does not start: a blank page stands in for it.
         Dim Vorlage As String = Path.Combine(WSStart.App.Path, "Grafiken", "ELPost.jpg")
