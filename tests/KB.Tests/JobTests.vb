@@ -420,7 +420,7 @@ Public Class JobTests
     <Fact>
     Public Sub Zahlungsverkehr_SEPAUeberweisung_92500()
         Dim Ziel As String = D.SEPAEinrichten()
-        Dim Vorher As Integer = Allgemein.Ueberweisungen.Count
+        Dim Vorher As Integer = Allgemein.Ueberweisungen.Count, Seit As Date = Now
         Allgemein.Ueberweisungen.Add({Nothing, "Erika Musterfrau", "", "Hohe Straße 12", "50667 Köln", "DR II 12/26", "AT611904300234573201", "Bank Austria", "BKAUATWWXXX", Nothing, "80,00", "Auszahlung 12/26"}, True)
         Allgemein.Ueberweisungen.Add({Nothing, "Max Mustermann", "", "Schildergasse 5", "50667 Köln", "DR II 13/26", "NL91ABNA0417164300", "ABN AMRO", "ABNANL2AXXX", Nothing, "40,50", "Auszahlung 13/26"}, True)
         ' A German IBAN with the BIC of its bank (bank directory): not flagged, so no question stops the run.
@@ -447,6 +447,8 @@ Public Class JobTests
         Dim Posten = X.Descendants.Where(Function(E) E.Name.LocalName = "CdtTrfTxInf").ToList
         Assert.Equal(3 + Vorher, Posten.Count)
         Assert.Contains(Posten, Function(P) P.Descendants.Any(Function(E) E.Name.LocalName = "IBAN" AndAlso E.Value = "NL91ABNA0417164300") AndAlso P.Descendants.Any(Function(E) E.Name.LocalName = "InstdAmt" AndAlso Decimal.Parse(E.Value, Globalization.CultureInfo.InvariantCulture) = 40.5D))
+        ' The list on the default printer carries the header (layout 501) with the values the job sets.
+        Assert.Matches("Liste: \d+\s+Seite 1 von 1\s+Bank: Sparkasse KölnBonn\s+Konto: DE37370501980001234567", RegelTests.Gedruckt("Erika Musterfrau", Seit))
     End Sub
 
     <Fact>

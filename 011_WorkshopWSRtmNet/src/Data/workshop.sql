@@ -1897,6 +1897,11 @@ INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2250, 'Belehr
 +025+000009000Mit ADV: «MITADV»');
 -- 014 Kassenbuch.KB1Druck: the KB-I cover (layout 500) of the year closing with the value it sets.
 INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2251, 'Deckblatt Kassenbuch I: Daten', '+000+000010000Kassenbuch: «KBBUCH»');
+-- 014 clsZahlungsverkehr.PrintUebListe: the header of the transfer and debit lists (layout 501) with the values it sets; the rows start at 57 mm.
+INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2270, 'Überweisungsliste: Kopf', '+000+000010000Liste: «LISTENR»
++005+000010000Seite «AKTUELLESEITE» von «ANZAHLSEITEN»
++010+000010000Bank: «BANK»
++015+000010000Konto: «KONTO»');
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2201, 39, 2201, 1, 30, 20);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2202, 291, 2201, 1, 30, 20);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2203, 45, 2202, 1, 30, 20);
@@ -2288,6 +2293,7 @@ INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2250, 221, 2250, 1, 30, 20);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2251, 427, 2216, 1, 30, 20);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2252, 500, 2251, 1, 30, 20);
+INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (2270, 501, 2270, 1, 30, 20);
 -- 003 96716 nicht erledigte ZVs: the names of the case file stacks (018 Allgemein.StapelNamen writes them to Stapel.dat; stack n is line n + 1).
 INSERT INTO Setup (ID, Dateiname, Inhalt) VALUES (9716, 'Stapel.dat', 'Stapel 0
 Stapel 1
