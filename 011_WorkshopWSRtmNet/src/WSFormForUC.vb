@@ -214,6 +214,11 @@
         Me.Close()
     End Sub
 
+    Private Sub mFormUC_HideForm() Handles mFormUC.HideForm
+        ' A modal form that is hidden ends its ShowDialog; the control stays for the caller.
+        Me.Hide()
+    End Sub
+
 
     Private Sub WSFormForUC_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         ' KeyPreview is True, so the form gets keys before the focused child and passes them on.

@@ -194,7 +194,8 @@ Public Class clsWSDatenbanken
                 .NotCloseable = mNotCloseable
                 ' The index is set before Gehezu so the jump uses that index's order.
                 mDB.SetIndex(mIndex)
-                If Len(GeheZu) > 0 Then mDB.Gehezu(GeheZu)
+                ' The grid opens on the position of its own index.
+                If Len(GeheZu) > 0 Then .IndexObj.MoveTo(GeheZu)
                 .Caption = mFrmCaption
                 GoParams.Owner = Me
                 Return .Go(GoParams)

@@ -201,8 +201,8 @@ Public Class wsBank
 
         If SW IsNot Nothing Then
             With SW
-                ' Selected record: field 1 is the BIC, field 2 is the bank name.
-                txtBic.Text = .Fields(1)
+                ' Selected record: field 5 is the BIC, field 2 is the bank name.
+                txtBic.Text = .Fields(5)
                 txtBank.Text = .Fields(2)
             End With
         End If
