@@ -125,6 +125,46 @@ Public Class MaskenTests
     End Sub
 
     <Fact>
+    Public Sub KB2_Ueberweisung_BankWaehlen_92210()
+        Dim Akte As DRAkte = D.NeueAkte("Rhein Spedition GmbH", "Bruno Wahl", "Neumarkt 4", "50667 Köln")
+        Dim Gewaehlt As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                ' A typed name or BIC opens the list on that bank; Anzeigen (Bank list) or a double-click (BIC list) takes it into BIC and Bank once its record screen is closed.
+                B.Dialoge("frmIOM") = Sub(M) CType(M, WSFormUC).PerformButtonClick(1)     ' Schließen
+                B.Dialoge("frmUeberweisung") = Sub(U)
+                                                   Dim BIC = B.Feld(Of Editfield)(U, "txtBic"), Bank = B.Feld(Of Editfield)(U, "txtBank")
+                                                   BIC.Text = "" : Bank.Text = "Hamburger"
+                                                   B.Dialoge("frmDatengrid") = Sub(L)
+                                                                                B.Warte()     ' the list draws its rows
+                                                                                B.Befehl(CType(L, WSFormUC), 0)
+                                                                            End Sub
+                                                   B.Feld(Of Button)(U, "btnBank").PerformClick()
+                                                   Gewaehlt.Add(BIC.Text & " " & Bank.Text)
+                                                   BIC.Text = "DUSS" : Bank.Text = ""
+                                                   B.Dialoge("frmDatengrid") = Sub(L)
+                                                                                B.Warte()
+                                                                                GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Alle(Of DataGridView)(L).First, {EventArgs.Empty})
+                                                                            End Sub
+                                                   B.Feld(Of Button)(U, "btnBIC").PerformClick()
+                                                   Gewaehlt.Add(BIC.Text & " " & Bank.Text)
+                                                   CType(U, WSForm).CommandButton(2).PerformClick()     ' nicht überweisen
+                                               End Sub
+                B.Starte(92210)
+                Dim F As frmKB2 = B.Fenster(Of frmKB2)()
+                Dim DR = B.Feld(Of wsGVControls.wsDR)(F, "wsDRNr")
+                DR.DRNr = Akte.DRNr
+                DR.ReadData()
+                B.Warte()
+                B.Feld(Of Editfield)(F, "txtEingezahlt").Text = clsRtm.WSStr(30, 2)
+                B.Feld(Of Editfield)(F, "txtAuszuzahlen").Text = clsRtm.WSStr(30, 2)
+                B.Befehl(F, 0)
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        Assert.Equal({"HASPDEHHXXX Hamburger Sparkasse", "DUSSDEDDXXX Stadtsparkasse Düsseldorf"}, Gewaehlt)
+    End Sub
+
+    <Fact>
     Public Sub Zahlungsverkehr_LetzteSeite_92500()
         D.SEPAEinrichten()
         Allgemein.Ueberweisungen.Add({Nothing, "Karl Letzter", "", "Zeppelinstraße 1", "50667 Köln", "DR II 14/26", "DE02120300000000202051", "DKB", "COLSDE33XXX", Nothing, "12,00", "Auszahlung 14/26"}, True)
