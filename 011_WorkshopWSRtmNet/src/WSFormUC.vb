@@ -321,7 +321,10 @@ Partial Public Class WSFormUC
         Try
             If Not clsRtm.VB6App() OrElse FormModal Then
                 If FormModal Then
+                    ' Mono leaves the other windows disabled when the dialog ends by Hide (frmDatengrid's button 0).
+                    Dim Frei As List(Of Form) = Application.OpenForms.Cast(Of Form).Where(Function(F) F.Enabled).ToList
                     ParentForm.ShowDialog()
+                    Frei.ForEach(Sub(F) F.Enabled = True)
                     ' DialogResult here is this control's own property, set by
                     ' Command_ClickIntern, not the host form's. It is OK after button 0, and
                     ' None after button 1 or after a click whose handler set Cancel.
