@@ -67,38 +67,6 @@ Partial Public Class clsAbschluss
             If Len(mEMailSchlusszusammenstellung) = 0 Then mEMailSchlusszusammenstellung = "gv-abrechnung@olg.justiz.hessen.de"
             If Allgemein.Schalter.Bundesland = eBundeslaender.Hessen Then
                mSignieren = BoolOption(REGKEY, "SignierenHessen")
-               '-> Die Landgerichtsbezirke:
-               mLGKennung = 0
-               Anzahl = IntVal(Allgemein.CurrentSetting("AbrechnungHessen", "AnzahlLGBezirke", Nothing))
-               If Anzahl > 0 Then
-                  Dim ia() As String
-                  Dim sGL As String
-                  Dim sKenn As String
-                  Dim sGerichtUpper As String
-                  sGerichtUpper = UCase(Allgemein.Anwender.Gericht)
-                  mLGKennungen = New List(Of String)
-                  ' Each setting LG1..LGn has the form "prefix-entry|entry". It yields one list
-                  ' item "prefix - entry" per entry. Example: "A-x|y" adds "A - x" and "A - y". A
-                  ' setting without "-" adds nothing.
-                  For i = 1 To Anzahl
-                     sLG = WSSetting("AbrechnungHessen", "LG" & i.ToString, Nothing)
-                     u = InStr(sLG, "-")
-                     If u > 0 Then
-                        sGL = Left(sLG, u - 1) & " - "
-                        ia = Split(Mid(sLG, u + 1), "|")
-                        ' u is reused as the loop variable here. This is harmless because InStr
-                        ' recomputes it for each setting.
-                        For u = 0 To UBound(ia)
-                           sKenn = sGL & ia(u)
-                           mLGKennungen.Add(sKenn)
-                           ' mLGKennung is the 1-based list position of the last entry containing
-                           ' the user's court name, ignoring case. It stays 0 when nothing
-                           ' matches.
-                           If InStr(UCase(ia(u)), sGerichtUpper) > 0 Then mLGKennung = mLGKennungen.Count
-                        Next
-                     End If
-                  Next
-               End If
             End If
          Case eBundeslaender.Thueringen
             mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Bemessungsgrenze"))
@@ -183,6 +151,41 @@ Partial Public Class clsAbschluss
             mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYRLP, "Prozentsatz1"))
             mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYRLP, "Prozentsatz2"))
       End Select
+      ' Hessen and Baden-Württemberg read the court districts; page 1 lists them under Baden-Württemberg.
+      If Allgemein.Schalter.Bundesland = eBundeslaender.Hessen Or Allgemein.Schalter.Bundesland = eBundeslaender.BADENW Then
+         '-> Die Landgerichtsbezirke:
+         mLGKennung = 0
+         Anzahl = IntVal(Allgemein.CurrentSetting("AbrechnungHessen", "AnzahlLGBezirke", Nothing))
+         If Anzahl > 0 Then
+            Dim ia() As String
+            Dim sGL As String
+            Dim sKenn As String
+            Dim sGerichtUpper As String
+            sGerichtUpper = UCase(Allgemein.Anwender.Gericht)
+            mLGKennungen = New List(Of String)
+            ' Each setting LG1..LGn has the form "prefix-entry|entry". It yields one list
+            ' item "prefix - entry" per entry. Example: "A-x|y" adds "A - x" and "A - y". A
+            ' setting without "-" adds nothing.
+            For i = 1 To Anzahl
+               sLG = WSSetting("AbrechnungHessen", "LG" & i.ToString, Nothing)
+               u = InStr(sLG, "-")
+               If u > 0 Then
+                  sGL = Left(sLG, u - 1) & " - "
+                  ia = Split(Mid(sLG, u + 1), "|")
+                  ' u is reused as the loop variable here. This is harmless because InStr
+                  ' recomputes it for each setting.
+                  For u = 0 To UBound(ia)
+                     sKenn = sGL & ia(u)
+                     mLGKennungen.Add(sKenn)
+                     ' mLGKennung is the 1-based list position of the last entry containing
+                     ' the user's court name, ignoring case. It stays 0 when nothing
+                     ' matches.
+                     If InStr(UCase(ia(u)), sGerichtUpper) > 0 Then mLGKennung = mLGKennungen.Count
+                  Next
+               End If
+            Next
+         End If
+      End If
    End Sub
 #Region " Monatsabschluss "
    Private Sub MachUeberweisung()

@@ -26,8 +26,8 @@ Partial Public Class clsAbschluss
 					.ButtonEnabled(30) = False
 
 					' Data(29) is unused by default and is set before the state-specific
-					' block. For Bremen, CreateCheckbox(29) later overwrites it, so this line
-					' must stay ahead of that block.
+					' block. For Baden-Württemberg, CreateCheckbox(29) later overwrites it, so this
+					' line must stay ahead of that block.
 					.Data(29).TypeOfControl = WSRtmNet.assControlType.eNothing
 
 					With .Data(1)
@@ -43,11 +43,11 @@ Partial Public Class clsAbschluss
 						.Columns = 4
 					End With
 
-					' Bremen and Saarland get one flat fee share at index 4, which is the
+					' Baden-Württemberg and Saarland get one flat fee share at index 4, which is the
 					' first control. The other listed states get the graded limit and share
 					' rows below.
 					Select Case Schalter.Bundesland
-						Case eBundeslaender.Bremen, eBundeslaender.Saarland
+						Case eBundeslaender.BADENW, eBundeslaender.Saarland
 							'Zeile 2
 							With .Data(4)
 								.FirstControl = True
@@ -64,7 +64,7 @@ Partial Public Class clsAbschluss
 
 							'Kontierungsdaten allgem. GV-depositenkonto für Entnahmevergütung
 
-							If Schalter.Bundesland = eBundeslaender.Bremen Then
+							If Schalter.Bundesland = eBundeslaender.BADENW Then
 								With .Data(21)
 									.TypeOfControl = WSRtmNet.assControlType.eEditField
 									.Typ = eEditfieldTypen.typZIFFERN

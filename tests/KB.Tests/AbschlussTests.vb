@@ -70,6 +70,35 @@ Public Class AbschlussTests
     End Sub
 
     <Fact>
+    Public Sub Monatsabschluss_BW_82101()
+        Dim Datum As String = Allgemein.GVDatum, Jahr As String = Right(Datum, 4)
+        Dim Einstellungen As String = Path.Combine(clsCommon.RuntimeDataDir, "GV", "wssettings.ini")
+        Dim Abschluesse As Integer = DBs.DBs.Abschluesse.AnzahlDSaetze
+        Allgemein.GVDatum = "15.06." & Jahr
+        ' The court districts come from the program's settings, as the server's wssettings.ini holds them.
+        File.WriteAllText(Einstellungen, "[AbrechnungHessen]" & vbCrLf & "AnzahlLGBezirke=1" & vbCrLf & "LG1=ST-Stuttgart" & vbCrLf)
+        Try
+            Dim Gebuehren As Double, Vorschau As New Dictionary(Of String, List(Of String))
+            Abschluss(82101, 6, Gebuehren, Nothing, Vorschau, Declarations.eBundeslaender.BADENW,
+                      Sub(A)
+                          ' Page 1 under Baden-Württemberg: share, debtor number, both addresses, court district.
+                          A.Text(4) = "63" : A.Text(21) = "123456789" : A.Text(24) = "kasse@lbv.bwl.de" : A.Text(25) = "gv@lbv.bwl.de" : A.Text(28) = "ST - Stuttgart"
+                      End Sub)
+            ' GV 5 BW prints the month's figures; at the quarter's end the KB-II cover its year, quarter and pages.
+            Assert.Contains("Gebühren + Doku (Sp. 1-2): " & clsRtm.WSStr(Gebuehren, 2), Vorschau("Monatsabschluss 06." & Jahr))
+            Dim Deckblatt As List(Of String) = Vorschau("Deckblatt KB II Juni " & Jahr)
+            Assert.Contains("Jahr: " & Jahr, Deckblatt)
+            Assert.Contains("Quartal: 2", Deckblatt)
+            Assert.Contains(Deckblatt, Function(Z) Z.StartsWith("Seiten: "))
+        Finally
+            File.Delete(Einstellungen)
+            ' The year's fee shares go by all closings of the year: June's leaves again, as the other tests count theirs alone.
+            If DBs.DBs.Abschluesse.AnzahlDSaetze > Abschluesse Then DBs.DBs.Abschluesse.Delete(Abschluesse + 1)
+            Allgemein.GVDatum = Datum
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Buchung_nach_Jahresabschluss_92210()
         Dim Datum As String = Allgemein.GVDatum, Jahr As Integer = CInt(Right(Datum, 4))
         Dim Neu As String = Path.Combine(WSStart.App_DataDir, "KB2" & Right(CStr(Jahr + 1), 2) & ".DBD")
@@ -88,8 +117,8 @@ Public Class AbschlussTests
         End Try
     End Sub
 
-    ''' <summary>Books a case, checks the refusal without a backup of today and makes one, prints the book, and runs the closing ID (in Land, NRW unless given) for Monat; returns the summary page's text and the transfer it queued (taken out of the queue again); with Vorschau, first the preview's page jobs, each job's lines under its name.</summary>
-    Private Function Abschluss(ID As Integer, Monat As Integer, ByRef Gebuehren As Double, ByRef Ueberweisung As String(), Optional Vorschau As Dictionary(Of String, List(Of String)) = Nothing, Optional Land As Declarations.eBundeslaender = Declarations.eBundeslaender.NRW) As String
+    ''' <summary>Books a case, checks the refusal without a backup of today and makes one, prints the book, and runs the closing ID (in Land, NRW unless given) for Monat, page 1 filled by Seite1 if given; returns the summary page's text and the transfer it queued (taken out of the queue again); with Vorschau, first the preview's page jobs, each job's lines under its name.</summary>
+    Private Function Abschluss(ID As Integer, Monat As Integer, ByRef Gebuehren As Double, ByRef Ueberweisung As String(), Optional Vorschau As Dictionary(Of String, List(Of String)) = Nothing, Optional Land As Declarations.eBundeslaender = Declarations.eBundeslaender.NRW, Optional Seite1 As Action(Of frmWSAssistent) = Nothing) As String
         Dim Vorher As Declarations.eBundeslaender = Allgemein.Schalter.Bundesland
         Allgemein.Schalter.Bundesland = Land
         Try
@@ -125,6 +154,7 @@ Public Class AbschlussTests
                     B.Dialoge("frmUeberweisung") = Sub(U) CType(U, WSForm).CommandButton(0).PerformClick() ' Überweisen
                     B.Starte(ID)
                     CType(B.Fenster(Of frmWSAssistent)().Controls.Find("1-" & (Monat - 1), True).Single, RadioButton).Checked = True ' Abrechnungsmonat
+                    Seite1?.Invoke(B.Fenster(Of frmWSAssistent)())
                     B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Grunddaten (NRW: 61 % bis 15.000 €)
                     B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Einstellungen; "im Vormonat kein Abschluss": Ja
                     Zusammenfassung = B.Fenster(Of frmWSAssistent)().Text(1)
