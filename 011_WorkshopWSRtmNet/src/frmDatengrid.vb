@@ -521,8 +521,9 @@ Imports System.Runtime.InteropServices
 
     Private Sub Grid_RowChange() Handles Grid.RowChange
         ' mRecord is updated before the event is raised, so handlers that read Record see the new
-        ' row.
-        mRecord = Grid.Record
+        ' row. A hidden form keeps the record it was hidden with: Mono's grid still moves on to the
+        ' next row after the Return that chose it.
+        If Visible Then mRecord = Grid.Record
         RaiseEvent RowChange()
     End Sub
 
