@@ -69,18 +69,18 @@ Partial Public Class clsAbschluss
                mSignieren = BoolOption(REGKEY, "SignierenHessen")
             End If
          Case eBundeslaender.Thueringen
-            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Bemessungsgrenze"))
-            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Mehrbetrag1"))
-            mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Mehrbetrag2"))
+            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Bemessungsgrenze"))
+            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Mehrbetrag1"))
+            mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Mehrbetrag2"))
             ' The third additional amount has no registry value of its own and always equals the
             ' second.
             mMehrbetrag3 = mMehrbetrag2
-            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Prozentsatz1"))
-            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Prozentsatz2"))
-            mProzentsatz3 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Prozentsatz3"))
-            mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Prozentsatz4"))
-            mTeilzeit = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "Teilzeit")) <> 0
-            mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYTH, "ReduzierteArbeitszeit")
+            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Prozentsatz1"))
+            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Prozentsatz2"))
+            mProzentsatz3 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Prozentsatz3"))
+            mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Prozentsatz4"))
+            mTeilzeit = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYTH, "Teilzeit")) <> 0
+            mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYTH, "ReduzierteArbeitszeit")
          Case eBundeslaender.BADENW
             ' The fixed recipient lines are written and committed only while field 63 is empty, so
             ' existing entries in fields 63 to 66 are kept.

@@ -119,7 +119,7 @@ Partial Public Class clsAbschluss
 
 							End If
 
-						Case 1, 4, 7, 8, 9, 11, 12, 16
+						Case 1, 4, 5, 7, 8, 9, 11, 12, 16
 							'Zeile 2
 							With .Data(2)
 								If Not (Schalter.Bundesland = eBundeslaender.NRW) Or Not (Schalter.Bundesland = eBundeslaender.RHEINLANDPFALZ) Then

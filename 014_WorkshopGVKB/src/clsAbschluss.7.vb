@@ -16,7 +16,7 @@ Partial Public Class clsAbschluss
                 Case 1
                     mMonat = WSR.IntVal(.Data(1).Result)
                     Select Case GVD.Allgemein.Schalter.Bundesland
-                        Case Declarations.eBundeslaender.BADENW, Declarations.eBundeslaender.THUERINGEN
+                        Case Declarations.eBundeslaender.BADENW
                             mProzentsatz1 = WSR.WSVal(.Data(4).Result)
                             mDebitorenkonto = .Data(21).Result
                             mIBANGV = .Data(22).Result
@@ -34,7 +34,7 @@ Partial Public Class clsAbschluss
                             If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.BADENW Then
                                 mSignieren = .ResultBoolean(29)
                             End If
-                        Case Declarations.eBundeslaender.Bayern, Declarations.eBundeslaender.Niedersachsen, Declarations.eBundeslaender.Bremen, Declarations.eBundeslaender.Hamburg, Declarations.eBundeslaender.NRW, Declarations.eBundeslaender.SCHLESWIG, Declarations.eBundeslaender.Sachsen
+                        Case Declarations.eBundeslaender.Bayern, Declarations.eBundeslaender.Niedersachsen, Declarations.eBundeslaender.Bremen, Declarations.eBundeslaender.Hamburg, Declarations.eBundeslaender.NRW, Declarations.eBundeslaender.SCHLESWIG, Declarations.eBundeslaender.Sachsen, Declarations.eBundeslaender.THUERINGEN
                             mBemessungsgrenze = WSR.WSVal(.Data(3).Result)
                             mProzentsatz1 = WSR.WSVal(.Data(4).Result)
                             mMehrbetrag1 = WSR.WSVal(.Data(5).Result)
@@ -245,9 +245,10 @@ Partial Public Class clsAbschluss
                                 Exit Sub
                             End If
                             ' Fields 5, 7 and 9 hold the Mehrbeträge and fields 4, 6, 8 and 10 the
-                            ' percentages. Exit For stops at the first bad field so ErrObjNr
-                            ' points to it, and the following If leaves the Sub.
-                            For i = 5 To 9 Step 2
+                            ' percentages; Niedersachsen's page has fields 4 to 6 only. Exit For stops at the first
+                            ' bad field so ErrObjNr points to it, and the following If leaves the Sub.
+                            iTemp = If(GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Niedersachsen, 6, 10)
+                            For i = 5 To iTemp - 1 Step 2
                                 If Not WSR.IntVal(.Data(i).Result) > 0 Then
                                     Cancel = True
                                     Msg = "Sie müssen einen Mehrbetrag eingeben"
@@ -256,7 +257,7 @@ Partial Public Class clsAbschluss
                                 End If
                             Next i
                             If Cancel Then Exit Sub
-                            For i = 4 To 10 Step 2
+                            For i = 4 To iTemp Step 2
                                 ' Percentages must lie in 1..100 after IntVal; 0 and anything
                                 ' above 100 are rejected.
                                 If WSR.IntVal(.Data(i).Result) <= 0 Or WSR.IntVal(.Data(i).Result) > 100 Then
@@ -269,7 +270,7 @@ Partial Public Class clsAbschluss
                             If Cancel Then Exit Sub
                             ' The calculation treats Mehrbetrag 3 as equal to Mehrbetrag 2, so
                             ' both entries must match.
-                            If Not WSR.IntVal(.Data(9).Result) = WSR.IntVal(.Data(7).Result) Then
+                            If iTemp = 10 AndAlso Not WSR.IntVal(.Data(9).Result) = WSR.IntVal(.Data(7).Result) Then
                                 Cancel = True
                                 Msg = "Der Mehrbetrag 3 muss gleich dem Mehrbetrag 2 sein"
                                 ErrObjNr = 9
@@ -461,6 +462,7 @@ Partial Public Class clsAbschluss
     ''' </summary>
     Private Sub DruckeAbrechnung(OwnerObject As IWin32Window)
         PrintSchlusssummenbuchung(OwnerObject)
+        CreateVars(False)
         If Not PrintMonatsabschluss(OwnerObject) Then
             PrintQuartalsabschluss(OwnerObject)
         End If

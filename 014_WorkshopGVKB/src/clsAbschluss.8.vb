@@ -123,7 +123,6 @@ Partial Public Class clsAbschluss
                                   "FROM Textbausteine INNER JOIN Overlay ON Textbausteine.ID = Overlay.BausteinID " &
                                   "WHERE Overlay.ProtokollID = " & lID & "  ORDER BY Overlay.Seite;", Nothing, Nothing, Nothing, False, lAnzahl)
             If Not lDB Is Nothing Then
-                CreateVars(False)
                 mDrucker = New Druck(OwnerObject, Nothing, mAnzahlDrucke, mPreview, mDevName, mSchacht)
                 mDrucker.Duplex = Drawing.Printing.Duplex.Simplex
                 With mDrucker
@@ -283,7 +282,7 @@ Partial Public Class clsAbschluss
                 LiesAbschluesse()
                 RechneSaar()
             Case eBundeslaender.BADENW, eBundeslaender.BRANDENBURG, eBundeslaender.BREMEN, eBundeslaender.RHEINLANDPFALZ,
-                 eBundeslaender.THUERINGEN, eBundeslaender.HAMBURG, eBundeslaender.BERLIN, eBundeslaender.NRW
+                 eBundeslaender.THUERINGEN, eBundeslaender.HAMBURG, eBundeslaender.BERLIN, eBundeslaender.NRW, eBundeslaender.NIEDERSACHSEN
                 RechneBW()
         End Select
     End Sub

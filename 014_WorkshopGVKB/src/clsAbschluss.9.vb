@@ -98,7 +98,7 @@ Partial Public Class clsAbschluss
             ' Wert1 is captured before this subtraction, so it stays the gross tier amount.
             mVerguetung -= mEinbehalteneVerguetung
 
-            If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.Hamburg Then
+            If GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.Hamburg Or GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NIEDERSACHSEN Then
 
                 mGebuehrenanteil = mGebuehren * mProzentsatz1 * 0.01
                 WSRtmNet.clsRtm.Runden(WSRtmNet.clsCommon.Curr_Digits, mGebuehrenanteil)
@@ -122,7 +122,7 @@ Partial Public Class clsAbschluss
 
             mJahresWert1 = mBemessungsgrenze
 
-            If Not (GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.Hamburg) Then
+            If Not (GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.Hamburg Or GVDaten.Allgemein.Schalter.Bundesland = WSRtmNet.Declarations.eBundeslaender.NIEDERSACHSEN) Then
 
                 Differenz1 = mMehrbetrag1 - mBemessungsgrenze
                 Differenz2 = mMehrbetrag2 - mMehrbetrag1

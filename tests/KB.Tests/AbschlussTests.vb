@@ -99,6 +99,69 @@ Public Class AbschlussTests
     End Sub
 
     <Fact>
+    Public Sub Monatsabschluss_Niedersachsen_82101()
+        ' Niedersachsen's page: limit and share, the excess and its share (fields 3 to 6 only).
+        Dim G As Double, Vorschau As List(Of String) = Nothing
+        Dim Zusammenfassung As String = Frueh(2, Declarations.eBundeslaender.NIEDERSACHSEN, G, Vorschau, {"10", "60", "10", "40"})
+        ' 60 % up to the limit of 10, 40 % on the excess.
+        Dim V As Double = Math.Round(6 + (G - 10) * 0.4, 2)
+        Assert.Contains("Errechnete Vergütung: " & clsRtm.WSStr(V, 2) & " €", Zusammenfassung)
+        Assert.Contains("Vergütung: " & clsRtm.WSStr(V, 2), Vorschau)
+        Assert.Contains("Abzuliefern: " & clsRtm.WSStr(G - V, 2), Vorschau)
+    End Sub
+
+    <Fact>
+    Public Sub Monatsabschluss_Hamburg_82101()
+        ' Hamburg: 60 % up to the limit of 40, 65 % on the excess; March closes the quarter.
+        Dim G As Double, Vorschau As List(Of String) = Nothing
+        Dim Zusammenfassung As String = Frueh(3, Declarations.eBundeslaender.HAMBURG, G, Vorschau, {"40", "60", "50000", "65", "60000", "70", "60000", "75"})
+        Assert.Contains("Errechnete Vergütung: " & clsRtm.WSStr(Math.Round(24 + (G - 40) * 0.65, 2), 2) & " €", Zusammenfassung)
+        ' The Schlusszusammenstellung carries the month's fees, no placeholder stays.
+        Assert.Contains(clsRtm.WSStr(G, 2), Vorschau)
+        Assert.DoesNotContain(Vorschau, Function(Z) InStr(Z, "«") > 0)
+    End Sub
+
+    <Fact>
+    Public Sub Monatsabschluss_Thueringen_82101()
+        ' Thüringen's graded limits and shares reach the calculation and are offered again at the next closing.
+        Dim G As Double, Vorschau As List(Of String) = Nothing
+        Dim Zusammenfassung As String = Frueh(1, Declarations.eBundeslaender.THUERINGEN, G, Vorschau, {"10", "60", "20", "50", "30", "40", "30", "30"})
+        Dim V As Double = Math.Round(6 + 5 + 4 + (G - 30) * 0.3, 2)
+        Assert.Contains("Errechnete Vergütung: " & clsRtm.WSStr(V, 2) & " €", Zusammenfassung)
+        Assert.Contains("Vergütung: " & clsRtm.WSStr(V, 2), Vorschau)
+        Frueh(2, Declarations.eBundeslaender.THUERINGEN, G, Vorschau, Nothing, Sub(A) Assert.Equal({"10,00", "20,00", "50,00"}, {A.Text(3), A.Text(5), A.Text(6)}))
+    End Sub
+
+    ''' <summary>
+    ''' Closes an early month (no other test closes one before it) under Land with page 1's fields 3 ff. typed;
+    ''' the closing leaves again afterwards. Vorschau: the lines of the month's GV 5, or else of the summary.
+    ''' </summary>
+    Private Function Frueh(Monat As Integer, Land As Declarations.eBundeslaender, ByRef G As Double, ByRef Vorschau As List(Of String), Felder As String(), Optional Pruefe As Action(Of frmWSAssistent) = Nothing) As String
+        Dim Datum As String = Allgemein.GVDatum, Jahr As String = Right(Datum, 4)
+        Dim Abschluesse As Integer = DBs.DBs.Abschluesse.AnzahlDSaetze
+        Allgemein.GVDatum = "15." & Format(Monat, "00") & "." & Jahr
+        Try
+            Dim Seiten As New Dictionary(Of String, List(Of String))
+            Dim Zusammenfassung As String = Abschluss(82101, Monat, G, Nothing, Seiten, Land,
+                Sub(A)
+                    Pruefe?.Invoke(A)
+                    For i As Integer = 0 To If(Felder Is Nothing, -1, Felder.Length - 1)
+                        A.Text(3 + i) = Felder(i)
+                    Next
+                End Sub)
+            Dim Monatsabschluss As String = "Monatsabschluss " & Format(Monat, "00") & "." & Jahr
+            Vorschau = If(Seiten.ContainsKey(Monatsabschluss), Seiten(Monatsabschluss), Seiten("Schlusszusammenstellung " & clsCommon.MonthName(Monat, False) & " " & Jahr))
+            Return Zusammenfassung
+        Finally
+            ' The year's shares go by all closings of the year: this one leaves again.
+            For i As Integer = Abschluesse + 1 To DBs.DBs.Abschluesse.AnzahlDSaetze
+                DBs.DBs.Abschluesse.Delete(i)
+            Next
+            Allgemein.GVDatum = Datum
+        End Try
+    End Function
+
+    <Fact>
     Public Sub Buchung_nach_Jahresabschluss_92210()
         Dim Datum As String = Allgemein.GVDatum, Jahr As Integer = CInt(Right(Datum, 4))
         Dim Neu As String = Path.Combine(WSStart.App_DataDir, "KB2" & Right(CStr(Jahr + 1), 2) & ".DBD")
