@@ -638,8 +638,9 @@ Fehler:
         ' gives "0012" & "24" & "1005" = "0012241005". The leading 1 or 0 of the last block tells
         ' direct debits from transfers while ListeNummer stays below 1000.
         VolNr = Right$("0000" & AW(1), 4) & Right$(GVDatum, 2) & Right$(CStr(i + ListeNummer), 4)
-        ' Every new volume number starts the log number again at "0001".
-        LogNr = "0001"
+        ' The log number is the list number, e.g. "0005" for list 5, so each list's file has a name
+        ' and message ID of its own.
+        LogNr = Right$("0000" & CStr(ListeNummer), 4)
 
     End Sub
 

@@ -602,8 +602,8 @@ Public Class clsKB2
     Public Sub New()
         mDruck = New clsKB2Speicher(False)
         mSpool = New clsKB2Speicher(True)
-        mListNrUeb = New DatenSeq(MakePath(App_DataDir, "Ueblist.nr"), 2)
-        mListNrLast = New DatenSeq(MakePath(App_DataDir, "Last.nr"), 2)
+        mListNrUeb = New DatenSeq(MakePath(App_DataDir, "Ueblist.nr"), 2, Nothing, True)
+        mListNrLast = New DatenSeq(MakePath(App_DataDir, "Last.nr"), 2, Nothing, True)
         ' Reading the number here creates the counter file with 1 if it is missing or not
         ' positive.
         Dim Nr As Int32 = Nummer

@@ -420,16 +420,17 @@ Public Class JobTests
     <Fact>
     Public Sub Zahlungsverkehr_SEPAUeberweisung_92500()
         Dim Ziel As String = D.SEPAEinrichten()
-        Dim Vorher As Integer = Allgemein.Ueberweisungen.Count, Seit As Date = Now
+        Dim Vorher As Integer = Allgemein.Ueberweisungen.Count, Seit As Date = Now, Liste As Integer = Allgemein.KB2.ListNrUeberweisungen
         Allgemein.Ueberweisungen.Add({Nothing, "Erika Musterfrau", "", "Hohe Straße 12", "50667 Köln", "DR II 12/26", "AT611904300234573201", "Bank Austria", "BKAUATWWXXX", Nothing, "80,00", "Auszahlung 12/26"}, True)
         Allgemein.Ueberweisungen.Add({Nothing, "Max Mustermann", "", "Schildergasse 5", "50667 Köln", "DR II 13/26", "NL91ABNA0417164300", "ABN AMRO", "ABNANL2AXXX", Nothing, "40,50", "Auszahlung 13/26"}, True)
         ' A German IBAN with the BIC of its bank (bank directory): not flagged, so no question stops the run.
         Allgemein.Ueberweisungen.Add({Nothing, "Karl Konto", "", "Ringstraße 9", "50667 Köln", "DR II 15/26", "DE89370400440532013000", "Commerzbank", "COBADEFFXXX", Nothing, "20,00", "Auszahlung 15/26"}, True)
-        Bedienung.ImUI(
+        Dim Anzahl As Integer = Vorher + 3
+        Dim Ausgabe As Action(Of Bedienung) =
             Sub(B)
                 B.Starte(92500)
                 Dim L As frmList = B.Fenster(Of frmList)()
-                Assert.Equal(Vorher + 3, L.AnzahlEintraege)
+                Assert.Equal(Anzahl, L.AnzahlEintraege)
                 L.PerformButtonClick(2)                         ' Ausgabe
                 B.Warte(800)
                 B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Konto und Speicherort
@@ -440,7 +441,8 @@ Public Class JobTests
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' die ausgegebenen Überweisungen löschen
                 B.Warte(500)
                 Assert.Empty(B.Meldungen)
-            End Sub)
+            End Sub
+        Bedienung.ImUI(Ausgabe)
         Assert.Equal(0, Allgemein.Ueberweisungen.Count)
         Dim Datei As String = Directory.GetFiles(Ziel, "SEPA_U_*.xml").OrderBy(Function(F) File.GetLastWriteTime(F)).Last     ' the payment wizard's page test writes one too
         Dim X As XDocument = XDocument.Load(Datei)
@@ -448,7 +450,58 @@ Public Class JobTests
         Assert.Equal(3 + Vorher, Posten.Count)
         Assert.Contains(Posten, Function(P) P.Descendants.Any(Function(E) E.Name.LocalName = "IBAN" AndAlso E.Value = "NL91ABNA0417164300") AndAlso P.Descendants.Any(Function(E) E.Name.LocalName = "InstdAmt" AndAlso Decimal.Parse(E.Value, Globalization.CultureInfo.InvariantCulture) = 40.5D))
         ' The list on the default printer carries the header (layout 501) with the values the job sets.
-        Assert.Matches("Liste: \d+\s+Seite 1 von 1\s+Bank: Sparkasse KölnBonn\s+Konto: DE37370501980001234567", RegelTests.Gedruckt("Erika Musterfrau", Seit))
+        Assert.Matches("Liste: " & Liste & "\s+Seite 1 von 1\s+Bank: Sparkasse KölnBonn\s+Konto: DE37370501980001234567", RegelTests.Gedruckt("Erika Musterfrau", Seit))
+
+        ' A later list (the list number is read again from its file after 5 seconds) has the next number, which
+        ' the booking screen (92210) shows, and a file of its own beside the first, which stays as it was.
+        Dim Erste As String = File.ReadAllText(Datei)
+        Threading.Thread.Sleep(5500)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92210)
+                Assert.StartsWith("nächste Überweisung in Liste-Nr. " & (Liste + 1) & ",", B.Feld(Of Label)(B.Fenster(Of frmKB2)(), "lblUebListe").Text)
+            End Sub)
+        Seit = Now
+        Allgemein.Ueberweisungen.Add({Nothing, "Lena Zweitliste", "", "Domkloster 4", "50667 Köln", "DR II 16/26", "DE89370400440532013000", "Commerzbank", "COBADEFFXXX", Nothing, "15,00", "Auszahlung 16/26"}, True)
+        Anzahl = 1
+        Bedienung.ImUI(Ausgabe)
+        Assert.Matches("Liste: " & (Liste + 1) & "\s+Seite 1 von 1", RegelTests.Gedruckt("Lena Zweitliste", Seit))
+        Assert.NotEqual(Datei, Directory.GetFiles(Ziel, "SEPA_U_*.xml").OrderBy(Function(F) File.GetLastWriteTime(F)).Last)
+        Assert.Equal(Erste, File.ReadAllText(Datei))
+    End Sub
+
+    <Fact>
+    Public Sub Zahlungsverkehr_SEPALastschrift_92500()
+        ' Two direct-debit lists, the second after the list number is read again from its file (after 5 seconds):
+        ' the second is printed as the next list and has a SEPA file of its own.
+        Dim Ziel As String = D.SEPAEinrichten(), Liste As Integer = Allgemein.KB2.ListNrLastschriften
+        Allgemein.Anwender.GlaeubigerID = "DE98ZZZ09999999999"
+        Allgemein.Anwender.Commit()
+        Allgemein.Options.Zahlungsverkehr.Speicherort(False) = Ziel
+        For Each Name As String In {"Egon Erstlast", "Zora Zweitlast"}
+            Dim Seit As Date = Now
+            Allgemein.Lastschriften.Add({"2", "000126", Name, "", "Ring 1", "50667 Köln", "Az 1", "DE89370400440532013000", "Commerzbank", "COBADEFFXXX", "25,00", "", "", "", "", "", "", "Einzug", "", "2", "", ""}, True)
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(92500)
+                    Dim L As frmList = B.Fenster(Of frmList)()
+                    L.SetTab(1)                                 ' Lastschriften
+                    B.Warte()
+                    L.PerformButtonClick(2)                     ' Ausgabe
+                    B.Warte(800)
+                    For i As Integer = 1 To 3                   ' Konto und Speicherort, Drucker, Datei erstellen
+                        B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    Next
+                    B.Warte(1000)
+                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                    B.Warte(500)
+                    Assert.Empty(B.Meldungen)
+                End Sub)
+            Assert.Matches("Liste: " & Liste & "\s", RegelTests.Gedruckt(Name, Seit))
+            Liste += 1
+            Threading.Thread.Sleep(5500)
+        Next
+        Assert.Equal(2, Directory.GetFiles(Ziel, "SEPA_L_*.xml").Length)
     End Sub
 
     <Fact>
