@@ -825,8 +825,7 @@ Public Class wsGrid
 
                         START = mIndexObj.LogSatz(-1) - 1
                     End If
-                    ' NormOptik ignores targets of 0 or below, so the start row is at least 1.
-                    If START <= 0 Then START = 1
+                    If START < 0 Then START = 0
                     ' Keeps Grid_Scroll from reacting while the start row is positioned. NormOptik
                     ' also clears mNoEvents when it finishes.
                     mNoEvents = True
@@ -1246,9 +1245,9 @@ Public Class wsGrid
     End Sub
 
     Private Sub NormOptik(ByVal Ziel As Int32)
-        ' Targets of 0 or below are ignored, so row 0 is never selected from here, and so is every
-        ' target in a grid without rows (an empty database).
-        If Ziel <= 0 OrElse Grid.Rows.Count = 0 Then Exit Sub
+        ' Negative targets are ignored, and so is every target in a grid without rows (an empty
+        ' database).
+        If Ziel < 0 OrElse Grid.Rows.Count = 0 Then Exit Sub
         ' A target past the last row (a grid of one row) goes to the last row.
         If Ziel >= Grid.Rows.Count Then Ziel = Grid.Rows.Count - 1
         CurrentRow = Ziel

@@ -127,27 +127,32 @@ Public Class MaskenTests
     <Fact>
     Public Sub KB2_Ueberweisung_BankWaehlen_92210()
         Dim Akte As DRAkte = D.NeueAkte("Rhein Spedition GmbH", "Bruno Wahl", "Neumarkt 4", "50667 Köln")
-        Dim Gewaehlt As New List(Of String)
+        Dim Gewaehlt As New List(Of String), Steht As New List(Of String)
         Bedienung.ImUI(
             Sub(B)
-                ' A typed name or BIC opens the list on that bank; Anzeigen (Bank list) or a double-click (BIC list) takes it into BIC and Bank once its record screen is closed.
-                B.Dialoge("frmIOM") = Sub(M) CType(M, WSFormUC).PerformButtonClick(1)     ' Schließen
+                ' A typed name or BIC opens the list on that bank, the first one too; Anzeigen, a double-click or Return takes the bank the list stands on (also with no match) into BIC and Bank.
                 B.Dialoge("frmUeberweisung") = Sub(U)
                                                    Dim BIC = B.Feld(Of Editfield)(U, "txtBic"), Bank = B.Feld(Of Editfield)(U, "txtBank")
-                                                   BIC.Text = "" : Bank.Text = "Hamburger"
-                                                   B.Dialoge("frmDatengrid") = Sub(L)
-                                                                                B.Warte()     ' the list draws its rows
-                                                                                B.Befehl(CType(L, WSFormUC), 0)
-                                                                            End Sub
-                                                   B.Feld(Of Button)(U, "btnBank").PerformClick()
-                                                   Gewaehlt.Add(BIC.Text & " " & Bank.Text)
-                                                   BIC.Text = "DUSS" : Bank.Text = ""
-                                                   B.Dialoge("frmDatengrid") = Sub(L)
-                                                                                B.Warte()
-                                                                                GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Alle(Of DataGridView)(L).First, {EventArgs.Empty})
-                                                                            End Sub
-                                                   B.Feld(Of Button)(U, "btnBIC").PerformClick()
-                                                   Gewaehlt.Add(BIC.Text & " " & Bank.Text)
+                                                   Dim Waehle = Sub(Knopf As String, Text As String, Wahl As String)
+                                                                    BIC.Text = If(Knopf = "btnBIC", Text, "") : Bank.Text = If(Knopf = "btnBank", Text, "")
+                                                                    B.Dialoge("frmIOM") = Sub(M) CType(M, WSFormUC).PerformButtonClick(1)     ' Schließen
+                                                                    B.Dialoge("frmDatengrid") = Sub(L)
+                                                                                                    B.Warte()     ' the list draws its rows
+                                                                                                    Dim G = Alle(Of DataGridView)(L).First
+                                                                                                    Steht.Add(G.CurrentRow.Cells(4).Value & " " & G.CurrentRow.Cells(1).Value)     ' BIC, Name
+                                                                                                    If Wahl = "Anzeigen" Then B.Befehl(CType(L, WSFormUC), 0)
+                                                                                                    If Wahl = "Doppelklick" Then GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(G, {EventArgs.Empty})
+                                                                                                    If Wahl = "Return" Then GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(G, {New KeyEventArgs(Keys.Enter)})
+                                                                                                End Sub
+                                                                    B.Feld(Of Button)(U, Knopf).PerformClick()
+                                                                    Gewaehlt.Add(BIC.Text & " " & Bank.Text)
+                                                                End Sub
+                                                   Waehle("btnBank", "Hamburger", "Anzeigen")
+                                                   Waehle("btnBIC", "DUSS", "Doppelklick")
+                                                   Waehle("btnBank", "Commerzbank", "Return")
+                                                   Waehle("btnBIC", "BYLADEM1001", "Anzeigen")
+                                                   Waehle("btnBank", "Xyzbank", "Anzeigen")
+                                                   Waehle("btnBank", "Xyzbank", "Return")
                                                    CType(U, WSForm).CommandButton(2).PerformClick()     ' nicht überweisen
                                                End Sub
                 B.Starte(92210)
@@ -161,7 +166,8 @@ Public Class MaskenTests
                 B.Befehl(F, 0)
                 Assert.Empty(B.Meldungen)
             End Sub)
-        Assert.Equal({"HASPDEHHXXX Hamburger Sparkasse", "DUSSDEDDXXX Stadtsparkasse Düsseldorf"}, Gewaehlt)
+        Assert.Equal({"HASPDEHHXXX Hamburger Sparkasse", "DUSSDEDDXXX Stadtsparkasse Düsseldorf", "COBADEFFXXX Commerzbank", "BYLADEM1001 Deutsche Kreditbank Berlin"}, Steht.Take(4))
+        Assert.Equal(Steht, Gewaehlt)
     End Sub
 
     <Fact>
