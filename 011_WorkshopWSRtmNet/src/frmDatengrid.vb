@@ -601,9 +601,9 @@ Imports System.Runtime.InteropServices
     Private Sub frmDatengrid_CommandClick(ByVal sender As Object, ByVal e As WSCommandClickEventArgs) Handles Me.CommandClick
         ' Button 0 takes the record of the row the grid stands on and only hides a modal form, so
         ' the instance and its Record stay available to the caller. Button 1 hides just the grid.
-        If e.ID = 0 Then mRecord = Grid.Record
-        If e.ID = 0 AndAlso Modal Then
-            Me.Hide()
+        If e.ID = 0 Then
+            mRecord = Grid.Record
+            If Modal Then Me.Hide()
         ElseIf e.ID = 1 Then
             Grid.Visible = False
         End If
