@@ -110,8 +110,11 @@ Public Class AutoAssiTests
         Dim Fehler As ExceptionDispatchInfo = Nothing
         Dim UI As New Thread(
             Sub()
-                ' An error inside a window message shows no dialog here: it fails the test.
-                AddHandler Application.ThreadException, Sub(s, e) Fehler = ExceptionDispatchInfo.Capture(e.Exception)
+                ' An error inside a window message shows no dialog here: it fails the test, unless Mono's own window code raised it.
+                AddHandler Application.ThreadException, Sub(s, e)
+                                                            Console.WriteLine(e.Exception.ToString)
+                                                            If VomProjekt(e.Exception) Then Fehler = ExceptionDispatchInfo.Capture(e.Exception)
+                                                        End Sub
                 Try
                     Aktion()
                 Catch ex As Exception

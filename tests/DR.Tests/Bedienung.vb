@@ -25,10 +25,10 @@ Public Class Bedienung
         Dim Fehler As Exception = Nothing
         Dim UI As New Thread(
             Sub()
-                ' An error inside a window message shows no dialog here: it fails the test.
+                ' An error inside a window message shows no dialog here: it fails the test, unless Mono's own window code raised it.
                 Dim Fang As ThreadExceptionEventHandler = Sub(s, e)
                                                               Console.WriteLine(e.Exception.ToString)
-                                                              If B.SchrittFehler Is Nothing Then B.SchrittFehler = e.Exception
+                                                              If B.SchrittFehler Is Nothing AndAlso VomProjekt(e.Exception) Then B.SchrittFehler = e.Exception
                                                           End Sub
                 AddHandler Application.ThreadException, Fang
                 ' A thread timer that posts to the main window: it also reaches modal loops, where
