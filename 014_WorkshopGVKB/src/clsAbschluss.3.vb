@@ -50,9 +50,9 @@ Partial Public Class clsAbschluss
       Select Case Allgemein.Schalter.Bundesland
          Case eBundeslaender.Hessen, eBundeslaender.Saarland
             '-> Prozentsatz:
-            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "ProzentsatzSaar"))
-            mDebitorenkonto = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Debitorenkonto")
-            mIBANGV = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "IBANGV")
+            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "ProzentsatzSaar"))
+            mDebitorenkonto = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Debitorenkonto")
+            mIBANGV = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "IBANGV")
             ' A non-empty but non-numeric debtor account is cleared to Nothing. An empty value is
             ' left as read.
             If Len(mDebitorenkonto) > 0 Then
@@ -60,7 +60,7 @@ Partial Public Class clsAbschluss
                If Not IsNumeric(mDebitorenkonto) Then mDebitorenkonto = Nothing
             End If
             '-> Empfänger für die eMail
-            mEMailSchlusszusammenstellung = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "eMailSchlusszusammenstellung")
+            mEMailSchlusszusammenstellung = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "eMailSchlusszusammenstellung")
             'EMail der Kasse:
             mEMailAbrSchein = Allgemein.CurrentSetting("AbrechnungHessen", "SafeID", "SAFE_ID_PLACEHOLDER")
             ' If the registry holds no recipient, this fixed address is used.
@@ -102,22 +102,22 @@ Partial Public Class clsAbschluss
             mTeilzeit = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Teilzeit")) <> 0
             mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "ReduzierteArbeitszeit")
          Case eBundeslaender.Bremen, eBundeslaender.Niedersachsen, eBundeslaender.NRW
-            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Bemessungsgrenze"))
-            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Mehrbetrag1"))
-            mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Mehrbetrag2"))
+            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Bemessungsgrenze"))
+            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Mehrbetrag1"))
+            mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Mehrbetrag2"))
             mMehrbetrag3 = mMehrbetrag2
-            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Prozentsatz1"))
-            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Prozentsatz2"))
-            mProzentsatz3 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Prozentsatz3"))
-            mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Prozentsatz4"))
-            mTeilzeit = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "Teilzeit")) <> 0
-            mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "ReduzierteArbeitszeit")
+            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz1"))
+            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz2"))
+            mProzentsatz3 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz3"))
+            mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz4"))
+            mTeilzeit = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Teilzeit")) <> 0
+            mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "ReduzierteArbeitszeit")
             ' The limited-service values are read only for Lower Saxony and Bremen, from the same
             ' key as North Rhine-Westphalia.
             If Allgemein.Schalter.Bundesland = eBundeslaender.Niedersachsen Or Allgemein.Schalter.Bundesland = eBundeslaender.Bremen Then
                '-> Begrenzt dienstfähige Sonderdefinitionen:
-               mBegrenztDienstfaehig = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "BegrenztDienstfaehig")) <> 0
-               mReduzierteDienstzeit = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYNRW, "ReduzierteDienstzeit")
+               mBegrenztDienstfaehig = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "BegrenztDienstfaehig")) <> 0
+               mReduzierteDienstzeit = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "ReduzierteDienstzeit")
             End If
             ' mNRWNDS is set only in this branch.
             mNRWNDS = True
@@ -133,23 +133,28 @@ Partial Public Class clsAbschluss
             mTeilzeit = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYSH, "Teilzeit")) <> 0
             mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYSH, "ReduzierteArbeitszeit")
          Case eBundeslaender.Brandenburg
-            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Bemessungsgrenze"))
-            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Mehrbetrag1"))
-            mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Mehrbetrag2"))
+            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Bemessungsgrenze"))
+            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Mehrbetrag1"))
+            mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Mehrbetrag2"))
             mMehrbetrag3 = mMehrbetrag2
-            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Prozentsatz1"))
-            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Prozentsatz2"))
-            mProzentsatz3 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Prozentsatz3"))
-            mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Prozentsatz4"))
-            mTeilzeit = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "Teilzeit")) <> 0
-            mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYBR, "ReduzierteArbeitszeit")
+            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Prozentsatz1"))
+            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Prozentsatz2"))
+            mProzentsatz3 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Prozentsatz3"))
+            mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Prozentsatz4"))
+            mTeilzeit = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Teilzeit")) <> 0
+            mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "ReduzierteArbeitszeit")
          Case eBundeslaender.RheinlandPfalz
-            ' Rhineland-Palatinate reads only four values. All other limits, amounts and rates
-            ' keep whatever they held before.
-            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYRLP, "Bemessungsgrenze"))
-            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYRLP, "Mehrbetrag1"))
-            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYRLP, "Prozentsatz1"))
-            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYRLP, "Prozentsatz2"))
+            ' Rhineland-Palatinate's values are stored with those of North Rhine-Westphalia.
+            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Bemessungsgrenze"))
+            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Mehrbetrag1"))
+            mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Mehrbetrag2"))
+            mMehrbetrag3 = mMehrbetrag2
+            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz1"))
+            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz2"))
+            mProzentsatz3 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz3"))
+            mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz4"))
+            mTeilzeit = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Teilzeit")) <> 0
+            mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "ReduzierteArbeitszeit")
       End Select
       ' Hessen and Baden-Württemberg read the court districts; page 1 lists them under Baden-Württemberg.
       If Allgemein.Schalter.Bundesland = eBundeslaender.Hessen Or Allgemein.Schalter.Bundesland = eBundeslaender.BADENW Then

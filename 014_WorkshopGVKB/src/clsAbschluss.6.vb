@@ -39,12 +39,12 @@ Partial Public Class clsAbschluss
 
         Select Case Allgemein.Schalter.Bundesland
 
-            Case eBundeslaender.Hessen, eBundeslaender.SachsenAnhalt
+            Case eBundeslaender.Hessen, eBundeslaender.Saarland, eBundeslaender.SachsenAnhalt
 
                 ' wenn sowieso alle Eingaben gecheckt sind, in den Registerdaten speichern
                 Call RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "ProzentsatzSaar", mProzentsatz1)
 
-                ' Hessen and Sachsen-Anhalt share this branch, but only Hessen stores the mailbox,
+                ' Hessen, Saarland and Sachsen-Anhalt share this branch, but only Hessen stores the mailbox,
                 ' IBAN and signing settings.
                 If Allgemein.Schalter.Bundesland = eBundeslaender.Hessen Then
 

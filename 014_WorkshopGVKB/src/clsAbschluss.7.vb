@@ -34,7 +34,9 @@ Partial Public Class clsAbschluss
                             If GVD.Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.BADENW Then
                                 mSignieren = .ResultBoolean(29)
                             End If
-                        Case Declarations.eBundeslaender.Bayern, Declarations.eBundeslaender.Niedersachsen, Declarations.eBundeslaender.Bremen, Declarations.eBundeslaender.Hamburg, Declarations.eBundeslaender.NRW, Declarations.eBundeslaender.SCHLESWIG, Declarations.eBundeslaender.Sachsen, Declarations.eBundeslaender.THUERINGEN
+                        Case Declarations.eBundeslaender.SAARLAND
+                            mProzentsatz1 = WSR.WSVal(.Data(4).Result)
+                        Case Declarations.eBundeslaender.Bayern, Declarations.eBundeslaender.Niedersachsen, Declarations.eBundeslaender.Bremen, Declarations.eBundeslaender.Hamburg, Declarations.eBundeslaender.NRW, Declarations.eBundeslaender.RHEINLANDPFALZ, Declarations.eBundeslaender.SCHLESWIG, Declarations.eBundeslaender.BRANDENBURG, Declarations.eBundeslaender.Sachsen, Declarations.eBundeslaender.THUERINGEN
                             mBemessungsgrenze = WSR.WSVal(.Data(3).Result)
                             mProzentsatz1 = WSR.WSVal(.Data(4).Result)
                             mMehrbetrag1 = WSR.WSVal(.Data(5).Result)
@@ -237,7 +239,7 @@ Partial Public Class clsAbschluss
                                 End If
                             End If
 
-                        Case Declarations.eBundeslaender.Bayern, Declarations.eBundeslaender.Niedersachsen, Declarations.eBundeslaender.Bremen, Declarations.eBundeslaender.Hamburg, Declarations.eBundeslaender.NRW, Declarations.eBundeslaender.SCHLESWIG, Declarations.eBundeslaender.Sachsen
+                        Case Declarations.eBundeslaender.Bayern, Declarations.eBundeslaender.Niedersachsen, Declarations.eBundeslaender.Bremen, Declarations.eBundeslaender.Hamburg, Declarations.eBundeslaender.NRW, Declarations.eBundeslaender.RHEINLANDPFALZ, Declarations.eBundeslaender.SCHLESWIG, Declarations.eBundeslaender.BRANDENBURG, Declarations.eBundeslaender.Sachsen
                             If Not WSR.IntVal(.Data(3).Result) > 0 Then
                                 Cancel = True
                                 Msg = "Sie müssen eine Bemessungsgrenze angeben"

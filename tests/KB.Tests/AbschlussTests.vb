@@ -14,6 +14,8 @@ Public Class AbschlussTests
     Public Sub Monatsabschluss_82101()
         Dim Datum As String = Allgemein.GVDatum
         Allgemein.GVDatum = "15.11." & Right(Datum, 4)
+        ' The shares stored by other closings under NRW's key leave: the defaults apply.
+        clsRtm.RegLoeschen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID & "\MonatsabschlussNRW")
         Try
             Dim Gebuehren As Double, Ueberweisung As String() = Nothing
             Dim Zusammenfassung As String = Abschluss(82101, 11, Gebuehren, Ueberweisung)
@@ -100,7 +102,7 @@ Public Class AbschlussTests
 
     <Fact>
     Public Sub Monatsabschluss_Niedersachsen_82101()
-        ' Niedersachsen's page: limit and share, the excess and its share (fields 3 to 6 only).
+        ' Niedersachsen's page: limit and share, the excess and its share (fields 3 to 6 only), offered again at the next closing.
         Dim G As Double, Vorschau As List(Of String) = Nothing
         Dim Zusammenfassung As String = Frueh(2, Declarations.eBundeslaender.NIEDERSACHSEN, G, Vorschau, {"10", "60", "10", "40"})
         ' 60 % up to the limit of 10, 40 % on the excess.
@@ -108,6 +110,7 @@ Public Class AbschlussTests
         Assert.Contains("Errechnete Vergütung: " & clsRtm.WSStr(V, 2) & " €", Zusammenfassung)
         Assert.Contains("Vergütung: " & clsRtm.WSStr(V, 2), Vorschau)
         Assert.Contains("Abzuliefern: " & clsRtm.WSStr(G - V, 2), Vorschau)
+        Frueh(3, Declarations.eBundeslaender.NIEDERSACHSEN, G, Vorschau, Nothing, Sub(A) Assert.Equal({"10,00", "60,00", "10,00", "40,00"}, {A.Text(3), A.Text(4), A.Text(5), A.Text(6)}))
     End Sub
 
     <Fact>
@@ -132,9 +135,46 @@ Public Class AbschlussTests
         Frueh(2, Declarations.eBundeslaender.THUERINGEN, G, Vorschau, Nothing, Sub(A) Assert.Equal({"10,00", "20,00", "50,00"}, {A.Text(3), A.Text(5), A.Text(6)}))
     End Sub
 
+    <Fact>
+    Public Sub Monatsabschluss_Saarland_82101()
+        ' Saarland's share typed on page 1 reaches the calculation and is offered again at the next closing.
+        Dim G As Double, Vorschau As List(Of String) = Nothing
+        Dim Zusammenfassung As String = Frueh(3, Declarations.eBundeslaender.SAARLAND, G, Vorschau, Nothing, Sub(A) A.Text(4) = "55")
+        Verguetung(Zusammenfassung, Vorschau, G, Math.Round(G * 0.55, 2))
+        Frueh(4, Declarations.eBundeslaender.SAARLAND, G, Vorschau, Nothing, Sub(A) Assert.Equal("55,00", A.Text(4)))
+    End Sub
+
+    <Theory, InlineData(Declarations.eBundeslaender.RHEINLANDPFALZ), InlineData(Declarations.eBundeslaender.BRANDENBURG)>
+    Public Sub Monatsabschluss_gestaffelt_82101(Land As Declarations.eBundeslaender)
+        ' An empty limit is refused on its field; the graded limits and shares and the extra Vergütung typed
+        ' reach the calculation, and the limits and shares are offered again at the next closing.
+        Dim G As Double, Vorschau As List(Of String) = Nothing, Felder As String() = {"10", "60", "20", "50", "30", "40", "30", "30"}
+        Dim Zusammenfassung As String = Frueh(3, Land, G, Vorschau, Felder,
+            Sub(A)
+                A.Text(3) = ""
+                A.Command(frmWSAssistent.WSButtons.WegKnopf).PerformClick()
+                Assert.Equal("Sie müssen eine Bemessungsgrenze angeben", A.Controls.Find("lblHilfe", True).Single.Text)
+                Assert.Same(A.Data(3).Ctrl, A.ActiveControl)
+                A.Text(2) = "10"
+            End Sub)
+        Verguetung(Zusammenfassung, Vorschau, G, Math.Round(6 + 5 + 4 + (G - 30) * 0.3, 2))
+        Assert.Contains("Zusätzl. Vergütung (§§ 4 Abs. 1 o. Abs. 3, § 5 GVVergVO): 10,00 €", Zusammenfassung)
+        Frueh(4, Land, G, Vorschau, Nothing, Sub(A) Assert.Equal(Felder.Select(Function(F) F & ",00"), Enumerable.Range(3, 8).Select(Function(i) A.Text(i))))
+    End Sub
+
+    ''' <summary>The summary, GV 5 and the Schlusszusammenstellung (its bare figures) carry the Vergütung V of the fees G and the rest to deliver.</summary>
+    Private Shared Sub Verguetung(Zusammenfassung As String, Vorschau As List(Of String), G As Double, V As Double)
+        Assert.Contains("Errechnete Vergütung: " & clsRtm.WSStr(V, 2) & " €", Zusammenfassung)
+        Assert.Contains("Abzuliefernde Gebühren: " & clsRtm.WSStr(G - V, 2) & " €", Zusammenfassung)
+        Assert.Contains("Vergütung: " & clsRtm.WSStr(V, 2), Vorschau)
+        Assert.Contains("Abzuliefern: " & clsRtm.WSStr(G - V, 2), Vorschau)
+        Assert.Contains(clsRtm.WSStr(V, 2), Vorschau)
+        Assert.Contains(clsRtm.WSStr(G - V, 2), Vorschau)
+    End Sub
+
     ''' <summary>
     ''' Closes an early month (no other test closes one before it) under Land with page 1's fields 3 ff. typed;
-    ''' the closing leaves again afterwards. Vorschau: the lines of the month's GV 5, or else of the summary.
+    ''' the closing leaves again afterwards. Vorschau: the lines of the month's GV 5 and of its Schlusszusammenstellung.
     ''' </summary>
     Private Function Frueh(Monat As Integer, Land As Declarations.eBundeslaender, ByRef G As Double, ByRef Vorschau As List(Of String), Felder As String(), Optional Pruefe As Action(Of frmWSAssistent) = Nothing) As String
         Dim Datum As String = Allgemein.GVDatum, Jahr As String = Right(Datum, 4)
@@ -149,8 +189,7 @@ Public Class AbschlussTests
                         A.Text(3 + i) = Felder(i)
                     Next
                 End Sub)
-            Dim Monatsabschluss As String = "Monatsabschluss " & Format(Monat, "00") & "." & Jahr
-            Vorschau = If(Seiten.ContainsKey(Monatsabschluss), Seiten(Monatsabschluss), Seiten("Schlusszusammenstellung " & clsCommon.MonthName(Monat, False) & " " & Jahr))
+            Vorschau = Seiten.Where(Function(S) S.Key = "Monatsabschluss " & Format(Monat, "00") & "." & Jahr OrElse S.Key = "Schlusszusammenstellung " & clsCommon.MonthName(Monat, False) & " " & Jahr).SelectMany(Function(S) S.Value).ToList
             Return Zusammenfassung
         Finally
             ' The year's shares go by all closings of the year: this one leaves again.
