@@ -414,7 +414,7 @@ Partial Public Class frmList
     ''' <param name="Col">Spalte</param>
     ''' <value>"Zeilentext"</value>
     ''' <returns>"Zeilentext"</returns>
-    ''' <remarks>Zeile/Spalte beginnen bei 1</remarks>
+    ''' <remarks>Zeile beginnt bei 0, Spalte bei 1</remarks>
     Public Property CellText(ByVal Row As Integer, ByVal Col As Integer) As String
         Get
             Dim RetVal As String = String.Empty
@@ -449,7 +449,7 @@ Partial Public Class frmList
                 If Col < 1 Or Col > .Columns.Count Then
                     clsRtm.WSMsgBox("Ungültige Spalte " & Col, "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information)
                 Else
-                    If Row < 1 Or Row > .Items.Count Then
+                    If Row < 0 Or Row >= .Items.Count Then
                         clsRtm.WSMsgBox("Ungültige Zeile " & Row, "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information)
                     Else
                         If Col = 1 Then

@@ -441,7 +441,7 @@ Partial Public Class clsZahlungsverkehr
                         Else
                             I = 2
                         End If
-                        For Zeile = 1 To Span
+                        For Zeile = 0 To Span - 1
                             Gefunden = (MachDRNr6st(.CellText(Zeile, I), False) = DRNr)
                             If Gefunden Then
                                 If mListenTyp = eZahlVerkTyp.zLastSchrift Then

@@ -493,10 +493,10 @@ Partial Public Class clsZahlungsverkehr
                   If mListenTyp = eZahlVerkTyp.zLastSchrift Then
                     If Len(mReferenzID) > 0 Then
                       Zeile += 4
-                      ' Errors are suppressed, so a row with no matching entry at Art - 1 prints
-                      ' no mandate ID.
+                      ' Errors are suppressed, so a row with no matching entry at Art prints no
+                      ' mandate ID.
                       On Error Resume Next
-                      .mmExt(Zeile, 63, "MandantID:" & mSEPALastschriften(Art - 1).MandantenID, 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, 42)
+                      .mmExt(Zeile, 63, "MandantID:" & mSEPALastschriften(Art).MandantenID, 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, 42)
                       On Error GoTo 0
                       ' The reference ID is suffixed with the row index to make it unique per row.
                       .mmExt(Zeile, 108, "ID: " & mReferenzID & CStr(Art), 6, Druck.eWSDruckKonstantenVB6.wsNormal, 0, SPALTE2)

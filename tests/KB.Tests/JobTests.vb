@@ -420,8 +420,11 @@ Public Class JobTests
     <Fact>
     Public Sub Zahlungsverkehr_SEPAUeberweisung_92500()
         Dim Ziel As String = D.SEPAEinrichten()
+        Dim Akte As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Erika Musterfrau", "Hohe Straße 12", "50667 Köln")
+        Akte.KostenSchuldner = New ZahlungswegAdresse With {.Name1 = "Erika Musterfrau", .Strasse = "Hohe Straße 12", .PLZOrt = "50667 Köln"}
+        Assert.True(Akte.Schreiben())
         Dim Vorher As Integer = Allgemein.Ueberweisungen.Count, Seit As Date = Now, Liste As Integer = Allgemein.KB2.ListNrUeberweisungen
-        Allgemein.Ueberweisungen.Add({Nothing, "Erika Musterfrau", "", "Hohe Straße 12", "50667 Köln", "DR II 12/26", "AT611904300234573201", "Bank Austria", "BKAUATWWXXX", Nothing, "80,00", "Auszahlung 12/26"}, True)
+        Allgemein.Ueberweisungen.Add({Akte.DRNr, "Erika Musterfrau", "", "Hohe Straße 12", "50667 Köln", "DR II 12/26", "AT611904300234573201", "Bank Austria", "BKAUATWWXXX", Nothing, "80,00", "Auszahlung 12/26"}, True)
         Allgemein.Ueberweisungen.Add({Nothing, "Max Mustermann", "", "Schildergasse 5", "50667 Köln", "DR II 13/26", "NL91ABNA0417164300", "ABN AMRO", "ABNANL2AXXX", Nothing, "40,50", "Auszahlung 13/26"}, True)
         ' A German IBAN with the BIC of its bank (bank directory): not flagged, so no question stops the run.
         Allgemein.Ueberweisungen.Add({Nothing, "Karl Konto", "", "Ringstraße 9", "50667 Köln", "DR II 15/26", "DE89370400440532013000", "Commerzbank", "COBADEFFXXX", Nothing, "20,00", "Auszahlung 15/26"}, True)
@@ -431,6 +434,14 @@ Public Class JobTests
                 B.Starte(92500)
                 Dim L As frmList = B.Fenster(Of frmList)()
                 Assert.Equal(Anzahl, L.AnzahlEintraege)
+                ' A new transfer for a file already in the list: the duplicate check reads the list's rows.
+                B.Dialoge("frmSelectBox") = Sub(S) CType(S, frmSelectBox).PerformButtonClick(0)     ' the file's payee as offered
+                L.PerformButtonClick(5)                         ' Neu
+                Dim M As frmIOM = B.Fenster(Of frmIOM)()
+                M.IO(1).Text = Akte.DRNr
+                Verlasse(M.IO(1), "OnLostFocus")
+                M.PerformButtonClick(1)                         ' Abbrechen
+                B.Warte()
                 L.PerformButtonClick(2)                         ' Ausgabe
                 B.Warte(800)
                 B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Konto und Speicherort
@@ -462,7 +473,7 @@ Public Class JobTests
                 Assert.StartsWith("nächste Überweisung in Liste-Nr. " & (Liste + 1) & ",", B.Feld(Of Label)(B.Fenster(Of frmKB2)(), "lblUebListe").Text)
             End Sub)
         Seit = Now
-        Allgemein.Ueberweisungen.Add({Nothing, "Lena Zweitliste", "", "Domkloster 4", "50667 Köln", "DR II 16/26", "DE89370400440532013000", "Commerzbank", "COBADEFFXXX", Nothing, "15,00", "Auszahlung 16/26"}, True)
+        Allgemein.Ueberweisungen.Add({Akte.DRNr, "Lena Zweitliste", "", "Domkloster 4", "50667 Köln", "DR II 16/26", "DE89370400440532013000", "Commerzbank", "COBADEFFXXX", Nothing, "15,00", "Auszahlung 16/26"}, True)
         Anzahl = 1
         Bedienung.ImUI(Ausgabe)
         Assert.Matches("Liste: " & (Liste + 1) & "\s+Seite 1 von 1", RegelTests.Gedruckt("Lena Zweitliste", Seit))
@@ -473,19 +484,34 @@ Public Class JobTests
     <Fact>
     Public Sub Zahlungsverkehr_SEPALastschrift_92500()
         ' Two direct-debit lists, the second after the list number is read again from its file (after 5 seconds):
-        ' the second is printed as the next list and has a SEPA file of its own.
+        ' the second is printed as the next list and has a SEPA file of its own. The first has two rows, each
+        ' printed with its own mandate ID.
         Dim Ziel As String = D.SEPAEinrichten(), Liste As Integer = Allgemein.KB2.ListNrLastschriften
+        Dim Akte As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Egon Erstlast", "Ring 1", "50667 Köln")
+        Akte.KostenSchuldner = New ZahlungswegAdresse With {.Name1 = "Egon Erstlast", .Strasse = "Ring 1", .PLZOrt = "50667 Köln"}
+        Assert.True(Akte.Schreiben())
         Allgemein.Anwender.GlaeubigerID = "DE98ZZZ09999999999"
         Allgemein.Anwender.Commit()
         Allgemein.Options.Zahlungsverkehr.Speicherort(False) = Ziel
-        For Each Name As String In {"Egon Erstlast", "Zora Zweitlast"}
+        For Each Namen As String() In {New String() {"Egon Erstlast", "Anna Andere"}, New String() {"Zora Zweitlast"}}
             Dim Seit As Date = Now
-            Allgemein.Lastschriften.Add({"2", "000126", Name, "", "Ring 1", "50667 Köln", "Az 1", "DE89370400440532013000", "Commerzbank", "COBADEFFXXX", "25,00", "", "", "", "", "", "", "Einzug", "", "2", "", ""}, True)
+            For Each Name As String In Namen
+                Allgemein.Lastschriften.Add({"2", Akte.DRNr, Name, "", "Ring 1", "50667 Köln", "Az 1", "DE89370400440532013000", "Commerzbank", "COBADEFFXXX", "25,00", "", "", "", "", "", "", "Einzug", "", "2", "", ""}, True)
+            Next
             Bedienung.ImUI(
                 Sub(B)
                     B.Starte(92500)
                     Dim L As frmList = B.Fenster(Of frmList)()
                     L.SetTab(1)                                 ' Lastschriften
+                    B.Warte()
+                    ' A new direct debit for a file (register 2) already in the list: the duplicate check reads the list's rows.
+                    B.Dialoge("frmSelectBox") = Sub(S) CType(S, frmSelectBox).PerformButtonClick(0)     ' the file's payer as offered
+                    L.PerformButtonClick(5)                     ' Neu
+                    Dim M As frmIOM = B.Fenster(Of frmIOM)()
+                    M.IO(1).Text = "2"
+                    M.IO(2).Text = Akte.DRNr
+                    Verlasse(M.IO(2), "OnLostFocus")
+                    M.PerformButtonClick(1)                     ' Abbrechen
                     B.Warte()
                     L.PerformButtonClick(2)                     ' Ausgabe
                     B.Warte(800)
@@ -497,7 +523,11 @@ Public Class JobTests
                     B.Warte(500)
                     Assert.Empty(B.Meldungen)
                 End Sub)
-            Assert.Matches("Liste: " & Liste & "\s", RegelTests.Gedruckt(Name, Seit))
+            Dim Text As String = RegelTests.Gedruckt(Namen(0), Seit)
+            Assert.Matches("Liste: " & Liste & "\s", Text)
+            For Each Name As String In Namen                    ' its name, its number and amount, its mandate ID
+                Assert.Matches(Name & ".*\n.*\n\s*MandantID:REF-Az 1/" & Name & "\s", Text)
+            Next
             Liste += 1
             Threading.Thread.Sleep(5500)
         Next
@@ -574,9 +604,9 @@ Public Class JobTests
             End Sub)
     End Sub
 
-    ''' <summary>Leaves a field, as the focus moving on does (its Leave handler).</summary>
-    Private Shared Sub Verlasse(C As Control)
-        GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C, {EventArgs.Empty})
+    ''' <summary>Leaves a field, as the focus moving on does (its Leave handler, or another such as OnLostFocus).</summary>
+    Private Shared Sub Verlasse(C As Control, Optional Ereignis As String = "OnLeave")
+        GetType(Control).GetMethod(Ereignis, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C, {EventArgs.Empty})
     End Sub
 
     ''' <summary>Clicks a control (its Click event).</summary>
