@@ -701,7 +701,7 @@ Partial Public Class frmList
     ''' <param name="Daten">Daten</param>
     Public Sub UpdateRow(ByVal Index As Integer, ByRef Daten() As String)
 
-        ' Index is clamped to 1..Count, and Daten(0) becomes the item text. Only min(columns - 1,
+        ' Index is clamped to 0..Count, and Daten(0) becomes the item text. Only min(columns - 1,
         ' UBound(Daten)) further values are copied. For example, 4 columns and 2 values update the
         ' text and subitem 1, and the rest stay unchanged.
         If clsRtm.IsBound(Daten) Then
@@ -709,8 +709,8 @@ Partial Public Class frmList
             Dim UB As Integer
 
             With Me.lstView
-                If Index <= 0 Then
-                    Index = 1
+                If Index < 0 Then
+                    Index = 0
                 ElseIf Index > .Items.Count Then
                     Index = .Items.Count
                 End If

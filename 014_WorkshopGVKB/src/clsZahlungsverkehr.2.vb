@@ -584,11 +584,16 @@ Partial Public Class clsZahlungsverkehr
                 Daten = frmZahlVerk.GibDatensatz(frmZahlVerk.Row())
 
                 ' Without a selected record, an empty record of the right size is built: 22 fields
-                ' for direct debits, 17 for open items and 12 for transfers.
+                ' for direct debits, 19 for cheques, 16 for the other lists with a register, 17 for
+                ' open items and 12 for transfers (the lists with a register add their sum).
                 If Not IsBound(Daten) Then
                     Select Case mListenTyp
                         Case eZahlVerkTyp.zLastSchrift
                             ReDim Daten(21)
+                        Case eZahlVerkTyp.zScheckEinreicher
+                            ReDim Daten(18)
+                        Case eZahlVerkTyp.zNachNahmen, eZahlVerkTyp.zZahlschein, eZahlVerkTyp.zBotenListe
+                            ReDim Daten(15)
                         Case eZahlVerkTyp.zOffenePosten
                             ReDim Daten(16)
                         Case eZahlVerkTyp.zUeberweisung

@@ -116,7 +116,10 @@ Partial Public Class clsZahlungsverkehr
 
                 With Feld
 
-                    If Not Dritte AndAlso i = 0 Then Satz(i) = mRegister
+                    ' Field 1 shows the register: a new record has it from ShowMask, a row of the list as
+                    ' tally marks ("II" is 2). mRegister is no source here, as showing the mask reads it
+                    ' from the still empty field 1.
+                    If Not Dritte AndAlso i = 0 AndAlso Not mNeu Then Satz(i) = CStr(Len(Satz(i)))
 
                     If IsBound(mSperre) AndAlso mListenTyp <> eZahlVerkTyp.zUeberweisung AndAlso mListenTyp <> eZahlVerkTyp.zOffenePosten Then
                         '            Steuerung des Tabstops, sperren von Feldern

@@ -525,8 +525,9 @@ Partial Public Class clsZahlungsverkehr
                 VonFeld = 4
                 BisFeld = 9
         End Select
-        ' Each list type has its own range of amount fields that are summed after every change.
-        If VonFeld > 0 Then BerechneSumme(VonFeld, BisFeld)
+        ' Each list type has its own range of amount fields that are summed after every change, once
+        ' the mask has built them (it raises Change while it builds its fields).
+        If VonFeld > 0 AndAlso frmEingabe.IOM.IO(BisFeld) IsNot Nothing Then BerechneSumme(VonFeld, BisFeld)
         VonFeld = 0
         Select Case mListenTyp
             Case eZahlVerkTyp.zUeberweisung

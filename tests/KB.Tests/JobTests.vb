@@ -475,6 +475,7 @@ Public Class JobTests
         ' Two direct-debit lists, the second after the list number is read again from its file (after 5 seconds):
         ' the second is printed as the next list and has a SEPA file of its own.
         Dim Ziel As String = D.SEPAEinrichten(), Liste As Integer = Allgemein.KB2.ListNrLastschriften
+        Dim Dateien As Integer = Directory.GetFiles(Ziel, "SEPA_L_*.xml").Length
         Allgemein.Anwender.GlaeubigerID = "DE98ZZZ09999999999"
         Allgemein.Anwender.Commit()
         Allgemein.Options.Zahlungsverkehr.Speicherort(False) = Ziel
@@ -501,7 +502,64 @@ Public Class JobTests
             Liste += 1
             Threading.Thread.Sleep(5500)
         Next
-        Assert.Equal(2, Directory.GetFiles(Ziel, "SEPA_L_*.xml").Length)
+        Assert.Equal(Dateien + 2, Directory.GetFiles(Ziel, "SEPA_L_*.xml").Length)
+    End Sub
+
+    <Fact>
+    Public Sub Zahlungsverkehr_Erfassen_92500()
+        ' Neu opens the entry form on each tab that has one, with the register (building the form summed amount
+        ' fields not built yet and hung; the lists without an empty record opened none). Two direct debits typed in,
+        ' the first changed by Bearbeiten, stand in the list, the print and the SEPA file.
+        Dim Ziel As String = D.SEPAEinrichten(), Seit As Date = Now, Zeilen As New List(Of String)
+        Allgemein.Anwender.GlaeubigerID = "DE98ZZZ09999999999"
+        Allgemein.Anwender.Commit()
+        Allgemein.Options.Zahlungsverkehr.Speicherort(False) = Ziel
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92500)
+                Dim L As frmList = B.Fenster(Of frmList)(), F As frmIOM = Nothing
+                For Each Tab As Integer In {2, 3, 4, 5, 6, 1}   ' Nachnahmen … Offene Posten, then Lastschriften
+                    L.SetTab(Tab)
+                    B.Warte()
+                    L.PerformButtonClick(5)                     ' Neu
+                    F = B.Fenster(Of frmIOM)()
+                    Assert.Equal(If(Tab = 6, "", "2"), F.IO(1).Text)
+                    If Tab > 1 Then B.Befehl(F, 1)
+                Next
+                For Each Satz In {({"Egon Erfasst", "25,00", ""}), ({"Zora Erfasst", "12,50", "2,50"})}
+                    For Each Feld In {(2, "126"), (3, Satz(0)), (8, "DE89370400440532013000"), (9, "Commerzbank"), (10, "COBADEFFXXX"), (11, Satz(1)), (12, Satz(2))}
+                        F.IO(Feld.Item1).Text = Feld.Item2
+                    Next
+                    B.Befehl(F, 0)                              ' OK: the mandate date is asked for,
+                    F.IO(19).Text = "01.01.26"
+                    B.Befehl(F, 0)                              ' then the sequence type
+                    F.IO(20).Text = "2"
+                    B.Befehl(F, 0)
+                Next
+                B.Befehl(F, 1)
+                Assert.Contains(B.Meldungen, Function(M) M.Contains("Datum der Einzugsermächtigung"))
+                Assert.Contains(B.Meldungen, Function(M) M.Contains("Typ der Lastschrift"))
+                L.SelectListItem(0)
+                L.PerformButtonClick(6)                         ' Bearbeiten
+                F = B.Fenster(Of frmIOM)()
+                F.IO(11).Text = "30,00"
+                B.Befehl(F, 0)
+                For Z As Integer = 0 To L.AnzahlEintraege - 1
+                    Dim Satz As String() = L.GibDatensatz(Z)
+                    Zeilen.Add(Satz(2) & " " & Satz(10) & " " & Satz(UBound(Satz)))
+                Next
+                L.PerformButtonClick(2)                         ' Ausgabe
+                B.Warte(800)
+                For i As Integer = 1 To 3                       ' Konto und Speicherort, Drucker, Datei erstellen
+                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                Next
+                B.Warte(1000)
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+            End Sub)
+        Assert.Equal({"Egon Erfasst 30,00 30,00", "Zora Erfasst 12,50 15,00"}, Zeilen)
+        Assert.Matches("(?s)Egon Erfasst.*30,00.*Zora Erfasst.*15,00.*45,00", RegelTests.Gedruckt("Zora Erfasst", Seit))
+        Dim X As XDocument = XDocument.Load(Directory.GetFiles(Ziel, "SEPA_L_*.xml").OrderBy(Function(P) File.GetLastWriteTime(P)).Last)
+        Assert.Equal({"30", "15"}, X.Descendants.Where(Function(E) E.Name.LocalName = "InstdAmt").Select(Function(E) E.Value))
     End Sub
 
     <Fact>
