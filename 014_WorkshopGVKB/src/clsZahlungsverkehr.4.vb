@@ -467,7 +467,7 @@ Fehler:
         With frmZahlVerk
 
             Z = .GridRows
-            For Zeile = 1 To Z 'alle Zeilen abgrasen
+            For Zeile = 0 To Z - 1 'alle Zeilen abgrasen
 
                 DRS = .GibDatensatz(Zeile)
 

@@ -392,13 +392,13 @@ Partial Public Class clsZahlungsverkehr
                 ReDim Daten(Stellen, AnzeigeFelder)
                 For I = 0 To Stellen
                     Satz = .GibDatensatz(I)
+                    DS = True
                     Select Case mListenTyp
                         Case eZahlVerkTyp.zUeberweisung
                             DS = CheckDSUeberweisung(Satz, Msg)
                         Case eZahlVerkTyp.zLastSchrift
                             DS = CheckDSLast(Satz, Msg)
-                        ' List types without a check keep DS from the previous row, and DS starts
-                        ' as False.
+                        ' List types without a check take each row as it stands.
                         Case eZahlVerkTyp.zBotenListe
                         Case eZahlVerkTyp.zScheckEinreicher
                         Case eZahlVerkTyp.zOffenePosten

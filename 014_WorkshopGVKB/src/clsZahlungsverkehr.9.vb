@@ -113,14 +113,14 @@ Partial Public Class clsZahlungsverkehr
                     ReadBotenListen(True, False, False)
                     ReadBotenListen(False, True, False)
                     ' ReadOffene works on the current list type and BelegTabelle, so both are
-                    ' switched to open items for the call. Only the list type is restored;
-                    ' BelegTabelle still points to the open items afterwards.
-                    Dim AlterTyp As eZahlVerkTyp = mListenTyp
+                    ' switched to open items for the call and restored after it.
+                    Dim AlterTyp As eZahlVerkTyp = mListenTyp, AlteTabelle As DatenTab = BelegTabelle
                     mListenTyp = eZahlVerkTyp.zOffenePosten
                     BelegTabelle = Nothing
                     BelegTabelle = Allgemein.OffenePosten
                     ReadOffene(False)
                     mListenTyp = AlterTyp
+                    BelegTabelle = AlteTabelle
                     ReadScheckEinreicher(False)
                     If InsertDataToGrid Then
                         With frmZahlVerk

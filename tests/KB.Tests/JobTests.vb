@@ -593,6 +593,63 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Zahlungsverkehr_Ausgabe_92500()
+        ' On Nachnahmen, Zahlscheine, Scheckeinreicher, Botenliste and Offene Posten (92500) an empty entry is
+        ' refused, two are typed in and the first is changed by Bearbeiten; Ausgabe runs through the wizard
+        ' (the first four lists read their rows from 1 and took every row as faulty; the sums left their table
+        ' on the open items, whose rows then overwrote the list shown) and empties the first four, cash on
+        ' delivery and payslips going to the open items, which print with all six.
+        Dim Marke As String = "Ausgabe" & Format(Now, "HHmmssfff"), Seit As Date = Now
+        Dim Akte As DRAkte = D.NeueAkte("Rhenag AG", "Ida " & Marke, "Venloer Straße 9", "50672 Köln")
+        Akte.KostenSchuldner = New ZahlungswegAdresse With {.Name1 = "Rhenag AG", .Strasse = "Bayenthalgürtel 9", .PLZOrt = "50968 Köln"}
+        Assert.True(Akte.Schreiben())
+        GC.Collect() : GC.WaitForPendingFinalizers()
+        Bedienung.ImUI(
+            Sub(B)
+                B.Dialoge("frmSelectBox") = Sub(S) CType(S, frmSelectBox).PerformButtonClick(0)     ' the file's payer as offered
+                B.Starte(92500)
+                Dim L As frmList = B.Fenster(Of frmList)()
+                For Each Tab As Integer In {2, 3, 4, 5, 6}
+                    Dim Betrag As Integer = If(Tab = 6, 4, 8)
+                    L.SetTab(Tab)
+                    B.Warte()
+                    L.PerformButtonClick(5)                     ' Neu
+                    Dim F As frmIOM = B.Fenster(Of frmIOM)()
+                    B.Meldungen.Clear()
+                    B.Befehl(F, 0)
+                    Assert.Single(B.Meldungen)
+                    For Each Wert In {"25,00", "12,50"}
+                        For Each Feld In {(If(Tab = 6, 1, 2), Akte.DRNr), (If(Tab = 6, 12, 3), "Ida " & Marke), (Betrag, Wert), (15, "123456"), (16, "DE89370400440532013000"), (17, "Commerzbank"), (18, "COBADEFFXXX")}
+                            If Feld.Item1 < 15 OrElse Tab = 4 Then F.IO(Feld.Item1).Text = Feld.Item2
+                        Next
+                        B.Befehl(F, 0)
+                    Next
+                    B.Befehl(F, 1)
+                    L.SelectListItem(Enumerable.Range(0, L.AnzahlEintraege).First(Function(Z) L.GibDatensatz(Z).Contains("25,00")))
+                    L.PerformButtonClick(6)                     ' Bearbeiten
+                    F = B.Fenster(Of frmIOM)()
+                    F.IO(Betrag).Text = "30,00"
+                    B.Befehl(F, 0)
+                    L.PerformButtonClick(2)                     ' Ausgabe
+                    B.Warte(800)
+                    Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    Do While A IsNot Nothing
+                        For i As Integer = 1 To A.Elemente         ' the first form of cash on delivery
+                            If A.Data(i).TypeOfControl = Declarations.assControlType.eComboBox AndAlso CType(A.Data(i).Ctrl, ComboBox).SelectedIndex < 0 Then CType(A.Data(i).Ctrl, ComboBox).SelectedIndex = 0
+                        Next
+                        B.Klick(If(A.PageNr = A.AnzahlSchritte, frmWSAssistent.WSButtons.ReadyButton, frmWSAssistent.WSButtons.WegKnopf))
+                        A = B.Fenster(Of frmWSAssistent)()
+                    Loop
+                    Assert.Single(B.Meldungen)
+                    If Tab < 6 Then Assert.Equal(0, L.AnzahlEintraege)
+                Next
+            End Sub)
+        GC.Collect() : GC.WaitForPendingFinalizers()
+        Dim Zeilen = RegelTests.Gedruckt(Marke, Seit).Split(ChrW(10)).Where(Function(Z) Z.Contains(Marke)).Select(Function(Z) Z.Trim.Split(" "c).Last)
+        Assert.Equal({"12,50", "12,50", "12,50", "30,00", "30,00", "30,00"}, Zeilen.OrderBy(Function(Z) Z))
+    End Sub
+
+    <Fact>
     Public Sub Quotelung_92105()
         Dim Erste As DRAkte = D.NeueAkte("Autohaus Rhein GmbH", "Bernd Quote", "Deutzer Freiheit 3", "50679 Köln")
         Dim Zweite As DRAkte = D.NeueAkte("Möbel Hansen KG", "Bernd Quote", "Deutzer Freiheit 3", "50679 Köln")
