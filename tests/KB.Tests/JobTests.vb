@@ -541,6 +541,9 @@ Public Class JobTests
         ' fields not built yet and hung; the lists without an empty record opened none). Two direct debits typed in,
         ' the first changed by Bearbeiten, stand in the list, the print and the SEPA file.
         Dim Ziel As String = D.SEPAEinrichten(), Seit As Date = Now, Zeilen As New List(Of String)
+        Dim Akte As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Egon Erfasst", "Ring 1", "50667 Köln")
+        Akte.KostenSchuldner = New ZahlungswegAdresse With {.Name1 = "Egon Erfasst", .Strasse = "Ring 1", .PLZOrt = "50667 Köln"}
+        Assert.True(Akte.Schreiben())
         Allgemein.Anwender.GlaeubigerID = "DE98ZZZ09999999999"
         Allgemein.Anwender.Commit()
         Allgemein.Options.Zahlungsverkehr.Speicherort(False) = Ziel
@@ -556,8 +559,11 @@ Public Class JobTests
                     Assert.Equal(If(Tab = 6, "", "2"), F.IO(1).Text)
                     If Tab > 1 Then B.Befehl(F, 1)
                 Next
+                B.Dialoge("frmSelectBox") = Sub(S) CType(S, frmSelectBox).PerformButtonClick(0)     ' the file's payer as offered
                 For Each Satz In {({"Egon Erfasst", "25,00", ""}), ({"Zora Erfasst", "12,50", "2,50"})}
-                    For Each Feld In {(2, "126"), (3, Satz(0)), (8, "DE89370400440532013000"), (9, "Commerzbank"), (10, "COBADEFFXXX"), (11, Satz(1)), (12, Satz(2))}
+                    F.IO(2).Text = Akte.DRNr
+                    Verlasse(F.IO(2), "OnLostFocus")            ' the file's data fill the entry
+                    For Each Feld In {(3, Satz(0)), (8, "DE89370400440532013000"), (9, "Commerzbank"), (10, "COBADEFFXXX"), (11, Satz(1)), (12, Satz(2))}
                         F.IO(Feld.Item1).Text = Feld.Item2
                     Next
                     B.Befehl(F, 0)                              ' OK: the mandate date is asked for,
