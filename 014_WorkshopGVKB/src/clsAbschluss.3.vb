@@ -101,7 +101,8 @@ Partial Public Class clsAbschluss
             mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Prozentsatz4"))
             mTeilzeit = IntVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "Teilzeit")) <> 0
             mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEY, "ReduzierteArbeitszeit")
-         Case eBundeslaender.Bremen, eBundeslaender.Niedersachsen, eBundeslaender.NRW
+         Case eBundeslaender.Bremen, eBundeslaender.Niedersachsen, eBundeslaender.NRW, eBundeslaender.RheinlandPfalz
+            ' Rhineland-Palatinate's values are stored with those of North Rhine-Westphalia.
             mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Bemessungsgrenze"))
             mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Mehrbetrag1"))
             mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Mehrbetrag2"))
@@ -119,8 +120,8 @@ Partial Public Class clsAbschluss
                mBegrenztDienstfaehig = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "BegrenztDienstfaehig")) <> 0
                mReduzierteDienstzeit = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "ReduzierteDienstzeit")
             End If
-            ' mNRWNDS is set only in this branch.
-            mNRWNDS = True
+            ' mNRWNDS is set only in this branch, and not for Rhineland-Palatinate.
+            If Allgemein.Schalter.Bundesland <> eBundeslaender.RheinlandPfalz Then mNRWNDS = True
          Case eBundeslaender.SCHLESWIG
             mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYSH, "Bemessungsgrenze"))
             mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_LOCAL_MACHINE, REGKEYSH, "Mehrbetrag1"))
@@ -143,18 +144,6 @@ Partial Public Class clsAbschluss
             mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Prozentsatz4"))
             mTeilzeit = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Teilzeit")) <> 0
             mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "ReduzierteArbeitszeit")
-         Case eBundeslaender.RheinlandPfalz
-            ' Rhineland-Palatinate's values are stored with those of North Rhine-Westphalia.
-            mBemessungsgrenze = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Bemessungsgrenze"))
-            mMehrbetrag1 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Mehrbetrag1"))
-            mMehrbetrag2 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Mehrbetrag2"))
-            mMehrbetrag3 = mMehrbetrag2
-            mProzentsatz1 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz1"))
-            mProzentsatz2 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz2"))
-            mProzentsatz3 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz3"))
-            mProzentsatz4 = WSVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Prozentsatz4"))
-            mTeilzeit = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "Teilzeit")) <> 0
-            mReduzierteArbeitszeit = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYNRW, "ReduzierteArbeitszeit")
       End Select
       ' Hessen and Baden-Württemberg read the court districts; page 1 lists them under Baden-Württemberg.
       If Allgemein.Schalter.Bundesland = eBundeslaender.Hessen Or Allgemein.Schalter.Bundesland = eBundeslaender.BADENW Then
