@@ -21,13 +21,17 @@ Public Class Datenbereich
         Allgemein.GVDatum = clsCommon.DA8                  ' as the logon sets it (Anwendung.App_Init)
     End Sub
 
-    ''' <summary>A DR-II case file with creditor and debtor (of this year or JahreZurueck before), written to the register as the jobs read it.</summary>
-    Public Function NeueAkte(Glaeubiger As String, Schuldner As String, Strasse As String, PLZOrt As String, Optional JahreZurueck As Integer = 0) As DRAkte
+    ''' <summary>
+    ''' A DR-II case file with creditor and debtor (of this year or JahreZurueck before), written to the register as the
+    ''' jobs read it; MitKostenschuldner makes the debtor its cost debtor too, whom the payment lists offer as payee.
+    ''' </summary>
+    Public Function NeueAkte(Glaeubiger As String, Schuldner As String, Strasse As String, PLZOrt As String, Optional JahreZurueck As Integer = 0, Optional MitKostenschuldner As Boolean = False) As DRAkte
         Dim Jahr As String = Format(CInt(Right(Allgemein.GVDatum, 2)) - JahreZurueck, "00")
         Dim Akte As New DRAkte With {.Register = Enums.eSperren.DR2, .AuftragsEingang = Allgemein.GVDatum,
             .DRNr = Format(Allgemein.Register.LetzteAkte(Enums.eSperren.DR2, CInt(Jahr)) + 1, "0000") & Jahr}
         Akte.Glaeubiger = New clsSchuldner With {.Name1 = Glaeubiger, .Strasse = "Höherweg 100", .PLZOrt = "40233 Düsseldorf"}
         Akte.Schuldner(1) = New clsSchuldner With {.Name1 = Schuldner, .Strasse = Strasse, .PLZOrt = PLZOrt}
+        If MitKostenschuldner Then Akte.KostenSchuldner = New ZahlungswegAdresse With {.Name1 = Schuldner, .Strasse = Strasse, .PLZOrt = PLZOrt}
         Assert.True(Akte.Schreiben())
         Return Akte
     End Function

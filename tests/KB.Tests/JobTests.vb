@@ -420,9 +420,7 @@ Public Class JobTests
     <Fact>
     Public Sub Zahlungsverkehr_SEPAUeberweisung_92500()
         Dim Ziel As String = D.SEPAEinrichten()
-        Dim Akte As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Erika Musterfrau", "Hohe Straße 12", "50667 Köln")
-        Akte.KostenSchuldner = New ZahlungswegAdresse With {.Name1 = "Erika Musterfrau", .Strasse = "Hohe Straße 12", .PLZOrt = "50667 Köln"}
-        Assert.True(Akte.Schreiben())
+        Dim Akte As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Erika Musterfrau", "Hohe Straße 12", "50667 Köln", MitKostenschuldner:=True)
         Dim Vorher As Integer = Allgemein.Ueberweisungen.Count, Seit As Date = Now, Liste As Integer = Allgemein.KB2.ListNrUeberweisungen
         Allgemein.Ueberweisungen.Add({Akte.DRNr, "Erika Musterfrau", "", "Hohe Straße 12", "50667 Köln", "DR II 12/26", "AT611904300234573201", "Bank Austria", "BKAUATWWXXX", Nothing, "80,00", "Auszahlung 12/26"}, True)
         Allgemein.Ueberweisungen.Add({Nothing, "Max Mustermann", "", "Schildergasse 5", "50667 Köln", "DR II 13/26", "NL91ABNA0417164300", "ABN AMRO", "ABNANL2AXXX", Nothing, "40,50", "Auszahlung 13/26"}, True)
@@ -487,9 +485,7 @@ Public Class JobTests
         ' the second is printed as the next list and has a SEPA file of its own. The first has two rows, each
         ' printed with its own mandate ID.
         Dim Ziel As String = D.SEPAEinrichten(), Liste As Integer = Allgemein.KB2.ListNrLastschriften
-        Dim Akte As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Egon Erstlast", "Ring 1", "50667 Köln")
-        Akte.KostenSchuldner = New ZahlungswegAdresse With {.Name1 = "Egon Erstlast", .Strasse = "Ring 1", .PLZOrt = "50667 Köln"}
-        Assert.True(Akte.Schreiben())
+        Dim Akte As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Egon Erstlast", "Ring 1", "50667 Köln", MitKostenschuldner:=True)
         Dim Dateien As Integer = Directory.GetFiles(Ziel, "SEPA_L_*.xml").Length
         Allgemein.Anwender.GlaeubigerID = "DE98ZZZ09999999999"
         Allgemein.Anwender.Commit()
@@ -541,9 +537,7 @@ Public Class JobTests
         ' fields not built yet and hung; the lists without an empty record opened none). Two direct debits typed in,
         ' the first changed by Bearbeiten, stand in the list, the print and the SEPA file.
         Dim Ziel As String = D.SEPAEinrichten(), Seit As Date = Now, Zeilen As New List(Of String)
-        Dim Akte As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Egon Erfasst", "Ring 1", "50667 Köln")
-        Akte.KostenSchuldner = New ZahlungswegAdresse With {.Name1 = "Egon Erfasst", .Strasse = "Ring 1", .PLZOrt = "50667 Köln"}
-        Assert.True(Akte.Schreiben())
+        Dim Akte As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Egon Erfasst", "Ring 1", "50667 Köln", MitKostenschuldner:=True)
         Allgemein.Anwender.GlaeubigerID = "DE98ZZZ09999999999"
         Allgemein.Anwender.Commit()
         Allgemein.Options.Zahlungsverkehr.Speicherort(False) = Ziel
