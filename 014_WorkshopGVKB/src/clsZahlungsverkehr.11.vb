@@ -201,6 +201,7 @@ Partial Public Class clsZahlungsverkehr
                             ' The option is stored per list type under REGKEY\ListentypN and is
                             ' always True at this point.
                             BoolOption(REGKEY & "\Listentyp" & CStr(mListenTyp), "PDFKopie") = mPDFKopie
+                            If Page < .NextPageNr Then PrintListe(Assi)
                     End Select
                 Case eZahlVerkTyp.zOffenePosten
                     Select Case Page
@@ -253,8 +254,7 @@ Partial Public Class clsZahlungsverkehr
                             mOffsetY = .ResultValue(5)
                             mPDFKopie = True
                             BoolOption(REGKEY & "\Listentyp" & CStr(mListenTyp), "PDFKopie") = mPDFKopie
-                            If Page < .NextPageNr Then
-                            End If
+                            If Page < .NextPageNr Then PrintListe(Assi)
                     End Select
 
                 Case eZahlVerkTyp.zZahlschein
@@ -286,8 +286,7 @@ Partial Public Class clsZahlungsverkehr
                             mOffsetY = .ResultValue(3)
                             RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGZAHLSCHEIN & "\" & CStr(Zahlschein), "OffsetX", CStr(mOffsetX))
                             RegSchreiben(HKeys.HKEY_LOCAL_MACHINE, REGZAHLSCHEIN & "\" & CStr(Zahlschein), "OffsetY", CStr(mOffsetY))
-                            If Page < .NextPageNr Then
-                            End If
+                            If Page < .NextPageNr Then PrintListe(Assi)
                     End Select
             End Select
         End With

@@ -405,6 +405,73 @@ Partial Public Class clsZahlungsverkehr
         End If
     End Sub
 
+    ''' <summary>
+    ''' Prints the list of Nachnahmen, Zahlscheine, Scheckeinreicher or the Botenliste when the
+    ''' wizard leaves its printer page: each row with its DR number, name, file reference and
+    ''' amount (fields 7 to 13), then the sum and the count. Nachnahmen print it on the list
+    ''' printer; the file goes into mJobs, which a cancelled wizard deletes.
+    ''' </summary>
+    Private Sub PrintListe(OwnerObject As IWin32Window)
+        Dim Titel As String = "Botenliste", Satz() As String, Zeile, Betrag, Summe As Double
+        Dim Anzahl, i, j As Integer
+        Select Case mListenTyp
+            Case eZahlVerkTyp.zNachNahmen : Titel = "Nachnahmen"
+            Case eZahlVerkTyp.zZahlschein : Titel = "Zahlscheine"
+            Case eZahlVerkTyp.zScheckEinreicher : Titel = "Scheckeinreicher"
+        End Select
+        WSStart.ChangeMouse(True)
+        If mListenTyp = eZahlVerkTyp.zNachNahmen Then
+            mDrucker = New WSRtmNet.Druck(OwnerObject, Titel, 1, WSStart.IstIde, DruckerName2, Schacht2)
+        Else
+            mDrucker = New WSRtmNet.Druck(OwnerObject, Titel, If(mListenTyp = eZahlVerkTyp.zScheckEinreicher, AnzahlDruckeScheck, If(mListenTyp = eZahlVerkTyp.zBotenListe, AnzahlDruckeBote, 1)), WSStart.IstIde, Druckername, Schacht)
+        End If
+        With mDrucker
+            .JobName = Titel & " vom " & DateTo6(GVDatum)
+            .Copytype = WSRtmNet.Druck.eCopyTypes.CopyToPrinterAndPDF
+            .DocPath = mDocPath
+            .ApplicationName = WSStart.App.Title
+            .Author = Anwender.Name & " " & Amtsbezeichnung
+            For i = 0 To frmZahlVerk.GridRows - 1
+                Satz = frmZahlVerk.GibDatensatz(i)
+                If Not IsBound(Satz) Then Continue For
+                If Anzahl Mod 40 = 0 Then
+                    If Anzahl > 0 Then .AddPage()
+                    Zeile = 15
+                    .mm(Zeile, RandLinks, Anwender.Name, 12, 0)
+                    .mm(Zeile + 6, RandLinks, Anwender.Strasse & " * " & Anwender.PLZOrt, 10)
+                    .mm(Zeile + 12, RandLinks, Titel & " vom " & GVDatum & ", Konto " & Anwender.Konto(GewaehltesKonto) & " bei " & Anwender.Bank(GewaehltesKonto), 12)
+                    .mm(Zeile + 12, RandRechts, "Seite " & (Anzahl \ 40 + 1), 12, CType(128, Druck.eWSDruckKonstantenVB6))
+                    Zeile += 19
+                    .mm(Zeile, RandLinks, "Nr.", 8)
+                    .mm(Zeile, 20, "DR-Nr.")
+                    .mm(Zeile, 45, "Name")
+                    .mm(Zeile, 125, "AZ")
+                    .mm(Zeile, RandRechts, "Betrag", 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                    .LinieMM(Zeile + 1, RandLinks, Zeile + 1, RandRechts, 10)
+                End If
+                Betrag = 0
+                For j = 7 To 13
+                    Betrag += WSVal(Satz(j))
+                Next
+                Summe += Betrag
+                Anzahl += 1
+                Zeile += 6
+                .mm(Zeile, RandLinks, CStr(Anzahl), 8, 0)
+                .mm(Zeile, 20, "DR-" & New String("I"c, Len(Satz(0))) & " " & Satz(1))
+                .mmExt(Zeile, 45, Satz(2) & ", " & Satz(5), 8, 0, 78)
+                .mmExt(Zeile, 125, Satz(6), 8, 0, 45)
+                .mm(Zeile, RandRechts, Format$(Betrag, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+            Next
+            .LinieMM(Zeile + 1, RandLinks, Zeile + 1, RandRechts, 10)
+            Zeile += 6
+            .mm(Zeile, RandLinks, "Summe: " & Format$(Summe, "#,##0.00") & ", Anzahl: " & Anzahl, 8, 0)
+            CopyRightDruck(mDrucker, False, Zeile + 6, Nothing, False, 13)
+            .Print(-1)
+            mJobs(0) = .DocFile
+        End With
+        WSStart.ChangeMouse(False)
+    End Sub
+
     Private Sub MakeNNFiles()
         Dim Zeilen As Integer
         Dim Satz() As String

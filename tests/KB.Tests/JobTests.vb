@@ -598,7 +598,8 @@ Public Class JobTests
         ' refused, two are typed in and the first is changed by Bearbeiten; Ausgabe runs through the wizard
         ' (the first four lists read their rows from 1 and took every row as faulty; the sums left their table
         ' on the open items, whose rows then overwrote the list shown) and empties the first four, cash on
-        ' delivery and payslips going to the open items, which print with all six.
+        ' delivery and payslips going to the open items, which print with all six. The first four print their
+        ' list when the wizard leaves its printer page (nothing printed them).
         Dim Marke As String = "Ausgabe" & Format(Now, "HHmmssfff"), Seit As Date = Now
         Dim Akte As DRAkte = D.NeueAkte("Rhenag AG", "Ida " & Marke, "Venloer Straße 9", "50672 Köln")
         Akte.KostenSchuldner = New ZahlungswegAdresse With {.Name1 = "Rhenag AG", .Strasse = "Bayenthalgürtel 9", .PLZOrt = "50968 Köln"}
@@ -630,6 +631,7 @@ Public Class JobTests
                     F = B.Fenster(Of frmIOM)()
                     F.IO(Betrag).Text = "30,00"
                     B.Befehl(F, 0)
+                    Seit = Now
                     L.PerformButtonClick(2)                     ' Ausgabe
                     B.Warte(800)
                     Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
@@ -641,7 +643,11 @@ Public Class JobTests
                         A = B.Fenster(Of frmWSAssistent)()
                     Loop
                     Assert.Single(B.Meldungen)
-                    If Tab < 6 Then Assert.Equal(0, L.AnzahlEintraege)
+                    If Tab < 6 Then
+                        Assert.Equal(0, L.AnzahlEintraege)
+                        ' the list printed when the wizard left its printer page
+                        Assert.Matches("(?s)" & {"Nachnahmen", "Zahlscheine", "Scheckeinreicher", "Botenliste"}(Tab - 2) & " vom .*" & Marke & ".*30,00.*" & Marke & ".*12,50.*Summe: 42,50, Anzahl: 2", RegelTests.Gedruckt(Marke, Seit))
+                    End If
                 Next
             End Sub)
         GC.Collect() : GC.WaitForPendingFinalizers()

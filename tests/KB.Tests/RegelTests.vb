@@ -142,13 +142,13 @@ Public Class RegelTests
         Assert.Contains(Zeilen, Function(Z) Z.Contains("Kostenschuldner / Schuldner") AndAlso Z.Contains("Summe"))
         Assert.Contains(Zeilen, Function(Z) System.Text.RegularExpressions.Regex.IsMatch(Z, "Gesamtsummen:\s+42,75(\s+0,00){5}\s+42,75\s*$"))
     End Sub
-    ''' <summary>The text of the file with Marke that the default printer CUPS-PDF wrote since Seit to ~/PDF of the user in /etc/passwd (within a minute).</summary>
+    ''' <summary>The text of the newest file with Marke that the default printer CUPS-PDF wrote since Seit to ~/PDF of the user in /etc/passwd (within a minute).</summary>
     Friend Shared Function Gedruckt(Marke As String, Seit As Date) As String
         Dim Ordner As String = Path.Combine(File.ReadAllLines("/etc/passwd").Select(Function(Z) Z.Split(":"c)).First(Function(F) F(0) = Environment.UserName)(5), "PDF")
         Dim Text As String = Nothing, Ende As Date = Now.AddSeconds(60)
         Do
             Threading.Thread.Sleep(500)
-            For Each Datei As String In Directory.GetFiles(Ordner, "*.pdf").Where(Function(F) File.GetLastWriteTime(F) >= Seit.AddSeconds(-1))
+            For Each Datei As String In Directory.GetFiles(Ordner, "*.pdf").Where(Function(F) File.GetLastWriteTime(F) >= Seit.AddSeconds(-1)).OrderBy(Function(F) File.GetLastWriteTime(F))
                 Using P As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Datei & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
                     Dim T As String = P.StandardOutput.ReadToEnd
                     If T.Contains(Marke) Then Text = T
