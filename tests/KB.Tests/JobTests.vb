@@ -235,7 +235,7 @@ Public Class JobTests
                 Using Platz As Process = D.ZweiterArbeitsplatz()
                     B.Klick(frmWSAssistent.WSButtons.WegKnopf)  ' Einstellungen
                     Assert.Contains(B.Meldungen, Function(M) M.Contains("nur ein Arbeitsplatz"))
-                    Platz.Kill()
+                    Platz.Kill() : Platz.WaitForExit()
                 End Using
                 B.Meldungen.Clear()
                 B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Einstellungen: the old book is printed
