@@ -223,7 +223,7 @@ Partial Public Class frmWSAssistent
                     ' The help label is the last item added, so IndexInArray points at it in
                     ' mControls. Without help text, IndexInArray is 0.
                     aUnit.IndexInArray = mControls.Count - 1
-                    aUnit.HelpHashCode = mControls(aUnit.IndexInArray).GetHashCode
+                    aUnit.HelpHashCode = Kennung(mControls(aUnit.IndexInArray))
                 Else
                     aUnit.IndexInArray = 0
                 End If
@@ -341,7 +341,7 @@ Partial Public Class frmWSAssistent
                             End If
                             wsCtrl.Location = New System.Drawing.Point(mLeftPosition + aUnit.UseLeft, lngLastLine)
                             mControls.Add(ctrlAnzeige)
-                            mData(i).HashCode = ctrlAnzeige.GetHashCode
+                            mData(i).HashCode = Kennung(ctrlAnzeige)
                             ' The next line is computed from lngTop, not from the location
                             ' used just above.
                             lngLastLine = CalculateNewPosition(lngTop, ctrlAnzeige, 0, False)
@@ -373,7 +373,7 @@ Partial Public Class frmWSAssistent
                             End If
                         End With
                         mControls.Add(ctrlAnzeige)
-                        mData(i).HashCode = ctrlAnzeige.GetHashCode
+                        mData(i).HashCode = Kennung(ctrlAnzeige)
                         ' UseTop is applied before and after the rule, and the rule's own
                         ' height is not added. Example: rule at y 104, UseTop 4, ABSTAND 5
                         ' puts the next line at 113.
@@ -457,7 +457,7 @@ Partial Public Class frmWSAssistent
                             .Enabled = aUnit.Enabled
                         End With
                         mControls.Add(ctrlAnzeige)
-                        mData(i).HashCode = ctrlAnzeige.GetHashCode
+                        mData(i).HashCode = Kennung(ctrlAnzeige)
                     Case Declarations.assControlType.eLabel             '\\ 0 ============================
                         ' ---------------------------------------------------------------------------
                         ' Label
@@ -488,7 +488,7 @@ Partial Public Class frmWSAssistent
                         End If
                         ctrlAnzeige.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
 
-                        mData(i).HashCode = ctrlAnzeige.GetHashCode
+                        mData(i).HashCode = Kennung(ctrlAnzeige)
                     Case Declarations.assControlType.eCommandButton     '\\ 1 ==================================
                         ' ---------------------------------------------------------------------------
                         ' Button
@@ -566,7 +566,7 @@ Partial Public Class frmWSAssistent
                             AddHandler wsCtrl.Click, AddressOf Control_Click
                         End With
                         mControls.Add(ctrlAnzeige)
-                        mData(i).HashCode = ctrlAnzeige.GetHashCode
+                        mData(i).HashCode = Kennung(ctrlAnzeige)
                         lngLastLine = CalculateNewPosition(lngTop, ctrlAnzeige, 0, False)
                     Case Declarations.assControlType.eVvzYesNo
                         '\\ 800001 =====================================================================
@@ -684,7 +684,7 @@ Partial Public Class frmWSAssistent
                             .Visible = True
                             lngLastLine = CalculateNewPosition(lngTop, ctrlAnzeige, lngStart, False)
                             mControls.Add(ctrlAnzeige)
-                            mData(i).HashCode = ctrlAnzeige.GetHashCode
+                            mData(i).HashCode = Kennung(ctrlAnzeige)
                             AddHandler .TextChanged, AddressOf Control_TextChanged
                             AddHandler .Click, AddressOf Control_TextChanged
                             AddHandler .GotFocus, AddressOf Control_GotFocus
@@ -752,7 +752,7 @@ Partial Public Class frmWSAssistent
                             .Enabled = aUnit.Enabled
                         End With
                         mControls.Add(ctrlAnzeige)
-                        mData(i).HashCode = ctrlAnzeige.GetHashCode
+                        mData(i).HashCode = Kennung(ctrlAnzeige)
                         ' ########## Type of Control ##########
                     Case Declarations.assControlType.eOptionButton      '\\ 8 ===========================
                         ' ---------------------------------------------------------------------------
@@ -860,7 +860,7 @@ Partial Public Class frmWSAssistent
                             End If
                         End With
                         mControls.Add(ctrlAnzeige)
-                        mData(i).HashCode = ctrlAnzeige.GetHashCode
+                        mData(i).HashCode = Kennung(ctrlAnzeige)
 
                         ' ########## Type of Control ##########
                     Case Declarations.assControlType.eComboBox, Declarations.assControlType.eComboEdit '\\ 176
@@ -916,7 +916,7 @@ Partial Public Class frmWSAssistent
                             AddHandler .GotFocus, AddressOf Control_GotFocus
                             AddHandler .LostFocus, AddressOf Control_LostFocus
                             mControls.Add(ctrlAnzeige)
-                            mData(i).HashCode = ctrlAnzeige.GetHashCode
+                            mData(i).HashCode = Kennung(ctrlAnzeige)
 
                             ' NEU 21.05.2008:
                             Dim addFunc As Boolean = False
@@ -929,7 +929,7 @@ Partial Public Class frmWSAssistent
                                 .Width = .Width - aFunction.Width - clsCommon.ABSTAND
                                 aFunction.Location = New System.Drawing.Point(.Left + .Width + clsCommon.ScreenX, lngTop)
                                 aFunction.Height = .Height
-                                mData(i).FunktionHashCode = aFunction.GetHashCode
+                                mData(i).FunktionHashCode = Kennung(aFunction)
                             End If
                         End With
                     ' List and checked list share the sizing rules below.
@@ -1043,7 +1043,7 @@ Partial Public Class frmWSAssistent
                         lngLastLine = CalculateNewPosition(lngTop, ctrlAnzeige, lngStart, False)
 
                         mControls.Add(ctrlAnzeige)
-                        mData(i).HashCode = ctrlAnzeige.GetHashCode
+                        mData(i).HashCode = Kennung(ctrlAnzeige)
                     ' UseHeight from 1 to 15 counts lines of "A" plus two 3D borders, and
                     ' above 15 is pixels. 0 or less fills to the bottom and anchors there.
                     Case Declarations.assControlType.ePrinter     '\\ 64 ======================================
@@ -1099,7 +1099,7 @@ Partial Public Class frmWSAssistent
                         End With
                         lngLastLine = CalculateNewPosition(lngTop, ctrlAnzeige, lngStart, False)
                         mControls.Add(ctrlAnzeige)
-                        mData(i).HashCode = ctrlAnzeige.GetHashCode
+                        mData(i).HashCode = Kennung(ctrlAnzeige)
                     Case Declarations.assControlType.eEditField         '\\ &H80 =========================
                         ' ---------------------------------------------------------------------------
                         ' Edit Area
@@ -1310,7 +1310,7 @@ Partial Public Class frmWSAssistent
                             ' --------------------------------------------------------------------------------------------------------
 
                             mControls.Add(ctrlAnzeige)
-                            mData(i).HashCode = ctrlAnzeige.GetHashCode
+                            mData(i).HashCode = Kennung(ctrlAnzeige)
 
                             ' -------------------------------------------------------------
                             ' Folgende Elemente werden generell an Control angehängt:
@@ -1325,7 +1325,7 @@ Partial Public Class frmWSAssistent
                                 With aButton
                                     ' Tag holds the same hash as mData(i).HashCode, which
                                     ' links the button to its field.
-                                    If ctrlAnzeige IsNot Nothing Then .Tag = ctrlAnzeige.GetHashCode
+                                    If ctrlAnzeige IsNot Nothing Then .Tag = Kennung(ctrlAnzeige)
                                     .Name = CType(i, String)
                                     .Parent = Me.picControls
                                     ' The Font constructor falls back to another family when
@@ -1362,7 +1362,7 @@ Partial Public Class frmWSAssistent
                                     ctrlFunk.Location = New System.Drawing.Point(ctrlAnzeige.Right, lngTop)
                                     ctrlFunk.Height = ctrlAnzeige.Height
                                     ' Weiter
-                                    mData(i).FunktionHashCode = ctrlFunk.GetHashCode
+                                    mData(i).FunktionHashCode = Kennung(ctrlFunk)
                                 End If
                             End If
                         End With
@@ -1473,7 +1473,7 @@ Partial Public Class frmWSAssistent
 
                         lngLastLine = CalculateNewPosition(lngTop, ctrlAnzeige, lngStart, False)
                         mControls.Add(ctrlAnzeige)
-                        mData(i).HashCode = ctrlAnzeige.GetHashCode
+                        mData(i).HashCode = Kennung(ctrlAnzeige)
                     Case Declarations.assControlType.ePicture     '\\ 128 ====================================
                         ' ---------------------------------------------------------------------------
                         ' Bild einfügen
@@ -1559,7 +1559,7 @@ Partial Public Class frmWSAssistent
                         End With
                         lngLastLine = CalculateNewPosition(lngTop, ctrlAnzeige, lngStart, False)
                         mControls.Add(ctrlAnzeige)
-                        mData(i).HashCode = ctrlAnzeige.GetHashCode
+                        mData(i).HashCode = Kennung(ctrlAnzeige)
                     Case Declarations.assControlType.eKalender          '\\ 2048 ======================
                         ' ---------------------------------------------------------------------------
                         ' Kalender-Control
@@ -1606,7 +1606,7 @@ Partial Public Class frmWSAssistent
                         End With
                         lngLastLine = CalculateNewPosition(lngTop, ctrlAnzeige, lngStart, False)
                         mControls.Add(ctrlAnzeige)
-                        mData(i).HashCode = ctrlAnzeige.GetHashCode
+                        mData(i).HashCode = Kennung(ctrlAnzeige)
                         ' ########## Type of Control ##########
                     Case Declarations.assControlType.eProgressBar
                     Case Declarations.assControlType.eUniText

@@ -259,6 +259,16 @@ Partial Public Class frmWSAssistent
 
 	End Function
 
+	' A control's key in HashCode, FunktionHashCode, HelpHashCode and a button's Tag. Mono takes an object's hash code
+	' from the address it has when first asked, so controls made after a garbage collection often got the hash code of
+	' an earlier one, and FindControl then found another field. This number is each control's own while it lives.
+	Private Shared ReadOnly mKennungen As New ConditionalWeakTable(Of Object, Object)
+	Private Shared mLetzteKennung As Integer
+
+	Private Shared Function Kennung(Ctrl As Object) As Integer
+		Return CInt(mKennungen.GetValue(Ctrl, Function(x) Threading.Interlocked.Increment(mLetzteKennung)))
+	End Function
+
 	Private Function FindControl(HashCode As Integer, Optional FindeFunktion As Boolean = False) As Control
 		Dim Ctrl As Control
 		' A hash code of 0 means "no control" and always yields Nothing.
@@ -266,13 +276,13 @@ Partial Public Class frmWSAssistent
 
 			If FindeFunktion Then
 				For Each Ctrl In cmdFunktion
-					If Ctrl.GetHashCode = HashCode Then
+					If Kennung(Ctrl) = HashCode Then
 						Return Ctrl
 					End If
 				Next
 			Else
 				For Each Ctrl In mControls
-					If Ctrl.GetHashCode = HashCode Then
+					If Kennung(Ctrl) = HashCode Then
 						Return Ctrl
 					End If
 				Next
@@ -285,7 +295,7 @@ Partial Public Class frmWSAssistent
 		If Ctrl IsNot Nothing Then
 			Dim btn As Button
 			For Each btn In cmdFunktion
-				If CInt(btn.Tag) = Ctrl.GetHashCode Then
+				If CInt(btn.Tag) = Kennung(Ctrl) Then
 					Return btn
 				End If
 			Next

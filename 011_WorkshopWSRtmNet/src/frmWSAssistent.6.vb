@@ -174,7 +174,7 @@ Partial Public Class frmWSAssistent
             mControls.Add(rbCtrl)
             ' The first option's hash code stands for the whole group in FindData and in the
             ' helper button's Tag.
-            If i = 0 Then mData(Index).HashCode = rbCtrl.GetHashCode
+            If i = 0 Then mData(Index).HashCode = Kennung(rbCtrl)
 
             NextY = CalculateNewPosition(j, rbCtrl, 0, False)
 
@@ -330,7 +330,7 @@ Partial Public Class frmWSAssistent
             ' A button press collects the current values before the host is told.
             BuildResult()
         End If
-        i = FindData(Ctrl.GetHashCode)
+        i = FindData(Kennung(Ctrl))
         If i > 0 Then
             ' Radio buttons report changes even when the element's RaiseEvents is off.
             If mData(i).RaiseEvents Then
@@ -364,7 +364,7 @@ Partial Public Class frmWSAssistent
         If E Is Nothing Then Exit Sub
 
         '09-12-2006: mData anstatt mData_iObject
-        i4 = FindData(E.GetHashCode())
+        i4 = FindData(Kennung(E))
 
         Select Case FKeyNumber
             ' On DB-connected fields F3 runs the database lookup. Otherwise it tries postal-code
@@ -434,7 +434,7 @@ Partial Public Class frmWSAssistent
                 s = WortVorPosition(Von, iPos)
                 strVorgabe = Nothing
 
-                Index = FindData(Ctrl.GetHashCode)
+                Index = FindData(Kennung(Ctrl))
                 If Index > 0 Then
                     If mData(Index).TypeOfControl = Declarations.assControlType.eEditField Then
                         'Eventuell zwischen Strasse und Ort trennen und Editfeld füllen
@@ -617,7 +617,7 @@ Partial Public Class frmWSAssistent
             oButton = CType(sender, Button)
             iCtrl = clsRtm.IntVal(CType(sender, Button).Tag)
         ElseIf TypeOf sender Is Editfield Then
-            iCtrl = CType(sender, Editfield).GetHashCode
+            iCtrl = Kennung(sender)
             oButton = FindButton(CType(sender, Editfield))
         Else
             Exit Sub
