@@ -408,23 +408,19 @@ Partial Public Class clsZahlungsverkehr
     ''' <summary>
     ''' Prints the list of Nachnahmen, Zahlscheine, Scheckeinreicher or the Botenliste when the
     ''' wizard leaves its printer page: each row with its DR number, name, file reference and
-    ''' amount (fields 7 to 13), then the sum and the count. Nachnahmen print it on the list
-    ''' printer; the file goes into mJobs, which a cancelled wizard deletes.
+    ''' amount (the row's sum, last column), then the sum and the count. Nachnahmen print it on the
+    ''' list printer; the file goes into mJobs, which a cancelled wizard deletes.
     ''' </summary>
     Private Sub PrintListe(OwnerObject As IWin32Window)
-        Dim Titel As String = "Botenliste", Satz() As String, Zeile, Betrag, Summe As Double
-        Dim Anzahl, i, j As Integer
+        Dim Titel As String = "Botenliste", Drucke As Integer = AnzahlDruckeBote, Drucker As String = Druckername, Fach As Integer = Schacht
+        Dim Satz() As String, Zeile, Betrag, Summe As Double, Anzahl, i As Integer
         Select Case mListenTyp
-            Case eZahlVerkTyp.zNachNahmen : Titel = "Nachnahmen"
-            Case eZahlVerkTyp.zZahlschein : Titel = "Zahlscheine"
-            Case eZahlVerkTyp.zScheckEinreicher : Titel = "Scheckeinreicher"
+            Case eZahlVerkTyp.zNachNahmen : Titel = "Nachnahmen" : Drucke = 1 : Drucker = DruckerName2 : Fach = Schacht2
+            Case eZahlVerkTyp.zZahlschein : Titel = "Zahlscheine" : Drucke = 1
+            Case eZahlVerkTyp.zScheckEinreicher : Titel = "Scheckeinreicher" : Drucke = AnzahlDruckeScheck
         End Select
         WSStart.ChangeMouse(True)
-        If mListenTyp = eZahlVerkTyp.zNachNahmen Then
-            mDrucker = New WSRtmNet.Druck(OwnerObject, Titel, 1, WSStart.IstIde, DruckerName2, Schacht2)
-        Else
-            mDrucker = New WSRtmNet.Druck(OwnerObject, Titel, If(mListenTyp = eZahlVerkTyp.zScheckEinreicher, AnzahlDruckeScheck, If(mListenTyp = eZahlVerkTyp.zBotenListe, AnzahlDruckeBote, 1)), WSStart.IstIde, Druckername, Schacht)
-        End If
+        mDrucker = New WSRtmNet.Druck(OwnerObject, Titel, Drucke, WSStart.IstIde, Drucker, Fach)
         With mDrucker
             .JobName = Titel & " vom " & DateTo6(GVDatum)
             .Copytype = WSRtmNet.Druck.eCopyTypes.CopyToPrinterAndPDF
@@ -449,10 +445,7 @@ Partial Public Class clsZahlungsverkehr
                     .mm(Zeile, RandRechts, "Betrag", 8, CType(128, Druck.eWSDruckKonstantenVB6))
                     .LinieMM(Zeile + 1, RandLinks, Zeile + 1, RandRechts, 10)
                 End If
-                Betrag = 0
-                For j = 7 To 13
-                    Betrag += WSVal(Satz(j))
-                Next
+                Betrag = WSVal(Satz(UBound(Satz)))
                 Summe += Betrag
                 Anzahl += 1
                 Zeile += 6
