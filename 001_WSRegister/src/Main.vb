@@ -735,6 +735,7 @@ Ende:
 
                                 'Verzeichnisse zählen daher nicht mit.
                                 mae -= 1
+                                ReDim Preserve Field(mae)
 
                             End If
 
