@@ -690,7 +690,7 @@ Public Class cls840er 'Class 840er-ZU erstellen
             End If
         End With
 
-        If Not mDaten Is Nothing Then
+        If Not mDaten Is Nothing AndAlso mDaten.ContainsKey("Uhrzeit") Then
             With mDaten
                 ' The Dictionary indexer throws on a missing key. SaveData always writes these
                 ' keys together.
@@ -1285,6 +1285,8 @@ Public Class cls840er 'Class 840er-ZU erstellen
         Select Case mZustellungsTyp
             Case eZustellungsTyp.zPrivat
                 If mGepfaendeteAnsprueche = ePfaendungsTyp.epfBank Then
+                    F2 = pgForder + 6
+                    F3 = pgForder + 7
                     F11 = pgForder + 8
                 Else
                     F11 = pgForder + 6
