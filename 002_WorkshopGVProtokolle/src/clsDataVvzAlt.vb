@@ -150,7 +150,8 @@ Public Class clsDataVvzAlt
                                 If WSVal(mDatenHaupt(I)) <> 0 Then
                                     bTemp = True
                                 Else
-                                    bTemp = CBool(mDatenHaupt(IntVal(Parts(0))))
+                                    ssTemp = HauptDaten(IntVal(Parts(0)))
+                                    bTemp = Len(ssTemp) > 0 AndAlso CBool(ssTemp)
                                 End If
 
                                 WriteProp(.XMLPropertyName, bTemp, mVVZ)
