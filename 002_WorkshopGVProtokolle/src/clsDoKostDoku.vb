@@ -154,6 +154,7 @@ Public Class clsDoKostDoku
     End With
 
     ' Kept in a field so DisposeWS can dispose it.
+    mDoku?.Dispose()
     mDoku = New clsKostenDoku
 
     For i = mVon To mBis
@@ -224,6 +225,7 @@ Public Class clsDoKostDoku
             Msg = "Sie müssen einen Jahrgang wählen"
             ErrObjNr = eAssi.ctJahrgang
           Else
+            mLetzte = 0
             On Error Resume Next
             ' The count of cases in the chosen year. It becomes the upper limit and the default
             ' for Bis-DR on the next page.
