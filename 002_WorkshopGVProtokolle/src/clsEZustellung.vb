@@ -170,7 +170,7 @@ Public Class clsEZustellung
                     If mAkte.Register = eSperren.DR1 Then mIstElektronisch = mAkte.EingangElektronisch
 
                     lngVal = mAkte.AnzahlSchuldner
-                    ReDim mSchuldner(lngVal)
+                    ReDim mSchuldner(lngVal - 1)
                     For nr = 1 To lngVal
                         With mAkte.Schuldner(nr)
                             s = .Name1
@@ -656,7 +656,7 @@ Public Class clsEZustellung
                         nr = ShowOpen(pdf, "Wählen Sie die Dokumente aus", Nothing, "*.*", 0, "*", mAkte.DocPath, eFileDialogFlags.CheckFileExists Or eFileDialogFlags.CheckPathExists Or eFileDialogFlags.AllowMultiSelect, Assi)
                         If nr > 0 Then
                             For i = 0 To nr - 1
-                                If Not mDateien.Contains(FileName(pdf(i))) Then
+                                If Not mDateien.Contains(pdf(i)) Then
                                     ' The document being served is matched by file name alone,
                                     ' ignoring case.
                                     If UCase(FileName(mZuZustSchriftstueck)) = UCase(FileName(pdf(i))) Then
