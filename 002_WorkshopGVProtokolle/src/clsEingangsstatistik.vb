@@ -251,6 +251,7 @@ Public Class clsEingangsstatistik
                 Case eAssCtrls.pgEinstellungen
                     .CreateTempResults()
 
+                    Dim AltJahr As Integer = mJahr
                     mJahr = clsRtm.IntVal(.Value(eAssCtrls.ctVonJahr))
                     mVonNr = clsRtm.IntVal(.Value(eAssCtrls.ctVonNr))
                     mBisNr = clsRtm.IntVal(.Value(eAssCtrls.ctBisNr))
@@ -264,7 +265,7 @@ Public Class clsEingangsstatistik
                         Exit Sub
                     End If
 
-                    If .Value(eAssCtrls.ctVonJahr) > mJahr Then
+                    If mJahr <> AltJahr Then
                         mBisNr = Allgemein.Register.LetzteAkte(2, clsRtm.IntVal(.Value(eAssCtrls.ctVonJahr)))
                         .Text(eAssCtrls.ctBisNr) = CStr(mBisNr)
                     End If
@@ -310,7 +311,7 @@ Public Class clsEingangsstatistik
     End Sub
 
     ''' <summary>
-    ''' Printer, tray and copies are taken over only from page 2. These are the values AssReady
+    ''' Printer, tray, copies and splitter position are taken over only from page 2. These are the values AssReady
     ''' and PrintResult use.
     ''' </summary>
     Private Sub Assi_AssSaveResults(ByVal Page As Integer) Handles Assi.AssSaveResults
@@ -323,6 +324,7 @@ Public Class clsEingangsstatistik
                     mDevName = tmpData.Druckername
                     mSchacht = tmpData.Schacht
                     mAnzahlDrucke = tmpData.AnzahlDrucke
+                    mSplitterDistance = tmpData.SplitterDistance
             End Select
         End With
     End Sub
@@ -389,11 +391,14 @@ Public Class clsEingangsstatistik
     End Sub
 
     ''' <summary>
-    ''' Printer and tray are written back for the next run before printing.
+    ''' Printer, tray, copies, register and splitter position are written back for the next run before printing.
     ''' </summary>
     Private Sub Assi_AssReady() Handles Assi.AssReady
         clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
         clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "AnzahlDrucke", mAnzahlDrucke)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "OptDR", CInt(mOptDR))
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
 
         PrintResult()
     End Sub
