@@ -125,7 +125,6 @@ Public Class clsFormularspeicher
 		' second one.
 		If WSAllgemeinCode.GibForm(MyForm, "frmList", sTitle) Then
 			clsRtm.WSSetFocus(MyForm)
-			MyForm.Dispose()
 			MyForm = Nothing
 		Else
 
@@ -327,6 +326,7 @@ Public Class clsFormularspeicher
 				If Akte IsNot Nothing Then
 					' Forms are printed only for DR-I files; other entries are passed over.
 					If Akte.Register = eSperren.DR1 Then
+						MyDrittschuldner = 0
 						With Akte
 							For FalleIndex = 1 To .AnzahlDrittschuldner
 								Zustellung = .DrittSchuldner(FalleIndex)
@@ -716,10 +716,10 @@ Public Class clsFormularspeicher
 
 	End Sub
 
-	Private Sub mSpeicher_Change()
+	Private Sub mSpeicher_Change() Handles mSpeicher.Change
 		' Ignored while mFirstStart is set, during the first start and during the EAO rebuild
 		' in DeleteItems.
-		If Not CBool(mFirstStart) Then
+		If Not CBool(mFirstStart) AndAlso frmSpeicher IsNot Nothing Then
 			frmSpeicher.Clear(False)
 			LiesDaten()
 		End If
@@ -814,12 +814,12 @@ Public Class clsFormularspeicher
 	End Sub
 
 	Private Sub frmKorrektur_AssReady() Handles frmKorrektur.AssReady
-		mChangedData = Nothing
 		With frmKorrektur
 			If clsRtm.IsBound(mChangedData) Then
 				SaveData(mRow)
 			End If
 		End With
+		mChangedData = Nothing
 
 		frmKorrektur.Dispose()
 		frmKorrektur = Nothing
