@@ -474,6 +474,7 @@ Public Class clsGV9 : Inherits WSClass
         End With
         ' mAkte must be set from here on, because DocPath and DruckeSeiten use it directly.
         DocName = Allgemein.DokumentName(mAkte?.PrintJobName("GV 9", True))
+        mDrucker?.Dispose()
         mDrucker = New Druck(Assi, "GV 9", mAnzahl, mPreview, mDevName, mSchacht)
         With mDrucker
             ChangeMouse(True)
