@@ -106,8 +106,8 @@ Public Class clsPrintEGVPVertrag
          ' Start quarter from the month. Month 5 gives 5 \ 3 = 1, and the remainder step below
          ' raises it to 2. Month 6 gives 2 directly, month 12 gives 4.
          mQuartal = mAbMonat \ 3
+         If mAbMonat Mod 3 > 0 Then mQuartal += 1
       End If
-      If mAbMonat Mod 3 > 0 Then mQuartal += 1
       ' No stored printer means the system default is used, which also sets mSchacht.
       If Len(mDevName) = 0 Then mDevName = GetDefaultPrinter(mSchacht)
       ' The price stays a string with a comma decimal. It is shown and printed exactly as
@@ -280,7 +280,8 @@ Public Class clsPrintEGVPVertrag
                ' The printer element exists only when the contract is printed.
                If mVersand <> eVersand.vEMailMitSignatur Then
                   mDevName = .Data(eAssCtrls.pgFertigStellen).Druckername
-                  mSchacht = .Data(eAssCtrls.pgFertigStellen).AnzahlDrucke
+                  mSchacht = .Data(eAssCtrls.pgFertigStellen).Schacht
+                  mAnzahlDrucke = .Data(eAssCtrls.pgFertigStellen).AnzahlDrucke
                   mDuplex = .Data(eAssCtrls.pgFertigStellen).Duplex
                End If
          End Select
@@ -352,6 +353,7 @@ Public Class clsPrintEGVPVertrag
       ' Falls back to the default printer if none is set yet.
       If Len(mDevName) = 0 Then mDevName = GetDefaultPrinter(mSchacht)
       ' Builds the print job with mAnzahlDrucke copies, for the preview too.
+      If mDrucker IsNot Nothing Then mDrucker.Dispose()
       mDrucker = New Druck(Assi, FRMCAPTION, mAnzahlDrucke, Preview, mDevName, mSchacht, eWSDruckKonstantenVB6.wsDUPLEX)
       Dim Datei As String = MakePath(App.Path, "Grafiken", "WSLogo.jpg")
       ' The logo is drawn only when the file exists; otherwise the contract prints without it.
@@ -380,9 +382,11 @@ Public Class clsPrintEGVPVertrag
                   N = "Sehr geehrtes Musterfirma-Team," & vbNewLine & vbNewLine &
                       "hiermit sende ich Ihnen den von mir signierten Vertrag zur Nutzung der Governikus-Software zu." & vbNewLine & vbNewLine &
                       Allgemein.Anreden.StandardGruss() & vbNewLine & Allgemein.Anwender.Name()
-                  SendMail(mEmpfaengerEMail, FRMCAPTION, "Musterfirma GmbH", FRMCAPTION, D)
+                  SendMail(mEmpfaengerEMail, N, "Musterfirma GmbH", FRMCAPTION, D)
                End If
             End If
+            mDrucker.Dispose()
+            mDrucker = Nothing
          Else
             With mDrucker
                .DocPath = App_DataDir
