@@ -206,7 +206,7 @@ Partial Public Class clsSeriendruckEZU
               With d
                 Select Case .TypeOfControl
                   Case WSRtmNet.Declarations.assControlType.ePrinter
-                    .AllowDuplex = InStr(UCase(.ItemData), "NODUPLEX") > 0
+                    .AllowDuplex = InStr(UCase(.ItemData), "NODUPLEX") = 0
                     .Druckername = mDevName
                     .Schacht = mSchacht
                     .AnzahlDrucke = mAnzahlDrucke
