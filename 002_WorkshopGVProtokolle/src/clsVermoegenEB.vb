@@ -165,6 +165,7 @@ Public Class clsVermoegenEB
         ' Kept in a field so PrintQuestion and the header helpers print on the same printer
         ' without passing it along.
         mDrucker = Drucker
+        CountSeiten = (Seite <> -1)
 
         If EB2.AbschnitteA IsNot Nothing Then
             X = EB2.AbschnitteA.Count - 1
