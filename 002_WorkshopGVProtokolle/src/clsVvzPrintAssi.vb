@@ -226,7 +226,8 @@ Inherits WSClass
   Private Sub Assi_AssSaveResults(Page As Integer) Handles Assi.AssSaveResults
     With Assi
       mDevName = .Data(eCtrls.ctPrinter).Druckername
-      mSchacht = .Data(eCtrls.ctPrinter).AnzahlDrucke
+      mSchacht = .Data(eCtrls.ctPrinter).Schacht
+      mAnzahlDrucke = .Data(eCtrls.ctPrinter).AnzahlDrucke
       mDuplex = .Data(eCtrls.ctPrinter).Duplex
       mSplitterDistance = .Data(eCtrls.ctPrinter).SplitterDistance
 
