@@ -122,7 +122,7 @@ Public Class clsZU840
         MyBase.Go(GoParams)
         If GibForm(frm, "frmWSAssistent", FRMCAPTION) Then
             clsRtm.WSSetFocus(frm)
-            frm.Dispose() : frm = Nothing
+            frm = Nothing
         Else
             InitAssi()
         End If
@@ -228,6 +228,7 @@ Public Class clsZU840
         Dim copySavedValues As Boolean
         Dim dicSupplData As Dictionary(Of String, Object)
         Dim gewDS() As String = Nothing
+        Dim gleicheDSVorher As Boolean = mGleicheDrittSchuldner
 
         ' If the first file has no third-party debtors, name matching is switched off for this
         ' run.
@@ -293,7 +294,7 @@ Public Class clsZU840
 
         ' The outer loop runs once per selected third-party debtor, using 0-based positions in
         ' gewDS. When the count is 0, the range is printed once.
-        For Zaehl1 = 0 To mAnzahlGewaehlteDrittschuldner
+        For Zaehl1 = 0 To If(mGleicheDrittSchuldner, mAnzahlGewaehlteDrittschuldner, 0)
             For zaehl = mVon To mBis
                 With Allgemein.Register
                     ' The file key is the number followed by the two-digit year. For example, file
@@ -427,6 +428,7 @@ Public Class clsZU840
             ReDim Preserve PostZUDaten(anzPlZU - 1)
             DoPostZU(PostZUDaten)
         End If
+        mGleicheDrittSchuldner = gleicheDSVorher
         Allgemein.CVars = Nothing
         PostZUDaten = Nothing
         da = Nothing
@@ -527,6 +529,7 @@ Public Class clsZU840
                         ' previous year here.
                         mJahr = CType(.Data(1), AssData).Result
                         ReadLast()
+                        CType(.Data(1), AssData).Result = mJahr
                         If mLetzte = 0 Then
                             Cancel = True
                             Msg = "Für diesen Jahrgang sind (noch) keine Akten gespeichert"
@@ -905,7 +908,7 @@ Public Class clsZU840
     End Sub
 
     ''' <summary>
-    ''' The flag is reset on every focus loss. It is only set again when the start file of the range
+    ''' The flag is reset when the start file control on page 2 loses focus. It is only set again when the start file of the range
     ''' has no third-party debtors.
     ''' </summary>
     Private Sub Assi_AssLostFocus(Page As Int32, Index As Int32) Handles Assi.AssLostFocus
@@ -914,7 +917,7 @@ Public Class clsZU840
         Dim ds As String = String.Empty
         Dim key As String = String.Empty
 
-        mKeineDrittschuldner = False
+        If Page = eassCtrls.pgEingaben AndAlso Index = eassCtrls.ctVonDR Then mKeineDrittschuldner = False
         With Assi
             Select Case Page
                 Case 2
