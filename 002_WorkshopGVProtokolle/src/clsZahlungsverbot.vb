@@ -325,6 +325,7 @@ Public Class clsZahlungsverbot
                 End With
             End If
 
+            mDrucker?.Dispose()
             mDrucker = Nothing
 
         Next
@@ -538,6 +539,7 @@ Public Class clsZahlungsverbot
                         ' This counts the last case number again for the entered year. It can
                         ' also ask about the previous year and switch mJahr.
                         ReadLast()
+                        .Data(eAssi.ctJahrgang).Result = mJahr
                         If mLetzte = 0 Then
                             Cancel = True
                             Msg = "Für diesen Jahrgang sind (noch) keine Akten gespeichert"
