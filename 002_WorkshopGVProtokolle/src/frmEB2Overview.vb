@@ -234,6 +234,7 @@ Public Class frmEB2Overview
                 mEditedAbschnitt = -1
                 Me.mTyp = eAbschnittTyp.eAbschnittA
                 ' -1 makes mEB2_Ready append the result as a new row rather than overwrite one.
+                Me.mEinAbschnittA = Nothing
                 mEB2 = New clsEB2(Me.mEinAbschnittA, mSpiegel)
                 mEB2.Go(GoParams)
 
@@ -265,6 +266,7 @@ Public Class frmEB2Overview
                 If mAbschnittB IsNot Nothing Then
                     If WSMsgBox("Möchten Sie den Abschnitt B nun löschen?", "Löschen", WSMsgBoxButtons.YesNo, TDStandardIcon.Warning, Nothing) = TaskDialogResult.Yes Then
                         mAbschnittB = Nothing
+                        mDirty = True
                         ChangeButton(CInt(myButtons.btnAbschnittB), "Absch&nitt B", "Erfasst einen Abschnitt B")
                         ButtonEnabled(CInt(myButtons.btnDeleteAbschnittB)) = False
                     End If
@@ -310,6 +312,7 @@ Public Class frmEB2Overview
                 ' The list and the list view share indexes, so the same position is removed from
                 ' both to keep them aligned.
                 mListAbschnittA.RemoveAt(Index)
+                mDirty = True
                 Me.lstView.Items.RemoveAt(Index)
                 UpdateInfo()
             End If
