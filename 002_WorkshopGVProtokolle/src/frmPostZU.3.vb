@@ -368,9 +368,11 @@ Partial Public Class frmPostZU
             If mAkte IsNot Nothing Then
                 Unr = "Post-ZU"
                 If CVars IsNot Nothing Then
-                    SchriftStueck = CVars.Item("SCHRIFTSTUECK1").ToString
-                    If Len(SchriftStueck) > 0 Then
-                        Unr = Unr & " (" & SchriftStueck & ")"
+                    If CVars.Contains("SCHRIFTSTUECK1") Then
+                        SchriftStueck = CVars.Item("SCHRIFTSTUECK1").ToString
+                        If Len(SchriftStueck) > 0 Then
+                            Unr = Unr & " (" & SchriftStueck & ")"
+                        End If
                     End If
                 End If
                 If mZustellAdresse IsNot Nothing Then
@@ -517,6 +519,8 @@ Partial Public Class frmPostZU
                         NpD = Nothing
                     End If
                 End If
+                If NpD IsNot Nothing Then NpD.Dispose()
+                NpD = Nothing
             Else
                 WSMsgBox("Sie haben noch kein Formular zum Drucken ausgewählt." & vbCr & vbCr & _
                        "Bitte wechseln Sie auf die Registerkarte ""Optionen""" & vbCr & _
