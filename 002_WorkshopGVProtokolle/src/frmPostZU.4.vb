@@ -85,6 +85,9 @@ Partial Public Class frmPostZU
                     Else
                         AnzahlExemplare = 1
                         DruckeSeiten(IDUEBERGABEURKUNDE, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, , , , , AnzahlExemplare, , mSchachtRest, "Postübergabeurkunden")
+                        Druck.Print(mPreview)
+                        If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
+                        Druck = Nothing
 
 
                         Druck = New Druck(Me, "Übergabe", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, CType(-1, Druck.eWSDruckKonstantenVB6)))
