@@ -342,6 +342,7 @@ Partial Public Class frmPostZU
                         ' Once loaded, Enter moves focus like Tab. Suppressing the key press keeps
                         ' the Enter from reaching the focused control.
                         e.SuppressKeyPress = True
+                        b = Not Geladen
                         Select Case True
                             Case Geladen
                                 Call clsRtm.wsSendKeys(Keys.Tab)
