@@ -128,7 +128,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                             End If
                         End If
                     End If
-                    Valid = (mAkte IsNot Nothing)
+                    Valid = Valid AndAlso (mAkte IsNot Nothing)
                 End If
             End With
         End If
@@ -168,6 +168,7 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                 mDRNr = Left(.DRNr, Len(.DRNr) - 2)
                 mJahr = Right(.DRNr, 2)
                 mSchuldnerNr = .SchuldnerNr
+                mAkte = Nothing
                 ' The file is only looked up when more than the two year digits were entered.
                 If Len(mDRNr & mJahr) > 2 Then
                     mAkte = Register.Akte(eSperren.DR2, mDRNr & mJahr, False, ErrorCode, False)
@@ -175,6 +176,8 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                 If mAkte IsNot Nothing Then
                     ' A file without any debtor counts as not chosen.
                     GibDRAkte = (mAkte.AnzahlSchuldner) > 0
+                Else
+                    GibDRAkte = False
                 End If
             End If
         End With
