@@ -267,11 +267,13 @@ Public Class clsDruckStatistikNeu
     Else
       clsRtm.InsertMsg(lString, 1, "=")
     End If
+    mRecSet?.Dispose()
     mRecSet = WSRtmNet.WSAllgemeinCode.OpenWorkshopMDB(lString, Nothing, Nothing, Nothing, False, lErr)
 
     If mMitVorkommnisse Then
       ' mBisVorkommnisse is passed in the slot that returns lErr above. It is then used as the
       ' number of incident types.
+      mRecVorkommnisse?.Dispose()
       mRecVorkommnisse = WSRtmNet.WSAllgemeinCode.OpenWorkshopMDB("SELECT * FROM Vorkommnisse ORDER BY Nr",
                                                                   Nothing, Nothing, Nothing, False, mBisVorkommnisse)
     End If
@@ -805,7 +807,7 @@ Public Class clsDruckStatistikNeu
       If BezirkNr = 0 Then
         If mAlleBezirkeSeparatDrucken Then .Add("Keinem Bezirk zugeordnet", "BEZIRKNAME")
       Else
-        .Add(GVDaten.Allgemein.Bezirke(BezirkNr), "BEZIRKNAME")
+        .Add(GVDaten.Allgemein.Bezirke(CInt(Val(mBezirke(BezirkNr)))), "BEZIRKNAME")
       End If
 
       .Add(WSRtmNet.clsCommon.MonthName(lMonat, False), "MONAT")
@@ -1483,7 +1485,7 @@ Public Class clsDruckStatistikNeu
             If lAkte IsNot Nothing Then
               lAkten.Add(lAkte)
             Else
-              Stop
+              Continue For
             End If
           Next
         End If
@@ -2587,6 +2589,8 @@ Public Class clsDruckStatistikNeu
       WSRtmNet.clsCommon.CToD(lTempDate, 0, lIntDummy, lJahr)
     End If
 
+    If lJahr = 0 Then lJahr = WSRtmNet.clsRtm.IntVal(mThisYear)
+
     ' Akte 1 laden
     Akte = GVDaten.Allgemein.Register.Akte(GVDaten.Enums.eSperren.Erledigt, "1" & Right(mThisYear, 2), True, Nothing, False)
 
@@ -3077,6 +3081,7 @@ Public Class clsDruckStatistikNeu
     mRecVorkommnisse?.Dispose()
     mRecVorkommnisse = Nothing
 
+    mPrtRS?.Dispose()
     mPrtRS = Nothing
     'Dispose von Assi
     Assi = Nothing
