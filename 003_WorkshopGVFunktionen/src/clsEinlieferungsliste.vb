@@ -101,8 +101,9 @@ Public Class clsEinlieferungsliste
             If WSAllgemeinCode.GibForm(frm, "frmWSAssistent", FRMCAPTION) Then
                 Call clsRtm.WSSetFocus(frm)
                 frm = Nothing
+            Else
+                Call InitAssi()
             End If
-            Call InitAssi()
         Else
             Call clsRtm.WSMsgBox("Datei nicht gefunden" & vbCr & "Eine zum Druck der Einlieferungsliste benötigte Datei konnte nicht gefunden werden. Bitte setzen Sie sich mit unserer Hotline in Verbindung.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Critical, Nothing)
         End If
@@ -407,6 +408,8 @@ Public Class clsEinlieferungsliste
             ' printed.
             mDrucker?.Dispose()
             mDrucker = Nothing
+            ' The open preview still draws the image, so it is released here only after printing.
+            If Not mPreview Then img.Dispose()
         End If
 
     End Sub
