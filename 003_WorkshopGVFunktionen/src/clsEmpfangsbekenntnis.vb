@@ -319,8 +319,8 @@ Public Class clsEmpfangsbekenntnis
             ' yet.
             If Not Exist(MakePath(pFolder, READYFILE)) Then
                 mFoldersList.Add(pFolder)
-                If pCount = mMaxFolders Then Exit For
                 pCount += 1
+                If pCount = mMaxFolders Then Exit For
             End If
         Next
         SearchFolders = mFoldersList.Count > 0
