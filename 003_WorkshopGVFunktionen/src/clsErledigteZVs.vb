@@ -233,7 +233,7 @@ Public Class clsErledigteZVs
         mStopSearch = False
         WSStart.ChangeMouse(False)
 
-        mInfo.Close()
+        mInfo?.Close()
         mInfo?.Dispose()
         mInfo = Nothing
         ' Returns the last used index, so -1 means no case matched.
