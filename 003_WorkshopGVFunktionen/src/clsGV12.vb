@@ -229,6 +229,7 @@ Public Class clsGV12
         mRecSet = Nothing
         mRecVorkommnisse?.Dispose()
         mRecVorkommnisse = Nothing
+        mPrtRS?.Dispose()
         mPrtRS = Nothing
         Assi = Nothing
         ' The print variables are cleared so the overlay values of this report are not left
@@ -418,6 +419,7 @@ Public Class clsGV12
                     mDevName = .Druckername
                     mSchacht = .Schacht
                     mDuplex = .Duplex
+                    mAnzahlDrucke = .AnzahlDrucke
                     mSplitterDistance = .SplitterDistance
                 End With
                 RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
@@ -463,6 +465,7 @@ Public Class clsGV12
         If Not mBlanko Then
             NeueAnalyse()
             DoTheLoop()
+            If mBreak Then Return
         End If
 
         PrintGV12()
@@ -550,7 +553,9 @@ Public Class clsGV12
         End If
         Dim mBezirk As Integer
         Dim mSelStm As String = "Select Overlay.ID, Overlay.Seite, Overlay.Zeile, Overlay.Spalte, Overlay.ProtokollID, Textbausteine.Textbaustein FROM Textbausteine INNER JOIN Overlay On Textbausteine.ID = Overlay.BausteinID WHERE (((Overlay.ProtokollID) = " & PRTID & ")) ORDER BY Overlay.Seite, Overlay.Zeile, Overlay.Spalte"
-        Dim mPrtRS As WSDatareader = OpenWorkshopMDB(mSelStm)
+        mPrtRS?.Dispose()
+        mPrtRS = OpenWorkshopMDB(mSelStm)
+        Dim mErsteSeite As Boolean = True
         If mPrtRS Is Nothing Then Return
         If (mDrucker Is Nothing) Then Call InitPrinter()
 
@@ -561,7 +566,7 @@ Public Class clsGV12
                 With mDrucker
                     ' Document archive path and job name are set only while the first sheet is
                     ' prepared, and only when printing for real.
-                    If mBezirk = 0 Then
+                    If mErsteSeite Then
                         If (Not mPreView) Then
                             .Copytype = Druck.eCopyTypes.CopyToPDF
                             .DocPath = MakePath(WSStart.App_DataDir, "Dok", Right(clsCommon.DA8, 2), "Register")
@@ -573,6 +578,7 @@ Public Class clsGV12
                         If mMitUnterschrift Then Call GVDaten.Gemeinsam.DruckeUnterschrift(mDrucker, 267, 170)
                         .AddPage()
                     End If
+                    mErsteSeite = False
                 End With
                 Call GVDaten.Allgemein.PrintOverlay(mDrucker, mPrtRS, Nothing, False, 0, Nothing, 0, False, False, Nothing, mAnzahlDrucke)
             End If
@@ -807,10 +813,10 @@ Public Class clsGV12
                                 If mAuswertung.Register = eSperren.DR2 Then
                                     AddValueToKennziffer(UseBezirk, "2b", clsCommon.JulianDay(mAuswertung.AuftragsEingang), mDRAkte.SchoenDRNr)
                                     Dim mTempBoolean As Boolean
-                                    ' For files from years before the selected one, only whether
-                                    ' an Erledigt-ab date is set matters here. The date itself is
-                                    ' not compared.
-                                    If mJahr < mVonJahr AndAlso Not mAuswertung.Erledigt AndAlso mErledigtAb > 0 Then
+                                    ' For files from years before the selected one, an unfinished
+                                    ' file received before the Erledigt-ab date counts as
+                                    ' finished.
+                                    If mJahr < mVonJahr AndAlso Not mAuswertung.Erledigt AndAlso mErledigtAb > 0 AndAlso clsCommon.JulianDay(mAuswertung.AuftragsEingang) < mErledigtAb Then
                                         mTempBoolean = False
                                     Else
                                         mTempBoolean = Not mAuswertung.Erledigt
