@@ -75,7 +75,7 @@ Public Class clsGV13
     Private mPrtID As Integer
 
     'Anlage
-    Private ReadOnly mMaxUeberweisungen As Integer
+    Private ReadOnly mMaxUeberweisungen As Integer = MAXUEBERWEISUNGENNEU
     Private mBeimAG As String
     Private mAnzahlDRI As Integer
     Private mDRISachen(,) As String
@@ -193,10 +193,13 @@ Public Class clsGV13
         Dim rs As WSDatareader
 
         mPrtID = IDGV13
+        mPrintAnlageDRI = False
+        mPrintAnlageUeberweisungen = False
         ' Rows are ordered by page, row and column so the overlay is drawn in reading order.
         SELTB = "SELECT Overlay.ID, Overlay.Seite, Overlay.Zeile, Overlay.Spalte, Overlay.ProtokollID, Textbausteine.Textbaustein FROM Textbausteine INNER JOIN Overlay ON Textbausteine.ID = Overlay.BausteinID WHERE (((Overlay.ProtokollID) = " & mPrtID & ")) ORDER BY Overlay.Seite, Overlay.Zeile, Overlay.Spalte"
         rs = WSAllgemeinCode.OpenWorkshopMDB(SELTB)
         If rs IsNot Nothing Then
+            mDrucker?.Dispose()
             mDrucker = New WSRtmNet.Druck(Assi, "GV 13 drucken", mAnzahlDrucke, mPreview, mDeviceName, mSchacht, If(mDuplex, Duplex.Vertical, Duplex.Simplex))
             CVars = New Microsoft.VisualBasic.Collection
             ' CVars is a keyed Collection, and Add throws on a duplicate key. Each key may
@@ -292,7 +295,7 @@ Public Class clsGV13
 
             If CVars Is Nothing Then Exit Sub
             With CVars
-                ' The annex flag is set only here. It stays False when there are no transfers or
+                ' The annex flag is set here. It stays False when there are no transfers or
                 ' when the print is blank.
                 mPrintAnlageUeberweisungen = mAnzahlUeberweisungen > mMaxUeberweisungen
                 If mAnzahlUeberweisungen > mMaxUeberweisungen Then
@@ -338,7 +341,7 @@ Public Class clsGV13
         If IsBound(mDRISachen) Then
             If CVars IsNot Nothing Then
                 With CVars
-                    ' The annex flag is set only here. It stays False when there are no DR-I
+                    ' The annex flag is set here. It stays False when there are no DR-I
                     ' entries or when the print is blank.
                     mPrintAnlageDRI = mAnzahlDRI > MaxAnzahl
                     If mAnzahlDRI > MaxAnzahl Then
@@ -423,6 +426,7 @@ Public Class clsGV13
         End If
         If Not IsBound(Daten) Then Exit Sub
 
+        mDrucker?.Dispose()
         mDrucker = New WSRtmNet.Druck(Assi, "anlage GV 13 drucken", mAnzahlDrucke, mPreview, mDeviceName, mSchacht, If(mDuplex, Duplex.Vertical, Duplex.Simplex))
 
         With mDrucker
