@@ -65,6 +65,7 @@ Public Class clsPersonalbedarfsberechnung
     End Sub
 
     Private Sub clsPersonalbedarfsberechnung_DisposeWS() Handles Me.DisposeWS
+        Call DruckerDispose()
     End Sub
 
     Public Overrides Function Go(GoParams As GoParams) As DialogResult
@@ -276,6 +277,9 @@ Public Class clsPersonalbedarfsberechnung
                 CType(mDrucker, WSDispose).Dispose()
                 mDrucker = Nothing
             End If
+
+            TryCast(CObj(mPrtRS), IDisposable)?.Dispose()
+            mPrtRS = Nothing
 
         End With
 
