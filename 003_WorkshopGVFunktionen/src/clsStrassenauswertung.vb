@@ -149,7 +149,7 @@ Public Class clsStrassenauswertung
 		WSStart.ChangeMouse(True)
 
 		mAbbruch = False
-		mInfo = New clsProgress
+		mAnzahlBezirke = 0
 		mAkte = New DRAkte
 		ReDim mBezirkNamen(500)
 		ReDim mBezirkSum(1, 500)
@@ -547,7 +547,9 @@ Public Class clsStrassenauswertung
 						ErrObjNr = eAssi.ctVon
 
 
-                    ElseIf .ResultBoolean(eAssi.ctPerEMail) Then
+					End If
+
+					If .ResultBoolean(eAssi.ctPerEMail) Then
 						If Len(.Result(eAssi.ctEMailAdresse)) = 0 Then
 							Msg = "Für den Versand per E-Mail oder EGVP müssen Sie die Adresse des Empfängers eingeben"
 							ErrObjNr = eAssi.ctEMailAdresse
