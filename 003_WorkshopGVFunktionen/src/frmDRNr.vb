@@ -83,6 +83,7 @@ Public Class frmDRNr
                     Else
                         ' If reading the file fails, the year is reset to the current year from
                         ' GVDatum.
+                        lstSchuldner.Items.Clear()
                         wsDR.Jahr = Strings.Right(GVDatum, 2)
                     End If
                 End With
