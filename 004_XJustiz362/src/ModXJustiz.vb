@@ -238,7 +238,9 @@ Public Module ModXJustiz
             SGO = New TypeGDSSchriftgutobjekte
             Dim DokumentList As New List(Of TypeGDSDokument)
             For i As Integer = 1 To Dateien.Count
-                DokumentList.Add(CreateDokument(Dateien(i - 1)))
+                Dim Dok As TypeGDSDokument = CreateDokument(Dateien(i - 1))
+                Dok.identifikation.nummerImUebergeordnetenContainer = CStr(i)
+                DokumentList.Add(Dok)
             Next
             SGO.dokument = DokumentList.ToArray()
             ' ToArray copied the entries, so clearing the list leaves SGO.dokument intact.
