@@ -565,10 +565,10 @@ Public Class TypeGDSAnschrift
     End Function
     
     ''' <summary>
-    ''' A Date is a value type, so this returns True even for an unset date (Date.MinValue).
+    ''' Returns True only once erfassungsdatum has been set, so an unset date is not written.
     ''' </summary>
     Public Overridable Function ShouldSerializeerfassungsdatum() As Boolean
-        Return Not (Object.Equals(Me.merfassungsdatum, Nothing))
+        Return Me._shouldSerializeerfassungsdatum
     End Function
     
     ''' <summary>
