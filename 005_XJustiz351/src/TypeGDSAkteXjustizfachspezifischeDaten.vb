@@ -181,7 +181,7 @@ Public Class TypeGDSAkteXjustizfachspezifischeDaten
         End Get
         Set
             Me.mruecksendungEEBerforderlich = value
-            Me._shouldSerializeruecksendungEEBerforderlich = value
+            Me._shouldSerializeruecksendungEEBerforderlich = true
         End Set
     End Property
     
