@@ -49,7 +49,7 @@ Public Class TypeGDSDokumentXjustizfachspezifischeDaten
     
     ''' <summary>
     ''' Starts True while its flag starts False, so a new instance writes no
-    ''' ruecksendungEEB.erforderlich element until the property is set to True.
+    ''' ruecksendungEEB.erforderlich element until the property is set.
     ''' </summary>
     Private mruecksendungEEBerforderlich As Boolean = true
     
@@ -188,10 +188,9 @@ Public Class TypeGDSDokumentXjustizfachspezifischeDaten
         End Get
         Set
             Me.mruecksendungEEBerforderlich = value
-            ' The flag follows the value, not the fact of assignment. Setting True marks the
-            ' element for output and setting False drops it, so ruecksendungEEB.erforderlich is
-            ' only ever written as True.
-            Me._shouldSerializeruecksendungEEBerforderlich = value
+            ' As with akteneinsicht, any assignment marks the element for output, even False,
+            ' so an explicit False is written and read back.
+            Me._shouldSerializeruecksendungEEBerforderlich = true
         End Set
     End Property
     Private _shouldSerializeruecksendungEEBerforderlich As Boolean
