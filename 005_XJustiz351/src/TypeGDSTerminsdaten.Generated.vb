@@ -152,11 +152,11 @@ Public Class TypeGDSTerminsdaten
     End Property
     
     ''' <summary>
-    ''' A Boolean boxed for Object.Equals never equals Nothing, so this returns True and
-    ''' oeffentlich is always written, including False.
+    ''' Returns True once oeffentlich has been assigned, so an unassigned value is not
+    ''' written, while an assigned False is.
     ''' </summary>
     Public Overridable Function ShouldSerializeoeffentlich() As Boolean
-        Return Not (Object.Equals(Me.moeffentlich,Nothing))
+        Return _shouldSerializeoeffentlich
     End Function
     
     ''' <summary>
