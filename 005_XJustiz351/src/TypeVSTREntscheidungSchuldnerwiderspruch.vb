@@ -86,11 +86,10 @@ Public Class TypeVSTREntscheidungSchuldnerwiderspruch
     
     ''' <summary>
     ''' XmlSerializer calls ShouldSerialize plus the property name to decide whether to write that
-    ''' element. A Date boxed to Object is never Nothing, so this always returns True. The date is
-    ''' written even if it was never set, and then holds Date's default value.
+    ''' element. The date is written only after it has been set through the property.
     ''' </summary>
     Public Overridable Function ShouldSerializedatumDerEntscheidung() As Boolean
-        Return Not (Object.Equals(Me.mdatumDerEntscheidung, Nothing))
+        Return Me._shouldSerializedatumDerEntscheidung
     End Function
     
     ''' <summary>
