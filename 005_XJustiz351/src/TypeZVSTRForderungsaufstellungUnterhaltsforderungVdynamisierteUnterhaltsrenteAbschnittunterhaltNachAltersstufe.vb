@@ -105,18 +105,17 @@ Public Class TypeZVSTRForderungsaufstellungUnterhaltsforderungVdynamisierteUnter
     End Property
     
     ''' <summary>
-    ''' A boxed Decimal never equals Nothing, so this returns True. The element is therefore written
-    ''' even when never set, with value 0.
+    ''' Returns True only once the percentage has been set, so an unset value is left out.
     ''' </summary>
     Public Overridable Function ShouldSerializeprozentsatzmindestunterhalt() As Boolean
-        Return (Object.Equals(Me.mprozentsatzmindestunterhalt, Nothing)<>true)
+        Return Me._shouldSerializeprozentsatzmindestunterhalt
     End Function
     
     ''' <summary>
-    ''' Same rule as for the percentage: an unset amount is written as 0 rather than left out.
+    ''' Same rule as for the percentage: an unset amount is left out rather than written as 0.
     ''' </summary>
     Public Overridable Function ShouldSerializeabzugbetragkindergeldinEuro() As Boolean
-        Return (Object.Equals(Me.mabzugbetragkindergeldinEuro, Nothing)<>true)
+        Return Me._shouldSerializeabzugbetragkindergeldinEuro
     End Function
     
     Public Overridable Function ShouldSerializealtersstufe() As Boolean
