@@ -78,14 +78,14 @@ Partial Public Class TypeZVSTRForderungsaufstellungUnterhaltsforderungVdynamisie
     
     '''<remarks/>
     Public Overridable Function ShouldSerializebetragsonstigeLeistunginEuro() As Boolean
-        ' A boxed Decimal never equals Nothing, so this always returns True. A fresh instance
-        ' therefore writes both amounts as 0.
-        Return Not (Object.Equals(Me.mbetragsonstigeLeistunginEuro, Nothing))
+        ' True only once a value has been assigned through the setter. A fresh instance
+        ' therefore leaves both amounts out.
+        Return Me._shouldSerializebetragsonstigeLeistunginEuro
     End Function
     
     '''<remarks/>
     Public Overridable Function ShouldSerializederzeitigerZahlbetraginEuro() As Boolean
-        Return Not (Object.Equals(Me.mderzeitigerZahlbetraginEuro, Nothing))
+        Return Me._shouldSerializederzeitigerZahlbetraginEuro
     End Function
     
     '''<remarks/>
