@@ -462,9 +462,8 @@ Public Class TypeGDSTod
    End Property
 
    Public Overridable Function ShouldSerializeeintragungsdatum() As Boolean
-      ' A boxed Date is never Nothing, so this returns True even when no date was ever set. The
-      ' element is then written with the default Date value.
-      Return Not Object.Equals(Me.meintragungsdatum, Nothing)
+      ' The element is written only after a date has been set through the property.
+      Return Me._shouldSerializeeintragungsdatum
    End Function
 
    Public Overridable Function ShouldSerializetodErklaert() As Boolean
