@@ -680,7 +680,7 @@ Public Class TypeGDSXdomeaAnwendungsspezifischeErweiterungType
     End Property
     
     Public Overridable Function ShouldSerializeversionsdatum() As Boolean
-        Return Not Object.Equals(Me.mversionsdatum,Nothing)
+        Return _shouldSerializeversionsdatum
     End Function
     
     Public Overridable Function ShouldSerializekennung() As Boolean
