@@ -148,7 +148,7 @@ Public Class TypeZVSTRAnspruchPfUEBAuswahl_forderungAusAnspruchAnspruchmodulI
     End Property
     
     Public Overridable Function ShouldSerializebausparsummeinEuro() As Boolean
-        Return Not Object.Equals(Me.mbausparsummeinEuro, Nothing)
+        Return Me._shouldSerializebausparsummeinEuro
     End Function
     
     ''' <summary>
