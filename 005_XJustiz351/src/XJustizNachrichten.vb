@@ -28,7 +28,7 @@ Public Class XJustizNachrichten
     Private mBeteiligteCount As Integer
     ''' <summary>
     ''' Filled by CreateBeteiligten and read when the 2500001 message is assembled. It is
-    ''' replaced only when CreateAkten receives at least one file.
+    ''' cleared for each 2500001 message and replaced only when CreateAkten receives at least one file.
     ''' </summary>
     Private mBeteiligungen As List(Of TypeGDSBeteiligung)
 
@@ -441,6 +441,7 @@ Public Class XJustizNachrichten
 
                     ' Must run before grunddaten is built. It fills mBeteiligungen, which
                     ' becomes the beteiligung list, and it sets fachdaten on the message.
+                    mBeteiligungen = Nothing
                     CreateAkten(Parameter, mNachricht)
 
                     With mNachricht
@@ -449,7 +450,7 @@ Public Class XJustizNachrichten
                         With .grunddaten
                             .verfahrensdaten = New TypeGDSGrunddatenVerfahrensdaten
                             ' mBeteiligungen is Nothing only if no file has been handed over
-                            ' on this instance yet.
+                            ' in this call.
                             If mBeteiligungen IsNot Nothing Then
                                 .verfahrensdaten.beteiligung = mBeteiligungen.ToArray
                             End If
@@ -680,7 +681,7 @@ Public Class XJustizNachrichten
                 .ort = str
                 If Len(Partei.Land) > 0 Then
                     If LandOK(Partei.Land) Then
-                        .staat.code = Partei.Land
+                        .staat = New CodeGDSStaatenTyp3 With {.listVersionID = CodeListe_Version(6), .code = Partei.Land}
                     End If
                 End If
             End With
@@ -689,8 +690,8 @@ Public Class XJustizNachrichten
     End Function
 
     ''' <summary>
-    ''' Returns the current counter. When Partei is Nothing, no party is added and the counter
-    ''' comes back unchanged; that value is 0 only if no party has been created yet. Callers add
+    ''' Returns the current counter. When Partei is Nothing, no party is added and 0 is
+    ''' returned. Callers add
     ''' a reference only for values above 0.
     ''' </summary>
     Private Function CreateBeteiligten(ByVal Akte As DRAkte, ByVal Partei As Adresse, ByVal Typ As Integer, ByVal Index As Integer) As Integer
@@ -816,7 +817,7 @@ Public Class XJustizNachrichten
             End With
             mBeteiligungen.Add(mBeteiligung)
         End If
-        Return mBeteiligteCount
+        Return If(Partei IsNot Nothing, mBeteiligteCount, 0)
     End Function
 
     Private Function CreateTitel(ByVal Akte As DRAkte, ByVal Sonderakte As TypeGVZSonderakte) As Boolean
@@ -986,7 +987,7 @@ Public Class XJustizNachrichten
     Private Function LandOK(ByVal Land As String) As Boolean
         LandOK = False
         If Len(Land) > 1 AndAlso Len(Land) < 4 Then
-            LandOK = False
+            LandOK = True
         End If
     End Function
 
