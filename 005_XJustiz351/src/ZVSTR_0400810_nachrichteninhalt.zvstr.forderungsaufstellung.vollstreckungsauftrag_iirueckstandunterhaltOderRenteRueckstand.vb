@@ -65,7 +65,7 @@ Public Class TypeZVSTRForderungsaufstellungVollstreckungsauftragIirueckstandunte
     End Property
 
     Public Overridable Function ShouldSerializezinsenvollstreckungstitel() As Boolean
-        Return Not (Object.Equals(Me.mzinsenvollstreckungstitel, Nothing))
+        Return Me._shouldSerializezinsenvollstreckungstitel
     End Function
 
     Public Overridable Function ShouldSerializerueckstandhoeheUndZeitraum() As Boolean
