@@ -65,7 +65,7 @@ Public Class TypeZVSTRForderungsaufstellungGewoehnlicheForderungIvkostenZwangsvo
     End Property
     
     Public Overridable Function ShouldSerializebisherigeVollstreckungskostenanlage() As Boolean
-        Return Not(System.Object.Equals(Me.mbisherigeVollstreckungskostenanlage, Nothing))
+        Return _shouldSerializebisherigeVollstreckungskostenanlage
     End Function
     
     Public Overridable Function Serialize() As String
@@ -268,11 +268,11 @@ Public Class TypeZVSTRForderungsaufstellungGewoehnlicheForderungIvkostenZwangsvo
     End Property
     
     Public Overridable Function ShouldSerializegerichtskosten() As Boolean
-        Return Not(System.Object.Equals(Me.mgerichtskosten, Nothing))
+        Return _shouldSerializegerichtskosten
     End Function
     
     Public Overridable Function ShouldSerializeinkassokostenanlage() As Boolean
-        Return Not(System.Object.Equals(Me.minkassokostenanlage, Nothing))
+        Return _shouldSerializeinkassokostenanlage
     End Function
     
     Public Overridable Function ShouldSerializeanwaltskostengemaessRVG() As Boolean
@@ -521,23 +521,23 @@ Public Class TypeZVSTRForderungsaufstellungGewoehnlicheForderungIvkostenZwangsvo
     End Property
     
     Public Overridable Function ShouldSerializeanwaltskostengegenstandswert() As Boolean
-        Return Not(System.Object.Equals(Me.manwaltskostengegenstandswert, Nothing))
+        Return _shouldSerializeanwaltskostengegenstandswert
     End Function
     
     Public Overridable Function ShouldSerializeverfahrensgebuehr() As Boolean
-        Return Not(System.Object.Equals(Me.mverfahrensgebuehr, Nothing))
+        Return _shouldSerializeverfahrensgebuehr
     End Function
     
     Public Overridable Function ShouldSerializeauslagenpauschale() As Boolean
-        Return Not(System.Object.Equals(Me.mauslagenpauschale, Nothing))
+        Return _shouldSerializeauslagenpauschale
     End Function
     
     Public Overridable Function ShouldSerializeumsatzsteuer() As Boolean
-        Return Not(System.Object.Equals(Me.mumsatzsteuer, Nothing))
+        Return _shouldSerializeumsatzsteuer
     End Function
     
     Public Overridable Function ShouldSerializezwischensummeRechtsanwaltskostenInEuro() As Boolean
-        Return Not(System.Object.Equals(Me.mzwischensummeRechtsanwaltskostenInEuro, Nothing))
+        Return _shouldSerializezwischensummeRechtsanwaltskostenInEuro
     End Function
     
     Public Overridable Function Serialize() As String
