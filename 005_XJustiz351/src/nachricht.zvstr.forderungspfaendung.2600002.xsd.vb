@@ -27,7 +27,7 @@ Public Class nachrichtzvstrforderungspfaendung2600002
     ''' value.
     ''' </summary>
     <XmlAttribute("schemaLocation", [Namespace]:="http://www.w3.org/2001/XMLSchema-instance")>
-    Public SchemaLocation As String = "http://xjustiz.de xjustiz_2600_zwangsvollstreckung_3_4.xsd"
+    Public SchemaLocation As String = "http://www.xjustiz.de xjustiz_2600_zwangsvollstreckung_3_4.xsd"
 
     Private Shared _serializerXml As XmlSerializer
 
