@@ -502,10 +502,10 @@ Public Class nachrichtzvstrforderungspfaendung2600002FachdatenBeschlussdatenErga
     End Property
     
     Public Overridable Function ShouldSerializeItem() As Boolean
-        ' Item is a Boolean, so it boxes to an object that is never Nothing and this comparison is
-        ' never equal. The method therefore returns True for both True and False, and an entnahme
-        ' element is always written, even when the setter never ran.
-        Return Not Object.Equals(Me.mitem,Nothing)
+        ' Item is a Boolean, so it boxes to an object that is never Nothing and cannot show whether
+        ' it was set. The method therefore returns True only once the setter has run, and no
+        ' entnahme element is written when the setter never ran.
+        Return _shouldSerializeItem
     End Function
     
     Public Overridable Function ShouldSerializeItemElementName() As Boolean
