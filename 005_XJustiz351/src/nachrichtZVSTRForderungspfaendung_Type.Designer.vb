@@ -79,12 +79,12 @@ Imports WSRtmNet
 
     '''<remarks/>
     Public Overridable Function ShouldSerializewertinEuro() As Boolean
-        Return Not Equals(Me.mwertinEuro, Nothing)
+        Return Me._shouldSerializewertinEuro
     End Function
 
     '''<remarks/>
     Public Overridable Function ShouldSerializedatum() As Boolean
-        Return Not Equals(Me.mdatum, Nothing)
+        Return Me._shouldSerializedatum
     End Function
 
     '''<remarks/>
