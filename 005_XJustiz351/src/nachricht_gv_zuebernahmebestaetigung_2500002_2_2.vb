@@ -610,7 +610,7 @@ Public Class TypeGVZSonderakte
     End Property
     
     Public Overridable Function ShouldSerializeeingangsdatum() As Boolean
-        Return Not Object.Equals(Me.meingangsdatum, Nothing)
+        Return Me._shouldSerializeeingangsdatum
     End Function
     
     Public Overridable Function ShouldSerializeforderung() As Boolean
