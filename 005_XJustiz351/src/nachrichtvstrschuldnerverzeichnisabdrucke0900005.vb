@@ -806,7 +806,7 @@ Public Class nachrichtvstrschuldnerverzeichnisabdrucke0900005FachdatenAbdruckzei
     '''ShouldSerialize-Methode(n)
     ''' </summary>
     Public Overridable Function ShouldSerializebeginn() As Boolean
-        If (Object.Equals(Me.mbeginn, Nothing)) Then
+        If (Not _shouldSerializebeginn) Then
             Return false
         End If
         Return true
@@ -816,7 +816,7 @@ Public Class nachrichtvstrschuldnerverzeichnisabdrucke0900005FachdatenAbdruckzei
     '''ShouldSerialize-Methode(n)
     ''' </summary>
     Public Overridable Function ShouldSerializeende() As Boolean
-        If (Object.Equals(Me.mende, Nothing)) Then
+        If (Not _shouldSerializeende) Then
             Return false
         End If
         Return true
