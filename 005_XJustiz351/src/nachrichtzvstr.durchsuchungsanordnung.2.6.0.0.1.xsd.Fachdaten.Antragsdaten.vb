@@ -157,11 +157,11 @@ Public Class nachrichtzvstrdurchsuchungsanordnung2600001FachdatenAntragsdaten
 	End Property
 
 	''' <summary>
-	''' The boxed Date is compared with a null Object and is never equal, so this always returns
-	''' True. antragsdatum is therefore always written, as 0001-01-01 if it was never set.
+	''' Returns whether antragsdatum was assigned. An instance whose date was never set leaves the
+	''' element out.
 	''' </summary>
 	Public Overridable Function ShouldSerializeantragsdatum() As Boolean
-		Return (Not Object.Equals(Me.mantragsdatum, Nothing))
+		Return Me._shouldSerializeantragsdatum
 	End Function
 
 	Public Overridable Function ShouldSerializeangabenZumSchuldner() As Boolean
