@@ -57,7 +57,7 @@ Public Class nachrichtzvstrdurchsuchungsanordnung2600001FachdatenBeschlussdatenF
     'NOTE: The generated procedure may be disabled if the parent property is set to disabled
     Public Overridable Function ShouldSerializehoeheinEuro() As Boolean 
         ' -- XJustiz Required:False Nillable:False
-        Return Not Object.Equals((Me.mhoeheinEuro), (Nothing))
+        Return Me._shouldSerializehoeheinEuro
     End Function 
     
     'NOTE: The generated procedure may be disabled if the parent property is set to disabled
@@ -233,9 +233,8 @@ Public Class nachrichtzvstrdurchsuchungsanordnung2600001FachdatenBeschlussdatenF
     
     Dim _shouldSerializehoeheinEuro As Boolean
     ''' <summary>
-    ''' Decimal is a value type, so the boxed value is never Nothing and
-    ''' ShouldSerializehoeheinEuro always returns True. An amount that was never set is written
-    ''' as 0.
+    ''' Decimal is a value type, so ShouldSerializehoeheinEuro checks the set-flag instead of
+    ''' this value. An amount that was never set is left out.
     ''' </summary>
     Dim mhoeheinEuro As Decimal
     
