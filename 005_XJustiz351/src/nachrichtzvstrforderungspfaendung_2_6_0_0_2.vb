@@ -80,11 +80,11 @@ Public Class nachrichtzvstrforderungspfaendung2600002FachdatenBeschlussdatenErga
     End Property
     
     ''' <summary>
-    ''' A boxed Decimal is never equal to Nothing, so this returns True for every value. An instance
-    ''' whose amount was never set still writes betrag.inEuro, with the value 0.
+    ''' Returns True once betraginEuro has been set. An instance whose amount was never set writes
+    ''' no betrag.inEuro element.
     ''' </summary>
     Public Overridable Function ShouldSerializebetraginEuro() As Boolean
-        Return Not Object.Equals(Me.mbetraginEuro, Nothing)
+        Return Me._shouldSerializebetraginEuro
     End Function
     
     ''' <summary>
