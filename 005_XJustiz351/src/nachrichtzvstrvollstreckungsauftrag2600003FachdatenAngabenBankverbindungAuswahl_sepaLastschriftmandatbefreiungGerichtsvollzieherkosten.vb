@@ -64,9 +64,9 @@ Private mbefreiungGerichtsvollzieherkostenGemaess As String
 
 
 Public Overridable Function ShouldSerializesepaLastschriftmandat() As Boolean
-	' A boxed Boolean is never Nothing, so this comparison is never equal and the method
-	' returns True. The flag is always written, whether it is true or false.
-	Return Not Object.Equals(msepaLastschriftmandat, Nothing)
+	' The flag is written when a caller has set it, or when no exemption text is given,
+	' so only one branch of the choice appears unless both were set explicitly.
+	Return _shouldSerializesepaLastschriftmandat OrElse String.IsNullOrEmpty(befreiungGerichtsvollzieherkostenGemaess)
 End Function
 
 
