@@ -65,7 +65,7 @@ Public Class nachrichtzvstrvollstreckungsauftrag2600003
     ''' message. When a document is loaded, its attribute value replaces this one.
     ''' </summary>
     <XmlAttribute(AttributeName:="schemaLocation", [Namespace]:="http://www.w3.org/2001/XMLSchema-instance")> _
-    Public SchemaLocation As String = "http://xjustiz.de xjustiz_2600_zwangsvollstreckung_3_4.xsd"
+    Public SchemaLocation As String = "http://www.xjustiz.de xjustiz_2600_zwangsvollstreckung_3_4.xsd"
     
 #Region "Serialize/Deserialize"
     ' nachrichtzvstrvollstreckungsauftrag2600003
@@ -550,16 +550,15 @@ Public Class nachrichtzvstrvollstreckungsauftrag2600003Fachdaten
     End Property
 
     ''' <summary>
-    ''' The field is a Date, so it is boxed for the shared Object.Equals call and is never Nothing.
-    ''' This therefore always returns True, and antragsdatum is written even when never set, with
-    ''' the value Date.MinValue.
+    ''' The field is a Date and is never Nothing, so the flag kept by the setter decides instead.
+    ''' An antragsdatum that was never set is left out rather than written as Date.MinValue.
     ''' </summary>
     Public Overridable Function ShouldSerializeantragsdatum() As Boolean
-        Return Not(Equals(Me.mantragsdatum, Nothing))
+        Return Me._shouldSerializeantragsdatum
     End Function
 
     ''' <summary>
-    ''' As with antragsdatum, a boxed Boolean is never Nothing. This element is always written, as
+    ''' A boxed Boolean is never Nothing. This element is always written, as
     ''' true or false.
     ''' </summary>
     Public Overridable Function ShouldSerializeweitereGlaeubigerGemaessAnlage() As Boolean
