@@ -200,7 +200,7 @@ Public Class TypeGVZSonderakte
     
     '''<remarks/>
     Overridable Function ShouldSerializeeingangsdatum() As Boolean
-        Return Not(Object.Equals(Me.meingangsdatum, Nothing))
+        Return Me._shouldSerializeeingangsdatum
     End Function
     
     '''<remarks/>
