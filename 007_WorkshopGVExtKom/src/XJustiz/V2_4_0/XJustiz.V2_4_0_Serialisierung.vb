@@ -178,16 +178,16 @@ Namespace XJustiz.V2_4_0
         ''' Renaming a property without renaming its method silently drops the check.
         ''' </summary>
         Public Overridable Function ShouldSerializedatum() As Boolean
-            Return Not Object.Equals(mdatum, Nothing)
+            Return _shouldSerializedatum
         End Function
         Public Overridable Function ShouldSerializezinssatz() As Boolean
-            Return Not Object.Equals(mzinssatz, Nothing)
+            Return _shouldSerializezinssatz
         End Function
         Public Overridable Function ShouldSerializezinsbeginndatum() As Boolean
-            Return Not Object.Equals(mzinsbeginndatum, Nothing)
+            Return _shouldSerializezinsbeginndatum
         End Function
         Public Overridable Function ShouldSerializezinsendedatum() As Boolean
-            Return Not Object.Equals(mzinsendedatum, Nothing)
+            Return _shouldSerializezinsendedatum
         End Function
         Public Overridable Function ShouldSerializebuchungsart() As Boolean
             ' The serializer calls this before it reads buchungsart, so a field never touched is
