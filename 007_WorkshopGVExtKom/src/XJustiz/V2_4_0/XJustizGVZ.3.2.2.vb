@@ -144,19 +144,19 @@ Namespace XJustiz.V2_4_0
         Private Shared sSerializer As XmlSerializer
         
         Public Overridable Function ShouldSerializetiteldatum() As Boolean
-            Return Not (System.Object.Equals(Me.mtiteldatum, Nothing))
+            Return Me._shouldSerializetiteldatum
         End Function
         
         Public Overridable Function ShouldSerializezustelldatum() As Boolean
-            Return Not (System.Object.Equals(Me.mzustelldatum, Nothing))
+            Return Me._shouldSerializezustelldatum
         End Function
         
         Public Overridable Function ShouldSerializerechtsnachfolgedatum() As Boolean
-            Return Not (System.Object.Equals(Me.mrechtsnachfolgedatum, Nothing))
+            Return Me._shouldSerializerechtsnachfolgedatum
         End Function
         
         Public Overridable Function ShouldSerializerechtsnachfolgezustelldatum() As Boolean
-            Return Not (System.Object.Equals(Me.mrechtsnachfolgezustelldatum, Nothing))
+            Return Me._shouldSerializerechtsnachfolgezustelldatum
         End Function
         
         ''' <summary>
