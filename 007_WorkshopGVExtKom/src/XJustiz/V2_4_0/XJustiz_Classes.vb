@@ -757,10 +757,9 @@ Public Class TypeGDSAnschrift
     End Function
     
     Public Overridable Function ShouldSerializeerfassungsdatum() As Boolean
-        ' Object.Equals receives a boxed DateTime and a null reference here, so this returns True
-        ' for every instance. erfassungsdatum is therefore always written, even when never set,
-        ' and then carries the default DateTime value.
-        Return Not object.Equals(me.merfassungsdatum, nothing)
+        ' True only once the erfassungsdatum setter has run, so a date that was never set is not
+        ' written.
+        Return Me._shouldSerializeerfassungsdatum
     End Function
     
     Public Overridable Function ShouldSerializeortunbekannt() As Boolean
