@@ -6,10 +6,13 @@ Public Class clsWsInternet : Inherits Workshop.WSRtmNet.WSClass
 
     Public Shared Function GetServerResponse(URL As String) As String
         Dim objRequest As WebRequest = System.Net.WebRequest.Create(URL)
-        Dim objResponse As HttpWebResponse = objRequest.GetResponse
-        Dim objStream As IO.Stream = objResponse.GetResponseStream()
-        Dim objSReader As New IO.StreamReader(objStream)
-        Return objSReader.ReadToEnd()
+        Using objResponse As HttpWebResponse = objRequest.GetResponse
+            Using objStream As IO.Stream = objResponse.GetResponseStream()
+                Using objSReader As New IO.StreamReader(objStream)
+                    Return objSReader.ReadToEnd()
+                End Using
+            End Using
+        End Using
     End Function
 
     ''' <summary>
