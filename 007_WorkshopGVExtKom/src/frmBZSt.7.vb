@@ -290,6 +290,8 @@ Err_:
         mSeitenaufbau = False
         SucheAktiv = False
         Hinweis = "Fehler aufgetreten"
+        panContent.Enabled = True
+        Cursor = Cursors.Default
         Call Fehlermeldung(NameOf(DoFuelleMaske), Err.GetException, ErrMsg)
         DoFuelleMaske = Professional
 
@@ -369,8 +371,8 @@ Err_:
                                     ' missing, no message is shown and the result is False.
                                     If InStr(Browser.BodyInnerText, "Prüfungsmodus") > 0 Then
                                         If InStr(Browser.BodyInnerText, "keine Fehler") > 0 Then
-                                            DoFuelleMaskeBeenden = True
                                             FertigstellenKlicken()
+                                            DoFuelleMaskeBeenden = True
                                         Else
                                             DoFuelleMaskeBeenden = False
                                             Call clsRtm.WSMsgBox("Es sind Prüffehler aufgetreten. Bitte beachten Sie die Meldungen im Browser.", "Prüffehler BZSt", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning)
