@@ -211,7 +211,7 @@ Partial Public Class frmBZSt
                 If Len(neuHinweis) > 0 Then
                     i = InStrRev(neuHinweis, " ")
                     If i > 0 Then
-                        neuHinweis = Mid(neuHinweis, 5)
+                        neuHinweis = Mid(neuHinweis, i + 1)
                         Dim iCountRows As Integer = IntVal(neuHinweis)
                         Dim iMaxRows As Integer = IntVal(WSSetting(SECTION, "TableLinesPerPage", "10"))
                         ' Pages are rounded up. For example, 23 messages at 10 lines per page give
