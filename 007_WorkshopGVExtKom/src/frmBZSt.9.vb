@@ -244,7 +244,7 @@ Partial Class frmBZSt : Inherits WSRtmNet.WSForm
                                 Case eBZStDocument.eBZSTDocDownload
                                     ' Only while waiting for PDFs. In any other hint state Quit
                                     ' stays True without a prompt and without Abbruch.
-                                    If Hinweis = HINWEISWARTEAUFPDF Then
+                                    If Hinweis IsNot Nothing AndAlso Hinweis.StartsWith(HINWEISWARTEAUFPDF, StringComparison.Ordinal) Then
                                         If mLoginWith = eLoginWith.eLoginElsterStick Then
                                             Dim Msg As String = "Das Herunterladen der PDF-Dateien ist noch nicht abgeschlossen." + vbCr + vbCr +
                                                      "Möchten Sie jetzt das Downloadverzeichnis angeben, falls nicht, werden Sie automatisch abgemeldet. "
