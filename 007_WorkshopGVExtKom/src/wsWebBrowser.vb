@@ -204,8 +204,8 @@ Public Class wsWebBrowser
     End Function
 
     Public Sub Navigate(url As String)
-        If Not mBrowserInitialized Then
-            ' Before initialization the url becomes the initial address of the newly created
+        If Browser Is Nothing Then
+            ' While no browser exists, the url becomes the initial address of the newly created
             ' browser instead of being loaded.
             InitCEFBrowser(url)
         Else
@@ -230,7 +230,7 @@ Public Class wsWebBrowser
     Public Function HasFocus() As Boolean
 
         Dim lResponse As JavascriptResponse = EvaluateScript("document.hasFocus()")
-        HasFocus = lResponse.Success
+        HasFocus = lResponse IsNot Nothing AndAlso lResponse.Success AndAlso CBool(lResponse.Result)
 
     End Function
     Public Sub ExecuteClickEvent(ByVal ElementName As String)
@@ -342,7 +342,9 @@ Public Class wsWebBrowser
 
     ReadOnly Property DocumentFormsLength As Integer
         Get
-            Return CInt(GetText("document.forms.length"))
+            Dim FormsCount As Integer
+            Integer.TryParse(GetText("document.forms.length"), FormsCount)
+            Return FormsCount
         End Get
     End Property
 
@@ -666,6 +668,7 @@ Public Class wsWebBrowser
         End If
         Dim KeyArgs As KeyEventArgs = New KeyEventArgs(Key)
         BrowserInvoke(New OnKeydownDel(AddressOf OnKeydownInt), KeyArgs)
+        Handled = KeyArgs.Handled
     End Sub
 
 
