@@ -40,6 +40,7 @@ Public Class clsADSeite
 		Dim Result As New clsADSeite
 		With Result
 			.NichtSchliessen = NichtSchliessen
+			.Params = Params
 			.Seite = Seite
 			.SeitenLaenge = SeitenLaenge
 			.SeitenTitel = SeitenTitel
@@ -265,6 +266,7 @@ Public Class clsADSeite
 									.Adresse = .Akte.Schuldner(-1)
 								End If
 							Else
+								Adr = Enums.eAdresse.Schldner
 								.Adresse = .Akte.Schuldner(-1)
 							End If
 						Case "D"
