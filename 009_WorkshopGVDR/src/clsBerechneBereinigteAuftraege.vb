@@ -42,7 +42,7 @@ Public Class clsBerechneBereinigteAuftraege
     Private mErgebnisseMonate As Collections.Generic.List(Of Collections.Generic.List(Of Collections.Generic.List(Of Integer)))
     Private mErgebnisseQuartal As Collections.Generic.List(Of Collections.Generic.List(Of Collections.Generic.List(Of Integer)))
     Private ReadOnly mBezirkeSeparatDrucken As Boolean
-    Private ReadOnly mJahr As Integer
+    Private mJahr As Integer
     Private ReadOnly mRegister As eSperren
 
     ''' <summary>
@@ -61,10 +61,10 @@ Public Class clsBerechneBereinigteAuftraege
         mJahr = Jahr
         mRegister = Register
         mBezirkeSeparatDrucken = AlleBezirkeSeparat
-        ' Only -3 is kept. Any other value, including 1 to 4, becomes 5, and the period check
+        ' Only 1 to 4 are kept. Any other value becomes 5, and the period check
         ' treats that as the whole year.
         Select Case Quartal
-            Case -3
+            Case 1 To 4
                 mQuartal = Quartal
             Case Else
                 mQuartal = 5
@@ -330,6 +330,7 @@ Public Class clsBerechneBereinigteAuftraege
         If mUebertrag > 0 Then ReDim Preserve mDRUebertrag(mUebertrag - 1)
         If mAbgegebene > 0 Then ReDim Preserve mDRAbgegebene(mAbgegebene - 1)
         If mMehrfacherfassungen > 0 Then ReDim Preserve mDRMehrfacherfassungen(mMehrfacherfassungen - 1)
+        If mMehrfacherfassungen4a > 0 Then ReDim Preserve mDRMehrfacherfassungen4a(mMehrfacherfassungen4a - 1)
         If mProtest > 0 Then ReDim Preserve mDRProtest(mProtest - 1)
         ' Protest cases are moved from Summe4a over to Summe4b.
         If mDruckHessen Then
