@@ -209,7 +209,9 @@ Public Class clsGV20
       ' unreadable registry value falls back to one copy.
       If mAnzahlDrucke <= 0 OrElse mAnzahlDrucke > 9 Then mAnzahlDrucke = 1
 
+      Dim argJahr As Integer = mJahr
       WSRtmNet.clsCommon.CToD(WorkshopDaten.GVDatum, 0, mQuartal, mJahr)
+      If argJahr > 0 Then mJahr = argJahr
       ' CToD returns the month here, and (month + 2) \ 3 maps it to its quarter. For example,
       ' month 7 gives 9 \ 3 = 3 and month 12 gives 14 \ 3 = 4. Elsewhere in this class the value 5
       ' stands for the whole year.
@@ -351,7 +353,7 @@ Public Class clsGV20
    End Sub
    ''' <summary>
    ''' Each edit recomputes and refreshes the two locked result fields. Fields not handled below,
-   ''' such as the 4a duplicates or protest cases, still lead to the recomputation, but their value
+   ''' such as the protest cases, still lead to the recomputation, but their value
    ''' reaches mBerechneAuftraege only in AssSaveResults.
    ''' </summary>
    Private Sub Assi_AssChange(ByVal Page As Integer, ByVal Index As Integer) Handles Assi.AssChange
@@ -367,6 +369,9 @@ Public Class clsGV20
                   Case eFelder.ctUebertrag
                      mChanged = True
                      mBerechneAuftraege.Uebertragene = WSRtmNet.clsRtm.IntVal(.Text(Index))
+                  Case eFelder.ctMehrfacherfassungen4a
+                     mChanged = True
+                     mBerechneAuftraege.Mehrfacherfassungen4a = WSRtmNet.clsRtm.IntVal(.Text(Index))
 
                   Case eFelder.ctMehrfacherfassungen
                      mChanged = True
