@@ -345,7 +345,7 @@ Public Class clsShowHistory
 		If WSRtmNet.WSAllgemeinCode.ReadCTLFromDB(MD, Files, 0, Nothing) > 0 Then
 			If frmEingabe IsNot Nothing Then
 				With frmEingabe
-					If GVDaten.Allgemein.InitDialogRest(frmEingabe, MD, Files, False, True, False) = False Then frmEingabe.Schliessen() : frmEingabe = Nothing : Exit Sub
+					If GVDaten.Allgemein.InitDialogRest(frmEingabe, MD, Files, False, True, False) = False Then frmEingabe.Schliessen() : frmEingabe = Nothing : WSRtmNet.WSStart.ChangeMouse(False) : Exit Sub
 					.Go(GoParams)
 				End With
 			End If
