@@ -49,6 +49,7 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
     Public Sub New()
 
         Me.mAnzahlFelder = AnzahlFelder
+        mFelder = mAnzahlFelder
         ' Adresse exists from the start, so the first page load can read its fields before
         ' anything is assigned.
         Adresse = New WSRtmNet.Adresse
@@ -102,7 +103,7 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
             Else
                 ' The guard keeps the count from falling below the four address fields. The
                 ' number is reset to 0 so that a later enable appends the field again.
-                If mFelder > mAnzahlFelder Then
+                If mFeldeMail <> 0 AndAlso mFelder > mAnzahlFelder Then
                     mFeldeMail = 0
                     mFelder -= 1
                 End If
@@ -127,7 +128,7 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
                     mFelder = mFeldTelefon
                 End If
             Else
-                If mFelder > mAnzahlFelder Then
+                If mFeldTelefon <> 0 AndAlso mFelder > mAnzahlFelder Then
                     mFeldTelefon = 0
                     mFelder -= 1
                 End If
@@ -153,7 +154,7 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
                     mFelder = mFeldAZ
                 End If
             Else
-                If mFelder > mAnzahlFelder Then
+                If mFeldAZ <> 0 AndAlso mFelder > mAnzahlFelder Then
                     mFeldAZ = 0
                     mFelder -= 1
                 End If
@@ -178,7 +179,7 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
                     mFelder = mFeldFax
                 End If
             Else
-                If mFelder > mAnzahlFelder Then
+                If mFeldFax <> 0 AndAlso mFelder > mAnzahlFelder Then
                     mFeldFax = 0
                     mFelder -= 1
                 End If
@@ -289,6 +290,18 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
         If mMitBank Then
             mFeldBank = UseElement + mFelder
             mFelder += 3
+        End If
+        If mMitTelefon Then
+            mFeldTelefon = UseElement + mFelder
+            mFelder += 1
+        End If
+        If mMitFax Then
+            mFeldFax = UseElement + mFelder
+            mFelder += 1
+        End If
+        If mMitEmail Then
+            mFeldeMail = UseElement + mFelder
+            mFelder += 1
         End If
 
     End Sub
@@ -616,9 +629,9 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
                                         If mMitFax Then
                                             .Text(mFeldFax) = Rec.Fields(DBs.fAdrFax)
                                         End If
-                                        ' The e-mail slot is filled for both MitEGVP and
-                                        ' MitEmail, since a SAFE-ID uses the same slot.
-                                        If mMitEGVP Or mMitEmail Then
+                                        ' The e-mail slot is filled whenever MitEmail is set;
+                                        ' under MitEGVP it carries the SAFE-ID.
+                                        If mMitEmail Then
                                             .Text(mFeldeMail) = Rec.Fields(DBs.fAdrEMail)
                                         End If
 
