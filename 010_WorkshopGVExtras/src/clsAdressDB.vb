@@ -448,8 +448,8 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 	Public Overrides Function Go(ByVal GoParams As GoParams) As DialogResult
 		MyBase.Go(GoParams)
 
-		With GoParams
-			GoIntern(GoParams)
+		With mStartParams
+			GoIntern(GoParams, .Edit, .AktuelleAdresse, .DBIndex, .NurSchuldner, .MitDrittSch)
 		End With
 
 		Return DialogResult.OK
@@ -1112,7 +1112,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 						If frmStammGrid Is Nothing Then
 							bNew = True
 						Else
-							bNew = Not frmStammAdressen.Record Is Nothing
+							bNew = Not Record Is Nothing
 						End If
 						If bNew Then
 							xCaption = "Stammadressen"
@@ -1223,9 +1223,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 										' Daher, halbwegs eindeutig checken ob der dort aufzunehmende SchldnRecord
 										' schon vorhanden ist.
 										For DDSchNr = 1 To Akte.AnzahlDrittschuldner
-											For i = 1 To .Count
-												If Not FindeDrittschuldner(RecSet, Akte.DrittSchuldner(DDSchNr)) Then Suchstring &= CStr(i) & "|"
-											Next i
+											If Not FindeDrittschuldner(RecSet, Akte.DrittSchuldner(DDSchNr)) Then Suchstring &= CStr(DDSchNr) & "|"
 										Next DDSchNr
 									End If
 
@@ -1713,8 +1711,8 @@ End Sub
 					Z(2) = Daten(2, x)
 					Z(3) = Daten(3, x)
 					Z(4) = Format(A.GesamtForderung, "##0.00")
+					frmList.EintragHinzufuegen(Z)
 				End If
-				frmList.EintragHinzufuegen(Z)
 			End If
 		Next
 	End Sub
@@ -1854,10 +1852,20 @@ End Sub
 									End If
 									Auftrag = z <= mAbJahr
 								ElseIf Len(.Fields(DBs.fAdrAenderungsDatum)) > 0 Then
-									' Without a last file, the last four characters of the
-									' change date are compared as the year. A record with
+									' Without a last file, the year of the change date is
+									' compared, read from the last two characters of a
+									' six-digit date or the last four otherwise. A record with
 									' neither value is always marked.
-									Auftrag = IntVal(Right(.Fields(DBs.fAdrAenderungsDatum), 4)) <= mAbJahr
+									z = IntVal(Right(.Fields(DBs.fAdrAenderungsDatum), 4))
+									If Len(.Fields(DBs.fAdrAenderungsDatum)) = 6 Then
+										z = IntVal(Right(.Fields(DBs.fAdrAenderungsDatum), 2))
+										If Not z > IntVal(Right(GVDatum, 2)) Then
+											z = 2000 + z
+										Else
+											z = 1900 + z
+										End If
+									End If
+									Auftrag = z <= mAbJahr
 								Else
 									Auftrag = True
 								End If
