@@ -126,7 +126,6 @@ Public Class clsCleanUp : Inherits WSClass
         ' started.
         If WSAllgemeinCode.GibForm(X, "frmWSAssistent", FRMCAPTION) = True Then
             Call clsRtm.WSSetFocus(X)
-            X.Dispose()
             X = Nothing
             Return DialogResult.OK
         End If
@@ -786,6 +785,7 @@ L0:
                     R = Nothing
                 Next M
             End If
+            RS.Dispose()
             RS = Nothing
         End If
 
