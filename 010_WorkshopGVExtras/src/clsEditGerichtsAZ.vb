@@ -87,7 +87,7 @@ Public Class clsEditGerichtsAZ
                     Allgemein.GerichtsAZ.Commit()
 
                     FuelleGrid()
-                    .GridRow = row
+                    .GridRow = Math.Max(0, Math.Min(row - 1, .AnzahlEintraege - 1))
                 End With
             End If
         End If
@@ -112,6 +112,7 @@ Public Class clsEditGerichtsAZ
                     If Not InitDialogRest(frmEingabe, "Gerichts-AZ", IOM, False, True, False) Then
                         frmEingabe.Dispose()
                         frmEingabe = Nothing
+                        ChangeMouse(False)
                         Exit Sub
                     End If
                     ' The mask is prefilled from the selected row. Columns 1 and 2 follow the
