@@ -292,11 +292,11 @@ Public Class clsMapAdress
                         End If
                      Else
                         If Not NoMessageBox Then
-                           xParent = xRoot.SelectSingleNode("error")
+                           xParent = xDoc.SelectSingleNode("error")
                            If xParent IsNot Nothing Then
-                              AdrString = "Fehler " & xParent.SelectSingleNode("code").ToString & ": " & xParent.SelectSingleNode("message").ToString
+                              AdrString = "Fehler " & xParent.SelectSingleNode("code")?.InnerText & ": " & xParent.SelectSingleNode("message")?.InnerText
                            Else
-                              AdrString = "Statusantwort: " & xDoc.ToString
+                              AdrString = "Statusantwort: " & xDoc.OuterXml
                            End If
                            clsRtm.WSMsgBox(AdrString, "Geo-Koordinaten", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
                         End If
@@ -932,9 +932,6 @@ fehler:
                      ErrObjNr = eOptions.fTelOpt_URL
                   ElseIf Val(.Data(eOptions.fTelOpt_Kodierung).Result) <> 0 AndAlso InStr(Anwendung, "%2") = 0 Then
                      Msg = "Der Anwendungsstring muss den Platzhalter ""%2"" enthalten, damit der Ort korrekt eingefügt werden kann."
-                     ErrObjNr = eOptions.fTelOpt_URL
-                  ElseIf Val(.Data(eOptions.fTelOpt_Kodierung).Result) <> 0 AndAlso InStr(Anwendung, "%3") = 0 Then
-                     Msg = "Der Anwendungsstring muss den Platzhalter ""%3"" enthalten, damit die Straße korrekt eingefügt werden kann."
                      ErrObjNr = eOptions.fTelOpt_URL
                   End If
                End If
