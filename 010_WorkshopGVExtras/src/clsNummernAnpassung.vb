@@ -74,7 +74,6 @@ Partial Public Class clsNummernAnpassung
         ' a second one.
         If GibForm(TempForm, "frmWSAssistent", FRMCAPTION) Then
             WSSetFocus(TempForm)
-            TempForm.Dispose()
             TempForm = Nothing
         Else
             InitAssi()
