@@ -169,7 +169,6 @@ Public Class clsSearchEVInso
         ' opening a second one.
         If GibForm(f, "frmWSAssistent", FRMCAPTION) Then
             clsRtm.WSSetFocus(f)
-            f.Dispose()
             f = Nothing
         Else
             InitAssi()
@@ -354,6 +353,7 @@ Public Class clsSearchEVInso
             iFormat = 0
             mRechts = 190
             MaxZeile = MAXPORTRAIT
+            Zusatz = 10
             ' mCount is the last row index, not the number of rows. With 55 rows per portrait
             ' page, mCount 54 gives 54 \ 55 + 1 = 1 page and mCount 55 gives 2 pages.
             ' Landscape uses 40 rows per page.
@@ -363,6 +363,7 @@ Public Class clsSearchEVInso
             ' The right edge is 198 + 87 = 285 mm in landscape, against 190 mm in portrait.
             mRechts = MAXLANDSCAPE + 87
             MaxZeile = MAXLANDSCAPE
+            Zusatz = 3
             mSeiten = mCount \ 40 + 1
         End If
         If mDuplex Then mDuplex = mSeiten > 0
@@ -373,6 +374,7 @@ Public Class clsSearchEVInso
         End If
 
         mAktuelleSeite = 0
+        If mDrucker IsNot Nothing Then mDrucker.Dispose()
         mDrucker = New Druck(OwnerObject, mFrmCaption & mFRMCAPTIONZUSATZ, mAnzahl, Vorschau, mDevName, mSchacht)
         With mDrucker
             .PageOrientation = If(MaxZeile = MAXLANDSCAPE, Druck.ePageOrientation.Landscape, Druck.ePageOrientation.Portrait)
@@ -498,9 +500,6 @@ Public Class clsSearchEVInso
         mIndex.CancelAction = mBreak
         With Record
             UpdateInfo(Left(.Fields(DBs.fAdrName1), 1))
-            If .Fields(DBs.fAdrName1) = "Musterfirma Transporte GmbH" Then
-                Stop
-            End If
             Select Case mSuchTyp
                 Case eSuchTyp.suchEV
                     ' A chain is only read when its field number is positive. Of each chain,
@@ -511,7 +510,7 @@ Public Class clsSearchEVInso
                             mCount += 1
                             CheckBounds()
                             s1 = .Fields(DBs.fAdrName1)
-                            If Len(.Fields(DBs.fAdrName2)) > 0 Then s1 += .Fields(DBs.fAdrName2)
+                            If Len(.Fields(DBs.fAdrName2)) > 0 Then s1 &= " " & .Fields(DBs.fAdrName2)
                             s1 &= ", " & .Fields(DBs.fAdrStrasse) & ", " & .Fields(DBs.fAdrPLZOrt)
                             mDaten(0, mCount) = s1
                             mDaten(1, mCount) = clsCommon.DateTo8(ev.Fields(DBs.fkEVDatum))
@@ -528,7 +527,7 @@ Public Class clsSearchEVInso
                             mCount += 1
                             CheckBounds()
                             s1 = .Fields(DBs.fAdrName1)
-                            If Len(.Fields(DBs.fAdrName2)) > 0 Then s1 += .Fields(DBs.fAdrName2)
+                            If Len(.Fields(DBs.fAdrName2)) > 0 Then s1 &= " " & .Fields(DBs.fAdrName2)
                             s1 &= ", " & .Fields(DBs.fAdrStrasse) & ", " & .Fields(DBs.fAdrPLZOrt)
                             mDaten(0, mCount) = s1
                             mDaten(1, mCount) = clsCommon.DateTo8(inso.Fields(DBs.fkInsoDatum))
@@ -565,7 +564,7 @@ Public Class clsSearchEVInso
                             mCount += 1
                             CheckBounds()
                             s1 = .Fields(DBs.fAdrName1)
-                            If Len(.Fields(DBs.fAdrName2)) > 0 Then s1 += .Fields(DBs.fAdrName2)
+                            If Len(.Fields(DBs.fAdrName2)) > 0 Then s1 &= " " & .Fields(DBs.fAdrName2)
                             s1 &= ", " & .Fields(DBs.fAdrStrasse) & ", " & .Fields(DBs.fAdrPLZOrt)
                             mDaten(0, mCount) = s1
                             'VAK
@@ -632,6 +631,7 @@ Public Class clsSearchEVInso
         clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "BisBuchstabe", mBisBuchstabe)
 
         ' The index is keyed by Name1, so the letter range applies to the first name line.
+        If mIndex IsNot Nothing Then mIndex.Dispose()
         mIndex = GVDaten.Allgemein.AdressenIndex(DBs.fAdrName1)
         If mIndex IsNot Nothing Then
             DoTheLoop()
