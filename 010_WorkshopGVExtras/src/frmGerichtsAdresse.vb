@@ -451,7 +451,7 @@ Public Class frmGerichtsAdresse
                 ' every "*" row. For example, with 3 courts, the second social entry (index 1)
                 ' loads record 4.
                 mGerichtsAdressen = .GerichtsAdressenHolen(lstGerichte.Items.Count + lstSozialgerichte.SelectedIndex)
-                mGerichtsAdresse = mGerichtsAdressen(lstGerichte.Items.Count + lstSozialgerichte.SelectedIndex)
+                mGerichtsAdresse = mGerichtsAdressen(0)
             End With
             FuelleLabel()
         End If
