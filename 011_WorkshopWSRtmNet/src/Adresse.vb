@@ -68,7 +68,7 @@ Public Class Adresse : Inherits WSDispose : Implements ICloneable, Kommunikation
                 p = InStr(PLZOrt, " ")
                 If p > 0 Then
                     mPLZ = Left(PLZOrt, p - 1)
-                    mOrt = Mid(PLZOrt, p)
+                    mOrt = Mid(PLZOrt, p + 1)
                 End If
             End If
         End If
@@ -561,7 +561,7 @@ Public Class Adresse : Inherits WSDispose : Implements ICloneable, Kommunikation
                 End If
 
                 Dim LandName As String
-                Dim pl As String
+                Dim pl As String = mPLZ
                 ExtractLandName(LandName, pl)
                 Dim DruckText As String = Nothing
                 ' Anrede persönliche zufügen:
@@ -577,7 +577,7 @@ Public Class Adresse : Inherits WSDispose : Implements ICloneable, Kommunikation
                 'Strasse zufügen
                 If Len(mStrasse) > 0 Then DruckText = DruckText & mStrasse & vbCrLf
                 ' The postcode/city line, and with it the country line, is printed only when
-                ' ExtractLandName produced a postcode.
+                ' there is a postcode.
                 If Len(pl) > 0 Then
                     ' 18.01.2013 - der Ort (Opitonal) fehlt sonst
                     DruckText = DruckText & pl & " " & Ort & vbCrLf
@@ -922,7 +922,6 @@ Public Class Adresse : Inherits WSDispose : Implements ICloneable, Kommunikation
         LandName = Nothing
         PL = mPLZ
         ExtractLandName(LandName, PL)
-        PLZ = PL
         Ergebnis = Nothing
         '27.11.2013 - Anrede in Adresse hat verschiedene Bedeutung und wird nun in Standardanredeformel übergeben
         If rtmMain.gAdresseMitAnrede Then If Len(mAdrAnrede) > 0 Then Ergebnis = Ergebnis & mAdrAnrede & " "
@@ -931,8 +930,8 @@ Public Class Adresse : Inherits WSDispose : Implements ICloneable, Kommunikation
         If Len(Zusatz) > 0 Then Ergebnis = Ergebnis & Zusatz & vbCrLf
         If Len(Zusatz2) > 0 Then Ergebnis = Ergebnis & Zusatz2 & vbCrLf
         If Len(mStrasse) > 0 Then Ergebnis = Ergebnis & mStrasse & vbCrLf
-        If Len(PLZ) > 0 Then
-            Ergebnis = Ergebnis & PLZ & " " & Ort & vbCrLf
+        If Len(PL) > 0 Then
+            Ergebnis = Ergebnis & PL & " " & Ort & vbCrLf
             If Len(LandName) > 0 Then Ergebnis = Ergebnis & LandName & vbCrLf
         End If
         ' Telefon, Fax und Email bewust nicht hier eingebaut!
@@ -1092,17 +1091,13 @@ Public Class Adresse : Inherits WSDispose : Implements ICloneable, Kommunikation
                 ElseIf EndeSuche = True And IsNumeric(Mid(Hausnummer, GefundenPosition, 1)) = True Then
                     ' The first digit met after a non-digit (scanning from the right) ends the
                     ' number. For example, "12a" gives the suffix "a" and leaves "12" in the ByRef
-                    ' argument. A suffix sorting outside "A" to "ZZ", such as "-14", clears the
-                    ' number argument instead and keeps scanning. A number with no non-digit
-                    ' character returns Nothing.
+                    ' argument. A range suffix such as "-14" is returned the same way and leaves
+                    ' the start number in place. A number with no non-digit character returns
+                    ' Nothing.
                     HausNrZusatz = Trim(Mid(Hausnummer, GefundenPosition + 1))
                     Hausnummer = Trim(Left(Hausnummer, GefundenPosition))
-                    ' Je nach Bedeutung des Zusatztextes löschen, falls dieser ein Bereich ist.
-                    If UCase(HausNrZusatz) < "A" Or UCase(HausNrZusatz) > "ZZ" Then
-                        Hausnummer = Nothing
-                    Else
-                        Exit For
-                    End If
+                    ' Ein Bereich als Zusatztext bleibt mit der Startnummer erhalten.
+                    Exit For
                 End If
             Next
         End If
