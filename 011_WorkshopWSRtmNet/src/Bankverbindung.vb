@@ -83,10 +83,10 @@ Public Class Bankverbindung
     ''' </summary>
     Public ReadOnly Property BLZ As String
         Get
-            If Len(mIBAN) > 0 Then
+            If Len(mIBAN) >= 12 Then
                 If Left(IBAN, 2).ToUpper = "DE" Then
-                    ' An IBAN that starts with DE but has fewer than 12 characters makes
-                    ' Substring throw.
+                    ' An IBAN that starts with DE but has fewer than 12 characters gives
+                    ' an empty result.
                     Return mIBAN.Substring(4, 8)
                 End If
             End If
