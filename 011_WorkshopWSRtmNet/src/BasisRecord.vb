@@ -72,7 +72,11 @@ Public Class BasisRecord
 
     Public Overrides Function GetHashCode() As Integer
         RaiseEvent Update()
-        Return mDaten.GetHashCode
+        Dim h As Long = Count
+        For i As Integer = 1 To Count
+            h = (h * 31 + If(Fields(i), String.Empty).GetHashCode) And &HFFFFFFFFL
+        Next
+        Return CInt(h And &H7FFFFFFFL)
     End Function
 
     ''' <summary>
@@ -258,6 +262,7 @@ Public Class BasisRecord
     ''' </summary>
     Public Overloads Shared Operator =(ByVal Rec1 As BasisRecord, ByVal Rec2 As BasisRecord) As Boolean
         If Rec1 Is Rec2 Then Return True
+        If Rec1 Is Nothing OrElse Rec2 Is Nothing Then Return False
         If Rec1.Count <> Rec2.Count Then Return False
         For i As Integer = 1 To Rec1.Count
             If Rec1.Fields(i) <> Rec2.Fields(i) Then Return False
@@ -267,6 +272,7 @@ Public Class BasisRecord
 
     Public Overloads Shared Operator <>(ByVal Rec1 As BasisRecord, ByVal Rec2 As BasisRecord) As Boolean
         If Rec1 Is Rec2 Then Return False
+        If Rec1 Is Nothing OrElse Rec2 Is Nothing Then Return True
         If Rec1.Count <> Rec2.Count Then Return True
         For i As Integer = 1 To Rec1.Count
             If Rec1.Fields(i) <> Rec2.Fields(i) Then Return True
