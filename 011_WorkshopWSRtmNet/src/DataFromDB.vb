@@ -184,6 +184,7 @@ StepOn:
         If Not Rec Is Nothing Then
             Select Case Err.Number
                 Case 9  'Index außerhalb des Bereichs. Feld wird ignoriert
+                    If VonF = BisF Then FoundPos = VonF
                     ' The message appears only when the computed target lies outside Felder. Other
                     ' error 9 cases end silently.
                     If FeldNummer + FoundPos < LBound(Felder) Or FeldNummer + FoundPos > UBound(Felder) Then
@@ -231,6 +232,7 @@ Analyse:
                 If Right$(Ersatz, 1) <> clsCommon.SEP_PATH Then Ersatz = Ersatz & clsCommon.SEP_PATH
                 ' "«RtmDir»Kunden.db" becomes SupportDBPath & SEP_PATH & "Kunden.db".
                 Text = Left$(Text, EndPos - 1) & Ersatz & Mid$(Text, FoundPos + 1)
+                FoundPos = EndPos + Len(Ersatz) - 1
             End If
             GoTo Analyse
         End If
