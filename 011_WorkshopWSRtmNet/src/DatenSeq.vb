@@ -185,7 +185,7 @@ Public Class DatenSeq
     Public Overloads Overrides Function Add(Text As String) As Integer
         CheckState()
 
-        If mMaxItems > 0 AndAlso Count > mMaxItems Then Exit Function
+        If mMaxItems > 0 AndAlso MyBase.Count >= mMaxItems Then Exit Function
 
         Add = MyBase.Add(Text)
 
@@ -248,6 +248,7 @@ Public Class DatenSeq
 
         If (mMaxItems > 0) Then ReDim L(mMaxItems)
 
+        Try
         Do While (DS.EndOfStream = False)
             D += 1
 
@@ -266,7 +267,9 @@ Public Class DatenSeq
 
             L(D) = M
         Loop
+        Finally
         DS.Close()
+        End Try
         DS = Nothing
 
         mFileTime = FileDateTime(mDatei)
@@ -343,7 +346,7 @@ Public Class DatenSeq
                 S.Close()
                 S = Nothing
 
-                mFileTime = Now
+                mFileTime = FileDateTime(mDatei)
                 mTimeStamp = mFileTime
             End If
         End If
