@@ -160,6 +160,7 @@ Imports System.Text
                     Case eDatentypen.typString
                         mString(Type, Zeile) = value
                 End Select
+                mSummeValid(Spalte - 1) = False
                 mChanged = True
             End If
         End Set
@@ -200,6 +201,7 @@ Imports System.Text
                     Case eDatentypen.typString
                         mString(Type, Zeile) = clsRtm.WSStr(value, 2, False, False)
                 End Select
+                mSummeValid(Spalte - 1) = False
                 mChanged = True
             End If
 
@@ -465,6 +467,9 @@ Imports System.Text
             swDatei.WriteLine(sb)
             swDatei.Flush()
             clsRtm.WS_Close(swDatei)
+            If (mChanged) Then
+                SchreibDaten()
+            End If
             mFileTime = FileDateTime(mDatei)
             RaiseEvent Change()
             mChanged = False
@@ -516,10 +521,10 @@ Imports System.Text
             If (DoIt = False AndAlso mSyncAlways = False AndAlso (T - mTimeStamp).TotalSeconds <= 5) Then Exit Sub
             mTimeStamp = T
             If (clsRtm.Exist(mDatei)) Then
-                If (FileDateTime(mDatei) <> mFileTime) Then
+                If (FileDateTime(mDatei) <> mFileTime AndAlso Not mChanged) Then
                     LiesDaten()
                 End If
-            ElseIf (mRecords > 0) Then
+            ElseIf (mRecords > 0 AndAlso Not mChanged) Then
                 Me.Resize(0)
                 RaiseEvent Change()
             End If
@@ -542,6 +547,7 @@ Imports System.Text
             mFileTime = FileDateTime(mDatei)
             Zeile = 0
             Me.Resize(0)
+            Try
             Do While srDatei.EndOfStream() = False
                 Zeile = Zeile + 1
                 Me.Resize(Zeile)
@@ -571,7 +577,9 @@ Imports System.Text
                     End Select
                 Next Spalte
             Loop
-            clsRtm.WS_Close(srDatei)
+            Finally
+                clsRtm.WS_Close(srDatei)
+            End Try
             mChanged = False
             RaiseEvent Change()
         End If
@@ -649,16 +657,21 @@ Imports System.Text
                 If (clsRtm.Exist(mDatei)) Then
                     On Error Resume Next
                     clsRtm.SecureKillThis(mDatei)
-                    If Err.Number Then
-                        Err.Raise(Err.Number, TypeName(Me) & ".SchreibDaten", "Die Datei """ & mDatei & """ kann nicht gelöscht werden: " & Err.Description)
-                    End If
+                    lErr = Err.Number
+                    sDescr = Err.Description
                     On Error GoTo 0
+                    If lErr Then
+                        Err.Raise(lErr, TypeName(Me) & ".SchreibDaten", "Die Datei """ & mDatei & """ kann nicht gelöscht werden: " & sDescr)
+                    End If
                 End If
                 If (Len(sNewFile)) Then
                     On Error Resume Next
                     My.Computer.FileSystem.MoveFile(sNewFile, mDatei)
-                    If (Err.Number) Then
-                        Err.Raise(Err.Number, TypeName(Me) & ".SchreibDaten", "Die Datei """ & sNewFile & """ kann nicht in """ & mDatei & """ umbenannt werden: " & Err.Description)
+                    lErr = Err.Number
+                    sDescr = Err.Description
+                    On Error GoTo 0
+                    If (lErr) Then
+                        Err.Raise(lErr, TypeName(Me) & ".SchreibDaten", "Die Datei """ & sNewFile & """ kann nicht in """ & mDatei & """ umbenannt werden: " & sDescr)
                     End If
                     mFileTime = FileDateTime(mDatei)
                 End If
@@ -713,6 +726,7 @@ Imports System.Text
             Line = Me.Add(sAdd, False)
         End If
         mLong(0, Line) += 1
+        Array.Clear(mSummeValid, 0, mSummeValid.Length)
         mChanged = True
     End Sub
     Private Sub DatenTab_DisposeWS() Handles MyBase.DisposeWS
