@@ -520,7 +520,7 @@ Public Class Editfield
                 ' While focused, the user edits raw digits. Otherwise the display includes date
                 ' separators and needs room for them: two more for 4 or 8 digits and one more for
                 ' 2 digits.
-                If mControlHasFocus OrElse mDesignMode Then
+                If Not mControlHasFocus OrElse mDesignMode Then
                     If mTyp = eEditfieldTypen.typDATUM Then
                         If mDecimals = 0 Then
                             If mMaxLength = 4 OrElse mMaxLength = 8 Then
@@ -1022,7 +1022,7 @@ Public Class Editfield
             Case Keys.End
                 If e.Control Then
                     e.Handled = True
-                    mText = mText.Substring(mCursorPosition)
+                    mText = Strings.Left(mText, mCursorPosition)
                     mCursorPosition = Len(mText)
                     mTextChanged = True
                 End If
@@ -1374,7 +1374,7 @@ CheckKeyDownError:
                                                 mCursorPosition = 0
                                                 mSelLength = Len(NewText)
                                             Else
-                                                mCursorPosition = 0
+                                                mCursorPosition = Len(NewText)
                                             End If
                                             mTextChanged = True
                                         End If
@@ -1498,7 +1498,7 @@ CheckKeyPressError:
                 ' An initial value is set only when a positive minimum exists. A zero text then
                 ' shows the minimum.
                 If mMinimum > 0 Then
-                    If CDec(mText) <> 0 Then
+                    If IsNumeric(mText) AndAlso CDec(mText) <> 0 Then
                         .Text = mText
                     Else
                         .Text = CStr(mMinimum)
@@ -1696,7 +1696,7 @@ CheckKeyPressError:
                                     End If
                                 End If
 
-                                If PLen <> 8 Then
+                                If PLen <> If(mMaxLength > 0, mMaxLength, DATUMLANG) Then
                                     mErr = False
                                 Else
                                     clsCommon.CToD(mVal, mTag, mMonat, mJahr)
@@ -1914,13 +1914,14 @@ CheckKeyPressError:
         If Not mNoEvent Then Me.OnTextChanged(e)
     End Sub
 
-    Private Sub Editfield_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Click
+    Private Sub Editfield_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Inhalt.Click
         Me.OnClick(e)
     End Sub
 
     Private Sub Editfield_FontChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.FontChanged
+        If mShowUpDown Then Me.Width = Me.Width - mUpDownWidth
         If mAutoSize Then SetLength(False)
-        ResizeUpDown()
+        If mShowUpDown Then ResizeUpDown()
     End Sub
 
     Private Sub Inhalt_ReadOnlyChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Inhalt.ReadOnlyChanged
@@ -2028,7 +2029,7 @@ CheckKeyPressError:
                 e.Control.Left = .Item(.Count - 2).Right
             End With
             mAddedControlsSizes += e.Control.Width + clsCommon.ABSTAND
-            Me.Width += mAddedControlsSizes
+            Me.Width += e.Control.Width + clsCommon.ABSTAND
             e.Control.Anchor = (CType((System.Windows.Forms.AnchorStyles.Top _
                         Or (System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)),
                                       System.Windows.Forms.AnchorStyles))
