@@ -311,6 +311,7 @@ End Class
       v = 0
       Call Resize(0)
       e = False
+      mDefekt = False
       Do While Not fe.EndOfStream
         i = FindNextRecord(fe)
         If i > 0 Then
@@ -389,7 +390,7 @@ End Class
       ElseIf clsRtm.Exist(mDatei) Then
         On Error Resume Next
         If mSensible Then
-          Call clsRtm.WSKill(mDatei)
+          Call clsRtm.SecureKillThis(mDatei)
         Else
           Call clsRtm.WSKill(mDatei)
         End If
