@@ -177,8 +177,13 @@ Partial Public Class FindReplaceDialog
           ByVal replaceWith As String) As Integer
 
         Dim count As Integer
+        ' A selection that already holds a match is replaced by the first call.
+        If (m_TextBox.SelectionLength > 0 AndAlso _
+              String.Compare(m_TextBox.SelectedText, term, ignoreCase) = 0) Then
+            count = 1
+        End If
         With Me
-            ' Counts every call that did not return -1. The loop ends on the first -1.
+            ' Counts the selected match above and every call that did not return -1. The loop ends on the first -1.
             While (Not (.Replace(term, ignoreCase, replaceWith) = -1))
                 count += 1
             End While
