@@ -24,7 +24,7 @@ Private AssIndex As Collection
 #End Region
 
 ''' <summary>
-''' Remembers TabStop and Text of every child except the overlay panel, keyed by control Name, so
+''' Remembers TabStop and Text of every child except the overlay panel, keyed by control hash code, so
 ''' the values can be written back when the panel is removed.
 ''' </summary>
 Private Class WSTransPanelObject
@@ -58,8 +58,8 @@ Private Class WSTransPanelObject
             .TabStop = Ctrl.TabStop
             .Text = Ctrl.Text
           End With
-          ' Children need distinct Names, because a repeated Name makes Collection.Add throw.
-          ControlCollection.Add(Temp, Ctrl.Name)
+          ' Keyed by the control's hash code, so children without distinct Names are kept apart.
+          ControlCollection.Add(Temp, Ctrl.GetHashCode.ToString)
           ' Covered controls must not be reachable by Tab. Removing "&" takes away their Alt
           ' access keys, a literal "&&" is stripped too, and both come back only through
           ' RestoreControls.
@@ -85,10 +85,10 @@ Private Class WSTransPanelObject
   Public Sub RestoreControls(ByRef GpBox As GroupBox)
 
     For Each Ctrl As Control In GpBox.Controls
-      ' Controls are matched by Name, so controls added while the panel was shown keep their
+      ' Controls are matched by hash code, so controls added while the panel was shown keep their
       ' current values.
-      If ControlCollection.Contains(Ctrl.Name) Then
-        With CType(ControlCollection.Item(Ctrl.Name), Control)
+      If ControlCollection.Contains(Ctrl.GetHashCode.ToString) Then
+        With CType(ControlCollection.Item(Ctrl.GetHashCode.ToString), Control)
           Ctrl.TabStop = .TabStop
           Ctrl.Text = .Text
         End With
@@ -234,6 +234,7 @@ Private Sub PanelRausschmeissen(ByRef GpBox As GroupBox)
 
       ' Panel rauswerfen
       GpBox.Controls.Remove(TransTransObjekt.TransPanel)
+      TransTransObjekt.TransPanel.Dispose()
 
       ' die gelöschten Werte wieder herstellen
       TransTransObjekt.RestoreControls(GpBox)
