@@ -391,6 +391,7 @@ Public Class HelperClassVB6
         Dim item As SelectboxItem = Nothing
         Dim icon As System.Drawing.Icon = Nothing
         Dim img As System.Drawing.Image = Nothing
+        Dim icons As New List(Of System.Drawing.Icon)
         If Not ItemHelper Is Nothing Then
             si = New SelectboxItemHelper
             With si
@@ -411,7 +412,14 @@ Public Class HelperClassVB6
                             'No 64Bit
                         End Try
                         If Not img Is Nothing Then
-                            icon = System.Drawing.Icon.FromHandle(New System.Drawing.Bitmap(img).GetHicon)
+                            Using bmp As New System.Drawing.Bitmap(img)
+                                Dim hIcon As IntPtr = bmp.GetHicon
+                                Using tmp As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+                                    icon = CType(tmp.Clone, System.Drawing.Icon)
+                                End Using
+                                DestroyIcon(hIcon)
+                            End Using
+                            icons.Add(icon)
                         End If
                         ' A picture given through SetIcon takes precedence. Only when it yields no
                         ' image are IconNr and IconSize cast to the icon enums, without a range
@@ -427,6 +435,13 @@ Public Class HelperClassVB6
                 End If
             End With
         End If
-        Return clsRtm.SelectBox(si, Nr, HilfeIndex, StartPosition, KeyCode, NeuSchaltflaeche, Style)
+        Dim result As Integer = clsRtm.SelectBox(si, Nr, HilfeIndex, StartPosition, KeyCode, NeuSchaltflaeche, Style)
+        For Each ic As System.Drawing.Icon In icons
+            ic.Dispose()
+        Next
+        Return result
+    End Function
+    <DllImport("user32.dll")>
+    Private Shared Function DestroyIcon(hIcon As IntPtr) As Boolean
     End Function
 End Class

@@ -13,6 +13,7 @@
 #include "w32.h"
 #include <stdlib.h>
 #include <string.h>
+#include <dlfcn.h>
 #include "shell32.h"
 
 #define HWND_BROADCAST ((intptr_t)0xFFFF)
@@ -102,6 +103,17 @@ EXPORT BOOL SetWindowPos(intptr_t hWnd, intptr_t after, int x, int y, int cx, in
     if (!(flags & SWP_NOSIZE)) { pt[0] = cx; pt[1] = cy; mono_call(mono_swf_method("Control", "set_Size", 1), c, args, &failed); }
     if (!failed && !(flags & SWP_NOMOVE)) { pt[0] = x; pt[1] = y; mono_call(mono_swf_method("Control", "set_Location", 1), c, args, &failed); }
     return !failed;
+}
+
+/* Mono's Bitmap.GetHicon hands out a libgdiplus image as the icon handle, and Icon.FromHandle
+ * copies that image, so DestroyIcon releases it as user32 releases an HICON. */
+EXPORT BOOL DestroyIcon(intptr_t hIcon)
+{
+    void *gdip = dlopen("libgdiplus.so.0", RTLD_LAZY | RTLD_NOLOAD);
+    if (!gdip) gdip = dlopen("libgdiplus.so", RTLD_LAZY | RTLD_NOLOAD);
+    int (*dispose)(void *) = gdip ? (int (*)(void *))dlsym(gdip, "GdipDisposeImage") : NULL;
+    if (!hIcon || !dispose) { SET_LAST_ERROR(1402); return 0; }
+    return dispose((void *)hIcon) == 0;
 }
 
 /* user32's string table 800-810: the captions of the standard message box buttons, in the
