@@ -317,7 +317,7 @@ Public Class WSIO
             Dim pos As Integer = InStr(tmp, "/")
             ' Extension 6 holds "width/rest". Everything from the "/" on is kept. Example: "120/5"
             ' set to 80 becomes "80/5".
-            If pos > 0 Then tmp = Mid$(tmp, pos)
+            If pos > 0 Then tmp = Mid$(tmp, pos) Else tmp = ""
             Me.Extension(6) = Value & tmp
         End Set
     End Property
