@@ -226,7 +226,8 @@ Public Module PluginModule
 
     ''' <summary>
     ''' Any exported type implementing iWSProgPlugin is created through its public parameterless
-    ''' constructor. The last one found wins. Any exception yields Nothing.
+    ''' constructor. The last one found wins. An exception from a constructor is passed on; any other
+    ''' exception yields Nothing.
     ''' </summary>
     Private Function FindProgInterface(ByVal DLL As [Assembly]) As iWSProgPlugin
         Dim argument As Type
@@ -240,6 +241,8 @@ Public Module PluginModule
                         pr = DirectCast(Activator.CreateInstance(argument), iWSProgPlugin)
                     End If
                 Next
+            Catch ex As TargetInvocationException
+                Throw If(ex.InnerException, ex)
             Catch ex As Exception
                 pr = Nothing
             End Try
@@ -254,7 +257,11 @@ Public Module PluginModule
 
         ' In the IDE, errors from Main propagate to the caller instead of showing a message box.
         If WSStart.IstIde Then
-            GetStartprogPlugin.Main()
+            pr = GetStartprogPlugin()
+            If pr Is Nothing Then
+                Return False
+            End If
+            pr.Main()
             Return True
         Else
             pr = GetStartprogPlugin()
@@ -330,7 +337,7 @@ Public Module PluginModule
         dlls = GetPluginList
         If Not dlls Is Nothing Then
             Try
-                clsRtm.WSDebugFile(1, CStr(dlls.Count - 1) & " DLLs werden geladen")
+                clsRtm.WSDebugFile(1, CStr(dlls.Count) & " DLLs werden geladen")
                 For i = 0 To dlls.Count - 1
                     If clsRtm.Exist(dlls(i)) Then
                         Try
