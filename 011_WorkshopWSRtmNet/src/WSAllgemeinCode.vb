@@ -289,7 +289,7 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
         strDBLocation = clsRtm.MakePath({WSStart.App_DataDir, WSStart.USERMDB})
         If clsRtm.Exist(strDBLocation) = False Then
             clsRtm.WSMsgBox("Die Datei """ & WSStart.USERMDB & """ ist nicht im Verzeichnis """ & _
-                    clsRtm.PathName(mUsepathUser) & """ vorhanden.", "OpenUserDB", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, Nothing)
+                    WSStart.App_DataDir & """ vorhanden.", "OpenUserDB", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, Nothing)
             Return Nothing
         Else
             If mConnectionUser Is Nothing Then
@@ -311,6 +311,7 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
                     LoopFlag = True
                 Catch ex As Exception
                     LoopFlag = False
+                    Exit While
                 End Try
             End While
 
@@ -430,7 +431,8 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
                 Dim iSQLStatement As String
                 If Start > 0 Then
                     iSQLStatement = Mid$(SQLStatement, Start)
-                    Start = InStr(iSQLStatement, "ORDER")
+                    Dim OrderMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(iSQLStatement, "\bORDER\s+BY\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase Or System.Text.RegularExpressions.RegexOptions.RightToLeft)
+                    Start = If(OrderMatch.Success, OrderMatch.Index + 1, 0)
                     If Start > 0 Then
                         iSQLStatement = Trim$(Left$(iSQLStatement, Start - 1))
                     End If
@@ -645,6 +647,7 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
                     End If
                 End Try
             Loop
+            Conn.Dispose()
         Else
             Return True
         End If
