@@ -29,7 +29,8 @@ Public Class WSDatareader
         If Not mRS Is Nothing AndAlso mRS.HasRows Then
             Read()
         Else
-            mRS = Nothing
+            Close()
+            mEOF = True
         End If
     End Sub
 
@@ -128,6 +129,7 @@ Public Class WSDatareader
 
     Public ReadOnly Property StringItem(Name As String) As String
         Get
+            If mRS Is Nothing Then Return Nothing
             Return StringItem(mRS.GetOrdinal(Name))
         End Get
     End Property
