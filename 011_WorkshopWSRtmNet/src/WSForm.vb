@@ -379,11 +379,11 @@ Public Class WSForm
     Get
       Dim b As Button = FindButton(ID)
       If b IsNot Nothing Then
-        If mButtonStatus Is Nothing Then
+        If mButtonStatus Is Nothing OrElse cmdButtons.IndexOf(b) > UBound(mButtonStatus) Then
           ButtonEnabled = b.Enabled
         Else
-          ' A button added after DisableButtons has no slot in the snapshot, so its index is out
-          ' of range here.
+          ' A button added after DisableButtons has no slot in the snapshot, so it is read from
+          ' the button itself above.
           ButtonEnabled = mButtonStatus(cmdButtons.IndexOf(b))
         End If
       End If
@@ -679,7 +679,13 @@ Public Class WSForm
       ' is set). AfterButtonClick runs only when no handler cancelled.
       If Not ExitSub Then
         DisableButtons()
-        OnCommandClick(e)
+        Try
+          OnCommandClick(e)
+        Catch
+          If FormLoaded Then EnableButtons()
+          InProgress = False
+          Throw
+        End Try
         ' EnableButtons is skipped once the form is no longer loaded, because a handler may have
         ' closed or disposed it.
         If FormLoaded Then EnableButtons()
@@ -720,7 +726,7 @@ Public Class WSForm
     Get
       If mShowStatusbar Then
         If sbStd IsNot Nothing Then
-          If sbStd.Items.Count > 0 Then Return sbStd.Items(0).Text
+          If Id >= 0 AndAlso sbStd.Items.Count > Id Then Return sbStd.Items(Id).Text
         End If
       End If
     End Get
@@ -775,7 +781,7 @@ Public Class WSForm
       For i As Integer = 0 To sTxt.Count - 1
         Dim Text As String
         ' The list must already hold an entry at every index used, or this assignment throws.
-        If i > 0 Then cmdButtons(i) = New Button()
+        If i > 1 Then cmdButtons(i) = New Button With {.Tag = New WSButtonAttributes(i, False, Nothing, False)}
         Text = sTxt(i)
         With cmdButtons(i)
           .Parent = cmdButton0.Parent
@@ -793,7 +799,7 @@ Public Class WSForm
           .Anchor = AnchorStyles.Top Or AnchorStyles.Right
           .BringToFront()
           .Visible = True
-          AddHandler .Click, AddressOf cmdButton_Click
+          If i > 1 Then AddHandler .Click, AddressOf cmdButton_Click
         End With
       Next i
     End If
@@ -1004,7 +1010,7 @@ Public Class WSForm
           If oc Then
             Dim ex As New KeyEventArgs(Keys.Escape)
             WSForm_KeyDown(Me, ex)
-            e.Cancel = Not ex.Handled
+            e.Cancel = Not KontrolliertGeschlossen AndAlso Me.DialogResult = DialogResult.None
           End If
         End If
       End If
