@@ -83,8 +83,8 @@
 
     Protected Overrides ReadOnly Property CreateParams() As CreateParams
         Get
-            ' Captured on the first read only, before any bit is added, so the Else branch
-            ' restores the style the base reported at that moment.
+            ' Captured on the first read only, before any bit is added. The Else branch keeps
+            ' the style the base reports now, without the anti-flicker bit.
             If mOriginalExStyle = -1 Then
                 mOriginalExStyle = MyBase.CreateParams.ExStyle
             End If
@@ -94,7 +94,7 @@
             If clsRtm.WSDesignMode(Me) = False AndAlso mEnableAntiFlicker Then
                 cp.ExStyle = (cp.ExStyle Or 33554432)
             Else
-                cp.ExStyle = mOriginalExStyle
+                cp.ExStyle = (cp.ExStyle And Not 33554432)
             End If
             Return cp
         End Get
