@@ -694,8 +694,8 @@ Partial Public Class WSFormUC
                 End If
             End With
             With cmdButtons.Item(1)
-                ' The close button sits at the panel bottom, offset by the OK button's height.
-                .Location = New Point(clsCommon.ABSTAND, panButtons.ClientRectangle.Height - cmdButtons.Item(0).Height - clsCommon.ABSTAND)
+                ' The close button sits at the panel bottom, offset by its own height.
+                .Location = New Point(clsCommon.ABSTAND, panButtons.ClientRectangle.Height - cmdButtons.Item(1).Height - clsCommon.ABSTAND)
                 .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
             End With
         Else
@@ -879,8 +879,8 @@ Partial Public Class WSFormUC
             ' Only captions containing CR are touched: CR becomes a space and LF is removed. A
             ' caption with LF alone stays as it is.
             If Len(Caption) > 0 AndAlso Caption.Contains(vbCr) Then
-                Caption = Replace(Replace(Caption, vbLf, Nothing), vbCr, " ")
                 If Zusatz = 0 Then Zusatz = clsRtm.Tally(Caption, vbCr, False) + 1
+                Caption = Replace(Replace(Caption, vbLf, Nothing), vbCr, " ")
             End If
 
             .Size = cmdButton0.Size
@@ -1076,7 +1076,10 @@ Partial Public Class WSFormUC
             Dim i, p As Integer
 
             For i = 0 To ButtonArray.Count - 1
-                If i > 0 Then cmdButtons(i) = New Button
+                If i > 1 Then
+                    cmdButtons(i).Dispose()
+                    cmdButtons(i) = New Button With {.Tag = New WSButtonAttributes(i, False, Nothing, False)}
+                End If
                 s = ButtonArray(i)
 
                 With cmdButtons(i)
@@ -1092,7 +1095,7 @@ Partial Public Class WSFormUC
                     .Anchor = AnchorStyles.Top Or AnchorStyles.Right
                     .BringToFront()
                     .Visible = True
-                    AddHandler .Click, AddressOf cmdButton_Click
+                    If i > 1 Then AddHandler .Click, AddressOf cmdButton_Click
                 End With
             Next
         End If
@@ -1434,10 +1437,12 @@ Partial Public Class WSFormUC
                         End If
                 End Select
             End If
-        Else
-            ' A deferred close runs only when the key was handled.
-            If mCloseMe Then CloseMe()
+        End If
 
+        ' A deferred close runs once the key has been processed.
+        If mCloseMe Then
+            mCloseMe = False
+            CloseMe()
         End If
     End Sub
 
@@ -1727,6 +1732,10 @@ Partial Public Class WSFormUC
         Return mRelease & "|" & mDate & "|" & mCreator
     End Function
 
+    <DllImport("user32.dll")>
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
     Public Shadows Property Icon As Icon
         Get
             Dim vbIcoPic1 As Object = Nothing
@@ -1739,7 +1748,13 @@ Partial Public Class WSFormUC
                 End Using
                 If Not img Is Nothing Then
                     'nur 32x32 möglich
-                    mIcon = Icon.FromHandle(New Bitmap(img).GetHicon)
+                    Using bmp As New Bitmap(img)
+                        Dim hIcon As IntPtr = bmp.GetHicon
+                        Using tmpIcon As Icon = Icon.FromHandle(hIcon)
+                            mIcon = CType(tmpIcon.Clone(), Icon)
+                        End Using
+                        DestroyIcon(hIcon)
+                    End Using
                 Else
                     mIcon = Nothing
                 End If
@@ -1875,7 +1890,7 @@ Partial Public Class WSFormUC
             Else
                 Dim f As WSFormForUC = FormForUC
                 If f.MinimumSize.Width > 0 Then
-                    Return FormForUC.ClientSize
+                    Return FormForUC.MinimumSize
                 Else
                     Return FormForUC.MinimumSize
                 End If
