@@ -15,6 +15,7 @@ Class WSMenuTagObject
         ' Tag text is the ProgID, followed by a NUL char and Args only when Args is non-empty.
         ' ProgID 42 with Args "x" gives "42" & vbNullChar & "x"; with Args Nothing or "" it gives
         ' "42".
+        mProgID = ProgID
         NewIntern(ProgID.ToString() & If(Args?.Length > 0, vbNullChar & Args, ""), Owner, PositionHinterProgID, IconID)
     End Sub
     Public Sub New(TagText As String, Owner As Object, PositionHinterProgID As Integer)
