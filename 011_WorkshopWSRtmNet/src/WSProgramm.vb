@@ -331,9 +331,11 @@ FehlerBehandlung:
             Else
                 m_DisplayName(Anz) = CStr(SS)
             End If
+            RegEintragsSchluessel.Close()
             RegEintragsSchluessel = Nothing
             Anz += 1
         Next
+        RegDirSchluessel.Close()
         RegDirSchluessel = Nothing
         ReDim Preserve m_DisplayName(Anz - 1)
         ReDim Preserve m_Software(Anz - 1)
@@ -932,7 +934,7 @@ FehlerBehandlung:
         End If
 
         Select Case UnterVersion
-            Case -2 'Neuinstallation einer "alten Version"
+            Case -1 'Neuinstallation einer "alten Version"
                 If clsRtm.WSMsgBox("Diese Version von """ & Programm & """ ist älter als die zuletzt installierte!!!" & vbCr & vbCr &
                               "Diese Version: " & NeueVersion & vbCr &
                               "Letzte Version: " & OldVersion & vbCr & vbCr &
@@ -1103,11 +1105,11 @@ FehlerBehandlung:
         Erlaubt = USERNAME.Length = 0
         Erlaubt = Erlaubt OrElse Berechtigung.Length = 0
 
-        If Not Erlaubt Then Erlaubt = Permission.IndexOf("ws") > 0
+        If Not Erlaubt Then Erlaubt = Permission.IndexOf("ws") >= 0
 
         If Not Erlaubt Then
             For I = 0 To Berechtigung.Length - 1
-                If (Permission.IndexOf(Berechtigung.Substring(I, 1)) > 0) Then
+                If (Permission.IndexOf(Berechtigung.Substring(I, 1)) >= 0) Then
                     Erlaubt = True
                     Exit For
                 End If
@@ -1141,7 +1143,7 @@ FehlerBehandlung:
                 ' further down fails as well, Typ becomes 255.
                 ThisIO.Typ = ThisIO.Typ Or WSIO.InOut.ioNegiert
                 If Not (B > 0) Then Return
-                A = A.Substring(0, B - 1)
+                A = A.Substring(0, B)
             End If
 
             If (B > 0) AndAlso Not UserCheck(A) Then ThisIO.Typ = 255
@@ -1204,7 +1206,6 @@ FehlerBehandlung:
             If Not Zweig Is Nothing Then
                 If Zweig.GetValue(Variable) Is Nothing = False Then
                     Result = Zweig.GetValue(Variable, Nothing).ToString()
-                    Zweig.Close()
 
                     ' German or English boolean text is mapped to "0" and "-1", the VB values
                     ' for False and True once Val parses them.
@@ -1215,6 +1216,7 @@ FehlerBehandlung:
                             Result = "-1"
                     End Select
                 End If
+                Zweig.Close()
             End If
         End If
 
