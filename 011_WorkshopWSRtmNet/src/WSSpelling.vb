@@ -109,7 +109,7 @@ Public Class wsSpelling
                             If Not RTF Is Nothing Then
                                 With RTF
                                     .SelectionLength = 0
-                                    .Find(Feld(i), Index, RichTextBoxFinds.None)
+                                    .Find(Feld(i), Index, RichTextBoxFinds.WholeWord)
                                     .Refresh()
                                     ' The next search starts after the word just found.
                                     Index = .SelectionStart + .SelectionLength
@@ -124,6 +124,9 @@ Public Class wsSpelling
                     End With
                 End If
             Next i
+
+            ' Closes the progress dialog if no wrong word has closed it yet.
+            TaskDialogSchliessen()
 
             ' Marking the scratch document as saved stops Close from asking to save it.
             Wd.ActiveDocument.Saved = True
@@ -145,7 +148,7 @@ L_End_:
         Suggestion = Nothing
         ' False only when Word could not be started.
         CheckSpelling = Not mNoWord
-        If Not frmCorr Is Nothing Then frmCorr.Close()
+        If Not frmCorr Is Nothing Then frmCorr.Dispose()
         frmCorr = Nothing
 
         RTF = Nothing
