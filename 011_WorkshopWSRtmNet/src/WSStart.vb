@@ -381,6 +381,7 @@ Public Module WSStart
                     If Len(INIWert) > 0 Then
                         S = Left$(A, Pos1 - 1) & INIWert & Mid$(A, Pos2 + 1)
                         A = S
+                        Pos2 = Pos1 + Len(INIWert) - 1
                     End If
                 Else
                     Pos1 = 0
@@ -890,10 +891,10 @@ Public Module WSStart
 
         Dim S As String
         Dim l As Integer
-        Dim result As Boolean = True
+        Dim result As Boolean = String.IsNullOrEmpty(Berechtigung) OrElse MyApplication Is Nothing OrElse Len(MyApplication.USERNAME) = 0 OrElse InStr(WSProgramm.Permission, "ws") > 0
         If result = False Then
             For l = 0 To Berechtigung.Length - 1
-                If WSProgramm.Permission.IndexOf(Berechtigung.Substring(0, 1)) > 0 Then
+                If InStr(WSProgramm.Permission, Berechtigung.Substring(l, 1)) > 0 Then
                     result = True
                     Exit For
                 End If
@@ -901,7 +902,7 @@ Public Module WSStart
         End If
 
         If result = False Then
-            If Programm.Length > 0 Then
+            If Len(Programm) > 0 Then
                 S = "%1: Sie haben keine Berechtigung für ""%2"""
                 InsertMsg(S, 1, MyApplication.USERNAME)
                 InsertMsg(S, 2, Programm)
@@ -1129,9 +1130,11 @@ Public Module WSStart
     End Sub
 
     Private Sub PopUpClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosedEventArgs)
+        Dim menu As ContextMenuStrip = PopUpMenue
         PopUpCtrl.ContextMenuStrip = PopUpContextTresor
         PopUpCtrl = Nothing
         PopUpMenue = Nothing
+        If menu IsNot Nothing Then menu.Dispose()
     End Sub
 
 #Region "Hilfsfunktionen"
