@@ -104,7 +104,7 @@ Public Class WSStreamReader : Inherits WSDispose
                   ' A line without a comma is a single field. Surrounding quotes are removed,
                   ' but doubled quotes inside are kept.
                   If Left(Field, 1) = Chr(34) Then
-                     If Right(Field, 1) = Chr(34) Then
+                     If Len(Field) > 1 AndAlso Right(Field, 1) = Chr(34) Then
                         Field = VB.Mid(Field, 2, Len(Field) - 2)
                      End If
                   End If
@@ -134,11 +134,15 @@ Public Class WSStreamReader : Inherits WSDispose
                            ' For "x,y",z: n1 is 3, the closing quote k is 5 and the next comma
                            ' is 6. Field becomes x,y and R continues with z.
                            k = InStr(k + 1, R, Chr(34))
+                           If k > 0 AndAlso VB.Mid(R, k + 1, 1) = Chr(34) Then
+                              k = k + 1
+                              Continue Do
+                           End If
                            If k > n1 Then
                               If inString Then
                                  n1 = InStr(k + 1, R, DELIMITER)
                                  If n1 > 0 Then
-                                    Field = VB.Mid(R, 2, k - n2 - 1)
+                                    Field = Replace(VB.Mid(R, 2, k - n2 - 1), Chr(34) & Chr(34), Chr(34))
                                  Else
                                     ' Last field of the line: first and last character are
                                     ' dropped and doubled quotes become one.
@@ -151,9 +155,10 @@ Public Class WSStreamReader : Inherits WSDispose
                               Exit Do
                            ElseIf k = 0 Then
                               Field = Replace(VB.Mid(R, 2), Chr(34) & Chr(34), Chr(34))
+                              R = String.Empty
                               Exit Do
                            ElseIf k < n1 Then
-                              Field = VB.Mid(R, 2, k - n2 - 1)
+                              Field = Replace(VB.Mid(R, 2, k - n2 - 1), Chr(34) & Chr(34), Chr(34))
                               Exit Do
                            Else
                               inString = Not inString
