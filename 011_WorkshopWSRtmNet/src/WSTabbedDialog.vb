@@ -745,9 +745,11 @@ Public Class WSTabbedDialog : Inherits WSForm
 
                 If Not CommandsOnInitpage Then
                     Dim i As Integer
-                    For i = 0 To UBound(mKommandoState)
-                        mKommandoState(i) = WSStart.GUIStates.GUINothing
-                    Next
+                    If mKommandoState IsNot Nothing Then
+                        For i = 0 To UBound(mKommandoState)
+                            mKommandoState(i) = WSStart.GUIStates.GUINothing
+                        Next
+                    End If
                     mExtraButtonstate = WSStart.GUIStates.GUINothing
                 Else
                     ' Ist ok
@@ -791,7 +793,7 @@ Public Class WSTabbedDialog : Inherits WSForm
             Case Keys.Next
                 If CurrentStepIndex >= 0 Then
                     e.Handled = True
-                    If CurrentStepIndex < TabControl.StepCount Then
+                    If CurrentStepIndex < TabControl.StepCount - 1 Then
                         cmdWeiter.PerformClick()
                     ElseIf CurrentStepIndex = TabControl.StepCount - 1 Then
                         cmdFertigstellen.PerformClick()
