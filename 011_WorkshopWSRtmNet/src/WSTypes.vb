@@ -169,9 +169,11 @@ Public Module Subclass
 							End If
 						End If
 					End If
-					' Unlike the call above, this runs for every receiving form and its errors are
+					' Unlike the call above, this runs for all remaining cases and its errors are
 					' not suppressed.
-					WSStart.MyApplication?.WSEvent(Message.WParam, Message.LParam, siszSender)
+					If Form IsNot WSStart.MainForm OrElse Message.WParam = CType(3, IntPtr) Then
+						WSStart.MyApplication?.WSEvent(Message.WParam, Message.LParam, siszSender)
+					End If
 					WMHandler = True
 
 				Case &H20A     'WM_MOUSEWHEEL
