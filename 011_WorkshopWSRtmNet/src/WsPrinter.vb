@@ -94,7 +94,7 @@ Public Class WsPrinter
                 If lstPrinters.Items.Count > 0 AndAlso Len(mDeviceName) > 0 Then
                     index = -1
                     For Each item As String In lstPrinters.Items
-                        If item = mDeviceName Then
+                        If item = ListName(mDeviceName) Then
                             index = lstPrinters.Items.IndexOf(item)
                         End If
                     Next
@@ -103,7 +103,7 @@ Public Class WsPrinter
                     If index = -1 Then
                         mDeviceName = Druck.DefaultPrinterName
                         For Each item As String In lstPrinters.Items
-                            If item = mDeviceName Then
+                            If item = ListName(mDeviceName) Then
                                 index = lstPrinters.Items.IndexOf(item)
                             End If
                         Next
@@ -333,7 +333,7 @@ Public Class WsPrinter
             SuspendLayout()
             lstPrinters.Items.Clear()
             For Each s As String In Printing.PrinterSettings.InstalledPrinters()
-                lstPrinters.Items.Add(s)
+                lstPrinters.Items.Add(ListName(s))
             Next
 
             If Len(mDeviceName) > 0 Then
@@ -363,7 +363,7 @@ Public Class WsPrinter
                         With .Item(i)
                             ' Each item carries the tray's display name and the hash code of its
                             ' Kind. Schacht is matched against that number.
-                            list.Items.Add(New wsListItem(.SourceName, .Kind.GetHashCode))
+                            list.Items.Add(New wsListItem(.SourceName, .RawKind))
                         End With
                     Next
                 End If
@@ -382,17 +382,28 @@ Public Class WsPrinter
             Return res
         End Function
 
+        Private Function ListName(ByVal deviceName As String) As String
+            Return If(mShortDeviceName, GetShortDeviceName(deviceName), deviceName)
+        End Function
+
+        Private Function PrinterFromListName(ByVal name As String) As String
+            For Each s As String In Printing.PrinterSettings.InstalledPrinters()
+                If ListName(s) = name Then Return s
+            Next
+            Return name
+        End Function
+
         Private Sub LstPrinters_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lstPrinters.SelectedIndexChanged
             Dim p As New clsPrintFunctions
             ' The trays are cleared before the null check, so deselecting the printer leaves the
             ' tray list empty and Schacht then reads 0.
             lstPrinterTrays.Items.Clear()
             If lstPrinters.SelectedItem Is Nothing Then Exit Sub
-            mDeviceName = lstPrinters.SelectedItem.ToString
-            ' GetPaperBins returns the index of the last tray, not the count, so a tray is
-            ' preselected only when the printer has two or more trays. With one tray, nothing is
-            ' selected and Schacht keeps its previous value.
-            If GetPaperBins(mDeviceName, lstPrinterTrays) > 0 Then
+            mDeviceName = PrinterFromListName(lstPrinters.SelectedItem.ToString)
+            ' GetPaperBins returns the index of the last tray, not the count, so the filled list
+            ' is checked instead. A tray is preselected whenever the printer has at least one.
+            GetPaperBins(mDeviceName, lstPrinterTrays)
+            If lstPrinterTrays.Items.Count > 0 Then
                 SetPaperBin()
             End If
             Refresh()
@@ -446,6 +457,9 @@ Public Class WsPrinter
                     If CInt(SplitContainer.Width * distance) < SplitContainer.Panel1MinSize Then Exit Sub
                     SplitContainer.SplitterDistance = CInt(SplitContainer.Width * distance)
             End Select
+            ' The moved event stores the applied value; the proportional split stays in effect.
+            mSplitterDistance = 0
+            mSplitterPercent = distance
         End Sub
         Private Sub SplitContainer_SplitterMoved(sender As Object, e As SplitterEventArgs) Handles SplitContainer.SplitterMoved
             mSplitterDistance = SplitContainer.SplitterDistance
