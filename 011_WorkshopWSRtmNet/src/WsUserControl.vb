@@ -16,6 +16,7 @@ Public Class WsUserControl
             mInCallDisposeEvent = True
             'Wenn das Ereignis noch nicht ausgelöst wurde, dann jetzt auslösen
             If Not mDisposeCalled Then
+                mCancelDispose = False
                 RaiseEvent DisposeWS(Me, mCancelDispose)
                 If Not mCancelDispose Then
                     ''Sicher stellen, dass kein zweites mal ausgelöst wird
