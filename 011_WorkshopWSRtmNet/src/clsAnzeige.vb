@@ -174,7 +174,7 @@ Public Class clsAnzeige
                             If Trenner = 0 Then
                                 Trenner = Len(Text) + 1
                             End If
-                            Zeile = Left(Text, Trenner)
+                            Zeile = Left(Text, Trenner - 1)
                             If Mid$(Text, Trenner + 1, 1) = vbLf Then
                                 Page = 2
                             Else
