@@ -20,7 +20,7 @@ Public Class clsCheckIBAN
         Dim iBankMod97 As Int32
         Dim iCurrChar As Int32
         Dim iLen As Int32
-        Dim reValidate As Regex = New Regex("[a-zA-Z]{2}[0-9]{2}[a-zA-Z0-9]{11}([a-zA-Z0-9]?){0,16}", RegexOptions.IgnoreCase)      'BBAN might be full of some numbers
+        Dim reValidate As Regex = New Regex("^[A-Z]{2}[0-9]{2}[A-Z0-9]{11}([A-Z0-9]?){0,19}\z", RegexOptions.CultureInvariant)      'BBAN might be full of some numbers
         ' Spaces are removed and letters uppercased first, so grouped or lower-case input
         ' still reaches the pattern and the letter table.
         IBAN = Replace(UCase(IBAN), " ", "")
@@ -80,7 +80,7 @@ Public Class clsCheckIBAN
 
             Case "AD", "CZ", "ES", "MD", "PK", "RO", "SA", "SE", "SK", "TN", "VG" : Return 24
 
-            Case "AE", "GI", "GL" : Return 23
+            Case "AE", "GI" : Return 23
 
             Case "AO", "CV", "MZ", "PT" : Return 25
 
@@ -96,7 +96,7 @@ Public Class clsCheckIBAN
 
             Case "CH", "CR", "HR", "LI", "LV" : Return 21
 
-            Case "DK", "FO", "FI", "NL" : Return 18
+            Case "DK", "FO", "FI", "GL", "NL" : Return 18
 
             Case "IR", "IS", "TR" : Return 26
 
