@@ -825,7 +825,7 @@ Public Module clsCommon
     Public Function DToC(ByVal Tag As Integer, ByVal Monat As Integer, ByVal Jahr As Integer) As String
         Dim T As Integer
         If Monat < 1 Then
-            Jahr = Jahr - (Monat \ 12) - 1
+            Jahr = Jahr + (Monat \ 12) - 1
             Monat = 12 + Monat Mod 12
         ElseIf Monat > 12 Then
             Jahr = Jahr + (Monat - 1) \ 12
@@ -940,7 +940,7 @@ Public Module clsCommon
         Else
             ' A date still in the older year is counted within its own year. Otherwise the week is
             ' the last of the previous year and comes from the 31 December before, recursing once.
-            If Mid$(clsCommon.NormDatum(Datum2), 5) <> Mid$(clsCommon.NormDatum(Datum), 5) Then
+            If Right$(clsCommon.NormDatum(Datum2), 2) <> Right$(clsCommon.NormDatum(Datum), 2) Then
                 Tag = JulianDay(Datum)
                 Tag1 = JulianDay(clsCommon.LokalDatum("0101" & Mid(clsCommon.NormDatum(Datum), 5, 4)))
                 Rest = Tag1 Mod 7
@@ -956,7 +956,7 @@ Public Module clsCommon
     Public Function WordDate(ByVal Datum As String) As String
         Dim wd As String
         Dim rd As String = NormDatum(Datum)
-        wd = CStr(Val(Left$(rd, 2))) & ". " & MonthName(rd) & " "
+        wd = CStr(Val(Left$(rd, 2))) & ". " & MonthName(Datum) & " "
         ' bei Datum ohne Jahreszahl, das aktuelle zunehmen
         If Len(rd) = 6 Then wd = wd & Mid$(System.DateTime.Now.ToShortDateString, 7, 2)
         WordDate = wd & Mid$(rd, 5)
@@ -1012,7 +1012,7 @@ Public Module clsCommon
         ' Alles als Integer
         Dim Datum0 As String
         Datum0 = NormDatum(Datum)
-        If Len(Datum0) < 8 Then Datum0 = Kalenderday(JulianDay(Datum0))
+        If Len(Datum0) < 8 Then Datum0 = NormDatum(Kalenderday(JulianDay(Datum)))
         ' Nach Julianischen Kalendar konvertieren, aber mit der Jahresfomat 8 stellig
         Tag = CInt(Val(Left$(Datum0, 2)))
         Monat = CInt(Val(Mid$(Datum0, 3, 2)))
@@ -1084,7 +1084,7 @@ Public Module clsCommon
 
 
     Public Function DateIso8601() As String
-        Return DateIso8601(DA8)
+        Return DateIso8601(LokalDatum(Now().ToString("ddMMyyyy")))
     End Function
 
     Public Function DateIso8601(ByVal Datum As String) As String
@@ -1100,7 +1100,7 @@ Public Module clsCommon
     End Function
 
     Public Function DateToTime(ByVal Datum As Date) As String
-        Return Datum.ToString("hh:mm:ss")
+        Return Datum.ToString("HH:mm:ss")
     End Function
 
     Public Function DateTimeIso8601(ByVal Datum As String) As String
