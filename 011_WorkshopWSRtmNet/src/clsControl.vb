@@ -289,7 +289,7 @@ Public Class clsControl
                             .Anker = Feldnummer
                             .Vorlaenge = mIO(Feldnummer).Laenge
                         End With
-                        If mKette(ii).Anker <= 0 Then
+                        If Not mKette(ii).Valid Then
                             'Sonderbehandlung falls keine KetteCtl.### gefunden wurde bzw. sie ungültig ist...
                             mKette(ii) = Nothing
                         End If
@@ -479,9 +479,9 @@ Public Class clsControl
         Merk = String.Empty
         Titel = String.Empty
         If Reader IsNot Nothing Then
-            ' Any runtime error while parsing jumps to ExitFunction, which stores the current
-            ' value of Boo as mValid.
-            On Error GoTo ExitFunction
+            ' Any runtime error while parsing leaves the control invalid; the result is stored
+            ' as mValid at ExitFunction.
+            On Error GoTo Fehler
             Atemp = Reader.ReadLine()
             Atemp = Trim(Atemp)
             ' The first line is either the bare field count or contains a comma. In that case the
@@ -516,6 +516,10 @@ Public Class clsControl
 ' Empty lines and lines starting with an apostrophe are skipped without advancing ii, so they do
 ' not count toward the declared field count.
 ReadNext1:
+                    If Reader.EndOfStream Then
+                        Boo = False
+                        GoTo ExitFunction
+                    End If
                     Atemp = Trim(Reader.ReadLine())
                     Boo = True
                     If Len(Atemp) > 0 Then
@@ -542,6 +546,7 @@ ReadNext1:
                             Titel = Mid(Titel, 2, Len(Titel) - 2)
                         End If
                         While Right(Titel, 1) = "_"
+                            DefGen = Reader.ReadLine()
                             DefGen = Trim(DefGen)
                             If Len(DefGen) > 0 Then
                                 If AscW(DefGen) = 34 Then 'Hochkommata
@@ -664,7 +669,7 @@ ReadNext1:
                                     ' Teile(0) holds the record length plus one as written by
                                     ' SaveIntern. It is not read back, because the length is
                                     ' recomputed from the field lines above.
-                                    mIndizes = IntVal(Teile(2))
+                                    If Teile.Count > 2 Then mIndizes = IntVal(Teile(2))
                                     mMaxRecords = IntVal(Teile(1))
                                     ' Die Konversion übernimmt 
                                     ' das Update...
@@ -733,6 +738,9 @@ ReadNext1:
 ExitFunction:
         mValid = Boo
         Return Boo
+Fehler:
+        Boo = False
+        Resume ExitFunction
 
     End Function
 
@@ -821,7 +829,7 @@ ExitFunction:
                         If OName = ObjectName Then
                             If OIndex < 0 Then
                                 'Nur OName ohne Klammern oder mit leeren Klammern
-                                AnzGef = 0
+                                If AnzGef < 0 Then AnzGef = 0
                             ElseIf OIndex > AnzGef Then
                                 AnzGef = OIndex
                             End If
@@ -943,11 +951,10 @@ ExitFunction:
         If Wrt IsNot Nothing Then
             With Wrt
                 'Neu Aufbauen : 20.02.2012
-                .WriteLine("WS" & CType(Version, Integer) & KOMMA)
-                .WriteLine(mFelder)
+                .WriteLine("WS" & CType(Version, Integer) & KOMMA & mFelder)
                 For ii = 1 To mFelder
                     With mIO(ii)
-                        Meld = .Nachkomma & KOMMA & .Zeile & KOMMA & .Spalte & KOMMA & .Laenge & KOMMA & .TypInfo & KOMMA
+                        Meld = .Nachkomma & KOMMA & .Zeile & KOMMA & .Spalte & KOMMA & If(Me.Memo(ii) IsNot Nothing, CStr(Me.Memo(ii).Breit), CStr(.Laenge)) & KOMMA & .TypInfo & KOMMA
                         If mTyp = eControlTyp.ControlTyp_Maske Then
                             ' Only masks write the field reference, which matches the seven-part
                             ' lines that MachConfigZeile expects for masks.
