@@ -190,7 +190,7 @@ Public Class clsPrintCommand
 	<XmlIgnore>
 	Public Property FontColor As Color
 		Get
-			Return If(Not IsNothing(FontColorName) And FontColorName <> String.Empty, Color.FromName(FontColorName), Druck.DefaultFontColor)
+			Return If(Not IsNothing(FontColorName) And FontColorName <> String.Empty, ColorFromName(FontColorName), Druck.DefaultFontColor)
 		End Get
 		Set(value As Color)
 			FontColorName = value.Name
@@ -210,7 +210,7 @@ Public Class clsPrintCommand
 	<XmlIgnore>
 	Public Property LineColor As Color
 		Get
-			Return If(Not IsNothing(LineColorName) And LineColorName <> String.Empty, Color.FromName(LineColorName), Druck.DefaultFontColor)
+			Return If(Not IsNothing(LineColorName) And LineColorName <> String.Empty, ColorFromName(LineColorName), Druck.DefaultFontColor)
 		End Get
 		Set(value As Color)
 			LineColorName = value.Name
@@ -237,7 +237,7 @@ Public Class clsPrintCommand
 					buff = AreaColorName.Split("|")
 					Return Color.FromArgb(CInt(buff(0).ToString), CInt(buff(1).ToString), CInt(buff(2).ToString), CInt(buff(3).ToString))
 				Else
-					Return Color.FromName(AreaColorName)
+					Return ColorFromName(AreaColorName)
 				End If
 			Else
 				' An empty name yields Color.Empty, which makes AreaBrush return Nothing.
@@ -286,7 +286,7 @@ Public Class clsPrintCommand
 		Get
 			' A missing or empty name returns Druck.DefaultFontBrush; otherwise a new brush is
 			' created on each read.
-			Return If(Not IsNothing(FontColorName) AndAlso Len(FontColorName) > 0, New SolidBrush(Color.FromName(FontColorName)), Druck.DefaultFontBrush)
+			Return If(Not IsNothing(FontColorName) AndAlso Len(FontColorName) > 0, New SolidBrush(ColorFromName(FontColorName)), Druck.DefaultFontBrush)
 		End Get
 		Set(value As SolidBrush)
 			' Nothing stores the default brush's color name instead of clearing the color.
@@ -343,12 +343,15 @@ Public Class clsPrintCommand
 	End Property
 
 	''' <summary>
-	''' Read-only here; the style is only set through the Font setter.
+	''' Set through the Font setter or directly; kept in XML with the command.
 	''' </summary>
-	Public ReadOnly Property FontStyle() As FontStyle
+	Public Property FontStyle() As FontStyle
 		Get
 			Return mFontStyle
 		End Get
+		Set(value As FontStyle)
+			mFontStyle = value
+		End Set
 	End Property
 
 	<XmlIgnore>
@@ -444,6 +447,15 @@ Public Class clsPrintCommand
 	''' <remarks></remarks>
 	Overrides Function ToString() As String
 		Return Me.CommandType.ToString
+	End Function
+
+	Private Shared Function ColorFromName(ByVal name As String) As Color
+		Dim argb As Integer
+		' Colors without a known name are stored as hexadecimal ARGB, e.g. "ff123456".
+		If Not Color.FromName(name).IsKnownColor AndAlso Integer.TryParse(name, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+			Return Color.FromArgb(argb)
+		End If
+		Return Color.FromName(name)
 	End Function
 
 
@@ -847,7 +859,7 @@ Public Class clsPrintJob
 		Get
 			' Nothing and an empty name both give Color.Empty, since Visual Basic compares
 			' Nothing equal to an empty string.
-			Return If(BackColorName <> String.Empty, Color.FromName(BackColorName), Color.Empty)
+			Return If(BackColorName <> String.Empty, ColorFromName(BackColorName), Color.Empty)
 		End Get
 		Set(ByVal Value As Color)
 			mBackColorName = If(Not Value.IsEmpty, Value.Name, String.Empty)
@@ -883,7 +895,7 @@ Public Class clsPrintJob
 	End Property
 	<XmlIgnore> Public Property ForeColor() As Color
 		Get
-			Return If(ForeColorName <> String.Empty, Color.FromName(ForeColorName), Color.Empty)
+			Return If(ForeColorName <> String.Empty, ColorFromName(ForeColorName), Color.Empty)
 		End Get
 		Set(ByVal Value As Color)
 			mForeColorName = If(Not Value.IsEmpty, Value.Name, String.Empty)
@@ -959,7 +971,7 @@ Public Class clsPrintJob
 				Next
 				' The check for ".pdf" is case-sensitive, so a name ending in ".PDF" gets a
 				' second extension.
-				mDocFile = If(Len(DocPath) > 0, clsRtm.MakePath(True, DocPath, JobName & If(JobName.EndsWith(".pdf"), String.Empty, ".pdf")), String.Empty)
+				mDocFile = If(Len(DocPath) > 0, clsRtm.MakePath(True, DocPath, JobName & If(Len(JobName) > 0 AndAlso JobName.EndsWith(".pdf"), String.Empty, ".pdf")), String.Empty)
 			End If
 
 			Return mDocFile
@@ -1051,6 +1063,15 @@ Public Class clsPrintJob
 	''' <remarks></remarks>
 	Overrides Function ToString() As String
 		Return JobName
+	End Function
+
+	Private Shared Function ColorFromName(ByVal name As String) As Color
+		Dim argb As Integer
+		' Colors without a known name are stored as hexadecimal ARGB, e.g. "ff123456".
+		If Not Color.FromName(name).IsKnownColor AndAlso Integer.TryParse(name, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
+			Return Color.FromArgb(argb)
+		End If
+		Return Color.FromName(name)
 	End Function
 
 
