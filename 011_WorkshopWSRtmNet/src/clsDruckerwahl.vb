@@ -174,6 +174,7 @@ Public Class clsDruckerwahl
                 ' True.
                 mPreview = True
                 Assi.PerformButtonClick(0)
+                mPreview = False
         End Select
     End Sub
 
