@@ -61,7 +61,7 @@ Public Class clsGetVersionInfo
     Public ReadOnly Property AnzahlNeuerungen As Integer
         Get
             If mChangeLog.Count > 0 Then
-                Return mChangeLog(1).Neuerungen.Count
+                Return mChangeLog(0).Neuerungen.Count
             Else
                 Return 0
             End If
@@ -75,7 +75,7 @@ Public Class clsGetVersionInfo
     Public ReadOnly Property AnzahlVerbesserungen As Integer
         Get
             If mChangeLog.Count > 0 Then
-                Return mChangeLog(1).Verbesserungen.Count
+                Return mChangeLog(0).Verbesserungen.Count
             Else
                 Return 0
             End If
@@ -89,7 +89,7 @@ Public Class clsGetVersionInfo
     Public ReadOnly Property AnzahlKorrekturen As Integer
         Get
             If mChangeLog.Count > 0 Then
-                Return mChangeLog(1).Korrekturen.Count
+                Return mChangeLog(0).Korrekturen.Count
             Else
                 Return 0
             End If
@@ -126,6 +126,8 @@ Public Class clsGetVersionInfo
         Dim Ende As Long
         Dim Inhalt As String
 
+        mChangeLog = New clsChangeLog
+        mNumberOfVersions = 0
         F = OpenBinary(mFileName)
 
         If Not F Is Nothing Then
@@ -309,7 +311,7 @@ Public Class clsGetVersionInfo
                         ItemNummer = Trim$(Left$(VersionLines(0), J - 1))
                         K = InStr(1, VersionLines(0), ")")
                         If K > 0 Then
-                            ItemDatum = DateTo8(Mid$(VersionLines(0), J + 1, K - J - 1))
+                            ItemDatum = DateTo8(Mid$(VersionLines(0), J + 2, K - J - 2))
                             ' Text after the closing bracket stays in element 0, which is never
                             ' read as an entry.
                             VersionLines(0) = Mid$(VersionLines(0), K + 1)
