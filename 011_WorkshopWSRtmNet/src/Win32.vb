@@ -187,6 +187,7 @@ Namespace MS.API
     Public Enum QueryValue As Integer
         HTTP_QUERY_CONTENT_LENGTH = 5 Or &H20000000
         HTTP_QUERY_DATE = 9 Or &H40000000
+        HTTP_QUERY_LAST_MODIFIED = 11 Or &H40000000
         HTTP_QUERY_STATUS_CODE = 19 Or &H20000000
     End Enum
 

@@ -381,7 +381,9 @@ Public Class clsInternet
             End If
             If success Then
                 NativeMethods.HttpQueryInfoInteger(hOpenConnection, QueryValue.HTTP_QUERY_CONTENT_LENGTH, Laenge, 4, 0)
-                NativeMethods.HttpQueryInfoDate(hOpenConnection, QueryValue.HTTP_QUERY_DATE, Time, Len(Time), 0)
+                If NativeMethods.HttpQueryInfoDate(hOpenConnection, QueryValue.HTTP_QUERY_LAST_MODIFIED, Time, Len(Time), 0) <> Win32.WSBOOL.APITRUE Then
+                    NativeMethods.HttpQueryInfoDate(hOpenConnection, QueryValue.HTTP_QUERY_DATE, Time, Len(Time), 0)
+                End If
                 sDate = ConvertTime(Time)
 
                 findSpace = InStr(sDate, " ")
@@ -681,12 +683,14 @@ Public Class clsInternet
 
                     Next Index
 
-                    mUpdateExe = UCase(INIGetValue(mIniProgDatei, Section, INI_EXECUTE))
-                    If Left(mUpdateExe, 4) = "FILE" Then
+                    mUpdateExe = INIGetValue(mIniProgDatei, Section, INI_EXECUTE)
+                    If UCase(Left(mUpdateExe, 4)) = "FILE" Then
                         Index = IntVal(Mid(mUpdateExe, 5))
                         If Index > 0 And Index <= mUpdateFileCount Then
                             mUpdateExe = mUpdateFiles(Index - 1).Dateiname
                         End If
+                    Else
+                        mUpdateExe = Internet.Normalize(mUpdateExe)
                     End If
 
                     mShowFile = UCase(INIGetValue(mIniProgDatei, Section, INI_SHOW))
@@ -1188,7 +1192,7 @@ Public Class clsInternet
 
             Ext = "." & UCase(ExtName(Datei))
             If Ext <> ".DBD" Then
-                If Ext <> ".zip" Then
+                If Ext <> ".ZIP" Then
                     Gart = Download(MakeURL(Datenverzeichnis, Datei), MakePath(Pfad, Datei), ShowProgress, 0, Zip)
                 End If
             End If
@@ -1435,6 +1439,7 @@ Public Class clsInternet
                             End If
 
                             If Not CheckFileAccess(PathName(DATEINAME), AccessRights.FILE_WRITE_DATA) Then
+                                NativeMethods.InternetCloseHandle(hOpenConnection)
                                 Err.Raise(70, "clsInternet.ReadURLFile", "Die notwendigen Rechte zum Hinzufügen und Löschen von Dateien und Verzeichnissen fehlen im Verzeichnis """ & PathName(DATEINAME) & """")
                             End If
 
@@ -1547,8 +1552,14 @@ Public Class clsInternet
                             WSKill(TempFile)
                         Else
                             WSKill(DATEINAME)
+                            Err.Clear()
                             My.Computer.FileSystem.MoveFile(TempFile, DATEINAME)
-                            Changed = True
+                            If Err.Number <> 0 Then
+                                WSKill(TempFile)
+                                nStatus = 0
+                            Else
+                                Changed = True
+                            End If
                         End If
 
                         On Error GoTo 0
@@ -1901,8 +1912,9 @@ Public Class clsInternet
             Helper = MyApplication.UpdateHelper
             If Helper IsNot Nothing Then
                 With Helper
+                    Err.Clear()
                     .Go(mHID, MsgFile, True)
-                    Shown = True
+                    Shown = (Err.Number = 0)
                 End With
             End If
 
