@@ -13,8 +13,8 @@ Public Class clsKalenderButton
     Private Initialized As Boolean
     Private MyName As String
     ''' <summary>
-    ''' -1 means not yet measured. The first click through the button stores its position. When the
-    ''' first opening comes from a key, the offsets become 0 and stay so.
+    ''' -1 means not yet measured. The first opening stores the button's position, whether it comes
+    ''' from a click or from a key.
     ''' </summary>
     Private OffsetX As Integer = -1, OffsetY As Integer = -1
     Private TheKalender As clsTerminKalender
@@ -26,6 +26,7 @@ Public Class clsKalenderButton
     Private WithEvents Kalender As wsCalendar
     Private frKalender As Panel
     Private frKalenderLocation As Point
+    Private MyToolTip As ToolTip
 
     ''' <summary>
     ''' The button sits at the field's right edge and is shown only while the field is visible and
@@ -94,10 +95,9 @@ Public Class clsKalenderButton
             Else
                 .Text = ChrW(254)
             End If
-            Using MyToolTip As New ToolTip
-                ' Set up the ToolTip text for the object.
-                MyToolTip.SetToolTip(TheButton, "Öffnet eine Kalenderauswahl")
-            End Using
+            MyToolTip = New ToolTip
+            ' Set up the ToolTip text for the object.
+            MyToolTip.SetToolTip(TheButton, "Öffnet eine Kalenderauswahl")
             ' The button stays out of the tab order. The keyboard reaches the calendar through
             ' Alt+Down or F9 in the field.
             .TabStop = False
@@ -138,6 +138,10 @@ Public Class clsKalenderButton
                     Kalender = Nothing
                 End If
 
+                If Not MyToolTip Is Nothing Then
+                    MyToolTip.Dispose()
+                    MyToolTip = Nothing
+                End If
                 If Not TheButton Is Nothing Then
                     TheButton.Dispose()
                     TheButton = Nothing
@@ -146,9 +150,7 @@ Public Class clsKalenderButton
                 TheControlT = Nothing
                 TheControlW = Nothing
                 If Not TheControl Is Nothing Then
-                    ' This disposes the field handed to Init as well. Removing a button through
-                    ' the helper therefore destroys its field.
-                    TheControl.Dispose()
+                    ' The field handed to Init belongs to the caller and is only released here.
                     TheControl = Nothing
                 End If
 
@@ -198,9 +200,10 @@ Public Class clsKalenderButton
     Private Sub Kalender_Leave(sender As Object, e As EventArgs) Handles Kalender.Leave
         If Initialized = True Then
             Initialized = False
-            TheForm.Controls.RemoveByKey("Kalender" & Kalender.Handle.ToString)
+            TheForm.Controls.RemoveByKey("wsKalender" & Kalender.Handle.ToString)
             Kalender = Nothing
             TheForm.Controls.RemoveByKey("frKalender" & frKalender.Handle.ToString)
+            TheForm.BeginInvoke(New MethodInvoker(AddressOf frKalender.Dispose))
             frKalender = Nothing
         End If
     End Sub
@@ -213,9 +216,9 @@ Public Class clsKalenderButton
         If mNoClick = False Then
             If OffsetX = -1 Then
                 Dim BtnPoint, FormPoint As Point
-                Dim BTN As Button = sender
+                Dim BTN As Button = If(CType(sender, Button), TheButton)
                 OffsetX = 0 : OffsetY = 0
-                ' sender is Nothing when opened by key, so no location is stored then.
+                ' sender is Nothing when opened by key, so the own button is measured then.
                 If BTN IsNot Nothing Then
                     OffsetX += BTN.Right : OffsetY += BTN.Top
                     'Aktueller Buttonstandort ermitteln
