@@ -104,6 +104,10 @@ Public Class clsKalenderHelper
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                Dim Butt As clsKalenderButton
+                For Each Butt In Col
+                    Butt.Dispose()
+                Next
                 ' After disposal Col is Nothing, so Count and Resize must not be called any more.
                 Col = Nothing
             End If
