@@ -229,7 +229,7 @@ End Class
   Public Overridable Function StartProgItem(ByVal ID As Integer, MdiX As Integer, MdiY As Integer, MdiWidth As Integer, MdiHeight As Integer, Optional ByVal Args As Object = Nothing) As Boolean
     Dim R_ProgItem As ProgItem, Comp As iWSComponent = Nothing, _
     R_SiteValue As Boolean, GoParams_Dict As Dictionary(Of String, Object) = Nothing, SingleID As String = Nothing
-    R_SiteValue = True
+    R_SiteValue = False
     Try
       If ProgItems.ContainsKey(ID) Then
         R_ProgItem = ProgItems(ID)
