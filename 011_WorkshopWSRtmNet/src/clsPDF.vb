@@ -181,6 +181,7 @@ Public Class clsPDF
         clsNativeMethods.SetBkMode(hDC, eGDIBackgroundModes.TRANSPARENT)
 
         ' PDF Grafik nutzbar umformatieren und zurück in PDFgraphics
+        mPDFGraphics?.Dispose()
         mPDFGraphics = System.Drawing.Graphics.FromHdc(hDC)
 
         With mPDFGraphics
