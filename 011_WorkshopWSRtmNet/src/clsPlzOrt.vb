@@ -44,6 +44,8 @@ Public Module clsPlzOrt
 
 			End If
 
+		Else
+			Ort = String.Empty
 		End If
 		Return Ort
 	End Function
@@ -87,14 +89,14 @@ Public Module clsPlzOrt
 		If Len(PLZ) = 0 Then
 			If DB IsNot Nothing Then
 				DB = Nothing
-				DBNichtVorhanden = False
 			End If
+			DBNichtVorhanden = False
 
 			PLZAenderung = False
 
 		ElseIf DBNichtVorhanden Then
 			' Once the Orte index was missing, every later call fails here. Only the empty-PLZ
-			' branch, with DB still held, clears the flag.
+			' branch clears the flag.
 			PLZAenderung = False
 
 		Else
