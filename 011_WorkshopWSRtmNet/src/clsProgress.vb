@@ -45,7 +45,7 @@ Public Class clsProgress
         If Not rtmMain.MainformHandle = IntPtr.Zero Then
           .OwnerWindowHandle = rtmMain.MainformHandle
         Else
-          .OwnerWindowHandle = Form.ActiveForm.Handle
+          If Not Form.ActiveForm Is Nothing Then .OwnerWindowHandle = Form.ActiveForm.Handle
         End If
       End If
 
@@ -200,7 +200,7 @@ Public Class clsProgress
 
   Public ReadOnly Property MaxValue As Integer
     Get
-      If Not Progress.ProgressBar Is Nothing Then
+      If Not Progress Is Nothing AndAlso Not Progress.ProgressBar Is Nothing Then
         Return Progress.ProgressBar.Maximum
       Else
         Return 0
