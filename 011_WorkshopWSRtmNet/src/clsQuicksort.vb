@@ -102,7 +102,9 @@ Public Class clsQuicksort
 
     Sort.Suchbegriff = vKey
 
-    Do
+    Pos = Von
+    Compare = eCompareResults.Groesser
+    Do While Von <= Bis
       'Datenmenge halbieren, Pos = Zwischenposition berechnen
       Pos = (Bis - Von) \ 2 + Von
 
@@ -117,10 +119,13 @@ Public Class clsQuicksort
         Case eCompareResults.Kleiner
           Von = Pos + 1
       End Select
-    Loop Until Von > Bis
+    Loop
     ' When the last probe was smaller than the key, iPos becomes the slot after it.
     If Compare = eCompareResults.Kleiner Then
       iPos = Pos + 1
+      bReturn = False
+    Else
+      iPos = Pos
       bReturn = False
     End If
 
