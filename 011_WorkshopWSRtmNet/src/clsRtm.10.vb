@@ -629,24 +629,30 @@ Partial Public Module clsRtm
                 ' shell\<Cmd>\command.
                 If RgKey.GetValue("").ToString <> Nothing Then
 
-                    RgKey = RegKeyFromString("\HKEY_CLASSES_ROOT\" & RgKey.GetValue("").ToString)
+                    Dim RgExt As RegistryKey = RgKey
+
+                    RgKey = RegKeyFromString("\HKEY_CLASSES_ROOT\" & RgExt.GetValue("").ToString)
+
+                    RgExt.Close()
                 End If
 
                 If Not RgKey Is Nothing Then
 
-                    RgKey = RgKey.OpenSubKey("shell")
+                    RgKey = OpenSubKeyAndClose(RgKey, "shell")
 
                     If Not RgKey Is Nothing Then
 
-                        RgKey = RgKey.OpenSubKey(Cmd)
+                        RgKey = OpenSubKeyAndClose(RgKey, Cmd)
 
                         If Not RgKey Is Nothing Then
 
-                            RgKey = RgKey.OpenSubKey("command")
+                            RgKey = OpenSubKeyAndClose(RgKey, "command")
 
                             If Not RgKey Is Nothing Then
 
                                 s = RgKey.GetValue("").ToString()
+
+                                RgKey.Close()
 
                                 RgKey = Nothing
                             End If
@@ -660,9 +666,22 @@ Partial Public Module clsRtm
         Return s
 
 L0:
+        If RgKey IsNot Nothing Then RgKey.Close()
+
         RgKey = Nothing
 
         Resume Next
+    End Function
+
+    Private Function OpenSubKeyAndClose(ByVal Parent As RegistryKey, ByVal Name As String) As RegistryKey
+
+        Try
+
+            Return Parent.OpenSubKey(Name)
+        Finally
+
+            Parent.Close()
+        End Try
     End Function
 
 #End Region
@@ -875,7 +894,7 @@ L0:
         ' An invalid pattern leaves regex as Nothing, and the result is False.
         On Error Resume Next
 
-        Dim regex As New Regex(RegAusdruck, CType(IIf(IgnoreCase, RegexOptions.None, RegexOptions.IgnoreCase), RegexOptions))
+        Dim regex As New Regex(RegAusdruck, CType(IIf(IgnoreCase, RegexOptions.IgnoreCase, RegexOptions.None), RegexOptions))
 
         On Error GoTo 0
 
