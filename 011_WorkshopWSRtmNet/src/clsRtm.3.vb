@@ -318,7 +318,6 @@ Partial Public Module clsRtm
             If SchluesselObj IsNot Nothing Then
                 If SchluesselObj.GetValue(Variable) IsNot Nothing Then
                     RegLesenEx = SchluesselObj.GetValue(Variable, Nothing).ToString
-                    SchluesselObj.Close()
                     ' Boolean text is normalized case-insensitively to the VB numbers "0" and
                     ' "-1", matching what RegSchreibenEx stores.
                     Select Case RegLesenEx.ToUpper
@@ -330,6 +329,7 @@ Partial Public Module clsRtm
                             'Das ist in Reinform aus Win32-Programmen geschrieben.
                     End Select
                 End If
+                SchluesselObj.Close()
             End If
         End If
     End Function
@@ -546,7 +546,9 @@ Partial Public Module clsRtm
         On Error Resume Next
         ' On Error Resume Next covers the whole export, so a failure in opening, writing or
         ' closing is skipped silently.
-        Dim HauptKey As RegistryKey = RegKeyFromString(Zweig, Key)
+        Dim BasisKey As RegistryKey = GetRegKey(Zweig)
+        Dim HauptKey As RegistryKey = Nothing
+        If BasisKey IsNot Nothing Then HauptKey = BasisKey.OpenSubKey(Key, False)
         If HauptKey IsNot Nothing Then
             Dim Writer As System.IO.StreamWriter = OpenWrite(Datei)
             If Writer IsNot Nothing Then
@@ -598,9 +600,9 @@ Partial Public Module clsRtm
                     Else
                         A = Chr(34) & Variable & Chr(34) & "=" & Chr(34)
                     End If
-                    ' Only double quotes are escaped as \". A value with no name is the key's
+                    ' Backslashes are escaped as \\ and double quotes as \". A value with no name is the key's
                     ' (Default) value and is written as @=.
-                    WS_Print(File, A & Replace$(Suchen.ToString, """", "\""") & Chr(34))
+                    WS_Print(File, A & Replace$(Replace$(Suchen.ToString, "\", "\\"), """", "\""") & Chr(34))
                     ' === DWORD ===
                 Case RegistryValueKind.DWord
                     ' Pads the hex to 8 digits, so 255 gives "dword:000000FF". A negative Integer
@@ -612,7 +614,7 @@ Partial Public Module clsRtm
                     Dim Bytes As Byte() = CType(Suchen, Byte())
                     ' Each byte becomes two uppercase hex digits, joined by commas. For example
                     ' {1, 171} gives "hex:01,AB".
-                    A &= Right$("0" & UCase$(Hex$(Bytes(0))), 2)
+                    If Bytes.Length > 0 Then A &= Right$("0" & UCase$(Hex$(Bytes(0))), 2)
                     For IKey = 1 To UBound(Bytes)
                         A &= "," & Right$("0" & UCase$(Hex$(Bytes(IKey))), 2)
                     Next IKey
@@ -640,7 +642,7 @@ Partial Public Module clsRtm
                     ' them with the reader's CurrentEncoding, so both sides must use the same
                     ' encoding or the text changes.
                     Dim Bytes As Byte() = System.Text.Encoding.Default.GetBytes(Zwischenf)
-                    A &= Right$("0" & UCase$(Hex$(Bytes(0))), 2)
+                    If Bytes.Length > 0 Then A &= Right$("0" & UCase$(Hex$(Bytes(0))), 2)
                     For IKey = 1 To UBound(Bytes)
                         A &= "," & Right$("0" & UCase$(Hex$(Bytes(IKey))), 2)
                     Next IKey
@@ -657,6 +659,7 @@ Partial Public Module clsRtm
             For Each V In RKey.GetSubKeyNames()
                 SubKey = RKey.OpenSubKey(V, False)
                 RegExportThis(SubKey, File)
+                If SubKey IsNot Nothing Then SubKey.Close()
             Next
         End If
         RekDepExp -= 1 'Rekursionstiefenzähler verringern
@@ -672,6 +675,7 @@ Fehler:
         ' The failed subkey is dropped. Resume Next continues right after the statement that
         ' failed.
         RegFehlerCount += 1
+        If SubKey IsNot Nothing Then SubKey.Close()
         SubKey = Nothing
         Resume Next
     End Sub
@@ -693,6 +697,7 @@ Fehler:
         ' Datei öffnen, prüfen,ob brauchbar
         Rdr = OpenRead(Datei)
         If Rdr IsNot Nothing Then 'Prüfen, ob Aufruf erfolgreich
+            On Error GoTo ImportFehler
             Dim Splashtext As String = WSStart.MyApplication.SplashMessage
             ' The first line is read as the header and discarded without checking its content.
             If Not WS_Eof(Rdr) Then
@@ -717,6 +722,7 @@ Fehler:
                     Loop
                     If Len(A) > 0 Then
                         If Left$(A, 1) = "[" Then 'Schlüssel anlegen
+                            If CurKey IsNot Nothing Then CurKey.Close()
                             CurKey = Nothing
                             A = Mid$(A, 2, Len(A) - 2) 'String-Ende ")" und Anfang "(" weg
                             ' Keys starting with "-" are not deleted. CurKey stays Nothing, so the
@@ -735,10 +741,12 @@ Fehler:
                                         Stop
                                     End If
                                 End If
+                                Variable = String.Empty
+                                Value = Nothing
                                 vType = RegSplit(A, Variable, Value)
                                 On Error Resume Next
                                 If Len(Variable) > 0 Then
-                                    CurKey.DeleteSubKey(Variable)
+                                    CurKey.DeleteValue(Variable, False)
                                     If Value IsNot Nothing Then
                                         If vType = RegistryValueKind.ExpandString OrElse vType = RegistryValueKind.MultiString Then
                                             ' Bytes of hex(2) and hex(7) are decoded to text and
@@ -763,11 +771,12 @@ Fehler:
                                     'Somit wird das Set des Standardwertes ermöglicht.
                                     CurKey.SetValue("", Value)
                                 End If
-                                On Error GoTo 0
+                                On Error GoTo ImportFehler
                             End If
                         End If
                     End If
                 Loop
+                If CurKey IsNot Nothing Then CurKey.Close()
                 CurKey = Nothing
             End If
             WS_Close(Rdr)
@@ -776,6 +785,11 @@ Fehler:
             ' An empty file simply imports nothing.
             Throw New System.IO.FileNotFoundException(Nothing, Datei)
         End If
+        Exit Sub
+ImportFehler:
+        If CurKey IsNot Nothing Then CurKey.Close()
+        WS_Close(Rdr)
+        Throw Err.GetException()
     End Sub
 
     Private Function RegCreateKey(ByVal Key As String) As RegistryKey
@@ -786,9 +800,10 @@ Fehler:
         ' suppressed and yield Nothing.
         ZielKey = RegKeyFromString(Key)
         If ZielKey Is Nothing Then
-            ZielKey = RegCreateKey(PathName(Key))
-            If ZielKey IsNot Nothing Then
-                ZielKey = ZielKey.CreateSubKey(FileName(Key, False))
+            Dim ElternKey As RegistryKey = RegCreateKey(PathName(Key))
+            If ElternKey IsNot Nothing Then
+                ZielKey = ElternKey.CreateSubKey(FileName(Key, False))
+                ElternKey.Close()
             End If
         End If
         Return ZielKey
