@@ -34,6 +34,7 @@ Partial Public Module clsRtm
             End If
         End With
         frm.Close()
+        frm.Dispose()
         frm = Nothing
         Return ret
     End Function
@@ -70,7 +71,7 @@ Partial Public Module clsRtm
         Dim ret As String
 
         ret = Path.GetFileName(FilePath)
-        If OhneExtName Then ret = Replace(ret, ExtName(ret), Nothing)
+        If OhneExtName Then ret = Path.GetFileNameWithoutExtension(ret)
         Return ret
     End Function
 
@@ -172,7 +173,7 @@ Partial Public Module clsRtm
         Pos = Prog.IndexOf(""" """)
         If Pos > 0 Then
             Arguments = Prog.Substring(Pos + 2)
-            Prog = Prog.Substring(0, Pos)
+            Prog = Prog.Substring(0, Pos + 1)
         End If
         Try
             proc = Process.Start(Prog, Arguments)
@@ -272,7 +273,7 @@ Partial Public Module clsRtm
 
         Pattern = UCase(Pattern)
         FindHandle = NativeMethods.FindFirstFile(MakePath(Root, Pattern), file)
-        If FindHandle <> IntPtr.Zero Then
+        If FindHandle <> New IntPtr(-1) Then
             Do
                 If DontShowHidden AndAlso ((file.dwFileAttributes And FILE_ATTRIBUTE_HIDDEN) = FILE_ATTRIBUTE_HIDDEN) Then Continue Do
                 FileFound = file.cFileName
@@ -284,6 +285,7 @@ Partial Public Module clsRtm
                             Field(Cnt) = MakePath(Root, FileFound)
                         Else
                             Cnt -= 1
+                            ReDim Preserve Field(Cnt)
                         End If
                     Else
                         If IncludeFullPath Then
@@ -344,7 +346,7 @@ Partial Public Module clsRtm
             Try
                 ferr = "Es muss jetzt noch eine wichtige Erweiterung aus dem Internet nachgeladen werden." & vbCrLf &
                        "Die Installation startet nach dem Download."
-                Preq = MakePath(TempDir, Package)
+                Preq = MakePath(TempDir, ClearFileName(FileName(Package)))
                 If Package.StartsWith("HTTP", StringComparison.InvariantCultureIgnoreCase) Then
                     Url = Package
                 ElseIf Package.StartsWith("//") Then
@@ -387,8 +389,8 @@ Partial Public Module clsRtm
         Dim version As Version = Nothing
 
         info = FileVersionInfo.GetVersionInfo(Datei)
-        If Not info Is Nothing Then
-            version = New Version(info.FileVersion)
+        If Not info Is Nothing AndAlso Not String.IsNullOrEmpty(info.FileVersion) Then
+            System.Version.TryParse(info.FileVersion.Trim.Split(" "c)(0), version)
         End If
         Return version
     End Function
@@ -555,6 +557,7 @@ Partial Public Module clsRtm
                                         End With
                                     Else
                                         ID = IntVal(Ctl.Tag)
+                                        fixheight = False
                                     End If
                                     If ID <> -1 Then
                                         Ctl.Font = status
