@@ -502,14 +502,15 @@ Partial Public Module clsRtm
             BackupFile = MakePath(PathName(ReplacedFile), BaseName(ReplacedFile) & ".sik")
         End If
 
-        If Exist(ReplacedFile) Then
-            ' File.Replace puts the contents of ReplacedFile into NewFile and removes
-            ' ReplacedFile. The previous NewFile goes to BackupFile, or is discarded when
+        If Exist(ReplacedFile) AndAlso Exist(NewFile) Then
+            ' File.Replace puts the contents of NewFile into ReplacedFile and removes
+            ' NewFile. The previous ReplacedFile goes to BackupFile, or is discarded when
             ' BackupFile is Nothing.
-            File.Replace(ReplacedFile, NewFile, BackupFile, True)
+            File.Replace(NewFile, ReplacedFile, BackupFile, True)
+            WSReplaceFile = True
         Else
             On Error Resume Next
-            Call RenameFile(ReplacedFile, NewFile)
+            Call RenameFile(NewFile, ReplacedFile)
             WSReplaceFile = Err.Number = 0
             On Error GoTo 0
         End If
@@ -659,10 +660,12 @@ Partial Public Module clsRtm
                             Cb(II) = CA
                         Next
                         'Jedes Zeichen wird überschrieben...das geht JEDOCH nicht unbedingt auf einer SSD!
-                        FS = New StreamWriter(Datei)
+                        FS = New StreamWriter(New FileStream(Datei, FileMode.Open, FileAccess.Write))
                         If FS.BaseStream.CanWrite Then
-                            FS.Write(Cb)
-                            FS.Flush()
+                            For II = 0 To CInt(Size) - 1
+                                FS.BaseStream.WriteByte(CByte(AscW(CA) And &HFF))
+                            Next
+                            FS.BaseStream.Flush()
                         End If
                         FS.Close()
                     Loop
@@ -841,11 +844,13 @@ Partial Public Module clsRtm
         Dim Hilfetext As String
         If ItemHelper IsNot Nothing Then
             Items = New List(Of SelectboxItem)
-            ' ItemHelper.Items must not be Nothing here. That is the case when the text held only
-            ' a caption.
-            For Each R As SelectboxItem In ItemHelper.Items
-                Items.Add(R)
-            Next
+            ' ItemHelper.Items is Nothing when the text held only a caption; the list then stays
+            ' empty.
+            If ItemHelper.Items IsNot Nothing Then
+                For Each R As SelectboxItem In ItemHelper.Items
+                    Items.Add(R)
+                Next
+            End If
             With ItemHelper
                 Hilfetext = .Standardhilfe
                 If Len(.Hilfetext) > 0 Then
