@@ -122,10 +122,14 @@ Partial Public Module clsRtm
     ''' <param name="Text">Zu behandelnder Text, i.A. Labeltext oder Controltext</param>
     ''' <returns>Text ohne Accelerator</returns>
     Public Function RemoveAcceleratorKey(Text As String) As String
-        ' Every "&" is removed, so "A&&B" becomes "AB".
+        ' A single "&" is removed and "&&" becomes "&", so "A&&B" becomes "A&B".
         If Len(Text) > 0 Then
             'Accelerator entfernen ("&")
-            Text = Replace(Text, "&", "")
+            Dim Teile() As String = Split(Text, "&&")
+            For i As Integer = 0 To UBound(Teile)
+                Teile(i) = Teile(i).Replace("&", "")
+            Next
+            Text = Join(Teile, "&")
         End If
         Return Text
     End Function
