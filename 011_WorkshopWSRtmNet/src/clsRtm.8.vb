@@ -497,6 +497,9 @@ Partial Public Module clsRtm
                 If TypeOf ThisControl Is Button Then
                     With CType(ThisControl, Button)
 
+                        ThisID = CType(-1, StringIDs)
+                        ThisText = String.Empty
+
                         If .DialogResult > 0 Then
                             Select Case .DialogResult
                                 Case DialogResult.OK
@@ -577,7 +580,7 @@ Partial Public Module clsRtm
 
             If UCase(TypeName(Ctrl)) = "STATUSBAR" Then
                 If rtmMain.DebugMode Then MsgBox("Statusbar Panel 1" & vbCr & Message)
-                CType(Ctrl, StatusBar).Panels(1).Text = Message
+                CType(Ctrl, StatusBar).Panels(0).Text = Message
             Else
                 Ctrl.Text = Message
             End If
@@ -654,7 +657,11 @@ Fehler:
                                 MethodInfo = Nothing
                             End Try
 
-                            If Not MethodInfo Is Nothing Then Result = MethodInfo.Invoke(Klasse, Parameters)
+                            Try
+                                If Not MethodInfo Is Nothing Then Result = MethodInfo.Invoke(Klasse, Parameters)
+                            Catch ex As Exception
+                                Result = Nothing
+                            End Try
                         End If
 
                     End If
@@ -770,6 +777,7 @@ Fehler:
             Formatter.Serialize(Stream, Obj)
 
         Catch ex As Exception
+            Return False
 
         Finally
             If Stream Is Nothing Then
