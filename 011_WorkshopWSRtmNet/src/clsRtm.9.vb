@@ -212,7 +212,7 @@ Partial Module clsRtm
             'Maße in Registry auf Mindestmaße prüfen
             If My_Rect.Width < midX Then My_Rect.Width = midX
             ' Along with the width check above, the size is raised to the minimum even when
-            ' nothing was stored. The MDI-child branch below uses My_Rect in that case too.
+            ' nothing was stored. The MDI-child branch below uses the form's own bounds then.
             If My_Rect.Height < midY Then My_Rect.Height = midY
 
             If PosInRegistry Then 'Bounds setzen
@@ -318,6 +318,7 @@ Partial Module clsRtm
                 End If
             ElseIf .IsMdiChild AndAlso Cntnr IsNot Nothing Then
                 If WindowsState = FormWindowState.Normal Then
+                    If Not PosInRegistry Then My_Rect = .Bounds
                     With My_Rect
                         ' Right and bottom are fixed first, then left and top, so a child larger
                         ' than the container's client area ends up at its top-left corner.
