@@ -230,9 +230,9 @@ Public Class clsScanHelper
     Private ReadOnly mLogPixelsX As Integer
     Private ReadOnly mLogPixelsY As Integer
     ''' <summary>
-    ''' Five rows, index 0 to 4. Column 0 is the path, 1 the name and 2 the command line.
+    ''' Ten rows, index 0 to 9. Column 0 is the path, 1 the name and 2 the command line.
     ''' </summary>
-    Private ReadOnly mApps(4, 2) As String
+    Private ReadOnly mApps(9, 2) As String
     Private ReadOnly mConfigFile As String
     Private ReadOnly mConfigFileNeu As String
     Private ReadOnly m_lHndMsgWin As IntPtr
