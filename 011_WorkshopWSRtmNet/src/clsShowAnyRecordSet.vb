@@ -126,11 +126,11 @@ Public Class clsShowAnyRecordSet
         Dim Index As Integer
         Dim Total As Integer
         Dim s() As String
+        ' IDs 0 and 1 are taken by Abbruch and OK.
+        mBtnCount = 2
         If Args Is Nothing Then
             Exit Sub
         End If
-        ' IDs 0 and 1 are taken by Abbruch and OK.
-        mBtnCount = 2
         With Args
             If .ContainsKey("btnDrucken") Then
                 ' Print buttons appear only when the value is exactly 1.
