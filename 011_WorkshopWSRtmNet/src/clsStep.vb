@@ -49,7 +49,7 @@ Public Class clsStep : Inherits WSDispose
     Public Sub New(StepContent As Panel)
         Me.New(0, Nothing, Nothing, StepContent)
         'falls Steps aus dem Designer der TabbedDialoge heraus übernommen werden
-        If StepContent.Tag.GetType() Is GetType(clsStep) Then
+        If TypeOf StepContent.Tag Is clsStep Then
             mStepID = CType(StepContent.Tag, clsStep).StepID
             mCaption = CType(StepContent.Tag, clsStep).Caption
             mTooltipText = CType(StepContent.Tag, clsStep).TooltipText
