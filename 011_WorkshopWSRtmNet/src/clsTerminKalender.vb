@@ -49,6 +49,8 @@ Public Class clsTerminKalender
     Private Cache() As tCache
     Private CacheCount As Integer
     Private mCachable As Boolean
+    Private mCacheDatum As Integer
+    Private mCacheExtent As String
     Private mDBCount As Integer
     Private DelayDayChanged As Boolean
 
@@ -88,6 +90,7 @@ Public Class clsTerminKalender
             ' Setting a store reads its fields again and resets the record count, so CheckDB
             ' reports only records added after this point.
             mKalender = Value
+            ClearCache()
             If mKalender IsNot Nothing Then
                 FindFields()
                 mDBCount = mKalender.AnzahlDSaetze
@@ -118,7 +121,7 @@ Public Class clsTerminKalender
         If Len(Key) <> 8 Then Return Nothing
         On Error Resume Next
         If Left(Key, 1) = "*" Then
-            N = IntVal(Right(Key, 3))
+            N = IntVal(Right(Key, 6))
             Select Case Mid(Key, 2, 1)
                 Case "T" : R = " Tage"
                 Case "M" : R = " Monate"
@@ -767,6 +770,11 @@ Public Class clsTerminKalender
             mExtent = Extent
             If Len(Datum) = 0 Then Datum = DateTo6(DA8)
             mDatum = JulianDay(Datum)
+            If mCachable AndAlso (mDatum <> mCacheDatum OrElse mExtent <> mCacheExtent) Then
+                ClearCache()
+                mCacheDatum = mDatum
+                mCacheExtent = mExtent
+            End If
             Klg = DateKeys(Datum)
             mErrechneteTermine = False
             For I = 1 To Len(Klg) Step 8
@@ -868,6 +876,7 @@ Public Class clsTerminKalender
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                mKalender = Nothing
                 Cache = Nothing
                 mFeldNummern = Nothing
             End If
