@@ -140,7 +140,7 @@ End Enum
                 Case eValidatorType.DTAUSText
                     valLike = New clsValidLike()
                     With valLike
-                        .Pattern = "^[A-Z0-9 .,/+-]$"
+                        .Pattern = "^[A-Z0-9 .,/+-]+$"
                         ' Defaults apply only when the caller passed empty text; Nothing has
                         ' length 0.
                         If Len(ErrorMsg) = 0 Then ErrorMsg = "Eingabe enthält ungültige Zeichen"
@@ -196,8 +196,8 @@ End Enum
         For Each v In mCol
             v.Dispose()
         Next
-        ' mCol becomes Nothing, so Add and Resize need a new helper afterwards.
-        mCol = Nothing
+        ' mCol becomes an empty collection, so Add and Resize keep working afterwards.
+        mCol = New Collection
     End Sub
     ''' <summary>
     ''' Kann bei der Reaktion auf ein Resize-Event aufgerufen werden und passt die Warz- und Einzüge der Mailstreifen an.
@@ -222,7 +222,8 @@ End Enum
         Return "Val" & Ctrl.Name
     End Function
     Private Sub clsValidationHelper_DisposeWS() Handles Me.DisposeWS
-        ' Only drops the reference; validators are disposed solely through Clear.
+        ' Disposes all validators through Clear, then drops the reference.
+        Clear()
         mCol = Nothing
     End Sub
 End Class
