@@ -203,6 +203,7 @@ Public Class clsValidator
 						DirectCast(Me.TheForm, UserControl).Controls.RemoveByKey(MyName)
 					End If
 					' On Error GoTo 0
+					ThePicture.Dispose()
 				End If
 				ThePicture = Nothing
 			Else
@@ -524,7 +525,7 @@ BLZPruefen:
 				' and "Z" gives 35.
 				Ausgabe.Append(CStr(Asc(TestStr) - Asc("A") + 10))
 				If NurZiffern Then
-					If Quer <= Len(IBAN2) - 4 Then NurZiffern = False
+					If Quer < Len(IBAN2) - 4 Then NurZiffern = False
 				End If
 			End If
 		Next
