@@ -35,6 +35,7 @@ Partial Public Class clsWSDB
         ' GetSatz) returns at once without moving the position.
         If Busy Then Exit Sub
         Busy = True
+        Try
 
         SuchfeldLen = Len(Text)
         iLogSatz = mLogSatz
@@ -74,7 +75,9 @@ Partial Public Class clsWSDB
         ' record is reread.
         If Not Found Then mLogSatz = iLogSatz
         GetSatz(Index(mLogSatz))
-        Busy = False
+        Finally
+            Busy = False
+        End Try
     End Sub
 
     '---------------------------------------------------------------------------------------
@@ -985,6 +988,7 @@ ERR_getKette:
 
                         For i = 1 To aktAnzahl
 
+                            If Tiefe And InLines Then TabFeld(0, 0) = ""
                             For p = 0 To p0
                                 If Tiefe Then
                                     ' In Tiefe mode every row goes to row 0 and is handed to the
