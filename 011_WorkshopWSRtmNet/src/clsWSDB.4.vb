@@ -198,7 +198,8 @@ nextField:
             End If
             ' Lästige Resteinträge endgültig löschen
             Do While RestPtr > 0
-                clsRtm.GetAPI(mKettenFile, CLng(RestPtr - 1) * .GesamtSatzlaenge + mOffset_Naechst - 1, mPointerLang, .IstUnicode) ' savety - Pointer immer +- 0
+                ActKnoten = Space(mPointerLang)
+                clsRtm.GetAPI(mKettenFile, CLng(RestPtr - 1) * .GesamtSatzlaenge + mOffset_Naechst - 1, ActKnoten, .IstUnicode) ' savety - Pointer immer +- 0
                 If mPointerLang = 5 Then
                     NextPtr = rtmMain.IntegerFrom5Byte(ActKnoten)
                 Else
@@ -315,7 +316,7 @@ nextField:
                         NextRec = LastRec
                         Do While NextRec > 0
                             LastRec = NextRec
-                            clsRtm.GetAPI(mKettenFile, CLng(LastRec - 1) * RecLng, mPointerLang, .IstUnicode) ' savety - Pointer immer +- 0
+                            clsRtm.GetAPI(mKettenFile, CLng(LastRec - 1) * RecLng, Knoten, .IstUnicode) ' savety - Pointer immer +- 0
                             If mPointerLang = 5 Then
                                 NextRec = rtmMain.IntegerFrom5Byte(Knoten)
                             Else
@@ -635,6 +636,8 @@ Errors:
                         Next
 
                         BW.Flush()
+                        BW.Close()
+                        mFIdxFile.Close()
                         BW = Nothing
                         RaiseEvent UpdateProgress(PhaseSaveIndex, mAnzahlDSaetze, mAnzahlDSaetze)
                         mIdxSatz = Nothing
