@@ -113,7 +113,7 @@ Partial Public Class clsWSDB
                     neueIndex = clsRtm.OpenBinary(MakeIndexName(index))
                     Dim reader As BinaryReader = New BinaryReader(neueIndex)
                     jj = 0
-                    For kk = 1 To CShort(mAnzahlDSaetze)
+                    For kk = 1 To mAnzahlDSaetze
                         Zeiger(kk) = reader.ReadInt16
                         ' Pointer maps an old record number to its new one, and 0 marks a dropped
                         ' record. Example: if records 1 and 3 survive out of 3, Pointer is (1, 0,
@@ -127,9 +127,10 @@ Partial Public Class clsWSDB
                     neueIndex.Seek(0, SeekOrigin.Begin)
                     Dim writer As BinaryWriter = New BinaryWriter(neueIndex)
                     For kk = 1 To ii
-                        writer.Write(Zeiger(kk))
+                        writer.Write(CShort(Zeiger(kk)))
                     Next kk
                     writer.Flush()
+                    neueIndex.SetLength(CLng(ii) * 2)
                     writer = Nothing
                     neueIndex.Close()
                 Next index
@@ -217,7 +218,7 @@ Partial Public Class clsWSDB
         Exit Function
 
 ' This restores the state after a failure: the temporary file is closed, the lock is released, and
-' leftover Count.tmp and Data.tmp are removed. The function returns False.
+' leftover Count.tmp is removed, as is Data.tmp while Data.wsd still exists. The function returns False.
 Trap:
         On Error GoTo 0
         If neueDaten IsNot Nothing Then
@@ -234,7 +235,7 @@ Trap:
             End If
         End If
         Dim xpath2 As String = clsRtm.MakePath(mPfad, "Data.tmp")
-        If clsRtm.Exist(xpath2) Then
+        If clsRtm.Exist(xpath2) AndAlso clsRtm.Exist(clsRtm.MakePath(mPfad, "Data.wsd")) Then
             If mSensible Then
                 clsRtm.SecureKillThis(xpath2)
             Else
@@ -417,7 +418,20 @@ Trap:
                                     Len2Write = 0
                                     Do
                                         BlTextNeu = clsRtm.GetAPI(AltDatei, len2scan, 128, False)
-                                        If InStr(BlTextNeu, vbNullChar) > 0 Then
+                                        jj = InStr(BlTextNeu, vbNullChar)
+                                        If jj > 0 Then
+                                            If hasdata Then
+                                                dummy(0) = &H1A
+                                                dummy(1) = 0
+                                                dummy(2) = 0
+                                                dummy(3) = 0
+                                                BlTextAlt = Left(BlTextAlt, Len2Write) & Left(BlTextNeu, jj - 1)
+                                                Len2Write = Len(BlTextAlt)
+                                                cSatzByte = BitConverter.GetBytes(Len2Write)
+                                                For jj = 0 To 3
+                                                    dummy(jj + 4) = cSatzByte(jj)
+                                                Next
+                                            End If
                                             Exit Do
                                         Else
                                             'mindestens ein Block eingetragen
@@ -811,7 +825,7 @@ Trap:
             mError = 5
             Exit Sub
         End If
-        If IndexSpalte <= 0 OrElse IndexSpalte >= mControl.Indizes Then
+        If IndexSpalte <= 0 OrElse IndexSpalte > mControl.Indizes Then
             mError = 53
             Exit Sub
         End If
@@ -843,7 +857,7 @@ Trap:
 
         ReDim Preserve mIndexFile(az)
         ReDim Preserve mHeader(az)
-        mHeader(az) = New DB_MNode
+        If mHeader(az) Is Nothing Then mHeader(az) = New DB_MNode
         ReDim Preserve mHeaderDirty(az)
 
         ' The active index keeps pointing at the same index after the shift. If the active index
