@@ -950,6 +950,7 @@ L2:         ' Fehlerbehandlung für: On Error GoTo L2
                 laenge = UBound(BLOB) + 1
                 If laenge > 0 Then
                     OpenBlobFile(KetteNr, FeldNr)
+                    If mBlobFile Is Nothing Then Exit Function
                     ' New entries are always appended at the file length in whole blocks. This
                     ' relies on the length staying a multiple of 128, which the padding keeps.
                     ' Example: a 384-byte file gets the entry at byte 384 and pointer 4.
