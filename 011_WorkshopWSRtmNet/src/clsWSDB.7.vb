@@ -242,7 +242,7 @@ Partial Public Class clsWSDB
             S = IndexRead(IndexNr, P)
             FreePointer(IndexNr) = S.Keys(0).Block
         Else
-            Select Case mHeader(mIndexNr).Version
+            Select Case mHeader(IndexNr).Version
                 Case 0, 1
                     P = LofAPI(mIndexFile(IndexNr)) + 1
                 Case 2
@@ -605,8 +605,9 @@ Partial Public Class clsWSDB
         Dim I As Integer
         Dim ActiveEntry As CacheState
 
-        ' Under write-through no frame is ever dirty, so there is nothing to flush.
-        If mCacheWriteThrough OrElse mNodeCacheSize <= 0 Then Return
+        ' Under write-through no frame is ever dirty, so there is nothing to flush unless frames
+        ' are to be removed.
+        If (mCacheWriteThrough AndAlso Not Remove) OrElse mNodeCacheSize <= 0 Then Return
         If mIndexFile(IndexNr) Is Nothing AndAlso IndexNr > 0 Then IndexOpen(IndexNr)
         For I = 0 To mNodeCacheSize
             With mNodeCacheState(I)
@@ -678,6 +679,7 @@ Partial Public Class clsWSDB
         End If
         If Not LockDBIntern(True) Then
             WriteDebugMsG("DB kann nicht gesperrt werden.")
+            Check = False
             Exit Function
         End If
         'check header
