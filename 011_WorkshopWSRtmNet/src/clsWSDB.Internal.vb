@@ -88,9 +88,9 @@ Partial Public Class clsWSDB
         If mDBShared OrElse mAnzahlDSaetze = 0 Then
             If GesamtSatzLaenge > 0 Then
                 ' The count is the data file length divided by the record length, e.g. 2000 / 100
-                ' = 20, or 10 for Unicode. CInt rounds, so a partial trailing record counts as
-                ' whole once it passes half a record.
-                AnzReal = CInt(clsRtm.LofAPI(clsRtm.MakePath(mPfad, "Data.wsd")) / GesamtSatzLaenge)
+                ' = 20, or 10 for Unicode. The result is rounded down, so a partial trailing
+                ' record is not counted.
+                AnzReal = CInt(Math.Floor(clsRtm.LofAPI(clsRtm.MakePath(mPfad, "Data.wsd")) / GesamtSatzLaenge))
                 If IstUnicode Then AnzReal \= 2
             Else
                 AnzReal = 0
@@ -126,6 +126,7 @@ Partial Public Class clsWSDB
 
             If SatzNummer < 0 Or SatzNummer > mAnzahlDSaetze Then
                 mError = DBERR_BADRECORD
+                SatzNummer = 0
             ElseIf SatzNummer = 0 Then
                 SatzNummer = mAktSatz
             End If
@@ -354,6 +355,7 @@ Partial Public Class clsWSDB
         ' in Abhaengigkeit ob die DBs geteilt werden
         ' unterschiedlich behandeln
         If Not mReadOnly Then
+            Dim DBSelbst As Boolean = Not mLocked
             If Not mLocked Then LockDBIntern(True)
 
             If mLocked Then
@@ -401,7 +403,7 @@ Partial Public Class clsWSDB
                     mError = 7
                 End If
 
-                If mLocked Then LockDBIntern(False)
+                If mLocked And DBSelbst Then LockDBIntern(False)
             Else
                 mError = 70
             End If
@@ -443,6 +445,7 @@ Partial Public Class clsWSDB
 
         ' wie bei append
         AppendBig = (mAktSatz <= 0)
+        Dim DBSelbst As Boolean = AppendBig AndAlso Not mLocked
 
         If AppendBig Then
             If Not mLocked Then LockDBIntern(True)
@@ -478,6 +481,8 @@ Partial Public Class clsWSDB
             ' when nothing was written.
             If Not Record.Locked Then Entsperren(mAktSatz)
         End If
+
+        If DBSelbst And mLocked Then LockDBIntern(False)
 
         AppendBig = False
         mUpdateIndexOnly = False
