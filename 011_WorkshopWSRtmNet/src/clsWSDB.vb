@@ -206,9 +206,9 @@ Partial Public Class clsWSDB
         Me.New()
         ' An empty name leaves Valid False and sets no error.
         If Len(DBName) > 0 Then
-            ' The suffix check is case-sensitive, so a name ending in ".dbd" still gets ".DBD"
-            ' appended.
-            If Not DBName.EndsWith(".DBD", StringComparison.InvariantCulture) Then DBName += ".DBD"
+            ' The suffix check ignores case, so a name ending in ".dbd" gets no second
+            ' extension.
+            If Not DBName.EndsWith(".DBD", StringComparison.InvariantCultureIgnoreCase) Then DBName += ".DBD"
             If clsRtm.ExistFolder(DBName) Then
                 ' Any nonzero result from Oeffne aborts construction with an exception.
                 If Oeffne(DBName, IsReadOnly, SingleUse) <> 0 Then
@@ -293,9 +293,9 @@ Partial Public Class clsWSDB
                                 ReadSaetze()
                                 ' One cache slot per 400 \ Total records. With 4 indexes and
                                 ' 25000 records: 400 \ 4 = 100 and 25000 \ 100 = 250 slots,
-                                ' then clamped to 100..65536. Total must be between 1 and 400,
-                                ' or the inner division is by zero.
-                                mNodeCacheSize = mAnzahlDSaetze \ (400 \ Total)
+                                ' then clamped to 100..65536. Both divisors are kept at 1 or
+                                ' more, so no division is by zero.
+                                mNodeCacheSize = mAnzahlDSaetze \ Math.Max(1, 400 \ Math.Max(1, Total))
                                 If mNodeCacheSize < MINCACHESIZE Then
                                     mNodeCacheSize = MINCACHESIZE
                                 ElseIf mNodeCacheSize > MAXCACHESIZE Then
@@ -374,9 +374,10 @@ Partial Public Class clsWSDB
                 mDataFile.Seek(2, SeekOrigin.Begin)
                 mDataFile.Read(ub, 0, 4)
                 ' Needs at least 6 bytes. A byte below 10 at offset 3 or 5 marks the data file
-                ' as two bytes per character. This sets mControl.IstUnicode, not the
+                ' as two bytes per character. This sets mControl.IstUnicode and the
                 ' IstUnicode field copied in Init.
                 mControl.IstUnicode = ub(1) < 10 OrElse ub(3) < 10
+                IstUnicode = mControl.IstUnicode
             End If
         End If
         Return mDataFile
