@@ -97,7 +97,7 @@ Public Class clsWSDatenbanken
         End If
         If Len(GeheZu) > 0 Then
             If Not Dict Is Nothing Then
-                Dict.Add("Goto", GeheZu)
+                Dict("Goto") = GeheZu
             Else
                 Dict = ConvertToDict("/Goto:" & GeheZu, True)
             End If
@@ -129,6 +129,7 @@ Public Class clsWSDatenbanken
             ' WSRecordSet?
             mTypeOfData = eTypeOfData.dataWSRecordset
             RS = CType(Datenbank, clsWSRecordSet)
+            mDB = RS.DB
             dbTitle = BaseName(RS.DB.DBName)
             If Not mReadOnly Then mReadOnly = RS.ReadOnly
         ElseIf VarType(Datenbank) = VariantType.String Then
@@ -184,7 +185,7 @@ Public Class clsWSDatenbanken
                 Else
                     If Len(mFrmCaption) = 0 Then mFrmCaption = BaseName(mDB.DBName)
                 End If
-                If mReadOnly Then mFrmCaption &= " (schreibgeschützt)"
+                If mReadOnly AndAlso Not mFrmCaption.EndsWith(" (schreibgeschützt)") Then mFrmCaption &= " (schreibgeschützt)"
                 If mMitHinzu Then .AddCommand(CInt(eButtons.btnHinzu), "&Hinzufügen", "Einen Datensatz hinzufügen", False, True, Nothing, Nothing, 0, False)
                 If mMitReorg Then .AddCommand(CInt(eButtons.btnDelete), "&Löschen", "Als gelöscht markierte Datensätze löschen", False, True, Nothing, Nothing, 0, False)
                 If mMitFaxButton Then .AddCommand(CInt(eButtons.btnFax), "Fa&x", "Ein Fax erstellen", False, True, Nothing, Nothing, 0, False)
