@@ -499,7 +499,11 @@ Major_Index_Problem:
             Dim dummy As Integer
             ' Positions on record Value through its key and record number. No error is raised when
             ' it is not found.
-            dummy = Locate(BuildKey(Value, False), Value)
+            If mIndex = 0 Then
+                dummy = Locate("#" & Value, Value)
+            Else
+                dummy = Locate(BuildKey(Value, False), Value)
+            End If
         End Set
     End Property
 
@@ -1468,6 +1472,10 @@ Major_Index_Problem:
                                     Rec = mRecordSet.Record(RecNr(Daten(AktRec)), DoUpdate)
                                     If Rec IsNot Nothing Then
                                         RaiseEvent Action(Rec, Zusatz)
+                                        If DoUpdate Then
+                                            Rec.Update()
+                                            Rec.Entsperren()
+                                        End If
                                         Daten(AktRec) = 0
                                     Else
                                         Rec = mRecordSet.Record(RecNr(Daten(AktRec)))
