@@ -127,6 +127,37 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Zahlungsverbot_93045_DrucktImVorjahrWennDasJahrOhneAktenEingegebenIst()
+        Dim A As DRAkte = D.NeueAkte("Finanzamt Köln", "Vera Vorjahr", eSperren.DR1)
+        A.DrittSchuldner(1) = New Adresse With {.Name1 = "Sparkasse KölnBonn", .Strasse = "Hahnenstraße 57", .PLZOrt = "50667 Köln"}
+        Assert.True(A.Schreiben())
+        Dim Nr As String = CStr(CInt(Left(A.DRNr, 4)))
+        ' A new year without cases: the case above is in the previous one.
+        Dim Datum As String = Allgemein.GVDatum
+        Dim Jahr As String = CStr(CInt(Right(Datum, 4)) + 1)
+        Allgemein.GVDatum = Left(Datum, 6) & Jahr
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Protokolle, 93045)     ' "Akten aus dem Vorjahr?" Ja
+                    Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    F.Text(1) = Jahr                               ' the year without cases: Weiter asks again, Ja
+                    F.Text(4) = "Herr Kassierer"
+                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
+                    F.Text(1) = Nr
+                    F.Text(2) = Nr
+                    F.Text(6) = "10:15"
+                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: druckt
+                End Sub)
+        Finally
+            Allgemein.GVDatum = Datum
+        End Try
+        Assert.Contains("Druck ZU 122", Vorgaenge(A))
+    End Sub
+
+    <Fact>
     Public Sub SeriendruckEZU_96726_ZeigtDieZUDerAktenMitDrittschuldner()
         Dim A As DRAkte = D.NeueAkte("Amtsgericht Köln", "Ezra Zustell", eSperren.DR1)
         A.ArtAuftrag = "Z"
