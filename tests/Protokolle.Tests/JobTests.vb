@@ -387,6 +387,26 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub EB2Uebersicht_GibtDasLoeschenEinesAbschnittsABeimSchliessenZurueck()
+        Dim Daten As New clsEB2Data With {.AbschnitteA = New List(Of clsEB2AbschnittA) From {New clsEB2AbschnittA With {.GrundStueck = "Wohnhaus"}}}
+        Dim Ergebnis As clsEB2Data = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                Dim U As New frmEB2Overview("000126", Daten, Nothing)
+                AddHandler U.Ready, Sub(s, e) Ergebnis = e.EB2Data
+                U.Go(New GoParams(New ProgItem(95111), Nothing, MDITypes.NoMDICHild, Nothing, Nothing))
+                B.Warte()
+                Steuerelemente(U).OfType(Of ListView).Single.Items(0).Selected = True
+                U.PerformButtonClick(4)                         ' Abschnitt A löschen: Ja
+                B.Warte()
+                U.PerformButtonClick(1)                         ' Abbruch: "Änderungen speichern?" Ja
+                B.Warte()
+            End Sub)
+        Assert.NotNull(Ergebnis)
+        Assert.Empty(Ergebnis.AbschnitteA)
+    End Sub
+
+    <Fact>
     Public Sub VvzJuristisch_95300_SpeichertDenEntwurfUndZeigtIhn()
         Dim A As DRAkte = D.NeueAkte("Finanzamt Köln", "Muster Bau GmbH")
         Dim Seiten As List(Of String) = Nothing, Zeilen As Integer, Schritte As Integer
