@@ -308,6 +308,42 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Seriendruck840_93040_DrucktBeiEinerAkteJedenDrittschuldnerEinmal()
+        Dim A As DRAkte = D.NeueAkte("Finanzamt Bonn", "Doris Doppel", eSperren.DR1)
+        For Each Name As String In {"Kreissparkasse Köln", "Volksbank Bonn"}
+            Dim DS As New Adresse With {.Name1 = Name, .Strasse = "Neumarkt 18", .PLZOrt = "50667 Köln"}
+            DS.Property("ZU") = "3"
+            A.DrittSchuldner(A.AnzahlDrittschuldner + 1) = DS
+        Next
+        Assert.True(A.Schreiben())
+        Dim Nr As String = CStr(CInt(Left(A.DRNr, 4)))
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Protokolle, 93040)
+                    Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    Steuerelemente(F).OfType(Of CheckBox).First(Function(x) x.Name = "2").Checked = True  ' Drittschuldner wie in der ersten Akte
+                    F.Text(5) = "Herr Pförtner"
+                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
+                    F.Text(1) = Nr
+                    Steuerelemente(F).First(Function(x) x.Name = "1").Focus()
+                    Steuerelemente(F).First(Function(x) x.Name = "2").Focus()      ' leaving Von-DR: both third-party debtors are chosen
+                    B.Warte()
+                    F.Text(2) = Nr
+                    F.Text(10) = Allgemein.GVDatum
+                    F.Text(11) = "09:30"
+                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: druckt
+                    Assert.True(B.Fenster(Of frmWSAssistent)() Is Nothing, String.Join(" | ", B.Meldungen))
+                End Sub)
+        Finally
+            clsRtm.BoolOption("GV\Seriendruck 840", "GleicheDrittschuldner") = False
+        End Try
+        Assert.Equal(2, Vorgaenge(A).Where(Function(V) V.StartsWith("Druck ZU 122")).Count)
+    End Sub
+
+    <Fact>
     Public Sub Haftbefehl_93080_DrucktDenAntragUndTraegtIhnEin()
         Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Harald Haft")
         Dim Seiten As List(Of String) = Nothing
