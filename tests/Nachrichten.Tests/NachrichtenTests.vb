@@ -168,6 +168,26 @@ Public Class NachrichtenTests
     End Sub
 
     <Fact>
+    Public Sub Nachricht2500001_AnschriftOhneErfassungsdatumMitStaat()
+        Dim Akte As DRAkte = NeueAkte("Urs Säumig")
+        Akte.Schuldner(1).Land = "CH"
+        Dim P As New XJustizParameterGVZ With {
+            .AnwenderName = "Meier", .Dienstkurz = "OGV",
+            .Speicherort = D.NeuerOrdner("UebergabeStaat"),
+            .Betreff = "Aktenübergabe OGV Meier",
+            .Absender = New Adresse With {.Name1 = "OGV Meier", .OSCI = "safe-gv-meier"},
+            .Empfaenger = New Adresse With {.Name1 = "GV Schulz", .OSCI = "safe-gv-schulz"},
+            .Akten = New List(Of DRAkte) From {Akte}}
+        Dim R As XJustizResult = XHelper.XJustizAktuell.CreateNachricht2500001(P, Nothing)
+        Assert.True(R.Okay)
+        Dim X As XDocument = XDocument.Load(R.XMLDateiName)
+        ' No address carries a recording date that was never set (it was written as 0001-01-01).
+        Assert.Empty(Elemente(X, "erfassungsdatum"))
+        ' The debtor's two-letter country code goes into his address.
+        Assert.Equal("CH", Elemente(Elemente(X, "staat").Single, "code").Single.Value)
+    End Sub
+
+    <Fact>
     Public Sub Nachricht2500002_XJustiz362_BestaetigungVermerktUebergabe()
         Dim Alt As DRAkte = NeueAkte("Erika Säumig")
         Dim Jahr As String = Right(Allgemein.GVDatum, 2)
