@@ -147,26 +147,25 @@ Public Class TypeGVZForderungBuchung
     Private _shouldSerializezinssatz As Boolean
 
     Public Overridable Function ShouldSerializezinssatz() As Boolean
-        ' The same holds for the Decimal: zinssatz is always written, and a value of 0 appears in
-        ' the XML as an explicit 0.
-        Return Not Object.Equals(mzinssatz, Nothing)
+        ' The Decimal is written once it has been set, so an unset zinssatz is left out rather
+        ' than written as 0.
+        Return Me._shouldSerializezinssatz
     End Function
 
 
     Private _shouldSerializezinsbeginndatum As Boolean
 
     Public Overridable Function ShouldSerializezinsbeginndatum() As Boolean
-        ' Always True, as with datum, so zinsbeginndatum is written even when it was never
-        ' assigned.
-        Return Not Object.Equals(mzinsbeginndatum, Nothing)
+        ' Unlike datum, zinsbeginndatum is written only once it has been assigned.
+        Return Me._shouldSerializezinsbeginndatum
     End Function
 
 
     Private _shouldSerializezinsendedatum As Boolean
 
     Public Overridable Function ShouldSerializezinsendedatum() As Boolean
-        ' Always True, as with datum, so zinsendedatum is written even when it was never assigned.
-        Return Not Object.Equals(mzinsendedatum, Nothing)
+        ' Unlike datum, zinsendedatum is written only once it has been assigned.
+        Return Me._shouldSerializezinsendedatum
     End Function
 
 
@@ -749,24 +748,24 @@ Public Class TypeGVZSchuldtitel
     Private _shouldSerializetiteldatum As Boolean
 
     Public Overridable Function ShouldSerializetiteldatum() As Boolean
-        ' Always True, because a boxed Date never equals Nothing. The four Date tests in this
-        ' class therefore always write their elements.
+        ' Always True, because a boxed Date never equals Nothing, so titeldatum is always
+        ' written. The other three dates are written only once they have been assigned.
         Return Not Object.Equals(mtiteldatum, Nothing)
     End Function
 
 
     Public Overridable Function ShouldSerializezustelldatum() As Boolean
-        Return Not Object.Equals(mzustelldatum, Nothing)
+        Return Me._shouldSerializezustelldatum
     End Function
 
 
     Public Overridable Function ShouldSerializerechtsnachfolgedatum() As Boolean
-        Return Not Object.Equals(mrechtsnachfolgedatum, Nothing)
+        Return Me._shouldSerializerechtsnachfolgedatum
     End Function
 
 
     Public Overridable Function ShouldSerializerechtsnachfolgezustelldatum() As Boolean
-        Return Not Object.Equals(mrechtsnachfolgezustelldatum, Nothing)
+        Return Me._shouldSerializerechtsnachfolgezustelldatum
     End Function
 
 
