@@ -181,8 +181,9 @@ Public Class NachrichtenTests
         Dim R As XJustizResult = XHelper.XJustizAktuell.CreateNachricht2500001(P, Nothing)
         Assert.True(R.Okay)
         Dim X As XDocument = XDocument.Load(R.XMLDateiName)
-        ' No address carries a recording date that was never set (it was written as 0001-01-01).
+        ' No address or title carries a date that was never set (it was written as 0001-01-01).
         Assert.Empty(Elemente(X, "erfassungsdatum"))
+        Assert.Empty(Elemente(X, "rechtsnachfolgedatum"))
         ' The debtor's two-letter country code goes into his address.
         Assert.Equal("CH", Elemente(Elemente(X, "staat").Single, "code").Single.Value)
     End Sub
