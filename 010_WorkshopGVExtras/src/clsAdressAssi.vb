@@ -215,9 +215,9 @@ Public Class clsAdressAssi : Inherits WSRtmNet.WSDispose
                     mFelder += 3
                 End If
             Else
-                ' The count only shrinks when it covers at least the four base fields plus the
+                ' The count only shrinks when bank was enabled and it covers the four base fields plus the
                 ' three bank slots, e.g. 4 + 3 = 7.
-                If mFelder >= AnzahlFelder + 3 Then
+                If mFeldBank <> 0 AndAlso mFelder >= AnzahlFelder + 3 Then
                     mFeldBank = 0
                     mFelder -= 3
                 End If
