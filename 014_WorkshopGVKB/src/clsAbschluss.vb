@@ -153,7 +153,6 @@ Partial Public Class clsAbschluss
 		' started.
 		If GibForm(frm, "frmWSAssistent", FRMCAPTION) Then
 			WSSetFocus(frm)
-			frm?.Dispose()
 			frm = Nothing
 		Else
 			If CheckData() Then

@@ -55,7 +55,6 @@ Inherits WSClass
         If CheckFiles() AndAlso mCount > 0 Then
             If GibForm(ogFrm, "frmList", FRMCAPTION) Then
                 WSSetFocus(ogFrm)
-                ogFrm.Dispose()
                 ogFrm = Nothing
             Else
                 Call Init()

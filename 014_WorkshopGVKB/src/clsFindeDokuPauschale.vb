@@ -203,7 +203,6 @@ Public Class clsFindeDokuPauschale
             ' second one is started.
             If GibForm(Form, "frmWSAssistent", mCaption) Then
                 WSSetFocus(Form)
-                Form.Dispose()
                 Form = Nothing
             Else
                 InitAssi()

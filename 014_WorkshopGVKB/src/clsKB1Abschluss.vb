@@ -50,7 +50,7 @@ Public Class clsKB1Abschluss
         ' If a wizard with this caption is already open, focus that one instead of opening a
         ' second one.
         If GibForm(mFrm, "frmWSAssistent", mCaption) Then
-            WSSetFocus(mFrm) : mFrm.Dispose() : mFrm = Nothing
+            WSSetFocus(mFrm) : mFrm = Nothing
         Else
             mKB1 = Allgemein.KB1
             ' An empty book has nothing to close, so the wizard is not shown.

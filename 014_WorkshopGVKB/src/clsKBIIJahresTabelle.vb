@@ -175,7 +175,6 @@ Public Class clsKBIIJahresTabelle
     MyBase.Go(GoParams)
     If GibForm(Frm, "frmIOM", FRMCAPTION) Then
       WSSetFocus(Frm)
-      Frm.Dispose()
       Frm = Nothing
     Else
       Antwort = Me.Init

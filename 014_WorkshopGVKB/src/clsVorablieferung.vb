@@ -54,7 +54,6 @@ Public Class clsVorablieferung
       ' starts.
       If GibForm(MyForm, "frmWSAssistent", MYNAME) Then
          WSSetFocus(MyForm)
-         MyForm?.Dispose()
          MyForm = Nothing
       Else
          FRMRELEASE = "2.00"
