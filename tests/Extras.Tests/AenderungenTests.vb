@@ -82,6 +82,29 @@ Public Class AenderungenTests
     End Sub
 
     <Fact>
+    Public Sub GerichtsAZ_LoeschenWaehltDieFolgendeZeile()
+        With Allgemein.GerichtsAZ
+            .Clear(True)
+            .Add({"AG BONN", "5 C"}, True)
+            .Add({"LG KÖLN", "12 O"}, True)
+            .Add({"AG AACHEN", "3 C"}, True)
+            .Commit()
+        End With
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(99202)
+                Dim Liste As frmList = B.Fenster(Of frmList)()
+                Liste.GridRow = 0
+                Liste.PerformButtonClick(2)                          ' Löschen, mit Ja beantwortet
+                B.Warte()
+                Liste.PerformButtonClick(0)                          ' Bearbeiten
+                B.Warte()
+                Assert.Equal("LG KÖLN", Trim(B.Fenster(Of frmIOM)().IO(1).Text))
+            End Sub)
+        Assert.Equal(2, Allgemein.GerichtsAZ.Count)
+    End Sub
+
+    <Fact>
     Public Sub Rueckspeicherung_MitBelegtemArbeitsplatzOhneFehlerUndMitNeustart()
         Dim Ziel As String = Path.Combine(D.Ordner, "Sicherung2")
         Dim Lizenz As String = Path.Combine(WSStart.App_DataDir, "Licence.dat")

@@ -248,6 +248,25 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub EVInsoSuche_99110_ZweiterAufrufLaesstDenOffenenAssistentenStehen()
+        Dim R As clsWSRecord = DBs.DBs.Adressen.Add()
+        R.Fields(DBs.DBs.fAdrName1) = "Emil Erstaufruf"
+        R.Fields(DBs.DBs.fAdrStrasse) = "Am Wall 7"
+        R.Fields(DBs.DBs.fAdrPLZOrt) = "28195 Bremen"
+        R.Update()
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(99110)
+                Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.NotNull(A)
+                B.Starte(99110)
+                Assert.False(A.IsDisposed)
+                Assert.Same(A, B.Fenster(Of frmWSAssistent)())
+                B.Schliesse()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Dokumentensicherung_99020_SichertUndSpeichertDasDokumentenverzeichnisZurueck()
         Dim Dok As String = Path.Combine(WSStart.App_DataDir, "Dok")
         Dim Ziel As String = Path.Combine(D.Ordner, "DokSicherung")
