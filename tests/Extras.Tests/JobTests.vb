@@ -45,6 +45,29 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Gerichtsadressen_99007_NimmtDieAdresseDesGewaehltenSozialgerichts()
+        Dim Ordner As String = Path.Combine(clsCommon.RuntimeDataDir, clsCommon.PROG_ID)
+        Datenbank(Path.Combine(Ordner, "Gericht1"), 9, {1, 2}, New Dictionary(Of Integer, String) From {{1, "50667"}, {2, "KÖLN"}, {3, "Köln"}, {5, "0512301"}, {7, "0"}})
+        Datenbank(Path.Combine(Ordner, "Gericht2"), 32, {1},
+                  New Dictionary(Of Integer, String) From {{1, "0512301"}, {9, "50939"}, {12, "Köln"}, {14, "Luxemburger Str. 101"}, {16, "Amtsgericht"}, {18, "Köln"}},
+                  New Dictionary(Of Integer, String) From {{1, "0512300"}, {9, "50939"}, {12, "Köln"}, {14, "Luxemburger Str. 101"}, {16, "Landgericht"}, {18, "Köln"}},
+                  New Dictionary(Of Integer, String) From {{1, "05S0101"}, {9, "50679"}, {12, "Köln"}, {14, "An den Dominikanern 2"}, {16, "Sozialgericht"}, {18, "Köln"}})
+        Allgemein.CheckRhythmDone("Gerichte")
+        Bedienung.ImUI(
+            Sub(B)
+                Dim F As frmGerichtsAdresse = CType(B.Starte(99007, New Dictionary(Of String, Object) From {{"Ort", "50667 Köln"}}), frmGerichtsAdresse)
+                Bedienung.Finde(Of Button)(F, "cmdGericht").PerformClick()
+                B.Warte()
+                Dim Sozial As ListBox = Bedienung.Finde(Of ListBox)(F, "lstSozialgerichte")
+                Assert.Equal({"1. Sozialgericht Köln"}, Sozial.Items.Cast(Of String).ToArray)
+                Sozial.Focus()
+                Sozial.SelectedIndex = 0
+                B.Warte()
+                Assert.Equal("An den Dominikanern 2", F.Gerichtsadresse.Strasse)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Aufraeumen_99114_LoeschtNurDieAltenDaten()
         Dim Alt As String = Path.Combine(WSStart.App_DataDir, "DRII10.GVReg")
         Dim AltesLagerbuch As String = Path.Combine(WSStart.App_DataDir, "LABU15.DBD")
