@@ -854,6 +854,7 @@ ImportFehler:
                                 Return RegistryValueKind.DWord
                             Case "HEX", "HEX(7)", "HEX(2)"
                                 Dim HexSplit As String() = Microsoft.VisualBasic.Split(S, ",")
+                                If Len(S) = 0 Then HexSplit = New String() {}
                                 ReDim CodeData(UBound(HexSplit))
                                 For CodePos = 0 To UBound(HexSplit)
                                     CodeData(CodePos) = CByte("&h" & HexSplit(CodePos))
