@@ -39,6 +39,27 @@ Public Class RtmTests
     End Sub
 
     <Fact>
+    Public Sub WSReplaceFile_NeueDateiTrittAnDieStelleDerAlten()
+        ' DatenTab.SchreibDaten writes a temporary file and puts it in the table file's place.
+        Dim Alt As String = Path.GetTempFileName(), Neu As String = Path.GetTempFileName()
+        Try
+            File.WriteAllText(Alt, "alt")
+            File.WriteAllText(Neu, "neu")
+            Assert.True(clsRtm.WSReplaceFile(Alt, Neu, False))
+            Assert.Equal("neu", File.ReadAllText(Alt))
+            Assert.False(File.Exists(Neu))
+        Finally
+            File.Delete(Alt)
+            File.Delete(Neu)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CheckIBAN_DeutscheIBANIstGueltig()
+        Assert.True(New clsValidBanking().CheckIBAN("DE89370400440532013000"))
+    End Sub
+
+    <Fact>
     Public Sub JulianDay_Kalenderday_DatumHinUndZurueck()
         Dim Datum As String = clsCommon.LokalDatum("29022024")
         Dim Tag As Integer = clsCommon.JulianDay(Datum)

@@ -42,4 +42,34 @@ Public Class WSDBTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Pack_EntferntGeloeschteUndDerIndexFindetDieAnderen()
+        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "WSDBTest" & Guid.NewGuid.ToString("N"))
+        Dim DBName As String = Path.Combine(Ordner, "Adressen")
+        Dim Felder() As WSIO = Nothing, AnzahlDS As Integer, Index As String = Nothing
+        Try
+            CreateIO(String.Join(vbCrLf, "Adressen,2", "0,1,1,30,1,""Name@@7NAME""", "0,2,1,20,1,""Ort@@7ORT""", "1,100,1", "1,2,0"), Felder, AnzahlDS, Index)
+            Assert.True(clsRtm.DB_Create(DBName, Felder, AnzahlDS, Index))
+            Dim DB As clsWSDB = clsRtm.OpenWSDB(DBName)
+            For Each Satz As String() In {({"Schulz", "Bonn"}), ({"Müller", "Köln"}), ({"Adam", "Aue"})}
+                Dim Rec As clsWSRecord = DB.Add()
+                Rec.Fields(1) = Satz(0)
+                Rec.Fields(2) = Satz(1)
+                Rec.Update()
+            Next
+            DB.Records.Index(1).FindRecord("Schulz", "Bonn").Deleted = True
+            Assert.True(DB.Pack())
+            DB.Dispose()
+
+            DB = clsRtm.OpenWSDB(DBName)
+            Assert.Equal(2, DB.AnzahlDSaetze)
+            Assert.Equal("Köln", DB.Records.Index(1).FindRecord("Müller", "Köln").Fields("ORT"))
+            Assert.Equal("Aue", DB.Records.Index(1).FindRecord("Adam", "Aue").Fields("ORT"))
+            Assert.Null(DB.Records.Index(1).FindRecord("Schulz", "Bonn"))
+            DB.Dispose()
+        Finally
+            If Directory.Exists(Ordner) Then Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
 End Class
