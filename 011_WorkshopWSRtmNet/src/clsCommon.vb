@@ -1096,7 +1096,7 @@ Public Module clsCommon
         Return Left(ISODatum, 4) & "-" & Mid(ISODatum, 5, 2) & "-" & Right(ISODatum, 2)
     End Function
     Public Function DateTimeIso8601() As String
-        Return DateTimeIso8601(DA8, Now.ToString("HH:mm:ss"))
+        Return DateTimeIso8601(LokalDatum(Now().ToString("ddMMyyyy")), Now.ToString("HH:mm:ss"))
     End Function
 
     Public Function DateToTime(ByVal Datum As Date) As String
