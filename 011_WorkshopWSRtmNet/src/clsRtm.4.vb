@@ -193,7 +193,7 @@ Partial Public Module clsRtm
     ''' <returns>Name des Druckers</returns>
     Public Function GetDefaultPrinter(Optional ByRef schachtnummer As Integer = 0) As String
         With New PrinterSettings
-            If .PaperSources.Count > 0 Then schachtnummer = .PaperSources.Item(0).Kind.GetHashCode
+            If .PaperSources.Count > 0 Then schachtnummer = .PaperSources.Item(0).RawKind
             Return .PrinterName
         End With
     End Function
