@@ -1418,7 +1418,8 @@ Public Class clsInternet
                 If nSuccess Then
                     nSuccess = NativeMethods.HttpQueryInfoInteger(hOpenConnection, QueryValue.HTTP_QUERY_CONTENT_LENGTH, Buf, 4, 0) = Win32.WSBOOL.APITRUE
 
-                    nSuccess = NativeMethods.HttpQueryInfoDate(hOpenConnection, QueryValue.HTTP_QUERY_DATE, nTime, Len(nTime), 0) = Win32.WSBOOL.APITRUE
+                    nSuccess = NativeMethods.HttpQueryInfoDate(hOpenConnection, QueryValue.HTTP_QUERY_LAST_MODIFIED, nTime, Len(nTime), 0) = Win32.WSBOOL.APITRUE
+                    If Not nSuccess Then nSuccess = NativeMethods.HttpQueryInfoDate(hOpenConnection, QueryValue.HTTP_QUERY_DATE, nTime, Len(nTime), 0) = Win32.WSBOOL.APITRUE
 
                     If Len(DATEINAME) > 0 Then
                         LastDate = ConvertSystemTimeToLocalDate(nTime)
