@@ -12,8 +12,7 @@ Public Class WSDispose
 #Region "Event DisposeWS"
   ''' <summary>
   ''' Handlers may set Cancel to True to stop the disposal. The value is stored in mCancelDispose
-  ''' and is never reset here, so after a cancel a later handler must set it back to False before
-  ''' disposal can go ahead.
+  ''' and cleared before each raise, so a later Dispose goes ahead unless a handler cancels again.
   ''' </summary>
   Public Event DisposeWS(sender As Object, ByRef Cancel As Boolean)
 
@@ -76,6 +75,7 @@ Public Class WSDispose
       ' mDisposeCalled is set only when the event ends without a cancel, so it completes
       ' uncancelled at most once per object.
       If mDisposeCalled = False Then
+        mCancelDispose = False
         RaiseEvent DisposeWS(Me, mCancelDispose)
         If mCancelDispose = False Then
           mDisposeCalled = True

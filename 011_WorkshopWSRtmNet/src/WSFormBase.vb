@@ -109,6 +109,7 @@
             ' The event is raised on each Dispose until one raise is not cancelled. After that,
             ' later calls skip the event and proceed.
             If mDisposeCalled = False Then
+                mCancelDispose = False
                 RaiseEvent DisposeWS(Me, mCancelDispose)
                 If mCancelDispose = False Then
                     mDisposeCalled = True
