@@ -38,4 +38,16 @@ Partial Public Class WorkshopMDBTests
         Assert.False(Directory.Exists(Path.Combine(Ordner, "Neu", "Fehlt.DBD")))
     End Sub
 
+    <Fact>
+    Public Sub Control_Save_LiestFelderUndMemobreiteWieder()
+        Dim DBName As String = Path.Combine(Ordner, "Gespeichert", "Texte")
+        Assert.True(clsRtm.CreateWSDB("Texte", DBName))
+        Dim DB As clsWSDB = clsRtm.OpenWSDB(DBName)
+        ' Save writes Control.wsd and reads it back, as the next start does.
+        DB.Control.Save()
+        Assert.Equal(16, DB.Control.Felder)
+        Assert.Equal(78, DB.Control.Memo(3).Breit)
+        DB.Dispose()
+    End Sub
+
 End Class

@@ -55,6 +55,20 @@ Public Class RtmTests
     End Sub
 
     <Fact>
+    Public Sub OpenWSStream_Input_FeldMitVerdoppeltenAnfuehrungszeichen()
+        Dim Datei As String = Path.GetTempFileName()
+        File.WriteAllText(Datei, """Schulz """"Bau"""" GmbH"",Berlin" & vbCrLf)
+        Try
+            Using Reader As WSStreamReader = clsRtm.OpenWSStream(Datei)
+                Assert.Equal("Schulz ""Bau"" GmbH", Reader.Input())
+                Assert.Equal("Berlin", Reader.Input())
+            End Using
+        Finally
+            File.Delete(Datei)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CheckIBAN_DeutscheIBANIstGueltig()
         Assert.True(New clsValidBanking().CheckIBAN("DE89370400440532013000"))
     End Sub
