@@ -729,7 +729,7 @@ Public Class clsGV12
                             DoTheLoop()
                             mDataAvailable = True
                         End If
-                        PrintGV12()
+                        If mBlanko OrElse Not mBreak Then PrintGV12()
                         mPreView = False
                 End Select
         End Select
