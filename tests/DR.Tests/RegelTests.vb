@@ -103,6 +103,26 @@ Public Class RegelTests
         Assert.Equal({"Anton Ahrens", "Zora Zander"}, Reihenfolge)
     End Sub
 
+    <Fact>
+    Public Sub BereinigteAuftraege_JahrNullIstDasLaufendeJahrUndDasQuartalGilt()
+        ' The newest file of the year, received on the GV date.
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Quirin Quartal")
+        ' A quarter other than that of the GV date, as GV 20 passes it (1 to 4).
+        Dim Q As Integer = (CInt(Mid(Allgemein.GVDatum, 4, 2)) + 2) \ 3 Mod 4 + 1
+        Dim Neue, LetzteImQuartal As Integer
+        Bedienung.ImUI(
+            Sub(B)
+                Dim R As New clsBerechneBereinigteAuftraege(eSperren.DR2, 0, Q, False)
+                Neue = R.Neueintragungen : LetzteImQuartal = R.LetzteImQuartal
+                R.Dispose()
+                B.Warte()
+            End Sub)
+        ' Year 0 stands for the year of the GV date ...
+        Assert.Equal(A.Nummer, Neue)
+        ' ... and the file lies outside the chosen quarter.
+        Assert.NotEqual(A.Nummer, LetzteImQuartal)
+    End Sub
+
     Private Shared Sub Klick(C As Control, Ereignis As String, e As EventArgs)
         C.GetType.GetMethod(Ereignis, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C, {e})
     End Sub

@@ -75,6 +75,22 @@ Public Class NachrichtenTests
     End Sub
 
     <Fact>
+    Public Sub Nachricht0005005_XJustiz362_NummeriertDieAnhaenge()
+        D.SetzeXJustizVersion("3.6.2")
+        Dim Anlagen As String = D.NeuerOrdner("Anlagen362")
+        Dim Dateien As String() = {Path.Combine(Anlagen, "Protokoll.pdf"), Path.Combine(Anlagen, "Verzeichnis.pdf")}
+        For Each Datei As String In Dateien
+            File.WriteAllText(Datei, "%PDF-1.4")
+        Next
+        Dim N As New clsEGVPNachricht With {.FachdatenImportPfad = D.NeuerOrdner("EGVPAusgang362"), .Empfaenger = "Amtsgericht Düsseldorf",
+            .Empfaenger_ID = "safe-st1-amtsgericht-duesseldorf", .Betreff = "Zustellungsurkunde", .Text = "Anbei die Urkunden.", .Anhaenge = Dateien}
+        Dim Ordner As String = Nothing
+        Assert.True(N.Speichern(Ordner))
+        Dim X As XDocument = XDocument.Load(Path.Combine(Ordner, "attachments", "xjustiz_nachricht.xml"))
+        Assert.Equal({"1", "2"}, Elemente(X, "nummerImUebergeordnetenContainer").Select(Function(E) E.Value))
+    End Sub
+
+    <Fact>
     Public Sub Nachrichten2500001Und2500002_AktenUebergebenUndBestaetigen()
         Dim Alt As DRAkte = NeueAkte("Jürgen Müßig")
         Dim AltNr As Integer = Alt.Nummer
