@@ -613,7 +613,7 @@ Public Class Adresse : Inherits WSDispose : Implements ICloneable, Kommunikation
 
         If Drucker IsNot Nothing Then
             Dim LandName As String = Nothing
-            Dim Postleitzahl As String = Nothing
+            Dim Postleitzahl As String = mPLZ
             ExtractLandName(LandName, Postleitzahl)
             TextAdresse = VollName()
             If Len(mName2) > 0 Then TextAdresse = TextAdresse & ", " & mName2
