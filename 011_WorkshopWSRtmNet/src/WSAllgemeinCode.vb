@@ -324,7 +324,8 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
                 Dim iSQLStatement As String
                 If Start > 0 Then
                     iSQLStatement = Mid$(SQLStatement, Start)
-                    Start = InStr(iSQLStatement, "ORDER")
+                    Dim OrderMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(iSQLStatement, "\bORDER\s+BY\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase Or System.Text.RegularExpressions.RegexOptions.RightToLeft)
+                    Start = If(OrderMatch.Success, OrderMatch.Index + 1, 0)
                     If Start > 0 Then
                         iSQLStatement = Trim$(Left$(iSQLStatement, Start - 1))
                     End If
