@@ -781,7 +781,10 @@ Public Class WSForm
       For i As Integer = 0 To sTxt.Count - 1
         Dim Text As String
         ' The list must already hold an entry at every index used, or this assignment throws.
-        If i > 1 Then cmdButtons(i) = New Button With {.Tag = New WSButtonAttributes(i, False, Nothing, False)}
+        If i > 1 Then
+          cmdButtons(i).Dispose()
+          cmdButtons(i) = New Button With {.Tag = New WSButtonAttributes(i, False, Nothing, False)}
+        End If
         Text = sTxt(i)
         With cmdButtons(i)
           .Parent = cmdButton0.Parent
