@@ -373,7 +373,7 @@ Public Class DatenSeq
                 If FileDateTime(mDatei) = mFileTime Then Exit Sub
 
                 LiesDaten()
-            Else
+            ElseIf Not Changed Then
                 Clear()
             End If
         End If
