@@ -72,4 +72,22 @@ Public Class WSDBTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub DatenTab_ZeilenOhneSyncKommenMitDerNaechstenSynchronisiertenInDieDatei()
+        Dim Datei As String = Path.Combine(Path.GetTempPath(), "DatenTab" & Guid.NewGuid.ToString("N") & ".dat")
+        Try
+            Using T As New DatenTab(Datei, 2, "SL")
+                T.Add({"Bonn", "1"}, False)
+                T.Add({"Köln", "2"})
+            End Using
+            Using T As New DatenTab(Datei, 2, "SL")
+                Assert.Equal(2, T.Count)
+                Assert.Equal("Bonn", T.Item(1, 1))
+                Assert.Equal("Köln", T.Item(2, 1))
+            End Using
+        Finally
+            File.Delete(Datei)
+        End Try
+    End Sub
+
 End Class

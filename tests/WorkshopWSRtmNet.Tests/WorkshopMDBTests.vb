@@ -46,6 +46,16 @@ Public Class WorkshopMDBTests
     End Sub
 
     <Fact>
+    Public Sub OpenWorkshopMDB_LeeresErgebnisStehtAmEnde()
+        Dim Anzahl As Integer = -1
+        Dim R As WSDatareader = OpenWorkshopMDB("SELECT * FROM Protokoll WHERE ID = -1", Nothing, Nothing, Nothing, False, Anzahl)
+        Assert.Equal(0, Anzahl)
+        Assert.True(R.EOF)
+        Assert.False(R.Read())
+        Assert.Null(R.StringItem("ProtokollName"))
+    End Sub
+
+    <Fact>
     Public Sub ReadCTLFromDB_MaskeAdrNeuLegtDieAdressdatenbankAn()
         Dim Felder() As WSIO = Nothing, AnzahlDS As Integer, Index As String = Nothing
         Dim DBName As String = Path.Combine(Ordner, "Daten", "Adressen")
