@@ -1839,12 +1839,13 @@ End Sub
 							Next x
 
 							If Auftrag Then
-								If Len(.Fields(DBs.fAdrLetzteAkte)) > 0 Then
+								If Len(.Fields(DBs.fAdrLetzteAkte)) > 0 OrElse Len(.Fields(DBs.fAdrAenderungsDatum)) = 6 Then
 									' The year comes from the last two digits of the last
-									' file. Up to the current two-digit year means 20xx, above
+									' file, without one from those of a six-digit change date.
+									' Up to the current two-digit year means 20xx, above
 									' it means 19xx. Example in 2024: "19" gives 2019, "95"
 									' gives 1995.
-									z = IntVal(Right(.Fields(DBs.fAdrLetzteAkte), 2))
+									z = IntVal(Right(If(Len(.Fields(DBs.fAdrLetzteAkte)) > 0, .Fields(DBs.fAdrLetzteAkte), .Fields(DBs.fAdrAenderungsDatum)), 2))
 									If Not z > IntVal(Right(GVDatum, 2)) Then
 										z = 2000 + z
 									Else
@@ -1852,20 +1853,10 @@ End Sub
 									End If
 									Auftrag = z <= mAbJahr
 								ElseIf Len(.Fields(DBs.fAdrAenderungsDatum)) > 0 Then
-									' Without a last file, the year of the change date is
-									' compared, read from the last two characters of a
-									' six-digit date or the last four otherwise. A record with
+									' Without a last file, the last four characters of the
+									' change date are compared as the year. A record with
 									' neither value is always marked.
-									z = IntVal(Right(.Fields(DBs.fAdrAenderungsDatum), 4))
-									If Len(.Fields(DBs.fAdrAenderungsDatum)) = 6 Then
-										z = IntVal(Right(.Fields(DBs.fAdrAenderungsDatum), 2))
-										If Not z > IntVal(Right(GVDatum, 2)) Then
-											z = 2000 + z
-										Else
-											z = 1900 + z
-										End If
-									End If
-									Auftrag = z <= mAbJahr
+									Auftrag = IntVal(Right(.Fields(DBs.fAdrAenderungsDatum), 4)) <= mAbJahr
 								Else
 									Auftrag = True
 								End If

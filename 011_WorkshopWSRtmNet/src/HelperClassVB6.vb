@@ -412,13 +412,7 @@ Public Class HelperClassVB6
                             'No 64Bit
                         End Try
                         If Not img Is Nothing Then
-                            Using bmp As New System.Drawing.Bitmap(img)
-                                Dim hIcon As IntPtr = bmp.GetHicon
-                                Using tmp As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
-                                    icon = CType(tmp.Clone, System.Drawing.Icon)
-                                End Using
-                                DestroyIcon(hIcon)
-                            End Using
+                            icon = VB6Converter.ImageToIcon(img)
                             icons.Add(icon)
                         End If
                         ' A picture given through SetIcon takes precedence. Only when it yields no
@@ -440,8 +434,5 @@ Public Class HelperClassVB6
             ic.Dispose()
         Next
         Return result
-    End Function
-    <DllImport("user32.dll")>
-    Private Shared Function DestroyIcon(hIcon As IntPtr) As Boolean
     End Function
 End Class

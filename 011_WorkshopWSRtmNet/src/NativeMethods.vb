@@ -34,6 +34,9 @@ Public Module NativeMethods
     End Function
 
 #Region "user32"
+    <DllImport("user32.dll")>
+    Friend Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
     <DllImport("user32.dll", EntryPoint:="SendMessageW", CharSet:=CharSet.Unicode)>
     Friend Function SendMessage(ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As UIntPtr, ByVal lParam As IntPtr) As IntPtr
     End Function

@@ -25,6 +25,18 @@ Public Class VB6Converter
         End If
         Return Nothing
     End Function
+    ''' <summary>
+    ''' An icon of its own made from image (through an HICON, which is released again).
+    ''' </summary>
+    Friend Shared Function ImageToIcon(ByVal image As System.Drawing.Image) As System.Drawing.Icon
+        Using bmp As New System.Drawing.Bitmap(image)
+            Dim hIcon As IntPtr = bmp.GetHicon
+            Using tmp As System.Drawing.Icon = System.Drawing.Icon.FromHandle(hIcon)
+                ImageToIcon = CType(tmp.Clone, System.Drawing.Icon)
+            End Using
+            MS.API.NativeMethods.DestroyIcon(hIcon)
+        End Using
+    End Function
 
     Public Function FontToStdFont(ByVal Font As System.Drawing.Font) As Object
         If (Not Font Is Nothing) Then

@@ -278,6 +278,14 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
         Command = New SqliteCommand(SQLStatement, mConnectionUser)
     End Sub
 
+    ''' <summary>
+    ''' The 1-based position of the last ORDER BY clause of SQL, in any case; 0 without one.
+    ''' </summary>
+    Private Function OrderByStart(ByVal SQL As String) As Integer
+        Dim OrderMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(SQL, "\bORDER\s+BY\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase Or System.Text.RegularExpressions.RegexOptions.RightToLeft)
+        Return If(OrderMatch.Success, OrderMatch.Index + 1, 0)
+    End Function
+
     Public Function OpenUserDB(ByVal SQLStatement As String, Optional ByVal Owner As Object = Nothing, Optional ByVal AufrufVon As String = Nothing, Optional ByRef Pfad As String = Nothing, Optional ByVal IgnoreEmpty As Boolean = False, Optional ByRef RecordCount As Integer = 0) As WSDatareader
         Dim Datareader As WSDatareader = Nothing
         Dim Command As SqliteCommand
@@ -324,8 +332,7 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
                 Dim iSQLStatement As String
                 If Start > 0 Then
                     iSQLStatement = Mid$(SQLStatement, Start)
-                    Dim OrderMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(iSQLStatement, "\bORDER\s+BY\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase Or System.Text.RegularExpressions.RegexOptions.RightToLeft)
-                    Start = If(OrderMatch.Success, OrderMatch.Index + 1, 0)
+                    Start = OrderByStart(iSQLStatement)
                     If Start > 0 Then
                         iSQLStatement = Trim$(Left$(iSQLStatement, Start - 1))
                     End If
@@ -432,8 +439,7 @@ Imports System.Data.OleDb 'Damit ist die OLEDOBbank objekt bibliothek eingebunde
                 Dim iSQLStatement As String
                 If Start > 0 Then
                     iSQLStatement = Mid$(SQLStatement, Start)
-                    Dim OrderMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(iSQLStatement, "\bORDER\s+BY\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase Or System.Text.RegularExpressions.RegexOptions.RightToLeft)
-                    Start = If(OrderMatch.Success, OrderMatch.Index + 1, 0)
+                    Start = OrderByStart(iSQLStatement)
                     If Start > 0 Then
                         iSQLStatement = Trim$(Left$(iSQLStatement, Start - 1))
                     End If

@@ -1732,10 +1732,6 @@ Partial Public Class WSFormUC
         Return mRelease & "|" & mDate & "|" & mCreator
     End Function
 
-    <DllImport("user32.dll")>
-    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
-    End Function
-
     Public Shadows Property Icon As Icon
         Get
             Dim vbIcoPic1 As Object = Nothing
@@ -1748,13 +1744,7 @@ Partial Public Class WSFormUC
                 End Using
                 If Not img Is Nothing Then
                     'nur 32x32 möglich
-                    Using bmp As New Bitmap(img)
-                        Dim hIcon As IntPtr = bmp.GetHicon
-                        Using tmpIcon As Icon = Icon.FromHandle(hIcon)
-                            mIcon = CType(tmpIcon.Clone(), Icon)
-                        End Using
-                        DestroyIcon(hIcon)
-                    End Using
+                    mIcon = VB6Converter.ImageToIcon(img)
                 Else
                     mIcon = Nothing
                 End If
@@ -1888,12 +1878,7 @@ Partial Public Class WSFormUC
             If clsRtm.VB6App() Then
                 Return mMinimumSize
             Else
-                Dim f As WSFormForUC = FormForUC
-                If f.MinimumSize.Width > 0 Then
-                    Return FormForUC.MinimumSize
-                Else
-                    Return FormForUC.MinimumSize
-                End If
+                Return FormForUC.MinimumSize
             End If
         End Get
         Set(ByVal value As Size)

@@ -449,7 +449,7 @@ Public Class clsPrintCommand
 		Return Me.CommandType.ToString
 	End Function
 
-	Private Shared Function ColorFromName(ByVal name As String) As Color
+	Friend Shared Function ColorFromName(ByVal name As String) As Color
 		Dim argb As Integer
 		' Colors without a known name are stored as hexadecimal ARGB, e.g. "ff123456".
 		If Not Color.FromName(name).IsKnownColor AndAlso Integer.TryParse(name, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
@@ -859,7 +859,7 @@ Public Class clsPrintJob
 		Get
 			' Nothing and an empty name both give Color.Empty, since Visual Basic compares
 			' Nothing equal to an empty string.
-			Return If(BackColorName <> String.Empty, ColorFromName(BackColorName), Color.Empty)
+			Return If(BackColorName <> String.Empty, clsPrintCommand.ColorFromName(BackColorName), Color.Empty)
 		End Get
 		Set(ByVal Value As Color)
 			mBackColorName = If(Not Value.IsEmpty, Value.Name, String.Empty)
@@ -895,7 +895,7 @@ Public Class clsPrintJob
 	End Property
 	<XmlIgnore> Public Property ForeColor() As Color
 		Get
-			Return If(ForeColorName <> String.Empty, ColorFromName(ForeColorName), Color.Empty)
+			Return If(ForeColorName <> String.Empty, clsPrintCommand.ColorFromName(ForeColorName), Color.Empty)
 		End Get
 		Set(ByVal Value As Color)
 			mForeColorName = If(Not Value.IsEmpty, Value.Name, String.Empty)
@@ -1063,15 +1063,6 @@ Public Class clsPrintJob
 	''' <remarks></remarks>
 	Overrides Function ToString() As String
 		Return JobName
-	End Function
-
-	Private Shared Function ColorFromName(ByVal name As String) As Color
-		Dim argb As Integer
-		' Colors without a known name are stored as hexadecimal ARGB, e.g. "ff123456".
-		If Not Color.FromName(name).IsKnownColor AndAlso Integer.TryParse(name, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then
-			Return Color.FromArgb(argb)
-		End If
-		Return Color.FromName(name)
 	End Function
 
 

@@ -364,6 +364,15 @@ Public Class clsInternet
 
     End Sub
 
+    ''' <summary>
+    ''' The file's Last-Modified time, or the server's Date where the answer has none; False
+    ''' when neither is there.
+    ''' </summary>
+    Private Function QueryFileDate(ByVal hRequest As IntPtr, ByRef Time As SYSTEMTIME) As Boolean
+        Return NativeMethods.HttpQueryInfoDate(hRequest, QueryValue.HTTP_QUERY_LAST_MODIFIED, Time, Len(Time), 0) = Win32.WSBOOL.APITRUE OrElse
+            NativeMethods.HttpQueryInfoDate(hRequest, QueryValue.HTTP_QUERY_DATE, Time, Len(Time), 0) = Win32.WSBOOL.APITRUE
+    End Function
+
     Public Function GetInternetFileInfo(URL As String, ByRef Laenge As Integer, ByRef Datum As String, ByRef Zeit As String) As MS.API.HTTPStatus
         Dim hOpenConnection As IntPtr
         Dim Response As MS.API.HTTPStatus
@@ -381,9 +390,7 @@ Public Class clsInternet
             End If
             If success Then
                 NativeMethods.HttpQueryInfoInteger(hOpenConnection, QueryValue.HTTP_QUERY_CONTENT_LENGTH, Laenge, 4, 0)
-                If NativeMethods.HttpQueryInfoDate(hOpenConnection, QueryValue.HTTP_QUERY_LAST_MODIFIED, Time, Len(Time), 0) <> Win32.WSBOOL.APITRUE Then
-                    NativeMethods.HttpQueryInfoDate(hOpenConnection, QueryValue.HTTP_QUERY_DATE, Time, Len(Time), 0)
-                End If
+                QueryFileDate(hOpenConnection, Time)
                 sDate = ConvertTime(Time)
 
                 findSpace = InStr(sDate, " ")
@@ -1418,8 +1425,7 @@ Public Class clsInternet
                 If nSuccess Then
                     nSuccess = NativeMethods.HttpQueryInfoInteger(hOpenConnection, QueryValue.HTTP_QUERY_CONTENT_LENGTH, Buf, 4, 0) = Win32.WSBOOL.APITRUE
 
-                    nSuccess = NativeMethods.HttpQueryInfoDate(hOpenConnection, QueryValue.HTTP_QUERY_LAST_MODIFIED, nTime, Len(nTime), 0) = Win32.WSBOOL.APITRUE
-                    If Not nSuccess Then nSuccess = NativeMethods.HttpQueryInfoDate(hOpenConnection, QueryValue.HTTP_QUERY_DATE, nTime, Len(nTime), 0) = Win32.WSBOOL.APITRUE
+                    nSuccess = QueryFileDate(hOpenConnection, nTime)
 
                     If Len(DATEINAME) > 0 Then
                         LastDate = ConvertSystemTimeToLocalDate(nTime)
