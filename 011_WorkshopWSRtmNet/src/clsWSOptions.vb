@@ -211,7 +211,7 @@ Option Explicit On
 
   Public Property PreviewWindowSize() As ePreviewSize
     Get
-      Return CType(Microsoft.VisualBasic.Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "PreviewWindowMode"), 2), ePreviewSize)
+      Return CType(Val(Microsoft.VisualBasic.Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "PreviewWindowMode"), 2)), ePreviewSize)
     End Get
     Set(value As ePreviewSize)
       clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "PreviewWindowMode", CStr(value))
@@ -260,7 +260,7 @@ Option Explicit On
 
   Public Property ExpressBarWidth() As Integer
     Get
-      Dim result As Integer = CInt(Microsoft.VisualBasic.Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "ExpressBarWidth"), 2))
+      Dim result As Integer = CInt(Val(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "ExpressBarWidth")))
       ' Values outside 70..699 are replaced by a computed width. Because ButtonDefWidth returns 0,
       ' the numerator is 0 and the result is 90.
       If result < 70 OrElse result >= 700 Then
@@ -280,7 +280,7 @@ Option Explicit On
 
   Public Property ExpressBarHeight() As Integer
     Get
-      Dim result As Integer = CInt(Microsoft.VisualBasic.Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "ExpressBarHeight"), 2))
+      Dim result As Integer = CInt(Val(Microsoft.VisualBasic.Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "ExpressBarHeight"), 2)))
       ' Anything outside 1..3 becomes 1.
       If result < 1 OrElse result > 3 Then
         result = 1
