@@ -101,6 +101,10 @@ Public Class clsWatch
                           Optional Notify As IO.NotifyFilters = IO.NotifyFilters.FileName Or IO.NotifyFilters.DirectoryName) As Boolean
 
         mFolderPath = Path
+        If mWatcher IsNot Nothing Then
+            StopWatch()
+            mWatcher.Dispose()
+        End If
         mWatcher = New IO.FileSystemWatcher()
 
         With mWatcher
