@@ -2,7 +2,7 @@ Imports Workshop.WSRtmNet.MS.API
 
 Public Class frmAbout
 
-    Const BCM_SETSHIELD = &H1604
+    Const BCM_SETSHIELD = &H160C
     Const BCM_SETNOTE = &H1609
     ' For Button style:
     Const GWL_STYLE As Integer = -16
