@@ -82,6 +82,11 @@ Partial Public Class frmEditCompletionData
                 ' Empty input is ignored, both when adding and when saving.
                 If Len(s) > 0 Then
                     If mEditMode Then
+                        If mPopupMode Then
+                            mThisCombo.Items(mThisItm) = s
+                        Else
+                            mAutoComplete(mThisItm) = s
+                        End If
                         lstData.Items(mThisItm) = s
                         mEditMode = False
                         ChangeButton(myButtons.btnHinzu, StandardText(StringIDs.Add), "Neuen Eintrag hinzufügen")
@@ -97,7 +102,7 @@ Partial Public Class frmEditCompletionData
                                 If Not .Contains(s) Then .Add(s)
                             End With
                         End If
-                        lstData.Items.Add(s)
+                        If Not lstData.Items.Contains(s) Then lstData.Items.Add(s)
                         txtEingabe.Clear()
                     End If
                     WSSetFocus(txtEingabe)
@@ -117,7 +122,17 @@ Partial Public Class frmEditCompletionData
                 With lstData
                     If .SelectedItem IsNot Nothing Then
                         If WSMsgBox("Möchten Sie den gewählten Eintrag wirklich löschen?", "Löschen", WSMsgBoxButtons.YesNo, TDStandardIcon.Question) = TaskDialogResult.Yes Then
+                            s = .SelectedItem.ToString
+                            If mPopupMode Then
+                                mThisCombo.Items.Remove(s)
+                            Else
+                                mAutoComplete.Remove(s)
+                            End If
                             .Items.Remove(.SelectedItem)
+                            If mEditMode Then
+                                mEditMode = False
+                                ChangeButton(myButtons.btnHinzu, StandardText(StringIDs.Add), "Neuen Eintrag hinzufügen")
+                            End If
                         End If
                     End If
                 End With
