@@ -458,7 +458,7 @@ Partial Public Class frmIOM
             RaiseEvent RecordClick(Index)
             ' After a record click, focus returns to the last edited field of the current page or,
             ' when there is none, to the last rich text box that lost focus.
-            If Currframe > 0 Then
+            If Currframe >= 0 Then
                If LastCtrl(Currframe) > 0 AndAlso Visible Then
                   On Error Resume Next
                   IO(LastCtrl(Currframe)).Focus()
@@ -2276,9 +2276,10 @@ Err_Handler:
       End Select
       If WSStart.IstIde Then
          Stop
+         ' Resume runs the failing statement again.
+         Resume
       End If
-      ' Resume runs the failing statement again.
-      Resume
+      Exit Function
    End Function
 
    Private Sub SetTabFocus()
@@ -2322,6 +2323,8 @@ Err_Handler:
             tmpFont = Ctrl.Font()
             If tmpFont IsNot Nothing Then
                With tmpFont
+                  FontName = .Name
+                  TmpDbl = .Size
                   If Not clsRtm.GetParamFromArgs(Attribs, "Name", TmpStr) Then
                      If Not clsRtm.GetParamFromArgs(Attribs, "FontName", TmpStr) Then
                         TmpStr = String.Empty
@@ -2454,10 +2457,13 @@ Err_Handler:
 
                Dim checkControl As Control = tmpCtrl.Parent
 
-               '--> Check parent tab until reach = first
-               While checkControl.Name <> tabIO.TabPages(0).Name
+               '--> Check parent until the tab page is reached
+               While checkControl IsNot Nothing AndAlso Not TypeOf checkControl Is TabPage
                   checkControl = checkControl.Parent
                End While
+               If checkControl IsNot Nothing Then
+                  tabIO.SelectedTab = CType(checkControl, TabPage)
+               End If
 
             End If
 
@@ -2546,6 +2552,12 @@ Err_Handler:
                   .Location = New Point(.Left - MinX, .Top - MinY)
                End With
 
+            End If
+
+            If mRTFBox(Index) IsNot Nothing Then
+               With mRTFBox(Index)
+                  .Location = New Point(.Left - MinX, .Top - MinY)
+               End With
             End If
 
          Else
@@ -2674,7 +2686,6 @@ Err_Handler:
                      If (.Laenge > 0) Then
                         Wert = String.Empty
                         If (.Typ = 70) Then
-                           Stop
                            If (.Nachkomma = 0) Then
                               If mchkBox(i).Checked Then
                                  Wert = "1"
@@ -2988,7 +2999,7 @@ Err_Handler:
 
          ModPos = InStrRev(Text, " ", Position)
 
-         value = Trim$(Mid$(Text, ModPos + 1, Position))     'Abschnitt vor Cursor -> Datum oder PLZ
+         value = Trim$(Mid$(Text, ModPos + 1, Position - ModPos))     'Abschnitt vor Cursor -> Datum oder PLZ
 
          Return value
       Else
