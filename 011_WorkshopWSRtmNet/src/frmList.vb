@@ -429,8 +429,8 @@ Partial Public Class frmList
                     End If
                     If Row < 0 Then
                         Row = 0
-                    ElseIf Row > .Items.Count Then
-                        Row = .Items.Count
+                    ElseIf Row > .Items.Count - 1 Then
+                        Row = .Items.Count - 1
                     End If
                     If Col = 1 Then
                         Return .Items(Row).Text
@@ -564,7 +564,7 @@ Partial Public Class frmList
     ''' </summary>
     Public Sub SelectListItem(ByVal Index As Integer)
         With Me.lstView
-            If Index >= 0 AndAlso Index <= .Items.Count Then
+            If Index >= 0 AndAlso Index < .Items.Count Then
                 .Items(Index).Selected = True
                 .Items(Index).EnsureVisible()
             End If
@@ -632,12 +632,14 @@ Partial Public Class frmList
     ''' <param name="Col">Spalten Nummer (>0)</param>
     Public Sub HideColumn(ByVal Col As Integer)
         With Me.lstView
-            If Col > 0 AndAlso Col <= .Columns.Count Then
+            If Col > 0 AndAlso Col < .Columns.Count Then
                 .Columns(Col).Width = 0
                 ' The 0 is also stored in the width cache. SetColwidth applies zero widths, so the
-                ' column stays hidden when widths are reapplied. The cache must have been
-                ' allocated by ReadColWidth.
-                Me.mColWidth(Col - 1) = 0
+                ' column stays hidden when widths are reapplied. The cache is only written when
+                ' ReadColWidth has allocated it.
+                If clsRtm.IsBound(Me.mColWidth) Then
+                    Me.mColWidth(Col) = 0
+                End If
             End If
         End With
     End Sub
@@ -648,15 +650,15 @@ Partial Public Class frmList
     ''' <param name="Nummer">Tab Nummer</param>
     ''' <param name="RaiseNoEvent">Nur vorbereiten, kein Event</param>
     Public Sub SetTab(ByVal Nummer As Integer, Optional ByVal RaiseNoEvent As Boolean = False, Optional ByVal IndexBeiNoEvent As Integer = 0)
-        ' Nummer is clamped to 0..TabCount. With RaiseNoEvent, IndexBeiNoEvent, clamped to
+        ' Nummer is clamped to 0..TabCount - 1. With RaiseNoEvent, IndexBeiNoEvent, clamped to
         ' 1..TabCount, replaces it. The chosen number is recorded even when there is no tab strip.
         Me.mNoEventTabClick = RaiseNoEvent
         If Me.mMitTabstrip Then
             With Me.TabStrip
                 If Nummer < 0 Then
                     Nummer = 0
-                ElseIf Nummer > .TabCount Then
-                    Nummer = .TabCount
+                ElseIf Nummer >= .TabCount Then
+                    Nummer = .TabCount - 1
                 End If
                 If RaiseNoEvent Then
                     If IndexBeiNoEvent < 1 Then
@@ -667,6 +669,7 @@ Partial Public Class frmList
                     Nummer = IndexBeiNoEvent
                 End If
                 .SelectTab(Nummer)
+                Me.mNoEventTabClick = False
             End With
         End If
         Me.mLastTabStripIndex = Nummer
@@ -689,9 +692,9 @@ Partial Public Class frmList
             Spalte = 1
         End If
         If Spalte = 1 Then
-            Me.lstView.Items.Item(Zeile).Text = Wert
+            Me.lstView.Items.Item(Zeile - 1).Text = Wert
         ElseIf Spalte <= Me.lstView.Columns.Count Then
-            Me.lstView.Items.Item(Zeile).SubItems.Item(Spalte).Text = Wert
+            Me.lstView.Items.Item(Zeile - 1).SubItems.Item(Spalte - 1).Text = Wert
         End If
     End Sub
     ''' <summary>
@@ -701,7 +704,7 @@ Partial Public Class frmList
     ''' <param name="Daten">Daten</param>
     Public Sub UpdateRow(ByVal Index As Integer, ByRef Daten() As String)
 
-        ' Index is clamped to 0..Count, and Daten(0) becomes the item text. Only min(columns - 1,
+        ' Index is clamped to 0..Count - 1, and Daten(0) becomes the item text. Only min(columns - 1,
         ' UBound(Daten)) further values are copied. For example, 4 columns and 2 values update the
         ' text and subitem 1, and the rest stay unchanged.
         If clsRtm.IsBound(Daten) Then
@@ -711,8 +714,8 @@ Partial Public Class frmList
             With Me.lstView
                 If Index < 0 Then
                     Index = 0
-                ElseIf Index > .Items.Count Then
-                    Index = .Items.Count
+                ElseIf Index > .Items.Count - 1 Then
+                    Index = .Items.Count - 1
                 End If
                 .Items.Item(Index).Text = Daten(0)
                 UB = .Columns.Count - 1
@@ -745,14 +748,14 @@ Partial Public Class frmList
             If Len(Me.mSearchString) > 0 Then
                 Me.mSearching = True
                 WSStart.ChangeMouse(True)
-                iLastRowNr = Me.Row()
+                iLastRowNr = Me.Row() + 1
                 Me.mLastRow = Me.Row + 1
                 If Me.mLastRow > Me.GridRows Then
                     Me.mLastRow = 1
                 End If
                 Me.OKClicked = False
 
-                ' The search begins at the current row index itself, not after it.
+                ' The search begins at the row after the current one.
                 Dim item As ListViewItem = Me.FindItemContainingText(Me.mSearchString, True, iLastRowNr)
                 If item IsNot Nothing Then
                     item.Selected = True
@@ -955,12 +958,12 @@ Partial Public Class frmList
         clsRtm.WSSetFocus(Me.lstView)
     End Sub
     ''' <summary>
-    ''' Zeilennummer (>0) auf der Cursor gesetzt werden soll
+    ''' Zeilennummer (ab 0) auf der Cursor gesetzt werden soll
     ''' </summary>
     ''' <param name="Row"></param>
     Public Sub SetCursorToRow(ByVal Row As Integer)
         With Me.lstView
-            If Row > 0 And Row <= .Items.Count Then
+            If Row >= 0 And Row < .Items.Count Then
                 .Items(Row).Selected = True
                 .Items(Row).EnsureVisible()
             End If
@@ -1070,6 +1073,7 @@ Partial Public Class frmList
                     .Visible = True
                     For i = 0 To strTerms.Length - 1
                         hasIcon = False
+                        strTab = Nothing
                         lngPos = InStr(strTerms(i), "@")
                         If (lngPos > 0) Then
                             strTab = Mid(strTerms(i), lngPos + 1)
@@ -1154,7 +1158,7 @@ Partial Public Class frmList
     Private Function FindItemContainingText(ByVal SearchText As String, ByVal SearchSubs As Boolean, ByVal StartIndex As Integer) As ListViewItem
         ' Matching is case-insensitive through ToLowerInvariant, and StartIndex is inclusive.
         ' There is no wrap-around, so rows above StartIndex are not found. A StartIndex below 0 or
-        ' at or beyond the last row restarts at row 0. With fewer than two rows the loop does not
+        ' beyond the last row restarts at row 0. With an empty list the loop does not
         ' run and Nothing is returned.
         Dim OuterLoopMax As Integer
         Dim InnerLoopMax As Integer
@@ -1165,11 +1169,11 @@ Partial Public Class frmList
         Dim SearchString As String = SearchText.ToLowerInvariant
         With lstView
             OuterLoopMax = .Items.Count - 1
-            If (StartIndex < 0) Or (StartIndex >= OuterLoopMax) Then
+            If (StartIndex < 0) Or (StartIndex > OuterLoopMax) Then
                 StartIndex = 0
             End If
 
-            If OuterLoopMax > 0 Then
+            If OuterLoopMax >= 0 Then
                 WSStart.ChangeMouse(True)
                 For i = StartIndex To OuterLoopMax
 
@@ -1210,7 +1214,7 @@ Partial Public Class frmList
                         ' This also refills the SelectedItem cache.
                         mSelectedItem = .SelectedItems(0)
                     Else
-                        Text = "-/-"
+                        Text = "-"
                     End If
                 Else
                     Text = "-"
@@ -1443,11 +1447,15 @@ Partial Public Class frmList
     Private Sub TabStrip_Selected(sender As Object, e As TabControlEventArgs) Handles TabStrip.Selected
         If Not Me.mNoTabChangeAllowed Then
             With Me.lstView
-                .Clear()
+                If Not Me.mNoEventTabClick Then
+                    .Clear()
+                End If
                 .Parent = e.TabPage
             End With
 
-            RaiseEvent TabstripClick(e.TabPageIndex)
+            If Not Me.mNoEventTabClick Then
+                RaiseEvent TabstripClick(e.TabPageIndex)
+            End If
             If Me.lstView.Items.Count > 0 Then
                 Me.lstView.Items(0).Focused = True
                 Me.lstView.Items(0).Selected = True
@@ -1567,7 +1575,7 @@ Partial Public Class frmList
     Private Sub lstView_DrawColumnHeader(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawListViewColumnHeaderEventArgs) Handles lstView.DrawColumnHeader
         ' Alignment stays at the default near (left) unless the header is centered or
         ' right-aligned.
-        Dim stringFormat As New System.Drawing.StringFormat()
+        Using stringFormat As New System.Drawing.StringFormat()
         If mUseOwnerDrawMode Then
             If e.Header.TextAlign = HorizontalAlignment.Center Then
                 stringFormat.Alignment = StringAlignment.Center
@@ -1582,6 +1590,7 @@ Partial Public Class frmList
             e.Graphics.DrawString(e.Header.Text, Me.Font, Brushes.Black, e.Bounds, stringFormat)
             'draw the text
         End If
+        End Using
     End Sub
     ''' <summary>
     ''' SortedExtern takes precedence and leaves sorting to the caller. Otherwise every header click
