@@ -261,7 +261,7 @@ Partial Public Class frmMain
         '
         Me.mnuFenster_AlleSchliessen.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.mnuFenster_AlleSchliessen.Name = "mnuFenster_AlleSchliessen"
-        Me.mnuFenster_AlleSchliessen.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.C), System.Windows.Forms.Keys)
+        Me.mnuFenster_AlleSchliessen.ShortcutKeys = System.Windows.Forms.Keys.None
         Me.mnuFenster_AlleSchliessen.ShowShortcutKeys = False
         Me.mnuFenster_AlleSchliessen.Size = New System.Drawing.Size(174, 22)
         Me.mnuFenster_AlleSchliessen.Tag = "75"
