@@ -166,6 +166,8 @@ Public Class frmMain
                 If millsecs < 300 Then
                     DoubleClickTime = False
                     HauptVerteiler(New HauptVerteilerEventArgs(WSStart.StdProgIDs.FileEndProg, Nothing, Nothing, False))
+                Else
+                    LastDoubleClick = Now
                 End If
             End If
 
@@ -614,6 +616,7 @@ Public Class frmMain
             ' While a protected operation runs, only IDs up to 999 are allowed through.
             If MyApplication.NoStart And (e.ProgID > 999) Then
                 WSMsgBox("Der laufende Vorgang darf nicht durch andere Funktionen unterbrochen werden", "Hauptverteiler", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
+                Depth -= 1
                 GoTo TidyUp
             End If
 
@@ -675,7 +678,11 @@ Public Class frmMain
                                     e.Handled = MVEA.Handled
                                 Case 0
                                 Case Else
-                                    Err.Raise(Err.Number, Err.Source, Err.Description)
+                                    Dim errNum As Integer = Err.Number
+                                    Dim errSrc As String = Err.Source
+                                    Dim errDesc As String = Err.Description
+                                    On Error GoTo ErrHandlerEvent
+                                    Err.Raise(errNum, errSrc, errDesc)
                             End Select
                         Else
                             On Error GoTo ErrHandlerEvent
@@ -874,7 +881,7 @@ ErrHandlerEvent:
 
             If PositionHinterProgID > -1 Then
                 ' A position of 0 means insert at the top of the collection.
-                If PositionHinterProgID = 0 Then
+                If PositionHinterProgID = 0 AndAlso NewMenuIndex = -1 Then
                     NewMenuIndex = 0
                 Else
                     Dim VorgangerIndex As Integer
@@ -991,7 +998,7 @@ ErrHandlerEvent:
                 'In Untermenüs weitersuchen
                 MI = CType(Item, ToolStripMenuItem)
                 If MI.DropDownItems.Count > 0 Then
-                    Removed = RemoveMenuItem(MI.DropDownItems, MenuItem, ProgID)
+                    Removed = RemoveMenuItem(MI.DropDownItems, MenuItem, ProgID) OrElse Removed
                     ' When removing by item, the search stops after a removal in a submenu. When
                     ' removing by ProgID, it continues with the next siblings.
                     If Removed AndAlso ProgID = -1 Then Exit For
@@ -1066,7 +1073,7 @@ ErrHandlerEvent:
                         Me.Toolbar.CreateToolbarItem(NewSeparator)
                         NewItem = NewSeparator
                         If ChildActivating Then
-                            ChildMenue.Add(New ToolStripSeparator)
+                            ChildMenue.Add(NewSeparator)
                         End If
                     Case Else
                         NewToolButton = New ToolStripButton
@@ -1323,7 +1330,7 @@ ErrHandlerEvent:
             If Args.WSContainsKey("Admin") Then
                 ' The "Admin" flag requests the runas verb unless the process already runs
                 ' elevated as an administrator.
-                If Not IsUserAdmin Or ElevationType <> MS.API.TOKEN_ELEVATION_TYPE.TokenElevationTypeDefault Then
+                If Not IsUserAdmin Or ElevationType = MS.API.TOKEN_ELEVATION_TYPE.TokenElevationTypeLimited Then
                     verb = "runas"
                 End If
             End If
@@ -1345,6 +1352,7 @@ ErrHandlerEvent:
                 F.CanShowLicence = WSStart.CANSHOWLICENCE
                 On Error GoTo 0
                 F.ShowDialog()
+                F.Dispose()
                 F = Nothing
                 Exit Sub
 
@@ -1559,6 +1567,14 @@ NoControlsOnForm:
         ChildActivating = True
 
         On Error Resume Next
+
+        ' Items of the previously active child are removed first. The new child's GUI_Extras then
+        ' fills a fresh list while ChildActivating is True.
+        If ChildMenue IsNot Nothing Then
+            Dim defaultChild As WSFormBase = Nothing
+            ChildDeactivate(defaultChild)
+        End If
+
         FF = TheChild.FileCaps
 
         If FF <> FileCapabilities.NotDefined Then
@@ -1587,14 +1603,6 @@ NoControlsOnForm:
                 SetProgIDState(CInt(StdProgIDs.FilePreviewNow), WSStart.GUIStates.GUIVisible)
             End If
         End If
-
-        ' Items of the previously active child are removed first. The new child's GUI_Extras then
-        ' fills a fresh list while ChildActivating is True.
-        If ChildMenue IsNot Nothing Then
-            Dim defaultChild As WSFormBase = Nothing
-            ChildDeactivate(defaultChild)
-        End If
-
 
         If ChildMenue Is Nothing Then
             ChildMenue = New List(Of Object)
@@ -1697,6 +1705,8 @@ NoControlsOnForm:
                         On Error Resume Next
                         Me.Toolbar.RemoveItemByKey(CType(.Item(i), ToolStripButton).Name)
                         On Error GoTo 0
+                    ElseIf TypeOf .Item(i) Is ToolStripStatusLabel Then
+                        Statusleiste.Items.Remove(CType(.Item(i), ToolStripStatusLabel))
                     Else
                         If TypeOf .Item(i) Is ToolStripSeparator Then
                             With CType(.Item(i), ToolStripSeparator)
@@ -1894,7 +1904,9 @@ NoControlsOnForm:
             ' A cancelled dialog leaves FileName empty, which VB treats as equal to Nothing, so
             ' the background stays unchanged.
             If fileDialog.FileName <> Nothing Then
+                Dim oldImage As Image = Me.BackgroundImage
                 Me.BackgroundImage = Image.FromFile(fileDialog.FileName)
+                oldImage?.Dispose()
                 Me.BackgroundImageLayout = ImageLayout.Stretch
             End If
             fileDialog = Nothing
