@@ -396,6 +396,10 @@ Public Class frmPreview
         If e.KeyChar = ChrW(System.Windows.Forms.Keys.Escape) Then Me.Close()
     End Sub
 
+    Private Sub FrmPreview_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        If Me.mG IsNot Nothing Then Me.mG.Dispose()
+    End Sub
+
     ''' <summary>
     ''' Only maximizing fits the page; other window states keep the current zoom here.
     ''' </summary>
