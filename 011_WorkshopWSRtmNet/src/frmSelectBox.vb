@@ -138,11 +138,11 @@ Public Class frmSelectBox
                 With mListBox
                     ' Up on the first entry wraps to the last, and Down on the last wraps to the
                     ' first.
-                    If .SelectedIndex = 0 Then .SelectedIndex = .Items.Count - 1
+                    If .SelectedIndex = 0 Then .SelectedIndex = .Items.Count - 1 : e.Handled = True
                 End With
             Case Keys.Down
                 With mListBox
-                    If .SelectedIndex = (.Items.Count - 1) Then .SelectedIndex = 0
+                    If .SelectedIndex = (.Items.Count - 1) Then .SelectedIndex = 0 : e.Handled = True
                 End With
             Case Keys.Enter
                 mListBox_DoubleClick(sender, e)
