@@ -370,7 +370,7 @@ Imports System.IO
           End With
 
           ObjFSO = New IWshRuntimeLibrary.FileSystemObject
-          InsertFolder(tvOrdner.Nodes, "R", ObjFSO.GetFolder(mBasePath))
+          InsertFolder(tvOrdner.Nodes("R").Nodes, "R", ObjFSO.GetFolder(mBasePath))
           ObjFSO = Nothing
         End If
       End If
@@ -386,7 +386,10 @@ Imports System.IO
         AktivName = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "ActiveNode")
         On Error Resume Next
         ' A stored key that is missing leaves SOdr as Nothing, and the first node is used.
-        If Len(AktivName) > 0 Then SOdr = tvOrdner.Nodes(AktivName)
+        If Len(AktivName) > 0 Then
+          Dim Treffer() As TreeNode = tvOrdner.Nodes.Find(AktivName, True)
+          If Treffer.Length > 0 Then SOdr = Treffer(0)
+        End If
         On Error GoTo 0
         If SOdr Is Nothing Then SOdr = tvOrdner.Nodes(0)
         SOdr.EnsureVisible()
@@ -422,11 +425,11 @@ Imports System.IO
       For Each Child In .SubFolders
         I = I + 1
         ' Keys encode the position in the folder walk, for example "R", "RS1", "RS1S2" for the
-        ' second subfolder of the first one. Every node goes into the same top-level collection.
-        ' The key stored as ActiveNode is looked up there at 520, and a change in subfolder
-        ' order can map it to a different folder.
-        Nodes.Add(Relation & "S" & I, Child.Name, 1)
-        InsertFolder(Nodes, Relation & "S" & I, Child)
+        ' second subfolder of the first one. Every node goes under the node of its parent folder.
+        ' The key stored as ActiveNode is searched in the whole tree at 520, and a change in
+        ' subfolder order can map it to a different folder.
+        Dim Knoten As TreeNode = Nodes.Add(Relation & "S" & I, Child.Name, 1, 2)
+        InsertFolder(Knoten.Nodes, Relation & "S" & I, Child)
       Next Child
     End With
   End Sub
@@ -549,6 +552,7 @@ Imports System.IO
 
             If clsStandarddialoge.ShowOpen(Dlg, "Dokument hinzufügen", Nothing, "Alle Dateien (*.*)" & Chr(0) & "*.*", _
                         0, Nothing, mLastPath, clsStandarddialoge.eFileDialogFlags.NoFlags, WSStart.MainForm) > 0 Then mFileName = Dlg(0)
+            If Len(mFileName) > 0 Then clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "LastPath", clsRtm.PathName(mFileName))
 
           End If
 
@@ -560,7 +564,7 @@ Imports System.IO
             ' C:\Docs is moved, D:\a.pdf is copied. UCase makes "c:" and "C:" compare equal.
             If Not .ContainsKey("Kopieren") Then
               ' Wenn man ein Dokument aus dem selben Laufwerk hinzufügt, sollte man den Parameter "Copy" übergeben
-              If UCase(clsRtm.DriveName(mFileName)) = UCase(fPath) Then
+              If UCase(clsRtm.DriveName(If(Len(mFileName) > 0, mFileName, mFiles(0)))) = UCase(fPath) Then
                 mCopy = False
               Else
                 mCopy = True
