@@ -12,7 +12,7 @@ Public Class frmSpezi
     Private FormatString As String
     Private Ergebnis As Double
     Private StaticErgebnis As Double
-    Private ReadOnly mOriNachKomma As Integer
+    Private mOriNachKomma As Integer
 
     Private mResult As String
     Private mNachkomma As Integer
@@ -183,6 +183,7 @@ Public Class frmSpezi
         mOkay = False
         If Len(FormatString) = 0 Then FormatString = "#0.00"
         CreateFormatString()
+        mOriNachKomma = mNachkomma
     End Sub
     Private Sub Adjust()
         Dim tmp1 As Integer
@@ -244,6 +245,7 @@ Public Class frmSpezi
             mLabelArray(i).Text = Nothing
         Next
         Ergebnis = 0
+        StaticErgebnis = 0
         ShowErgebnis()
         txtInput.Clear()
         txtInput.Focus()
