@@ -233,6 +233,7 @@ Public Class frmSpeziNeu
             mLabelArray(i).Text = ""
         Next i
         Ergebnis = 0
+        StaticErgebnis = 0
         Call ShowErgebnis()
         txtInput.Clear()
         txtInput.Focus()
