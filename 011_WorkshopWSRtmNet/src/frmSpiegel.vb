@@ -228,11 +228,12 @@ Partial Public Class frmSpiegel
     End Sub
 
     ''' <summary>
-    ''' When the source control's handle is destroyed, the mirror disposes itself. HandleCreated
-    ''' turns the timer back on.
+    ''' When the source control's handle is destroyed, the mirror drops the control and disposes
+    ''' itself. HandleCreated turns the timer back on while a control is attached.
     ''' </summary>
     Private Sub mCtrl_HandleDestroyed(ByVal sender As Object, ByVal e As System.EventArgs) Handles mCtrl.HandleDestroyed
         Timer1.Enabled = False
+        mCtrl = Nothing
         Dispose()
     End Sub
 
