@@ -420,7 +420,6 @@ Partial Public Class frmWSAssistent
 			If Index > 0 AndAlso Index <= mElemente Then
 				mData(Index) = value
 			End If
-			mData(Index) = value
 		End Set
 	End Property
 
@@ -567,7 +566,6 @@ Partial Public Class frmWSAssistent
 				For Lp = 1 To mGruppen
 					If mGruppenInfo(Lp) Is Nothing Then mGruppenInfo(Lp) = New AssGruppe
 				Next Lp
-				mGruppen = 0
 			End If
 		End Set
 	End Property
@@ -821,8 +819,8 @@ Partial Public Class frmWSAssistent
 			If mLoaded Then
 				Dim SepPos As Integer = InStr(mMainTitle, "@")
 				If SepPos > 0 Then
-					lblHilfe.Text = Strings.Left(mMainTitle, SepPos - 1)
-					ToolTip.SetToolTip(lblHilfe, Mid$(mMainTitle, SepPos + 1))
+					lblMainTitle.Text = Strings.Left(mMainTitle, SepPos - 1)
+					ToolTip.SetToolTip(lblMainTitle, Mid$(mMainTitle, SepPos + 1))
 				Else
 					lblMainTitle.Text = mMainTitle
 				End If
