@@ -735,13 +735,14 @@ Partial Public Class frmWSAssistent
         Dim Changed As Boolean
 
         Dim fName As String = String.Empty
+        Dim fFontName As String = String.Empty
         Dim fSize As Single = 0.0
         Dim fBold As Boolean = False
         Dim fItalic As Boolean = False
         Dim fUnderline As Boolean = False
-        If GetParamFromArgs(Extras, "FontName", fName) Then
+        If GetParamFromArgs(Extras, "FontName", fFontName) Then
             Changed = True
-        ElseIf GetParamFromArgs(Extras, "Name", fName) Then
+        ElseIf GetParamFromArgs(Extras, "Name", fFontName) Then
             Changed = True
         End If
         If Not GetParamFromArgs(Extras, "FontSize", fName) Then
@@ -795,7 +796,7 @@ Partial Public Class frmWSAssistent
             ' Style keys only need to be present. Any style not named is off, even if ThisFont has
             ' it.
             fSt = If(fBold, FontStyle.Bold, 0) Or If(fItalic, FontStyle.Italic, 0) Or If(fUnderline, FontStyle.Underline, 0)
-            CustomFont = New Font(ThisFont.FontFamily, fSize, fSt)
+            CustomFont = New Font(If(Len(fFontName) > 0, fFontName, ThisFont.FontFamily.Name), fSize, fSt)
         Else
             CustomFont = New Font(ThisFont, FontStyle.Regular)
         End If
