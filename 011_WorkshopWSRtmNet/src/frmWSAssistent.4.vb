@@ -66,9 +66,7 @@ Partial Public Class frmWSAssistent
 
         End If
         Me.ToolTip.SetToolTip(Me, strText)
-        ' Setting AutomaticDelay also resets InitialDelay to the same value, AutoPopDelay to
-        ' ten times it and ReshowDelay to a fifth of it.
-        ToolTip.AutomaticDelay = 12000
+        ToolTip.AutoPopDelay = 12000
 
 
         'Tooltip-Helper: reinit
@@ -990,7 +988,7 @@ Partial Public Class frmWSAssistent
                             End If
                             ' lngPos is the per-row measure used for the list height. Checked
                             ' lists add 2 to it.
-                            lngPos = clsRtm.WSMeasureText("A", .Font, False).Width
+                            lngPos = clsRtm.WSMeasureText("A", .Font, False).Height
                             If aUnit.TypeOfControl = Declarations.assControlType.eListChecked Then
                                 lngPos += 2
                             End If
@@ -1001,13 +999,11 @@ Partial Public Class frmWSAssistent
                             If IsArray(aUnit.Data) AndAlso clsRtm.IsBound(CType(aUnit.Data, Array)) Then
                                 lngDataIndex = UBound(CType(aUnit.Data, Array)) + 1
                             End If
-                            ' lngHelpBottom changes only at a SameLine help label and carries
-                            ' over between elements; it is 0 if none has occurred. When it
-                            ' reaches past the container, the height falls back to one text
-                            ' line.
+                            ' When the list top reaches past the container, the height falls
+                            ' back to one text line.
                             If aUnit.UseHeight < 0 Then
-                                If picControls.ClientRectangle.Height - lngHelpBottom > 0 Then
-                                    .Height = picControls.ClientRectangle.Height - lngHelpBottom - clsCommon.ABSTAND
+                                If picControls.ClientRectangle.Height - lngTop > 0 Then
+                                    .Height = picControls.ClientRectangle.Height - lngTop - clsCommon.ABSTAND
                                 Else
                                     .Height = clsRtm.WSMeasureText("A", .Font, False).Height
                                 End If
@@ -1339,7 +1335,7 @@ Partial Public Class frmWSAssistent
                                         .Text = "¦"
                                     End If
                                     .Location = New System.Drawing.Point(ctrlAnzeige.Right, lngTop)
-                                    .Size = New Size(ctrlAnzeige.Height, clsRtm.WSMeasureText(.Text, aButton.Font, False).Width)
+                                    .Size = New Size(clsRtm.WSMeasureText(.Text, aButton.Font, False).Width, ctrlAnzeige.Height)
                                     .TabStop = False
                                     Me.ToolTip.SetToolTip(aButton, "Öffnet den Kalender zur Datumsauswahl")
                                     ' The button is shown only when the field is enabled and
