@@ -248,9 +248,6 @@ Partial Public Class frmWSAssistent
                                 Case "DIR", "PATH"
                                     .Font = New Font("Arial", Me.Font.Size)
                                     .Text = "…"
-                                    ' Tag changes from the group hash code to the mode, and
-                                    ' Funktion_Click reads the mode from it.
-                                    .Tag = Modus
                                 Case "OPEN", "LOAD", "FILE", "SAVE"
                                     .Font = New Font("WingDings", Me.Font.Size)
                                     If Modus = "SAVE" Then
@@ -258,7 +255,6 @@ Partial Public Class frmWSAssistent
                                     Else
                                         .Text = "1"
                                     End If
-                                    .Tag = Modus
                             End Select
                         End If
                     Else
@@ -406,7 +402,7 @@ Partial Public Class frmWSAssistent
             If Position > 0 Then
                 If Mid(Text, Position, 1) = " " Then Position = Position - 1
                 i = InStrRev(Text, " ", Position)
-                strReturn = Trim(Mid(Text, i + 1, Position))
+                strReturn = Trim(Mid(Text, i + 1, Position - i))
             End If
         End If
         Return strReturn
@@ -724,7 +720,7 @@ Partial Public Class frmWSAssistent
                         v(2) = Replace(v(2), "\0", vbNullChar)
                     End If
 
-                    Select Case UCase(CType(sender, Button).Tag.ToString)
+                    Select Case UCase(v(0))
                         Case "DIR", "PATH"
                             If TypeOf Owner Is iFolderChecker Then
                                 w = Owner
@@ -752,7 +748,7 @@ Partial Public Class frmWSAssistent
                             '29.10.2012 
                             d = clsStandarddialoge.ShowSave(Trim(clsRtm.OptText(D1.Caption)), v(1), v(2), 0, clsRtm.PathName(d), Nothing, clsStandarddialoge.eFileDialogFlags.NoFlags, Me)
                         Case Else
-                            RaiseEvent AssControlClick(mAktuelleSeite, i)
+                            RaiseEvent AssControlClick(mAktuelleSeite, index)
                             d = Nothing
                     End Select
 
@@ -784,7 +780,7 @@ Partial Public Class frmWSAssistent
                                 '10-03-2008
                                 Control = FindControl(mData(j).HashCode, False)
                                 '29.10.2012 
-                                Select Case D1.TypeOfControl
+                                Select Case mData(j).TypeOfControl
                                     Case Declarations.assControlType.eEditField, Declarations.assControlType.eMehrzeiligesTextfeld, Declarations.assControlType.eRTF
                                         Control.Text = v(j)
                                     Case Declarations.assControlType.eOptionButton
@@ -810,7 +806,7 @@ Partial Public Class frmWSAssistent
                                     Case Declarations.assControlType.eComboBox, Declarations.assControlType.eListBox, Declarations.assControlType.eComboEdit, Declarations.assControlType.eListChecked
                                         If Len(v(j)) > 0 Then
                                             '23-02-2012
-                                            CType(Control, ListBox).SelectedIndex = clsRtm.FindStringinListControl(Control, v(j), True, True)
+                                            CType(Control, ListControl).SelectedIndex = clsRtm.FindStringinListControl(Control, v(j), True, True)
                                         End If
                                 End Select
                             End If
