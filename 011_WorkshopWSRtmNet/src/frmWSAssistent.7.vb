@@ -588,6 +588,7 @@ Partial Public Class frmWSAssistent
                 Cancel = False
                 ' Cancel is passed ByRef, so the handler can set it.
                 RaiseEvent AssAbbruch(mAktuelleSeite, Cancel)
+                If Cancel Then e.Cancel = True
             Case 3         '<<Zurück Button Back
                 'Zur vorherigen, sichtbaren Seite springen
                 If mAktuelleSeite > 1 Then
