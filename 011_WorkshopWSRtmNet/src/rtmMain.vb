@@ -417,6 +417,7 @@ Module rtmMain
         If mDebugMode Then
             strMsg = Now.ToString() & " - " & Msg
 
+            PathCreateBasic(clsRtm.MakePath(clsRtm.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Workshop"))
             mFile = New StreamWriter(clsRtm.MakePath(clsRtm.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Workshop", "RTMDebug.txt"), True)
             If mFile IsNot Nothing Then
                 mFile.WriteLine(strMsg)
