@@ -119,7 +119,7 @@ Public Class wsAdr
 	Private mEMailFeld As Integer
 	Private mGebFeld As Integer
 	Private mGebOrtFeld As Integer
-	Private ReadOnly mTitleWidth As Integer
+	Private mTitleWidth As Integer
 	Private mDummyCaption As String
 	Private ReadOnly mDragging As Integer
 	Private mRecordUpdating As Boolean
@@ -212,10 +212,10 @@ Public Class wsAdr
 
 		If Not clsRtm.WSDesignMode(Me) Then
 			' The icon size follows the height of txtName1 so the icons fit the row.
-			If txtName1.Height > 16 Then
-				Size = wsIcons.eIconSizes.X20
-			ElseIf txtName1.Height > 24 Then
+			If txtName1.Height > 24 Then
 				Size = wsIcons.eIconSizes.X24
+			ElseIf txtName1.Height > 16 Then
+				Size = wsIcons.eIconSizes.X20
 			End If
 			mImages = New List(Of Image)
 			With mImages
@@ -312,6 +312,7 @@ Public Class wsAdr
 		Set
 			' Negative widths are ignored.
 			If Value >= 0 Then
+				mTitleWidth = Value
 				txtName1.TitleWidth = mTitleWidth
 				txtName2.TitleWidth = mTitleWidth
 				txtZusatz.TitleWidth = mTitleWidth
@@ -553,7 +554,7 @@ Public Class wsAdr
 					cmdSuchen.Visible = mMitSuchen
 				End If
 				If mSaveType <> eSaveType.sOhneSpeichern Then
-					cmdSpeichern.Visible = mMitSuchen
+					cmdSpeichern.Visible = True
 				Else
 					cmdSpeichern.Visible = False
 				End If
@@ -881,7 +882,7 @@ Public Class wsAdr
 					End If
 				ElseIf AnzAdr = 1 Then
 					Rec.GetObject("Adresse", mAdr, FeldNrn(1))
-					mAdrNummer = 1
+					mAdrNummer = FeldNrn(1)
 				End If
 			ElseIf mAdrNummer > 0 Then
 				' Once the postcode has changed, the stored chain is not read again, and mAdr
@@ -1391,6 +1392,10 @@ L0:
 			Case 6
 				clsRtm.WSMsgBox(Err.Description & vbCr & vbCr & "Eine Reorganisation der Adress-Datenbank behebt dieses Problem!", "Adress-Datenbank", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, Nothing)
 				Resume Next
+			Case Else
+				clsRtm.WSMsgBox(Err.Description, "Adress-Datenbank", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, Nothing)
+				mSearching = False
+				Me.Cursor = Cursors.Default
 		End Select
 	End Sub
 
@@ -1689,7 +1694,7 @@ L0:
 		Ctrl = Nothing
 	End Sub
 
-	Private Sub txtName1_Enter(sender As Object, e As EventArgs) Handles txtName1.Enter
+	Private Sub txtName1_Enter(sender As Object, e As EventArgs) Handles txtName1.Enter, txtName2.Enter, txtZusatz.Enter, txtStrasse.Enter, txtPLZOrt.Enter, txtLand.Enter, txtAZ.Enter
 		Dim mCtrl As Editfield
 
 		mCtrl = CType(sender, Editfield)
@@ -1707,6 +1712,10 @@ L0:
 		mCtrl = Nothing
 
 		mLastCtrl = CType(sender, Editfield)
+	End Sub
+
+	Private Sub txtName1_Leave(sender As Object, e As EventArgs) Handles txtName1.Leave, txtName2.Leave, txtZusatz.Leave, txtStrasse.Leave, txtLand.Leave, txtAZ.Leave
+		CType(sender, Editfield).Caption = mDummyCaption
 	End Sub
 
 	Private Sub wsAdr_FontChanged(sender As Object, e As EventArgs) Handles Me.FontChanged
