@@ -332,7 +332,7 @@ Public Class wsAdresse
                     btnSuchen.Visible = mMitSuchen
                 End If
                 If mSaveType <> eSaveType.sOhneSpeichern Then
-                    btnSpeichern.Visible = mMitSuchen
+                    btnSpeichern.Visible = mMitButtons
                 End If
                 Adjust()
             Else
@@ -386,6 +386,7 @@ Public Class wsAdresse
                     Recordset = Value.DB.Records
                 End If
                 mRecord = Value
+                mAdrAenderung = False
                 ' SetDefinitions has already run through the Recordset assignment above, so the
                 ' field numbers used while filling are known. InitCompareString comes last so the
                 ' loaded values become the unchanged baseline.
@@ -641,6 +642,12 @@ Public Class wsAdresse
         mTxt(6) = txtOrt
         mTxt(7) = txtLand
         mTxt(8) = txtAz
+
+        ReDim mInfo(3)
+        mInfo(0) = lblInfo0
+        mInfo(1) = lblInfo1
+        mInfo(2) = lblInfo2
+        mInfo(3) = lblInfo3
     End Sub
 #End Region
 
@@ -743,7 +750,7 @@ Public Class wsAdresse
                         ToolTip.SetToolTip(lblInfo0, "Fax: " & .Fax)
                         ' The info labels get the hand cursor once per instance, because a Static
                         ' local in an instance method is kept per object.
-                        lblInfo0.Visible = False
+                        lblInfo0.Visible = True
 
                     End If
                     ' A telephone number takes precedence over the mobile number in the tooltip.
@@ -814,12 +821,12 @@ Public Class wsAdresse
                     ' Index is read afterwards as the chosen list position. Zero or less means no
                     ' address was taken.
                     If Index > 0 Then
-                        mRecord.GetObject("Adresse", AktObjekt, Nrn(Index))
+                        mRecord.GetObject("Adresse", mAdresse, Nrn(Index))
                         mAdrNummer = Nrn(Index)
                     End If
                 ElseIf Nr = 1 Then
                     mRecord.GetObject("Adresse", mAdresse, Nrn(1))
-                    mAdrNummer = 1
+                    mAdrNummer = Nrn(1)
                 End If
             Else
                 If mAdrNummer > 0 Then
@@ -1025,7 +1032,7 @@ Public Class wsAdresse
 
 
             ' TitleWidth setzen, bevor die Breite analysiert wird
-            If mTitleWidth <= 0 OrElse mTitelAutosize = False Then
+            If mTitleWidth <= 0 OrElse mTitelAutosize Then
                 With txtVorname
                     mTitleWidth = WSMeasureText(.Caption, Me.Font, True).Width + ABSTAND
                 End With
@@ -1260,6 +1267,7 @@ Public Class wsAdresse
             Case sender Is lblInfo1
                 Id = eInfoImages.infTel
             Case sender Is lblInfo2
+                Id = eInfoImages.infMail
                 RaiseEvent SendMail()
             Case sender Is lblInfo3
                 Id = eInfoImages.infBirthDay
@@ -1326,7 +1334,7 @@ Public Class wsAdresse
             Return mCaptionName1
         End Get
         Set(ByVal Value As String)
-            If Value <> mCaptionName1 AndAlso Len(mCaptionName1) > 0 Then
+            If Value <> mCaptionName1 AndAlso Len(Value) > 0 Then
                 mCaptionName1 = Value
                 mTxt(eAdrFields.fVorname).Caption = mCaptionName1
                 AddHotkey(mCaptionName1)
@@ -1343,7 +1351,7 @@ Public Class wsAdresse
             Return mCaptionAZ
         End Get
         Set(ByVal Value As String)
-            If Value <> mCaptionAZ AndAlso Len(mCaptionAZ) > 0 Then
+            If Value <> mCaptionAZ AndAlso Len(Value) > 0 Then
                 mCaptionAZ = Value
                 mTxt(eAdrFields.fAz).Caption = mCaptionAZ
                 AddHotkey(mCaptionAZ)
@@ -1716,7 +1724,7 @@ Public Class wsAdresse
     End Property
 
 
-    Private Sub mRS_RecordChange(ByVal SatzNr As Integer)
+    Private Sub mRS_RecordChange(ByVal SatzNr As Integer) Handles mRS.RecordChange
         ' A change that comes from this control's own SaveAdress is ignored, as is any record
         ' other than the one shown. Passing False keeps locked (ReadOnly) name fields as the user
         ' left them.
@@ -1858,6 +1866,9 @@ ErrorHandler:
             Case 6
                 WSMsgBox(Err.Description & vbCr & vbCr & "Eine Reorganisation der Adress-Datenbank behebt dieses Problem!", "Adress-Datenbank", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
                 Resume Next
+            Case Else
+                WSMsgBox(Err.Description, "Adress-Datenbank", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
+                mSearching = False
         End Select
     End Sub
     ''' <summary>
@@ -2125,7 +2136,7 @@ ErrorHandler:
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub txtVorname_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtZusatz.Leave
+    Private Sub txtVorname_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtNachname.Leave, txtVorname.Leave, txtZusatz.Leave, txtStrasse.Leave, txtPLZ.Leave, txtAz.Leave, txtHausNr.Leave, txtLand.Leave, txtOrt.Leave
         CType(sender, Editfield).Caption = mDummyCaption
 
         If sender Is mTxt(eAdrFields.fPLZ) Then
@@ -2152,7 +2163,7 @@ ErrorHandler:
             End If
         End With
         ' This flag is sticky. It turns True the first time any field is left with text different
-        ' from its text on Enter, and nothing in this control sets it back to False.
+        ' from its text on Enter, and only assigning a new Record sets it back to False.
         If mAdrAenderung = False Then mAdrAenderung = mTresor <> CType(sender, Editfield).Text
     End Sub
 
