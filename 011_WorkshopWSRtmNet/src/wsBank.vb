@@ -39,9 +39,8 @@ Public Class wsBank
     <Browsable(False)>
     Public Property Bankverbindung As Bankverbindung
         Get
-            ' A new object is built from the fields only while mBank is Nothing. After Bank has
-            ' been read or set, the stored object is returned, and it may be Nothing.
-            If mBank Is Nothing Then mBankverbindung = New Bankverbindung(IBAN, BIC, Bank)
+            ' A new object is built from the current fields on every read and stored.
+            mBankverbindung = New Bankverbindung(IBAN, BIC, Bank)
             Bankverbindung = mBankverbindung
         End Get
 
@@ -131,7 +130,7 @@ Public Class wsBank
         MyBase.New()
         InitializeComponent()
         mTitleWidth = TitelWidth
-        mBankverbindung = Bankverbindung
+        Me.Bankverbindung = Bankverbindung
     End Sub
 
     Public Sub New(TitelWidth As Integer)
@@ -151,6 +150,8 @@ Public Class wsBank
                 clsRtm.WSSetFocus(txtIBAN)
             Case bvIndex.fldBIC
                 clsRtm.WSSetFocus(txtBic)
+            Case bvIndex.fldBank
+                clsRtm.WSSetFocus(txtBank)
         End Select
     End Sub
 
@@ -224,7 +225,7 @@ Public Class wsBank
     End Sub
 
     Private Sub wsBank_DisposeWS(sender As Object, ByRef Cancel As Boolean) Handles Me.DisposeWS
-        Bankverbindung?.Dispose()
+        mBankverbindung?.Dispose()
         Bankverbindung = Nothing
     End Sub
 
