@@ -46,7 +46,7 @@ Public Class wsCalendar
     ''' Set when a count changes during a raised event, so the repaint happens after the event.
     ''' </summary>
     Private mChangings As Boolean
-    ReadOnly mDarkShadow As System.Drawing.Color
+    Private mDarkShadow As System.Drawing.Color
     Private mDatum As String
     Private mDayAlign As Integer
     Private mDayCount As Integer
@@ -55,7 +55,7 @@ Public Class wsCalendar
     Private mGridLines As Boolean = True
     ReadOnly mHeaderBackColor As Integer
     ReadOnly mHeaderForeColor As Integer
-    ReadOnly mHighLight As System.Drawing.Color
+    Private mHighLight As System.Drawing.Color
     Private mInEvent As Boolean
     Private mJahr As Integer
     Private mLeftMargin As Integer
@@ -132,8 +132,8 @@ Public Class wsCalendar
             ' construction.
             .SelectedIndex = i - 1
         End With
-        ' mWhiteBack is True at this point, so the window colours are always chosen. These
-        ' fields are ReadOnly and cannot be changed later.
+        ' mWhiteBack is True at this point, so the window colours are chosen here. The
+        ' WhiteBack setter chooses them again later.
         If mWhiteBack = True Then
             BackColor = System.Drawing.SystemColors.Window
             mHighLight = System.Drawing.SystemColors.ControlDark
@@ -379,12 +379,12 @@ Public Class wsCalendar
             End With
 
             ' Columns 0 to 5 use the normal colour and column 6 is red, the same column
-            ' RefreshMonthData marks as Sunday. The label names follow the system's first day
-            ' of week, so they line up with that column only when the week starts on Monday.
+            ' RefreshMonthData marks as Sunday. The label names are counted from Monday, so
+            ' they line up with the grid columns.
             For idx = 0 To 5
-                .DrawLabel(idx, WeekdayName(idx + 1, True, FirstDayOfWeek.System), .mCOLOR_NORMAL_FORE, False)
+                .DrawLabel(idx, WeekdayName(idx + 1, True, FirstDayOfWeek.Monday), .mCOLOR_NORMAL_FORE, False)
             Next idx
-            .DrawLabel(6, WeekdayName(7, True, FirstDayOfWeek.System), Color.Red, False)
+            .DrawLabel(6, WeekdayName(7, True, FirstDayOfWeek.Monday), Color.Red, False)
             .mTopMargin = iSaveTopMargin
         End With
     End Sub
@@ -751,18 +751,20 @@ Public Class wsCalendar
         If Len(wsDatum) = 8 Then
             With Me
                 Dim wsTag As Integer
-                ' CToD writes the new month and year straight into the fields. The ShownYear
-                ' raised by the year combo therefore sees no change and raises no YearChanged.
-                ' The month setter has no such check and rebuilds the month whenever the month
-                ' index actually changes.
-                clsCommon.CToD(wsDatum, wsTag, .mActiveMonth, .mActiveYear)
-                If .mActiveYear < VONJAHR Or .mActiveYear > BISJAHR Then
+                Dim wsMonat As Integer
+                Dim wsJahr As Integer
+                ' CToD writes into locals, so the fields change only through the combos. The
+                ' ShownYear raised by the year combo raises YearChanged when the year differs,
+                ' and the month setter rebuilds the month whenever the month index actually
+                ' changes.
+                clsCommon.CToD(wsDatum, wsTag, wsMonat, wsJahr)
+                If wsJahr < VONJAHR Or wsJahr > BISJAHR Then
                 Else
                     ' The combos are moved before ShownDay so that mStartPosMonth and
                     ' mDayCount belong to the new month when the day is applied. A day outside
                     ' 1..mDayCount is ignored there.
-                    .cboYear.SelectedIndex = (.mActiveYear - VONJAHR)
-                    .cboMonth.SelectedIndex = (.mActiveMonth - 1)
+                    .cboYear.SelectedIndex = (wsJahr - VONJAHR)
+                    .cboMonth.SelectedIndex = (wsMonat - 1)
                     ' erst WENN alle values=OK
                     .ShownDay = wsTag
                 End If
@@ -819,10 +821,14 @@ Public Class wsCalendar
     End Function
 
     Private Sub wsCalendar_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Leave
-        ' mVisible is set only in Load, so once focus leaves the control, StartChecking starts
-        ' no further scans.
+        ' Scans pause while focus is outside the control; Enter resumes them.
         Me.mVisible = False
         Me.StopChecking()
+    End Sub
+
+    Private Sub wsCalendar_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Enter
+        Me.mVisible = True
+        Me.StartChecking()
     End Sub
 
     ''' <summary>
@@ -894,11 +900,13 @@ Public Class wsCalendar
 
     ''' <summary>
     ''' The Graphics is dropped so the repaint triggered from Resize creates a new one.
-    ''' mBoldFont was made in Load and is not rebuilt here.
+    ''' mBoldFont is rebuilt from the new font.
     ''' </summary>
     Private Sub wsCalendar_FontChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.FontChanged
         If Not (Me.mGraphics Is Nothing) Then Me.mGraphics.Dispose()
         Me.mGraphics = Nothing
+        If Not (Me.mBoldFont Is Nothing) Then Me.mBoldFont.Dispose()
+        Me.mBoldFont = New Font(Me.Font, FontStyle.Bold)
         Me.cboMonth.Font = Me.Font
         Me.wsCalendar_Resize(sender, e)
     End Sub
@@ -908,7 +916,8 @@ Public Class wsCalendar
     End Sub
 
     ''' <summary>
-    ''' Key is the full keyData including modifier bits, so the cases match plain keys only.
+    ''' Key is the full keyData including modifier bits, so each case lists the combinations it
+    ''' handles.
     ''' mActiveDay moves in its encoded form, and when a month boundary is crossed, CalcDate
     ''' recomputes the offsets for the new month.
     ''' </summary>
@@ -932,16 +941,16 @@ Public Class wsCalendar
                             idx = .mDayCount - .mActiveDay + .mStartPosMonth
                             If .mActiveMonth = 12 Then
                                 .mActiveMonth = 1
+                                If .mActiveYear < BISJAHR Then
+                                    .ShownYear = .mActiveYear + 1
+                                Else
+                                    .ShownYear = VONJAHR
+                                End If
+                                .cboYear.SelectedIndex = .mActiveYear - VONJAHR
                                 ' Setting SelectedIndex runs ShownMonth through
                                 ' SelectedIndexChanged right here. The day computed after
                                 ' CalcDate below replaces whatever day that setter left.
                                 .cboMonth.SelectedIndex = .mActiveMonth - 1
-                                If .mActiveYear < BISJAHR Then
-                                    .mActiveYear += 1
-                                Else
-                                    .mActiveYear = VONJAHR
-                                End If
-                                .cboYear.SelectedIndex = .mActiveYear - VONJAHR
                             Else
                                 .mActiveMonth = .mActiveMonth + 1
                                 .cboMonth.SelectedIndex = .mActiveMonth - 1
@@ -965,15 +974,15 @@ Public Class wsCalendar
                                 .cboMonth.SelectedIndex = .mActiveMonth - 1
                             Else
                                 .mActiveMonth = 12
-                                .cboMonth.SelectedIndex = .mActiveMonth - 1
                                 If .mActiveYear > VONJAHR Then
-                                    .mActiveYear -= 1
+                                    .ShownYear = .mActiveYear - 1
                                 Else
                                     ' From January of VONJAHR the year stays at VONJAHR, while
                                     ' Left and PageUp wrap to BISJAHR.
                                     .mActiveYear = VONJAHR
                                 End If
                                 .cboYear.SelectedIndex = .mActiveYear - VONJAHR
+                                .cboMonth.SelectedIndex = .mActiveMonth - 1
                             End If
                             .CalcDate()
                             .mActiveDay = .mDayCount - 7 + idx + .mStartPosMonth
@@ -991,13 +1000,13 @@ Public Class wsCalendar
                                 .cboMonth.SelectedIndex = .mActiveMonth - 1
                             Else
                                 .mActiveMonth = 1
-                                .cboMonth.SelectedIndex = .mActiveMonth - 1
                                 If .mActiveYear < BISJAHR Then
-                                    .mActiveYear += 1
+                                    .ShownYear = .mActiveYear + 1
                                 Else
-                                    .mActiveYear = VONJAHR
+                                    .ShownYear = VONJAHR
                                 End If
                                 .cboYear.SelectedIndex = .mActiveYear - VONJAHR
+                                .cboMonth.SelectedIndex = .mActiveMonth - 1
                             End If
                             .CalcDate()
                             .mActiveDay = .mStartPosMonth + 1
@@ -1012,13 +1021,13 @@ Public Class wsCalendar
                         Else
                             If .mActiveMonth = 1 Then
                                 .mActiveMonth = 12
-                                .cboMonth.SelectedIndex = .mActiveMonth - 1
                                 If .mActiveYear > VONJAHR Then
-                                    .mActiveYear -= 1
+                                    .ShownYear = .mActiveYear - 1
                                 Else
-                                    .mActiveYear = BISJAHR
+                                    .ShownYear = BISJAHR
                                 End If
                                 .cboYear.SelectedIndex = .mActiveYear - VONJAHR
+                                .cboMonth.SelectedIndex = .mActiveMonth - 1
                             Else
                                 .mActiveMonth -= 1
                                 .cboMonth.SelectedIndex = .mActiveMonth - 1
@@ -1027,46 +1036,46 @@ Public Class wsCalendar
                             .mActiveDay = .mStartPosMonth + .mDayCount
                         End If
                     End If
-                Case Is = Keys.Home  ' Key 36
-                    If Key <> Keys.Shift Then
+                Case Is = Keys.Home, Is = (Keys.Home Or Keys.Control), Is = (Keys.Home Or Keys.Shift)  ' Key 36
+                    If Key = Keys.Home Then
                         bHandled = True
                         .mActiveDay = .mStartPosMonth + 1
-                    ElseIf Key = Keys.Control Then
+                    ElseIf Key = (Keys.Home Or Keys.Control) Then
                         ' control:jeweils Januar+Tag1
                         bHandled = True
                         .mActiveMonth = 1
                         .mActiveDay = .mStartPosMonth + 1
                         .cboMonth.SelectedIndex = .mActiveMonth - 1
-                    ElseIf Key = Keys.Shift Then
+                    ElseIf Key = (Keys.Home Or Keys.Shift) Then
                         ' Heute
                         bHandled = True
                         .mActiveMonth = clsRtm.IntVal(Mid(clsCommon.DA8, 4, 2))
                         .cboMonth.SelectedIndex = .mActiveMonth - 1
                         .mActiveDay = .mStartPosMonth + clsRtm.IntVal(Strings.Left(clsCommon.DA8, 2))
                     End If
-                Case Is = Keys.End  ' Key 35
-                    If Key = Keys.Shift Then
+                Case Is = Keys.End, Is = (Keys.End Or Keys.Control)  ' Key 35
+                    If Key = Keys.End Then
                         ' Letzter Tag im Monat
                         bHandled = True
                         .mActiveDay = .mDayCount + .mStartPosMonth
-                    ElseIf Key = Keys.Control Then
+                    ElseIf Key = (Keys.End Or Keys.Control) Then
                         ' control:jeweils Dezember+Tag31
                         bHandled = True
                         .mActiveMonth = 12
                         .cboMonth.SelectedIndex = .mActiveMonth - 1
                         .mActiveDay = .mDayCount + .mStartPosMonth
                     End If
-                Case Is = Keys.PageDown ' Next, Key 34
+                Case Is = Keys.PageDown, Is = (Keys.PageDown Or Keys.Control) ' Next, Key 34
                     ' The day number is kept across the month or year change and clamped
                     ' below. Example: day 31 moving into a 30-day month becomes 30.
                     idx = .mActiveDay - .mStartPosMonth
-                    If Key = Keys.Control Then
+                    If Key = (Keys.PageDown Or Keys.Control) Then
                         bHandled = True
                         ' Control: Next Year
                         If .mActiveYear < BISJAHR Then
-                            .mActiveYear += 1
+                            .ShownYear = .mActiveYear + 1
                         Else
-                            .mActiveYear = VONJAHR
+                            .ShownYear = VONJAHR
                         End If
                         .cboYear.SelectedIndex = .mActiveYear - VONJAHR
                     ElseIf Key = Keys.Shift Then
@@ -1079,9 +1088,9 @@ Public Class wsCalendar
                         Else
                             .mActiveMonth = 1
                             If .mActiveYear < BISJAHR Then
-                                .mActiveYear += 1
+                                .ShownYear = .mActiveYear + 1
                             Else
-                                .mActiveYear = VONJAHR
+                                .ShownYear = VONJAHR
                             End If
                             .cboYear.SelectedIndex = .mActiveYear - VONJAHR
                         End If
@@ -1095,15 +1104,15 @@ Public Class wsCalendar
                         End If
                         .cboMonth.SelectedIndex = .mActiveMonth - 1
                     End If
-                Case Is = Keys.PageUp  ' Key 33
+                Case Is = Keys.PageUp, Is = (Keys.PageUp Or Keys.Control)  ' Key 33
                     idx = .mActiveDay - .mStartPosMonth
-                    If Key = Keys.Control Then
+                    If Key = (Keys.PageUp Or Keys.Control) Then
                         bHandled = True
                         ' Control: Previous Year
                         If .mActiveYear > VONJAHR Then
-                            .mActiveYear -= 1
+                            .ShownYear = .mActiveYear - 1
                         Else
-                            .mActiveYear = BISJAHR
+                            .ShownYear = BISJAHR
                         End If
                         .cboYear.SelectedIndex = .mActiveYear - VONJAHR
                     ElseIf Key = Keys.Shift Then
@@ -1116,9 +1125,9 @@ Public Class wsCalendar
                         Else
                             .mActiveMonth = 12
                             If .mActiveYear > VONJAHR Then
-                                .mActiveYear -= 1
+                                .ShownYear = .mActiveYear - 1
                             Else
-                                .mActiveYear = BISJAHR
+                                .ShownYear = BISJAHR
                             End If
                             .cboYear.SelectedIndex = .mActiveYear - VONJAHR
                         End If
@@ -1249,9 +1258,9 @@ Public Class wsCalendar
                                         sTitle = sTitle & CStr(iCount) & " Termine"
                                     ElseIf Len(sTitle) = 0 Then
                                         ' Days with no holiday and no appointment show the
-                                        ' weekday name, taken from the system's first day of
-                                        ' week, as in the header.
-                                        sTitle = WeekdayName(iCol + 1, False, FirstDayOfWeek.System)
+                                        ' weekday name, counted from Monday as in the
+                                        ' header.
+                                        sTitle = WeekdayName(iCol + 1, False, FirstDayOfWeek.Monday)
                                     End If
                                 End If
                             End If
@@ -1401,10 +1410,9 @@ Public Class wsCalendar
                 Me.mMonat = 12
             End If
             If Me.mMonat <> Me.mActiveMonth Then
-                Me.ShownMonth = Me.mMonat
-                ' ShownMonth does not move cboMonth, so the index is synced here. That change
-                ' raises SelectedIndexChanged and runs ShownMonth once more with the same
-                ' month.
+                Me.mActiveMonth = Me.mMonat
+                ' Moving cboMonth raises SelectedIndexChanged, which runs ShownMonth once for
+                ' the new month.
                 Me.cboMonth.SelectedIndex = Me.mActiveMonth - 1
             End If
         End Set
@@ -1570,8 +1578,17 @@ Public Class wsCalendar
         End Get
         Set(ByVal Value As Boolean)
             Me.mWhiteBack = Value
-            ' Only triggers a repaint; mHighLight and mDarkShadow are ReadOnly and keep the
-            ' colours chosen in the constructor.
+            ' The colours are chosen the same way as in the constructor, then the control is
+            ' repainted.
+            If Me.mWhiteBack = True Then
+                Me.BackColor = System.Drawing.SystemColors.Window
+                Me.mHighLight = System.Drawing.SystemColors.ControlDark
+                Me.mDarkShadow = System.Drawing.SystemColors.ControlDarkDark
+            Else
+                Me.BackColor = System.Drawing.SystemColors.ButtonFace
+                Me.mHighLight = System.Drawing.SystemColors.ButtonHighlight
+                Me.mDarkShadow = System.Drawing.SystemColors.ButtonShadow
+            End If
             Me.Invalidate()
         End Set
     End Property
