@@ -41,7 +41,7 @@ Public Class wsFlowLayoutPanel : Inherits FlowLayoutPanel
         ' Überhang (UR) durch Division auf Padding verteilen
         LR = CType(Math.Floor((Me.Width - PanelWidthAllControls) / 2), System.Int32)
 
-        Rows = Math.Round(Me.Controls.Count / Columns, 0, MidpointRounding.AwayFromZero)
+        Rows = CType(Math.Ceiling(Me.Controls.Count / Columns), System.Int32)
         PanelHeightAllControls = CType(Math.Floor(Rows * maxControlHeight), System.Int32)
         ' LR and TB become negative when the content is wider or taller than the panel.
         TB = CType(Math.Floor((Me.Height - PanelHeightAllControls) / 2), System.Int32)
