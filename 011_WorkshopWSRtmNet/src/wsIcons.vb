@@ -17,6 +17,7 @@ Public Class wsIcons
 	Const IDEPFAD As String = "\\devserver.example\ws_programmierer\Ressourcen\GVWinNet\Designs"
 
 	Private Shared IconsEingelesen As Boolean
+	Private Shared tried As Boolean
 	Private Shared mAllIcons As List(Of Drawing.Icon)
 
 	Public Shared Event DesignChanged()
@@ -24,14 +25,12 @@ Public Class wsIcons
 	Public Overloads Shared ReadOnly Property AllIcons As List(Of Drawing.Icon)
 		Get
 			Dim dllname As String, dllpath As String, reg As String
-			' tried is Static, so it keeps its value across calls. ReInit cannot reset it, so
-			' once the prompt has been shown, no further load is attempted in this process,
-			' even after ReInit.
-			Static tried As Boolean
+			' tried is a shared field, so it keeps its value across calls. Once the prompt has
+			' been shown, no further load is attempted until ReInit resets it.
 			Dim Fehlerschutz As Boolean
 			Dim i As Integer
 			If USES_ICONS Then
-				' Loading happens at most once. After a success or after the prompt, later
+				' Loading happens at most once until ReInit. After a success or after the prompt, later
 				' reads return the cached list, which stays Nothing if loading failed.
 				If Not (IconsEingelesen Or tried) Then
 					' The default location is the Designs subfolder of the program folder if
@@ -144,7 +143,11 @@ Public Class wsIcons
 			' Only positive pixel sizes are enforced. The bitmap is scaled to size x size, so
 			' a non-square source is stretched. Values of zero or below keep the size
 			' GetBestFitIcon returned.
-			If size > 0 AndAlso ret.Width <> size Then ret = ResizeBitmap(ret, size)
+			If size > 0 AndAlso ret.Width <> size Then
+				Dim resized As Bitmap = ResizeBitmap(ret, size)
+				ret.Dispose()
+				ret = resized
+			End If
 			Return ret
 		Catch ex As Exception
 			Return Nothing
@@ -217,6 +220,7 @@ Public Class wsIcons
 	''' </summary>
 	Public Shared Sub ReInit()
 		IconsEingelesen = False
+		tried = False
 		mAllIcons = Nothing
 		RaiseEvent DesignChanged()
 	End Sub
