@@ -141,7 +141,7 @@ Public Property IsRTF() As Boolean
       CreateToolbarItem(wsToolbar.eItemStyle.tbrDefault, eButtons.ebSuchen, wsIcons.eIcons.SUCHEN, "Suchen im Text")
       If (m_Options And Declarations.eBigEdit.ReadOnly) = 0 Then
          CreateToolbarItem(wsToolbar.eItemStyle.tbrDefault, eButtons.ebSpell, wsIcons.eIcons.RECHTSCHREIBPRUEFUNG, "Rechtschreibprüfung starten")
-         Using MySpell As wsSpelling = New wsSpelling()
+         Dim MySpell As wsSpelling = New wsSpelling()
             If (MySpell.Init(Me.ItemsCount(), mTextfeld, Value)) Then
                mAddInCount = mAddInCount + 1
                ReDim Preserve mAddIns(mAddInCount)
@@ -150,8 +150,9 @@ Public Property IsRTF() As Boolean
                ' This is read after Init, so it is the index of the last item on the toolbar at
                ' this point.
                mAddInButtonIndex(mAddInCount) = ItemsCount() - 1
+            Else
+               MySpell.Dispose()
             End If
-         End Using
       End If
       If IsRTF = False Then
          If (m_Options And Declarations.eBigEdit.FixedFont) = 0 Then
@@ -272,11 +273,12 @@ Private Sub wsRTFToolbar_ItemClicked(ByVal ItemIndex As Integer, ByVal ID As Int
             Select Case ID
             Case eButtons.ebAusschneiden
                ' Clipboard.SetText rejects an empty string, so with nothing selected it fails.
-               ' Resume Next still lets the selection be cleared.
+               ' The selection is cleared only when the text reached the clipboard.
                On Error Resume Next
                Clipboard.Clear()
+               Err.Clear()
                Clipboard.SetText(.SelectedRtf, TextDataFormat.Rtf)
-               .SelectedRtf = Nothing
+               If Err.Number = 0 Then .SelectedRtf = Nothing
                On Error GoTo 0
 
             Case eButtons.ebKopieren
@@ -343,7 +345,7 @@ Private Sub wsRTFToolbar_ItemClicked(ByVal ItemIndex As Integer, ByVal ID As Int
                End If
             Case eButtons.ebKleinerRTF
                If .SelectionFont Is Nothing = False Then
-                  If .SelectionFont.Size > 0 Then
+                  If .SelectionFont.SizeInPoints > 1 Then
                      .SelectionFont = New Font(.SelectionFont.FontFamily, .SelectionFont.SizeInPoints - 1, .SelectionFont.Style)
                      mTextfeld.StatusbarText = .SelectionFont.Name & " " & .SelectionFont.SizeInPoints & "pt"
                   End If
@@ -432,7 +434,7 @@ Public Property Referenz() As iBigeditAddin
       Dim lIcon As wsIcons.eIcons
       If Value Is Nothing Then
          If mReferenz Is Nothing = False Then
-            For nCounter = 1 To lAddInCount
+            For nCounter = 1 To mAddInCount
                mAddIns(nCounter).DisposeAddIn(mAddInButtonIndex(nCounter))
                mAddIns(nCounter) = Nothing
             Next
