@@ -279,9 +279,9 @@ Public Class wsTabControl
             .panContent.BackColor = StepBackColor
             If ShowBorder Then
                 .panContentBorder.BackColor = StepBorderColor
-                .Visible = True
+                .panContentBorder.Visible = True
             Else
-                .Visible = False
+                .panContentBorder.Visible = False
             End If
         End With
     End Sub
