@@ -28,7 +28,7 @@ Partial Public Class wsTreeView
     End Sub
 
     Public Sub SelectNode(ByVal Index As Integer)
-        If (Index > 0 AndAlso Index <= tView.Nodes.Count) Then
+        If (Index >= 0 AndAlso Index < tView.Nodes.Count) Then
             tView.SelectedNode = tView.Nodes(Index)
         End If
     End Sub
@@ -198,6 +198,7 @@ Partial Public Class wsTreeView
         End Get
         Set(ByVal value As Boolean)
             mFullRowSelect = value
+            tView.FullRowSelect = mFullRowSelect
         End Set
     End Property
     Private mFullRowSelect As Boolean
