@@ -534,7 +534,7 @@ Public Class wsDR
             If mVonBis Then
                 ' Here mDRNr carries the two-digit year at its end. Stripping it lets the range
                 ' checks compare bare numbers.
-                mDRNr = Strings.Left(mDRNr, Len(mDRNr) - 2)
+                If Len(mDRNr) >= 2 Then mDRNr = Strings.Left(mDRNr, Len(mDRNr) - 2)
 
                 mBisDRNr = txtBisDR.Text
                 ' An empty or zero to-number means a range of one file.
@@ -817,7 +817,7 @@ ErrMsg:
     ''' it.
     ''' </summary>
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
-        Return ProcessKeys(msg, keyData)
+        Return ProcessKeys(msg, keyData) OrElse MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
     Private Sub wsDR_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -923,8 +923,11 @@ ErrMsg:
 
         If bInEvent = False Then
             bInEvent = True
-            FTasten(FKeyNumber)
-            bInEvent = False
+            Try
+                FTasten(FKeyNumber)
+            Finally
+                bInEvent = False
+            End Try
         End If
 
     End Sub
