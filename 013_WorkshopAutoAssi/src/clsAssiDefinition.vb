@@ -398,6 +398,7 @@ Public Class clsAssiDefinition
         'Tabelle AssiButtons lesen
         Const cStmt As String = "SELECT * FROM AssiButtons WHERE AssiID={0} ORDER BY Reihenfolge;"
         Dim SQLStmt As String = String.Format(cStmt, mAssiID)
+        cDBR.Dispose()
 
         cDBR = WSAllgemeinCode.OpenWorkshopMDB(SQLStmt, Nothing, Nothing, Nothing, False, mRCount)
         If cDBR IsNot Nothing AndAlso mRCount > 0 Then
@@ -407,6 +408,7 @@ Public Class clsAssiDefinition
             ' handles that row before Read moves on, and the loop ends when Read returns False.
             Do
               If mCommands Is Nothing Then mCommands = New List(Of AssCommands)
+              cCommands = New AssCommands
               If Not IsDBNull(.Item("ClickID")) Then cCommands.ClickID = IntVal(.Item("ClickID"))
               If Not IsDBNull(.Item("Caption")) Then cCommands.Caption = .Item("Caption")
               If Not IsDBNull(.Item("Tooltip")) Then cCommands.Tooltip = .Item("Tooltip")
