@@ -241,6 +241,7 @@ Public Class clsAssiSteps
         If Not IsDBNull(.Item("MainTitleBackcolor")) Then mVal = .Item("MainTitleBackcolor").ToString
         ' A colour is only set for a value greater than 0. Otherwise it stays Color.Empty.
         If Len(mVal) > 0 AndAlso IntVal(mVal) > 0 Then mMainTitleBackcolor = WSAllgemeinCode.ZahlZuFarbe(IntVal(mVal))
+        mVal = String.Empty
         If Not IsDBNull(.Item("MainTitleForeColor")) Then mVal = .Item("MainTitleForecolor").ToString
         If Len(mVal) > 0 AndAlso IntVal(mVal) > 0 Then mMainTitleForeColor = WSAllgemeinCode.ZahlZuFarbe(IntVal(mVal))
       End With
@@ -264,9 +265,10 @@ Public Class clsAssiSteps
           End If
         End With
       End If
-      cDBR.Dispose() : cDBR = Nothing
+      If cDBR IsNot Nothing Then cDBR.Dispose() : cDBR = Nothing
 
     End If
+    If cDBR IsNot Nothing Then cDBR.Dispose() : cDBR = Nothing
 
   End Sub
 End Class
