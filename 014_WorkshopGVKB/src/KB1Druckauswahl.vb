@@ -18,6 +18,7 @@ Public Class KB1DruckAuswahl : Inherits WSRtmNet.WSClass
   ''' them.
   ''' </summary>
   Private mVonKBNr, mBisKBNr As String
+  Private mMaxKBNr As String
   Private mDuplex As Boolean
   Private mPreview As Boolean
   ''' <summary>
@@ -67,6 +68,7 @@ Public Class KB1DruckAuswahl : Inherits WSRtmNet.WSClass
     Using KB1 As New clsKB1
       'Nummer der letzten Buchung ermitteln
       mBisKBNr = KB1.Count.ToString()
+      mMaxKBNr = mBisKBNr
     End Using
 
     Me.Assi = New frmWSAssistent
@@ -144,7 +146,7 @@ Public Class KB1DruckAuswahl : Inherits WSRtmNet.WSClass
             Msg = "Von-KB-Nr. darf nicht höher als Bis-Kb-Nr. sein"
             ErrObjNr = eAssCtrls.ctVonKB
             Exit Sub
-          ElseIf lngBisSeiteNr > IntVal(mBisKBNr) Then
+          ElseIf lngBisSeiteNr > IntVal(mMaxKBNr) Then
             Cancel = True
             Msg = "Bis-KB-Nr. darf nicht höher als die Anzahl der Buchungen sein"
             ErrObjNr = eAssCtrls.ctBisKB
@@ -169,7 +171,7 @@ Public Class KB1DruckAuswahl : Inherits WSRtmNet.WSClass
           End With
           'Kassenbuchnummern
           mVonKBNr = .Data(eAssCtrls.ctVonKB).Result
-          ' This also replaces the upper bound that Assi_AssValidate compares against.
+          ' The upper bound that Assi_AssValidate compares against is kept separately.
           mBisKBNr = .Data(eAssCtrls.ctBisKB).Result
       End Select
     End With
@@ -187,6 +189,7 @@ Public Class KB1DruckAuswahl : Inherits WSRtmNet.WSClass
     RegSchreiben(HKeys.HKEY_CURRENT_USER, "KB1", "SplitterDistance", mSplitterDistance)
 
     mPreview = False
+    mDrucker?.Dispose()
     mDrucker = New Druck(Assi, "Ausdruck KB-1", mAnzahlDrucke,
                          mPreview, mDruckername, mSchacht)
     With mDrucker
@@ -222,6 +225,7 @@ Public Class KB1DruckAuswahl : Inherits WSRtmNet.WSClass
           Assi.CreateTempResults()
           Assi_AssSaveResults(eAssCtrls.assPageEinstellungen)
 
+          mDrucker?.Dispose()
           mDrucker = New Druck(Assi, "Ausdruck KB-1", mAnzahlDrucke,
                                mPreview, mDruckername, mSchacht)
           With mDrucker
