@@ -92,8 +92,8 @@ Public Class KB2Druckauswahl : Inherits WSRtmNet.WSClass
 
       ' The triple-print checkbox only exists in the IDE, so outside it this stays False.
       mDreifachdruck = WSStart.IstIde 'bei Ausdruck Gekürzte Fassung
-      ' CInt(True) is -1, so an active second copy gives 1 - (-1) = 2 copies, otherwise 1.
-      mAnzahlDrucke = 1 - CInt(Schalter.KB2Zweitschrift) 'Hinweis auf 2fach-Kassenbuch
+      ' CInt(True) is -1, so an active second copy asks for at least 1 - (-1) = 2 copies.
+      mAnzahlDrucke = Math.Max(mAnzahlDrucke, 1 - CInt(Schalter.KB2Zweitschrift)) 'Hinweis auf 2fach-Kassenbuch
       If mAnzahlDrucke < 1 Then mAnzahlDrucke = 1
 
       mPreview = WSStart.IstIde
@@ -292,7 +292,9 @@ Public Class KB2Druckauswahl : Inherits WSRtmNet.WSClass
         ' Assi_AssReady.
         mPreview = True
         Assi.CreateTempResults()
-        Assi_AssValidate(eAssCtrls.assPageEinstellungen, False, Nothing, 0)
+        Dim Cancel As Boolean
+        Assi_AssValidate(eAssCtrls.assPageEinstellungen, Cancel, Nothing, 0)
+        If Cancel Then mPreview = False : Exit Sub
         Assi_AssSaveResults(eAssCtrls.assPageEinstellungen)
 
         Kassenbuch.KB2Druck(mDruckername, mSchacht, mAnzahlDrucke, mPreview, mDuplex,
