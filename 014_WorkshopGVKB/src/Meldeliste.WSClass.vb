@@ -55,7 +55,7 @@ Public Class clsMeldelisteMwSt
     ''' carry-over page break.
     ''' </summary>
     Private Const MAXDATEN As Integer = 41
-    Private Const MAXDATENVORSTEUER As Integer = 75
+    Private Const MAXDATENVORSTEUER As Integer = 65
 
     ''' <summary>
     ''' Settings are stored per user under PROG_ID and the caption. Changing FRMCAPTION moves
@@ -307,6 +307,7 @@ Public Class clsMeldelisteMwSt
         End If
         clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Versand", CInt(mVersand))
         clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Signieren", mSignieren)
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Kopie", mKopieDrucken)
 
         mPreview = False
         PrintList()
@@ -403,12 +404,16 @@ Public Class clsMeldelisteMwSt
             WSStart.ChangeMouse(True)
             ' Me is passed as the iRecordChecker. See Okay for the month test applied to each
             ' record.
+            mRecSetUmsatzsteuer?.Dispose()
             mRecSetUmsatzsteuer = GVDaten.DBs.DBs.Umsatzsteuer.Records.GetRange(1, mStart, mEnde, Me)
 
             If mRecSetUmsatzsteuer IsNot Nothing Then
                 FindData = mRecSetUmsatzsteuer.Count = 0
             End If
-            If Not FindData Then mRecSetVorsteuer = GVDaten.DBs.DBs.Vorsteuer.Records.GetRange(1, mStart, mEnde, Me)
+            If Not FindData Then
+                mRecSetVorsteuer?.Dispose()
+                mRecSetVorsteuer = GVDaten.DBs.DBs.Vorsteuer.Records.GetRange(1, mStart, mEnde, Me)
+            End If
             WSStart.ChangeMouse(False)
             If FindData Then
                 mBlanko = True
@@ -451,7 +456,7 @@ Public Class clsMeldelisteMwSt
             pAnzahl = 65
             For pZahl = 1 To pAnzahl
                 Zeile += 1
-                mDrucker.LinieMM(Zeile, mSpalten(0), Zeile, mSpalten(mRechterRand), 10)
+                mDrucker.LinieMM(Zeile, mSpalten(0), Zeile, mSpalten(7), 10)
                 Zeile += ZAB
             Next
         Else
@@ -461,8 +466,8 @@ Public Class clsMeldelisteMwSt
                 With mRecSetVorsteuer
                     pAnzahl = .Count
                     For pZahl = 1 To pAnzahl
-                        ' Paging works as in DoTheLoop, but with MAXDATENVORSTEUER = 75 rows
-                        ' per portrait page, so record 76 starts page 2.
+                        ' Paging works as in DoTheLoop, but with MAXDATENVORSTEUER = 65 rows
+                        ' per portrait page, so record 66 starts page 2.
                         pUmbruch = (pZahl Mod MAXDATENVORSTEUER) = 1 AndAlso pZahl > 1
                         If pUmbruch Then
                             mUebertrag = True
@@ -848,6 +853,7 @@ Public Class clsMeldelisteMwSt
                 .LinieMM(Zeile, mSpalten(0), Zeile, mSpalten(7), 10)
 
                 PrintVerticalLines(Zeile, 0, 0)
+                PrintVerticalLines(Zeile, 2, 7)
 
             End With
             Allgemein.CopyRightDruck(mDrucker, False, 0, Nothing, False, 13)
