@@ -361,6 +361,7 @@ Partial Public Class clsAbschluss
                                 Cancel = True
                                 Msg = "Abrechnungen müssen im gleichen Monat eines Jahres erfolgen"
                                 ErrObjNr = 1
+                                Exit Sub
                             End If
                         Else
                             Cancel = True
@@ -388,7 +389,7 @@ Partial Public Class clsAbschluss
                         End If
                         ' Page 3 checks the bank details only when private transfer was chosen on
                         ' page 2.
-                        If Len(.Data(3).Result) < 0 Then
+                        If Len(.Data(3).Result) = 0 Then
                             Cancel = True
                             Msg = "Sie müssen eine BLZ angeben"
                             ErrObjNr = 3
