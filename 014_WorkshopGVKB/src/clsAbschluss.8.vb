@@ -76,6 +76,7 @@ Partial Public Class clsAbschluss
             mSchlussDrucker = New Druck(OwnerObject, Nothing, mAnzahlDrucke, mPreview, mDevName, mSchacht)
             With mSchlussDrucker
                 lText = lDB.Item("ProtokollName").ToString
+                lDB.Close()
                 lDB = OpenWorkshopMDB("SELECT Overlay.ID, Overlay.Seite, Overlay.Zeile, Overlay.Spalte, Overlay.ProtokollID, Textbausteine.Textbaustein " &
                                        "FROM Textbausteine INNER JOIN Overlay ON Textbausteine.ID = Overlay.BausteinID " &
                                        "WHERE Overlay.ProtokollID = " & lID & "  ORDER BY Overlay.Seite;")
@@ -93,6 +94,8 @@ Partial Public Class clsAbschluss
                     lResult = PrintOverlay(mSchlussDrucker, lDB, Nothing, False, 0, Nothing, 0, False, False, Nothing, mAnzahlDrucke, lText, -1)
                     mDocFileSchlusszusammenstellung = .DocFile
                     mListe.Add(mDocFileSchlusszusammenstellung)
+                    lDB.Close()
+                    lDB = Nothing
                 End If
                 .Print(mPreview)
             End With
@@ -143,6 +146,10 @@ Partial Public Class clsAbschluss
                 mDrucker.Print(mPreview)
                 mDrucker = Nothing
             End If
+        End If
+        If Not lDB Is Nothing Then
+            lDB.Close()
+            lDB = Nothing
         End If
         Return lResult
     End Function
