@@ -151,10 +151,10 @@ Partial Public Class clsAbschluss
                     mJahresWert3 = Buffer2
                 End If
 
-                ' This band has no upper cap; everything above mMehrbetrag3 is taken at
+                ' This band has no upper cap; everything above mMehrbetrag2 is taken at
                 ' Prozentsatz4.
-                If Buffer - mMehrbetrag3 > 0 Then
-                    mJahresWert4 = Buffer - mMehrbetrag3
+                If Buffer - mMehrbetrag2 > 0 Then
+                    mJahresWert4 = Buffer - mMehrbetrag2
                     mWert4 = mJahresWert4 * mProzentsatz4 * 0.01
                     mVerguetung += mWert4
                 End If
@@ -170,7 +170,11 @@ Partial Public Class clsAbschluss
                 ' Splits the share by the ratio of fees to fees plus document charges. For
                 ' example, 300 fees and 100 charges put 75% on fees, and the charge part is the
                 ' remainder so both add up to the share.
-                mGebuehrenanteil = mVerguetung * (mGebuehren / (mGebuehren + mDokuPauschale))
+                If mGebuehren + mDokuPauschale <> 0 Then
+                    mGebuehrenanteil = mVerguetung * (mGebuehren / (mGebuehren + mDokuPauschale))
+                Else
+                    mGebuehrenanteil = mVerguetung
+                End If
                 WSRtmNet.clsRtm.Runden(WSRtmNet.clsCommon.Curr_Digits, mGebuehrenanteil)
                 mDokuAnteil = mVerguetung - mGebuehrenanteil
                 WSRtmNet.clsRtm.Runden(WSRtmNet.clsCommon.Curr_Digits, mDokuAnteil)
