@@ -112,6 +112,7 @@ Public Class clsCreateSEPA
 
                 mTestLauf = Testlauf
                 mNumberOfErrors = 0
+                clsRtm.WSErase(mFehlerhafte)
                 mBatchBooking = BatchBooking
                 mDatum = Datum
                 mUeberweisungen = Daten
@@ -603,6 +604,7 @@ Public Class clsCreateSEPA
                         End Select
 
                         .BtchBookg = CreateLastsschriften
+                        CreateLastsschriften = True
                     Else
                         .BtchBookg = False
                     End If
@@ -850,11 +852,11 @@ Public Class clsCreateSEPA
                         End If
 
                         .RmtInf.Item = Name
+                        CreateXMLSingleTransactionsLastschriften.Add(DrctDbtTxInf)
 
                     End If
 
                 End With
-                CreateXMLSingleTransactionsLastschriften.Add(DrctDbtTxInf)
             End If
         Next
     End Function
@@ -915,6 +917,7 @@ Public Class clsCreateSEPA
         Dim AddressZeilen As List(Of String) = Nothing
 
         CreateUeberweisungen = CheckDebitor(AddressZeilen)
+        If Not CreateUeberweisungen Then Return False
 
         If CreateUeberweisungen Then
 
@@ -994,8 +997,8 @@ Public Class clsCreateSEPA
 
 
                             ' Mismatches are listed only for DE IBANs. CreateUeberweisungen is
-                            ' reused as the per-entry flag, and the final result depends only on
-                            ' the error count.
+                            ' reused as the per-entry flag, and once the name check has passed the
+                            ' final result depends only on the error count.
                             If Not CreateUeberweisungen Then
                                 If Left(MessageID, 2) = "DE" Then
                                     mNumberOfErrors += 1
@@ -1013,7 +1016,7 @@ Public Class clsCreateSEPA
 
                             ' Vermerk1 and Vermerk2 are joined with a space and cut to 140
                             ' characters after normalising.
-                            Name2 = NormiereDTA(mUeberweisungen(i).Vermerk1 & " " & mUeberweisungen(i).Vermerk2, MAX140)
+                            Name2 = NormiereDTA(Trim(mUeberweisungen(i).Vermerk1 & " " & mUeberweisungen(i).Vermerk2), MAX140)
                             If Len(Name2) = 0 Then Name2 = "Az"
                             .RmtInf.Item = Name2
                         End With
