@@ -315,7 +315,7 @@ Public Class clsDauerauftrag
     ''' F5 on the bank name fills the bank fields from a third-party debtor. A single debtor is
     ''' taken directly, several are offered in a selection box, and with none nothing changes.
     ''' </summary>
-    Private Sub Assi_FKey(Page As Integer, Index As Integer, FKeyNumber As Integer)
+    Private Sub Assi_FKey(Page As Integer, Index As Integer, FKeyNumber As Integer) Handles Assi.AssFKey
         Dim objNr As Integer
         Dim s As String
         With Assi
@@ -361,7 +361,7 @@ Public Class clsDauerauftrag
         End With
     End Sub
 
-    Private Sub Assi_LoadPage(ByVal Page As Integer, ByVal Titel As String, ByVal Hilfe As String)
+    Private Sub Assi_LoadPage(ByVal Page As Integer, ByRef Titel As String, ByRef Hilfe As String) Handles Assi.AssLoadPage
         With Assi
             Select Case Page
                 Case ePages.assPageAllgDaten
@@ -501,7 +501,7 @@ Public Class clsDauerauftrag
                         .Typ = eEditfieldTypen.typWERT
                         .Caption = "&Betrag"
                         .MaxLength = 11
-                        .Enabled = mLocked
+                        .Enabled = Not mLocked
                         .Locked = mLocked
                         .TooltipText = "Höhe des Dauerauftrags"
                         .Decimals = 2
@@ -521,7 +521,7 @@ Public Class clsDauerauftrag
                         .Typ = eEditfieldTypen.typDATUM
                         .Caption = "E&rste Ausführung"
                         .MaxLength = 8
-                        .Enabled = mLocked
+                        .Enabled = Not mLocked
                         .Locked = mLocked
                         .TooltipText = "Datum der ersten Ausführung"
                         .Result = mErsteAusfuehrung
@@ -532,7 +532,7 @@ Public Class clsDauerauftrag
                         .Typ = eEditfieldTypen.typDATUM
                         .Caption = "Le&tzte Ausführung"
                         .MaxLength = 8
-                        .Enabled = mLocked
+                        .Enabled = Not mLocked
                         .Locked = mLocked
                         .TooltipText = "Datum der letzten Ausführung"
                         .Result = mLetzteAusfuehrung
@@ -544,7 +544,7 @@ Public Class clsDauerauftrag
                         .UseWidth = -1
                         .Caption = "Ausführungstag"
                         .AutoSelect = True
-                        .Enabled = mLocked
+                        .Enabled = Not mLocked
                         .Locked = mLocked
                         .Result = mAusfuehrungstag
                     End With
