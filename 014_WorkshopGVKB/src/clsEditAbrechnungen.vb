@@ -178,9 +178,9 @@ Inherits WSClass
         Dim txt As String = Nothing
 
         If ReadCTLFromDB(ctl, ctls, count, txt) > 0 Then
-            mActiveRow = Row
             ' While an edit form is open, no second one is created.
             If frmEdit Is Nothing Then
+                mActiveRow = Row
                 frmEdit = New IOM("frmAbrEditBayern")
                 With frmEdit
                     If .Create(ctls) Then
