@@ -182,9 +182,9 @@ Public Class clsFindeDokuPauschale
                         mAbNummer = 1
                     End If
                     mBisNummer = CInt(.Jahreswert(bM, eJahreswert.KBNummer))
-                    ' When the end number is not above the start number, the end is left open so
+                    ' When the end number is below the start number, the end is left open so
                     ' that every booking from mAbNummer onwards matches.
-                    If mBisNummer <= mAbNummer Then mBisNummer = Integer.MaxValue
+                    If mBisNummer < mAbNummer Then mBisNummer = Integer.MaxValue
                 End With
         End Select
         If mSilent Then
@@ -344,12 +344,12 @@ Public Class clsFindeDokuPauschale
                         If Len(.Druckername) = 0 Then
                             Msg = "Sie müssen einen Drucker auswählen"
                             ErrObjNr = eAssCtrls.ctPrinter
-                            Exit Sub
+                            Exit Select
                         End If
                         If .AnzahlDrucke < 1 Then
                             Msg = "Sie müssen die Anzahl der Ausdrucke angeben"
                             ErrObjNr = eAssCtrls.ctPrinter
-                            Exit Sub
+                            Exit Select
                         End If
                     End With
             End Select
@@ -539,6 +539,7 @@ Public Class clsFindeDokuPauschale
                     PrintSummen(Zeile - 4, True)
                     PrintSLines(Zeile + 1)
                     CopyRightDruck(mDrucker, True, 200, Nothing, False, 13)
+                    .AddPage()
                     PrintHeader(Zeile)
                 End If
                 Buchung = mBuchungen(i)
@@ -645,6 +646,7 @@ Public Class clsFindeDokuPauschale
             If Zeile + 45 > 270 Then
                 CopyRightDruck(mDrucker, False, 264, Nothing, False, 13)
                 .AddPage()
+                Seite += 1
                 DruckeKopf(Zeile, Seite)
             End If
             .mm(Zeile, SP2, "Summe Dokumentenpauschalen:", 10)
