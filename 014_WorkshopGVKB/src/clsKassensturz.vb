@@ -864,6 +864,9 @@ Public Class clsKassensturz
 					If Counter > -1 Then
 						ReDim Preserve mUeberweisungen(1, Counter) 
 						mAnzahlUeberweisungen =  Counter +1
+					Else
+						mAnzahlUeberweisungen = 0
+						Call WSErase(mUeberweisungen)
 					End If
 				End If
 
