@@ -247,7 +247,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
                 .AddButton(eMyButtons.btnUeberweisungen, "&Überw.", "Zeigt die gespeicherten Überweisungen an")
                 .AddButton(eMyButtons.btnVorschau, StandardText(CType(101, StringIDs)), "Vorschau des Kassensturzes")
                 .AddButton(eMyButtons.btnDrucken, StandardText(CType(100, StringIDs)), "Drucken des Kassensturzes")
-                If Not mNullstellung Then .AddButton(eMyButtons.btnGV13, "GV &13", "Drucken des Formulars GV 13")
+                If Not mNullstellung AndAlso Not mIstHessen Then .AddButton(eMyButtons.btnGV13, "GV &13", "Drucken des Formulars GV 13")
                 If Not mIstHessen Then
                     .AddButton(eMyButtons.btnDR1Uebersicht, "DR-&I-Übersicht", "Zeigt die Übersicht des DR-I")
                     .AddButton(eMyButtons.btnRename, "Name &ändern", "Ändern Sie die Namen der letzten 3 Eingabefelder")
@@ -379,7 +379,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
                 ' Amounts already withdrawn (24) have left the till but are still in the
                 ' target, so they are added back to actual cash. Example: actual 5000.00,
                 ' withdrawn 200.00 and target 5150.00 give a surplus of 50.00.
-                mSaldo = mIstBestand + WSVal(.Text(24)) - mSollBestand
+                mSaldo = mIstBestand + Allgemein.KB2.Entnahme - mSollBestand
                 Runden(Curr_Digits, mSaldo, Nothing)
                 Runden(Curr_Digits, mSummeAuslagen, Nothing)
                 ' What may still be withdrawn is total expenses minus the withdrawals booked
@@ -861,6 +861,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
                 ' again.
                 mFirstStart = True
                 mVorablieferungChanged = False
+                mNoChangeEvent = True
                 ClearControls()
                 mKassensturz.Go(mNullstellung, mMitUeberweisungen, False)
                 frmKassensturzNeu.SetFocusField(0)
@@ -906,6 +907,8 @@ Public Class clsKassensturzBKE : Inherits WSClass
                     ' and Calculate is ignored.
                     mNoChangeEvent = True
                     mMitUeberweisungen = IntVal(frmKassensturzNeu.Text(Index)) <> 0
+                    Dim iSonstige As Integer = If(mIstHessen, 12, 15)
+                    frmKassensturzNeu.Text(iSonstige) = WSStr(WSVal(frmKassensturzNeu.Text(iSonstige)) - mKassensturz.SonstigeEingegangeneBetraege, 2, False, False)
                     mKassensturz.Go(mNullstellung, mMitUeberweisungen, False)
                     Calculate()
                     mNoChangeEvent = False
