@@ -533,10 +533,10 @@ Public Class clsListeTGP
 
   MaxZeilen = mListe.GridRows
   ' Pages are rows divided by MAXZEILEN, rounded up: 70 rows give 2 pages, 71 give 3.
-  If MaxZeilen Mod MAXZEILEN = 0 Then
-   AnzahlSeiten = MaxZeilen \ MAXZEILEN
+  If MaxZeilen Mod clsListeTGP.MAXZEILEN = 0 Then
+   AnzahlSeiten = MaxZeilen \ clsListeTGP.MAXZEILEN
   Else
-   AnzahlSeiten = MaxZeilen \ MAXZEILEN + 1
+   AnzahlSeiten = MaxZeilen \ clsListeTGP.MAXZEILEN + 1
   End If
 
   mDrucker = New Druck(mListe, FRMCAPTION, mAnzahlDrucke, mPreview, mDevName, mSchacht, If(mDuplex, Printing.Duplex.Vertical, Printing.Duplex.Simplex))
@@ -559,7 +559,7 @@ Public Class clsListeTGP
 
     ' After every 35th row the page's column lines are closed and a new header resets Zeile to 26.
     ' At 7 per row (4 + 3), 35 rows reach about 271, above the footer at 285/286.
-    If I Mod MAXZEILEN = 0 Then
+    If I Mod clsListeTGP.MAXZEILEN = 0 AndAlso I < MaxZeilen Then
      PrintSLines(Zeile)                                                             'Seitenabschluss
      .AddPage()                                                                     '-- Neue Seite --
      Seite += 1
@@ -824,7 +824,7 @@ Public Class clsListeTGP
      DeleteTGP(mListe.Row(Nothing))
 
     Case eButtons.btnRegister
-     If mListe.Row(Nothing) > 0 Then
+     If mListe.Row(Nothing) >= 0 Then
       Dim DRNr As String = MachDRNr6st(mListe.CellText(mListe.Row(Nothing), 1), False)
       If IntVal(Left$(DRNr, DrNummerLength)) > 0 Then CallProgID(91221, "/Seite:Ford /DRNr:" & DRNr)
      End If
