@@ -319,7 +319,7 @@ Public Class clsRTZListe
 
                                         If isAufhebung Then
 
-                                            ok = InStr(1, UCase$(.Schuldner(1).Adr1Zeile), mSuch) > 0
+                                            ok = ok AndAlso InStr(1, UCase$(.Schuldner(1).Adr1Zeile), mSuch) > 0
 
                                         End If
 
@@ -635,9 +635,10 @@ Public Class clsRTZListe
         Dim gedruckt As Boolean
 
         z = frmRTZListe.GridRows()
-        ' Ceiling of rows / MAXZEILEN, e.g. 120 rows give 3 pages and 110 give 2. It must be set
+        ' Ceiling of rows / MAXZEILEN, e.g. 120 rows give 3 pages and 110 give 2, except that one
+        ' extra row still fits on the first page. It must be set
         ' before the first PrintHeader, which prints "Seite x von mAnzahlSeiten".
-        If z Mod MAXZEILEN = 0 Then
+        If z Mod MAXZEILEN = 0 OrElse (z > 1 AndAlso z Mod MAXZEILEN = 1) Then
 
             mAnzahlSeiten = z \ MAXZEILEN
 
@@ -665,10 +666,11 @@ Public Class clsRTZListe
                 .mm(y, S5, daten(4), Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 .mm(y, S6, daten(5), Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
-                ' A new page starts after the row whose index is a multiple of MAXZEILEN, so the
+                ' A new page starts after the row whose index is a multiple of MAXZEILEN, unless it
+                ' is the last row, so the
                 ' first page holds rows 0 to 55. Later pages start at y 27 instead of 31 because
                 ' their first row is placed after the header.
-                If j > 0 AndAlso j Mod MAXZEILEN = 0 Then
+                If j > 0 AndAlso j Mod MAXZEILEN = 0 AndAlso j < z - 1 Then
 
                     .AddPage()
                     i += 1
@@ -915,7 +917,7 @@ Public Class clsRTZListe
                 Case myButtons.btnRegister
 
 
-                        If frmRTZListe.Row() > 0 Then
+                        If frmRTZListe.Row() >= 0 Then
 
                             Dim drnr As String
 
