@@ -397,8 +397,8 @@ Partial Public Class clsZahlungsverkehr
 
         ' Removals only affect the grid. mDirty makes them wait for Save, and the message
         ' appears only if something was removed.
-        mDirty = Gel > 0
-        If mDirty Then WSMsgBox("Es wurden " & CStr(Gel) & " Datensätze aus den " & OptText(frmZahlVerk.GetActiveTab.Text) & " gelöscht.",
+        If Gel > 0 Then mDirty = True
+        If Gel > 0 Then WSMsgBox("Es wurden " & CStr(Gel) & " Datensätze aus den " & OptText(frmZahlVerk.GetActiveTab.Text) & " gelöscht.",
                                      "Aufräumen", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Question)
     End Sub
 
