@@ -135,6 +135,7 @@ Partial Public Class clsZahlungsverkehr
                             mUse01011999 = .ResultBoolean(eAssiCtrls.ctDruck01011999)
                         Else
                             mOffsetTage = IntVal(.ResultValue(eAssiCtrls.ctOffsetTage))
+                            If mListenTyp = eZahlVerkTyp.zLastSchrift Then Allgemein.Options.Zahlungsverkehr.OffSetTage = mOffsetTage
 
                         End If
                     End If
