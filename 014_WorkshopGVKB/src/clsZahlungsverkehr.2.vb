@@ -53,14 +53,14 @@ Partial Public Class clsZahlungsverkehr
         ' Scheckeinreicher, Botenliste and Offene Posten. The readers below never write slot 0.
         ReDim mSummen(6)
 
-        ' Split yields eight segments, so this lookup needs mListenTyp between 1 and 8. Without
+        ' Split yields eight segments, so this lookup needs mListenTyp between 1 and 7. Without
         ' "Single" the window keeps the generic caption and an empty tooltip.
         If mListenTyp > 0 AndAlso mSingle Then
             ' Each "|"-separated segment of FORMATTABSTRIP is one tab, so list type n picks
-            ' segment n-1. The tooltip is the text after "@". For example,
+            ' segment n. The tooltip is the text after "@". For example,
             ' "&Lastschriften@Lastschriftenlisten zu DR-I und DR-II" gives "Lastschriftenlisten zu
             ' DR-I und DR-II".
-            Tooltip = Split(FORMATTABSTRIP, "|")(mListenTyp - 1)
+            Tooltip = Split(FORMATTABSTRIP, "|")(mListenTyp)
             Pos = InStr(1, Tooltip, "@")
             Tooltip = Mid(Tooltip, Pos + 1)
         End If
@@ -197,7 +197,7 @@ Partial Public Class clsZahlungsverkehr
         DatenTab = Lastschriften
         Summe = 0
         Ze = DatenTab.Count
-        ' No DR filter is applied here. Every direct debit is listed and summed even while
+        ' The DR filter limits only the listed entries. Every direct debit is summed even while
         ' mLookingFor is set.
         For Z = 1 To Ze
             Daten = DatenTab.Record(Z)
@@ -214,7 +214,7 @@ Partial Public Class clsZahlungsverkehr
             ' Extends the record to 22 elements so that index 21 can hold the record total shown
             ' in the list. A longer record would be cut to 22.
             ReDim Preserve Daten(21)
-            If EintragHinzufuegen Then
+            If EintragHinzufuegen AndAlso (Len(mLookingFor) = 0 OrElse MachDRNr6st(Daten(1), False) = mLookingFor) Then
                 ' Turns the stored register number into its mark. For example, "2" becomes "II".
                 Daten(0) = New String("I"c, IntVal(Daten(0)))
                 Daten(1) = MachDRNr6st(Daten(1), True)
