@@ -174,7 +174,7 @@ Partial Public Class clsZahlungsverkehr
 
                             Case eZahlVerkTyp.zOffenePosten
 
-                                If i > 2 AndAlso i <= 8 Then Summe = Summe + WSVal(Satz(i))
+                                If (i > 2 AndAlso i <= 8) Or i = 16 Then Summe = Summe + WSVal(Satz(i))
 
                         End Select
 
@@ -1027,6 +1027,7 @@ Partial Public Class clsZahlungsverkehr
                 ' Kostenschuldner is preselected. For transfers, the Zahlungsempfaenger is
                 ' preselected when present.
                 If mListenTyp = eZahlVerkTyp.zUeberweisung Then Start = Index
+                Index = Index + 1
 
             End If
 
@@ -1072,7 +1073,7 @@ Partial Public Class clsZahlungsverkehr
 
             For i = 1 To .AnzahlAdressen
 
-                CType(Adrn(i), WSDispose).Dispose()
+                If i >= Index Then CType(Adrn(i), WSDispose).Dispose()
 
                 Adrn(i) = Nothing
 
