@@ -65,11 +65,11 @@ Partial Public Class clsZahlungsverkehr
                 PrintZettelHeader(Me.mDrucker, Zeile)
               Else
                 If Zeile > 270 Then
-                  PrintZettelHeader(Me.mDrucker, Zeile)
                   If lngI > 0 Then
                     Allgemein.CopyRightDruck(Me.mDrucker, False, MAXZEILE, Nothing, False, 13)
                     .AddPage()
                   End If
+                  PrintZettelHeader(Me.mDrucker, Zeile)
                 End If
               End If
 
@@ -464,8 +464,8 @@ Partial Public Class clsZahlungsverkehr
                 Zeile += 4
                 If mSammelUeberweisung AndAlso (mListenTyp = eZahlVerkTyp.zUeberweisung) Then
                   ' Collective transfers number rows from mVonNr. Example: mVonNr 5 and Art 2 give
-                  ' 6. All other lists number rows from 1.
-                  LfdNr = CStr(mVonNr + Art - 1)
+                  ' 7. All other lists number rows from 1.
+                  LfdNr = CStr(mVonNr + Art)
                 Else
                   LfdNr = CStr(Art + 1)
                 End If
