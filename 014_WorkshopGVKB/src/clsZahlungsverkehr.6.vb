@@ -359,7 +359,6 @@ Partial Public Class clsZahlungsverkehr
                 End If
                 If Not mDTAAufPlatte Then
                     DriveList = WSAllgemeinCode.FillDriveList(Nothing, DriveType.Removable, False)
-                    DriveList = Split(z, "|")
                 End If
                 mDrive = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "LWDTA")
                 FindDriveInList()
