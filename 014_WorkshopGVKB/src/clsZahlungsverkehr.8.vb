@@ -280,7 +280,7 @@ Partial Public Class clsZahlungsverkehr
                             RunningZeile = RunningZeile + 4
                             .mm(RunningZeile, 73, "Zwischensummen:", 8, CType(128, Druck.eWSDruckKonstantenVB6))
                             PrintSummeOffene(mDrucker, RunningZeile)
-                            CopyRightDruck(mDrucker, False, RunningZeile - RandLinks, Nothing, False, 13)
+                            CopyRightDruck(mDrucker, False, RunningZeile, Nothing, False, 13)
                             .AddPage()
                             Seite += 1
                             PrintHeaderOffene(mDrucker, RunningZeile, Seite)
