@@ -233,6 +233,7 @@ Partial Public Class clsZahlungsverkehr
         Dim Props(), Paar() As String
         Dim Zeile, Posten As String
         Dim sw As StreamWriter = Nothing
+        On Error Resume Next
         If clsRtm.IsBound(mSEPALastschriften) Then
             If clsRtm.IsBound(mResults) Then
                 Anzahl = UBound(mSEPALastschriften, 1)
@@ -305,6 +306,8 @@ Partial Public Class clsZahlungsverkehr
                                     clsRtm.WS_Print(sw, Mid(Saetze(i, j, k), 2))
                                 Next
                                 clsRtm.WS_Close(sw)
+                            Else
+                                Err.Raise(75)
                             End If
                         End If
                         sw?.Dispose()
