@@ -167,7 +167,7 @@ Partial Public Class frmKB2
             .Width += offset
         End With
 
-        grpBetraege.Width = grpBuchung.ClientRectangle.Width - 2 * (0 - abst)
+        grpBetraege.Width = grpBuchung.ClientRectangle.Width - 2 * (0 + abst)
 
         h = txtKBNr.Height + ABSTAND
         p = New Point(abst, h \ 2 + ABSTAND)
