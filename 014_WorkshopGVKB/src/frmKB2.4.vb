@@ -200,6 +200,7 @@ Partial Public Class frmKB2
                                     With mAkte.Zahlungen
                                         .Remove(Zahlungen)
                                     End With
+                                    mAkte.Schreiben()
                                 End If
                             End If
                         End If
