@@ -183,7 +183,7 @@ Partial Public Class frmKB2
                         mGewaehlteKB1Nr = -1
                         mGeldAusKB1 = False
                     Else
-                        Array.Clear(OP_Vorsch_Pointer, 0, OP_Vorsch_Pointer.Length)
+                        If OP_Vorsch_Pointer IsNot Nothing Then Array.Clear(OP_Vorsch_Pointer, 0, OP_Vorsch_Pointer.Length)
                         mGewaehlteOPVorsch = -1
                         mGewaehlteKB1Nr = 0
                         mGeldAusKB1 = True
