@@ -181,7 +181,7 @@ Public Class frmListen
                                 ' Records are pipe-separated: 0 DR-Nr, 1 amount, 3 and 4 name and
                                 ' addition, 5 and 6 address, 8 IBAN, 9 BIC.
                                 mZeile = Split(clsRtm.WS_LineInput(mStream), "|")
-                                If UBound(mZeile) > 1 Then
+                                If UBound(mZeile) > 8 Then
 
                                     mZPflichtiger(m) = mZeile(3)
                                     If Len(mZeile(4)) > 0 Then
@@ -378,7 +378,7 @@ Public Class frmListen
                     ' If printing fails, BuildArray and Hide are skipped, so Result is not rebuilt
                     ' and the dialog stays open.
                     If chkListeDrucken.Checked Then mOK = PrintList()
-                    If chkErledigung.Checked Then Call MachErledigung()
+                    If mOK AndAlso chkErledigung.Checked Then Call MachErledigung()
 
                     If mOK Then
                         BuildArray()
@@ -815,11 +815,11 @@ Public Class frmListen
         End If
 
         Dim maKt As Integer
-        ' The page count is the ceiling of mAnzahlItems / MAXBUCHUNGEN. Example: 50 rows give 50 \
+        ' The page count is the ceiling of all list rows / MAXBUCHUNGEN. Example: 50 rows give 50 \
         ' 24 = 2 with remainder 2, so 3 pages. Zero rows still give 1 page.
-        If mAnzahlItems > MAXBUCHUNGEN Then
-            maKt = mAnzahlItems \ MAXBUCHUNGEN
-            If mAnzahlItems Mod MAXBUCHUNGEN <> 0 Then maKt += 1
+        If lstView.Items.Count > MAXBUCHUNGEN Then
+            maKt = lstView.Items.Count \ MAXBUCHUNGEN
+            If lstView.Items.Count Mod MAXBUCHUNGEN <> 0 Then maKt += 1
         Else
             maKt = 1
         End If
