@@ -140,13 +140,14 @@ Public Class wsSigning
                      "Falls das Problem weiterhin besteht, melden Sie sich bitte bei der Hotline.", "Signieren")
             Return False
         End If
-        Dim PostData() As Byte = System.Text.Encoding.Default.GetBytes(jsonInitSession)
+        Dim PostData() As Byte = System.Text.Encoding.UTF8.GetBytes(jsonInitSession)
         jsonInitSession = Nothing
         With webRequest
             .Method = "POST"
             .ContentType = "application/json"
             .ContentLength = PostData.Length
             Dim Anzahl, Offset As Integer
+            response = Nothing
             Try
                 stream = .GetRequestStream()
                 stream.Write(PostData, 0, PostData.Length)
@@ -168,6 +169,7 @@ Public Class wsSigning
                         ' Read may return fewer bytes than requested, so the loop keeps reading
                         ' until the full advertised length is in Buffer.
                         Anzahl = stream.Read(Buffer, Offset, Length - Offset)
+                        If Anzahl <= 0 Then Throw New WebException("Die Verbindung zur Signier-Software wurde vorzeitig beendet.")
                         Offset = Anzahl + Offset
                     Loop While Offset < Length
                     stream = Nothing
@@ -207,6 +209,8 @@ Public Class wsSigning
                         End If
                 End Select
                 ret = False
+            Finally
+                If response IsNot Nothing Then response.Close()
             End Try
         End With
         webRequest = Nothing
