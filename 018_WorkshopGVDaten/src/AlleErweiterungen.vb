@@ -651,7 +651,7 @@ Public MustInherit Class BasisErweiterung
     Public Sub Sort()
         Using clsSort As New clsQuicksort
             ' Records are numbered 1 to Count. Compare and Swap below reorder the stored
-            ' records, not objects held in memory.
+            ' records, and live record objects move with their content to the new index.
             clsSort.Quicksort(1, Me.Count, Me, Nothing)
         End Using
     End Sub
@@ -661,19 +661,28 @@ Public MustInherit Class BasisErweiterung
     End Function
     Public Sub Swap(v1 As Integer, v2 As Integer, ByRef Zusatz As Object) Implements iSortHelper.Swap
         Dim sString As String()
+        Dim sErster As String()
+        Dim Satz1 As BasisErwSatz = Nothing
+        Dim Satz2 As BasisErwSatz = Nothing
 
-        ' The temporary array is sized from Inhalt, so Inhalt must already hold a record-width
-        ' array from an earlier FindItem before Swap runs.
-        ReDim sString(0 To Inhalt.Length - 1)
+        ' The temporary arrays are sized from the record width and do not touch Inhalt, so
+        ' records built from Inhalt keep their content.
         If mAkte IsNot Nothing Then
+            ReDim sErster(mAkte.Erw_Spalten(Erweiterung))
+            ReDim sString(mAkte.Erw_Spalten(Erweiterung))
             'Reihenfolge beachten
-            mAkte.Erw_Holen(Erweiterung, v1, Inhalt, 0, 0)
+            mAkte.Erw_Holen(Erweiterung, v1, sErster, 0, 0)
             mAkte.Erw_Holen(Erweiterung, v2, sString, 0, 0)
 
             ' Both records are read before either is written, so the second write cannot pick
             ' up data the first write already replaced.
-            mAkte.Erw_Speichern(Erweiterung, v2, Inhalt, 0, 0)
+            mAkte.Erw_Speichern(Erweiterung, v2, sErster, 0, 0)
             mAkte.Erw_Speichern(Erweiterung, v1, sString, 0, 0)
+
+            RaiseEvent Hallo(v1, Satz1)
+            RaiseEvent Hallo(v2, Satz2)
+            If Satz1 IsNot Nothing Then Satz1.Index = v2
+            If Satz2 IsNot Nothing Then Satz2.Index = v1
         End If
     End Sub
 
@@ -719,7 +728,8 @@ Public Class DRErweiterung
 
     Public Overloads Function Add() As DRErwSatz
         ' Add replaces index 0 with the index returned from Erw_Speichern.
-        Return Add(New DRErwSatz(Me, 0, Nothing))
+        Dim NeuInhalt(Felder) As String
+        Return Add(New DRErwSatz(Me, 0, NeuInhalt))
     End Function
 End Class
 Public Class DRErwSatz
@@ -755,8 +765,8 @@ Public Class clsTextRHW
         End Get
 
         Set(value As String)
-            ' The same array is reused for every line. This works because Add writes each line
-            ' through Erw_Speichern before the next pass overwrites it. Field 1 stays empty.
+            ' Each line gets its own array, because the added records keep the array they are
+            ' given. Field 1 stays empty.
             Dim NeueZeile(1) As String
             ' Setting replaces all stored lines, and an empty value leaves none.
             Me.Clear()
@@ -770,6 +780,7 @@ Public Class clsTextRHW
                 ' The text is split into 50-character lines in field 0. For example, 120
                 ' characters give lines of 50, 50 and 20.
                 Do
+                    ReDim NeueZeile(1)
                     NeueZeile(0) = Left(value, 50)
                     value = Mid(value, 51)
                     Me.Add(New DRErwSatz(Me, -1, NeueZeile))
