@@ -187,17 +187,17 @@ Dim cmdtext     As String
 
         If B IsNot Nothing Then
             With B
-                If Not IsDBNull (.Item ("Stapel").ToString) Then
+                If Not IsDBNull (.Item ("Stapel")) Then
                     AufStapel = WSR.clsRtm.IntVal (.Item ("Stapel").ToString)
                 End If
-                If Not IsDBNull (.Item ("AlsTermin").ToString) Then
+                If Not IsDBNull (.Item ("AlsTermin")) Then
                     ' Any nonzero value counts as True.
                     AlsTermin = WSR.clsRtm.IntVal (.Item ("AlsTermin").ToString) <> 0
                 End If
-                If Not IsDBNull (.Item ("MitNachfrage").ToString) Then
+                If Not IsDBNull (.Item ("MitNachfrage")) Then
                     MitNachfrage = WSR.clsRtm.IntVal (.Item ("MitNachfrage").ToString) <> 0
                 End If
-                If Not IsDBNull (.Item ("Zeitraum").ToString) Then
+                If Not IsDBNull (.Item ("Zeitraum")) Then
                     Zeitraum = .Item ("Zeitraum").ToString
                 End If
                 If Not IsDBNull (R.Item ("ReferenzID").ToString) Then
