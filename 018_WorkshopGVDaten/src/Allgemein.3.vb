@@ -39,7 +39,7 @@ Partial Public Module Allgemein
 
             ' Sch is negated again when the tray is set: 0 selects tray 1, any other value n
             ' selects tray n.
-            Sch = If(DruckerSchacht = 0, 1, -DruckerSchacht)
+            Sch = If(DruckerSchacht = 0, -1, -DruckerSchacht)
 
             If DuplexWert <> 0 Then
                 ' A3Duplexwert from the registry overrides the caller's value, but only when
@@ -436,6 +436,9 @@ Partial Public Module Allgemein
 
         Else
             ShowUeberweisung = 0
+            If Akte Is Nothing = False Then
+                Akte.NoRecordSearch = False
+            End If
         End If
 
     End Function
