@@ -142,7 +142,7 @@ Partial Public Module Allgemein
          End If
       End If
 
-      VornListe = Split("DR.|PROF.|DOKTOR|PROFESSOR|DR. JUR.|DR JUR", "|")
+      VornListe = Split("DR. JUR.|DR JUR|DR.|PROF.|DOKTOR|PROFESSOR", "|")
       ' The first matching entry wins and only that occurrence is removed. Titel keeps the list
       ' spelling with the first letter capitalised, so "PROF." becomes "Prof.".
       For i = 0 To UBound(VornListe)
@@ -329,6 +329,7 @@ Partial Public Module Allgemein
          End If
 
          FirstName = vbNullChar & FirstName & vbNullChar
+         Dim FirmaName As String = FirstName
          ' Chr(1) after the closing NUL marks a male entry and Chr(2) a female one, the same code
          ' byte FindeVornamen reads.
          Pos = InStr(1, mVornamen, FirstName & Chr(1))
@@ -347,7 +348,7 @@ Partial Public Module Allgemein
          End If
 
          Dim IsFirma As Integer
-         If FirstName = "Fa." OrElse FirstName = "fa" Then IsFirma = 1 Else IsFirma = 0
+         If FirmaName = vbNullChar & "FA." & vbNullChar OrElse FirmaName = vbNullChar & "FA" & vbNullChar OrElse FirstName = vbNullChar & "FA." & vbNullChar OrElse FirstName = vbNullChar & "FA" & vbNullChar Then IsFirma = 1 Else IsFirma = 0
 
          If IsMale > 0 Then
             GA = "M"
@@ -420,10 +421,13 @@ Partial Public Module Allgemein
       GA = UCase$(GA)
 
       ' The search starts at position 5. Without a comma, the surname is everything after the
-      ' first space from there on, or the whole name when there is no space.
+      ' first space from there on, else after the first space before it, or the whole name when
+      ' there is no space.
       Pos = InStr(5, Name1, ",")
       If Pos < 1 Then
-         Pos = InStr(5, Name1, " ") : Nachname = LTrim$(Mid$(Name1, Pos + 1))
+         Pos = InStr(5, Name1, " ")
+         If Pos < 1 Then Pos = InStr(1, Name1, " ")
+         Nachname = LTrim$(Mid$(Name1, Pos + 1))
       Else
          Nachname = Left$(Name1, Pos - 1)
       End If
@@ -441,6 +445,7 @@ Partial Public Module Allgemein
             Select Case GA
                Case "S" : AnredeText = "Rechtsbeistände" : Grussformel = AWort & " Damen und Herren" : Anschrift = "Rechtsbeistände"
                Case "M" : AnredeText = "Herrn Rechtsbeistand" : Grussformel = AWort & "r Herr Rechtsbeistand" : Anschrift = "Rechtsbeistand"
+               Case "W" : AnredeText = "Frau Rechtsbeiständin" : Grussformel = AWort & " Frau Rechtsbeiständin" : Anschrift = "Rechtsbeiständin"
             End Select
          Case "S"
             AnredeText = "An" : Grussformel = AWort & " Damen und Herren" : Anschrift = " "
@@ -531,9 +536,9 @@ Partial Public Module Allgemein
 
       Ort = Trim(Ort)
       IPos = InStr(Ort, " ", vbBinaryCompare) ' VB6 InStr matcht nicht mehr Ä - also kein " DN" !
-      ' "12345 Berlin" gives PLZ "12345" and Ort "Berlin". Without a space, only five leading
+      ' "12345 Berlin" gives PLZ "12345" and Ort "Berlin". Otherwise, only five leading
       ' digits are split off, so "12345Berlin" gives the same.
-      If IPos > 0 Then
+      If IPos > 0 AndAlso Left$(Ort, IPos - 1) Like "*#*" Then
          PLZ = Left$(Ort, IPos - 1)
          Ort = LTrim$(Mid$(Ort, IPos + 1))
       Else
