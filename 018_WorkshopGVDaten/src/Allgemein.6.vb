@@ -154,8 +154,10 @@ Partial Public Module Allgemein
                                     If (NeueAttr And Scripting.FileAttribute.ReadOnly) <> 0 Then MF.Attributes = (NeueAttr And Not Scripting.FileAttribute.ReadOnly)
                                 End If
                                 'Zeitsschätzung machen
-                                BytesKopiert += CLng(f.Size)
-                                NumberOfFiles += 1
+                                If Not UnterH OrElse FileSize = 0 Then
+                                    BytesKopiert += CLng(f.Size)
+                                    NumberOfFiles += 1
+                                End If
                                 MF = Nothing
                             End If
                         End If
@@ -365,7 +367,7 @@ FehlerBeimKopieren:
                 End If
             End If
             ' A negative StatistikTyp adds no key filter.
-            If StatistikTyp > -1 Then SQL = SQL & " AND (Instr([" & aTXT & "].[Key], '" & CStr(CInt(StatistikTyp) And &HFFFF) & "')>0)"
+            If StatistikTyp > -1 Then SQL = SQL & If(AlleKennziffern, " WHERE", " AND") & " (Instr([" & aTXT & "].[Key], '" & CStr(CInt(StatistikTyp) And &HFFFF) & "')>0)"
         Else
             aTXT = "Statistik2013"
             SQL = "Select * FROM " & aTXT & " WHERE (InStr( [" & aTXT & "].[Laender], '" & BL3 & "') > 0)"
