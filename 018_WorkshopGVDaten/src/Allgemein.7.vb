@@ -432,6 +432,7 @@ Partial Public Module Allgemein
                     Next
                 End With
                 If Found Then
+                    If Zaehler > UBound(ZielArray, 2) Then ReDim Preserve ZielArray(UBound(ZielArray, 1), Zaehler)
                     ZielArray(0, Zaehler) = .DRNr
                     ZielArray(1, Zaehler) = .AuftragsEingang
                     ZielArray(2, Zaehler) = .ArtAuftrag
