@@ -161,7 +161,7 @@ Partial Public Module Allgemein
             BlockV = IntVal(Right(ZahlFeld, 3))
 
             ' Plural endings are added only when the block is above 1.
-            If Block3 > 0 Then MZahl = MZahl & BlockInWorten(Block3, "Mld") & "millard" & If(Block3 > 1, "en", vbNullString)
+            If Block3 > 0 Then MZahl = MZahl & BlockInWorten(Block3, "Mld") & "milliarde" & If(Block3 > 1, "n", vbNullString)
             If Block2 > 0 Then MZahl = MZahl & BlockInWorten(Block2, "Mio") & "million" & If(Block2 > 1, "en", vbNullString)
             If Block1 > 0 Then MZahl = MZahl & BlockInWorten(Block1, "Tau") & "tausend"
             If BlockV > 0 Then MZahl = MZahl & BlockInWorten(BlockV, "Ein")
