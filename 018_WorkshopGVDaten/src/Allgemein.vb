@@ -730,7 +730,10 @@ Partial Public Module Allgemein
 				' Only one year's file is cached. A request for another year, compared
 				' case-insensitively by file name, replaces the cached DatenSeq with a new
 				' one.
-				If UCase(mStatistikAnfrageStA.Datei) <> UCase(Datei) Then mStatistikAnfrageStA = Nothing
+				If UCase(mStatistikAnfrageStA.Datei) <> UCase(Datei) Then
+					mStatistikAnfrageStA.Dispose()
+					mStatistikAnfrageStA = Nothing
+				End If
 			End If
 
 			If mStatistikAnfrageStA Is Nothing Then mStatistikAnfrageStA = New DatenSeq(Datei, 12,
