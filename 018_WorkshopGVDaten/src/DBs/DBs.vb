@@ -419,9 +419,10 @@ Namespace DBs
                     Dim strName$ = "KV20" + If(Bis2021, "13", "22")
                     Dim eRhythm As Enums.eCheckRhythm
                     Dim intTag% = clsCommon.DayOfYear(Allgemein.GVDatum)
-                    ' The fee schedule is checked against the server on the monthly rule.
+                    ' The fee schedule is checked against the server on the monthly rule, and daily
+                    ' in January and on the last day of the year.
                     eRhythm = Enums.eCheckRhythm.crMonatlich
-                    If Not intTag > 31 Then If intTag > 364 Then eRhythm = Enums.eCheckRhythm.crTaeglich
+                    If Not intTag > 31 OrElse intTag > 364 Then eRhythm = Enums.eCheckRhythm.crTaeglich
                     If CheckRhythm(strName, eRhythm, clsRtm.MakePath(clsCommon.RuntimeDataDir, clsCommon.PROG_ID, strName + ".DBD", "Control.wsd")) Then
                         If WSStart.Internet.Update(clsCommon.PROG_ID, strName + ".DBD", clsRtm.MakePath(clsCommon.RuntimeDataDir, clsCommon.PROG_ID), False) Then CheckRhythmDone(strName)
                     End If
@@ -855,6 +856,7 @@ Namespace DBs
 
             If mKVDB IsNot Nothing Then mKVDB.CloseAll(False)
             If mKVDB2013 IsNot Nothing Then mKVDB2013.CloseAll(False)
+            If mKVDB2022 IsNot Nothing Then mKVDB2022.CloseAll(False)
 
             If mProgDaten IsNot Nothing Then mProgDaten.Dispose() : mProgDaten = Nothing
 
