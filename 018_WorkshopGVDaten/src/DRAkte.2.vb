@@ -871,6 +871,7 @@ Partial Public Class DRAkte
 
     Public ReadOnly Property DrittSch(Optional Index As Integer = -1) As Adresse
         Get
+            If Index <= 0 Then Index = AktuellerDrittSchuldner
             Return DrittSchuldner(Index)
         End Get
     End Property
