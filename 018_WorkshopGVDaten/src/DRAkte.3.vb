@@ -221,13 +221,18 @@ Partial Public Class DRAkte
                End If
            End Get
            Set(value As String)
-               ' Only the first letter of the text is stored. "Basiszins" on "5" gives "B5", and
+               ' Only the type letter of the text is stored. "Basiszins" on "5" gives "B5", and
                ' "SRF-Satz" on "B5" gives "S5". An empty value removes the letter and leaves the
                ' rate.
                If mRegister = eSperren.DR2 Then
                    Dim S As String = mAkte(67)
                    If ByteVal(S, 1) > 64 Then S = Mid(S, 2)
-                   If Len(value) > 0 Then S = UCase(Left(value, 1)) & S
+                   Dim L As String = UCase(Left(value, 1))
+                   Select Case value
+                       Case "allg. Säumniszuschlag" : L = "Z"
+                       Case "Zuschlag nach SGB IV" : L = "G"
+                   End Select
+                   If Len(value) > 0 Then S = L & S
                    mAkte(67) = S
                    DoChangeEvent(ChangeEvents.chgForderung, 0)
                End If
