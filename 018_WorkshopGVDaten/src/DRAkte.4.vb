@@ -648,7 +648,7 @@ Partial Public Class DRAkte
                Zins = Math.Abs(HauptForderung(I))
                ' SGB surcharges are charged on the amount floored to a full multiple of 50 by
                ' integer division: 1234.56 becomes 1234, then 1200.
-               If HFTyp(I) = Enums.eZinstypen.TypSaeumnisSGB Then Zins = CInt(Int(Zins)) \ 50 * 50
+               If HFTyp(I) = Enums.eZinstypen.TypSaeumnisSGB Then Zins = (CInt(Int(Zins)) \ 50) * 50
                ' The rate is divided by 12 to give a charge per started month: 1200 at rate 12
                ' gives 1200 * 12 * 0.01 / 12 = 12.00.
                Zins = Zins * ZinsSatzHF(I) * 0.01 / 12
