@@ -318,6 +318,9 @@ Partial Public Class DRAkte
                             End If
                         End If
                     Next
+                    ' ----- Satz fuer den letzten Zeitraum ab Datum
+                    akZins = ZinsTestArray.Zinsen(sammeln_x, geldmarkt_lauf_x - 1)
+                    Call clsRtm.Runden(Workshop.WSRtmNet.clsCommon.Curr_Digits + 1, (IstZins + akZins), ZinsSatzText)
                 End If
                 ZinsTestArray = Nothing
             Case "Z", "G"
