@@ -422,7 +422,7 @@ Partial Public Class DRAkte
                 Dim t1020 As Integer = JulianDay(nebstProzentZinsenVom)
                 ' An interest start earlier than the title date with code 5 wins. If neither
                 ' date is set, the first title's date is used, and after that 1900.
-                If t1020 < Heute OrElse Heute = 0 Then
+                If t1020 > 0 AndAlso (t1020 < Heute OrElse Heute = 0) Then
                     Heute = t1020
                 End If
                 Dim cd = Titel
