@@ -136,6 +136,19 @@ Partial Public Class DRAkte
         End Set
     End Property
 
+    Private Sub ScheckNrLoeschen(ByVal Index As Enums.eZahlungsweg)
+        Dim Daten() As String
+
+        If Index > 0 AndAlso Not Index > ErwInfo(6, 0) Then
+            Daten = New String(Erw_Spalten(Enums.AkteErweiterung.erwZAHLUNGSWEG)) {}
+            Erw_Holen(Enums.AkteErweiterung.erwZAHLUNGSWEG, Index, Daten, 0, Erw_Spalten(Enums.AkteErweiterung.erwZAHLUNGSWEG))
+            If clsCommon.F = 0 Then
+                Daten(6) = String.Empty
+                Erw_Speichern(Enums.AkteErweiterung.erwZAHLUNGSWEG, Index, Daten, 0, Erw_Spalten(Enums.AkteErweiterung.erwZAHLUNGSWEG))
+            End If
+        End If
+    End Sub
+
 #End Region
 
 #Region "PKH"
@@ -685,7 +698,7 @@ Partial Public Class DRAkte
         End Get
         Set(ByVal value As Boolean)
             Const KEY As String = "WIDERSPRUCH"
-            [Property](KEY) = CStr(value)
+            [Property](KEY) = CStr(IntVal(value))
         End Set
     End Property
 #End Region
@@ -780,8 +793,9 @@ Partial Public Class DRAkte
         If UmwandelnInRegister > 0 Then
             If UmwandelnInRegister <> mRegister Then
                 If mRegister = Enums.eSperren.DR1 Then
+                    Dim blnProtest As Boolean = IstProtest
                     mRegister = Enums.eSperren.DR2
-                    If AnzahlDrittschuldner > 0 AndAlso Not IstProtest Then 'jetzt normale DR2-Akte
+                    If AnzahlDrittschuldner > 0 AndAlso Not blnProtest Then 'jetzt normale DR2-Akte
                         ReDim drs(AnzahlDrittschuldner - 1)
                         loB = UBound(drs)
                         For cur = 0 To loB
@@ -843,8 +857,8 @@ Partial Public Class DRAkte
 
             Erw_Loeschen(Enums.AkteErweiterung.erwRATENZAHLUNG, -1)
 
-            Zahlungsweg(Enums.eZahlungsweg.KSchuldner).ScheckNr = String.Empty
-            Zahlungsweg(Enums.eZahlungsweg.ZEmpfaenger).ScheckNr = String.Empty
+            ScheckNrLoeschen(Enums.eZahlungsweg.KSchuldner)
+            ScheckNrLoeschen(Enums.eZahlungsweg.ZEmpfaenger)
 
             For cur = 71 To 75
                 If Len(mAkte(cur)) > 0 Then
