@@ -519,7 +519,7 @@ Partial Public Class DRAkte
                     Else
                         Liste = Liste & ""
                     End If
-                    Liste = Liste & SchoenDRNr(CBool(Namen(I)))
+                    Liste = Liste & Gemeinsam.CreateDRNummer(mRegister, Namen(I), False, False)
                     W = True
                 End If
             Next
