@@ -38,6 +38,7 @@ Partial Public Class DRAkte
       WSRtmNet.clsRtm.WSErase(ErwInfo)
 
       mNummer = 0 : mJahr = 0
+      bn = Nothing
 
       If RegisterObject Is Nothing Then RegisterObject = Allgemein.Register
 
@@ -418,8 +419,10 @@ Lab00003:
 
       st = SchoenDRNr(False) & ": " & Rubrum(False) & vbCrLf
 
-      Clipboard.SetText(st)
-      Clipboard.SetData("WS_DRAkte", s)
+      Dim dob As New DataObject
+      dob.SetText(st)
+      dob.SetData("WS_DRAkte", s)
+      Clipboard.SetDataObject(dob, True)
    End Sub
 
    ''' <summary>
@@ -746,6 +749,7 @@ Lab00003:
 
       RegisterObject = Nothing
 
+      mErweiterungen?.Dispose()
       mErweiterungen = Nothing
    End Sub
 
@@ -755,6 +759,7 @@ Lab00003:
       End Get
       Set(value As String)
          Me.Property("AG") = value
+         Me.mDirty = True
       End Set
    End Property ' (Property) As String
 
