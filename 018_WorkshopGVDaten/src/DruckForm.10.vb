@@ -244,8 +244,8 @@ Partial Public Module DruckForm
 					Else
 						clsRtm.WSMsgBox("Es wurde kein Text mit dem Kürzel """ & Kuerzel & """ gefunden.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information)
 					End If
+					mDA_ReplaceText.Remove("K" & Kuerzel)
 				End If
-				mDA_ReplaceText.Remove("K" & Kuerzel)
 				Err.Clear()
 			End If
 		End If
@@ -287,8 +287,8 @@ Partial Public Module DruckForm
 				B = InStr(Aktenzeichen, ChrW(C))
 				If B > 0 Then
 					' A is the position of the B–N letter, or 0 if none was found. An O–T
-					' letter only counts when it stands before that position.
-					If B < A Then
+					' letter counts when none was found or when it stands before that position.
+					If A = 0 OrElse B < A Then
 						tmpText = "Land" : A = B
 						Exit For
 					End If
