@@ -44,6 +44,7 @@ Partial Public Module DruckForm
         Dim lCurrZinsen As clsZinslaeufe = Nothing
         Dim lZins As clsZinslauf
         Dim lDblTmp As Double
+        Dim lKopfGedruckt As Boolean = False
 
         If akte IsNot Nothing Then
             With akte
@@ -69,7 +70,7 @@ Partial Public Module DruckForm
                     If .VorgerMahnkosten <> 0.0 Then k += 1
                     If .KostenMahnverfahren <> 0.0 Then k += 1
                     If .FestgesetzteKosten <> 0.0 Then k += 1
-                    If (.FestgesetzteKosten + .KostenMahnverfahren) > 0 AndAlso Len(.nebstProzentZinsenVom) > 0 Then k += 1
+                    If (.FestgesetzteKosten + .KostenMahnverfahren) > 0 AndAlso Len(.nebstProzentZinsenVom) > 0 Then k += 2
                     If .KostenFruehererZV <> 0 Then k += 1
                     If .SonstZVKosten <> 0.0 Then k += 1
                     If .AntragsKosten <> 0.0 Then k += 1
@@ -214,9 +215,10 @@ Partial Public Module DruckForm
                                             lZins = .Item(k)
                                             ' Runs with a rate of zero or below produce no line
                                             ' and add nothing to the total. The column heading is
-                                            ' printed together with run 1.
+                                            ' printed together with the first run that prints.
                                             If lZins.ZinsSatz > 0 Then
-                                                If k = 1 Then
+                                                If Not lKopfGedruckt Then
+                                                    lKopfGedruckt = True
                                                     If ayoth Then
                                                         If byoth Then
                                                             zinstmp = "Zinsen/Zuschl."
@@ -620,7 +622,7 @@ err_errhand_cc:
                 Resume Next
 
             Case Else
-                Exit Function
+                Resume Next
 
         End Select
     End Function
