@@ -101,7 +101,7 @@ Partial Public Module DruckForm
                 End If
             End If
 
-            replaceVarErsatz(CVars, Target, VarPropName, OK, Fehler)
+            replaceVarErsatz(CVars, Target, (VarPropName), OK, Fehler)
             If Len(VarPropName) = 0 Then
                 VarPropName = GetVarByPropertyName(Target, CVars, Akte)
             End If
@@ -137,9 +137,25 @@ Partial Public Module DruckForm
                         ' Plain text with an RTF value turns the whole text into RTF. The variable
                         ' is then searched again from position 1 because the conversion moves
                         ' every position.
+                        ' Variables left unresolved before this one are counted and skipped in
+                        ' the converted text.
+                        Dim VorAnz As Integer = 0
+                        Dim SuchPos As Integer = 0
+                        Dim SuchStart As Integer
+                        Dim SuchEnde As Integer
+                        Dim SuchVer As Boolean
+                        Do
+                            FindVar(Text, SuchPos + 1, SuchStart, SuchEnde, SuchVer, IstRTF)
+                            If SuchStart <= 0 OrElse SuchStart >= MainLen OrElse SuchEnde <= SuchPos Then Exit Do
+                            VorAnz += 1
+                            SuchPos = SuchEnde
+                        Loop
                         Text = Replace(Replace(ConvertTextToRTF(Text), "\'ab", "«"), "\'bb", "»")
                         IstRTF = True
                         Target = FindVar(Text, 1, MainLen, MainStart, Verschachtelt, IstRTF)
+                        For VorNr As Integer = 1 To VorAnz
+                            Target = FindVar(Text, MainStart + 1, MainLen, MainStart, Verschachtelt, IstRTF)
+                        Next
                     End If
                 End If
                 ' MainLen holds the variable's start and MainStart its closing position. For a
@@ -304,7 +320,7 @@ ErrorHandler:
                     a = Mid(a, edt + 1)
                 End If
                 '*** Farbe übergeben ***
-                drucker.ForeColor = System.Drawing.Color.FromArgb(Farbe)
+                drucker.ForeColor = System.Drawing.Color.FromArgb(255, System.Drawing.Color.FromArgb(Farbe))
                 If Len(a) > 0 Then 'Gibt es noch was zu erledigen ?
                     ' SetPrintColor and SetPrintFontName call each other. Each call drops
                     ' everything up to the first colon, so the string gets shorter every time.
@@ -344,9 +360,10 @@ ErrorHandler:
                             End If
                             If Exist(GrName) Then
                                 ' A file that cannot be loaded leaves Img as Nothing, and nothing
-                                ' is printed.
+                                ' is printed. The print job draws the image later and keeps it, so it
+                                ' is read from memory and the file is not locked.
                                 On Error Resume Next
-                                Img = Drawing.Image.FromFile(GrName)
+                                Img = Drawing.Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(GrName)))
                                 If Not Img Is Nothing Then
                                 End If
                                 On Error GoTo 0
