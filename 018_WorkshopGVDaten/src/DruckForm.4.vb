@@ -89,6 +89,7 @@ Partial Module DruckForm
 
         'maximal 4 parameter: Start (X | Y) - Ende (X | Y)
         L = 0
+        p = 3
         ' Every command other than Winkel passes -1 to Drucker.mm, so an angle read by an earlier
         ' Winkel command never carries over.
         mWGrad = -1
@@ -161,7 +162,7 @@ Partial Module DruckForm
 
                     Select Case L
                         Case 1
-                            mYStart = IntVal(Mid(Zeichenfolge, mPosition, p))
+                            mYStart = Val(Mid(Zeichenfolge, mPosition, p))
                             ' An absolute start coordinate becomes the origin for every later
                             ' signed field. This module state carries over into later commands
                             ' too.
@@ -527,7 +528,7 @@ Partial Module DruckForm
                             mThisText = Mid(Zeichenfolge, mPosition, ThisNextChar)
                         End If
 
-                        mZeilenAbstand = IntVal(mThisText)	'die Zeilenhöhe ist bei Println wählbar!
+                        mZeilenAbstand = Val(mThisText)	'die Zeilenhöhe ist bei Println wählbar!
                         mPosition = mPosition + ThisNextChar
                         mThisText = Mid(Zeichenfolge, mPosition)
                     End If
