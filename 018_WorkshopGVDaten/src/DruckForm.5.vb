@@ -67,7 +67,7 @@ Partial Public Module DruckForm
         A = Mid(A, Len(Buf) + 4)
         Buf = Left(Buf, Cnt - 1)
       Else
-        A = Mid(A, S1 - 2)
+        A = Mid(A, S1 + 2)
       End If
     Else
       Buf = A
@@ -424,6 +424,8 @@ hdlerror:
           Adr = Nothing
         End If
       Case "PRINTQR"
+        Breite = 20
+        Hoehe = 20
         If AnzTeile >= 2 Then
           Breite = clsRtm.WSVal(Teile(0))
           Hoehe = clsRtm.WSVal(Teile(1))
@@ -462,7 +464,9 @@ hdlerror:
                                   ECCLevel.Q, 3)
           If Exist(_DateiPath) Then
             Using MyFileStream As New FileStream(_DateiPath, FileMode.Open, FileAccess.Read)
-              _Image = Image.FromStream(MyFileStream)
+              Using _StreamImage As System.Drawing.Image = Image.FromStream(MyFileStream)
+                _Image = New System.Drawing.Bitmap(_StreamImage)
+              End Using
             End Using
           End If
         End If
@@ -518,9 +522,8 @@ hdlerror:
         z2 = lBreite + 3
         z3 = z2 + WSVal(FindLimiter(params(1), vbNullString))
         KuvBreite = CInt(z3 - spalte)
-        ' params(2) is read even when it is not ZEILENABSTAND, so at least three parameters are
-        ' needed.
-        If InStr(UCase(params(2)), "ZEILENABSTAND") > 0 Then
+        ' params(2) is read only when a third parameter is given.
+        If paramcount > 2 AndAlso InStr(UCase(params(2)), "ZEILENABSTAND") > 0 Then
           mZeilenAbstand = CInt(FindLimiter(params(2), vbNullString))
           ' A value of zero or less falls back to mAttr, or to 5 when mAttr is not positive.
           If mZeilenAbstand <= 0 Then
@@ -537,7 +540,7 @@ hdlerror:
           mprKRZeileStart = 2
         End If
 
-        Unterparm = Split(params(mprKRZeileStart), ":")
+        Unterparm = Split(If(mprKRZeileStart < paramcount, params(mprKRZeileStart), vbNullString), ":")
         ' An optional BELEHRUNG:n field may follow. The notice is printed unless n is 0, and it is
         ' also printed when the field is absent.
         If UCase(Unterparm(0)) = "BELEHRUNG" Then
