@@ -183,7 +183,7 @@ Partial Public Module DruckForm
                         ' Register DR2 reads the name of the second title. Every other register
                         ' uses the second entry of SchriftStueck.
                         If Akte.Register = Enums.eSperren.DR2 Then
-                            getZReplacement = Akte.Titel(2).Name
+                            If Akte.Titel.Count > 1 Then getZReplacement = Akte.Titel(2).Name Else getZReplacement = Nothing
                         Else
                             getZReplacement = Akte.SchriftStueck(2)
                         End If
