@@ -499,7 +499,7 @@ Partial Public Module DruckForm
     End Function
 
     Private Function getMReplacement(ByVal Var As String, _
-                                     ByVal isOK As Boolean) As String
+                                     ByRef isOK As Boolean) As String
         Dim Replacement As String = String.Empty
 
         If Var.StartsWith("M") Then
