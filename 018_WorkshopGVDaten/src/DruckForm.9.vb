@@ -85,6 +85,8 @@ Partial Public Module DruckForm
                             Geb = IntVal(Left(Var, m - 1))
                             If Not CVars Is Nothing Then
                                 m = IntVal(CVars(Mid(Var, m + 1)))
+                            Else
+                                m = 0
                             End If
                             lRet = WSStr(GebuehrenErmittlung.FindeGebuehrNeu(CStr(Geb), Akte, False, m), Curr_Digits, False, False)
                             isOK = True
@@ -230,8 +232,8 @@ Partial Public Module DruckForm
                         CToD(GVDatum, 0, Seite, Jahr)
                         If Var = "DM" Then
                             ' Wraps the month inside the year without changing it. Month 11 with
-                            ' +3 gives (10 + 3) Mod 12 + 1 = 2.
-                            lRet = clsCommon.MonthName(((Seite - 1 + DayDiff) Mod 12) + 1, False)
+                            ' +3 gives 2, and month 2 with -3 gives 11.
+                            lRet = clsCommon.MonthName(((((Seite - 1 + DayDiff) Mod 12) + 12) Mod 12) + 1, False)
                         Else
                             lRet = Jahr + DayDiff
                         End If
