@@ -158,7 +158,7 @@ Partial Public Module DruckForm
                         ' Each trial starts from the full space again. This trial holds the
                         ' accepted text plus this title plus the orders.
                         bisex = Platz
-                        Number = Drucker.PrintRTF(clsRtm.ConvertTextToRTF(Ende & s0 & Brief & Daalles), Startspalte, Startzeile, Breite, bisex, Number)
+                        Number = Drucker.PrintRTF(clsRtm.ConvertTextToRTF(Ende & If(ErstZual > 0, "~p" & Right(360 \ kleiner + 100, 2) & vbCrLf & "~p" & Right(120 \ kleiner + 100, 2), String.Empty) & s0 & Brief & Daalles), Startspalte, Startzeile, Breite, bisex, Number)
                         ' A non-negative return is taken as overflow, so this title is dropped.
                         If (Number >= 0) Then
                             Voll = True
