@@ -423,7 +423,7 @@ Abbruch:
                     ' Field layout: FeldNummer holds number and text, +1 the table column and +3
                     ' the amount.
                     Feld(FeldNummer + 1) = .Fields(eKVFelder.fKV_KB2)
-                    If mRec.Fields(eKVFelder.fKV_NR) = "701" Then Wert = Options.Allgemein.TextKV701
+                    If mRec.Fields(eKVFelder.fKV_NR) = "701" Then Wert = Options.Allgemein.TextKV701 Else Wert = String.Empty
                     If Len(Wert) = 0 Then Wert = mRec.Fields(eKVFelder.fKV_TEXT)
                     Feld(FeldNummer) = mRec.Fields(eKVFelder.fKV_NR) & " " & Wert
                     Wert = mRec.Fields(eKVFelder.fKV_WERT)
