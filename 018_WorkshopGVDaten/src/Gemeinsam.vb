@@ -83,9 +83,10 @@ Public Module Gemeinsam
 
     Dim eGVP As New clsEGVP
     Dim Nachricht As New clsEGVPNachricht
+    Try
     If eGVP IsNot Nothing Then
       ' Returns False without sending when EGVP is not installed. Both objects are disposed on
-      ' every non-exception path.
+      ' every path.
       If eGVP.IsInstalled Then
         If Nachricht IsNot Nothing Then
           With Nachricht
@@ -106,10 +107,12 @@ Public Module Gemeinsam
         End If
       End If
     End If
+    Finally
     If eGVP IsNot Nothing Then eGVP.Dispose()
     eGVP = Nothing
     If Nachricht IsNot Nothing Then Nachricht.Dispose()
     Nachricht = Nothing
+    End Try
 
   End Function
 #End Region
@@ -373,13 +376,13 @@ Public Module Gemeinsam
             Case 2 'einfacher Footer bis zur nächsten Bogenformmarke
               iEnde = InStr(Inhalt, vbCrLf & "@4")
             Case 4 'Fensterbrief Anschlußtext  bis zum eor
-              iEnde = Len(Inhalt)
+              iEnde = Len(Inhalt) + 1
           End Select
         End If
 
         If iStart > 0 AndAlso iEnde > 0 Then
           'Plaintext ohne Bogenform gefunden
-          Inhalt = Mid(Inhalt, iStart, iEnde - iStart - 1)
+          Inhalt = Mid(Inhalt, iStart + 2, iEnde - iStart - 2)
         ElseIf iStart > 2 AndAlso iEnde = 0 Then
           'Plaintext einfach so
         Else
@@ -616,8 +619,8 @@ Public Module Gemeinsam
 
     'Suche alle DRNr mit den übrigen Daten Eingangsdatum, Name1, Name2, Schuldner, bzo
     Dim anz As Integer = LeseGanzesRegister(RegTyp, Jahr, Suchliste, SuchString, SucheIn) - 1
-    ' anz is the last index (count - 1), so the dialog only opens for two or more rows; fewer
-    ' rows take the not-found branch.
+    ' anz is the last index (count - 1), so the dialog only opens for two or more rows; a
+    ' single row is returned directly and no rows take the not-found branch.
     If anz > 0 Then
       'mehrere  DRNrs gefunden, daher Auswahl durch den Nutzer
       DoublUI = New frmList(Nothing, "DR-Nummer|Eingangsdatum|Art des Auftrags|Name des Gläubigers|Name des Schuldners|Sch.-Nr.", String.Empty, "Auswahl aus Dienstregister " & New String("I"c, CInt(RegTyp)), True, False, True)
@@ -645,6 +648,10 @@ Public Module Gemeinsam
       End With
       DoublUI.Dispose()
       DoublUI = Nothing
+
+    ElseIf anz = 0 Then
+      WSStart.ChangeMouse(False)
+      Auswahl = Suchliste(0, 0)
 
     Else
       Select Case RegTyp
