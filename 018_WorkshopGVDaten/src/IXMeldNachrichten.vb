@@ -61,7 +61,7 @@ Public Enum TypVorkommnis
 	PolizeilicheHilfe = 5
 	Gefaehrlichkeitsabfrage = 6
 	Beleidigung_RB = 7
-	BedrohungOhneWaffe_RB = 2
-	BedrohungMitHiebwaffe_RB = 3
-	BedrohungMitSchusswaffe_RB = 4
+	BedrohungOhneWaffe_RB = 8
+	BedrohungMitHiebwaffe_RB = 9
+	BedrohungMitSchusswaffe_RB = 10
 End Enum
