@@ -76,7 +76,7 @@ Public Class KB1Verwendung
 
   Public ReadOnly Property Betrag As Double
     Get
-      If Nr >= 0 Then
+      If Nr > 0 Then
         Return WSVal(mBuchung.Fields(6 + 4 * Nr - 4))
       Else
         Return 0
