@@ -31,7 +31,7 @@ Public Class KB2Buchung : Inherits WSDispose
       Dim sD As String
       ' Long layout: the amounts added later sit in fields 18 and 19, after the old ones. This
       ' keeps every old field at its old position.
-      If (.Control.Felder >= 16) Then
+      If (.Control.Felder >= 19) Then
         mDaten(0) = .Fields(1)
         mDaten(1) = .Fields(2)
         mDaten(2) = .Fields(3)
