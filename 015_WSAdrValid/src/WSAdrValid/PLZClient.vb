@@ -139,7 +139,7 @@ Namespace WSAdrValid
                         ' Every matching subject is applied in turn, so with several matches the
                         ' last one enumerated is the one used, and SetUser runs once per match.
                         If vCert2.Subject.Contains("CN=VALVINEX") Then
-                            Dim vThumb As String = "0x" + vCert2.Thumbprint.ToString
+                            Dim vThumb As String = vCert2.Thumbprint.ToString
                             svc.ClientCredentials.ClientCertificate.SetCertificate(vLocation, vName, X509FindType.FindByThumbprint, vThumb)
                             mNoCertificate = False
                             Call SetUser()
@@ -201,7 +201,13 @@ Namespace WSAdrValid
             Dim vSel As Integer
 
             If Not Adresse Is Nothing Then
+                If Not mPLZSVC Is Nothing Then mPLZSVC.Abort()
+                mPLZSVC = Nothing
                 mPLZSVC = NewPLZClient()
+                If mNoCertificate AndAlso Not mPLZSVC Is Nothing Then
+                    mPLZSVC.Abort()
+                    mPLZSVC = Nothing
+                End If
                 If Not mPLZSVC Is Nothing Then
                     'ValviNex.nrw sagt:
                     'Verbindung zum Demoserver prüfen
@@ -209,6 +215,7 @@ Namespace WSAdrValid
                     vPing = mPLZSVC.ping()
                     ' An empty ping reply discards the client, so no validation request is sent.
                     If Err.Number <> 0 OrElse Len(vPing) = 0 Then
+                        mPLZSVC.Abort()
                         mPLZSVC = Nothing
                     End If
                 End If
@@ -351,8 +358,10 @@ Namespace WSAdrValid
             End If
             Try
                 vProg = Process.Start(Prog, vArg)
-                vPID = vProg.Id
-                vProg.WaitForExit()
+                Using vProg
+                    vPID = vProg.Id
+                    vProg.WaitForExit()
+                End Using
                 ExecuteAndWait = True
             Catch ex As Exception
                 ExecuteAndWait = False
@@ -381,6 +390,7 @@ Namespace WSAdrValid
             ' The references are released only on the first call; later calls do nothing.
             If Not Me.disposedValue Then
                 If disposing Then
+                    If mPLZSVC IsNot Nothing Then mPLZSVC.Abort()
                 End If
 
                 mSvcUser = Nothing
