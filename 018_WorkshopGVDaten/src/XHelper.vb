@@ -133,6 +133,7 @@ Public Module XHelper
                 Next
             Catch ex As Exception
                 vResult = Nothing
+                Workshop.WSRtmNet.clsRtm.WSMsgBox("Beim Erzeugen des Interface-Objekts " & ClassName & " ist folgender Fehler aufgetreten:" & vbCr & ex.Message, ClassName, WSMsgBoxButtons.OKOnly, RXERR, ex.StackTrace)
             End Try
         End If
         Return vResult
