@@ -210,8 +210,6 @@ Public Class clsVorgaenge
                 If (mRecord IsNot Nothing) Then
                     ' A stored AlsTermin of 0 means the date is set as the file's deadline.
                     mAlsFrist = IntVal(mRecord.Fields(eVorgangFelder.AlsTermin)) = 0
-                Else
-                    mAlsFrist = True
                 End If
                 AlsFrist = mAlsFrist
             End Get
