@@ -278,7 +278,7 @@ Public Class clsKVO
         Do
           Index = Wert.IndexOf("#")
           If Index >= 0 Then
-            If IsNumeric(Wert(Index + 1)) Then
+            If Index + 1 < Wert.Length AndAlso IsNumeric(Wert(Index + 1)) Then
               Wert = Wert.Remove(Index, 2)
             Else
               Wert = Wert.Remove(Index, 1)
