@@ -116,6 +116,7 @@ Public Class clsAddFiles
 	Private Sub CheckAkte()
 		If mAkte IsNot Nothing Then
 			WSErase(mVerbundene)
+			mAnzahlVerbundene = 0
 			Dim DRNr As String = mAkte.MasterDRNr
 			If Len(DRNr) > 0 Then
 				If mDateien Is Nothing Then
@@ -255,9 +256,8 @@ Public Class clsAddFiles
 							DRNr = Mid(DRNr, j + 1)
 						End If
 					End If
-				Else
-					' Without linked cases, files come from the current case's own folder, so
-					' mAkte must be set here.
+				ElseIf mAkte IsNot Nothing Then
+					' Without linked cases, files come from the current case's own folder.
 					DRNr = mAkte.DRNr
 				End If
 				If Len(DRNr) > 0 Then
