@@ -566,6 +566,7 @@ Partial Public Class clsAnaylsiereSchuldner
 
         If Not clsRtm.IsBound(mWLRechtsformenInhalt) Then
             WLRechtsformenAnzeige()
+            If Not clsRtm.IsBound(mWLRechtsformenInhalt) Then Return RechtsformID
         End If
 
         For ndx = LBound(mWLRechtsformenInhalt) To UBound(mWLRechtsformenInhalt)
