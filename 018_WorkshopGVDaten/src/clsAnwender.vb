@@ -10,11 +10,13 @@ Public Class clsAnwender
     Private mZenVG As Adresse
     Private mAG As Adresse
     Private mAG2 As Adresse
+    Private mAG2ID As String
     Private mUseIBANPrintformat As Boolean
     Private WithEvents Edit As clsVerwSeq
 
     Public Sub New()
         MyBase.New(clsRtm.MakePath(WSStart.App_DataDir, "AWStammNeu"), -1, "AWStammNeu", False, False, False, False)
+        mSprechstundenBlock = clsRtm.IntVal(Me(52))
         If mSprechstundenBlock = 1 Then
             mStempelOffset = 7
         ElseIf mSprechstundenBlock = 2 Then
@@ -153,7 +155,7 @@ Public Class clsAnwender
             If Len(ID) = 0 Then ID = Me.AGXJustizID
             If Len(ID) > 0 Then
                 ' The office's own court is cached in mAG. Any other ID goes to mAG2, which is
-                ' loaded on first use and reused by later calls.
+                ' loaded on first use and reused by later calls for the same ID.
                 If ID = Me.AGXJustizID Then
                     If mAG Is Nothing Then
                         With New clsGerAdressen
@@ -167,7 +169,8 @@ Public Class clsAnwender
                     ' altering the cached court.
                     If Not mAG Is Nothing Then r = mAG.Clone
                 Else
-                    If mAG2 Is Nothing Then
+                    If mAG2 Is Nothing OrElse mAG2ID <> ID Then
+                        mAG2ID = ID
                         With New clsGerAdressen
                             mAG2 = .Gericht(ID)
                             If mAG2 IsNot Nothing Then
