@@ -408,7 +408,6 @@ Public Class clsDatenTransfer
         ' opened.
         If f IsNot Nothing Then
             WSRtmNet.clsRtm.WSSetFocus(f)
-            f.Dispose()
             f = Nothing
         Else
             ' DR II is locked before the wizard opens.
