@@ -696,9 +696,10 @@ Public Class clsDatenkontrolle
                                 For Reihe = LetzteGedruckte + 1 To IntVal(LetzteBuchung) - 1
                                     With kl.Record(VorigeZeile, False, False)
                                         If Val(.Fields(1)) = Reihe Then
-                                            ' Each rebuilt booking is written as fields 1 to 16.
-                                            For ReiheKBII = 1 To 16
-                                                Zeile = .Fields(ReiheKBII)
+                                            ' Each rebuilt booking is written as its 21 print-file slots (KB2Buchung's layout) in the new format, as fields 1 to 16 in the old one.
+                                            Dim Neu() As String = If(clsKB2.KB2Neu, New KB2Buchung(kl.Record(VorigeZeile, False, False)).Serialize(), Nothing)
+                                            For ReiheKBII = 1 To If(clsKB2.KB2Neu, 21, 16)
+                                                Zeile = If(Neu IsNot Nothing, Neu(ReiheKBII - 1), .Fields(ReiheKBII))
                                                 ' A fresh key from 1 to 255 is drawn for every line
                                                 ' and stored as the first character before Base64
                                                 ' encoding. This is the form sections 1 and 2
@@ -759,6 +760,8 @@ Public Class clsDatenkontrolle
                         End If
                     End If
                 End With
+                WSDB.Dispose()
+                WSDB = Nothing
             End If
         End If
 
