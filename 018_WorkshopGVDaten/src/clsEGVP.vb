@@ -655,14 +655,20 @@ Public Class clsEGVP
         Dim Zch As String
         Dim i As Integer
 
+        i = 1
         Do
 
-            i = InStr(DateiPfad, "\u00")
+            i = InStr(i, DateiPfad, "\")
 
             If i > 0 Then
-                Zch = Mid$(DateiPfad, i + 2, 4)
-                Zch = ChrW(CInt("&h" & Zch))
-                DateiPfad = Left$(DateiPfad, i - 1) & Zch & Mid$(DateiPfad, i + 6)
+                If Mid$(DateiPfad, i + 1, 1) = "u" And Len(DateiPfad) >= i + 5 Then
+                    Zch = Mid$(DateiPfad, i + 2, 4)
+                    Zch = ChrW(CInt("&h" & Zch))
+                    DateiPfad = Left$(DateiPfad, i - 1) & Zch & Mid$(DateiPfad, i + 6)
+                    i = i + 1
+                Else
+                    i = i + 2
+                End If
             End If
 
         Loop While i <> 0
@@ -811,9 +817,9 @@ Public Class clsEGVP
 
         ' Tupel tauschen
         For Spalte = 0 To UBound(mNachrichten, 1)
-            Dim s1 As Integer = IntVal(mNachrichten(Spalte, v1))
-            Dim s2 As Integer = IntVal(mNachrichten(Spalte, v2))
-            Swap(s1, s2, Nothing)
+            Dim s1 As String = mNachrichten(Spalte, v1)
+            mNachrichten(Spalte, v1) = mNachrichten(Spalte, v2)
+            mNachrichten(Spalte, v2) = s1
         Next
 
 
