@@ -86,10 +86,10 @@ Public Class clsEGVPNachrichtXML
     End Property
 
     ''' <summary>
-    ''' Stays Nothing until the first AnlageAdd, so Anlagen returns Nothing for a message without
-    ''' attachments.
+    ''' Created empty with the object, so XmlSerializer can fill the read-only Anlagen list; a
+    ''' message without attachments has an empty list.
     ''' </summary>
-    Private mAnlagen As List(Of clsEGVPNachrichtXMLAnhang)
+    Private mAnlagen As List(Of clsEGVPNachrichtXMLAnhang) = New List(Of clsEGVPNachrichtXMLAnhang)
 
     Public Sub AnlageAdd(Anlage As clsEGVPNachrichtXMLAnhang)
         If mAnlagen Is Nothing Then
