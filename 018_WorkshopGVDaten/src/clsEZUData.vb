@@ -58,6 +58,19 @@ Public Class clsEZUData
         Return other = Me
     End Function
 
+    Public Overrides Function GetHashCode() As Integer
+        ' Uses the same fields as operator =, with Nothing hashed like "".
+        Dim h As Integer = CInt(StatusID)
+        For Each s As String In {Datum, Uhrzeit, DRNr, Drittschuldner, Schuldner, SafeID, PDFDatei, NachrichtenOrdner, InterneKennung, Bestaetigung, Schriftstueck}
+            h = (h << 5) Xor (h >> 27) Xor HashText(s)
+        Next
+        Return h
+    End Function
+
+    Private Shared Function HashText(s As String) As Integer
+        Return If(s, "").GetHashCode()
+    End Function
+
     Public Function CompareTo(other As clsEZUData) As Integer Implements IComparable(Of clsEZUData).CompareTo
         ' Compares other with Me, so ascending sorts put the latest date first.
         Dim rueck As Integer = JulianDay(other.Datum).CompareTo(JulianDay(Me.Datum))
