@@ -144,7 +144,7 @@ Public Class clsEinzelneDatenbank
 								Fehler = True
 							Else
 								Fehler = False
-								mFehler = DBFehler.DBMussUpgedatetWerden
+								mFehler = DBFehler.DBKeinFehler
 							End If
 						End If
 				End Select
