@@ -138,13 +138,13 @@ Partial Public Class clsExpressAction
             If rsProt IsNot Nothing Then
                 With rsProt
                     If Not (IsDBNull(.Item("ReferenzID").ToString)) Then
-                        If clsRtm.IntVal(.Item("ReferenzID ").ToString) <> 0 Then
+                        If clsRtm.IntVal(.Item("ReferenzID").ToString) <> 0 Then
                             bUseRef = True
                             ' A nonzero ReferenzID replaces cData, so the overlay query and the
                             ' per-recipient reread below use the referenced protocol's ID. bUseRef
                             ' keeps cProtName from being overwritten at the reread.
                             cData = .Item("ReferenzID".ToString)
-                            cProtName = .Item("!ProtokollName").ToString
+                            cProtName = .Item("ProtokollName").ToString
                             SetStapelVars(rsProt, SPStapel, SPFachUseStapel, SPEinzug, cSPTray)
                         Else
                             bUseRef = False
@@ -262,6 +262,7 @@ Partial Public Class clsExpressAction
                                     End If
                                 End If
 
+                                mDrucker?.Dispose()
                                 mDrucker = New WSRtmNet.Druck(Nothing, "Protokolldruck", 1, WSStart.IstIde)
                                 With mDrucker
                                     .DruckerName = cDruckerName
@@ -276,7 +277,7 @@ Partial Public Class clsExpressAction
                                 ' A history entry is added and the case is saved after each
                                 ' recipient, so earlier recipients stay recorded if a later one
                                 ' fails.
-                                mAkte.History.Add(cBlister, cProtName & " für " & Adresse.Name1 & " " & Adresse.Name2)
+                                mAkte.History.Add(If(Zustellung, "Z", "P"), cProtName & " für " & Adresse.Name1 & " " & Adresse.Name2)
                                 mAkte.Schreiben(False)
                             Else
                                 ' Dic refers to the same dictionary as Args, not a copy, so
