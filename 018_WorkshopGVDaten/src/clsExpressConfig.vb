@@ -403,7 +403,12 @@ Public Class clsExpressConfig
                 .Result = CStr(1)
 
                 If Val(mData) > 0 Then
-                  If IntVal(mData) <= UBound(mPrtID) Then .Result = mData
+                  For i = 0 To UBound(mPrtID)
+                    If mPrtID(i) = Val(mData) Then
+                      .Result = CStr(i + 1)
+                      Exit For
+                    End If
+                  Next i
                 End If
               End With
 
@@ -558,10 +563,7 @@ Public Class clsExpressConfig
                   End If
                 End If
               End If
-            End If
-
-          Else
-            If mProgID = ProgIDs.FormularDruckZU Then
+            ElseIf mProgID = ProgIDs.FormularDruckZU AndAlso Not Cancel Then
               EmpTyp = .Result(eSpecialAssi.fZUDruckEmpfaenger)
               If Val(EmpTyp) < 2 Then
                 Cancel = True
@@ -688,7 +690,7 @@ Public Class clsExpressConfig
             mDuplex = 0
           End If
 
-          If mProgID = ProgIDs.FormularDruck Then
+          If mProgID = ProgIDs.FormularDruck OrElse mProgID = ProgIDs.FormularDruckZU Then
             mDINA3 = .ResultBoolean(eSpecialAssi.fDruckerA3)
           End If
       End Select
