@@ -223,7 +223,11 @@ L0:
                                                                           "-", _
                                                                           StandardText(StringIDs.Delete), _
                                                                           "Nach &oben", _
-                                                                          "Nach &unten"})
+                                                                          "Nach &unten", _
+                                                                          "-", _
+                                                                          "&1 Zeile", _
+                                                                          "&2 Zeilen", _
+                                                                          "&3 Zeilen"})
                     Select Case ctxt
                         Case eContext.ctOpen
                             TheButton_Click(Nothing, New EventArgs())
