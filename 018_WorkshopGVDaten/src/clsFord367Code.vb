@@ -1,3 +1,4 @@
+Imports System
 Imports System.IO
 Imports Workshop.WSRtmNet
 
@@ -120,6 +121,7 @@ Public Class clsFord367Code
                             ' The empty case creates the database in place, and AlteDB is released
                             ' because no record is read from it.
                             SICFile = "FORD367.DBD"
+                            DirectCast(AlteDB, WSDispose)?.Dispose()
                             AlteDB = Nothing
                         Else
                             SICFile = "FORD367Neu.DBD"
@@ -145,9 +147,8 @@ Public Class clsFord367Code
                                                 SICFile = "korrigiert!"
                                                 mIndex = AlteDB.Records.Index(0)
                                         End Select
-                                        ' Only the index is still needed once the source records
-                                        ' are in mIndex.
-                                        AlteDB = Nothing
+                                        ' AlteDB stays open until mIndex, which reads from it,
+                                        ' has been released.
                                         Fortschritt = New clsProgress
                                         ' Percent per record. With 400 records each record adds
                                         ' 0.25, so record 200 shows 50.
@@ -164,6 +165,8 @@ Public Class clsFord367Code
                                             Case eZusatz.zsFordDBDKonvertierung
                                                 DirectCast(mIndex, WSDispose)?.Dispose()
                                                 mIndex = Nothing
+                                                DirectCast(AlteDB, WSDispose)?.Dispose()
+                                                AlteDB = Nothing
                                                 DirectCast(NeueDB, WSDispose)?.Dispose()
                                                 NeueDB = Nothing
                                                 ' The old folder is kept as FORD367.SIC and
@@ -172,6 +175,8 @@ Public Class clsFord367Code
                                             Case eZusatz.zsFordDBDKorrektur
                                                 DirectCast(mIndex, WSDispose)?.Dispose()
                                                 mIndex = Nothing
+                                                DirectCast(AlteDB, WSDispose)?.Dispose()
+                                                AlteDB = Nothing
                                                 DirectCast(NeueDB, WSDispose)?.Dispose()
                                                 NeueDB = Nothing
                                                 With New Scripting.FileSystemObject
@@ -191,8 +196,18 @@ Public Class clsFord367Code
                                         If AlteDB.AnzahlDSaetze >= NeueDB.AnzahlDSaetze Then
                                             mZusatz = eZusatz.zsFordDBDKorrektur
                                         Else
+                                            DirectCast(NeueDB, WSDispose)?.Dispose()
+                                            NeueDB = Nothing
+                                            DirectCast(AlteDB, WSDispose)?.Dispose()
+                                            AlteDB = Nothing
                                             Exit For
                                         End If
+                                    Else
+                                        DirectCast(NeueDB, WSDispose)?.Dispose()
+                                        NeueDB = Nothing
+                                        DirectCast(AlteDB, WSDispose)?.Dispose()
+                                        AlteDB = Nothing
+                                        Exit For
                                     End If
                                 Next
                             End If
@@ -277,13 +292,13 @@ Public Class clsFord367Code
       End If
     End If
 
-    If alldb Then
-      If Ordner = -1 Then Erfolg = True
+    If alldb OrElse Ordner = eOrdner.ordKonfiguration Then
+      If Ordner = -1 OrElse Ordner = eOrdner.ordKonfiguration Then Erfolg = True : alldb = True
       If Erfolg = True Then
         If Ordner = -1 OrElse Ordner = eOrdner.ordKonfiguration Then
           DBDateiName = clsRtm.MakePath(Datenverzeichnis, "FORDCNF.DBD")
           Erfolg = clsRtm.CreatePath(clsRtm.MakePath(DBDateiName, "Dummy"))
-          Dateianlegen(DBDateiName, "FordcnfDBD", "Control.wsd")
+          If Dateianlegen(DBDateiName, "FordcnfDBD", "Control.wsd") = False Then Erfolg = False
         End If
       End If
     End If
@@ -316,6 +331,7 @@ Fehler:
     ' Typ comes from the first matching row. If there is none, error 3021 leads to Return Nothing,
     ' which gives False.
     Typ = D.Item("Typ")
+    TryCast(CObj(D), IDisposable)?.Dispose()
 
     'Jetzt die Typ-Varianten eigenst behandeln
 
@@ -357,9 +373,11 @@ Fehler:
         End Select
     End Select
 
+    TryCast(CObj(D), IDisposable)?.Dispose()
     Return True
 
 Fehler:
+    TryCast(CObj(D), IDisposable)?.Dispose()
     Select Case Err.Number
       Case 3021 'Datensatz nicht definiert
         Return Nothing
@@ -387,6 +405,7 @@ Fehler:
     If D Is Nothing Then Return False
 
     DInhalt = D.Item("Dateiinhalt").ToString
+    TryCast(CObj(D), IDisposable)?.Dispose()
 
     If Len(DInhalt) > 0 Then
       oDatei = clsRtm.OpenWrite(clsRtm.MakePath(Pfad, Datei))
@@ -491,7 +510,7 @@ Fehler:
     Dim SchriftGroesse As Integer
 
     With Drucker
-      SchriftGroesse = If(Akte IsNot Nothing, Akte.SchriftGroesse, mConfig(1))
+      SchriftGroesse = If(Akte IsNot Nothing, Akte.SchriftGroesse, mConfig?(1))
       ' A size of 0 from the case file or the configuration falls back to 7.
       If CInt(SchriftGroesse) = 0 Then SchriftGroesse = 7
       .MM(Zeile, Spalte, clsCommon.Copyright, SchriftGroesse)
