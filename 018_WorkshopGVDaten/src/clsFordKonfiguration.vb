@@ -5,8 +5,8 @@ Public Class clsFordKonfiguration
     Inherits clsEinzelneDatenbank
 
     ''' <summary>
-    ''' Field numbers in the configuration record. Values 12 to 15 are not read directly: each paper
-    ''' type adds 4 times its number to them.
+    ''' Field numbers in the configuration record. Values 12 to 15 are the fields for paper type 1:
+    ''' each further paper type adds 4 to them.
     ''' </summary>
     Private Enum eConfig
         Anwender = 1
@@ -146,58 +146,58 @@ Public Class clsFordKonfiguration
     Default Public Property SchriftGroesse(PapierTyp As Integer) As Integer
         Get
             If PapierTyp >= 1 AndAlso PapierTyp <= 3 Then
-                ' Per-paper slot is the base field plus 4 times the paper type. Example: paper 2
-                ' font size is 12 + 8 = field 20, and paper 3 line count is 15 + 12 = field 27.
-                Return Me.Item(eConfig.SchriftGroesse + PapierTyp * 4)
+                ' Per-paper slot is the base field plus 4 times one less than the paper type. Example:
+                ' paper 2 font size is 12 + 4 = field 16, and paper 3 line count is 15 + 8 = field 23.
+                Return Me.Item(eConfig.SchriftGroesse + (PapierTyp - 1) * 4)
             Else
                 Return 0
             End If
         End Get
         Set(value As Integer)
             If PapierTyp >= 1 AndAlso PapierTyp <= 3 Then
-                Me.Item(eConfig.SchriftGroesse + PapierTyp * 4) = value
+                Me.Item(eConfig.SchriftGroesse + (PapierTyp - 1) * 4) = value
             End If
         End Set
     End Property
     Public Property RandLinks(PapierTyp As Integer) As Integer
         Get
             If PapierTyp >= 1 AndAlso PapierTyp <= 3 Then
-                Return Me.Item(eConfig.RandLinks + PapierTyp * 4)
+                Return Me.Item(eConfig.RandLinks + (PapierTyp - 1) * 4)
             Else
                 Return 0
             End If
         End Get
         Set(value As Integer)
             If PapierTyp >= 1 AndAlso PapierTyp <= 3 Then
-                Me.Item(eConfig.RandLinks + PapierTyp * 4) = value
+                Me.Item(eConfig.RandLinks + (PapierTyp - 1) * 4) = value
             End If
         End Set
     End Property
     Public Property RandOben(PapierTyp As Integer) As Integer
         Get
             If PapierTyp >= 1 AndAlso PapierTyp <= 3 Then
-                Return Me.Item(eConfig.RandOben + PapierTyp * 4)
+                Return Me.Item(eConfig.RandOben + (PapierTyp - 1) * 4)
             Else
                 Return 0
             End If
         End Get
         Set(value As Integer)
             If PapierTyp >= 1 AndAlso PapierTyp <= 3 Then
-                Me.Item(eConfig.RandOben + PapierTyp * 4) = value
+                Me.Item(eConfig.RandOben + (PapierTyp - 1) * 4) = value
             End If
         End Set
     End Property
     Public Property Zeilen(PapierTyp As Integer) As Integer
         Get
             If PapierTyp >= 1 AndAlso PapierTyp <= 3 Then
-                Return Me.Item(eConfig.Zeilen + PapierTyp * 4)
+                Return Me.Item(eConfig.Zeilen + (PapierTyp - 1) * 4)
             Else
                 Return 0
             End If
         End Get
         Set(value As Integer)
             If PapierTyp >= 1 AndAlso PapierTyp <= 3 Then
-                Me.Item(eConfig.Zeilen + PapierTyp * 4) = value
+                Me.Item(eConfig.Zeilen + (PapierTyp - 1) * 4) = value
             End If
         End Set
     End Property
