@@ -774,7 +774,7 @@ Public Class clsForderungsaufstellung : Inherits WSRtmNet.WSDispose : Implements
             SeitenUebertrag(eDruckTyp.dtNormalDruck)
             Dim Weiter As Integer = 0
             Do
-                ZZ = Positionen(UBound(Positionen)).Text
+                If Positionen IsNot Nothing Then ZZ = Positionen(UBound(Positionen)).Text
                 ' Drucken returns the text position where the page ran out. A non-zero value
                 ' means the preliminary remarks go on on a new page.
                 Weiter = Drucken(ZZ, Positionen(1).Text + 2, Akte.MemoVorbemerkungen, SCHRIFTBREITE, , 0, eDruckart.eMehrzeiligerText, AnfangsPositionImText:=Weiter)
@@ -1010,7 +1010,7 @@ Public Class clsForderungsaufstellung : Inherits WSRtmNet.WSDispose : Implements
                                     LfdHFNr = HauptForderungNr(Vorgang(Buchung))
                                     HauptForderung(LfdHFNr) += ZinsWert(LfdHFNr)
                                     DruckSpalten(9) = ZinsWert(LfdHFNr)
-                                    DruckSpalten(10) = ZinsWert(LfdHFNr)
+                                    DruckSpalten(10) = -ZinsWert(LfdHFNr)
                                     ZinsWert(LfdHFNr) = 0
                                     ZinsDatum(LfdHFNr) = BisDatumLng
                                     DruckBuchung()
@@ -1172,7 +1172,7 @@ Public Class clsForderungsaufstellung : Inherits WSRtmNet.WSDispose : Implements
     ''' </summary>
     Private Sub VerrechnungaufHF(ByVal Schuldner As Integer, ByVal HFNr As Integer, ByRef Zahlung As Double, ByVal Kosten As Boolean)
         Dim Anzahl As Integer, Datenschlange As Integer
-        If Kosten = (Code(Vorgang(Datenschlange)) = FordEnums.eCodetypen.KVB) Then
+        If Kosten = (Code(Vorgang(HFNr)) = FordEnums.eCodetypen.KVB) Then
             BestimmteHF(HFNr, Zahlung)
         End If
 
@@ -2333,7 +2333,7 @@ ueberschrieben:
                         HauptForderungNr(What + 1) = CInt(WSVal(Kette(3, What)))
                     End If
                     Werte(What + 1) = WSVal(Kette(4, What))
-                    ZinsSatz(What + 1) = IntVal(Kette(5, What))
+                    ZinsSatz(What + 1) = CSng(WSVal(Kette(5, What)))
                     Vermerk(0, What + 1) = Kette(6, What)
                     Vermerk(1, What + 1) = Kette(7, What)
 
@@ -2705,7 +2705,7 @@ ueberschrieben:
                     End Select
                     Zeichen += Laenge
                 ElseIf Mid$(Zeichenfolge, Zeichen, 1) = "-" Then
-                    If Mid$(Zeichenfolge, 2, 4) Like "*." Then
+                    If Mid$(Zeichenfolge, Zeichen + 1, 4) Like "*." Then
                         Laenge = 5
                     Else
                         Laenge = 3
