@@ -293,6 +293,14 @@ Public Class clsGerAdressen
   End Function
 
 
+  Private Sub GerichteErweitern(ByVal Bis As Integer)
+    If UBound(Gerichte, 1) >= Bis Then Exit Sub
+    Dim Alt As Array = Gerichte
+    ReDim Gerichte(Bis, 1)
+    Array.Copy(Alt, Gerichte, Alt.Length)
+  End Sub
+
+
   ''' <summary>
   ''' Stellt fest, welche Gerichte größenmäßig für die eingegebene Adresse zuständig sind
   ''' </summary>
@@ -360,7 +368,7 @@ Public Class clsGerAdressen
         End If
       End If
       ' Without a postcode record the function ends with 0 and Gerichte stays Nothing.
-      If LieferRec Is Nothing Then Exit Function
+      If LieferRec Is Nothing Then GerichtDB.CloseAll() : Exit Function
       With LieferRec
         If Len(.Fields(Gericht1.fG1_PLZ)) Then
           Suchbeg = .Fields(Gericht1.fG1_PLZ)
@@ -437,7 +445,8 @@ Public Class clsGerAdressen
         End If
       End If
 
-      ' Rows 0 to 19 are available, and every court added below takes the next row through Index.
+      ' Rows 0 to 19 are available at first and more are added when needed, and every court added
+      ' below takes the next row through Index.
       If Gerichte Is Nothing Then ReDim Gerichte(19, 1)
 
       '-----Jetzt alle Gerichte herausfinden-----
@@ -572,6 +581,7 @@ Public Class clsGerAdressen
               Records = GerichtDB.Records.GetRange(Gericht4.fG4_SCHLUESSEL, Left$(GerichtsName, 5) & "60", Left$(GerichtsName, 5) & "699", Nothing)
               ' The range covers the seven-character keys under the regional prefix whose sixth
               ' character is 6, e.g. "1234560" to "1234569".
+              GerichteErweitern(Index + Records.Count + 2)
               If Records.Count > 0 Then
                 For i = 1 To Records.Count
                   GerRec = Records.Record(i, False, False)
@@ -612,6 +622,7 @@ Public Class clsGerAdressen
               'Zweigstelle des Generalstaatsanwalt
               Records = GerichtDB.Records.GetRange(Gericht4.fG4_SCHLUESSEL, "0000060", "00000699", Nothing)
               ' Same rule for the federal prefix: keys "0000060" to "0000069".
+              GerichteErweitern(Index + Records.Count)
               If Records.Count > 0 Then
                 For i = 1 To Records.Count
                   GerRec = Records.Record(i, False, False)
@@ -642,6 +653,7 @@ Public Class clsGerAdressen
               Records = .GetRange(Gericht2.fG2_SCHLUESSEL, Left$(GerichtsName, 2) & "S", Left$(GerichtsName, 2) & "SZ", Nothing)
               If Not Records Is Nothing Then
                 If Records.Count > 0 Then
+                  GerichteErweitern(Index + Records.Count + 1)
                   ' Without a postcode-specific social court every court of the prefix is listed.
                   ' Otherwise only the first of the range is listed, plus the one named by
                   ' Merkmale.
@@ -937,6 +949,7 @@ Public Class clsGerAdressen
             Case 2 : Datenbank = DB_STAATSANW : Feld = Gericht4.fG4_XJUSTIZID
           End Select
 
+          If Not DB Is Nothing Then DB.CloseAll()
           DB = OpenWSDB(MakePath(mUseDir, Datenbank), True, False)
           If Not DB Is Nothing Then
             Index = DB.Records.Index(Feld)
@@ -976,6 +989,7 @@ Public Class clsGerAdressen
           Dim Fax As Integer
           Dim Mail As Integer
           Dim egvp As Integer
+          Dim Homepage As Integer = -1
 
           ' The last character of the database name, 2 or 4, selects the field layout of the
           ' record.
@@ -991,6 +1005,7 @@ Public Class clsGerAdressen
               Fax = Gericht2.fG2_FAX
               Mail = Gericht2.fG2_EMAIL
               egvp = Gericht2.fG2_EGVP
+              Homepage = Gericht2.fG2_URL
             Case 4
               Name1 = Gericht4.fG4_Bez
               Name2 = Gericht4.fG4_BEZ2
@@ -1022,6 +1037,7 @@ Public Class clsGerAdressen
 
             .Email = Gerichtsatz.Fields(Mail)
             .OSCI = Gerichtsatz.Fields(egvp)
+            If Homepage > -1 Then .Property("Homepage") = Gerichtsatz.Fields(Homepage)
           End With
         End If
       End If
@@ -1037,7 +1053,7 @@ Public Class clsGerAdressen
       Dim Ergebnis As String = String.Empty
 
       Gericht = Me.Gericht(XJustizID)
-      If Not Gericht Is Nothing Then Ergebnis = Gericht.Property("URL")
+      If Not Gericht Is Nothing Then Ergebnis = Gericht.Property("Homepage")
 
       Return Ergebnis
     End Get
