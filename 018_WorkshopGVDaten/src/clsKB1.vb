@@ -315,6 +315,7 @@ Public Class clsKB1
 				On Error GoTo 0
 				Err.Raise(i, TypeName(Me), txt)
 			Else
+				On Error GoTo 0
 				s = Space(KB1LANG)
 				WS_Get(mFile, 1, s)
 				i = InStr(s, vbCr)
