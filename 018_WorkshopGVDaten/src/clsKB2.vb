@@ -57,6 +57,7 @@ Public Class clsKB2
         If mJahreswerte IsNot Nothing Then mJahreswerte.Dispose() : mJahreswerte = Nothing
         If mUeberschreitungen IsNot Nothing Then mUeberschreitungen.Dispose() : mUeberschreitungen = Nothing
         If mZwischenAbrechnungen IsNot Nothing Then mZwischenAbrechnungen.Dispose() : mZwischenAbrechnungen = Nothing
+        If mVorablieferungen IsNot Nothing Then mVorablieferungen.Dispose() : mVorablieferungen = Nothing
         For i As Int32 = 0 To 99
             If mInfoDB(i) IsNot Nothing Then
                 ' Info tables are closed before being disposed.
@@ -532,7 +533,7 @@ Public Class clsKB2
                 ' Becomes True as soon as one month has a nonzero paid-in value.
                 If Jahreswert(Monat, eJahreswert.Eingezahlt) <> 0.0# Then Buf = True
             Next
-            Return Buf
+            Return Not Buf
         End Get
     End Property
 
@@ -756,6 +757,7 @@ Public Class clsKB2
         End If
         On Error Resume Next
         ' A failed delete only shows a message; the closing still counts.
+        If mJahreswerte IsNot Nothing Then mJahreswerte.Dispose() : mJahreswerte = Nothing
         If Not clsRtm.SecureKill(MakePath(App_DataDir, KB2JAHRESWERTE)) Then
             WSMsgBox("Die Jahrestabelle konnte nicht gelöscht werden." & vbCr & vbCr &
                      "Bitte löschen Sie diese manuell, in dem Sie den Menüpunkt ""Kassenbuch - Abschlüsse - Korrektur Jahrestabelle"" aufrufen.", "Löschen Jahrestabelle",
@@ -783,12 +785,13 @@ Public Class clsKB2
                 End With
                 ' With the laptop mode active, the booking goes to the spool and is moved to
                 ' the print file later.
+                Dim BuchNr As Int32
                 If Aussendienst.Lormeza = Aussendienst.eAD.adLAPTOPAKTIV Then
-                    Spool(Buchung)
+                    BuchNr = Spool(Buchung)
                 Else
-                    Add(Buchung)
+                    BuchNr = Add(Buchung)
                 End If
-                Return True
+                Return BuchNr <> 0
             End If
         End If
     End Function
