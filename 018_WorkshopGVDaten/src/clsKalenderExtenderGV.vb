@@ -152,7 +152,7 @@ Public Class clsKalenderExtenderGV
                 ' The colour columns follow the code column, so Element + 1 picks the column for
                 ' that element.
                 col = mLastColors(CInt(Element) + 1)
-                If IsNumeric(col) Then rueck = Color.FromName(col) Else rueck = FindColor(col)
+                If IsNumeric(col) Then rueck = ColorFromOLE(IntVal(col)) Else rueck = FindColor(col)
             End If
             Return rueck
         End Get
