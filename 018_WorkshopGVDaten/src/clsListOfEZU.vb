@@ -99,9 +99,10 @@ Public Class clsListOfEZU
         ' content.
         If Exist(File) Then
             If mSerial Is Nothing Then mSerial = New System.Xml.Serialization.XmlSerializer(GetType(List(Of clsEZUData)))
-            Dim tr As New System.IO.StreamReader(File)
-            mRecords = mSerial.Deserialize(tr)
-            tr.Close()
+            Using tr As New System.IO.StreamReader(File)
+                mRecords = mSerial.Deserialize(tr)
+                tr.Close()
+            End Using
         Else
             mRecords = New List(Of clsEZUData)
         End If
@@ -110,11 +111,12 @@ Public Class clsListOfEZU
         If mSerial Is Nothing Then mSerial = New System.Xml.Serialization.XmlSerializer(GetType(List(Of clsEZUData)))
         If mSerial IsNot Nothing Then
             ' Overwrites the whole file with the current list.
-            Dim tr As New System.IO.StreamWriter(File)
-            If tr IsNot Nothing Then
-                mSerial.Serialize(tr, mRecords)
-                tr.Close()
-            End If
+            Using tr As New System.IO.StreamWriter(File)
+                If tr IsNot Nothing Then
+                    mSerial.Serialize(tr, mRecords)
+                    tr.Close()
+                End If
+            End Using
         End If
     End Sub
 
