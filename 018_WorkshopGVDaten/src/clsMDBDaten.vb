@@ -262,7 +262,7 @@ Public Class clsXJustizCodeListe
     Friend Sub New(ByVal Listen As CodelistenVerwalter, ByVal Codeliste As WSMDBTabellen.XJustizCodelisten, ByVal Version As String)
         ' Codeliste goes into the SQL as its number and Version as a quoted literal, sorted by
         ' SCHLUESSEL.
-        MyBase.New(GetType(clsXJustizCode), "SELECT * FROM CodeListen_XJustiz WHERE Codeliste=" & Codeliste & " AND Version='" & Version & "'  ORDER BY SCHLUESSEL")
+        MyBase.New(GetType(clsXJustizCode), "SELECT * FROM CodeListen_XJustiz WHERE Codeliste=" & Codeliste & " AND Version='" & If(Version, "").Replace("'", "''") & "'  ORDER BY SCHLUESSEL")
         ListenVerwalter = Listen
         mCodeliste = Codeliste
         mVersion = Version
