@@ -285,7 +285,7 @@ Public Class clsUeberweisungen
         If Len(DRNr) > Nothing Then
             DRNr = Allgemein.MachDRNr6st(DRNr, False)
             For i As Integer = 1 To Count
-                If Allgemein.MachDRNr6st(MyBase.Item(i, 1), False) = DRNr Then Result += MyBase.Value(i, 3)
+                If Allgemein.MachDRNr6st(MyBase.Item(i, 1), False) = DRNr Then Result += MyBase.Value(i, 11)
             Next
         End If
 
@@ -824,15 +824,15 @@ Public Class clsAssiSchritt
 
     Public ReadOnly Property MainTitleForeColor() As System.Drawing.Color
         Get
-            ' FromArgb(Integer) takes the top byte of the stored value as alpha and the lower
-            ' three bytes as red, green and blue.
-            Return System.Drawing.Color.FromArgb(IntVal(Felder.MainTitleForeColor))
+            ' FromOle reads the stored value as an OLE colour: the lower three bytes as red,
+            ' green and blue from low to high, or a system colour when the top bit is set.
+            Return System.Drawing.ColorTranslator.FromOle(IntVal(Felder.MainTitleForeColor))
         End Get
     End Property
 
     Public ReadOnly Property MainTitleBackColor() As System.Drawing.Color
         Get
-            Return System.Drawing.Color.FromArgb(IntVal(Felder.MainTitleBackColor))
+            Return System.Drawing.ColorTranslator.FromOle(IntVal(Felder.MainTitleBackColor))
         End Get
     End Property
 
@@ -878,7 +878,7 @@ Public Class clsAssiData
     Public Sub New(ByRef Daten() As String)
         MyBase.New(Daten)
 
-        Index = IntVal(Felder.SeiteID)
+        Index = IntVal(Felder.Index)
     End Sub ' New
 
 #Region "Felder"
