@@ -185,7 +185,7 @@ Public Class clsMyData
         Get
             If mAkte IsNot Nothing Then
                 If Index <= mAkte.AnzahlSchuldner Then
-                    If Akte.Schuldner(Index).AdressSatz Is Nothing Then
+                    If Akte.Schuldner(Index).AdressSatz IsNot Nothing Then
                         Schuldner = Akte.Schuldner(Index)
                     Else
                         Schuldner = Nothing
