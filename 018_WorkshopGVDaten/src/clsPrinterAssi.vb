@@ -215,8 +215,8 @@ Public Class clsPrinterAssi
 
     Private Sub Assi_AssReady() Handles Assi.AssReady
         ' The preview flag is always False here, because preview goes through the Preview event
-        ' instead. One is subtracted to turn the stored radio result back into the enum value.
-        RaiseEvent Ready(mDevName, mSchacht, False, mAnzahlDrucke, mDuplexDruck, mSendTo, mVersandArt - 1)
+        ' instead. mVersandArt already holds the enum value.
+        RaiseEvent Ready(mDevName, mSchacht, False, mAnzahlDrucke, mDuplexDruck, mSendTo, mVersandArt)
     End Sub
 
     Private Sub Assi_AssSaveResults(Page As Integer) Handles Assi.AssSaveResults
@@ -231,9 +231,14 @@ Public Class clsPrinterAssi
                         ' The splitter position is written to the registry as soon as results are
                         ' saved.
                         clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, mRegKey, "SplitterDistance", .SplitterDistance)
+                        mSplitterDistance = .SplitterDistance
                     End With
-                    ' From here on mVersandArt holds the 1-based radio result, not the enum value.
-                    mVersandArt = CInt(.Data(eAssiEnum.ctVersandart).Result)
+                    ' One is subtracted to turn the 1-based radio result back into the enum value.
+                    If mShowFax OrElse mShowEmail OrElse mShowSafeID Then
+                        mVersandArt = CInt(.Data(eAssiEnum.ctVersandart).Result) - 1
+                    Else
+                        mVersandArt = eNachrichtenVersand.nvDrucken
+                    End If
                     If mVersandArt <> eNachrichtenVersand.nvDrucken Then
                         mSendTo = .Result(eAssiEnum.ctSendTo)
                     Else
