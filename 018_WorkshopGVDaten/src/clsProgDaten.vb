@@ -59,7 +59,7 @@ Public Class clsProgDaten
     End Property
 
     ''' <summary>
-    ''' True whenever the query returns a reader at all. Unlike TabString, RS.Count is not checked.
+    ''' True only when the query returns a reader with at least one row, as checked by RS.Count.
     ''' </summary>
     Public ReadOnly Property TabExists(ByVal Kennung As String) As Boolean
         Get
@@ -68,7 +68,9 @@ Public Class clsProgDaten
                 Err.Raise(5, "clsProgDaten", "In einem Datenbankschlüssel darf kein Hochkomma angegeben werden, da dies zu einem Sicherheitsproblem im SQL-Statement führt")
             Else
                 Dim SQL As String = "SELECT * FROM TabFiles WHERE Kennung = '" & UCase(Kennung) & "'"
-                TabExists = (OpenWorkshopMDB(SQL) IsNot Nothing)
+                Dim RS As WSDatareader = OpenWorkshopMDB(SQL)
+                TabExists = (RS IsNot Nothing) AndAlso (RS.Count > 0)
+                RS = Nothing
             End If
         End Get
     End Property
@@ -88,7 +90,7 @@ Public Class clsProgDaten
             Else
                 Dim SQL As String = "SELECT * FROM Standardtexte WHERE Name = '" & TEXTID & "'"
                 RS = OpenWorkshopMDB(SQL)
-                If RS IsNot Nothing Then
+                If RS IsNot Nothing AndAlso RS.Count > 0 Then
                     StandardText = RS.Item("Text").ToString
                     RS = Nothing
                     If Not NoReplace Then DruckForm.ReplaceVar(StandardText, Akte)
