@@ -235,7 +235,7 @@ Public Class clsRaten
         MyBase.New(Parent, Enums.AkteErweiterung.erwTILGUNGSPLAN)
         mTilgungsplan = TGP
         Me.mAkte = TGP.Akte
-        If MyBase.Count <= 2 Then Clear()
+        If MyBase.Count <= 1 Then Clear()
     End Sub
 
     Private Sub mTilgungsplan_Hallo(ByRef Raten As clsRaten) Handles mTilgungsplan.Hallo
@@ -414,7 +414,7 @@ Friend Class clsRatenHeader
 	Private Sub SaveKR()
 		' The first six characters (the five flags and "&") are kept. Each cost position is
 		' appended as "KVNr|Anzahl|Betrag|KBSpeicher", the same format CreateKR reads.
-		Dim mHilf As String = Left(mInhalt(eFelder.Reserve), 6)
+		Dim mHilf As String = Left(Reserve, 6)
 		Dim mPos As String
 		Dim X As Integer
 		If mKR IsNot Nothing Then
