@@ -664,7 +664,7 @@ L0:
 			' Frist holds the closing day.
 			mClosed = (Test.AnzahlFelder < 0)
 			Dim dat As Int32 = Test.Frist
-			If dat > 0 Then mClosedDate = Kalenderday(dat)
+			If mClosed AndAlso dat > 0 Then mClosedDate = Kalenderday(dat) Else mClosedDate = String.Empty
 			' CInt(True) is -1 in VB, so a closed register counts one case fewer than it has
 			' records. For example, 20 records with a closing record last gives 19.
 			mAnzahlAkten = Last + CInt(mClosed)
@@ -917,14 +917,14 @@ L0:
 
 	Private Function KuerzDatei(Datei As String, Lang As Int64) As Boolean
 		If Lang < 0 Then Return False
-		Using fs As New FileStream(Datei, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
-			Try
+		Try
+			Using fs As New FileStream(Datei, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
 				fs.SetLength(Lang)
 				Return True
-			Catch
-				Return False
-			End Try
-		End Using
+			End Using
+		Catch
+			Return False
+		End Try
 	End Function
 
 	Public Function PruefRegister(ByVal Register As String, ByVal Jahr As String, ByVal RegTyp As Enums.eSperren) As String
@@ -954,11 +954,13 @@ L0:
 
 				' A trailing partial record is cut off first.
 				If DRLng Mod Grenze <> 0 Then
+					CloseFiles()
 					If KuerzDatei(MakePath(App_DataDir, Register & Jahr & ".GVReg"), (DRLng \ Grenze) * Grenze) Then
 						Loeschliste += Register & Jahr & " auf " & (DRLng \ Grenze) * Grenze & " Byte gekürzt." & vbCrLf
 					Else
 						Loeschliste += Register & Jahr & " konnte nicht auf " & (DRLng \ Grenze) * Grenze & " Byte gekürzt werden." & vbCrLf
 					End If
+					If Not Init(RegTyp, IntVal(Jahr)) Then Return Loeschliste
 				End If
 
 				Anz = CInt(DRLng \ Grenze)
@@ -973,6 +975,7 @@ L0:
 						Loeschliste += Register & Jahr & " kann nicht auf eine vernünftige Länge gekürzt werden." & vbCrLf
 					End If
 					Anz = CInt(FileLen(DateiName) \ Grenze)
+					If Not Init(RegTyp, IntVal(Jahr)) Then Return Loeschliste
 				End If
 
 				If Stopped Then
