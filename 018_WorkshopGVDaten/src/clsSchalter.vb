@@ -198,6 +198,7 @@ l2:
             clsRtm.WS_Close(SchalterF)
         End If
         SchalterF = Nothing
+        JetztTime = mFileTime
         Resume Next
     End Sub
     Private Property Wert(SchalterNr As SchalterNrn) As Integer
