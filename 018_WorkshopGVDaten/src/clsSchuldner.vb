@@ -40,7 +40,7 @@ Public Class clsSchuldner : Inherits AdresseMitDB
       End Get
       Set(value As Int32)
          ' The record field is written only when the value actually changes.
-         If mZone <> value Then
+         If WegegeldZone <> value Then
             mZone = value
             If AdressSatz Is Nothing = False Then
                If DBs.fAdrWegegeldZone > 0 Then AdressSatz.Fields(DBs.fAdrWegegeldZone) = mZone
