@@ -189,7 +189,7 @@ Public Class clsShowDoku : Inherits WSClass
                      If Len(PathName) = 2 And IsNumeric(PathName) Then
                         ' Übergeben
                      ElseIf UCase(PathName) = "GENERALAKTEN" Then
-                        AddExtraNodes(Tree, SF1, "RG", 0, "|Allgemein@RGALL|Kostenwesen@RGKST|Zustellungen@RGDRI|Zwangsvollstreckungen@RGDR2|Proteste@RGPRO|Versteigerungen@RGVER|EBAO@RGEBAO|Sonstiges@RGSON|")
+                        AddExtraNodes(Tree, SF1, "RG", 0, "|Allgemein@RGALL|Kostenwesen@RGKST|Zustellungen@RGDR1|Zwangsvollstreckungen@RGDR2|Proteste@RGPRO|Versteigerungen@RGVER|EBAO@RGEBAO|Sonstiges@RGSON|")
                      ElseIf UCase(PathName) = "SAMMELAKTEN" Then
                         AddExtraNodes(Tree, SF1, "RS", 0, "|Sonstiges@RSSON|Proteste@RSPRO|Bekanntmachungen@RSBEK|Kostenbelege@RSKST|Geld@RSGELD|")
                      Else
