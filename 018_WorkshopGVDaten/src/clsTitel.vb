@@ -19,11 +19,11 @@ Public Class clsTitel
             Return MyBase.Add(New clsEinTitel(Me, 0, Inhalt))
         Else
             Dim lngIndex As Integer = 1
-            ' Runs for slots 1 and 2. Every slot that is still empty gets the same designation, so
-            ' two empty slots both receive it.
+            ' Runs for slots 1 and 2. Only the first slot that is still empty gets the designation.
             Do
                 If Len(Akte.SchriftStueck(lngIndex)) = 0 Then
                     Akte.SchriftStueck(lngIndex) = Bezeichnung
+                    Exit Do
                 End If
                 lngIndex += 1
             Loop While lngIndex <= 2
@@ -59,7 +59,7 @@ Public Class clsTitel
                         ' own fields. Index 3 and above return Nothing. The title date is left
                         ' empty.
                         If Index <= 2 Then
-                            Dim Inhalt() As String = {Akte.SchriftStueck(Index), Akte.I(23), Nothing, Akte.I(24), CStr(1), Akte.AnzahlSeiten.ToString}
+                            Dim Inhalt() As String = {Akte.SchriftStueck(Index), Akte.I(23), Nothing, Akte.I(24), Nothing, CStr(1), Akte.AnzahlSeiten.ToString}
                             mvarEinTitel = New clsEinTitel(Me, Index, Inhalt)
                         End If
 
@@ -254,7 +254,7 @@ Public Class clsEinTitel
                 strVolltext &= ", Az.: " & AZ
             End If
 
-            If Len(Zustelldatum) > 0 Then
+            If MitZustellung AndAlso Len(Zustelldatum) > 0 Then
                 If Val(Zustelldatum) > 0 Then
                     strVolltext &= ", zugestellt am " & clsCommon.DateTo8(Zustelldatum)
                 End If
