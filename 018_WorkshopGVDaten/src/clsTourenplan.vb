@@ -293,7 +293,7 @@ Public Class clsTourenplan
 #Region "Assistent-Ereignisse"
 	Private Sub Assi_AssValidate(Page As Integer, ByRef Cancel As Boolean, ByRef Msg As String, ByRef ErrObjNr As Integer) Handles Assi.AssValidate
 		With Assi
-			If Len(.Data(eAssi.ctPrinter).Druckername) = 0 Then Msg = "Sie müssen einen Drucker auswählen" : ErrObjNr = 1 : Exit Sub
+			If Len(.Data(eAssi.ctPrinter).Druckername) = 0 Then Msg = "Sie müssen einen Drucker auswählen" : ErrObjNr = 1 : Cancel = True : Exit Sub
 			' There is no Exit Sub here, so a missing date below replaces this message.
 			If .Data(eAssi.ctPrinter).AnzahlDrucke = 0 Then Msg = "Sie müssen die Anzahl der Drucke angeben" : ErrObjNr = 1
 			' Printing appointments requires a date, since they are fetched for that day.
