@@ -234,7 +234,7 @@ Public Class clsUpdate
                                     ' the found key differs ignoring case.
                                     For Z1 = 1 To DBVon.Records.Count
                                        RecVon = DBVon.Record(Z1, False)
-                                       RecNach = DBIndex.MoveTo(RecVon.Fields(IndexN))
+                                       RecNach = DBIndex.MoveTo(RecVon.Fields(IndexV))
                                        If RecNach Is Nothing Then
                                           CopyRecord(DBRelation, RecVon, DBNach.Add)
                                        Else
@@ -362,6 +362,8 @@ Public Class clsUpdate
                                     ' Matching records are overwritten, and missing ones are added
                                     ' as new records.
                                     IndexN = DBNach.Control.Index(1, 1)
+                                    IndexV = DBVon.Control.FeldNummer(DBNach.Control.Feld(IndexN).Name)
+                                    If IndexV <= 0 Then IndexV = DBVon.Control.Index(1, 1)
                                     DBIndex = DBNach.Records.Index(IndexN)
                                     MsgText = "Datensätze: %1 -> %2"
                                     InsertMsg(MsgText, 1, FileName(ZielPfad, False))
@@ -372,7 +374,7 @@ Public Class clsUpdate
                                     For Z1 = 1 To DBVon.Records.Count
                                        RecVon = DBVon.Record(Z1, False)
                                        If RecVon IsNot Nothing Then
-                                          RecNach = DBNach.Records.Index(IndexN).FindRecord(RecVon.Fields(IndexN))
+                                          RecNach = DBNach.Records.Index(IndexN).FindRecord(RecVon.Fields(IndexV))
                                           If RecNach Is Nothing Then
                                              'Neu hinzunehmen
                                              RecNach = DBNach.Records.Add
