@@ -16,7 +16,7 @@ Public Class clsUserEdit
     cfListe = 1
     fListeListe = 1
 
-    cfSettings = 11
+    cfSettings = 12
     fSettingsName = 1
     fSettingsPassword = 2
     fSettingsHint = 3
