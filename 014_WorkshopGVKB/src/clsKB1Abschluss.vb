@@ -266,12 +266,14 @@ Public Class clsKB1Abschluss
         ' Restore the saved file first, so repeated forward and back passes always start from the
         ' same book.
         RestoreKB1()
+        On Error Resume Next
         IO.File.Copy(mDateiname, mDateiSik, True)
         If Err.Number <> 0 Then
             WSMsgBox("Die Sicherungskopie der Datei kann nicht angelegt werden." & vbCrLf & ErrorMessage(Err, 0), "Jahresabschluss", _
                      WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red)
             ret = False
         Else
+            On Error GoTo 0
             mNeueNummer = 0
             With mKB1
                 For i = 1 To .Count
