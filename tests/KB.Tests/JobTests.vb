@@ -532,6 +532,23 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Zahlungsverkehr_SEPALastschrift_92500_Gruppen()
+        ' A one-off and a recurring direct debit as a batch booking: both files are written and listed,
+        ' each holds its own debit only, as its NbOfTxs says.
+        Dim Ziel As String = Path.Combine(D.Ordner, "SEPAGruppen")
+        Directory.CreateDirectory(Ziel)
+        Dim L As clsSEPALastschrift() = {
+            New clsSEPALastschrift With {.SequenceTyp = Enums.eSEPASequenceType.seqOOFF, .Name1 = "Otto Einmal", .IBAN = "DE89370400440532013000", .BIC = "COBADEFFXXX", .Betrag = 10, .Vermerk1 = "Az 1", .DatumEinzugsermaechtigung = Allgemein.GVDatum},
+            New clsSEPALastschrift With {.SequenceTyp = Enums.eSEPASequenceType.seqRCUR, .Name1 = "Rita Wieder", .IBAN = "DE89370400440532013000", .BIC = "COBADEFFXXX", .Betrag = 20, .Vermerk1 = "Az 2", .DatumEinzugsermaechtigung = Allgemein.GVDatum}}
+        Dim SEPA As New clsCreateSEPA
+        Assert.True(SEPA.GoSEPA_Lastschriften(L, True, False, Allgemein.GVDatum, Ziel, "1", "1", New Adresse With {.Name1 = "Hans Vollstrecker", .IBAN = "DE37370501980001234567", .BIC = "COLSDE33XXX"}, "DE98ZZZ09999999999", "REF", False))
+        Assert.Equal(2, SEPA.Results.GetLength(1))
+        For Each Datei As String In Directory.GetFiles(Ziel, "SEPA_L_*.xml")
+            Assert.Single(XDocument.Load(Datei).Descendants().Where(Function(E) E.Name.LocalName = "DrctDbtTxInf"))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Zahlungsverkehr_Erfassen_92500()
         ' Neu opens the entry form on each tab that has one, with the register (building the form summed amount
         ' fields not built yet and hung; the lists without an empty record opened none). Two direct debits typed in,
