@@ -308,7 +308,7 @@ Public Module Gemeinsam
       ' Returns False for an empty path or a missing file; nothing is printed then.
       DruckeGrafik = Exist(Grafik)
       If DruckeGrafik Then
-        GrafikBild = System.Drawing.Image.FromFile(Grafik)
+        GrafikBild = System.Drawing.Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(Grafik)))
         If GrafikBild IsNot Nothing Then
           Drucker.PlayGrafik(GrafikBild, Zeile, Spalte, Hoch, Breit, 300, 0)
         End If
@@ -326,7 +326,7 @@ Public Module Gemeinsam
       With Options.GrafikNachrichten
         If Len(.Unterschrift) > 0 Then
           If Exist(.Unterschrift) Then
-            GrafikBild = System.Drawing.Image.FromFile(.Unterschrift)
+            GrafikBild = System.Drawing.Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(.Unterschrift)))
             If GrafikBild IsNot Nothing Then
               UnterschriftsZeile = .UnterschriftZeile
               UnterschriftsSpalte = .UnterschriftSpalte
