@@ -36,4 +36,13 @@ Public Class AkteTests
         Assert.Equal(Allgemein.GVDatum, Gelesen.AuftragsEingang)
     End Sub
 
+    ''' <summary>The text of a file is stored in lines of 50 characters and must come back whole.</summary>
+    <Fact>
+    Public Sub TextRHW_LangerTextKommtGanzZurueck()
+        Dim Akte As New DRAkte With {.Register = eSperren.DR2}
+        Dim Text As String = New String("a"c, 50) & New String("b"c, 50) & "cc"
+        Akte.TextRHW = Text
+        Assert.Equal(Text, Akte.TextRHW)
+    End Sub
+
 End Class

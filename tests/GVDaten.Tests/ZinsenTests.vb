@@ -24,4 +24,23 @@ Public Class ZinsenTests
         Assert.Equal(1000 * (122 * 8.62 + 91 * 8.37) / 366 / 100, Zinsen, 6)
     End Sub
 
+    <Fact>
+    Public Sub SGBZuschlag_AufDenBetragAbgerundetAufVolle50Euro()
+        ' 1234.56 EUR at 12 % a year under § 24 SGB IV: the surcharge is taken on 1200 EUR, 12.00 EUR a month.
+        Dim Akte As New DRAkte With {.Register = eSperren.DR2, .AuftragsEingang = Allgemein.GVDatum, .Forderung_Betrag = 1234.56}
+        Akte.Zinsen.Add(12, "Zuschlag nach SGB IV", 1234.56, clsCommon.Kalenderday(clsCommon.JulianDay(Allgemein.GVDatum) - 60), "", False)
+        Assert.Equal(12, Akte.GesamtSaeumnisZuschlag, 6)
+    End Sub
+
+    <Fact>
+    Public Sub Basiszins_NachDemLetztenZinswechselMitAufschlag()
+        File.WriteAllLines(Path.Combine(clsCommon.RuntimeDataDir, "Disk.dat"), {
+            "01012024, 3.62, 4.75",
+            "01072024, 3.37, 4.5"})
+        ' 1000 EUR at 5 points over the base rate from 1.8.2024: 8.37 % a year, a day's interest of 1000 * 8.37 % / 365.
+        Dim Akte As New DRAkte With {.Register = eSperren.DR2, .AuftragsEingang = Allgemein.GVDatum, .Forderung_Betrag = 1000}
+        Akte.Zinsen.Add(5, "Basiszins", 1000, "01082024", "", False)
+        Assert.Equal(1000 * 8.37 / 100 / 365, Akte.GesamtTageszins, 2)
+    End Sub
+
 End Class
