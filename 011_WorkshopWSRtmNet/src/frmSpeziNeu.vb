@@ -11,7 +11,7 @@ Public Class frmSpeziNeu
     ''' </summary>
     Dim StaticErgebnis As Double
 
-    ReadOnly mOriNachKomma As Integer
+    Dim mOriNachKomma As Integer
     Dim mResult As String
     Dim mNachkomma As Integer
     Dim mLabelArray() As Label
@@ -224,6 +224,7 @@ Public Class frmSpeziNeu
         If Len(FormatString) = 0 Then FormatString = "#0.00"
 
         Call CreateFormatString()
+        mOriNachKomma = mNachkomma
 
     End Sub
 
@@ -332,7 +333,7 @@ Public Class frmSpeziNeu
                 Else
                     StrTemp = txtResult.Text
                 End If
-                ' The returned string uses the decimal count currently chosen in the dialog.
+                ' The returned string uses the caller's decimal count, or with none the one chosen in the dialog.
                 mResult = Format(clsRtm.WSVal(StrTemp), FormatString)
             Case Else
         End Select
