@@ -220,7 +220,7 @@ Option Explicit On
 
   Public Property PreviewZoom() As ePreviewZoom
     Get
-      Return CType(Microsoft.VisualBasic.Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "PreviewZoom"), 2), ePreviewZoom)
+      Return CType(Val(Microsoft.VisualBasic.Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "PreviewZoom"), 2)), ePreviewZoom)
     End Get
     Set(value As ePreviewZoom)
       clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "PreviewZoom", CStr(value))
@@ -331,7 +331,7 @@ Option Explicit On
 
   Public Property MDIChildWState() As System.Windows.Forms.FormWindowState
     Get
-      Dim res As System.Windows.Forms.FormWindowState = CType(Microsoft.VisualBasic.Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "MDIChildWState"), 2), System.Windows.Forms.FormWindowState)
+      Dim res As System.Windows.Forms.FormWindowState = CType(Val(Microsoft.VisualBasic.Left(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID, "MDIChildWState"), 2)), System.Windows.Forms.FormWindowState)
 
       ' Out-of-range values and Minimized both become Normal, so a child window is never restored
       ' minimized.
