@@ -45,4 +45,13 @@ Public Class AkteTests
         Assert.Equal(Text, Akte.TextRHW)
     End Sub
 
+    <Fact>
+    Public Sub Titel_EinerZustellakte_StehtEinmalUndOhneZustelldatum()
+        Dim Akte As New DRAkte With {.Register = eSperren.DR1}
+        Akte.Titel.Add("Urteil", "LG Köln", "", "5 O 12/24", "", True)
+        Assert.Equal(0, Len(Akte.SchriftStueck(2)))
+        Assert.Equal(Akte.AnzahlSeiten, Akte.Titel(1).Seiten)
+        Assert.DoesNotContain("zugestellt", Akte.Titel(1).Volltext(True))
+    End Sub
+
 End Class
