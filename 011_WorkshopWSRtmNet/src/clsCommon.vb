@@ -750,9 +750,8 @@ Public Module clsCommon
 
 
     Public Function DayName(ByVal Datum As String) As String
-        ' With FirstDayOfWeek.System, WeekdayName counts from the system's first weekday. The
-        ' Monday-based index names the right day only where the week starts on Monday.
-        DayName = WeekdayName(1 + CInt(clsCommon.DayOfWeek(Datum)), False, FirstDayOfWeek.System)
+        ' DayOfWeek counts from Monday, and so does WeekdayName here.
+        DayName = WeekdayName(1 + CInt(clsCommon.DayOfWeek(Datum)), False, FirstDayOfWeek.Monday)
     End Function
 
     Public Function DayOfWeek(ByVal Datum As String) As Wochentage
