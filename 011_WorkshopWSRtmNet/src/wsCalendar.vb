@@ -1157,7 +1157,7 @@ Public Class wsCalendar
     Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
         ' ProcessCmdKey also sees keys while a child combo box has focus, so arrow keys move
         ' the day rather than the combo selection.
-        Return Me.ProcessKeys(msg, keyData)
+        Return Me.ProcessKeys(msg, keyData) OrElse MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
     Private Sub wsCalendar_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
