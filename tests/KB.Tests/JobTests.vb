@@ -195,6 +195,34 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub KB2_EinVorschussAusKB1_NebenOffenemPosten_92210()
+        Dim DRNr As String = D.NeueAkte("Sparda-Bank West", "Vera Vorschuss", "Breite Straße 6", "50667 Köln").DRNr
+        D.BucheKB1(DRNr, 45, "Vorschuss")
+        DirectCast(Allgemein.OffenePosten, DatenTab).Add({DRNr, clsCommon.DateTo6(Allgemein.GVDatum), "12.00", "12.00", "0.00", "0.00", "0.00", "0.00", "0.00", "0.00", "", "", "", "", "", "", "", ""}, False)
+        Allgemein.OffenePosten.Commit()
+        Dim Angeboten As Boolean = False
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Dialoge("frmSelectBox") = Sub(S) Waehle(CType(S, frmSelectBox), "Geld aus KB I verwenden")
+                    B.Dialoge("frmEingabe") = Sub(E)
+                                                  Angeboten = True                  ' the advance is offered for taking
+                                                  CType(E, WSForm).PerformButtonClick(1)     ' Abbrechen
+                                              End Sub
+                    B.Starte(92210)
+                    Dim DR = B.Feld(Of wsGVControls.wsDR)(B.Fenster(Of frmKB2)(), "wsDRNr")
+                    DR.DRNr = DRNr
+                    DR.ReadData()
+                    B.Warte()
+                End Sub)
+        Finally
+            Allgemein.OffenePosten.Remove(Allgemein.OffenePosten.Count)     ' the other tests' lists stay as they were
+            Allgemein.OffenePosten.Commit()
+        End Try
+        Assert.True(Angeboten)
+    End Sub
+
+    <Fact>
     Public Sub KB1_Drucken_92120()
         Dim Akte As DRAkte = D.NeueAkte("Gothaer Versicherung", "Eva Klein", "Mauritiussteinweg 2", "50676 Köln")
         Dim DRNr As String = Akte.DRNr
