@@ -508,6 +508,30 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Zahlungsverkehr_LastschriftenEinerAkte_92500()
+        ' Opened for one file (as its register does): the direct-debit tab lists that file's debits only.
+        Dim DRNr As String = D.NeueAkte("RheinEnergie AG", "Fritz Filter", "Ring 2", "50667 Köln").DRNr
+        Dim Vorher As Integer = Allgemein.Lastschriften.Count, Zeilen As New List(Of String)
+        For Each Nr As String In {DRNr, D.NeueAkte("RheinEnergie AG", "Olga Ohne", "Ring 3", "50667 Köln").DRNr}
+            Allgemein.Lastschriften.Add({"2", Nr, "Zahler " & Nr, "", "Ring 2", "50667 Köln", "Az 2", "DE89370400440532013000", "Commerzbank", "COBADEFFXXX", "10,00", "", "", "", "", "", "", "Einzug", "", "2", "", ""}, True)
+        Next
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(92500, New Dictionary(Of String, Object) From {{"Data", 1}, {"DRNr", DRNr}})
+                    Dim L As frmList = B.Fenster(Of frmList)()
+                    For Z As Integer = 0 To L.GridRows - 1
+                        Zeilen.Add(L.GibDatensatz(Z)(1))
+                    Next
+                End Sub)
+        Finally
+            Allgemein.Lastschriften.RemoveRange(Vorher + 1, Vorher + 2)     ' the other tests' lists stay as they were
+            Allgemein.Lastschriften.Commit()
+        End Try
+        Assert.Equal({Allgemein.MachDRNr6st(DRNr, True)}, Zeilen)
+    End Sub
+
+    <Fact>
     Public Sub Zahlungsverkehr_SEPALastschrift_92500()
         ' Two direct-debit lists, the second after the list number is read again from its file (after 5 seconds):
         ' the second is printed as the next list and has a SEPA file of its own. The first has two rows, each
