@@ -96,6 +96,35 @@ Public Class RegelTests
     End Sub
 
     <Fact>
+    Public Sub Startkontrolle_StelltFehlendeKB2BuchungenMitIhrenBetraegenWiederHer()
+        Dim Akte As DRAkte = D.NeueAkte("Sparkasse KölnBonn", "Rita Rest", "Hahnenstraße 57", "50667 Köln")
+        Dim Nummer As Integer = D.BucheKB2(Akte, 90, 30, 60)
+        D.BucheKB2(Akte, 10, 10, 0)
+        ' Printed up to the booking before (KBII.Sum line 21), and the print file lost this booking: it keeps
+        ' only the next one (21 lines). The check rebuilds the booking from the info database.
+        Dim Datei As String = Path.Combine(WSStart.App_DataDir, "KBIIDruk.DAT"), Summen As String = Path.Combine(WSStart.App_DataDir, "KBII.Sum")
+        Dim Druckdatei As Byte() = File.ReadAllBytes(Datei), Alt As String() = If(File.Exists(Summen), File.ReadAllLines(Summen), Nothing)
+        Dim Zeilen As String() = File.ReadAllLines(Datei)
+        File.WriteAllText(Datei, String.Join(vbCrLf, Zeilen.Skip(Zeilen.Length - 21)) & vbCrLf)
+        File.WriteAllLines(Summen, Enumerable.Range(1, 23).Select(Function(i) If(i = 21, CStr(Nummer - 1), If(Alt IsNot Nothing AndAlso i <= Alt.Length, Alt(i - 1), "0"))))
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Dialoge("frmWSAssistent") = Sub(A) CType(A, frmWSAssistent).Command(frmWSAssistent.WSButtons.ReadyButton).PerformClick()   ' the report
+                    Call New clsDatenkontrolle().Go(New GoParams(New ProgItem(Enums.ProgIDs.ExtrasStartkontrolle)))
+                End Sub)
+            Dim Druck As New clsKB2Speicher(False)
+            Dim Buchung As KB2Buchung = Enumerable.Range(1, Druck.Count).Select(Function(i) Druck.Buchung(i)).Single(Function(x) x.Nummer = Nummer)
+            Assert.Equal(90.0, Buchung.Eingezahlt, 2)
+            Assert.Equal(60.0, Buchung.Auszuzahlen, 2)
+        Finally
+            ' The cash book as it was, for the other tests.
+            File.WriteAllBytes(Datei, Druckdatei)
+            If Alt Is Nothing Then File.Delete(Summen) Else File.WriteAllLines(Summen, Alt)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub KB1_Druck_SchreibtDieZeilenWaagerecht()
         Dim Akte As DRAkte = D.NeueAkte("Provinzial AG", "Pia Quer", "Hohe Straße 4", "50667 Köln")
         D.BucheKB1(Akte.DRNr, 35, "Vorschuss")
