@@ -360,6 +360,26 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub DRUebergabe_911121_FindetDenImportordnerMitPolnischemNamen()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Lech Lodz")
+        EGVPPostfach()
+        ' The EGVP client writes letters above code 255 as \uXXXX into its settings: here the folder "Łódź".
+        Dim Import As String = Path.Combine(D.Ordner, "EGVP-Client", "Łódź")
+        Directory.CreateDirectory(Import)
+        File.WriteAllText(Path.Combine(D.Ordner, "EGVP-Client", "eBO_justiz", "postfach_mailbox_1", "pobox.preferences"),
+                          "NAME=GV Max Muster" & vbCrLf & "IMPORT_OUTBOX_FOLDER=" & Path.Combine(D.Ordner, "EGVP-Client") & "/\u0141\u00f3d\u017a" & vbCrLf)
+        Try
+            Bedienung.ImUI(
+                Sub(B) B.Starte(New Start_Funktionen, 911121, New Dictionary(Of String, Object) From {
+                                {"DR2", A.DRNr}, {"Datei", Path.Combine(D.Ordner, "Uebergabe", "xjustiz_nachricht.xml")},
+                                {"SafeID", "safe-gv-schulz"}, {"EmpfName", "GV Schulz"}, {"EmpfID", "safe-gv-schulz"}}))
+        Finally
+            File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties"))
+        End Try
+        Assert.Single(Directory.GetFiles(Import, "xjustiz_nachricht.xml", SearchOption.AllDirectories))
+    End Sub
+
+    <Fact>
     Public Sub Loeschliste_91009_MeldetDieLeereListe()
         Dim Meldungen As New List(Of String)
         Bedienung.ImUI(
