@@ -118,6 +118,7 @@ Public Class clsProgress
   End Sub
 
   Public Sub Close()
+    FormWirdGeschlossen = True
     Progress?.Close()
   End Sub
 
@@ -233,8 +234,8 @@ Public Class clsProgress
   End Sub
 
   Private Sub Progress_Closing(sender As Object, e As TaskDialogClosingEventArgs) Handles Progress.Closing
-    ' Any close not started by DisposeWS counts as a user cancel. If an Abbruch handler sets
-    ' Cancel, e.Cancel keeps the dialog open.
+    ' Any close not started by Close or DisposeWS counts as a user cancel. If an Abbruch
+    ' handler sets Cancel, e.Cancel keeps the dialog open.
     If Not FormWirdGeschlossen Then Abbrechen(e.Cancel)
   End Sub
 
