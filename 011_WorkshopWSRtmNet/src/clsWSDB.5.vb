@@ -418,26 +418,16 @@ Trap:
                                     Len2Write = 0
                                     Do
                                         BlTextNeu = clsRtm.GetAPI(AltDatei, len2scan, 128, False)
+                                        ' A null character ends the memo like the end marker, but only once a block
+                                        ' has been read.
                                         jj = InStr(BlTextNeu, vbNullChar)
-                                        If jj > 0 Then
-                                            If hasdata Then
-                                                dummy(0) = &H1A
-                                                dummy(1) = 0
-                                                dummy(2) = 0
-                                                dummy(3) = 0
-                                                BlTextAlt = Left(BlTextAlt, Len2Write) & Left(BlTextNeu, jj - 1)
-                                                Len2Write = Len(BlTextAlt)
-                                                cSatzByte = BitConverter.GetBytes(Len2Write)
-                                                For jj = 0 To 3
-                                                    dummy(jj + 4) = cSatzByte(jj)
-                                                Next
-                                            End If
-                                            Exit Do
-                                        Else
+                                        If jj = 0 Then
                                             'mindestens ein Block eingetragen
                                             hasdata = True
+                                            jj = InStr(BlTextNeu, Chr(&H1A))
+                                        ElseIf Not hasdata Then
+                                            Exit Do
                                         End If
-                                        jj = InStr(BlTextNeu, Chr(&H1A))
                                         If jj > 0 Then
                                             'gefunden. jj ist die 1-basierte Position im Block
                                             dummy(0) = &H1A
