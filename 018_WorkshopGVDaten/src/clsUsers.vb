@@ -251,6 +251,7 @@ Public Class clsUsers
 
           '*** wenn gefunden, dann das Passwort weg-machen
           With lRet
+            .Password = Password
             .CryptedPassword = Nothing
 
             '*** und jetzt noch den Benutzer entschlüsseln
