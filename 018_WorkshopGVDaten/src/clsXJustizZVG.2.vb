@@ -126,7 +126,7 @@ Partial Public Class clsXJustizZVG
                 Helper.CreateCode(mBehoerdenKennung, "*praefix", Nothing, "16", "ags", Nothing)
                 Helper.CreateCode(mBehoerdenKennung, "*kennung", "urn:de:bund:destatis:bevoelkerungsstatistik:schluessel:ags", "2021-11-30", mGemeindeschluessel_Suchbereich, Nothing)
 
-                Helper.CreateChild(mXmlNode, "*behoerdenname", "*Melderegister", eBenoetigt.eBenoetigtNormal, False, Nothing)
+                Helper.CreateChild(mXmlNode, "*behoerdenname", "Melderegister", eBenoetigt.eBenoetigtNormal, False, Nothing)
 
             End With
             ' The return value is not needed because Behoerde_Erreichbar already appends the
@@ -620,11 +620,9 @@ Partial Public Class clsXJustizZVG
         With mXJustizGDSNachrichtenkopf
             .Attributes.SetNamedItem(Helper.Attribut(mXJustizVersion, clsXMLHelper.eAttrText.eAttrXJustizVersion_2))
 
-            ' When a file is set, its number fills aktenzeichen.empfaenger and also overrides
-            ' the AZAbsender argument.
+            ' When a file is set, its number overrides the AZAbsender argument.
             If Me.mAkte IsNot Nothing Then
                 AZAbsender = Me.mAkte.DRNrXJustiz
-                Helper.CreateChild(mXJustizGDSNachrichtenkopf, "aktenzeichen.empfaenger", Me.mAkte.DRNrXJustiz, eBenoetigt.eBenoetigtNein, False, Nothing)
             End If
 
             If Len(AZAbsender) > 0 Then
