@@ -109,11 +109,11 @@ Partial Public Class clsXJustizZVG
                             With XMLMother1
                                 XMLMother2 = CType(.AppendChild(Helper.Element("vollerName")), Xml.XmlElement)
                                 With XMLMother2
-                                    Helper.CreateChild(XMLMother2, "vorname", mVorname, Enums.eBenoetigt.eBenoetigtNormal)
+                                    Helper.CreateChild(XMLMother2, "vorname", mVorname, Enums.eBenoetigt.eBenoetigtNein)
                                     Helper.CreateChild(XMLMother2, "rufname", mRufname, Enums.eBenoetigt.eBenoetigtNein)
                                     Helper.CreateChild(XMLMother2, "titel", mTitel, Enums.eBenoetigt.eBenoetigtNein)
                                     Helper.CreateChild(XMLMother2, "namensvorsatz", mNamensVorsatz, Enums.eBenoetigt.eBenoetigtNein)
-                                    Helper.CreateChild(XMLMother2, "nachname", mNachname, Enums.eBenoetigt.eBenoetigtNein)
+                                    Helper.CreateChild(XMLMother2, "nachname", mNachname, Enums.eBenoetigt.eBenoetigtNormal)
                                     Helper.CreateChild(XMLMother2, "geburtsname", mGeburtsname, Enums.eBenoetigt.eBenoetigtNein)
                                     Helper.CreateChild(XMLMother2, "weitererName", mWeitererName, Enums.eBenoetigt.eBenoetigtNein)
                                 End With
@@ -570,15 +570,18 @@ Partial Public Class clsXJustizZVG
                     NodeName = XMLNachrichtZVSTR_GV6()
                     mFachdatenchild = Enums.eChilds.echildFachdatenAuskunftsersuchen
                 Case Else
-                    ' Slots without a mapping only show this message. Stop halts only when the
-                    ' program is not running as the EXE.
-                    WSRtmNet.clsRtm.WSMsgBox("Noch keine Zuordnung in clsXjustizZVG (XMLLoad) für diesen EreignisTyp. (" & i & ")" & vbCr &
-                                                          vbCr &
-                                                          WSRtmNet.clsRtm.PathName(XMLDateiFullname) &
-                                                          vbCr &
-                                                          vbCr &
-                                                    "Bitte überprüfen Sie, ob Sie die aktuellste Programmversion einsetzen und machen ggfls. ein Update.", "Interner Fehler", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Error_Red)
-                    If WSRtmNet.WSStart.IstEXE = False Then Stop
+                    ' Slots without a mapping are skipped. The message is shown only when the type maps
+                    ' to this single slot. Stop halts only when the program is not running as the EXE.
+                    If von = bis Then
+                        WSRtmNet.clsRtm.WSMsgBox("Noch keine Zuordnung in clsXjustizZVG (XMLLoad) für diesen EreignisTyp. (" & i & ")" & vbCr &
+                                                              vbCr &
+                                                              WSRtmNet.clsRtm.PathName(XMLDateiFullname) &
+                                                              vbCr &
+                                                              vbCr &
+                                                        "Bitte überprüfen Sie, ob Sie die aktuellste Programmversion einsetzen und machen ggfls. ein Update.", "Interner Fehler", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Error_Red)
+                        If WSRtmNet.WSStart.IstEXE = False Then Stop
+                    End If
+                    Continue For
 
             End Select
 
