@@ -114,10 +114,9 @@ Partial Public Class clsXJustizZVG
                             Next hItem
                         End If
 
-                        ' The first name is taken from the first stored address, which holds
-                        ' mVorname, so at least one address entry must exist at this point. Result
+                        ' The first name is taken from mVorname. Result
                         ' example: "Muster, Max".
-                        mSchuldnerbezeichnung = mSchuldnerbezeichnung & ", " & Me.SchuldnerAdresse(0).Vorname
+                        mSchuldnerbezeichnung = mSchuldnerbezeichnung & ", " & mVorname
                         hPfad = Me.MakeXMLString(Grunddaten_Verfahrensdaten, Grunddaten_Beteiligung, Grunddaten_Beteiligung_auswahl, Grunddaten_Beteiligung_natPerson)
 
                         hGrunddaten_Verfahrensdaten_Beteiligung = "geburt"
@@ -166,8 +165,8 @@ Partial Public Class clsXJustizZVG
                             mRegisternummer = Me.Text(Struktur, Me.MakeXMLString(hGrunddaten_Verfahrensdaten_Beteiligung, "registernummer"), -1, Nothing)
                         Else
                             hNameOrganisation = Me.MakeXMLString("auswahl_registerbehoerde", "sonstigeRegisterbehoerde")
-                            mRegisterbehoerde = Me.Text(Struktur, Me.MakeXMLString(hPfad, hNameOrganisation, "registerbehoerde"), -1, Nothing)
-                            mRegisterbezeichnung = Me.Text(Struktur, Me.MakeXMLString(hPfad, hNameOrganisation, "registerbezeichnung"), -1, Nothing)
+                            mRegisterbehoerde = Me.Text(Struktur, Me.MakeXMLString(hGrunddaten_Verfahrensdaten_Beteiligung, hNameOrganisation, "registerbehoerde"), -1, Nothing)
+                            mRegisterbezeichnung = Me.Text(Struktur, Me.MakeXMLString(hGrunddaten_Verfahrensdaten_Beteiligung, hNameOrganisation, "registerbezeichnung"), -1, Nothing)
                         End If
 
                         ' Addresses are only read when an organisation name was found. Otherwise
@@ -271,7 +270,7 @@ Partial Public Class clsXJustizZVG
                         If Not NurStatus Then
                             hItems = Me.GibNodeItemNr(Struktur, Nachrichtenpfad, hRollenbezeichnung, VersionHelper.GetCode(clsXMLVersion.eCodeliste.eCL_Rollenbezeichnung_DRV, "Schuldner*"), Nothing, Nothing)
                             If hItems > -1 Then
-                                hGrunddaten_Verfahrensdaten = Me.MakeXMLString("beteiligter", "auswahl_beteiligter", "natuerliche_Person")
+                                hGrunddaten_Verfahrensdaten = Me.MakeXMLString("beteiligter", "auswahl_beteiligter", "natuerlichePerson")
                                 hPfad = Me.MakeXMLString(hGrunddaten_Verfahrensdaten, "vollerName")
                                 hNachname = Me.Text(Struktur, Nachrichtenpfad, hItems, Me.MakeXMLString(hPfad, "nachname"))
                                 If Len(hNachname) > 0 Then
@@ -364,7 +363,7 @@ Partial Public Class clsXJustizZVG
                                                 ' node.
                                                 .Land = LiesStaat(Me.GetNode(Struktur, Nachrichtenpfad, hPfad, hSubItem, Nothing))
 
-                                                .Property("Rechtsform") = Me.Text(Struktur, Nachrichtenpfad, hSubItem, Me.MakeXMLString(hGrunddaten_Verfahrensdaten, "rechtsform", "code"))
+                                                .Property("Rechtsform") = Me.Text(Struktur, Nachrichtenpfad, hSubItem, Me.MakeXMLString(hGrunddaten_Verfahrensdaten, "angabenZurRechtsform", "rechtsform", "code"))
                                                 .Property("Sitz") = Me.Text(Struktur, Nachrichtenpfad, hSubItem, Me.MakeXMLString(hGrunddaten_Verfahrensdaten, "sitz", "ort"))
                                                 .Property("SitzStaat") = LiesStaat(Me.GetNode(Struktur, Nachrichtenpfad, Me.MakeXMLString(hGrunddaten_Verfahrensdaten, "sitz"), hSubItem, Nothing))
                                                 .Property("Kurz") = Me.Text(Struktur, Nachrichtenpfad, hSubItem, Me.MakeXMLString(hGrunddaten_Verfahrensdaten, "kurzbezeichnung"))
