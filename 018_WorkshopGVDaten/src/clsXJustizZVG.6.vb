@@ -22,6 +22,7 @@ Partial Public Class clsXJustizZVG
         ' The registration flag is set only if this second file loaded.
         If Not XMLLoad And mEreignisID = Enums.eXMLNachrichttyp.ntKBA Then
 
+            Err.Clear()
             XMLLesen.Load(clsRtm.MakePath(clsRtm.PathName(XMLDateiFullname), XMLNAME_REGKBA))
             XMLLoad = (Err.Number = 0)
 
@@ -424,6 +425,7 @@ Partial Public Class clsXJustizZVG
                 ' Path segments named "code" are rewritten to "*code" before NodeTextPruefen. The
                 ' setter and GibNodeItemNr do the same, so keep the three in step.
                 Singlenode = Replace(Singlenode, "/code", "/*code")
+                Singlenode = Replace(Singlenode, "/", "/" & GibNamespace() & ":")
 
                 If Nodechild <> Enums.eChilds.eChildNothing Then
                     Singlenode = GibNamespace() & ":" & GibNodeText(Nodechild) & "/" & GibNamespace() & ":" & Singlenode
@@ -437,6 +439,7 @@ Partial Public Class clsXJustizZVG
                 If ItemNr <> -1 Then
 
                     If Len(Unternode) > 0 Then
+                        Unternode = Replace(Unternode, "/code", "/*code")
                         Unternode = Replace(Unternode, "/", "/" & GibNamespace() & ":")
                         Unternode = Helper.NodeTextPruefen(Unternode)
                         Ret = Helper.XMLMotherNode.SelectNodes(Singlenode).Item(ItemNr).SelectSingleNode(GibNamespace() & ":" & Unternode).InnerText
