@@ -154,10 +154,12 @@ Public Class clsXMLHelper
         Do
             Check = InStr(Node, "*")
             If Check > 0 Then
-                If Mid(Node, Check - 1, 1) = ":" Then
+                If Check > 1 AndAlso Mid(Node, Check - 1, 1) = ":" Then
                     ' Removes the star together with the prefix in front of it, assuming that
                     ' prefix is as long as mNamespace. With "x:" the text "a/x:*b" becomes "a/b".
                     Node = Left(Node, Check - Len(mNamespace) - 1) & Mid(Node, Check + 1)
+                Else
+                    Node = Left(Node, Check - 1) & Mid(Node, Check + 1)
                 End If
             End If
         Loop While Check
@@ -207,6 +209,7 @@ Public Class clsXMLHelper
                     For I = 0 To ChildNodes.Count - 1
                         retvalcalc = -1
                         If Len(Inhalt) > 0 Or IsString Then
+                            strValue = LCase(ChildNodes.Item(I).InnerText)
                             If IsString Then
                                 If Left(strValue, Len(Inhalt)) = Inhalt Then
                                     retvalcalc = I
@@ -219,10 +222,10 @@ Public Class clsXMLHelper
                         Else
                             strValue = ChildNodes.Item(I).InnerText
                             If Len(strValue) > 0 Then
-                                retval = I
+                                retvalcalc = I
                             End If
                         End If
-                        If retval > -1 Then
+                        If retvalcalc > -1 Then
                             Items &= I & "|"
                         End If
                     Next
@@ -269,7 +272,7 @@ Public Class clsXMLHelper
                         ' If XMLMotherNode or the xmlns attribute is missing, the error is
                         ' swallowed and namespace_uri stays Nothing.
                         On Error Resume Next
-                        If XMLMotherNode.Attributes.GetNamedItem("xmlns:" & strSuchNamespace).Prefix = strSuchNamespace Then
+                        If XMLMotherNode.Attributes.GetNamedItem("xmlns:" & strSuchNamespace).LocalName = strSuchNamespace Then
                             namespace_uri = XMLMotherNode.Attributes.GetNamedItem("xmlns:" & strSuchNamespace).InnerText
                         End If
                         On Error GoTo 0
@@ -293,7 +296,7 @@ Public Class clsXMLHelper
                                 ' stays unprefixed even when a prefixed match comes later.
                                 If XMLMotherNode.Attributes.Item(I).InnerText = namespace_uri Then
                                     If InStr(XMLMotherNode.Attributes.Item(I).Name, ":") > 0 Then
-                                        strPrefix = XMLMotherNode.Attributes(I).Prefix & ":"
+                                        strPrefix = XMLMotherNode.Attributes(I).LocalName & ":"
                                     End If
                                     Exit For
                                 End If
