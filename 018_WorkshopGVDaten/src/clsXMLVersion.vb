@@ -258,7 +258,8 @@ Public Class clsXMLVersion
 
     ''' <summary>
     ''' Returns one entry per row of the list in its configured version, either
-    ''' "key&lt;sep&gt;value" or just the value. Returns Nothing when the query gives no reader.
+    ''' "key&lt;sep&gt;value" or just the value. Returns Nothing when the query gives no reader or
+    ''' no row.
     ''' </summary>
     Public Function GibCodeListe(CL As eCodeliste, Optional MitSchluessel As Boolean = False, Optional Trennzeichen As String = Nothing, Optional DeStatis As Boolean = False) As String()
         Dim SQL As String
@@ -296,7 +297,7 @@ Public Class clsXMLVersion
         CLSortier = Nothing
 
         CLA = WSRtmNet.WSAllgemeinCode.OpenWorkshopMDB(SQL, Nothing, Nothing, Nothing, False, 0)
-        If CLA IsNot Nothing Then
+        If CLA IsNot Nothing AndAlso Not CLA.EOF Then
             ' If the first row's key is not numeric, keys are added even when the caller passed
             ' False. Vvz_Arten depends on this and strips numeric keys again.
             If Not MitSchluessel Then
@@ -314,7 +315,7 @@ Public Class clsXMLVersion
                 Else
                     ReDim CLW(0)
                 End If
-                If MitSchluessel Then CLW(Index - 1) = CLA.Item("Schluessel").ToString & Trennzeichen
+                If MitSchluessel Then CLW(Index - 1) = CLA.Item(CLSchluesselSpalte).ToString & Trennzeichen
                 CLW(Index - 1) &= CLA.Item("Wert").ToString
             Loop While CLA.Read
         End If
@@ -567,7 +568,7 @@ Public Class clsXMLVersion
     Public Function Vvz_Arten(Optional FuerAnzeige As Boolean = False) As String()
         Dim s As String
         Dim VAnz() As String = GibCodeListe(eCodeliste.eCL_ArtVVZ)
-        If FuerAnzeige Then
+        If FuerAnzeige AndAlso VAnz IsNot Nothing Then
             For i = 0 To UBound(VAnz)
                 Dim p As Integer = InStr(VAnz(i), "@")
                 If p > 0 Then
