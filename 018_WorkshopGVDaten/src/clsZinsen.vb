@@ -177,7 +177,9 @@ Public Class clsZinsen
         Exit Sub
 Problem:
         ' Passes the error on to the caller under its number.
-        Err.Raise(Err.Number)
+        Dim ErrNr As Integer = Err.Number
+        WS_Close(ZinsStream)
+        Err.Raise(ErrNr)
     End Sub
     Public ReadOnly Property Count() As Integer
         Get
@@ -202,8 +204,8 @@ Problem:
     ''' </summary>
     Default Public Property Datum(Index As Integer) As Integer
         Get
+            CheckState()
             If Index > 0 AndAlso Index <= mZinsSaetze Then
-                CheckState()
                 Datum = mZinsDatum(Index)
             End If
         End Get
@@ -280,7 +282,9 @@ Problem:
         End Get
     End Property
     Private Function SucheZins(ZinsTyp As Integer, Datum As String) As Double
-        Return mZinssatz(ZinsTyp - 1, ZinsIndex(Datum))
+        Dim Index As Integer = ZinsIndex(Datum)
+        If mZinssatz Is Nothing Then Return 0
+        Return mZinssatz(ZinsTyp - 1, Index)
     End Function
 
     Public Sub Commit()
@@ -311,8 +315,8 @@ Problem:
                     WS_Print(ZinsStream, ZeilenText)
                 Next Index
                 WS_Close(ZinsStream)
-                mFileTime = Now
-                mTimeStamp = mFileTime
+                mFileTime = FileDateTime(mDatei)
+                mTimeStamp = Now
                 mChanged = False
             End If
         End If
