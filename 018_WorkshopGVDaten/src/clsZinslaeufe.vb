@@ -69,10 +69,10 @@ Public Class clsZinslauf
         Kosten = 5
     End Enum
     ''' <summary>
-    ''' TypText uses the numeric enum value directly as the index. The order of this array must
-    ''' match eZinstypen.
+    ''' TypText uses the numeric enum value directly as the index, so entry 0 is TypKeinTyp and the
+    ''' order of this array must match eZinstypen.
     ''' </summary>
-    Private ReadOnly ZinsText() As String = {"Basiszins", "SRF-Satz", "allg. Säumniszuschlag", "Zuschlag nach SGB IV"}
+    Private ReadOnly ZinsText() As String = {"", "Basiszins", "SRF-Satz", "allg. Säumniszuschlag", "Zuschlag nach SGB IV"}
     Private Const MAXZINSTYP As Integer = 4
 
     Friend Sub New(ByVal Erweiterung As BasisErweiterung, ByVal Index As Integer, ByRef Inhalt() As String)
