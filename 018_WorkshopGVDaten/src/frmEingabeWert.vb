@@ -31,7 +31,7 @@ Public Class frmEingabeWert
 
         MyBase.Go(New GoParams(Nothing, Nothing, MDITypes.Modal, Nothing, wsIcons.eIcons.None, Nothing))
 
-        ' Holds whatever CommandClick last stored, so it is also returned on cancel. It is 0 if no
+        ' Holds the value confirmed with ID 0. It is 0 on cancel or if no
         ' button was used.
         Return mWert
 
@@ -74,9 +74,7 @@ Public Class frmEingabeWert
 
     Private Sub frmEingabeWert_CommandClick(ByVal sender As System.Object, ByVal e As Workshop.WSRtmNet.WSCommandClickEventArgs) Handles Me.CommandClick
 
-        ' This is stored before the ID check, so every button records the typed value.
-        mWert = WSVal(Me.wsBetrag.Text)
-
+        ' The typed value is stored only once ID 0 has accepted it.
         Select Case e.ID
             ' Only ID 0 rejects negatives, keeping the dialog open with focus on the field. Other
             ' IDs close the dialog without checking.
@@ -86,8 +84,10 @@ Public Class frmEingabeWert
                     WSSetFocus(Me.wsBetrag)
                     Exit Sub
                 End If
+                mWert = WSVal(Me.wsBetrag.Text)
                 Me.Hide()
             Case Else
+                mWert = 0
                 Me.Hide()
         End Select
 
