@@ -223,7 +223,7 @@ Public Class frmErledigung
             Dim s As String = CType(sender, Button).Text
 
             Select Case True
-                Case sender Is wsText5
+                Case sender Is cmdTexte(eMyButtons.cmdTexte5)
                     ' immer in Zeile1 (Rest ueberschreiben)
                     If Len(wsText(erlFelder.Zeile1).Text) = 0 Then
                         wsText(erlFelder.Zeile1).Text = "Erledigt"
