@@ -246,7 +246,7 @@ Public Class frmLogon
                         i = clsCommon.JulianDay(DA8) - DateToJulian(FileDateTime(MakePath(mPath, PWFILE)))
                         If i > 90 Then      ' Ausserhalb gültiger EDV-Konzepte: Ultimatum: eskaliert nach 90 Tagen
                             ToolTipText(cmdAendern) = "Sie müssen das Passwort ändern (zuletzt vor " & i & " Tagen)"     '! Property Set
-                            TM = New Timers.Timer(500)
+                            If TM Is Nothing Then TM = New Timers.Timer(500) With {.SynchronizingObject = Me}
                             TM.AutoReset = True
                             TM.Start()
                         Else
@@ -255,7 +255,7 @@ Public Class frmLogon
                         End If
                     Else
                         ToolTipText(cmdAendern) = "Das Passwort wurde noch nie geändert"     '! Property Set
-                        TM = New Timers.Timer(500)
+                        If TM Is Nothing Then TM = New Timers.Timer(500) With {.SynchronizingObject = Me}
                         TM.AutoReset = True
                         TM.Start()
                     End If
