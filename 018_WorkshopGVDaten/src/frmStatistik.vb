@@ -109,9 +109,7 @@ Public Class frmStatistik
 
     Public Overrides Function Go(GoParams As GoParams) As DialogResult
 
-        MyBase.Go(GoParams)
-
-        ' Go always returns OK whether or not the captions were applied.
+        ' Go returns the base dialog's result whether or not the captions were applied.
         If clsRtm.IsBound(mCaptions) Then
             If UBound(mCaptions) < 3 Then
                 Dim index As Integer
@@ -146,7 +144,7 @@ Public Class frmStatistik
             End If
         End If
 
-        Return DialogResult.OK
+        Return MyBase.Go(GoParams)
 
     End Function
 
@@ -193,11 +191,16 @@ Public Class frmStatistik
                         clsRtm.WSMsgBox(txtDatum1.Text & " ist ein ungültiges Datum.", "Fehleingabe", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning_Orange, Nothing)
                         clsRtm.WSSetFocus(txtDatum1)
                     End If
-                    ' Must be reset before leaving early, otherwise every later click would be
-                    ' ignored.
+                    ' The dialog stays open until the date is valid. once must be reset before leaving
+                    ' early, otherwise every later click would be ignored.
+                    e.Cancel = True
                     once = False
                     Exit Sub
                 End If
+            Else
+                ' A cancel chooses no option and leaves the order type as it is.
+                mResult = -1
+                mArtAuftragAendern = False
             End If
 
             once = False
