@@ -183,7 +183,7 @@ Public Class frmSuchAdrInReg
             End If
             With Me.lstView
                 .Location = New Point(ABSTAND, Groesse.Height + (2 * ABSTAND))
-                .Size = New Size(ox, Me.panContent.ClientRectangle.Height - Me.frSuche.Height - (3 * ABSTAND))
+                .Size = New Size(ox, Me.panContent.ClientRectangle.Height - Groesse.Height - (3 * ABSTAND))
                 .Anchor = (AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right)
             End With
         Else
@@ -327,7 +327,7 @@ NeuesSuchen:
             If holDatenBeenden = False Then
                 AlleDRNrSpeichern = True
                 'Damit überprüft wird ob Adressen mehrfach angezeigt werden sollen
-                objAkte = Akte
+                objAkte = If(Allgemein.Register.Akte(mRegTyp, mDRNR, True, AktenFehler.keinFehler, False), Akte)
                 ' The arrays grow in steps of MAXEINTRAEGE, and only when their last slot is
                 ' already filled. ReDim Preserve keeps the existing entries.
                 If Me.mStrassenSuche Then
@@ -346,7 +346,10 @@ NeuesSuchen:
                     End If
                 Else
                     'neuen Array parallel zu mDRNrArray und mAdresseArray
-                    If Len(mDRNrArray(UBound(mDRNrArray))) > 0 Then
+                    If Not IsBound(mDRNrArray) Then
+                        ReDim mDRNrArray(MAXEINTRAEGE)
+                        ReDim mAdresseArray(MAXEINTRAEGE)
+                    ElseIf Len(mDRNrArray(UBound(mDRNrArray))) > 0 Then
                         ReDim Preserve mDRNrArray(UBound(mDRNrArray) + MAXEINTRAEGE)
                         ReDim Preserve mAdresseArray(UBound(mDRNrArray) + MAXEINTRAEGE)
                     End If
@@ -461,7 +464,7 @@ NeuesSuchen:
 
         Dim Adresse As Adresse = Nothing, sZeile As String, objAkte As DRAkte = Nothing, MainDRNr As String, i As Integer
         If mStrassenSuche Then
-            i = UBound(mStrassenArray)
+            i = mCount - 1
         Else
             i = UBound(mDRNrArray)
         End If
@@ -511,6 +514,7 @@ NeuesSuchen:
                 End With
             End If
         Else
+            objAkte = Allgemein.Register.Akte(RegTyp, DRNr, True, AktenFehler.keinFehler, False)
             If Not (objAkte Is Nothing) Then
                 With (objAkte)
                     Select Case mAdressentyp
@@ -692,7 +696,7 @@ NeuesSuchen:
                 ' property.
                 GoTo NurGlaeubiger
             Else
-                Me.frAdresse.Text = Replace(mAdressenueberschrift, "#", MachDRNr6st(mDRNR, True)) & "   " & Akte.ArtAuftrag
+                Me.frAdresse.Text = Replace(mAdressenueberschrift, "#", MachDRNr6st(mDRNR, True)) & "   " & ListAkte.ArtAuftrag
             End If
 
 NurGlaeubiger:
@@ -833,8 +837,8 @@ NurGlaeubiger:
                         'EV geleistet?
                         Me.lblEVGeleistet.Visible = False
                         Me.lblInsolvenz.Visible = False
-                        If Not Akte.Schuldner(1).AdressSatz Is Nothing Then
-                            Satz = Akte.Schuldner(1).AdressSatz
+                        If Not ListAkte.Schuldner(1).AdressSatz Is Nothing Then
+                            Satz = ListAkte.Schuldner(1).AdressSatz
                         End If
 
                         If Not Satz Is Nothing Then
@@ -861,6 +865,8 @@ NurGlaeubiger:
                                                 Me.lblEVGeleistet.Visible = True
                                             End If
                                         End With
+                                        Kette.Dispose()
+                                        Kette = Nothing
                                     End If
                                 End If
                                 If DBs.DBs.fAdrKetteInso > 0 Then
