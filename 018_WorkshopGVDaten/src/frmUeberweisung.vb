@@ -301,7 +301,7 @@ Public Class frmUeberweisung
             .Width = tblAdresse.Width
         End With
 
-        ButtonVisible(CInt(myButtons.btnVerwerfen)) = mHideBtnVerwerfen
+        ButtonVisible(CInt(myButtons.btnVerwerfen)) = Not (mHideBtnVerwerfen OrElse mNurEdit)
     End Sub
 
     Private Sub frmUeberweisung_Load(sender As Object, e As EventArgs) Handles MyBase.Load
