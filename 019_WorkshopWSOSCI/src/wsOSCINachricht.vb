@@ -107,6 +107,7 @@ Public Class wsOSCINachricht
     Public Property WSStatus As String
         Get
             ' The status is the first line of WSStatus.inbox.
+            If Not clsRtm.Exist(clsRtm.MakePath(mDirectory, "WSStatus.inbox")) Then Return String.Empty
             Using sStreamReader As New StreamReader(clsRtm.MakePath(mDirectory, "WSStatus.inbox"))
                 If sStreamReader Is Nothing Then
                     Return String.Empty
