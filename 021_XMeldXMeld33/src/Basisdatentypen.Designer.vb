@@ -124,7 +124,7 @@ Public Class typePersonensucheAuswahldaten
 	
 	'''<remarks/>
 	Public Overridable Function ShouldSerializesterbetag() As Boolean
-		Return (Object.Equals(Me.msterbetag, Nothing)=false)
+		Return _shouldSerializesterbetag
 	End Function
 	
 	'''<remarks/>
