@@ -143,7 +143,7 @@ Public Class typeFamilienstandOhnePflichtangaben
 
     Dim _shouldSerializedatumBeginnVorausgegangeneLP As Boolean
     Public Overridable Function ShouldSerializedatumBeginnVorausgegangeneLP() As Boolean
-        Return Not [Object].Equals(Me.mdatumBeginnVorausgegangeneLP, Nothing)
+        Return Me._shouldSerializedatumBeginnVorausgegangeneLP
     End Function
 
     ''' <summary>
@@ -155,7 +155,7 @@ Public Class typeFamilienstandOhnePflichtangaben
     ''' </remarks>
     Dim _shouldSerializedatumEnde As Boolean
     Public Overridable Function ShouldSerializedatumEnde() As Boolean
-        Return Not [Object].Equals(Me.mdatumEnde, Nothing)
+        Return Me._shouldSerializedatumEnde
     End Function
 
     ''' <summary>
