@@ -308,7 +308,7 @@ Public Class clsMRA
                 End With
             Else
                 clsRtm.WSSetFocus(Form)
-                Form.Dispose() : Form = Nothing
+                Form = Nothing
             End If
             mSchuldnerNeueinlesen = True
 
@@ -451,7 +451,7 @@ Public Class clsMRA
         Offset = InStr(UCase(UmlStrasse), "POSTFACH ")
 
         If Offset = 0 Then
-            Offset = InStr(UCase(UmlStrasse), "PF ")
+            Offset = InStr(" " & UCase(UmlStrasse), " PF ")
             If Offset > 0 Then PF_Nr = Mid(UmlStrasse, Offset + Len("PF "))
         Else
             PF_Nr = Mid(UmlStrasse, Offset + Len("POSTFACH "))
@@ -732,8 +732,8 @@ Public Class clsMRA
 
                                     If Len(.Result(eCtrls.ctStrasse)) + Len(.Result(eCtrls.ctGeburtsdatum)) +
                                              Len(.Result(eCtrls.ctGeburtsort)) = 0 Then
-                                        If .ResultValue(eCtrls.ctGeschlecht) < 1 Or
-                                                .ResultValue(eCtrls.ctGeschlecht) > 2 Then
+                                        If .ResultValue(eCtrls.ctGeschlecht) < 2 Or
+                                                .ResultValue(eCtrls.ctGeschlecht) > 5 Then
                                             Cancel = True
                                             Msg = "Sie müssen mindestens eine der folgenden Angaben machen: Straße, Geburtsdatum, Geburtsort, Geschlecht"
                                             ErrObjNr = eCtrls.ctStrasse
@@ -859,6 +859,18 @@ Public Class clsMRA
                         .TypeOfControl = Declarations.assControlType.eEditField
                         .Caption = "&PLZ/Ort"
                         .Result = mSuchePLZOrt
+                    End With
+                    With .Data(eCtrls.ctGeburtsdatum)
+                        .UseWidth = True
+                        .TypeOfControl = Declarations.assControlType.eEditField
+                        .Caption = "Geburts&datum"
+                        .Result = mSucheGeburtsdatum
+                    End With
+                    With .Data(eCtrls.ctGeburtsort)
+                        .UseWidth = True
+                        .TypeOfControl = Declarations.assControlType.eEditField
+                        .Caption = "Geb&urtsort"
+                        .Result = mSucheGeburtsort
                     End With
                     .CreateOptions(eCtrls.ctGeschlecht, "Geschlecht", mWLGeschlechter, 3, mSucheGeschlechtID, Nothing)
 
