@@ -614,7 +614,7 @@ Public Class typeNachweisdaten
     End Property
     
     Public Overridable Function ShouldSerializedatum() As Boolean
-        Return Not (System.[Object].Equals(Me.mdatum, Nothing))
+        Return _shouldSerializedatum
     End Function
     
     Public Overridable Function ShouldSerializebehoerdeoderaktenzeichen() As Boolean
