@@ -473,9 +473,9 @@ Public Class typeTod
     End Property
 
     Public Overridable Function ShouldSerializesterbetag() As Boolean
-        ' Date is a value type, so the boxed sterbetag never equals Nothing and this always
-        ' returns True. An unset date is therefore written as 0001-01-01.
-        Return Not object.Equals((Me.sterbetag), (Nothing))
+        ' Date is a value type, so the flag kept by the setter tells whether a date was given.
+        ' An unset date is therefore left out of the XML.
+        Return Me._shouldSerializesterbetag
     End Function
 
     Public Overridable Function ShouldSerializesterbeortStaat() As Boolean
