@@ -417,7 +417,7 @@ Public Class typeDatenabrufDatenAbrufendeStelle
 
     'Definition der Serialisierungstechnologie fuer den Typen "sicherheitsbehoerde"
     Public Overridable Function ShouldSerializesicherheitsbehoerde() As Boolean
-        Return Not System.Object.Equals(Me.msicherheitsbehoerde, Nothing)
+        Return _shouldSerializesicherheitsbehoerde
     End Function
 
     'Definition der Serialisierungstechnologie fuer den Typen "abrufberechtigteStelle"
