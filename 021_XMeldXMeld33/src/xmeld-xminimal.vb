@@ -84,7 +84,7 @@ Public Class IdentifikationNachricht
     End Property
 
     Public Overridable Function ShouldSerializeerstellungszeitpunkt() As Boolean
-        Return Not Object.Equals(merstellungszeitpunkt, Nothing)
+        Return _shouldSerializeerstellungszeitpunkt
     End Function
 
     Public Overridable Function ShouldSerializenachrichtentyp() As Boolean
