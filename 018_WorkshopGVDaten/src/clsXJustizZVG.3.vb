@@ -484,7 +484,7 @@ Partial Public Class clsXJustizZVG
                                     Helper.CreateChild(Zweig4, "rufname", mRufname, eBenoetigtNein)
                                     Helper.CreateChild(Zweig4, "titel", mTitel, eBenoetigtNein)
                                     Helper.CreateChild(Zweig4, "namensvorsatz", mNamensVorsatz, eBenoetigtNein)
-                                    Helper.CreateChild(Zweig4, "nachname", mNachname, eBenoetigtNein)
+                                    Helper.CreateChild(Zweig4, "nachname", mNachname, eBenoetigtNormal)
                                     Helper.CreateChild(Zweig4, "geburtsname", mGeburtsname, eBenoetigtNein)
                                     Helper.CreateChild(Zweig4, "nachname.alt", mNachname_Alt, eBenoetigtNein)
                                     Helper.CreateChild(Zweig4, "namenszusatz", mNamenszusatz, eBenoetigtNein)
