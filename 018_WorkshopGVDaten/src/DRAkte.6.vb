@@ -288,7 +288,7 @@ Partial Public Class DRAkte
                             If xVorgang = 0 Then Continue For
 
                             Heute = JulianDay(.VonDatum)
-                            cVor = UCase(Left(.TypText, 1)) & .ZinsSatz
+                            cVor = If(.Typ > 0 AndAlso .Typ <= 4, Mid$("BSZG", .Typ, 1), String.Empty) & .ZinsSatz
                             If xVorgang = HVErst Then
                                 HauptForderungNr = 1
                                 xVorgang = 0
