@@ -40,7 +40,6 @@ Public Class frmErledigung
 
 
     Public Overrides Function Go(ByVal GoParams As WSRtmNet.GoParams) As System.Windows.Forms.DialogResult
-        MyBase.Go(GoParams)
 
         'Hier ist im Parameter eine Akte uebergeben worden
         If (Not mAkte Is Nothing) Then
@@ -92,6 +91,7 @@ Public Class frmErledigung
                 End If
             End With
         End If
+        MyBase.Go(GoParams)
         ' OK is returned even when no Akte was passed; the fields then stay empty.
         Return Windows.Forms.DialogResult.OK
     End Function
