@@ -43,4 +43,17 @@ Public Class ZinsenTests
         Assert.Equal(1000 * 8.37 / 100 / 365, Akte.GesamtTageszins, 2)
     End Sub
 
+    <Fact>
+    Public Sub Basiszins_NebenDemSGBZuschlagAufDieselbeForderung()
+        File.WriteAllLines(Path.Combine(clsCommon.RuntimeDataDir, "Disk.dat"), {
+            "01012024, 3.62, 4.75",
+            "01072024, 3.37, 4.5"})
+        ' 1000 EUR at 5 points over the base rate from 1.8.2024, and on the same 1000 EUR the SGB IV
+        ' surcharge: the day's interest stays 1000 * 8.37 % / 365.
+        Dim Akte As New DRAkte With {.Register = eSperren.DR2, .AuftragsEingang = Allgemein.GVDatum, .Forderung_Betrag = 1000}
+        Akte.Zinsen.Add(5, "Basiszins", 1000, "01082024", "", False)
+        Akte.Zinsen.Add(12, "Zuschlag nach SGB IV", 1000, "01082024", "", False)
+        Assert.Equal(1000 * 8.37 / 100 / 365, Akte.GesamtTageszins, 2)
+    End Sub
+
 End Class
