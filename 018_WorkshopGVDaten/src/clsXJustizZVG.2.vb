@@ -207,7 +207,7 @@ Partial Public Class clsXJustizZVG
                 Dim tInStr As Integer = InStr(UCase(tStrasseHsNr), "POSTFACH ")
 
                 If tInStr = 0 Then
-                    tInStr = InStr(UCase(tStrasseHsNr), "PF ")
+                    tInStr = InStr(" " & UCase(tStrasseHsNr), " PF ")
 
                     If tInStr > 0 Then
                         tPostfach = Mid(tStrasseHsNr, tInStr + Len("PF "))
