@@ -2258,7 +2258,7 @@ End Sub
 											x = UCase(AA.Strasse)
 											If InStr(x, "POSTF") > 0 Then
 												AA = Nothing
-											ElseIf InStr(x, "PF ") > 0 Then
+											ElseIf InStr(" " & x, " PF ") > 0 Then
 												AA = Nothing
 											ElseIf Len(x) = 0 Then
 												AA = Nothing

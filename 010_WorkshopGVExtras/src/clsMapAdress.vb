@@ -216,7 +216,7 @@ Public Class clsMapAdress
             ' Post-office box addresses ("POSTFACH" or "PF ") are not looked up. The function then
             ' returns Nothing without a message. ShowMap applies the same rule.
             If InStr(sVal, "POSTFACH") = 0 Then
-               If InStr(sVal, "PF ") = 0 Then
+               If InStr(" " & sVal, " PF ") = 0 Then
                   On Error GoTo fehler
                   ' The status text must contain "OK", or the lookup ends with Nothing before the
                   ' search request is sent.
@@ -345,7 +345,7 @@ fehler:
          If Len(AdrData) > 0 Then
             sVal = UCase(AdrData)
             If InStr(sVal, "POSTFACH") = 0 Then
-               If InStr(sVal, "PF ") = 0 Then
+               If InStr(" " & sVal, " PF ") = 0 Then
                   sVal = GOOGLE_GEO
                   Call WSRtmNet.clsRtm.InsertMsg(sVal, 1, WSStart.InternetString(AdrData, mKodierung = Kodierung.UTF8))
                   On Error GoTo fehler
@@ -618,7 +618,7 @@ fehler:
          If Len(Strasse) > 0 Then
             Aufruf = UCase(Strasse)
             If InStr(Aufruf, "POSTFACH") = 0 Then
-               If InStr(Aufruf, "PF ") = 0 Then
+               If InStr(" " & Aufruf, " PF ") = 0 Then
                   Select Case mMapProvider
                      Case MapProvider.Other
                         ' The user's template gets the unencoded CodeString text. It is checked
