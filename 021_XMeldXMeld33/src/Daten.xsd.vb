@@ -787,8 +787,7 @@ Public Class typeFreieSucheAuswahldatenTod
     Private msterbeortStaat As typeFreieSucheAuswahldatenTodSterbeortStaat
 
     ''' <summary>
-    ''' Starts at Date.MinValue and, like the other dates in this file, is always written. An
-    ''' unset value appears as 0001-01-01.
+    ''' Starts at Date.MinValue; it is written only once the setter has run.
     ''' </summary>
     Private msterbetag As Date
 
@@ -847,9 +846,9 @@ Public Class typeFreieSucheAuswahldatenTod
 #Region "Methods"
 
     Public Overridable Function ShouldSerializesterbetag() As Boolean
-        ' A boxed Date never equals Nothing, so this returns True even when sterbetag was
-        ' never set.
-        Return Not Object.Equals(msterbetag, Nothing)
+        ' A boxed Date never equals Nothing, so the flag kept by the setter tells whether a date
+        ' was given; an unset sterbetag is left out of the XML.
+        Return Me._shouldSerializesterbetag
     End Function
 
     Public Overridable Function ShouldSerializesterbeortStaat() As Boolean
