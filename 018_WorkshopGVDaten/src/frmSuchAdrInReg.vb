@@ -304,7 +304,7 @@ Public Class frmSuchAdrInReg
 
         Dim holDatenBeenden As Boolean, sStrasse As String, sPLZOrt As String
         Dim AlleDRNrSpeichern As Boolean, Adresse As Adresse = Nothing
-        Dim objAkte As DRAkte, Namenspruefen As Boolean, i As Integer
+        Dim objAkte As DRAkte, Gelesen As DRAkte, Namenspruefen As Boolean, i As Integer
 NeuesSuchen:
         ' Restart after the extended-search toggle: the detail panes, the list and the stored file
         ' numbers are reset. mNeuStart makes GibDaten begin again from mDRNrSpeicher.
@@ -327,7 +327,8 @@ NeuesSuchen:
             If holDatenBeenden = False Then
                 AlleDRNrSpeichern = True
                 'Damit überprüft wird ob Adressen mehrfach angezeigt werden sollen
-                objAkte = If(Allgemein.Register.Akte(mRegTyp, mDRNR, True, AktenFehler.keinFehler, False), Akte)
+                Gelesen = Allgemein.Register.Akte(mRegTyp, mDRNR, True, AktenFehler.keinFehler, False)
+                objAkte = If(Gelesen, Akte)
                 ' The arrays grow in steps of MAXEINTRAEGE, and only when their last slot is
                 ' already filled. ReDim Preserve keeps the existing entries.
                 If Me.mStrassenSuche Then
@@ -441,7 +442,7 @@ NeuesSuchen:
 
                 objAkte = Nothing
                 If AlleDRNrSpeichern Then
-                    Call AdresseInTabelle(mRegTyp, mDRNR)
+                    Call AdresseInTabelle(Gelesen)
                 End If
             End If
         Loop Until (holDatenBeenden = True Or Abbruch = True Or mGeaenderteSuche = True)
@@ -460,9 +461,9 @@ NeuesSuchen:
     End Sub
 
 
-    Private Sub AdresseInTabelle(ByVal RegTyp As eSperren, ByVal DRNr As String)
+    Private Sub AdresseInTabelle(ByVal objAkte As DRAkte)
 
-        Dim Adresse As Adresse = Nothing, sZeile As String, objAkte As DRAkte = Nothing, MainDRNr As String, i As Integer
+        Dim Adresse As Adresse = Nothing, sZeile As String, MainDRNr As String, i As Integer
         If mStrassenSuche Then
             i = mCount - 1
         Else
@@ -485,7 +486,6 @@ NeuesSuchen:
                 Me.lstView_ItemSelectionChanged(Nothing, Nothing)
             End If
         ElseIf mAktenSuche Then
-            objAkte = Allgemein.Register.Akte(RegTyp, DRNr, True, AktenFehler.keinFehler, False)
             If (Not objAkte Is Nothing) Then
                 With (objAkte)
                     sZeile = .DRNr & " " & .Glaeubiger.Name1
@@ -514,7 +514,6 @@ NeuesSuchen:
                 End With
             End If
         Else
-            objAkte = Allgemein.Register.Akte(RegTyp, DRNr, True, AktenFehler.keinFehler, False)
             If Not (objAkte Is Nothing) Then
                 With (objAkte)
                     Select Case mAdressentyp
