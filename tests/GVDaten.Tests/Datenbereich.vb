@@ -27,6 +27,16 @@ Public Class Datenbereich
         Allgemein.GVDatum = clsCommon.Kalenderday(clsCommon.JulianDay(clsCommon.DA8))
     End Sub
 
+    ''' <summary>A new DR-II file with the next free number of the GV year, not yet written.</summary>
+    Public Shared Function NeueAkte(Schuldner As String, Strasse As String, PLZOrt As String) As DRAkte
+        Dim Jahr As String = Right(Allgemein.GVDatum, 2)
+        Dim Nr As Integer = Allgemein.Register.LetzteAkte(eSperren.DR2, CInt(Jahr)) + 1
+        Dim Akte As New DRAkte With {.Register = eSperren.DR2, .DRNr = Format(Nr, "0000") & Jahr, .AuftragsEingang = Allgemein.GVDatum}
+        Akte.Glaeubiger = New clsSchuldner With {.Name1 = "Stadtwerke Düsseldorf AG", .Strasse = "Höherweg 100", .PLZOrt = "40233 Düsseldorf"}
+        Akte.Schuldner(1) = New clsSchuldner With {.Name1 = Schuldner, .Strasse = Strasse, .PLZOrt = PLZOrt}
+        Return Akte
+    End Function
+
     ''' <summary>The settings file wssettings.ini with one [URL] entry, as WSStart.WSSetting reads it.</summary>
     Public Sub SetzeURL(Schluessel As String, URL As String)
         Dim Datei As String = Path.Combine(clsCommon.RuntimeDataDir, "GV", "wssettings.ini")

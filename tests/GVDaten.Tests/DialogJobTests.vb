@@ -12,12 +12,7 @@ Public Class DialogJobTests
     End Sub
 
     Private Shared Function NeueAkte() As DRAkte
-        Dim Jahr As String = Right(Allgemein.GVDatum, 2)
-        Dim Nr As Integer = Allgemein.Register.LetzteAkte(eSperren.DR2, CInt(Jahr)) + 1
-        Dim Akte As New DRAkte With {.Register = eSperren.DR2, .DRNr = Format(Nr, "0000") & Jahr, .AuftragsEingang = Allgemein.GVDatum}
-        Akte.Glaeubiger = New clsSchuldner With {.Name1 = "Stadtwerke Düsseldorf AG", .Strasse = "Höherweg 100", .PLZOrt = "40233 Düsseldorf"}
-        Akte.Schuldner(1) = New clsSchuldner With {.Name1 = "Jürgen Müßig", .Strasse = "Königsallee 12", .PLZOrt = "40212 Düsseldorf"}
-        Return Akte
+        Return Datenbereich.NeueAkte("Jürgen Müßig", "Königsallee 12", "40212 Düsseldorf")
     End Function
 
     Private Shared Function Finde(Of T As Control)(F As Form, Name As String) As T

@@ -10,10 +10,7 @@ Public Class SuchAdrInRegTests
     <Fact>
     Public Sub Adressensuche_ListetDenGefundenenSchuldner()
         Dim Jahr As String = Right(Allgemein.GVDatum, 2)
-        Dim DRNr As String = Format(Allgemein.Register.LetzteAkte(eSperren.DR2, CInt(Jahr)) + 1, "0000") & Jahr
-        Dim Akte As New DRAkte With {.Register = eSperren.DR2, .DRNr = DRNr, .AuftragsEingang = Allgemein.GVDatum}
-        Akte.Glaeubiger = New clsSchuldner With {.Name1 = "Stadtwerke Köln GmbH", .Strasse = "Höherweg 100", .PLZOrt = "40233 Düsseldorf"}
-        Akte.Schuldner(1) = New clsSchuldner With {.Name1 = "Ottilie Suchbar", .Strasse = "Hohe Straße 12", .PLZOrt = "50667 Köln"}
+        Dim Akte As DRAkte = Datenbereich.NeueAkte("Ottilie Suchbar", "Hohe Straße 12", "50667 Köln")
         Assert.True(Akte.Schreiben())
 
         Dim Lauf = Dialoge.Ausfuehren(
