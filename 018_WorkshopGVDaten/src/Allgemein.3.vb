@@ -428,17 +428,14 @@ Partial Public Module Allgemein
             With UeberweisungsForm
                 .Go(New GoParams(New ProgItem(1), Nothing, Declarations.MDITypes.Modal, Nothing, wsIcons.eIcons.None, Nothing))
                 ShowUeberweisung = .RueckGabe
-                If Akte Is Nothing = False Then
-                    Akte.NoRecordSearch = False
-                End If
             End With
             UeberweisungsForm.Dispose() : UeberweisungsForm = Nothing
 
         Else
             ShowUeberweisung = 0
-            If Akte Is Nothing = False Then
-                Akte.NoRecordSearch = False
-            End If
+        End If
+        If Akte Is Nothing = False Then
+            Akte.NoRecordSearch = False
         End If
 
     End Function

@@ -158,17 +158,17 @@ Partial Public Module DruckForm
                         ' Each trial starts from the full space again. This trial holds the
                         ' accepted text plus this title plus the orders.
                         bisex = Platz
-                        Number = Drucker.PrintRTF(clsRtm.ConvertTextToRTF(Ende & If(ErstZual > 0, "~p" & Right(360 \ kleiner + 100, 2) & vbCrLf & "~p" & Right(120 \ kleiner + 100, 2), String.Empty) & s0 & Brief & Daalles), Startspalte, Startzeile, Breite, bisex, Number)
+                        ' Right(x + 100, 2) gives two digits. Size 8 gives "45" and "15"; size
+                        ' 12 gives "30" and "10". These codes go only between accepted titles.
+                        Dim NeuEnde As String = Ende & If(ErstZual > 0, "~p" & Right(360 \ kleiner + 100, 2) & vbCrLf & "~p" & Right(120 \ kleiner + 100, 2), String.Empty) & s0 & Brief
+                        Number = Drucker.PrintRTF(clsRtm.ConvertTextToRTF(NeuEnde & Daalles), Startspalte, Startzeile, Breite, bisex, Number)
                         ' A non-negative return is taken as overflow, so this title is dropped.
                         If (Number >= 0) Then
                             Voll = True
                         ElseIf (I < wieviel) AndAlso Platz - bisex < 4.5 Then
                             Voll = True
                         Else
-                            ' Right(x + 100, 2) gives two digits. Size 8 gives "45" and "15"; size
-                            ' 12 gives "30" and "10". These codes go only between accepted titles.
-                            If (ErstZual > 0) Then Ende = Ende & "~p" & Right(360 \ kleiner + 100, 2) & vbCrLf & "~p" & Right(120 \ kleiner + 100, 2)
-                            Ende = Ende & s0 & Brief
+                            Ende = NeuEnde
                             ' Keeps the last title index that fit. For a merged group, this is its
                             ' final member, so the count below stays correct.
                             ErstZual = I

@@ -694,10 +694,11 @@ Public Class clsDatenkontrolle
                                 ' The first mismatch abandons the rebuild and leaves the print
                                 ' file untouched.
                                 For Reihe = LetzteGedruckte + 1 To IntVal(LetzteBuchung) - 1
-                                    With kl.Record(VorigeZeile, False, False)
+                                    Dim Satz As clsWSRecord = kl.Record(VorigeZeile, False, False)
+                                    With Satz
                                         If Val(.Fields(1)) = Reihe Then
                                             ' Each rebuilt booking is written as its 21 print-file slots (KB2Buchung's layout) in the new format, as fields 1 to 16 in the old one.
-                                            Dim Neu() As String = If(clsKB2.KB2Neu, New KB2Buchung(kl.Record(VorigeZeile, False, False)).Serialize(), Nothing)
+                                            Dim Neu() As String = If(clsKB2.KB2Neu, New KB2Buchung(Satz).Serialize(), Nothing)
                                             For ReiheKBII = 1 To If(clsKB2.KB2Neu, 21, 16)
                                                 Zeile = If(Neu IsNot Nothing, Neu(ReiheKBII - 1), .Fields(ReiheKBII))
                                                 ' A fresh key from 1 to 255 is drawn for every line

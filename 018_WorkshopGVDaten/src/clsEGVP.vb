@@ -817,9 +817,7 @@ Public Class clsEGVP
 
         ' Tupel tauschen
         For Spalte = 0 To UBound(mNachrichten, 1)
-            Dim s1 As String = mNachrichten(Spalte, v1)
-            mNachrichten(Spalte, v1) = mNachrichten(Spalte, v2)
-            mNachrichten(Spalte, v2) = s1
+            clsRtm.Swap(mNachrichten(Spalte, v1), mNachrichten(Spalte, v2))
         Next
 
 

@@ -92,9 +92,6 @@ Public Class clsEGVPNachrichtXML
     Private mAnlagen As List(Of clsEGVPNachrichtXMLAnhang) = New List(Of clsEGVPNachrichtXMLAnhang)
 
     Public Sub AnlageAdd(Anlage As clsEGVPNachrichtXMLAnhang)
-        If mAnlagen Is Nothing Then
-            mAnlagen = New List(Of clsEGVPNachrichtXMLAnhang)
-        End If
         mAnlagen.Add(Anlage)
     End Sub
 

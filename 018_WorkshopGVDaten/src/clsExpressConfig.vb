@@ -241,7 +241,7 @@ Public Class clsExpressConfig
   Private Sub Special_LoadPage(ByVal Page As Integer,
                                ByRef Titel As String, _
                                ByRef Hilfe As String)
-    Dim Tmp As String, i As Integer
+    Dim Tmp As String
 
     With Assi
       Select Case Page
@@ -358,18 +358,7 @@ Public Class clsExpressConfig
                 .Data = mProtokolle
                 .UseHeight = 1800
                 .UseWidth = -1
-                .Result = "1"
-
-                ' A stored protocol ID above zero selects its row. If the ID is no longer listed,
-                ' the first row stays selected.
-                If Val(mData) > 0 Then
-                  For i = 0 To UBound(mPrtID)
-                    If mPrtID(i) = Val(mData) Then
-                      .Result = CStr(i + 1)
-                      Exit For
-                    End If
-                  Next i
-                End If
+                .Result = ProtokollZeile()
               End With
 
               With .Data(eSpecialAssi.fZUDruckEmpfaenger)
@@ -400,16 +389,7 @@ Public Class clsExpressConfig
                 .UseWidth = -1
 
                 .Data = mProtokolle
-                .Result = CStr(1)
-
-                If Val(mData) > 0 Then
-                  For i = 0 To UBound(mPrtID)
-                    If mPrtID(i) = Val(mData) Then
-                      .Result = CStr(i + 1)
-                      Exit For
-                    End If
-                  Next i
-                End If
+                .Result = ProtokollZeile()
               End With
 
               .CreateCheckbox(eSpecialAssi.fProtokollSofortDruck, _
@@ -696,6 +676,19 @@ Public Class clsExpressConfig
       End Select
     End With
   End Sub
+
+  ''' <summary>
+  ''' The list row (from 1) of the stored protocol ID. An ID of zero or one no longer listed gives the
+  ''' first row.
+  ''' </summary>
+  Private Function ProtokollZeile() As String
+    If Val(mData) > 0 Then
+      For i As Integer = 0 To UBound(mPrtID)
+        If mPrtID(i) = Val(mData) Then Return CStr(i + 1)
+      Next i
+    End If
+    Return "1"
+  End Function
 
   Private Sub LoadProtokolle(ByVal ProgID As ProgIDs)
     Dim rd As WSDatareader, i As Integer, Str As String, tmp() As String = Nothing, Records As Integer

@@ -161,24 +161,18 @@ Public Class clsFord367Code
                                         End With
                                         DirectCast(Fortschritt, WSDispose)?.Dispose()
                                         Fortschritt = Nothing
+                                        DirectCast(mIndex, WSDispose)?.Dispose()
+                                        mIndex = Nothing
+                                        DirectCast(AlteDB, WSDispose)?.Dispose()
+                                        AlteDB = Nothing
+                                        DirectCast(NeueDB, WSDispose)?.Dispose()
+                                        NeueDB = Nothing
                                         Select Case mZusatz
                                             Case eZusatz.zsFordDBDKonvertierung
-                                                DirectCast(mIndex, WSDispose)?.Dispose()
-                                                mIndex = Nothing
-                                                DirectCast(AlteDB, WSDispose)?.Dispose()
-                                                AlteDB = Nothing
-                                                DirectCast(NeueDB, WSDispose)?.Dispose()
-                                                NeueDB = Nothing
                                                 ' The old folder is kept as FORD367.SIC and
                                                 ' FORD367Neu.DBD takes the name FORD367.DBD.
                                                 RenameFolders(DBDFile, ResFile)
                                             Case eZusatz.zsFordDBDKorrektur
-                                                DirectCast(mIndex, WSDispose)?.Dispose()
-                                                mIndex = Nothing
-                                                DirectCast(AlteDB, WSDispose)?.Dispose()
-                                                AlteDB = Nothing
-                                                DirectCast(NeueDB, WSDispose)?.Dispose()
-                                                NeueDB = Nothing
                                                 With New Scripting.FileSystemObject
                                                     ' SCHROTT.DBD is deleted after the correction, and
                                                     ' Frage = False ends the loop.
@@ -192,16 +186,8 @@ Public Class clsFord367Code
                                     If Frage = False Then Exit For
                                     NeueDB = clsRtm.OpenWSDB(clsRtm.MakePath(App_DataDir, "FORD367.DBD"), False, False)
                                     AlteDB = clsRtm.OpenWSDB(clsRtm.MakePath(App_DataDir, "SCHROTT.DBD"), False, False)
-                                    If Not NeueDB Is Nothing AndAlso Not AlteDB Is Nothing Then
-                                        If AlteDB.AnzahlDSaetze >= NeueDB.AnzahlDSaetze Then
-                                            mZusatz = eZusatz.zsFordDBDKorrektur
-                                        Else
-                                            DirectCast(NeueDB, WSDispose)?.Dispose()
-                                            NeueDB = Nothing
-                                            DirectCast(AlteDB, WSDispose)?.Dispose()
-                                            AlteDB = Nothing
-                                            Exit For
-                                        End If
+                                    If Not NeueDB Is Nothing AndAlso Not AlteDB Is Nothing AndAlso AlteDB.AnzahlDSaetze >= NeueDB.AnzahlDSaetze Then
+                                        mZusatz = eZusatz.zsFordDBDKorrektur
                                     Else
                                         DirectCast(NeueDB, WSDispose)?.Dispose()
                                         NeueDB = Nothing
@@ -292,15 +278,11 @@ Public Class clsFord367Code
       End If
     End If
 
-    If alldb OrElse Ordner = eOrdner.ordKonfiguration Then
-      If Ordner = -1 OrElse Ordner = eOrdner.ordKonfiguration Then Erfolg = True : alldb = True
-      If Erfolg = True Then
-        If Ordner = -1 OrElse Ordner = eOrdner.ordKonfiguration Then
-          DBDateiName = clsRtm.MakePath(Datenverzeichnis, "FORDCNF.DBD")
-          Erfolg = clsRtm.CreatePath(clsRtm.MakePath(DBDateiName, "Dummy"))
-          If Dateianlegen(DBDateiName, "FordcnfDBD", "Control.wsd") = False Then Erfolg = False
-        End If
-      End If
+    If (alldb AndAlso Ordner = -1) OrElse Ordner = eOrdner.ordKonfiguration Then
+      alldb = True
+      DBDateiName = clsRtm.MakePath(Datenverzeichnis, "FORDCNF.DBD")
+      Erfolg = clsRtm.CreatePath(clsRtm.MakePath(DBDateiName, "Dummy"))
+      If Dateianlegen(DBDateiName, "FordcnfDBD", "Control.wsd") = False Then Erfolg = False
     End If
 
     Return If(Erfolg = True AndAlso alldb = True, True, False)

@@ -101,7 +101,6 @@ Public Class clsListOfEZU
             If mSerial Is Nothing Then mSerial = New System.Xml.Serialization.XmlSerializer(GetType(List(Of clsEZUData)))
             Using tr As New System.IO.StreamReader(File)
                 mRecords = mSerial.Deserialize(tr)
-                tr.Close()
             End Using
         Else
             mRecords = New List(Of clsEZUData)
@@ -112,10 +111,7 @@ Public Class clsListOfEZU
         If mSerial IsNot Nothing Then
             ' Overwrites the whole file with the current list.
             Using tr As New System.IO.StreamWriter(File)
-                If tr IsNot Nothing Then
-                    mSerial.Serialize(tr, mRecords)
-                    tr.Close()
-                End If
+                mSerial.Serialize(tr, mRecords)
             End Using
         End If
     End Sub

@@ -826,13 +826,13 @@ Public Class clsAssiSchritt
         Get
             ' FromOle reads the stored value as an OLE colour: the lower three bytes as red,
             ' green and blue from low to high, or a system colour when the top bit is set.
-            Return System.Drawing.ColorTranslator.FromOle(IntVal(Felder.MainTitleForeColor))
+            Return Workshop.WSRtmNet.clsRtm.ColorFromOLE(IntVal(Felder.MainTitleForeColor))
         End Get
     End Property
 
     Public ReadOnly Property MainTitleBackColor() As System.Drawing.Color
         Get
-            Return System.Drawing.ColorTranslator.FromOle(IntVal(Felder.MainTitleBackColor))
+            Return Workshop.WSRtmNet.clsRtm.ColorFromOLE(IntVal(Felder.MainTitleBackColor))
         End Get
     End Property
 
