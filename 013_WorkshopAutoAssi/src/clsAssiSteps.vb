@@ -265,7 +265,6 @@ Public Class clsAssiSteps
           End If
         End With
       End If
-      If cDBR IsNot Nothing Then cDBR.Dispose() : cDBR = Nothing
 
     End If
     If cDBR IsNot Nothing Then cDBR.Dispose() : cDBR = Nothing

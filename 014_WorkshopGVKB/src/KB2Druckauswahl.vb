@@ -94,7 +94,6 @@ Public Class KB2Druckauswahl : Inherits WSRtmNet.WSClass
       mDreifachdruck = WSStart.IstIde 'bei Ausdruck Gekürzte Fassung
       ' CInt(True) is -1, so an active second copy asks for at least 1 - (-1) = 2 copies.
       mAnzahlDrucke = Math.Max(mAnzahlDrucke, 1 - CInt(Schalter.KB2Zweitschrift)) 'Hinweis auf 2fach-Kassenbuch
-      If mAnzahlDrucke < 1 Then mAnzahlDrucke = 1
 
       mPreview = WSStart.IstIde
 #If D_OL <> 1 Then

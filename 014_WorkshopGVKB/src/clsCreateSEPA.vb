@@ -917,7 +917,6 @@ Public Class clsCreateSEPA
         Dim AddressZeilen As List(Of String) = Nothing
 
         CreateUeberweisungen = CheckDebitor(AddressZeilen)
-        If Not CreateUeberweisungen Then Return False
 
         If CreateUeberweisungen Then
 
@@ -1059,6 +1058,8 @@ Public Class clsCreateSEPA
                 Document.SaveToFile(FileName)
             End If
 
+        Else
+            Return False
         End If
         ' The checking pass reports errors; a file written despite them is listed in Results.
         Return mNumberOfErrors = 0 OrElse Not mTestLauf

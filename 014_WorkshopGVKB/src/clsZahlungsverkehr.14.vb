@@ -101,9 +101,6 @@ Partial Public Class clsZahlungsverkehr
                         .Drucker(mListenTyp = eZahlVerkTyp.zUeberweisung) = Druckername
                         .Duplex(mListenTyp = eZahlVerkTyp.zUeberweisung) = Duplex
                         .Schacht(mListenTyp = eZahlVerkTyp.zUeberweisung) = Schacht
-                        If mListenTyp = eZahlVerkTyp.zLastSchrift Then
-                            .OffSetTage = mOffsetTage
-                        End If
                     End With
                     UebListenZahl = IntVal(.ResultValue(eAssiCtrls.ctDruckAnzahlListen))
                     RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "UebListenZahl", UebListenZahl)

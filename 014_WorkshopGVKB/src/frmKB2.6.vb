@@ -168,7 +168,7 @@ Partial Public Class frmKB2
                             mGewaehlteKB1Nr = -1
                             mGeldAusKB1 = False
                         Else
-                            If OP_Vorsch_Pointer IsNot Nothing Then WSErase(OP_Vorsch_Pointer)
+                            WSErase(OP_Vorsch_Pointer)
                             mGewaehlteOPVorsch = -1
                             mGewaehlteKB1Nr = .GridRow
                             mGeldAusKB1 = True
@@ -183,7 +183,7 @@ Partial Public Class frmKB2
                         mGewaehlteKB1Nr = -1
                         mGeldAusKB1 = False
                     Else
-                        If OP_Vorsch_Pointer IsNot Nothing Then Array.Clear(OP_Vorsch_Pointer, 0, OP_Vorsch_Pointer.Length)
+                        WSErase(OP_Vorsch_Pointer)
                         mGewaehlteOPVorsch = -1
                         mGewaehlteKB1Nr = 0
                         mGeldAusKB1 = True

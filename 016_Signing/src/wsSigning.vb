@@ -186,7 +186,6 @@ Public Class wsSigning
                         End If
                     End If
                 End If
-                response.Close()
 
             Catch ex As WebException
                 ' The value 2 is WebExceptionStatus.ConnectFailure, meaning nothing answered on

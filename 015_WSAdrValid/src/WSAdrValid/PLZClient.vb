@@ -105,6 +105,8 @@ Namespace WSAdrValid
 
             If mNoCertificate Then
                 Call InstallCertificate(vPLZSVC)
+                ' Without a certificate the client cannot be used: it is closed and none is returned.
+                If mNoCertificate Then vPLZSVC.Abort() : Return Nothing
             End If
 
             Return vPLZSVC
@@ -202,12 +204,7 @@ Namespace WSAdrValid
 
             If Not Adresse Is Nothing Then
                 If Not mPLZSVC Is Nothing Then mPLZSVC.Abort()
-                mPLZSVC = Nothing
                 mPLZSVC = NewPLZClient()
-                If mNoCertificate AndAlso Not mPLZSVC Is Nothing Then
-                    mPLZSVC.Abort()
-                    mPLZSVC = Nothing
-                End If
                 If Not mPLZSVC Is Nothing Then
                     'ValviNex.nrw sagt:
                     'Verbindung zum Demoserver prüfen
