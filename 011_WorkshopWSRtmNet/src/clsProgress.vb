@@ -241,11 +241,10 @@ Public Class clsProgress
 
   Private Sub clsProgress_DisposeWS() Handles Me.DisposeWS
 
-    ' This is set before Close so that Progress_Closing does not raise Abbruch again for this
-    ' close.
-    FormWirdGeschlossen = True
+    ' Close sets FormWirdGeschlossen first, so that Progress_Closing does not raise Abbruch again
+    ' for this close.
+    Close()
     If Not Progress Is Nothing Then
-      Progress.Close()
       RemoveHandler Progress.Tick, AddressOf Tick
       RemoveHandler ButtonAbbrechen.Click, AddressOf ButtonClick
       Progress.Dispose()

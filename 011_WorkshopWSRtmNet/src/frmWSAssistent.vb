@@ -161,10 +161,6 @@ Partial Public Class frmWSAssistent
             Else
                 On Error Resume Next
                 zWert = DirectCast(Owner, WSForm).Wert(ValType)
-                Dim zErr As Long = Err.Number
-                If zErr <> 0 Then
-                    zWert = 0
-                End If
                 On Error GoTo 0
 
             End If

@@ -417,8 +417,9 @@ Module rtmMain
         If mDebugMode Then
             strMsg = Now.ToString() & " - " & Msg
 
-            PathCreateBasic(clsRtm.MakePath(clsRtm.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Workshop"))
-            mFile = New StreamWriter(clsRtm.MakePath(clsRtm.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Workshop", "RTMDebug.txt"), True)
+            Dim LogDir As String = clsRtm.MakePath(clsRtm.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Workshop")
+            PathCreateBasic(LogDir)
+            mFile = New StreamWriter(clsRtm.MakePath(LogDir, "RTMDebug.txt"), True)
             If mFile IsNot Nothing Then
                 mFile.WriteLine(strMsg)
                 mFile.Flush()

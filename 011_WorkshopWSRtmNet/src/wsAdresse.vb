@@ -598,6 +598,12 @@ Public Class wsAdresse
         txtLand.Visible = mMitLand
         txtAz.Visible = mMitAktenzeichen
 
+        FelderZuordnen()
+
+    End Sub
+
+    ''' <summary>The edit fields and info labels in the arrays that all indexed access goes through.</summary>
+    Private Sub FelderZuordnen()
         ' Array positions must match the eAdrFields values (0 to 8). All indexed access and the
         ' compare string depend on this order.
         ReDim mTxt(MAXEDITFIELDS)
@@ -617,7 +623,6 @@ Public Class wsAdresse
         mInfo(1) = lblInfo1
         mInfo(2) = lblInfo2
         mInfo(3) = lblInfo3
-
     End Sub
     ''' <summary>
     ''' New
@@ -632,22 +637,7 @@ Public Class wsAdresse
 
         mTitleWidth = TitleWidth
 
-        ReDim mTxt(MAXEDITFIELDS)
-        mTxt(0) = txtVorname
-        mTxt(1) = txtNachname
-        mTxt(2) = txtZusatz
-        mTxt(3) = txtStrasse
-        mTxt(4) = txtHausNr
-        mTxt(5) = txtPLZ
-        mTxt(6) = txtOrt
-        mTxt(7) = txtLand
-        mTxt(8) = txtAz
-
-        ReDim mInfo(3)
-        mInfo(0) = lblInfo0
-        mInfo(1) = lblInfo1
-        mInfo(2) = lblInfo2
-        mInfo(3) = lblInfo3
+        FelderZuordnen()
     End Sub
 #End Region
 

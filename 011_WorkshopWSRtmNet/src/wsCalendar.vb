@@ -134,15 +134,7 @@ Public Class wsCalendar
         End With
         ' mWhiteBack is True at this point, so the window colours are chosen here. The
         ' WhiteBack setter chooses them again later.
-        If mWhiteBack = True Then
-            BackColor = System.Drawing.SystemColors.Window
-            mHighLight = System.Drawing.SystemColors.ControlDark
-            mDarkShadow = System.Drawing.SystemColors.ControlDarkDark
-        Else
-            BackColor = System.Drawing.SystemColors.ButtonFace
-            mHighLight = System.Drawing.SystemColors.ButtonHighlight
-            mDarkShadow = System.Drawing.SystemColors.ButtonShadow
-        End If
+        FarbenWaehlen()
         mTerminEvents = True
         mDayAlign = 2
         mDoNotResize = False
@@ -946,7 +938,6 @@ Public Class wsCalendar
                                 Else
                                     .ShownYear = VONJAHR
                                 End If
-                                .cboYear.SelectedIndex = .mActiveYear - VONJAHR
                                 ' Setting SelectedIndex runs ShownMonth through
                                 ' SelectedIndexChanged right here. The day computed after
                                 ' CalcDate below replaces whatever day that setter left.
@@ -1005,7 +996,6 @@ Public Class wsCalendar
                                 Else
                                     .ShownYear = VONJAHR
                                 End If
-                                .cboYear.SelectedIndex = .mActiveYear - VONJAHR
                                 .cboMonth.SelectedIndex = .mActiveMonth - 1
                             End If
                             .CalcDate()
@@ -1026,7 +1016,6 @@ Public Class wsCalendar
                                 Else
                                     .ShownYear = BISJAHR
                                 End If
-                                .cboYear.SelectedIndex = .mActiveYear - VONJAHR
                                 .cboMonth.SelectedIndex = .mActiveMonth - 1
                             Else
                                 .mActiveMonth -= 1
@@ -1077,7 +1066,6 @@ Public Class wsCalendar
                         Else
                             .ShownYear = VONJAHR
                         End If
-                        .cboYear.SelectedIndex = .mActiveYear - VONJAHR
                     ElseIf Key = Keys.Shift Then
                         ' Shift: Next Wk
                     Else
@@ -1092,7 +1080,6 @@ Public Class wsCalendar
                             Else
                                 .ShownYear = VONJAHR
                             End If
-                            .cboYear.SelectedIndex = .mActiveYear - VONJAHR
                         End If
                     End If
                     If bHandled = True Then
@@ -1114,7 +1101,6 @@ Public Class wsCalendar
                         Else
                             .ShownYear = BISJAHR
                         End If
-                        .cboYear.SelectedIndex = .mActiveYear - VONJAHR
                     ElseIf Key = Keys.Shift Then
                         ' Shift: Prev Wk
                     Else
@@ -1129,7 +1115,6 @@ Public Class wsCalendar
                             Else
                                 .ShownYear = BISJAHR
                             End If
-                            .cboYear.SelectedIndex = .mActiveYear - VONJAHR
                         End If
                     End If
                     If bHandled = True Then
@@ -1580,18 +1565,23 @@ Public Class wsCalendar
             Me.mWhiteBack = Value
             ' The colours are chosen the same way as in the constructor, then the control is
             ' repainted.
-            If Me.mWhiteBack = True Then
-                Me.BackColor = System.Drawing.SystemColors.Window
-                Me.mHighLight = System.Drawing.SystemColors.ControlDark
-                Me.mDarkShadow = System.Drawing.SystemColors.ControlDarkDark
-            Else
-                Me.BackColor = System.Drawing.SystemColors.ButtonFace
-                Me.mHighLight = System.Drawing.SystemColors.ButtonHighlight
-                Me.mDarkShadow = System.Drawing.SystemColors.ButtonShadow
-            End If
+            FarbenWaehlen()
             Me.Invalidate()
         End Set
     End Property
+
+    ''' <summary>The back, highlight and shadow colours for a white or a button-coloured back.</summary>
+    Private Sub FarbenWaehlen()
+        If mWhiteBack = True Then
+            BackColor = System.Drawing.SystemColors.Window
+            mHighLight = System.Drawing.SystemColors.ControlDark
+            mDarkShadow = System.Drawing.SystemColors.ControlDarkDark
+        Else
+            BackColor = System.Drawing.SystemColors.ButtonFace
+            mHighLight = System.Drawing.SystemColors.ButtonHighlight
+            mDarkShadow = System.Drawing.SystemColors.ButtonShadow
+        End If
+    End Sub
 
     Public Property GridLines() As Boolean
         Get
