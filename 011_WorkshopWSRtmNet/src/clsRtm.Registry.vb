@@ -190,7 +190,6 @@ Partial Public Module clsRtm
     ''' mit Nullen, dann CLEAR und REDIM
     ''' </summary>    
     ''' <param name="Daten">Das Passwort</param>    
-    ''' <remarks>Implementiert im Rahmen des Ticket #215</remarks>
     Public Sub WSErase(ByVal Daten As Array)
         ' Sets every element to its default (0 or Nothing) and keeps the length. Nothing is
         ' ignored.
@@ -432,7 +431,6 @@ Partial Public Module clsRtm
     ''' Akzeptiert ausnahmsweise auch Pfade. Ansonsten fehlerhaft
     ''' </summary>    
     ''' <param name="Key">Erwartet einen Registry-Keystring (ohne Value, nur Key)</param>
-    ''' <remarks>Implementiert im Rahmen des Ticket #215</remarks>
     Public ReadOnly Property RegKeyFromString(ByVal Key As String) As RegistryKey
         Get
             Dim Zweig As String
@@ -469,7 +467,6 @@ Partial Public Module clsRtm
     ''' Gibt einen Key aus der Registry nach Stringform zurück
     ''' </summary>    
     ''' <param name="Key">Erwartet einen Registry-Keystring (ohne Value, nur Key)</param>
-    ''' <remarks>Implementiert im Rahmen des Ticket #215</remarks>
     Public ReadOnly Property RegKeyFromString(ByVal Zweig As clsRtm.HKeys, ByVal SubKey As String) As RegistryKey
         Get
             ' The subkey is opened writable in the default view. The caller owns the returned key
@@ -541,7 +538,6 @@ Partial Public Module clsRtm
     ''' <param name="Datei">Die Exportdatei</param>
     ''' <remarks>Dies ist eine rekursive Funktion: Änderungen am Code nur
     ''' mit sehr großer Vorsicht vornehmen!</remarks>
-    ''' Implementiert im Rahmen des Ticket #215
     Public Sub RegExport(ByVal Zweig As clsRtm.HKeys, ByVal Key As String, ByVal Datei As String)
         On Error Resume Next
         ' On Error Resume Next covers the whole export, so a failure in opening, writing or
@@ -730,7 +726,7 @@ Fehler:
                             If Left$(A, 1) <> "-" Then
                                 CurKey = RegCreateKey(A) 'Key anlegen
                             Else
-                                'Ticket#1081: Funktion nicht mehr langer unterstützt
+                                'Funktion nicht mehr langer unterstützt
                             End If
                         Else 'Wert eintragen
                             ' Value lines before any key line, or under a key that could not be
@@ -754,7 +750,7 @@ Fehler:
                                             ' split on NUL, so "a" NUL "b" NUL NUL gives
                                             ' {"a","b"}.
                                             Value = Rdr.CurrentEncoding.GetString(Value)
-                                            'Remove last NUL-char of expanded String, QT! #215
+                                            'Remove last NUL-char of expanded String, QT!
                                             While CStr(Value).EndsWith(vbNullChar)
                                                 Value = CStr(Value).Substring(0, CStr(Value).Length - 1)
                                             End While

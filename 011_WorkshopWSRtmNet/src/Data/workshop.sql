@@ -774,7 +774,7 @@ INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (55, 26, 2, 1, 20, 20);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (56, 379, 2, 1, 20, 20);
 INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (57, 429, 2, 1, 20, 20);
--- Issue 22 / 25.10: the data of the jobs that print these layouts, a short label and its variable a line
+-- The data of the jobs that print these layouts, a short label and its variable a line
 -- (format of text blocks 1 and 2); the overlay rows put them below the layout name, page by page.
 INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (2201, 'Zustellungsurkunde: Daten', '+000+000009000DR-Nr.: «DRNR»
 +005+000009000Schuldner: «SN» «SZ»
