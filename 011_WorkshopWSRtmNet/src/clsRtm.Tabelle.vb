@@ -10,9 +10,9 @@ Partial Public Module clsRtm
 
         ' Errors while building the text are skipped, and the box is still shown.
         On Error Resume Next
-        Dim Dritti As String, A As Integer = 0
+        Dim Meldung As String, A As Integer = 0
         Dim LenDA As Int32
-        Dritti = "Versionsinformation zum Dialog" & Chr(13) & """" & Caption & """" & ": " & Chr(13) & Chr(13)
+        Meldung = "Versionsinformation zum Dialog" & Chr(13) & """" & Caption & """" & ": " & Chr(13) & Chr(13)
         ' The trailing "|" ends every segment, including the last. Without it InStr would
         ' return 0, Mid(…, 1) would never shorten the text, and the loop would not end.
         If Microsoft.VisualBasic.Right(Versionstext, 1) <> "|" Then
@@ -26,18 +26,18 @@ Partial Public Module clsRtm
                 ' von, then one tab-indented line for each further segment.
                 Select Case A
                     Case 1
-                        Dritti = Dritti & "Versionsnummer: " & Microsoft.VisualBasic.Left(Versionstext, LenDA - 1) & Chr(13)
+                        Meldung = Meldung & "Versionsnummer: " & Microsoft.VisualBasic.Left(Versionstext, LenDA - 1) & Chr(13)
                     Case 2
-                        Dritti = Dritti & "Datum: " & Microsoft.VisualBasic.Left(Versionstext, LenDA - 1) & Chr(13)
+                        Meldung = Meldung & "Datum: " & Microsoft.VisualBasic.Left(Versionstext, LenDA - 1) & Chr(13)
                     Case 3
-                        Dritti = Dritti & "Erstellt von: " & Microsoft.VisualBasic.Left(Versionstext, LenDA - 1) & Chr(13)
+                        Meldung = Meldung & "Erstellt von: " & Microsoft.VisualBasic.Left(Versionstext, LenDA - 1) & Chr(13)
                     Case Else
-                        Dritti = Dritti & Chr(9) & Microsoft.VisualBasic.Left(Versionstext, LenDA - 1) & Chr(13)
+                        Meldung = Meldung & Chr(9) & Microsoft.VisualBasic.Left(Versionstext, LenDA - 1) & Chr(13)
                 End Select
             End If
             Versionstext = Microsoft.VisualBasic.Mid(Versionstext, LenDA + 1)
         Loop
-        WSMsgBox(Dritti, Caption, Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
+        WSMsgBox(Meldung, Caption, Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
     End Sub
     ''' <summary>
     ''' Gridview in einem Modal geöffneten Index aufrufen
@@ -134,14 +134,14 @@ Partial Public Module clsRtm
         Return Text
     End Function
     Private Function ConvertToRTF(OriginalText As String, Optional OhneHeader As Boolean = False) As String
-        Dim Dritti As String, Pos As Integer, Teile() As String, Vorher As String
+        Dim Txt As String, Pos As Integer, Teile() As String, Vorher As String
         Dim Neu As String = String.Empty, Steuer As String
         Dim xUL As Boolean, xFett As Boolean, xKursiv As Boolean, U As Integer, Breite As Integer
         Dim Wert As Double, Geändert As Integer
-        Dritti = OriginalText
+        Txt = OriginalText
         ' Text already starting with "{\" is treated as RTF and returned unchanged.
-        If Microsoft.VisualBasic.Left(UCase(Dritti), 2) = "{\" Then
-            ConvertToRTF = Dritti
+        If Microsoft.VisualBasic.Left(UCase(Txt), 2) = "{\" Then
+            ConvertToRTF = Txt
             Exit Function
         End If
         'Unterstützte Textformatierungen
@@ -161,16 +161,16 @@ Partial Public Module clsRtm
         '~S, ~E Grundschriftgröße wechseln
         '~Pn Schriftgröße aus n (240 / n)
         '~Cn Farbe n aus der Farbtabelle
-        Dritti = Replace(Dritti, "\", "\\")
+        Txt = Replace(Txt, "\", "\\")
         ' Backslashes were doubled first. Escaping braces and tabs afterwards keeps the
         ' backslashes added here from being doubled again.
-        Dritti = Replace(Dritti, "{", "\{")
-        Dritti = Replace(Dritti, "}", "\}")
-        Dritti = Replace(Dritti, Chr(9), "\tab ")
-        Dritti = Replace(Dritti, "~h", "")
-        Dritti = Replace(Dritti, "~H", "")
-        Dritti = Replace(Dritti, "~d", "")
-        Dritti = Replace(Dritti, "~D", "")
+        Txt = Replace(Txt, "{", "\{")
+        Txt = Replace(Txt, "}", "\}")
+        Txt = Replace(Txt, Chr(9), "\tab ")
+        Txt = Replace(Txt, "~h", "")
+        Txt = Replace(Txt, "~H", "")
+        Txt = Replace(Txt, "~d", "")
+        Txt = Replace(Txt, "~D", "")
         On Error GoTo L25
         Pos = 0
         Dim E As Double 'Einzug
@@ -178,17 +178,17 @@ Partial Public Module clsRtm
         Dim b As Integer
         Breite = 20
         U = 1
-        Do While Len(Dritti) > 0
+        Do While Len(Txt) > 0
             ' Lines end at vbCr, and a following vbLf is dropped too. A lone vbLf is not a
             ' line break and stays in the text.
-            Pos = InStr(Dritti, vbCr) 'Zeilenumbruch prüfen
+            Pos = InStr(Txt, vbCr) 'Zeilenumbruch prüfen
             If Pos > 0 Then
-                Vorher = Left(Dritti, Pos - 1) 'Zeile abtrennen
-                Dritti = Mid(Dritti, Pos + 1)
-                If Left(Dritti, 1) = vbLf Then Dritti = Mid(Dritti, 2)
+                Vorher = Left(Txt, Pos - 1) 'Zeile abtrennen
+                Txt = Mid(Txt, Pos + 1)
+                If Left(Txt, 1) = vbLf Then Txt = Mid(Txt, 2)
             Else
-                Vorher = Dritti
-                Dritti = ""
+                Vorher = Txt
+                Txt = ""
             End If
             'Steuerzeilen abfangen
             If Left(LTrim(Vorher), 1) = "." Then
@@ -291,15 +291,15 @@ Partial Public Module clsRtm
         ' Without header the text is only wrapped in a group with reset paragraph formatting,
         ' to be placed inside existing RTF.
         If OhneHeader Then
-            Dritti = "{\pard\plain\fs20 " & Neu & "}"
+            Txt = "{\pard\plain\fs20 " & Neu & "}"
         Else
-            Dritti = "{\rtf1\ansi\deff0\deftab720\deflang1031{\fonttbl{\f0\fswiss Arial;}" &
+            Txt = "{\rtf1\ansi\deff0\deftab720\deflang1031{\fonttbl{\f0\fswiss Arial;}" &
                       "{\f1\fswiss MS Sans Serif;}{\f2\froman\fcharset2 Symbol;}" &
                       "{\f3\fmodern Courier New;}{\f4\froman Times New Roman;}}" &
                       "{\colortbl\red0\green0\blue0;\red255\green0\blue255;\red0\green255\blue255;\red128\green0\blue128;" &
                       "\red255\green255\blue0;\red255\green0\blue0;\red0\green255\blue0;}\pard\plain\fs20 " & Neu & "}"
         End If
-        ConvertToRTF = Dritti
+        ConvertToRTF = Txt
         Exit Function
 L25:
         MsgBox("Fehler " & Err.Number & ": " & Err.Description, MsgBoxStyle.Critical, "ConvertToRTF")

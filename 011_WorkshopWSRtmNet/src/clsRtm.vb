@@ -40,8 +40,8 @@ Partial Public Module clsRtm
     '
     Public Function WSZipExtractToDirectory(ByVal ZipFileName As String, ByVal ZielPfadName As String, Optional ByVal Overwrite As Boolean = False) As Boolean
 
-        Dim noog As String
-        Dim noog2 As String
+        Dim ZielDatei As String
+        Dim ZielOrdner As String
 
         Try
 
@@ -62,21 +62,21 @@ Partial Public Module clsRtm
                     End If
                     '
                     For Each entry As ZipArchiveEntry In zipArchive.Entries
-                        noog = IO.Path.GetFullPath(System.IO.Path.Combine(ZielVoll, entry.FullName))
+                        ZielDatei = IO.Path.GetFullPath(System.IO.Path.Combine(ZielVoll, entry.FullName))
                         ' Entries that resolve outside the target, such as "..\x", abort the whole
                         ' extraction. Files written before that stay on disk.
-                        If Not noog.StartsWith(ZielVoll, StringComparison.OrdinalIgnoreCase) Then
+                        If Not ZielDatei.StartsWith(ZielVoll, StringComparison.OrdinalIgnoreCase) Then
                             Throw New IOException("Eintrag '" & entry.FullName & "' liegt außerhalb des Zielverzeichnisses.")
                         End If
-                        noog2 = IO.Path.GetDirectoryName(noog)
-                        If String.IsNullOrEmpty(noog2) = False Then
-                            If Not ExistFolder(noog2) Then
-                                CreatePath(noog2)
+                        ZielOrdner = IO.Path.GetDirectoryName(ZielDatei)
+                        If String.IsNullOrEmpty(ZielOrdner) = False Then
+                            If Not ExistFolder(ZielOrdner) Then
+                                CreatePath(ZielOrdner)
                             End If
                         End If
                         ' An entry with an empty Name is a directory entry, so only its folder is
                         ' created.
-                        If String.IsNullOrEmpty(entry.Name) = False Then entry.ExtractToFile(noog, True)
+                        If String.IsNullOrEmpty(entry.Name) = False Then entry.ExtractToFile(ZielDatei, True)
                     Next
                     '
                 End Using
@@ -292,10 +292,10 @@ Partial Public Module clsRtm
     Public Function GeoDistance(ByVal StartLaenge As Double, ByVal StartBreite As Double, ByVal ZielLaenge As Double, ByVal ZielBreite As Double) As Double
 
         ' Ausgangsgroessen in Sekunden umrechnen
-        Dim daten As Double
-        Dim dber As Double
-        Dim ddaten As Double
-        Dim dlaen As Double
+        Dim StartBreiteSek As Double
+        Dim StartLaengeSek As Double
+        Dim ZielBreiteSek As Double
+        Dim ZielLaengeSek As Double
 
         Dim flae, pi2, r2, rad As Double
         pi2 = Math.Atan(1) * 4                  ' Berechne Pi
@@ -303,10 +303,10 @@ Partial Public Module clsRtm
         flae = 206264.80625                     ' DMS in Sekunden
         r2 = flae * flae                        ' 1 durch Quadrat
         '
-        daten = StartBreite * 3600
-        dber = StartLaenge * 3600
-        ddaten = ZielBreite * 3600
-        dlaen = ZielLaenge * 3600
+        StartBreiteSek = StartBreite * 3600
+        StartLaengeSek = StartLaenge * 3600
+        ZielBreiteSek = ZielBreite * 3600
+        ZielLaengeSek = ZielLaenge * 3600
         rad = pi2 / 3600 / 180                  ' Sekunden in Bogenmass
 
         ' Berechne die Entfernung
@@ -323,7 +323,7 @@ Partial Public Module clsRtm
         Dim k, k1, k2, k3 As Double             ' Hilfswerte
         Dim lat2 As Double
         '
-        B0 = 0.5 * (daten + ddaten) * rad       ' mittlere Breite
+        B0 = 0.5 * (StartBreiteSek + ZielBreiteSek) * rad       ' mittlere Breite
         tsinb = Math.Sin(B0)                     ' Vor.: Sinus und Cosinus
         tsinb = tsinb * tsinb
         cosu = Math.Cos(B0)
@@ -338,14 +338,14 @@ Partial Public Module clsRtm
         k2 = -k1 * (3 * calpha3 + k)
         k3 = -u / (12 * r2)
         ' Folgende Entfernungen
-        gbog = Math.Abs(daten - ddaten)
-        rbog = Math.Abs(dlaen - dber)
+        gbog = Math.Abs(StartBreiteSek - ZielBreiteSek)
+        rbog = Math.Abs(ZielLaengeSek - StartLaengeSek)
         vn = cosu * rbog * (1 + k2 * gbog * gbog + k3 * rbog * rbog * tsinb)
         ' Formeln beruhen auf {EMDC 1982)
         ' Dabei werden max 10m (!!)einfache Genauigkeit erreicht
         ' Bestimme Azimut (gegen Norden)
-        lat2 = Math.Atan(0.99665723 * Math.Tan(daten * rad))
-        B1 = Math.Atan(0.99665723 * Math.Tan(ddaten * rad))
+        lat2 = Math.Atan(0.99665723 * Math.Tan(StartBreiteSek * rad))
+        B1 = Math.Atan(0.99665723 * Math.Tan(ZielBreiteSek * rad))
         sinb = Math.Sin(0.5 * (B1 - lat2))
         sinu = Math.Sin(vn * rad * 0.5)
         sinc2 = Math.Sqrt(sinb * sinb + Math.Cos(lat2) * Math.Cos(B1) * sinu * sinu)
@@ -483,8 +483,8 @@ Public Sub wsSendKeys(ByVal Keys As System.Windows.Forms.Keys)
     ''' </summary>
     Public Function FindStringinListControl(ByVal ListControl As System.Windows.Forms.Control, ByVal SearchText As String, Optional ByVal FindExact As Boolean = True, Optional ByVal DoSelect As Boolean = True) As Integer
 
-        Dim noog As Integer
-        noog = -1
+        Dim FoundIndex As Integer
+        FoundIndex = -1
         '
         On Error Resume Next
         '
@@ -494,12 +494,12 @@ Public Sub wsSendKeys(ByVal Keys As System.Windows.Forms.Keys)
 
                 With DirectCast(ListControl, System.Windows.Forms.ListBox)
 
-                    noog = .FindString(SearchText)
+                    FoundIndex = .FindString(SearchText)
 
                     If DoSelect = True Then
-                        If noog >= 0 Then
-                            .SelectedIndex = noog
-                            .SelectedItem = .Items(noog)
+                        If FoundIndex >= 0 Then
+                            .SelectedIndex = FoundIndex
+                            .SelectedItem = .Items(FoundIndex)
                         End If
                     End If
 
@@ -511,12 +511,12 @@ Public Sub wsSendKeys(ByVal Keys As System.Windows.Forms.Keys)
                 ' swallowed by On Error and -1 is returned.
                 With DirectCast(ListControl, System.Windows.Forms.ComboBox)
 
-                    noog = .FindString(SearchText)
+                    FoundIndex = .FindString(SearchText)
 
                     If DoSelect = True Then
-                        If noog >= 0 Then
-                            .SelectedIndex = noog
-                            .SelectedItem = .Items(noog)
+                        If FoundIndex >= 0 Then
+                            .SelectedIndex = FoundIndex
+                            .SelectedItem = .Items(FoundIndex)
                         End If
                     End If
 
@@ -528,7 +528,7 @@ Public Sub wsSendKeys(ByVal Keys As System.Windows.Forms.Keys)
         '
         On Error GoTo 0
         '
-        Return noog
+        Return FoundIndex
         '
     End Function
 
