@@ -372,8 +372,7 @@ L25:
 
     Public ReadOnly Property TableKuerzelLength As Integer
         Get
-            ' The limit 4 is also written literally in Table and TableInit, so keep them in
-            ' step.
+            ' Table and TableInit apply the same limit to inputs and keys.
             Return 4
         End Get
     End Property
@@ -401,7 +400,7 @@ L25:
             Else
                 ' Only inputs of up to four characters can be abbreviations, the same limit
                 ' TableInit applies to keys.
-                If mTableLength > 0 AndAlso Len(Eingabe) <= 4 Then
+                If mTableLength > 0 AndAlso Len(Eingabe) <= TableKuerzelLength Then
                     For I = 1 To mTableLength
                         ' Exact, case-sensitive match because of Option Compare Binary. With
                         ' duplicate keys the first entry from the file wins. Entries start at
@@ -482,7 +481,7 @@ L25:
                 KLen = Len(K)
                 ' Keys longer than four characters are skipped, but their value line has
                 ' already been read, so the pairing stays intact.
-                If KLen >= 1 AndAlso KLen <= 4 Then
+                If KLen >= 1 AndAlso KLen <= TableKuerzelLength Then
                     Dim P As Integer = InStr(W, "^"), pp As Integer
                     Do While P > 0
                         pp = ByteVal(W, P + 1)
