@@ -890,7 +890,7 @@ FehlerBehandlung:
 
         Dim SR_Textdatei As StreamReader
         Dim Haupt As Integer
-        Dim Firstnd As Integer
+        Dim ZweiterPunkt As Integer
         Dim HInfo As String
         Dim UnterVersion As Integer
         Dim Zwischenschritt As Boolean = True
@@ -902,10 +902,10 @@ FehlerBehandlung:
         ' stored, 1 newer, 0 equal.
         If OldVersion.Length > 0 Then
             Haupt = OldVersion.IndexOf(".")
-            Firstnd = OldVersion.IndexOf(".", Haupt + 1)
+            ZweiterPunkt = OldVersion.IndexOf(".", Haupt + 1)
             alteMajor = CInt(OldVersion.Substring(0, Haupt))
-            alteMinor = CInt(OldVersion.Substring(Haupt + 1, Firstnd - Haupt))
-            alteBuild = CInt(OldVersion.Substring(Firstnd + 1))
+            alteMinor = CInt(OldVersion.Substring(Haupt + 1, ZweiterPunkt - Haupt))
+            alteBuild = CInt(OldVersion.Substring(ZweiterPunkt + 1))
 
             If (WSStart.App.Version.Major < alteMajor) Then
                 UnterVersion = -1

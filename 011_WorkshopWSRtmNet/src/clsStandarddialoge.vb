@@ -579,8 +579,8 @@ Imports System.Runtime.InteropServices
                                Optional ByVal Icon As wsIcons.eIcons = wsIcons.eIcons.NOICON _
                                ) As Boolean
         Dim ret As DialogResult
-        Dim obt As String = String.Empty
-        Dim ttt As String = String.Empty
+        Dim Titel As String = String.Empty
+        Dim Hilfe As String = String.Empty
 
         '+++ ReDim
         If MitOrdnerSuche Then
@@ -622,12 +622,12 @@ Imports System.Runtime.InteropServices
                 ' "Auswahl"; without "@" the second part stays empty.
                 Dim iPos As Integer = InStr(TitelText, "@")
                 If iPos > 0 Then
-                    obt = Left$(TitelText, iPos - 1)
-                    ttt = Mid$(TitelText, iPos + 1)
+                    Titel = Left$(TitelText, iPos - 1)
+                    Hilfe = Mid$(TitelText, iPos + 1)
                 Else
-                    obt = TitelText
+                    Titel = TitelText
                 End If
-                .ChangeTitel(obt, ttt)
+                .ChangeTitel(Titel, Hilfe)
             End If
             ' An omitted TitelHoehe arrives as 0, which keeps the form's own title height.
             If TitelHoehe <> Nothing Then

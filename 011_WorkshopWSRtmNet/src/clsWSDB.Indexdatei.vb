@@ -744,7 +744,7 @@ Partial Public Class clsWSDB
     '-----------------------------------------------------
     Public Function FindPropertyNames() As Integer
         Dim PrFeld As Integer, Satz As Integer, I As Integer, P As Integer, Anz As Integer
-        Dim LechzImp As Integer, Eintrag As String, NeuEin As Boolean, LaengeZ As Integer
+        Dim MemoPointer As Integer, Eintrag As String, NeuEin As Boolean, LaengeZ As Integer
         Dim Lz As String, SomeZ As String()
 
         'Sortieren ist hier auch nicht von Vorteil
@@ -763,9 +763,9 @@ Partial Public Class clsWSDB
             Lz = GetField(Satz, PrFeld)
             ' The property field holds a 5-byte memo pointer. A value of 0 or less means the
             ' record has no properties.
-            LechzImp = IntegerFrom5Byte(Lz)
-            If LechzImp > 0 Then
-                Lz = GetMemo(0, PrFeld, LechzImp)
+            MemoPointer = IntegerFrom5Byte(Lz)
+            If MemoPointer > 0 Then
+                Lz = GetMemo(0, PrFeld, MemoPointer)
                 If Len(Lz) > 0 Then
                     SomeZ = Split(Lz, vbCr)
                     LaengeZ = UBound(SomeZ)

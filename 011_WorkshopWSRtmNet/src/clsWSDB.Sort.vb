@@ -513,7 +513,7 @@ Errors:
         Dim Progress As clsProgress = Nothing ' Fortschrittsanzeige....
         Dim NoLock As Boolean
         Dim mIdxSatz() As Integer
-        Dim ChillOut As Integer
+        Dim Intervall As Integer
         Dim Sektor As Integer
         Dim Stepp() As Integer
         Dim mFIdxFile As FileStream
@@ -584,12 +584,12 @@ Errors:
                     Next
 
                     ReDim qsKeyString(mAnzahlDSaetze)
-                    ChillOut = mAnzahlDSaetze \ MINCACHESIZE
-                    If ChillOut < 1 Then ChillOut = 1
+                    Intervall = mAnzahlDSaetze \ MINCACHESIZE
+                    If Intervall < 1 Then Intervall = 1
                     ' The column being built is made the active index while its keys are read.
                     mIndexNr = mSpalte
                     For LogSatz = 1 To mAnzahlDSaetze
-                        If LogSatz Mod ChillOut = 0 Then RaiseEvent UpdateProgress(1, LogSatz, mAnzahlDSaetze)
+                        If LogSatz Mod Intervall = 0 Then RaiseEvent UpdateProgress(1, LogSatz, mAnzahlDSaetze)
                         qsKeyString(LogSatz) = BuildKey(mSpalte, LogSatz, False)
                     Next
 

@@ -341,15 +341,15 @@ Public Class frmPreview
             With Me.PreviewToolbar
                 Select Case Style
                     Case wsToolStripItemStyle.Seperator
-                        Dim foo As New ToolStripSeparator
-                        .CreateToolbarItem(foo)
+                        Dim NewSeparator As New ToolStripSeparator
+                        .CreateToolbarItem(NewSeparator)
 
                     Case wsToolStripItemStyle.None
 
                     Case wsToolStripItemStyle.Text, wsToolStripItemStyle.Image
-                        Dim foo As ToolStripButton = New ToolStripButton
-                        If foo IsNot Nothing Then
-                            With foo
+                        Dim NewToolButton As ToolStripButton = New ToolStripButton
+                        If NewToolButton IsNot Nothing Then
+                            With NewToolButton
                                 If Style < 4 Then .DisplayStyle = CType(Style, ToolStripItemDisplayStyle) 'werte übereinstimmend
                                 If Style = wsToolStripItemStyle.Image Then
                                     .Image = wsIcons.GetImageIcon(ImageNr, Me.PreviewToolbar.IconSize)
@@ -368,9 +368,9 @@ Public Class frmPreview
                                 ' Nothing, and two buttons with the same tooltip get the same
                                 ' name.
                                 .Name = "cmd" & ToolTipText.Replace(" ", "").Replace("ä", "ae").Replace("ö", "oe").Replace("ü", "ue").Replace("ß", "ss").Replace("-", "")
-                                AddToolBarClick(foo, action)
+                                AddToolBarClick(NewToolButton, action)
                             End With
-                            If Not foo Is Nothing Then .CreateToolbarItem(foo)
+                            If Not NewToolButton Is Nothing Then .CreateToolbarItem(NewToolButton)
                         End If
 
                     Case wsToolStripItemStyle.ImageAndText
