@@ -990,8 +990,7 @@ Public Class clsPrintJob
 		Get
 			' Returns Nothing when no foreground color is set, so callers must check before
 			' drawing.
-			Dim resultBrush As SolidBrush = If(Not ForeColor.IsEmpty, New SolidBrush(ForeColor), Nothing)
-			Return resultBrush
+			Return If(Not ForeColor.IsEmpty, New SolidBrush(ForeColor), Nothing)
 
 		End Get
 	End Property

@@ -94,7 +94,7 @@ Imports System.Runtime.InteropServices
                 ' Dateien is assigned only on OK. After a cancel it keeps the caller's array and
                 ' the function returns 0.
                 Dateien = .FileNames
-                ret = CInt(Dateien.Length)
+                ret = Dateien.Length
             End If
         End With
         Return ret

@@ -95,7 +95,7 @@ Public Class frmAbout
         Dim MyhWnd As IntPtr = cmdSysinfo.Handle
         ' An lParam of 1 turns the shield icon on.
         NativeMethods.SendMessage(MyhWnd, BCM_SETSHIELD, UIntPtr.Zero, CType(1, IntPtr))
-        NativeMethods.SendMessage(MyhWnd, BCM_SETNOTE, UIntPtr.Zero, CType("Hiermit rufen Sie die Windows Systeminformation auf", String))
+        NativeMethods.SendMessage(MyhWnd, BCM_SETNOTE, UIntPtr.Zero, "Hiermit rufen Sie die Windows Systeminformation auf")
     End Sub
 #End Region
 

@@ -294,13 +294,13 @@ Public Class frmSpezi
             For i = mLabelCount - 1 To 1 Step -1
                 mLabelArray(i).Text = mLabelArray(i - 1).Text
             Next
-            mLabelArray(0).Text = tmp1 & CStr(Format(clsRtm.WSVal(A), FormatString))
+            mLabelArray(0).Text = tmp1 & Format(clsRtm.WSVal(A), FormatString)
             ' An "=" line from F2 closes the block. The total restarts at zero after being written
             ' to the history.
             If tmp1 = "=" Then
                 Ergebnis = 0
                 StaticErgebnis = 0
-                txtResult.Text = CStr(Format(StaticErgebnis, FormatString))
+                txtResult.Text = Format(StaticErgebnis, FormatString)
             End If
         End If
     End Sub

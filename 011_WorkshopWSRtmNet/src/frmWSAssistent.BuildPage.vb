@@ -516,7 +516,7 @@ Partial Public Class frmWSAssistent
                             ' text height 15, UseHeight 2, ButtonExtra 8 gives 38.
                             If aUnit.UseHeight > 0 Then
                                 If aUnit.UseHeight < 10 Then
-                                    .Height = (CType(clsRtm.TextHeightScreen("A", wsCtrl.Font), Integer) * CType(aUnit.UseHeight, Integer)) + rtmMain.ButtonExtra
+                                    .Height = (clsRtm.TextHeightScreen("A", wsCtrl.Font) * aUnit.UseHeight) + rtmMain.ButtonExtra
                                 Else
                                     .Height = aUnit.UseHeight
                                 End If
@@ -1143,10 +1143,10 @@ Partial Public Class frmWSAssistent
                                 ' width unchanged.
                                 Dim longestText As String = clsRtm.OptText(aUnit.Caption)
                                 .Width = clsRtm.WSMeasureText(longestText, .Font, False).Width + 2 * clsCommon.ABSTAND
-                                .TitleWidth = CType(.Width, Integer)
+                                .TitleWidth = .Width
                             ElseIf aUnit.TitleWidth > 0 Then
                                 .Width = aUnit.TitleWidth
-                                .TitleWidth = CType(.Width, Integer)
+                                .TitleWidth = .Width
                             Else
                                 If aUnit.TitleWidth = 0 Then
                                     If Len(aUnit.Caption) > 0 Then
@@ -1154,7 +1154,7 @@ Partial Public Class frmWSAssistent
                                     Else
                                         .Width = 0
                                     End If
-                                    .TitleWidth = CType(.Width, Integer)
+                                    .TitleWidth = .Width
                                 End If
                             End If
                             ' --- End TitleWidth ---------------
@@ -1506,7 +1506,7 @@ Partial Public Class frmWSAssistent
                                 ' The toolbar spans the rest of the row. The editor then
                                 ' starts below it, its height plus ABSTAND further down.
                                 Dim lngSpace As Integer = lngListLength - intLeft
-                                .Width = CType(lngSpace, Integer)
+                                .Width = lngSpace
                                 ' und auch den nächsten freien Top-Wert erhöhen.
                                 ' Erhöhung nach unten:
                                 lngTop = lngTop + .Height + clsCommon.ABSTAND
