@@ -1718,9 +1718,9 @@ Partial Public Class frmWSAssistent
         Loading = False
         ctrlLast = Nothing
         ' The dialog buttons come after all page controls in tab order, in the order 3, 2, 1.
-        Me.CommandButton(3).TabIndex = mTabCounter
-        Me.CommandButton(2).TabIndex = mTabCounter + 1
-        Me.CommandButton(1).TabIndex = mTabCounter + 2
+        Me.CommandButton(WSButtons.HilfeKnopf).TabIndex = mTabCounter
+        Me.CommandButton(WSButtons.WegKnopf).TabIndex = mTabCounter + 1
+        Me.CommandButton(WSButtons.CancelButton).TabIndex = mTabCounter + 2
     End Sub
 
 End Class

@@ -140,9 +140,9 @@ Partial Public Class frmWSAssistent
         ' Without a cancel option, closing acts as clicking button 0 (Fertigstellen), which runs
         ' validation. Otherwise it acts as button 1 (Cancel).
         If mNoCancel Then
-            PerformButtonClick(0)
+            PerformButtonClick(WSButtons.ReadyButton)
         Else
-            PerformButtonClick(1)
+            PerformButtonClick(WSButtons.CancelButton)
         End If
     End Sub
 
@@ -450,30 +450,30 @@ Partial Public Class frmWSAssistent
                     Exit Select
                 End If
             Case Keys.PageUp    'Bild-hoch
-                With CommandButton(3)
+                With CommandButton(WSButtons.HilfeKnopf)
                     ' Keys only act on visible and enabled buttons, so they cannot reach a step
                     ' the buttons currently forbid.
                     If .Visible AndAlso .Enabled Then
                         e.Handled = True
-                        CommandButton(3).PerformClick()
+                        CommandButton(WSButtons.HilfeKnopf).PerformClick()
                     End If
                 End With
             Case Keys.PageDown, Keys.F10
                 ' Shift+PageDown and Shift+F10 go back, like PageUp.
                 If Not e.Shift Then
                     'NEXT
-                    With CommandButton(2)
+                    With CommandButton(WSButtons.WegKnopf)
                         If .Visible AndAlso .Enabled Then
                             e.Handled = True
-                            CommandButton(2).PerformClick()
+                            CommandButton(WSButtons.WegKnopf).PerformClick()
                         End If
                     End With
                 Else
                     'SHIFT-PageDown, SHIFT-F10
-                    With CommandButton(3)
+                    With CommandButton(WSButtons.HilfeKnopf)
                         If .Visible AndAlso .Enabled Then
                             e.Handled = True
-                            CommandButton(3).PerformClick()
+                            CommandButton(WSButtons.HilfeKnopf).PerformClick()
                         End If
                     End With
                 End If
@@ -555,7 +555,7 @@ Partial Public Class frmWSAssistent
         Dim Step2 As String = String.Empty
 
         Select Case e.ID
-            Case 0     'Default-OK "Fertigstellen"
+            Case WSButtons.ReadyButton     'Default-OK "Fertigstellen"
                 ' With a report as the last page, Fertigstellen on the page before it goes on to
                 ' the report as Weiter does (AssReady, then the report page); the form stays open.
                 If LastPageIsReport AndAlso mAktuelleSeite = mAnzahlSchritte - 1 Then
@@ -584,12 +584,12 @@ Partial Public Class frmWSAssistent
                     e.Cancel = True
                 End If
 
-            Case 1      'Cancel
+            Case WSButtons.CancelButton      'Cancel
                 Cancel = False
                 ' Cancel is passed ByRef, so the handler can set it.
                 RaiseEvent AssAbbruch(mAktuelleSeite, Cancel)
                 If Cancel Then e.Cancel = True
-            Case 3         '<<Zurück Button Back
+            Case WSButtons.HilfeKnopf         '<<Zurück Button Back
                 'Zur vorherigen, sichtbaren Seite springen
                 If mAktuelleSeite > 1 Then
                     'Zielseite
@@ -624,7 +624,7 @@ Partial Public Class frmWSAssistent
                     mAktuelleSeite = mNaechsteSeite
                     StartSeite()
                 End If
-            Case 2          'Weiter Next>>
+            Case WSButtons.WegKnopf          'Weiter Next>>
                 'Zur nächsten, sichtbaren Seite springen
                 If mAktuelleSeite > 0 Then
                     'Schritt-Nr.

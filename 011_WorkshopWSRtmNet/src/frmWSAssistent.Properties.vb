@@ -260,11 +260,11 @@ Partial Public Class frmWSAssistent
 			If mLoaded Then
 				Dim SepPos As Integer = InStr(mReadyText, "@")
 				If SepPos > 0 Then
-					ChangeButton(0,
+					ChangeButton(WSButtons.ReadyButton,
 								 Strings.Left(mReadyText, SepPos - 1), Mid$(mReadyText, SepPos + 1))
 				Else
 					' Without "@", the default finish tooltip is used.
-					ChangeButton(0, mReadyText, TOOLTIPFERTIGSTELLEN)
+					ChangeButton(WSButtons.ReadyButton, mReadyText, TOOLTIPFERTIGSTELLEN)
 				End If
 			End If
 		End Set
@@ -290,7 +290,7 @@ Partial Public Class frmWSAssistent
 
 			' The standard text applies only when no explicit ReadyText is set, and only once
 			' loaded.
-			If mLoaded AndAlso Len(mReadyText) = 0 Then CommandButton(0).Text = StandardText(StringID)
+			If mLoaded AndAlso Len(mReadyText) = 0 Then CommandButton(WSButtons.ReadyButton).Text = StandardText(StringID)
 		End Set
 	End Property
 
@@ -380,10 +380,10 @@ Partial Public Class frmWSAssistent
 			If mLoaded Then
 				Dim SepPos As Integer = InStr(mOkayText, "@")
 				If SepPos > 0 Then
-					ChangeButton(0,
+					ChangeButton(WSButtons.ReadyButton,
 								 Strings.Left(mOkayText, SepPos - 1), Mid$(mOkayText, SepPos + 1))
 				Else
-					CommandButton(0).Text = mOkayText
+					CommandButton(WSButtons.ReadyButton).Text = mOkayText
 				End If
 			End If
 		End Set
@@ -757,9 +757,9 @@ Partial Public Class frmWSAssistent
 		Set(ByVal value As Boolean)
 			mNoOKFertigstellen = value
 			If mNoOKFertigstellen Then
-				HideButton(0)
+				HideButton(WSButtons.ReadyButton)
 			Else
-				ShowButton(0)
+				ShowButton(WSButtons.ReadyButton)
 			End If
 		End Set
 	End Property
@@ -777,9 +777,9 @@ Partial Public Class frmWSAssistent
 		Set(ByVal value As Boolean)
 			mNoCancel = value
 			If mNoCancel Then
-				HideButton(1)
+				HideButton(WSButtons.CancelButton)
 			Else
-				ShowButton(1)
+				ShowButton(WSButtons.CancelButton)
 			End If
 		End Set
 	End Property
@@ -865,10 +865,10 @@ Partial Public Class frmWSAssistent
 			If mLoaded Then
 				Dim SepPos As Integer = InStr(mCancelText, "@")
 				If SepPos > 0 Then
-					ChangeButton(1,
+					ChangeButton(WSButtons.CancelButton,
 								 Strings.Left(mCancelText, SepPos - 1), Mid$(mCancelText, SepPos + 1))
 				Else
-					CommandButton(1).Text = mCancelText
+					CommandButton(WSButtons.CancelButton).Text = mCancelText
 				End If
 			End If
 		End Set
@@ -895,7 +895,7 @@ Partial Public Class frmWSAssistent
 			End If
 
 			' The standard text applies only when no explicit CancelText is set.
-			If mLoaded AndAlso Len(mCancelText) = 0 Then CommandButton(1).Text = StandardText(StringID)
+			If mLoaded AndAlso Len(mCancelText) = 0 Then CommandButton(WSButtons.CancelButton).Text = StandardText(StringID)
 		End Set
 	End Property
 
@@ -910,12 +910,12 @@ Partial Public Class frmWSAssistent
 		Get
 			' The getter reads the button state back, so direct changes to the button are
 			' reported.
-			mCanCancel = CommandButton(1).Enabled
+			mCanCancel = CommandButton(WSButtons.CancelButton).Enabled
 			Return mCanCancel
 		End Get
 		Set(ByVal value As Boolean)
 			mCanCancel = value
-			CommandButton(1).Enabled = mCanCancel
+			CommandButton(WSButtons.CancelButton).Enabled = mCanCancel
 		End Set
 	End Property
 
@@ -976,12 +976,12 @@ Partial Public Class frmWSAssistent
 
 
 		' Button IDs: 0 finish, 1 cancel, 2 forward, 3 back. "#n" loads a standard resource text.
-		ChangeButton(0, "#110", TOOLTIPFERTIGSTELLEN)
-		ChangeButton(1, "#2", "Bearbeitung abbrechen")
+		ChangeButton(WSButtons.ReadyButton, "#110", TOOLTIPFERTIGSTELLEN)
+		ChangeButton(WSButtons.CancelButton, "#2", "Bearbeitung abbrechen")
 
 
-		AddCommand(2, "#112", TOOLTIPWEITER)
-		AddCommand(3, "#111", TOOLTIPZURUECK)
+		AddCommand(WSButtons.WegKnopf, "#112", TOOLTIPWEITER)
+		AddCommand(WSButtons.HilfeKnopf, "#111", TOOLTIPZURUECK)
 
 		' The inner integer division must not give 0, so ABSTAND * 24 may be at most 1440. For
 		' example, with ABSTAND * 24 = 96: 1440 \ 96 = 15 and 2040 \ 15 = 136.
