@@ -76,7 +76,7 @@ Partial Public Class frmWSAssistent
         ReadyButton = 0
         CancelButton = 1
         WegKnopf = 2
-        HilfeKnopf = 3
+        ZurueckKnopf = 3
     End Enum
 
     Public Enum ePageStatus
@@ -450,12 +450,12 @@ Partial Public Class frmWSAssistent
                     Exit Select
                 End If
             Case Keys.PageUp    'Bild-hoch
-                With CommandButton(WSButtons.HilfeKnopf)
+                With CommandButton(WSButtons.ZurueckKnopf)
                     ' Keys only act on visible and enabled buttons, so they cannot reach a step
                     ' the buttons currently forbid.
                     If .Visible AndAlso .Enabled Then
                         e.Handled = True
-                        CommandButton(WSButtons.HilfeKnopf).PerformClick()
+                        CommandButton(WSButtons.ZurueckKnopf).PerformClick()
                     End If
                 End With
             Case Keys.PageDown, Keys.F10
@@ -470,10 +470,10 @@ Partial Public Class frmWSAssistent
                     End With
                 Else
                     'SHIFT-PageDown, SHIFT-F10
-                    With CommandButton(WSButtons.HilfeKnopf)
+                    With CommandButton(WSButtons.ZurueckKnopf)
                         If .Visible AndAlso .Enabled Then
                             e.Handled = True
-                            CommandButton(WSButtons.HilfeKnopf).PerformClick()
+                            CommandButton(WSButtons.ZurueckKnopf).PerformClick()
                         End If
                     End With
                 End If
@@ -589,7 +589,7 @@ Partial Public Class frmWSAssistent
                 ' Cancel is passed ByRef, so the handler can set it.
                 RaiseEvent AssAbbruch(mAktuelleSeite, Cancel)
                 If Cancel Then e.Cancel = True
-            Case WSButtons.HilfeKnopf         '<<Zurück Button Back
+            Case WSButtons.ZurueckKnopf         '<<Zurück Button Back
                 'Zur vorherigen, sichtbaren Seite springen
                 If mAktuelleSeite > 1 Then
                     'Zielseite

@@ -981,7 +981,7 @@ Partial Public Class frmWSAssistent
 
 
 		AddCommand(WSButtons.WegKnopf, "#112", TOOLTIPWEITER)
-		AddCommand(WSButtons.HilfeKnopf, "#111", TOOLTIPZURUECK)
+		AddCommand(WSButtons.ZurueckKnopf, "#111", TOOLTIPZURUECK)
 
 		' The inner integer division must not give 0, so ABSTAND * 24 may be at most 1440. For
 		' example, with ABSTAND * 24 = 96: 1440 \ 96 = 15 and 2040 \ 15 = 136.

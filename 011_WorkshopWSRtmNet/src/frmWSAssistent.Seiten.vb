@@ -476,7 +476,7 @@ Partial Public Class frmWSAssistent
     End Property
 
     ''' <summary>
-    ''' Shows, hides, relabels and enables WegKnopf, ReadyButton, HilfeKnopf and CancelButton for
+    ''' Shows, hides, relabels and enables WegKnopf, ReadyButton, ZurueckKnopf and CancelButton for
     ''' the given one-based page.
     ''' </summary>
     Private Sub ChangeButtonStatus(ByVal Page As Integer)
@@ -492,7 +492,7 @@ Partial Public Class frmWSAssistent
                 ChangeButton(WSButtons.ReadyButton, StandardText(Declarations.StringIDs.OK))
             End If
             ChangeButton(WSButtons.ReadyButton, Nothing, TOOLTIPOK)
-            HideButton(WSButtons.HilfeKnopf)
+            HideButton(WSButtons.ZurueckKnopf)
             ChangeButton(WSButtons.CancelButton, StandardText(Declarations.StringIDs.Close))
         ElseIf Page = mAnzahlSchritte Then
             If Not mSofortFertig Then
@@ -509,9 +509,9 @@ Partial Public Class frmWSAssistent
             ShowButton(WSButtons.ReadyButton)
             ChangeButton(WSButtons.ReadyButton, Nothing, TOOLTIPOK)
             If Page > 1 Then
-                ShowButton(WSButtons.HilfeKnopf)
+                ShowButton(WSButtons.ZurueckKnopf)
             Else
-                HideButton(WSButtons.HilfeKnopf)
+                HideButton(WSButtons.ZurueckKnopf)
             End If
         Else
             ShowButton(WSButtons.WegKnopf)
@@ -525,14 +525,14 @@ Partial Public Class frmWSAssistent
         ' stays enabled.
         If LastPageIsReport AndAlso Page = mAnzahlSchritte Then
             HideButton(WSButtons.CancelButton)
-            CommandButton(WSButtons.HilfeKnopf).Enabled = False
+            CommandButton(WSButtons.ZurueckKnopf).Enabled = False
             CommandButton(WSButtons.WegKnopf).Enabled = True
         Else
             If Not mNoCancel Then
                 CommandButton(WSButtons.CancelButton).Enabled = True
             End If
-            ' Outside a report-only last page, HilfeKnopf is enabled only from page 2 on.
-            CommandButton(WSButtons.HilfeKnopf).Enabled = (Page > 1)
+            ' Outside a report-only last page, ZurueckKnopf is enabled only from page 2 on.
+            CommandButton(WSButtons.ZurueckKnopf).Enabled = (Page > 1)
             If mSofortFertig Then
                 ' With mSofortFertig, finishing early needs mKannFertig. Otherwise Ready is
                 ' enabled only on the last page.
