@@ -350,7 +350,7 @@ Public Class frmPreview
                         Dim NewToolButton As ToolStripButton = New ToolStripButton
                         If NewToolButton IsNot Nothing Then
                             With NewToolButton
-                                If Style < 4 Then .DisplayStyle = CType(Style, ToolStripItemDisplayStyle) 'werte übereinstimmend
+                                If Style < wsToolStripItemStyle.Seperator Then .DisplayStyle = CType(Style, ToolStripItemDisplayStyle) 'werte übereinstimmend
                                 If Style = wsToolStripItemStyle.Image Then
                                     .Image = wsIcons.GetImageIcon(ImageNr, Me.PreviewToolbar.IconSize)
                                     .Image.Tag = ImageNr
