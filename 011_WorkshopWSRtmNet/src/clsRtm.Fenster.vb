@@ -870,23 +870,23 @@ ErrorHandler:
     ''' in Declarations verdrahtet werden.</remarks>
     Public Function CreateDefaultText(Tag As String) As String
         Dim i As Integer
-        Dim well As Integer
+        Dim Pos As Integer
         Dim Acc As String
 
         If Left(Tag, 1) = "#" Then
-            well = Len(Tag)
+            Pos = Len(Tag)
 
-            ' well ends at the position of the last digit after '#'. At least one digit must
+            ' Pos ends at the position of the last digit after '#'. At least one digit must
             ' follow '#', otherwise CInt receives an empty string and fails.
-            For i = 2 To well
+            For i = 2 To Pos
                 If Not IsNumeric(Mid(Tag, i, 1)) Then
-                    well = i - 1
+                    Pos = i - 1
                     Exit For
                 End If
             Next
 
             ' Example: "#123abc" takes StringID 123 and appends "abc".
-            Tag = StandardText(CType(CInt(Mid(Tag, 2, well - 1)), Declarations.StringIDs)) & Mid(Tag, well + 1)
+            Tag = StandardText(CType(CInt(Mid(Tag, 2, Pos - 1)), Declarations.StringIDs)) & Mid(Tag, Pos + 1)
 
             'Accessor-Behandlung
             If Left(Right(Tag, 2), 1) = "&" Then
@@ -895,13 +895,13 @@ ErrorHandler:
                 ' text's first "&" is removed, which clears any existing accelerator.
                 Acc = Right(Tag, 1)
                 Tag = Left(Tag, Len(Tag) - 2)
-                well = InStr(1, Tag, Acc, vbTextCompare)
-                If Acc = "-" OrElse well > 0 Then
+                Pos = InStr(1, Tag, Acc, vbTextCompare)
+                If Acc = "-" OrElse Pos > 0 Then
                     Tag = Replace(Tag, "&", Nothing, 1, 1)
-                    well = InStr(1, Tag, Acc, vbTextCompare)
-                    If well > 0 Then Tag = Left(Tag, well - 1) &
+                    Pos = InStr(1, Tag, Acc, vbTextCompare)
+                    If Pos > 0 Then Tag = Left(Tag, Pos - 1) &
                                                     "&" &
-                                                Mid(Tag, well)
+                                                Mid(Tag, Pos)
                 End If
             End If
         End If

@@ -50,7 +50,7 @@ Partial Public Class clsWSDB
         Dim Bis_Julian As Integer
         Dim Bis_mit_MaxString As String = String.Empty
         Dim mit_IndexNr As Integer
-        Dim karte As Long
+        Dim FeldJulian As Long
         Dim mVonRec As Integer
         Dim mBisRec As Integer
 
@@ -130,8 +130,8 @@ Partial Public Class clsWSDB
         ' The first record decides whether the loop runs. If it lies outside the range, neither
         ' ActionStart nor ActionEnd is raised.
         If Bis_Julian > 0 Then
-            karte = JulianDay(mDataField(Feld))
-            If karte <= Bis_Julian AndAlso karte >= Von_Julian Then
+            FeldJulian = JulianDay(mDataField(Feld))
+            If FeldJulian <= Bis_Julian AndAlso FeldJulian >= Von_Julian Then
                 DoAction = True
             End If
         Else
@@ -941,7 +941,7 @@ L2:         ' Fehlerbehandlung für: On Error GoTo L2
             Dim EndPointer As Integer
             Dim laenge As Integer
             Dim header() As Byte
-            Dim byffer() As Byte
+            Dim Puffer() As Byte
             Dim i As Integer
             Dim rest As Integer
 
@@ -959,17 +959,17 @@ L2:         ' Fehlerbehandlung für: On Error GoTo L2
                     ReDim header(7)
                     header(0) = &H1A
                     header(1) = CByte(BlobType) ' Base=0
-                    byffer = BitConverter.GetBytes(laenge)
+                    Puffer = BitConverter.GetBytes(laenge)
                     For i = 0 To 3
-                        header(i + 4) = byffer(i)
+                        header(i + 4) = Puffer(i)
                     Next
                     PutBytesAPI(mBlobFile, ende, header, 8)
                     PutBytesAPI(mBlobFile, ende + 8, BLOB, laenge)
                     ' Fülle mit 0x00 auf die 128-byte-Grundgröße auf
                     rest = (laenge + 8) Mod 128
                     If rest > 0 Then
-                        ReDim byffer(128 - rest - 1)
-                        PutBytesAPI(mBlobFile, ende + (laenge + 8), byffer, 128 - rest)
+                        ReDim Puffer(128 - rest - 1)
+                        PutBytesAPI(mBlobFile, ende + (laenge + 8), Puffer, 128 - rest)
                     End If
                     ' Satz ist fertig
                     PutBLOB = EndPointer + 1
@@ -988,7 +988,7 @@ L2:         ' Fehlerbehandlung für: On Error GoTo L2
             Dim EndPointer As Integer
             Dim laenge As Integer
             Dim header() As Byte
-            Dim byffer() As Byte
+            Dim Puffer() As Byte
             Dim i As Integer
             Dim rest As Integer
 
@@ -1005,9 +1005,9 @@ L2:         ' Fehlerbehandlung für: On Error GoTo L2
                     ReDim header(7)
                     header(0) = &H1A
                     header(1) = 0 ' Type Base
-                    byffer = BitConverter.GetBytes(laenge)
+                    Puffer = BitConverter.GetBytes(laenge)
                     For i = 0 To 3
-                        header(i + 4) = byffer(i)
+                        header(i + 4) = Puffer(i)
                     Next
                     PutBytesAPI(mBlobFile, ende, header, 8)
                     PutAPI(mBlobFile, ende + 8, Memo, False)
