@@ -357,7 +357,7 @@ Partial Public Module clsRtm
     End Sub
     Public Sub RegSchreiben(ByVal Zweig As HKeys, ByVal Subkey As String, ByVal Variable As String, ByVal Inhalt As String)
         If Left(Subkey, Len("\")) <> "\" Then Subkey = "\" & Subkey
-        RegSchreibenEx(Zweig, "Software\Workshop" & Subkey, Variable, CStr(Inhalt))
+        RegSchreibenEx(Zweig, "Software\Workshop" & Subkey, Variable, Inhalt)
     End Sub
     Public Sub RegSchreiben(ByVal Zweig As HKeys, ByVal Subkey As String, ByVal Variable As String, ByVal Inhalt As Integer)
         If Left(Subkey, Len("\")) <> "\" Then Subkey = "\" & Subkey

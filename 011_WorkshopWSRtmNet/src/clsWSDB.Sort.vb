@@ -269,9 +269,9 @@ nextField:
                     ' mDataField(KettFeld) holds the head pointer on the left and, in the
                     ' two-pointer layout, the tail pointer on the right. With a single pointer
                     ' both reads give the same value.
-                    NewPointer = Left$(CStr(mDataField(KettFeld)), mPointerLang)
+                    NewPointer = Left$(mDataField(KettFeld), mPointerLang)
                 Else
-                    NewPointer = Right$(CStr(mDataField(KettFeld)), mPointerLang)
+                    NewPointer = Right$(mDataField(KettFeld), mPointerLang)
                 End If
                 If mPointerLang = 5 Then
                     LastRec = rtmMain.IntegerFrom5Byte(NewPointer)
@@ -306,7 +306,7 @@ nextField:
                 Else
                     ' END-Record Einfügen (am Kettenende) ...
                     If mPointerFLang > 7 Then
-                        mDataField(KettFeld) = Left$(CStr(mDataField(KettFeld)), mPointerLang) & NewPointer
+                        mDataField(KettFeld) = Left$(mDataField(KettFeld), mPointerLang) & NewPointer
                         If mPointerLang = 5 Then
                             ActRec = RSet(rtmMain.IntegerTo5Byte(LastRec), mPointerLang)
                         Else
