@@ -521,7 +521,7 @@ Partial Public Class frmWSAssistent
                                     .Height = aUnit.UseHeight
                                 End If
                             Else
-                                .Height = CType(clsRtm.TextHeightScreen("A", wsCtrl.Font), Integer) + rtmMain.ButtonExtra
+                                .Height = clsRtm.TextHeightScreen("A", wsCtrl.Font) + rtmMain.ButtonExtra
                             End If
                             ' UseWidth 0 sizes to the caption plus ButtonExtra. 1 uses the
                             ' width of a fixed sample text, so all such buttons share that
@@ -1543,7 +1543,7 @@ Partial Public Class frmWSAssistent
                             End If
                             .Width = lngPos
                             .Location = New System.Drawing.Point(intLeft, lngTop)
-                            .Dock = CType(If(aUnit.Dock = DockStyle.None, aUnit.Dock, If(Elemente = 1, DockStyle.Fill, DockStyle.None)), DockStyle)
+                            .Dock = If(aUnit.Dock = DockStyle.None, aUnit.Dock, If(Elemente = 1, DockStyle.Fill, DockStyle.None))
                             .Visible = True
                             ' Result is loaded as plain text through the NormalerText indexer,
                             ' before any handler is attached.
@@ -1700,7 +1700,7 @@ Partial Public Class frmWSAssistent
                     ' The element's own Dock wins. Otherwise a multi-line or RTF control at
                     ' the left edge fills the page only when it is the sole element. This
                     ' replaces any Dock set earlier.
-                    ctrlAnzeige.Dock = CType(If(aLoop.Dock <> DockStyle.None, aLoop.Dock, If(btnClick AndAlso mElemente = 1, DockStyle.Fill, DockStyle.None)), DockStyle)
+                    ctrlAnzeige.Dock = If(aLoop.Dock <> DockStyle.None, aLoop.Dock, If(btnClick AndAlso mElemente = 1, DockStyle.Fill, DockStyle.None))
                     ' ctrlLast and lngLastTop move on only when this element created a
                     ' control. An element after a Nothing slot, a picture or an empty option
                     ' caption therefore lines up with the last real control.
