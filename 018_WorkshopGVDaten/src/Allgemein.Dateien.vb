@@ -9,7 +9,7 @@ Imports Workshop.WSRtmNet.Declarations
 
 Partial Public Module Allgemein
 
-    '   2003-03-28 : WS_ACS29772: Vorbereitung GroßschreibungA-Z
+    '   2003-03-28 : Vorbereitung GroßschreibungA-Z
     Public Function MachHausnrZusatz(ByRef Hausnummer As String) As String
         '++++++++++++++++++++++++++++++++++
         Dim Hnr As String
