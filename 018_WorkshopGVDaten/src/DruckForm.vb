@@ -57,7 +57,7 @@ Partial Public Module DruckForm
                         ' Example: Startspalte 250 gives 413 - 250 = 163. Startspalte 120 gives
                         ' 83. Either result is capped at 90 below.
                         If (Startspalte > 209) Then
-                            Breite = 413 - CDbl(Startspalte)
+                            Breite = 413 - Startspalte
                         Else
                             Breite = 203 - Startspalte
                         End If

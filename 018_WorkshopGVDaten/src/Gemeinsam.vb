@@ -247,7 +247,6 @@ Public Module Gemeinsam
     Dim Tage As Double
     Dim Zinsen As Double
     Dim A As Integer, Z As Integer, Monate As Integer
-    ZinsSatz = CDbl(ZinsSatz)
     Select Case ZinsTyp
       Case Enums.eZinstypen.TypBasiszins, Enums.eZinstypen.TypSRFSatz
         With DBs.DBs.GeldmarktSaetze

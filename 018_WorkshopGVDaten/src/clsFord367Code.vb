@@ -494,7 +494,7 @@ Fehler:
     With Drucker
       SchriftGroesse = If(Akte IsNot Nothing, Akte.SchriftGroesse, mConfig?(1))
       ' A size of 0 from the case file or the configuration falls back to 7.
-      If CInt(SchriftGroesse) = 0 Then SchriftGroesse = 7
+      If SchriftGroesse = 0 Then SchriftGroesse = 7
       .MM(Zeile, Spalte, clsCommon.Copyright, SchriftGroesse)
     End With
 
