@@ -799,8 +799,7 @@ Public Class clsKB2
 #Region "Speichern/Buchen"
 
     Public Function Spool(Buchung As KB2Buchung) As Int32
-        Dim Rueck As Int32 = Anhaengen(mSpool, Buchung, False)
-        Return Rueck
+        Return Anhaengen(mSpool, Buchung, False)
     End Function
 
     Public Function Add(Buchung As KB2Buchung, Optional Repair As Boolean = False) As Int32
