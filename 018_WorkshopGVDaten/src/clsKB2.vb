@@ -193,15 +193,15 @@ Public Class clsKB2
             Dim ABS1 As Double, DokuPauschale As Double
             If LandMitBKE() Then
                 Select Case Schalter.Bundesland
-                    Case CType(6, eBundeslaender), CType(10, eBundeslaender)
+                    Case eBundeslaender.HESSEN, eBundeslaender.SAARLAND
                         Prozent = CDbl(RegValue(KEYSH, "ProzentsatzSaar"))
-                    Case CType(4, eBundeslaender), CType(7, eBundeslaender), CType(8, eBundeslaender)
+                    Case eBundeslaender.BREMEN, eBundeslaender.NIEDERSACHSEN, eBundeslaender.NRW
                         Prozent = CDbl(RegValue(KEYNRW, "Prozentsatz1"))
-                    Case CType(11, eBundeslaender)
+                    Case eBundeslaender.SCHLESWIG
                         Prozent = CDbl(RegValue(KEY, "Prozentsatz1"))
-                    Case CType(12, eBundeslaender)
+                    Case eBundeslaender.BRANDENBURG
                         Prozent = CDbl(RegValue(KEYBR, "Prozentsatz1"))
-                    Case CType(9, eBundeslaender)
+                    Case eBundeslaender.RHEINLANDPFALZ
                         Prozent = CDbl(RegValue(KEYRHP, "Prozentsatz1"))
                     Case Else
                         Prozent = CDbl(RegValue(KEYSH, "Prozentsatz1"))
@@ -877,7 +877,7 @@ Public Class clsKB2
             Dim DR As DRAkte, Buch As KB2Buchung, i As Int32
             For i = 1 To n
                 Buch = mSpool.Buchung(i)
-                If Schalter.Bundesland > CType(12, eBundeslaender) OrElse Schalter.Bundesland = CType(3, eBundeslaender) Then
+                If Schalter.Bundesland > eBundeslaender.BRANDENBURG OrElse Schalter.Bundesland = eBundeslaender.BERLIN Then
                     If Len(Buch.DRNr) > 0 Then
                         If Not Buch.Gebuehren = 0.0# Then
                             If Not Buch.Gebuehr90Prozent Then
