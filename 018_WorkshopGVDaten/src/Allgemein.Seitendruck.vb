@@ -265,7 +265,7 @@ Dim F       As frmErledigung
 
         F = New frmErledigung (Akte, Info, Kurzbezeichnung, KBNummer)
 
-        F.Go (New GoParams (New ProgItem (1), Nothing, CType (2, Declarations.MDITypes), Nothing, CType (83, eIcons), Nothing))
+        F.Go (New GoParams (New ProgItem (1), Nothing, Declarations.MDITypes.Modal, Nothing, eIcons.ERLEDIGT, Nothing))
 
     End If
 
@@ -542,10 +542,10 @@ Dim ProtokollID As Integer
                    .Add (Jahr, "J")
 
                     Select Case Schalter.Bundesland
-                        ' Hessen always gets BKE = 1, the state with enum value 5 gets 1 only from
-                        ' 2016 on, and all others get 0.
+                        ' Hessen always gets BKE = 1, Hamburg gets 1 only from 2016 on, and all
+                        ' others get 0.
                         Case eBundeslaender.Hessen : .Add (1, "BKE")
-                        Case CType (5, eBundeslaender)
+                        Case eBundeslaender.Hamburg
                             If Jahr > 2015 Then
                                 .Add (1, "BKE")
                             Else
@@ -711,7 +711,7 @@ Public Function DruckeSeiten (ByVal   Protokollid      As Integer,
                      Optional ByVal   ProtokollName    As String = Nothing,
                      Optional ByVal   DocPath          As String = Nothing,
                      Optional ByVal   Author           As String = Nothing,
-                     Optional ByVal   CopyType         As WSR.Druck.eCopyTypes = CType (0, WSR.Druck.eCopyTypes),
+                     Optional ByVal   CopyType         As WSR.Druck.eCopyTypes = WSR.Druck.eCopyTypes.NoCopy,
                      Optional ByVal   AufStapel        As Integer = -1,
                      Optional ByVal   AlsTermin        As Boolean = False,
                      Optional ByVal   MitUhrzeit       As Boolean = False,
@@ -754,7 +754,7 @@ Dim Referenz As Boolean
                               "WHERE ID = " & Protokollid, Nothing, Nothing, Nothing, False, 0)
                 End If
             Else
-                WSR.clsRtm.WSMsgBox ("Ein Protokoll mit der ID " & Protokollid.ToString & " wurde nicht gefunden." , "Hinweis", CType (0, Declarations.WSMsgBoxButtons), CType (65530, Declarations.TDStandardIcon), MessageBoxDefaultButton.Button1, "Möglicherweise muss die Workshop-Datenbank auf den neuesten Stand gebracht werden.")
+                WSR.clsRtm.WSMsgBox ("Ein Protokoll mit der ID " & Protokollid.ToString & " wurde nicht gefunden." , "Hinweis", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange, MessageBoxDefaultButton.Button1, "Möglicherweise muss die Workshop-Datenbank auf den neuesten Stand gebracht werden.")
                 Return False
             End If
         End If

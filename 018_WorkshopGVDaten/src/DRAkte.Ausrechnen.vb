@@ -82,7 +82,7 @@ Partial Public Class DRAkte
                     Case FordEnums.eCodetypen.ZAHF, FordEnums.eCodetypen.HFZ, FordEnums.eCodetypen.ZMIN, FordEnums.eCodetypen.Saldo
                     Case FordEnums.eCodetypen.HFPLUS, FordEnums.eCodetypen.ZABGB497, FordEnums.eCodetypen.ZMAX
                         ' --- Uninteressante Codes
-                    Case FordEnums.eCodetypen.HF, FordEnums.eCodetypen.KV, FordEnums.eCodetypen.HFD, FordEnums.eCodetypen.HFL, CType(29, FordEnums.eCodetypen) To CType(31, FordEnums.eCodetypen)
+                    Case FordEnums.eCodetypen.HF, FordEnums.eCodetypen.KV, FordEnums.eCodetypen.HFD, FordEnums.eCodetypen.HFL, FordEnums.eCodetypen.KVB To FordEnums.eCodetypen.HFSGB
                         Ber_HF(ZinsMonate, HFNum, Betrag, code, AktZinstyp, Zinstypen, HFArray, ZinsSatz, HFDatumArray, NaechstesKostenVorgangsDatum, HFZaehlerArray)
                     Case FordEnums.eCodetypen.KU
                         ' --- Kostenunverzinslich

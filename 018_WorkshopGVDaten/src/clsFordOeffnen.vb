@@ -53,7 +53,7 @@ Public Class clsFordOeffnen
                 End If
             Else
                 ' A missing Ford367 database also ends with DialogResult.None.
-                WSMsgBox("Ford367-Datenbank konnte nicht geöffnet werden." & vbCr & "Bitte wenden Sie sich an die Hotline.", "clsFordOeffnen", CType(0, Declarations.WSMsgBoxButtons), CType(65529, Declarations.TDStandardIcon), Nothing)
+                WSMsgBox("Ford367-Datenbank konnte nicht geöffnet werden." & vbCr & "Bitte wenden Sie sich an die Hotline.", "clsFordOeffnen", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Error_Red, Nothing)
                 ImWrong = DialogResult.No
                 Exit Function
 

@@ -2679,7 +2679,7 @@ ueberschrieben:
                 ' G must come before any drawing command, since Groesse divides every column
                 ' offset.
                 If Groesse = 0 Then
-                    WSMsgBox("Es muß zuerst eine Schriftgröße gesetzt werden." & vbCr & "Beispiel: G12", "Fehler", CType(0, Declarations.WSMsgBoxButtons), CType(65530, Declarations.TDStandardIcon), Nothing)
+                    WSMsgBox("Es muß zuerst eine Schriftgröße gesetzt werden." & vbCr & "Beispiel: G12", "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange, Nothing)
                     WSStart.MyApplication.DoExit(True)
                 End If
 
@@ -2729,7 +2729,7 @@ ueberschrieben:
                 Else
                     ' Rows and columns of the first corner must be relative.
                     If Teil < 3 Then
-                        WSMsgBox("Es können keine festen Positionen angegeben werden." & vbCr & vbCr & "Falscher String: " & vbCr & Zeichenfolge, "Fehler", CType(0, Declarations.WSMsgBoxButtons), CType(65530, Declarations.TDStandardIcon), Nothing)
+                        WSMsgBox("Es können keine festen Positionen angegeben werden." & vbCr & vbCr & "Falscher String: " & vbCr & Zeichenfolge, "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange, Nothing)
                         WSStart.MyApplication.DoExit(True)
                     End If
 
@@ -2803,7 +2803,7 @@ ueberschrieben:
                 ' resets the static PosIndex.
                 If Aktion = eProzedur.DruckZeile Then
                     If Not Positionspeichern Then
-                        WSMsgBox("Spaltenpositionsangaben (P) dürfen nicht nach der Druckzeilenangabe (S) kommen.", "Fehler", CType(0, Declarations.WSMsgBoxButtons), CType(65530, Declarations.TDStandardIcon), Nothing)
+                        WSMsgBox("Spaltenpositionsangaben (P) dürfen nicht nach der Druckzeilenangabe (S) kommen.", "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange, Nothing)
                         WSStart.MyApplication.DoExit(True)
                     End If
                 Else
@@ -2818,7 +2818,7 @@ ueberschrieben:
                 On Error GoTo 0
                 If Not Endevorgabe Then
                     If Aktion = eProzedur.SpaltenPosition Then
-                        WSMsgBox("Die Linien müssen vor der Angabe der Textpositionen gezogen werden.", "Fehler", CType(0, Declarations.WSMsgBoxButtons), CType(65530, Declarations.TDStandardIcon), Nothing)
+                        WSMsgBox("Die Linien müssen vor der Angabe der Textpositionen gezogen werden.", "Fehler", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Warning_Orange, Nothing)
                         WSStart.MyApplication.DoExit(True)
                     End If
                 ElseIf Not PosIndex > UBound(Pos) Then

@@ -433,7 +433,7 @@ Public Class clsGerAdressen
 
           Dim StraßenWahl As SelectboxItemHelper = SelectboxConvertTextToItemHelper(Likestring)
 
-          SelectBox(StraßenWahl, Auswahl, -1, CType(-2, eStartPosition), 0, False, CType(0, eSelectboxStyle))
+          SelectBox(StraßenWahl, Auswahl, -1, eStartPosition.Erster, 0, False, eSelectboxStyle.Liste)
 
           ' Entry 1, "alle anderen Straßen", keeps the court from the postcode record; entry 2 is
           ' GerichtsMerkmale(0).
@@ -889,7 +889,7 @@ Public Class clsGerAdressen
       End If
     End If
 
-    If Len(PLZ) = 0 OrElse Not IsNumeric(PLZ) Then PLZ = WSInputBox(CType(4, eEditfieldTypen), "Gerichtsadresse", "Bitte geben Sie die PLZ für die gewünschte Gerichtsadresse an.", Nothing, True, 1, 99999, Nothing, 0, 0)
+    If Len(PLZ) = 0 OrElse Not IsNumeric(PLZ) Then PLZ = WSInputBox(eEditfieldTypen.typZIFFERN, "Gerichtsadresse", "Bitte geben Sie die PLZ für die gewünschte Gerichtsadresse an.", Nothing, True, 1, 99999, Nothing, 0, 0)
 
     If Len(PLZ) Then
       ' Typ - 1 is used directly as the row in the list just built by WahlGerichte.
@@ -916,7 +916,7 @@ Public Class clsGerAdressen
       If Len(Antw) Then
         If Typ = GerichtsTyp.gAlle Then
           Dim GerichtsWahl As SelectboxItemHelper = SelectboxConvertTextToItemHelper("Welches Gericht|" & Antw)
-          SelectBox(GerichtsWahl, Index, -1, CType(-2, eStartPosition), 0, False, CType(0, eSelectboxStyle))
+          SelectBox(GerichtsWahl, Index, -1, eStartPosition.Erster, 0, False, eSelectboxStyle.Liste)
           ' Entry 0 of the list is the title, so Index 1 is the first name in Antw.
           If Index > 0 Then Gericht = Split(Antw, "|")(Index - 1)
         Else

@@ -775,7 +775,7 @@ Public Class clsKB2
         ' Returns False when there is no fee or the user declines.
         If Wert > 0.0# Then
             If WSMsgBox("Möchten Sie ein Entgelt für Zustellungen (KV 701) i.H.v. " & FormatCurrency(Wert) & " jetzt unter der KB-II-Nr. " & Nummer & " in Spalte 13 verbuchen?", "Entgelte verbuchen",
-                        Declarations.WSMsgBoxButtons.YesNo, CType(100, Declarations.TDStandardIcon)) = TaskDialogResult.Yes Then
+                        Declarations.WSMsgBoxButtons.YesNo, Declarations.TDStandardIcon.Question) = TaskDialogResult.Yes Then
                 Dim Buchung As New KB2Buchung
                 With Buchung
                     If Akte IsNot Nothing Then .DRNr = MachDRNr6st(Akte.DRNr)

@@ -405,7 +405,7 @@ Friend Class clsRatenHeader
                             S = "Wegegeld (Zone " & wg.Zone(False, mSchu.PLZOrt, mSchu.AdressSatz) & ")"
                             wg = Nothing
 						End If
-						mKR.Add(Nothing, Allgemein.GVDatum, mEinPos(0), S, WSRtmNet.clsRtm.IntVal(mEinPos(1)), WSRtmNet.clsRtm.WSVal(mEinPos(2)), 0, CType(WSRtmNet.clsRtm.IntVal(mEinPos(3)), Enums.eKBSpeicher), CType(2, Enums.eKostenStatus), Nothing, Nothing)
+						mKR.Add(Nothing, Allgemein.GVDatum, mEinPos(0), S, WSRtmNet.clsRtm.IntVal(mEinPos(1)), WSRtmNet.clsRtm.WSVal(mEinPos(2)), 0, CType(WSRtmNet.clsRtm.IntVal(mEinPos(3)), Enums.eKBSpeicher), Enums.eKostenStatus.kstBerechnet, Nothing, Nothing)
 					End If
 				End If
 			Next
