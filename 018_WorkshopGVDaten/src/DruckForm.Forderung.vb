@@ -18,9 +18,9 @@ Partial Public Module DruckForm
                                      , Optional testdruck As Boolean = False _
                                      ) As Double
 
-        Dim ayoth As Boolean
-        Dim byoth As Boolean
-        Dim reasysys As Boolean
+        Dim lHatZuschlaege As Boolean
+        Dim lHatZinsen As Boolean
+        Dim lVAKUmgebucht As Boolean
         Dim lAltKostenFruehererZV As Double
         Dim lAltAntragsKosten As Double
         Dim lAltAntragsKostenVAK As Double
@@ -30,11 +30,11 @@ Partial Public Module DruckForm
         Dim xlcolp0 As Double
         Dim xlcolp1 As Double
         Dim xlcolp2 As Double
-        Dim lStrTmp1 As String
+        Dim lWaehrung As String
 
         Dim hausVZinsen As Double
-        Dim reasys As Double
-        Dim reasize As Double
+        Dim lZinsSumme As Double
+        Dim lKostenZinsen As Double
         Dim lZinsBetrag As Double
         Dim lUeberzahlung As Double
         Dim k As Integer
@@ -123,8 +123,8 @@ Partial Public Module DruckForm
                         ' file changed.
                         If UCase(prttyp) = "E" OrElse UCase(prttyp) = "V" Then
                             If Not .StatistikAlt.EVGeleistet OrElse Not .StatistikAlt.EVEroeffnet Then
-                                reasysys = .AntragsKostenVAK <> 0
-                                If reasysys Then
+                                lVAKUmgebucht = .AntragsKostenVAK <> 0
+                                If lVAKUmgebucht Then
                                     lAltKostenFruehererZV = .KostenFruehererZV
                                     lAltAntragsKosten = .AntragsKosten
                                     lAltAntragsKostenVAK = .AntragsKostenVAK
@@ -142,7 +142,7 @@ Partial Public Module DruckForm
                             .AusrechnenForderung(JulianDay(DateTo6(GVDatum)) + 1)
                         End If
 
-                        lStrTmp1 = " " & .WaehrungsText
+                        lWaehrung = " " & .WaehrungsText
                         xlcolp0 = .Forderung_Betrag
                         If xlcolp0 <> 0.0 Then
                             ' The text holds four 7-character prefixes selected by Forderungsart 0
@@ -161,9 +161,9 @@ Partial Public Module DruckForm
                                     For k = 1 To .Count
                                         lZins = .Item(k)
                                         If lZins.Typ = Enums.eZinstypen.TypSaeumnisSGB OrElse lZins.Typ = Enums.eZinstypen.TypSaeumnisZuschlag Then
-                                            ayoth = True
+                                            lHatZuschlaege = True
                                         Else
-                                            byoth = True
+                                            lHatZinsen = True
                                         End If
                                     Next k
 
@@ -171,7 +171,7 @@ Partial Public Module DruckForm
                                     ' line unless detail is requested. This matches the one line
                                     ' the height estimate reserves for that case.
                                     If zinsendetailliert = False AndAlso .Count > 3 Then
-                                        reasys = 0
+                                        lZinsSumme = 0
                                         For k = 1 To .Count
                                             lZins = .Item(k)
                                             ' End date rule: an empty end date uses GerechnetBis.
@@ -192,12 +192,12 @@ Partial Public Module DruckForm
                                             ' Runs are summed unrounded here. The detailed branch
                                             ' rounds each run, so the two layouts can differ by
                                             ' cents.
-                                            reasys += RechneZinsen(akte, lZins.Betrag, lZins.ZinsSatz, lZins.Typ, lZins.VonDatum, Kalenderday(1 + Tage1))
+                                            lZinsSumme += RechneZinsen(akte, lZins.Betrag, lZins.ZinsSatz, lZins.Typ, lZins.VonDatum, Kalenderday(1 + Tage1))
                                         Next
 
-                                        If reasys <> 0 Then
-                                            If ayoth Then
-                                                If byoth Then
+                                        If lZinsSumme <> 0 Then
+                                            If lHatZuschlaege Then
+                                                If lHatZinsen Then
                                                     zinstmp = "Zinsen/Zuschläge"
                                                 Else
                                                     zinstmp = "Säumniszuschläge"
@@ -206,9 +206,9 @@ Partial Public Module DruckForm
                                                 zinstmp = "Zinsen"
                                             End If
                                             drucker.mm(uhoehe, startspalte, "Berechnete " & zinstmp, 8)
-                                            drucker.mm(uhoehe, xlcolp1, WSStr(reasys, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                                            drucker.mm(uhoehe, xlcolp1, WSStr(lZinsSumme, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                             uhoehe += 3.5
-                                            xlcolp0 += reasys
+                                            xlcolp0 += lZinsSumme
                                         End If
                                     Else
                                         For k = 1 To .Count
@@ -219,8 +219,8 @@ Partial Public Module DruckForm
                                             If lZins.ZinsSatz > 0 Then
                                                 If Not lKopfGedruckt Then
                                                     lKopfGedruckt = True
-                                                    If ayoth Then
-                                                        If byoth Then
+                                                    If lHatZuschlaege Then
+                                                        If lHatZinsen Then
                                                             zinstmp = "Zinsen/Zuschl."
                                                         Else
                                                             zinstmp = "Säumniszuschl."
@@ -229,7 +229,7 @@ Partial Public Module DruckForm
                                                         zinstmp = "Zinsen"
                                                     End If
                                                     drucker.mm(uhoehe, startspalte, zinstmp, 8)
-                                                    drucker.mm(uhoehe, startspalte + 29, "von " & lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                                                    drucker.mm(uhoehe, startspalte + 29, "von " & lWaehrung, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                                     drucker.mm(uhoehe, startspalte + 39, "vom", 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                                                     drucker.mm(uhoehe, startspalte + 55, "bis", 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                                                     uhoehe += 3.5
@@ -319,10 +319,10 @@ Partial Public Module DruckForm
                                     Tage1 = JulianDay(akte.GerechnetBis)
                                 End If
                             End If
-                            reasize = RechneZinsen(akte, .FestgesetzteKosten + .KostenMahnverfahren, .nebstProzentZinsen, .nebstProzentZinsenTyp, .nebstProzentZinsenVom, Kalenderday(1 + Tage1))
-                            Runden(Curr_Digits, reasize, Nothing)
+                            lKostenZinsen = RechneZinsen(akte, .FestgesetzteKosten + .KostenMahnverfahren, .nebstProzentZinsen, .nebstProzentZinsenTyp, .nebstProzentZinsenVom, Kalenderday(1 + Tage1))
+                            Runden(Curr_Digits, lKostenZinsen, Nothing)
                             drucker.mm(uhoehe, startspalte, "Zinsen", 8)
-                            drucker.mm(uhoehe, startspalte + 29, "von " & lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            drucker.mm(uhoehe, startspalte + 29, "von " & lWaehrung, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             drucker.mm(uhoehe, startspalte + 39, "vom", 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                             drucker.mm(uhoehe, startspalte + 55, "bis", 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                             uhoehe += 3.5
@@ -339,9 +339,9 @@ Partial Public Module DruckForm
                             drucker.mm(uhoehe, startspalte + 29, WSStr(.FestgesetzteKosten + .KostenMahnverfahren, 2, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             drucker.mm(uhoehe, startspalte + 39, DateTo8(.nebstProzentZinsenVom), 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
                             drucker.mm(uhoehe, startspalte + 55, DateTo8(Kalenderday(Tage1)), 8, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
-                            drucker.mm(uhoehe, xlcolp1, FormatCurrency(reasize), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            drucker.mm(uhoehe, xlcolp1, FormatCurrency(lKostenZinsen), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe += 3.5
-                            xlcolp0 += reasize
+                            xlcolp0 += lKostenZinsen
                         End If
 
                         If .KostenFruehererZV <> 0.0 Then
@@ -520,14 +520,14 @@ Partial Public Module DruckForm
                         If .GesamtTageszins <> 0.0 OrElse .GesamtSaeumnisZuschlag = 0.0 Then
                             drucker.mm(uhoehe, startspalte, "Tageszins nach " & DateTo8(Kalenderday(Tage1)) & ": ______ Tage x " & WSStr(.GesamtTageszins, Curr_Digits + 1, False, False), 6)
                             drucker.LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 26, 1)
-                            drucker.mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            drucker.mm(uhoehe, xlcolp1, lWaehrung, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         End If
 
                         If .GesamtSaeumnisZuschlag <> 0.0 Then
                             uhoehe += 3.5
                             drucker.mm(uhoehe, startspalte, "Säumniszuschlag: ______ Monate x " & WSStr(.GesamtSaeumnisZuschlag, 2, False, False), 6)
                             drucker.LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 26, 1)
-                            drucker.mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            drucker.mm(uhoehe, xlcolp1, lWaehrung, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         End If
 
                         uhoehe += 4.5
@@ -537,22 +537,22 @@ Partial Public Module DruckForm
                         With drucker
                             .mm(uhoehe, startspalte, "abzügl. am _________ gezahlter", 8)
                             .LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 30, 1)
-                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            .mm(uhoehe, xlcolp1, lWaehrung, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                             uhoehe += 4.5
                             .mm(uhoehe, startspalte, "Zwischensumme", 8)
                             .LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 30, 1)
-                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            .mm(uhoehe, xlcolp1, lWaehrung, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                             uhoehe += 4.5
                             .mm(uhoehe, startspalte, "weitere Zinsen:", 8)
                             .LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 30, 1)
-                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            .mm(uhoehe, xlcolp1, lWaehrung, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                             uhoehe += 4.5
                             .mm(uhoehe, startspalte, "FORDERUNG DES GLÄUBIGERS:", 8)
                             .LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 30, 1)
-                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            .mm(uhoehe, xlcolp1, lWaehrung, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                             ' VAK costs get their own line only here. The shift above has already
                             ' zeroed them for E/V printouts with open EV.
@@ -581,14 +581,14 @@ Partial Public Module DruckForm
                                 .mm(uhoehe, xlcolp1, FormatCurrency(lDblTmp), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             Else
                                 .LinieMM(uhoehe + 0.5, xlcolp1, uhoehe + 0.5, xlcolp1 - 30, 1)
-                                .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                                .mm(uhoehe, xlcolp1, lWaehrung, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             End If
 
                             uhoehe += 1.5
                             .LinieMM(uhoehe, startspalte, uhoehe, xlcolp1, 1)
                             uhoehe += 6
                             .mm(uhoehe, startspalte, "INSGESAMT ZU ZAHLEN:", 8)
-                            .mm(uhoehe, xlcolp1, lStrTmp1, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            .mm(uhoehe, xlcolp1, lWaehrung, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             uhoehe = uhoehe + 1
                             .LinieMM(uhoehe, startspalte, uhoehe, xlcolp1, 1)
 
@@ -600,7 +600,7 @@ Partial Public Module DruckForm
 
                     ' The remark is printed last, below everything else.
                     drucker.mm(uhoehe, startspalte, akte.Anmerkung)
-                    If reasysys Then
+                    If lVAKUmgebucht Then
                         With akte
                             .KostenFruehererZV = lAltKostenFruehererZV
                             .AntragsKosten = lAltAntragsKosten
