@@ -71,7 +71,7 @@ Public Class clsDatenTransfer
     Public Overrides Function Go(ByVal GoParams As WSRtmNet.GoParams) As System.Windows.Forms.DialogResult
         Dim R As System.Windows.Forms.DialogResult = Windows.Forms.DialogResult.OK
         Dim s As String
-        Dim brest As Boolean
+        Dim bWeiter As Boolean
 
         MyBase.Go(GoParams)
         If mArgs Is Nothing Then mArgs = GoParams.Args
@@ -80,23 +80,23 @@ Public Class clsDatenTransfer
             Case 911121 'Akte(n) versenden
                 If mArgs IsNot Nothing Then
                     With mArgs
-                        ' DR2 and DR1 hold "|"-separated file numbers. brest becomes True if
+                        ' DR2 and DR1 hold "|"-separated file numbers. bWeiter becomes True if
                         ' either list yields any entries.
                         If .WSContainsKey("DR2") Then
                             s = .Item("DR2")
                             If Len(s) > 0 Then
                                 mDR2Akten = Split(s, "|")
-                                brest = WSRtmNet.clsRtm.IsBound(mDR2Akten)
+                                bWeiter = WSRtmNet.clsRtm.IsBound(mDR2Akten)
                             End If
                         End If
                         If .WSContainsKey("DR1") Then
                             s = .Item("DR1")
                             If Len(s) > 0 Then
                                 mDR1Akten = Split(s, "|")
-                                brest = brest Or WSRtmNet.clsRtm.IsBound(mDR1Akten)
+                                bWeiter = bWeiter Or WSRtmNet.clsRtm.IsBound(mDR1Akten)
                             End If
                         End If
-                        If brest Then
+                        If bWeiter Then
                             If .WSContainsKey("Datei") Then
                                 mNachrichtenOrdner = .Item("Datei").ToString
 
@@ -106,13 +106,13 @@ Public Class clsDatenTransfer
                                     ' then used as the message folder.
                                     If UCase(mNachrichtenOrdner).EndsWith(UCase(".xml")) Then mNachrichtenOrdner = clsRtm.PathName(mNachrichtenOrdner)
 
-                                    brest = IO.Directory.Exists(clsRtm.PathName(mNachrichtenOrdner))
+                                    bWeiter = IO.Directory.Exists(clsRtm.PathName(mNachrichtenOrdner))
                                 End If
-                                If Not brest Then clsRtm.WSMsgBox("Der Pfad zur Speicherung der Übergabe existiert nicht oder konnte nicht angelegt werden.", "Fehler", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Error)
+                                If Not bWeiter Then clsRtm.WSMsgBox("Der Pfad zur Speicherung der Übergabe existiert nicht oder konnte nicht angelegt werden.", "Fehler", WSRtmNet.Declarations.WSMsgBoxButtons.OKOnly, WSRtmNet.Declarations.TDStandardIcon.Error)
                             End If
                         End If
 
-                        If brest Then
+                        If bWeiter Then
 
                             If .WSContainsKey("SafeID") Then mSafeID = .Item("SafeID").ToString
 
@@ -444,7 +444,7 @@ Public Class clsDatenTransfer
     End Sub
 
     Private Sub Assi_AssLoadPage(ByVal Page As Integer, ByRef Titel As String, ByRef Hilfe As String) Handles Assi.AssLoadPage
-        Dim assm As String
+        Dim HinweisText As String
 
         With Assi
             .MainTitle = "Übernahme"
@@ -494,25 +494,25 @@ Public Class clsDatenTransfer
                         mNaechsteDR1 = Allgemein.Register.LetzteAkte(1, Right(Allgemein.GVDatum, 2)) + 1
                     End If
 
-                    assm = vbNewLine & vbNewLine & "Wenn Sie nun auf ""~fFertigstellen~f"" klicken, werden insgesamt %1 neue Akte%2 gespeichert." & vbNewLine & "Die erste neu gespeicherte DR-II-Akte erhält die Nummer %3."
-                    WSRtmNet.clsRtm.InsertMsg(assm, 1, mAkten.Count.ToString)
+                    HinweisText = vbNewLine & vbNewLine & "Wenn Sie nun auf ""~fFertigstellen~f"" klicken, werden insgesamt %1 neue Akte%2 gespeichert." & vbNewLine & "Die erste neu gespeicherte DR-II-Akte erhält die Nummer %3."
+                    WSRtmNet.clsRtm.InsertMsg(HinweisText, 1, mAkten.Count.ToString)
                     ' Appends "n" to "Akte" when more than one file is saved.
-                    WSRtmNet.clsRtm.InsertMsg(assm, 2, If(mAkten.Count > 1, "n", Nothing))
-                    WSRtmNet.clsRtm.InsertMsg(assm, 3, Allgemein.MachDRNr6st(mNaechsteDR2 & "/" & Right(Allgemein.GVDatum, 2), True))
+                    WSRtmNet.clsRtm.InsertMsg(HinweisText, 2, If(mAkten.Count > 1, "n", Nothing))
+                    WSRtmNet.clsRtm.InsertMsg(HinweisText, 3, Allgemein.MachDRNr6st(mNaechsteDR2 & "/" & Right(Allgemein.GVDatum, 2), True))
 
                     If Not Allgemein.Schalter.DR1imDR2 Then
-                        assm = assm & vbNewLine & "Die erste neu gespeicherte DR-I-Akte erhält die Nummer %4."
-                        WSRtmNet.clsRtm.InsertMsg(assm, 4, Allgemein.MachDRNr6st(mNaechsteDR1 & "/" & Right(Allgemein.GVDatum, 2), True))
+                        HinweisText = HinweisText & vbNewLine & "Die erste neu gespeicherte DR-I-Akte erhält die Nummer %4."
+                        WSRtmNet.clsRtm.InsertMsg(HinweisText, 4, Allgemein.MachDRNr6st(mNaechsteDR1 & "/" & Right(Allgemein.GVDatum, 2), True))
                     End If
 
-                    assm = WSRtmNet.clsRtm.ConvertTextToRTF(assm, Assi.Font)
+                    HinweisText = WSRtmNet.clsRtm.ConvertTextToRTF(HinweisText, Assi.Font)
 
                     With .Data(eAssCtrls.ctHinweis)
                         .IconID = WSRtmNet.wsIcons.eIcons.INFORMATION
                         .TypeOfControl = WSRtmNet.Declarations.assControlType.eRTFLabel
                         .UseWidth = -1
                         .UseHeight = -1
-                        .Result = assm
+                        .Result = HinweisText
                     End With
 
             End Select
