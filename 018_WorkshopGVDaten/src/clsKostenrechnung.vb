@@ -298,13 +298,13 @@ Public Class clsKostenrechnung
     Public Shadows ReadOnly Property Count(Optional ByVal FilledOnly As Boolean = False, Optional ByVal AuftragsNr As String = Nothing) As Integer
         Get
             Dim RV As Integer
-            Dim mevas As clsKostenZeile
+            Dim Zeile As clsKostenZeile
 
             If Len(AuftragsNr) > 0 AndAlso Not FilledOnly Then FilledOnly = True
             If MyBase.Count > 0 Then
                 If FilledOnly OrElse Len(AuftragsNr) > 0 Then
-                    For Each mevas In Me
-                        With mevas
+                    For Each Zeile In Me
+                        With Zeile
                             If FilledOnly AndAlso Len(AuftragsNr) = 0 Then
                                 If .Anzahl > 0 Then
                                 ' Möglich, dass alle 0 werden
@@ -401,7 +401,7 @@ Public Class clsKostenrechnung
         Dim Gebuehren As Double
         Dim GespeicherteGebuehren As Double
         Dim GespeicherteAP As Double
-        Dim mevas As clsKostenZeile
+        Dim Zeile As clsKostenZeile
         Dim RV As Double
 
         ' Zero means the cap has not been looked up yet. It is cached for later calls and is
@@ -420,11 +420,11 @@ Public Class clsKostenrechnung
         AuslagenMax = mMaxAuslagen - AuslagenMax
         AuslagenMax = Runden(Curr_Digits, AuslagenMax, Nothing)
         If AlleGespeicherten Then
-            For Each mevas In Me
+            For Each Zeile In Me
                 ' Paid amounts of allowance lines from every order are subtracted, not only those
                 ' of the selected order.
-                If mevas.KVNr = mKVAPNummer Then
-                    AuslagenMax -= mevas.Bezahlt
+                If Zeile.KVNr = mKVAPNummer Then
+                    AuslagenMax -= Zeile.Bezahlt
                 End If
             Next
         End If
