@@ -42,7 +42,7 @@ Partial Public Module DruckForm
         Dim ErstZual As Integer, s0 As String = String.Empty
         Dim Brief As String
         Dim Platz As Double
-        Dim bisex As Double, Number As Integer
+        Dim Hoehe As Double, Number As Integer
         Dim Daalles As String = String.Empty
 
         If (Akte IsNot Nothing) Then
@@ -157,15 +157,15 @@ Partial Public Module DruckForm
                         Brief = Brief & vbCrLf
                         ' Each trial starts from the full space again. This trial holds the
                         ' accepted text plus this title plus the orders.
-                        bisex = Platz
+                        Hoehe = Platz
                         ' Right(x + 100, 2) gives two digits. Size 8 gives "45" and "15"; size
                         ' 12 gives "30" and "10". These codes go only between accepted titles.
                         Dim NeuEnde As String = Ende & If(ErstZual > 0, "~p" & Right(360 \ kleiner + 100, 2) & vbCrLf & "~p" & Right(120 \ kleiner + 100, 2), String.Empty) & s0 & Brief
-                        Number = Drucker.PrintRTF(clsRtm.ConvertTextToRTF(NeuEnde & Daalles), Startspalte, Startzeile, Breite, bisex, Number)
+                        Number = Drucker.PrintRTF(clsRtm.ConvertTextToRTF(NeuEnde & Daalles), Startspalte, Startzeile, Breite, Hoehe, Number)
                         ' A non-negative return is taken as overflow, so this title is dropped.
                         If (Number >= 0) Then
                             Voll = True
-                        ElseIf (I < wieviel) AndAlso Platz - bisex < 4.5 Then
+                        ElseIf (I < wieviel) AndAlso Platz - Hoehe < 4.5 Then
                             Voll = True
                         Else
                             Ende = NeuEnde
@@ -191,12 +191,12 @@ Weiter:
             End If
         End If
         If (Testdruck) Then
-            MacheTitel = bisex
+            MacheTitel = Hoehe
         Else
-            bisex = Platz
+            Hoehe = Platz
             ' Position is scaled by 1440 / 25.4, the twips per millimetre.
-            Number = Drucker.PrintRTF(Workshop.WSRtmNet.clsRtm.ConvertTextToRTF(Ende & Daalles), Startspalte * 56.69291338582678, Startzeile * 56.69291338582678, Breite, bisex, Number, True, True)
-            MacheTitel = (Startzeile + bisex)
+            Number = Drucker.PrintRTF(Workshop.WSRtmNet.clsRtm.ConvertTextToRTF(Ende & Daalles), Startspalte * 56.69291338582678, Startzeile * 56.69291338582678, Breite, Hoehe, Number, True, True)
+            MacheTitel = (Startzeile + Hoehe)
         End If
         mErstelleTitel = False
 
