@@ -419,11 +419,11 @@ Partial Public Class DRAkte
                     End With
                 Next
 
-                Dim t1020 As Integer = JulianDay(nebstProzentZinsenVom)
+                Dim NebstZinsenTag As Integer = JulianDay(nebstProzentZinsenVom)
                 ' An interest start earlier than the title date with code 5 wins. If neither
                 ' date is set, the first title's date is used, and after that 1900.
-                If t1020 > 0 AndAlso (t1020 < Heute OrElse Heute = 0) Then
-                    Heute = t1020
+                If NebstZinsenTag > 0 AndAlso (NebstZinsenTag < Heute OrElse Heute = 0) Then
+                    Heute = NebstZinsenTag
                 End If
                 Dim cd = Titel
                 If Heute = 0 AndAlso cd.Count > 0 Then Heute = JulianDay(cd.Item(1).Datum)
@@ -465,11 +465,11 @@ Partial Public Class DRAkte
                     HauptForderungNr = 0
                     HGL = 3
 
-                    t1020 = JulianDay(nebstProzentZinsenVom)
+                    NebstZinsenTag = JulianDay(nebstProzentZinsenVom)
                     ' When interest starts on the claim date with type 0, one event carries
                     ' the rate from mAkte(67). Otherwise the claim is posted without a rate
-                    ' and a separate interest run starts at t1020.
-                    If t1020 = Heute AndAlso CInt(nebstProzentZinsenTyp) = 0 Then
+                    ' and a separate interest run starts at NebstZinsenTag.
+                    If NebstZinsenTag = Heute AndAlso CInt(nebstProzentZinsenTyp) = 0 Then
 
                         cVor = mAkte(67)
 
@@ -479,8 +479,8 @@ Partial Public Class DRAkte
 
                         cVor = String.Empty
                         MachVorgang(Vorg, AnzahlVorgaenge, xVorgang, cLeer, Heute, HGL, cVor, Text, HauptForderungen, HauptForderungNr)
-                        If t1020 > 0 Then
-                            Heute = t1020
+                        If NebstZinsenTag > 0 Then
+                            Heute = NebstZinsenTag
                             cVor = mAkte(67)
                             HGL = 6
                             xVorgang = 0
