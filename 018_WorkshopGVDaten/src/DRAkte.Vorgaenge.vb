@@ -591,9 +591,8 @@ Partial Public Class DRAkte
 
         End If
 
-        Dim den1 As DRAkte = Me
         ' Payments are added in both branches as HGL 4 and are never tied to a claim number.
-        For Each EW As clsEineZahlung In den1.Zahlungen
+        For Each EW As clsEineZahlung In Me.Zahlungen
 
             HGL = 4
 
