@@ -483,7 +483,7 @@ Partial Public Class clsXJustizZVG
         Dim von As Integer
         Dim bis As Integer
         Dim Pos As Integer
-        Dim xPot As Boolean = False
+        Dim Gefunden As Boolean = False
 
         ' Each message type maps to a range of candidate slots, tried in ascending order, and the
         ' first slot whose root element exists in XMLLesen wins. For example, ntKBA tries 11 to
@@ -613,9 +613,9 @@ Partial Public Class clsXJustizZVG
                 End If
             Loop Until Pos = -1
             If Helper.XMLMotherNode Is Nothing Then
-                xPot = False
+                Gefunden = False
             Else
-                xPot = True
+                Gefunden = True
                 Helper.XML = XMLLesen
                 If Not mKBARegistrierung Then
                     ' KBA registration messages are read in the ITNrw namespace. All other
@@ -643,11 +643,11 @@ Partial Public Class clsXJustizZVG
         Next
         ' Fachdaten are read only when a root element matched. mLoaded stays unchanged when
         ' nothing matched.
-        If xPot Then
+        If Gefunden Then
             XMLLoad_XJustiz_3(NurStatus)
             mLoaded = True
         End If
-        Return xPot
+        Return Gefunden
     End Function
 
 
