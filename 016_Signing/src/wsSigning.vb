@@ -23,7 +23,7 @@ Public Class wsSigning
                             Optional ByRef SignedFileName As String = Nothing) As Boolean
         ' BNotK selects the notary card session; otherwise the smartcard session is used.
         Dim URL As String = WSStart.WSSetting("URL", "SignLifeCC", "http://localhost:8080") & If(BNotK, "/bnotksession/bnotksession", "/smartcardsession/smartcardsession")
-        Dim strServer As String
+        Dim ZielDatei As String
         Dim webRequest As HttpWebRequest = HttpWebRequest.Create(URL)
 
         Dim ret, ok, p7s As Boolean
@@ -49,11 +49,11 @@ Public Class wsSigning
         ' The extension check ignores case. Every file that is not a PDF gets a detached signature
         ' next to it, for example "brief.docx" gets "brief.docx.p7s".
         If "." & UCase(ExtName(Datei)) <> UCase(".pdf") Then
-            strServer = Datei & ".p7s"
+            ZielDatei = Datei & ".p7s"
             p7s = True
         ElseIf Copy = True Then
             ' For example, "brief.pdf" becomes "brief-signed.pdf" in the same directory.
-            strServer = MakePath(PathName(Datei), BaseName(Datei) & "-signed." & ExtName(Datei))
+            ZielDatei = MakePath(PathName(Datei), BaseName(Datei) & "-signed." & ExtName(Datei))
         Else
             ' Replacing in place also needs rights on the file itself, because the file is deleted
             ' and recreated.
@@ -64,7 +64,7 @@ Public Class wsSigning
             End If
             ' The signed PDF is first written beside the original and only renamed over it after
             ' the original has been deleted.
-            strServer = Datei & ".tmp"
+            ZielDatei = Datei & ".tmp"
         End If
 
         '** Dokument einlesen
@@ -216,21 +216,21 @@ Public Class wsSigning
         If ret = True Then
             ' Any existing .tmp, -signed copy or .p7s is deleted first. If it survives the delete,
             ' the run stops before anything is written.
-            If Exist(strServer) = True Then
+            If Exist(ZielDatei) = True Then
                 Try
-                    Kill(strServer)
+                    Kill(ZielDatei)
                 Catch ex As Exception
                 End Try
                 '** PruefenObGeloescht
-                If Exist(strServer) = True Then
-                    WSMsgBox("Die Datei '" & FileName(strServer) & "' kann nicht gelöscht werden, um sie durch die neue Version zu ersetzen." & vbCr &
+                If Exist(ZielDatei) = True Then
+                    WSMsgBox("Die Datei '" & FileName(ZielDatei) & "' kann nicht gelöscht werden, um sie durch die neue Version zu ersetzen." & vbCr &
                              "Bitte beheben Sie dieses Problem und starten danach den Signiervorgang erneut.", "Signieren", , TDStandardIcon.Error_Red)
                     ret = False
                 End If
             End If
             If ret = True Then
                 '** Signierte Datei erzeugen nach ({Datei}.Tmp), ({Datei}-signed) oder ({Datei}.P7s)
-                Dim newFile As New FileStream(strServer, FileMode.Create, FileAccess.ReadWrite)
+                Dim newFile As New FileStream(ZielDatei, FileMode.Create, FileAccess.ReadWrite)
                 If Not newFile Is Nothing Then
                     newFile.Write(Buffer, 0, Buffer.Length)
                     With newFile
@@ -238,15 +238,15 @@ Public Class wsSigning
                         .Close()
                     End With
                     newFile.Dispose()
-                    If Exist(strServer) = True Then
-                        SignedFileName = strServer
+                    If Exist(ZielDatei) = True Then
+                        SignedFileName = ZielDatei
                     End If
                     ok = True
                 End If
 
                 ' Only the in-place PDF case uses ".tmp". The original is deleted only after the
                 ' signed data is on disk, so a failed delete leaves both files and a warning.
-                If ExtName(strServer) = "tmp" Then
+                If ExtName(ZielDatei) = "tmp" Then
                     Try
                         Kill(Datei)
                     Catch ex As Exception
@@ -254,11 +254,11 @@ Public Class wsSigning
                     If Exist(Datei) = True Then
                         '** Die Temp-Datei kann nicht in die Originaldatei kopiert werden.
                         WSMsgBox("Die Datei '" & FileName(Datei) & "' kann nicht gelöscht werden, um sie durch die neue Version zu ersetzen." & vbCr &
-                                 "Die signierte Datei ist als '" & FileName(strServer) & "' erzeugt worden. Bitte beheben Sie das Problem.", "Signieren", , TDStandardIcon.Warning)
+                                 "Die signierte Datei ist als '" & FileName(ZielDatei) & "' erzeugt worden. Bitte beheben Sie das Problem.", "Signieren", , TDStandardIcon.Warning)
                     Else
-                        Name(strServer, Datei)
+                        Name(ZielDatei, Datei)
                         If Exist(Datei) = False Then
-                            WSMsgBox("Die Datei '" & FileName(strServer) & "' kann nicht zu '" & FileName(Datei) & "' umbenannt werden, ist jedoch vorhanden.", "Signieren", , TDStandardIcon.Warning)
+                            WSMsgBox("Die Datei '" & FileName(ZielDatei) & "' kann nicht zu '" & FileName(Datei) & "' umbenannt werden, ist jedoch vorhanden.", "Signieren", , TDStandardIcon.Warning)
                         End If
                     End If
                 End If
@@ -268,7 +268,7 @@ Public Class wsSigning
 
         ' The result is ok, which is set once the signed data is written. A later failure to
         ' replace the original still returns True, because the signed version exists under
-        ' strServer.
+        ' ZielDatei.
         Return ok
 
     End Function
