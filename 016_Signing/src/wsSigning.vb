@@ -188,12 +188,12 @@ Public Class wsSigning
                 End If
 
             Catch ex As WebException
-                ' The value 2 is WebExceptionStatus.ConnectFailure, meaning nothing answered on
-                ' the local port, so the user is asked to start the signature program.
+                ' WebExceptionStatus.ConnectFailure means nothing answered on the local port, so
+                ' the user is asked to start the signature program.
                 Anzahl = CType(ex.Status, Integer)
                 Dim Msg As String = ex.Message
                 Select Case Anzahl
-                    Case 2
+                    Case WebExceptionStatus.ConnectFailure
                         WSMsgBox("Das Programm 'Sign Life! CC' ist vermutlich nicht gestartet." & vbCr &
                                  "Bitte starten Sie das Programm jetzt." & vbCr & vbCr &
                                  "Wenn das Programm gestartet ist, versuchen Sie es bitte erneut.", "Signieren", , TDStandardIcon.Warning)
