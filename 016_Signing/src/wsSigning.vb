@@ -102,7 +102,7 @@ Public Class wsSigning
         jsonInitSession = jsonInitSession & NameValueLine(2, "fieldName", "sigField")
         jsonInitSession = jsonInitSession & NameValueLine(2, "rotate", "90")
         jsonInitSession = jsonInitSession & NameValueLine(2, "adjustForRotate", "true")
-        ' This line also closes the field object opened at 80.
+        ' This line also closes the "field" object opened above.
         jsonInitSession = jsonInitSession & NameValueLine(2, "pageRange", "first", , True)
 
 
@@ -118,7 +118,7 @@ Public Class wsSigning
         ' args object was closed by the layout line.
         jsonInitSession = jsonInitSession & NameValueLine(2, Nothing, Nothing, , True)
         jsonInitSession = jsonInitSession & NameValueLine(1, "document.name", FileName(Datei))
-        ' As the last entry this closes the outer object opened at 77, with no trailing comma.
+        ' As the last entry this closes the outer object opened by the first line, with no trailing comma.
         jsonInitSession = jsonInitSession & NameValueLine(1, "document.content", base64Doc, , True, True)
 
         ' The large Base64 text is now inside jsonInitSession and is released here, as the JSON is
@@ -275,7 +275,7 @@ Public Class wsSigning
 
     ''' <summary>
     ''' Builds one line of the request JSON, indented by Level * 2 spaces. Name and Value go between
-    ''' quotes unchanged, so they must already be valid JSON string content; the text at 101 relies
+    ''' quotes unchanged, so they must already be valid JSON string content; the decorator's "text" relies
     ''' on this for its \n breaks.
     ''' </summary>
     Private Function NameValueLine(Level As Integer, ByRef Name As String, ByRef Value As String, Optional IsObject As Boolean = False, Optional EndObject As Boolean = False, Optional Last As Boolean = False) As String
