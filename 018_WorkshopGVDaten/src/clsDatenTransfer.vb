@@ -487,11 +487,11 @@ Public Class clsDatenTransfer
                     ' The next numbers are read from the register each time this page loads, with
                     ' the last two characters of GVDatum as the year. The preview therefore
                     ' matches the register at that moment.
-                    mNaechsteDR2 = Allgemein.Register.LetzteAkte(2, Right(Allgemein.GVDatum, 2)) + 1
+                    mNaechsteDR2 = Allgemein.Register.LetzteAkte(Enums.eSperren.DR2, Right(Allgemein.GVDatum, 2)) + 1
                     If Allgemein.Schalter.DR1imDR2 Then
                         mNaechsteDR1 = 0
                     Else
-                        mNaechsteDR1 = Allgemein.Register.LetzteAkte(1, Right(Allgemein.GVDatum, 2)) + 1
+                        mNaechsteDR1 = Allgemein.Register.LetzteAkte(Enums.eSperren.DR1, Right(Allgemein.GVDatum, 2)) + 1
                     End If
 
                     HinweisText = vbNewLine & vbNewLine & "Wenn Sie nun auf ""~fFertigstellen~f"" klicken, werden insgesamt %1 neue Akte%2 gespeichert." & vbNewLine & "Die erste neu gespeicherte DR-II-Akte erhält die Nummer %3."
