@@ -215,7 +215,6 @@ Partial Public Class clsAbschluss
             'wie es dort ganz oben steht, werden die zwei addierten Positionen bereits vorher
             'kaufmännisch gerundet => 0,73 statt 0,72
 
-            'Siehe Ticket #19350
             WSRtmNet.clsRtm.Runden(WSRtmNet.clsCommon.Curr_Digits, mVerguetung)
 
             mAbzuliefern = mGebuehren + mDokuPauschale - mVerguetung
