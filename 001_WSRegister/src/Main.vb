@@ -70,7 +70,7 @@ Public Module Main
 
         Dim i As Integer
         Dim fi As Integer
-        Dim mae As Integer
+        Dim Cnt As Integer
         Dim Argumente As String
         Dim Argument As String
         Dim Unregister As Boolean
@@ -201,7 +201,7 @@ Public Module Main
                                                 ' the result is overwritten below, and an exception
                                                 ' here is not reported.
                                                 assiRes = RS.UnregisterAssembly(ass)
-                                            Catch mungae As UnauthorizedAccessException
+                                            Catch ex As UnauthorizedAccessException
                                                 If Unregister Then
                                                     MsgBox("Zum Registrieren der Dateien werden Administratorenrechte benötigt." & vbCrLf &
                                                            "Bitte starten Sie das Programm erneut mit Administratorenrechten.",
@@ -221,7 +221,7 @@ Public Module Main
                                                 If assiRes = False Then
                                                     [error] &= IO.Path.GetFileName(DllName) & vbCrLf
                                                 Else
-                                                    mae += 1
+                                                    Cnt += 1
                                                 End If
                                             End If
 
@@ -235,7 +235,7 @@ Public Module Main
                                                     ' assembly from this folder. In register mode only
                                                     ' this result decides success or error.
                                                     assiRes = RS.RegisterAssembly(ass, System.Runtime.InteropServices.AssemblyRegistrationFlags.SetCodeBase)
-                                                Catch mungae As UnauthorizedAccessException
+                                                Catch ex As UnauthorizedAccessException
                                                     MsgBox("Zum Registrieren der Dateien werden Administratorenrechte benötigt." & vbCrLf &
                                                            "Bitte starten Sie das Programm erneut mit Administratorenrechten.",
                                                            MsgBoxStyle.OkOnly,
@@ -247,7 +247,7 @@ Public Module Main
                                                 If assiRes = False Then
                                                     [error] &= IO.Path.GetFileName(DllName) & vbCrLf
                                                 Else
-                                                    mae += 1
+                                                    Cnt += 1
                                                 End If
                                             End If
 
@@ -278,7 +278,7 @@ Public Module Main
                                 If fi <> 0 Then
                                     [error] &= IO.Path.GetFileName(DllName) & vbCrLf
                                 Else
-                                    mae += 1
+                                    Cnt += 1
                                 End If
                             End If
 
@@ -292,7 +292,7 @@ Public Module Main
                                 If fi <> 0 Then
                                     [error] &= IO.Path.GetFileName(DllName) & vbCrLf
                                 Else
-                                    mae += 1
+                                    Cnt += 1
                                 End If
                             End If
 
@@ -342,9 +342,9 @@ Public Module Main
                     End If
                     ' Any failure makes the exit code -1 and discards the success count. The
                     ' message names the error file even if the file could not be written.
-                    mae = -1
+                    Cnt = -1
                 Else
-                    meldung = "Registrierung erfolgreich abgeschlossen. (" & mae.ToString & ")"
+                    meldung = "Registrierung erfolgreich abgeschlossen. (" & Cnt.ToString & ")"
                     If Unregister Then
                         meldung = "De- " & meldung
                     End If
@@ -352,7 +352,7 @@ Public Module Main
             End If
         Else
             meldung = "Keine Registrierungen vorgenommen."
-            mae = 0
+            Cnt = 0
         End If
 
 Ende:
@@ -365,7 +365,7 @@ Ende:
             End If
         End If
 
-        Return mae
+        Return Cnt
 
     End Function
 
@@ -418,19 +418,19 @@ Ende:
     ''' </summary>
     Private Function UserIsAdmin() As Boolean
 
-        Dim mue As Boolean
+        Dim IstAdmin As Boolean
         Dim identity = System.Security.Principal.WindowsIdentity.GetCurrent()
         Dim principal As New System.Security.Principal.WindowsPrincipal(identity)
 
         Try
-            mue = principal.IsInRole(System.Security.Principal.WindowsBuiltInRole.Administrator)
-        Catch mungae As UnauthorizedAccessException
-            mue = False
+            IstAdmin = principal.IsInRole(System.Security.Principal.WindowsBuiltInRole.Administrator)
+        Catch ex As UnauthorizedAccessException
+            IstAdmin = False
         Catch ex As Exception
-            mue = False
+            IstAdmin = False
         End Try
 
-        Return mue
+        Return IstAdmin
 
     End Function
 
@@ -618,7 +618,7 @@ Ende:
 
         Dim fields As New List(Of String())
         Dim tempField() As String = Nothing
-        Dim mae As Integer
+        Dim Cnt As Integer
         Dim Patterns() As String
         Dim i As Integer
 
@@ -633,9 +633,9 @@ Ende:
 
         For i = 0 To Patterns.Count - 1
 
-            mae = GetAllFilesIntern2(Root, Patterns(i), tempField, IncludeFullPath, Counter, DontShowHidden, MitDirs)
+            Cnt = GetAllFilesIntern2(Root, Patterns(i), tempField, IncludeFullPath, Counter, DontShowHidden, MitDirs)
 
-            If mae > 0 Then
+            If Cnt > 0 Then
                 fields.Add(tempField)
             End If
 
@@ -645,19 +645,19 @@ Ende:
 
             For i = 0 To fields.Count - 1
 
-                mae = fields(i).Count 'gefundene Elemente im aktuellen Pattern
+                Cnt = fields(i).Count 'gefundene Elemente im aktuellen Pattern
 
                 'Fields soll gleich lang sein wie die Summe (gefundenen Elemente aller Patterns)
                 If Field Is Nothing Then
-                    ReDim Field(mae - 1)
+                    ReDim Field(Cnt - 1)
                 Else
                     ' Example: "*.dll" finds 3 files and "*.ocx" finds 2. Field grows from 0..2 to
                     ' 0..4, and the second array is copied starting at 5 - 2 = 3. A file matching
                     ' two patterns appears twice.
-                    ReDim Preserve Field(Field.Count + mae - 1)
+                    ReDim Preserve Field(Field.Count + Cnt - 1)
                 End If
 
-                fields(i).CopyTo(Field, Field.Count - mae)
+                fields(i).CopyTo(Field, Field.Count - Cnt)
 
             Next
 
@@ -685,15 +685,15 @@ Ende:
         'DontShowHidden = Hidden-Dateien (versteckte) werden NICHT aufgelistet.
         'MitDirs        - Verzeichnisse werden mit aufgelistet.
 
-        Dim mae As Integer
+        Dim Cnt As Integer
         Dim Datei As String
         Dim FHandle As IntPtr 'Wie bei den API-Funcs üblich ist das ein Handle auf die Dateiliste
         Dim FDaten As WIN32_FIND_DATA
 
         If Counter > -1 Then
-            mae = Counter
+            Cnt = Counter
         Else
-            mae = -1
+            Cnt = -1
         End If
 
         Pattern = UCase(Pattern)
@@ -717,11 +717,11 @@ Ende:
                     ' again with IsOkay before it is kept.
                     If Len(Pattern) = 0 Or IsOkay(Datei, Pattern) Then
 
-                        mae += 1
-                        ' mae is the index of the last filled slot and starts at -1, so the count
-                        ' returned is mae + 1. The slot is added before the directory test, and a
+                        Cnt += 1
+                        ' Cnt is the index of the last filled slot and starts at -1, so the count
+                        ' returned is Cnt + 1. The slot is added before the directory test, and a
                         ' skipped directory gives its index back.
-                        ReDim Preserve Field(mae)
+                        ReDim Preserve Field(Cnt)
 
                         If (FDaten.dwFileAttributes And IO.FileAttributes.Directory) = IO.FileAttributes.Directory Then
                             '16
@@ -729,22 +729,22 @@ Ende:
                             '0x20 -        The handle identifies a file or directory that is an archive file or directory. Applications typically use this flag to mark files for backup or removal.
                             If Datei <> "." And Datei <> ".." And MitDirs Then
 
-                                Field(mae) = IO.Path.Combine(Root, Datei)
+                                Field(Cnt) = IO.Path.Combine(Root, Datei)
 
                             Else
 
                                 'Verzeichnisse zählen daher nicht mit.
-                                mae -= 1
-                                ReDim Preserve Field(mae)
+                                Cnt -= 1
+                                ReDim Preserve Field(Cnt)
 
                             End If
 
                         Else
 
                             If IncludeFullPath Then
-                                Field(mae) = IO.Path.Combine(Root, Datei)
+                                Field(Cnt) = IO.Path.Combine(Root, Datei)
                             Else
-                                Field(mae) = Datei
+                                Field(Cnt) = Datei
                             End If
 
                         End If
@@ -768,7 +768,7 @@ Ende:
 
         End If
 
-        Return mae + 1
+        Return Cnt + 1
 
     End Function
 
