@@ -144,11 +144,11 @@ Partial Public Class frmKB2
         ' ToRTZ only ever changes from False to True. Once command 5 has run, the final refocus is
         ' skipped for all later commands.
         If Not ToRTZ Then
-            ToRTZ = (e.ID = 5)
+            ToRTZ = (e.ID = myButtons.btnRatenzahlung)
         End If
 
         Select Case e.ID
-            Case 0                          'verbuchen
+            Case myButtons.btnBuchen                          'verbuchen
                 If Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
                     DisplayMessage(eDisplayMsg.eBuchen)
                 Else
@@ -267,7 +267,7 @@ Partial Public Class frmKB2
                                     ' re-enabled only when the last part brings the remainder to
                                     ' zero.
                                     FuelleLabel(NochAufZuteilen)
-                                    ButtonEnabled(1) = False
+                                    ButtonEnabled(myButtons.btnSchliessen) = False
                             End Select
                         End If
                     Else
@@ -302,7 +302,7 @@ Partial Public Class frmKB2
                                     NochAufZuteilen = 0
                                     btnRestInsKBI.Visible = False
                                     mAufteil = False
-                                    ButtonEnabled(1) = True
+                                    ButtonEnabled(myButtons.btnSchliessen) = True
                                 Case Else
                                     clsRtm.WSSetFocus(wsDRNr)
                                     lLaeuft = False
@@ -360,9 +360,9 @@ Partial Public Class frmKB2
                         lblVorbKosten.Visible = False
                     End If
                 End If
-            Case 2
+            Case myButtons.btnErledigung
                 Allgemein.Erledigung(mAkte, mKB2.Nummer, Nothing)
-            Case 1
+            Case myButtons.btnSchliessen
                 mVorschussOderOPGewaehlt = False
                 If grpBetraege.Enabled AndAlso Not SofortAussteigen Then
                     ClearFields(False)
@@ -370,8 +370,8 @@ Partial Public Class frmKB2
                     wsDRNr.Jahr = Strings.Right(Allgemein.GVDatum, 2)
                     clsRtm.WSSetFocus(wsDRNr)
                     If Len(wsDRNr.Text) > 0 Then
-                        ButtonEnabled(2) = False
-                        ButtonEnabled(3) = False
+                        ButtonEnabled(myButtons.btnErledigung) = False
+                        ButtonEnabled(myButtons.btnRegister) = False
                     End If
                     ' The command is cancelled only after the fields were cleared. Otherwise
                     ' lAbbruch skips the list refresh.
@@ -379,14 +379,14 @@ Partial Public Class frmKB2
                 Else
                     lAbbruch = True
                 End If
-            Case 8								' Lastschriftenliste
+            Case myButtons.btnLastschrift								' Lastschriftenliste
                 If Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
                     DisplayMessage(eDisplayMsg.eListen)
                 Else
                     lErg = False
                     lDRNr = Nothing
                     Select Case e.ID
-                        Case 8
+                        Case myButtons.btnLastschrift
                             lAPath = mFeldLa
                             lAnzeige = "Lastschriften"
                     End Select
@@ -419,7 +419,7 @@ Partial Public Class frmKB2
                     End If
 
                     If lErg AndAlso Len(lDRNr) > 0 Then
-                        If e.ID = 8 Then
+                        If e.ID = myButtons.btnLastschrift Then
                             lFrm = New frmListen(lDRNr, mKB2.Nummer, frmListen.eListe.lstLastschrift)
                             lFrm.Go(New WSRtmNet.GoParams(Me.GoParams.ProgID, , , , Me.GoParams.Icon))
                             lErg = lFrm.OK
@@ -431,7 +431,7 @@ Partial Public Class frmKB2
                     End If 'lDRNr
                 End If
 
-            Case 3
+            Case myButtons.btnRegister
                 If mAkte IsNot Nothing Then
                     If mAkte.Register = Enums.eSperren.Undefined Then
                         ' Files without a register open the party page with the typed number,
@@ -444,12 +444,12 @@ Partial Public Class frmKB2
 
             ' lLaeuft is reset before closing, because this path reaches the end without an early
             ' exit. ToRTZ is already set for command 5, so no focus is restored afterwards.
-            Case 5                 ' Fehler
+            Case myButtons.btnRatenzahlung                 ' Fehler
                 lLaeuft = False
                 Schliessen()
                 WSStart.CallProgID(92410)
 
-            Case 4                          'Storno
+            Case myButtons.btnStorno                          'Storno
                 If Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
                     DisplayMessage(eDisplayMsg.eStorno)
                 Else
@@ -498,17 +498,17 @@ Partial Public Class frmKB2
                     End If
                 End If
 
-            Case 6                          'Postgebuehr
+            Case myButtons.btnKBZeigen                          'Postgebuehr
                 clsRtm.WSSetFocus(wsDRNr)
                 WSStart.CallProgID(92240)
                 lLaeuft = False
                 Exit Sub
-            Case 10                         'Rückbuchung
+            Case myButtons.btnSuchen                         'Rückbuchung
                 clsRtm.WSSetFocus(wsDRNr)
                 WSStart.CallProgID(92245)
                 lLaeuft = False
                 Exit Sub
-            Case 11                          'Überweisung
+            Case myButtons.btnAuslagenBuchen                          'Überweisung
                 AuslagenBuchen()
                 lLaeuft = False
                 Exit Sub
@@ -516,15 +516,15 @@ Partial Public Class frmKB2
 
         ' Lists are refreshed unless command 1 aborted or command 5 closed the form.
         If Not lAbbruch Then
-            If e.ID <> 5 Then
+            If e.ID <> myButtons.btnRatenzahlung Then
                 Buchungslisten()
             End If
         End If
 
         lLaeuft = False
         ' Commands 1 and 3 keep the focus where they left it.
-        If e.ID <> 1 Then
-            If e.ID <> 3 Then
+        If e.ID <> myButtons.btnSchliessen Then
+            If e.ID <> myButtons.btnRegister Then
                 If Not ToRTZ Then clsRtm.WSSetFocus(wsDRNr)
             End If
         End If

@@ -30,16 +30,16 @@ Partial Public Class frmKB2
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
         mVB6 = VB6App()
 
-        ChangeButton(0, "&Buchen", "Speichert diese Buchung (F10)")
-        ButtonEnabled(0) = False
-        AddCommand(2, "Erledigung", "Erledigungsvermerk zu dieser Akte")
-        AddCommand(3, "Dienstregister", "Dienstregister mit dieser Akte öffnen", , Not mVB6)
-        AddCommand(4, "Storno...", "Beliebige Buchung stornieren", , True)
-        AddCommand(5, "Ratenzahlung", "Startet die Ratenzahlung", , Not mVB6)
-        AddCommand(6, "Kassenbuch zeigen", "Zeigt die KB-II-Info-Datenbank",, True,, , 2)
-        AddCommand(8, "Lastschriften", "Lastschriften verbuchen")
-        AddCommand(10, "Suchen", "Suchen in der KB-II-Info-Datenbank", , True)
-        AddCommand(11, "Überweisung zu DR-Nr.", "Überweisung zu DR-NR.", , , , , 2)
+        ChangeButton(myButtons.btnBuchen, "&Buchen", "Speichert diese Buchung (F10)")
+        ButtonEnabled(myButtons.btnBuchen) = False
+        AddCommand(myButtons.btnErledigung, "Erledigung", "Erledigungsvermerk zu dieser Akte")
+        AddCommand(myButtons.btnRegister, "Dienstregister", "Dienstregister mit dieser Akte öffnen", , Not mVB6)
+        AddCommand(myButtons.btnStorno, "Storno...", "Beliebige Buchung stornieren", , True)
+        AddCommand(myButtons.btnRatenzahlung, "Ratenzahlung", "Startet die Ratenzahlung", , Not mVB6)
+        AddCommand(myButtons.btnKBZeigen, "Kassenbuch zeigen", "Zeigt die KB-II-Info-Datenbank",, True,, , 2)
+        AddCommand(myButtons.btnLastschrift, "Lastschriften", "Lastschriften verbuchen")
+        AddCommand(myButtons.btnSuchen, "Suchen", "Suchen in der KB-II-Info-Datenbank", , True)
+        AddCommand(myButtons.btnAuslagenBuchen, "Überweisung zu DR-Nr.", "Überweisung zu DR-NR.", , , , , 2)
 
 
         ' WSDR
@@ -502,12 +502,12 @@ Partial Public Class frmKB2
         ' add 3.1.24
         If FehlerKB2Druk OrElse FehlerNaechsteKBNr Then
             grpBuchung.WSEnabled(False)
-            ButtonEnabled(0) = False
-            ButtonEnabled(2) = False
-            ButtonEnabled(8) = False
-            ButtonEnabled(3) = False
-            ButtonEnabled(11) = False
-            CommandButton(11).BackColor = SystemColors.ButtonFace
+            ButtonEnabled(myButtons.btnBuchen) = False
+            ButtonEnabled(myButtons.btnErledigung) = False
+            ButtonEnabled(myButtons.btnLastschrift) = False
+            ButtonEnabled(myButtons.btnRegister) = False
+            ButtonEnabled(myButtons.btnAuslagenBuchen) = False
+            CommandButton(myButtons.btnAuslagenBuchen).BackColor = SystemColors.ButtonFace
 
             If FehlerKB2Druk Then
                 erg = "ACHTUNG!" & vbCr &

@@ -14,13 +14,13 @@ Partial Public Class frmKB2
 		Dim FL As Int32
 
 		If mAufteil Then
-			ButtonEnabled(8) = False
+			ButtonEnabled(myButtons.btnLastschrift) = False
 			Return
 		End If
 		If FehlerKB2Druk Then Return
 		If FehlerNaechsteKBNr Then Return
 		If mAufteil Then
-			ButtonEnabled(8) = False
+			ButtonEnabled(myButtons.btnLastschrift) = False
 			Return
 		End If
 		mNeueLastschriften = False
@@ -35,7 +35,7 @@ Partial Public Class frmKB2
 			mFeldLa = sp
 		End If
 
-		ButtonEnabled(8) = (FL > 0)
+		ButtonEnabled(myButtons.btnLastschrift) = (FL > 0)
 
 	End Sub
 	<System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining Or System.Runtime.CompilerServices.MethodImplOptions.NoOptimization)>
@@ -261,7 +261,7 @@ bye:
 		' Switches are read on every activation so changes made elsewhere take effect.
 		mAutoRechnen = Allgemein.Schalter.AuszuzahlenAutomatisch
 		mAutoAuslagen = Allgemein.Schalter.AuslagenAutomatisch
-		ButtonEnabled(4) = True
+		ButtonEnabled(myButtons.btnStorno) = True
 		If Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
 			Text = ADAKTIVCAPTION
 		Else
@@ -369,13 +369,13 @@ bye:
 		For Each contr In grpBetraege.Controls
 			If TypeOf contr Is Editfield Then
 				If Len(contr.Text) > 0 Then
-					ButtonEnabled(0) = True
-					ButtonEnabled(2) = True
-					ButtonEnabled(3) = True
+					ButtonEnabled(myButtons.btnBuchen) = True
+					ButtonEnabled(myButtons.btnErledigung) = True
+					ButtonEnabled(myButtons.btnRegister) = True
 					Exit For
 
 				Else
-					ButtonEnabled(0) = False
+					ButtonEnabled(myButtons.btnBuchen) = False
 				End If
 			End If
 		Next contr
