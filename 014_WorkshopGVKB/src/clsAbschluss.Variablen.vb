@@ -421,7 +421,7 @@ Partial Public Class clsAbschluss
                     ' In the annual closing the 13 keys are sums of the raw month values from
                     ' January to December, not of formatted strings as in the quarter case.
                     With Allgemein.KB2
-                        Monat = CType(1, eMonat)
+                        Monat = eMonat.Januar
                         Do
                             JahrEingezahlt += .Jahreswert(Monat, eJahreswert.Eingezahlt)
                             JahrGebuehren += .Jahreswert(Monat, eJahreswert.Gebuehren)

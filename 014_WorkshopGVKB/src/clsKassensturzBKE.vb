@@ -204,10 +204,10 @@ Public Class clsKassensturzBKE : Inherits WSClass
         Else
             ' The transfers switch is kept per user in the registry. It is written back when
             ' the close button is clicked.
-            mMitUeberweisungen = IntVal(RegLesen(CType(2, clsRtm.HKeys), REGKEY, "MitUeberweisungen")) <> 0
+            mMitUeberweisungen = IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "MitUeberweisungen")) <> 0
             ' This is the same state test that sets mIstHessen, so transfers are always off in
             ' the Hessen layout on start.
-            If Allgemein.Schalter.Bundesland = CType(6, eBundeslaender) Then mMitUeberweisungen = False
+            If Allgemein.Schalter.Bundesland = eBundeslaender.HESSEN Then mMitUeberweisungen = False
             mFirstStart = True
             InitForm()
         End If
@@ -219,7 +219,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
     ''' "Kassensturz HS" or "Kassensturz neu".
     ''' </summary>
     Private Sub InitForm()
-        mIstHessen = Allgemein.Schalter.Bundesland = CType(6, eBundeslaender)
+        mIstHessen = Allgemein.Schalter.Bundesland = eBundeslaender.HESSEN
         Dim sText As String
         Dim i As Integer, iLen As Integer
         Dim sFormName As String = "Kassensturz "
@@ -240,13 +240,13 @@ Public Class clsKassensturzBKE : Inherits WSClass
             With frmKassensturzNeu
                 .Owner = Me
                 .CloseButtonOnly = True
-                If Allgemein.Schalter.Bundesland = CType(6, eBundeslaender) Then .AddButton(eMyButtons.btnRestbetragHolen, "Rest holen", "Abzuliefernden Restbetrag aus dem letzten Abschluss holen")
+                If Allgemein.Schalter.Bundesland = eBundeslaender.HESSEN Then .AddButton(eMyButtons.btnRestbetragHolen, "Rest holen", "Abzuliefernden Restbetrag aus dem letzten Abschluss holen")
                 .AddButton(eMyButtons.btnRechnen, "&Rechnen", "Öffnet ein neues Fenster zur Berechnung von Beträgen und übernimmt den Betrag in das Feld ""Bargeld""")
                 .AddButton(eMyButtons.btnEinlesen, "Neu &Einlesen", "Alle gespeicherten Daten neu einlesen (manuell zu tätigende Eingaben bleiben unverändert)")
                 .AddButton(eMyButtons.btnKB1Zeigen, "&KB-I zeigen", "Zeigt alle Buchungen des KB-I, in denen noch ein Rest vorhanden ist")
                 .AddButton(eMyButtons.btnUeberweisungen, "&Überw.", "Zeigt die gespeicherten Überweisungen an")
-                .AddButton(eMyButtons.btnVorschau, StandardText(CType(101, StringIDs)), "Vorschau des Kassensturzes")
-                .AddButton(eMyButtons.btnDrucken, StandardText(CType(100, StringIDs)), "Drucken des Kassensturzes")
+                .AddButton(eMyButtons.btnVorschau, StandardText(StringIDs.Preview), "Vorschau des Kassensturzes")
+                .AddButton(eMyButtons.btnDrucken, StandardText(StringIDs.[Print]), "Drucken des Kassensturzes")
                 If Not mNullstellung AndAlso Not mIstHessen Then .AddButton(eMyButtons.btnGV13, "GV &13", "Drucken des Formulars GV 13")
                 If Not mIstHessen Then
                     .AddButton(eMyButtons.btnDR1Uebersicht, "DR-&I-Übersicht", "Zeigt die Übersicht des DR-I")
@@ -255,7 +255,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
                     ' Characters 65 to 67 build the registry names "Freie Eingabe A" to "C".
                     ' They map to fields 28 to 30 through i - 65 + 28.
                     For i = 65 To 67
-                        sText = RegLesen(CType(2, clsRtm.HKeys), REGKEY, "Freie Eingabe " & Chr(i))
+                        sText = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Freie Eingabe " & Chr(i))
                         If Len(sText) > 0 Then
                             With mIOFeld(i - 65 + 28)
                                 iLen = Len(OptText(.Caption))
@@ -295,7 +295,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
 
     Private Sub ShowRechnen()
         frmRechnen = New frmBetrag
-        frmRechnen.Go(New GoParams(MyBase.GoParams.ProgID, mArgs, CType(2, MDITypes), Nothing, CType(26, wsIcons.eIcons), Nothing))
+        frmRechnen.Go(New GoParams(MyBase.GoParams.ProgID, mArgs, MDITypes.Modal, Nothing, wsIcons.eIcons.TASCHENRECHNER, Nothing))
     End Sub
 
     ''' <summary>
@@ -409,7 +409,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
                     .Text(31) = "0"
                 End If
             End If
-            .SetStatus(sMsg, CType(-1, wsIcons.eIcons))
+            .SetStatus(sMsg, wsIcons.eIcons.NOICON)
         End With
     End Sub
 
@@ -432,7 +432,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
             End With
             WSStart.CallProgID(92500, args)
         Else
-            WSMsgBox("Es sind keine Überweisungen gespeichert.", "Überweisungen zeigen", CType(0, WSMsgBoxButtons), CType(106, TDStandardIcon), Nothing)
+            WSMsgBox("Es sind keine Überweisungen gespeichert.", "Überweisungen zeigen", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
             frmKassensturzNeu.SetFocusField(0)
         End If
     End Sub
@@ -461,8 +461,8 @@ Public Class clsKassensturzBKE : Inherits WSClass
     ''' </summary>
     Public Overrides Sub Drucken(OwnerObject As IWin32Window, Preview As Boolean, NoGUI As Boolean)
         If mKassensturz IsNot Nothing Then
-            mDevName = RegLesen(CType(2, clsRtm.HKeys), REGKEY, "Drucker")
-            mSchacht = IntVal(RegLesen(CType(2, clsRtm.HKeys), REGKEY, "Schacht"))
+            mDevName = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
+            mSchacht = IntVal(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
             If Len(mDevName) = 0 Then mDevName = GetDefaultPrinter(mSchacht)
             mDrucker = New Druck(OwnerObject, "Kassensturz " & DateSort(Allgemein.GVDatum), 1, Preview, mDevName, mSchacht)
             Dim sText As String
@@ -477,7 +477,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
                     mSchacht = .DruckerschachtNummer
                     .JobName = "Kassensturz " & DateSort(Allgemein.GVDatum)
                     .DocPath = MakePath(New String() {WSStart.App_DataDir, "Dok", Right(Allgemein.GVDatum, 2), "Kassenbücher"})
-                    .Copytype = CType(2, Druck.eCopyTypes)
+                    .Copytype = Druck.eCopyTypes.CopyToPDF
                     y = 20
                     ' The title names the KB-II number one below the current Nummer.
                     .mm(y, 105, "Kassensturz vom " & Allgemein.GVDatum & " bis KB-II-Nr. " & CStr(Allgemein.KB2.Nummer - 1), 14, CType(257, Druck.eWSDruckKonstantenVB6), 0)
@@ -620,8 +620,8 @@ Public Class clsKassensturzBKE : Inherits WSClass
                     ' too.
                     Allgemein.CopyRightDruck(mDrucker, False, 0, Nothing, False, 13)
                     .Print(Preview, -1)
-                    RegSchreiben(CType(2, clsRtm.HKeys), REGKEY, "Drucker", mDevName)
-                    RegSchreiben(CType(2, clsRtm.HKeys), REGKEY, "Schacht", mSchacht)
+                    RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+                    RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
                 End If
             End With
         End If
@@ -710,17 +710,17 @@ Public Class clsKassensturzBKE : Inherits WSClass
         For i = 65 To 67
             items.Add(New SelectboxItem(RTrim(mIOFeld(i - 65 + 28).Caption)))
         Next
-        i = SelectBox(items, "Feldnamen ändern", 1, Nothing, -1, CType(-2, eStartPosition), 0, False, CType(0, eSelectboxStyle))
+        i = SelectBox(items, "Feldnamen ändern", 1, Nothing, -1, eStartPosition.Erster, 0, False, eSelectboxStyle.Liste)
         ' SelectBox returns a 1-based position; 0 or less means cancelled. Position 1 maps to
         ' field 28 and to "A" through i + 64.
         If i > 0 Then
-            sName = WSInputBox(CType(0, eEditfieldTypen), "Feldnamen ändern", "Geben Sie einen neuen Feldnamen ein (max. 40 Zeichen)", RTrim(mIOFeld(i - 1 + 28).Caption), True, -0.125, 40, Nothing, 0, 0)
+            sName = WSInputBox(eEditfieldTypen.typALLES, "Feldnamen ändern", "Geben Sie einen neuen Feldnamen ein (max. 40 Zeichen)", RTrim(mIOFeld(i - 1 + 28).Caption), True, -0.125, 40, Nothing, 0, 0)
             If Len(sName) > 0 Then
                 ' The form keeps its old caption. InitForm reads the new one only when the
                 ' window is opened again.
-                RegSchreiben(CType(2, clsRtm.HKeys), REGKEY, "Freie Eingabe " & Chr(i + 64), sName)
+                RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Freie Eingabe " & Chr(i + 64), sName)
                 mIOFeld(i - 1 + 28).Caption = sName
-                WSMsgBox("Sie müssen den Kassensturz jetzt einmal schließen und wieder neu öffnen, um die Änderung wirksam werden zu lassen.", "Feldnamen ändern", CType(0, WSMsgBoxButtons), CType(106, TDStandardIcon), Nothing)
+                WSMsgBox("Sie müssen den Kassensturz jetzt einmal schließen und wieder neu öffnen, um die Änderung wirksam werden zu lassen.", "Feldnamen ändern", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
             End If
         End If
     End Sub
@@ -730,7 +730,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
     ''' </summary>
     Private Sub PrintGV13()
         If mNullstellung Then
-            WSMsgBox("Für den Kassensturz mit Nullstellung kann zur Zeit noch kein Formular GV 13 gedruckt werden.", "Formular GV 13 drucken", CType(0, WSMsgBoxButtons), CType(106, TDStandardIcon), Nothing)
+            WSMsgBox("Für den Kassensturz mit Nullstellung kann zur Zeit noch kein Formular GV 13 gedruckt werden.", "Formular GV 13 drucken", WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
         Else
             Dim args As Dictionary(Of String, Object)
             Dim dBetrag As Double
@@ -748,13 +748,13 @@ Public Class clsKassensturzBKE : Inherits WSClass
                     .NichtAbgebuchteUeberweisungen = WSVal(frmKassensturzNeu.Text(17))
                     .SonstigeEingegangeneBetraege = WSVal(frmKassensturzNeu.Text(15))
                     ' The range starts one after the KB-II year value stored for that month.
-                    .VonKBNr = IntVal(Allgemein.KB2.Jahreswert(eMon, CType(1, Enums.eJahreswert)) + 1)
+                    .VonKBNr = IntVal(Allgemein.KB2.Jahreswert(eMon, Enums.eJahreswert.KBNummer) + 1)
                     .SummeSpalte4 = Allgemein.KB2.Summen.Eingezahlt + Allgemein.KB2.DruckBuchungen.Summe(4)
                     .AnzahlUeberweisungen = Allgemein.Ueberweisungen.Count
                 End With
                 .Add("DATEN", mKassensturz)
                 With Allgemein.KB2
-                    args.Add("VONKBNR", .Jahreswert(eMon, CType(1, Enums.eJahreswert)) + 1)
+                    args.Add("VONKBNR", .Jahreswert(eMon, Enums.eJahreswert.KBNummer) + 1)
                     args.Add("BISKBNR", .Nummer - 1)
                     args.Add("SPALTE4", WSStr(.Summen.Eingezahlt + .DruckBuchungen.Summe(4), 2, False, False))
                 End With
@@ -816,7 +816,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
             Dim dBetrag As Double
             ' The input is limited to between 0.01 and the open amount, and defaults to the
             ' full open amount.
-            Dim sEingabe As String = WSInputBox(CType(5, eEditfieldTypen), "Entnahme " & CurrName, "Geben Sie hier den zu entnehmenden Betrag ein (maximal " & FormatCurrency(mNochZuEntnehmen) & ").", WSStr(mNochZuEntnehmen, 2, False, False), True, 0.01, mNochZuEntnehmen, Nothing, 2, 0)
+            Dim sEingabe As String = WSInputBox(eEditfieldTypen.typWERT, "Entnahme " & CurrName, "Geben Sie hier den zu entnehmenden Betrag ein (maximal " & FormatCurrency(mNochZuEntnehmen) & ").", WSStr(mNochZuEntnehmen, 2, False, False), True, 0.01, mNochZuEntnehmen, Nothing, 2, 0)
             dBetrag = WSVal(sEingabe)
             If dBetrag > 0 AndAlso dBetrag <= mNochZuEntnehmen Then
                 ' The new KB2 total is the displayed withdrawn amount plus this withdrawal.
@@ -826,13 +826,13 @@ Public Class clsKassensturzBKE : Inherits WSClass
             ElseIf dBetrag > mNochZuEntnehmen Then
                 ' On retry, the method calls itself and starts again with a fresh Calculate.
                 ' Zero or a cancelled input changes nothing.
-                If WSMsgBox("Sie können nur maximal " & WSStr(mNochZuEntnehmen, 2, False, False) & " " & CurrName & " entnehmen." & vbCrLf & "Noch ein Versuch?", "Entnahme", CType(4, WSMsgBoxButtons), CType(100, TDStandardIcon), Nothing) = CType(2, TaskDialogResult) Then
+                If WSMsgBox("Sie können nur maximal " & WSStr(mNochZuEntnehmen, 2, False, False) & " " & CurrName & " entnehmen." & vbCrLf & "Noch ein Versuch?", "Entnahme", WSMsgBoxButtons.YesNo, TDStandardIcon.Question, Nothing) = TaskDialogResult.Yes Then
                     dBetrag = 0
                     Entnehmen()
                 End If
             End If
         Else
-            WSMsgBox("Es ist kein Betrag zum Entnehmen verfügbar.", FRMCAPTION, CType(0, WSMsgBoxButtons), CType(106, TDStandardIcon), Nothing)
+            WSMsgBox("Es ist kein Betrag zum Entnehmen verfügbar.", FRMCAPTION, WSMsgBoxButtons.OKOnly, TDStandardIcon.Information, Nothing)
         End If
     End Sub
 
@@ -880,7 +880,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
             Case eMyButtons.btnEntnahme
                 Entnehmen()
             Case eMyButtons.btnSchliessen
-                RegSchreiben(CType(2, clsRtm.HKeys), REGKEY, "MitUeberweisungen", mMitUeberweisungen)
+                RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "MitUeberweisungen", mMitUeberweisungen)
         End Select
     End Sub
 

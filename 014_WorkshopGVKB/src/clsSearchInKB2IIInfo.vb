@@ -266,7 +266,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
         MyBase.Go(GoParams)
         If GoParams.Args IsNot Nothing Then ExtractArgs(GoParams.Args)
         If Not InitAssi() Then
-            WSMsgBox("Es konnten keine KB-II-Infodatenbanken in """ & MakePath(App_DataDir) & """ gefunden werden.", FRMCAPTION, , CType(106, Declarations.TDStandardIcon))
+            WSMsgBox("Es konnten keine KB-II-Infodatenbanken in """ & MakePath(App_DataDir) & """ gefunden werden.", FRMCAPTION, , Declarations.TDStandardIcon.Information)
         End If
         Return Windows.Forms.DialogResult.OK
     End Function
@@ -510,7 +510,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
         If mCounter > 0 Then
             PrepareGrid()
         Else
-            WSMsgBox("Keine Treffer gefunden.", "Hinweis", , CType(106, Declarations.TDStandardIcon))
+            WSMsgBox("Keine Treffer gefunden.", "Hinweis", , Declarations.TDStandardIcon.Information)
             ' With no hits the wizard is opened again for a new search.
             InitAssi()
 
@@ -557,7 +557,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
             End If
         Else
             WSStart.ChangeMouse(False)
-            WSMsgBox("Es wurden keine Ergebnisse zum Suchbegriff """ & mSuchBegriff & """ gefunden.", FRMCAPTION, , CType(106, Declarations.TDStandardIcon))
+            WSMsgBox("Es wurden keine Ergebnisse zum Suchbegriff """ & mSuchBegriff & """ gefunden.", FRMCAPTION, , Declarations.TDStandardIcon.Information)
             mIsReady = False
         End If
         WSStart.ChangeMouse(False)

@@ -39,14 +39,14 @@ Public Class clsShowKBIIBuchung
                   If Left(DRNr, 1) = "I" Then
                      DRNr = Mid(DRNr, 2)
                      If Left(DRNr, 1) = "-" Then DRNr = Mid(DRNr, 2)
-                     ret = Allgemein.Register.Akte(CType(1, eSperren),
+                     ret = Allgemein.Register.Akte(eSperren.DR1,
                                                     DRNr,
                                                     False,
                                                     AktenFehler.keinFehler,
                                                     False
                                                     )
                   ElseIf Left(DRNr, 1) <> "S" Then
-                     ret = Allgemein.Register.Akte(CType(2, eSperren),
+                     ret = Allgemein.Register.Akte(eSperren.DR2,
                                                    DRNr,
                                                    False,
                                                    AktenFehler.keinFehler,

@@ -137,7 +137,7 @@ Public Class clsVorablieferung
                   "um eine Vorablieferung durchführen zu können.",
                   MYNAME,
                   WSMsgBoxButtons.OKOnly,
-                  CType(106, TDStandardIcon),
+                  TDStandardIcon.Information,
                   Nothing)
       End If
 
@@ -367,7 +367,7 @@ Public Class clsVorablieferung
 
       With Assi
          .Symbol = GoParams.Icon
-         .Icon = wsIcons.GetIcon(GoParams.Icon, CType(16, wsIcons.eIconSizes))
+         .Icon = wsIcons.GetIcon(GoParams.Icon, wsIcons.eIconSizes.X16)
       End With
 
    End Sub

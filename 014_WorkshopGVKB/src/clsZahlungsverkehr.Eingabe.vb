@@ -143,8 +143,8 @@ Partial Public Class clsZahlungsverkehr
             Dim y, x As Double
             Dim Datensatz() As String
             Dim i As Integer
-            Dim Drucker As String = clsRtm.RegLesen(CType(2, clsRtm.HKeys), REGKEY, "DruckerSumme")
-            Dim Schacht As Integer = clsRtm.IntVal(clsRtm.RegLesen(CType(2, clsRtm.HKeys), REGKEY, "SchachtSumme"))
+            Dim Drucker As String = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DruckerSumme")
+            Dim Schacht As Integer = clsRtm.IntVal(clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SchachtSumme"))
             ' If the stored printer no longer exists, the default printer is used with the stored
             ' tray.
             If Not Allgemein.ExistPrinter(Drucker) Then Drucker = clsRtm.GetDefaultPrinter(Schacht)
@@ -176,8 +176,8 @@ Partial Public Class clsZahlungsverkehr
                 .mm(y, x, clsCommon.Copyright, 6, CType(0, Druck.eWSDruckKonstantenVB6))
                 .Print(-1)
                 ' Printer and tray are saved after printing, so the next run uses the same choice.
-                clsRtm.RegSchreiben(CType(2, clsRtm.HKeys), REGKEY, "DruckerSumme", Drucker)
-                clsRtm.RegSchreiben(CType(2, clsRtm.HKeys), REGKEY, "SchachtSumme", Schacht)
+                clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DruckerSumme", Drucker)
+                clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SchachtSumme", Schacht)
             End With
             mDrucker = Nothing
         End If
@@ -202,9 +202,9 @@ Partial Public Class clsZahlungsverkehr
     End Sub
 
     Private Sub CleanUp()
-        mWelchesRegister = CType(2, eSperren)
-        mDRNr = clsRtm.RegLesen(CType(2, clsRtm.HKeys), REGKEY, "DRNr")
-        mJahr = clsRtm.RegLesen(CType(2, clsRtm.HKeys), REGKEY, "Jahr")
+        mWelchesRegister = eSperren.DR2
+        mDRNr = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "DRNr")
+        mJahr = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Jahr")
         ' An empty year or one later than the year of the current date falls back to the current
         ' year.
         If Len(mJahr) = 0 OrElse Val(mJahr) > Val(Right(Allgemein.GVDatum, 4)) Then mJahr = Right(Allgemein.GVDatum, 4)
@@ -349,7 +349,7 @@ Partial Public Class clsZahlungsverkehr
                     For i = 1 To Anzahl
                         Eintrag = .Item(i, 1)
                         If clsRtm.IntVal(Eintrag) > 0 Then
-                            Akte = Allgemein.Register.Akte(CType(2, eSperren), Eintrag, False, CType(0, AktenFehler), True)
+                            Akte = Allgemein.Register.Akte(eSperren.DR2, Eintrag, False, AktenFehler.keinFehler, True)
                             If Akte IsNot Nothing Then
                                 Eintrag = .Item(i, 2)
                                 If Len(.Item(i, 3)) > 0 Then Eintrag = Eintrag & " " & .Item(i, 3)
@@ -389,7 +389,7 @@ Partial Public Class clsZahlungsverkehr
                 Warnen = Page > 1
         End Select
         If Warnen Then
-            clsRtm.WSMsgBox(Meldung & " NICHT gültig sind und keinesfalls verwendet werden dürfen.", "Hinweis", CType(0, Declarations.WSMsgBoxButtons), CType(106, Declarations.TDStandardIcon), Nothing)
+            clsRtm.WSMsgBox(Meldung & " NICHT gültig sind und keinesfalls verwendet werden dürfen.", "Hinweis", Declarations.WSMsgBoxButtons.OKOnly, Declarations.TDStandardIcon.Information, Nothing)
             If clsRtm.IsBound(mJobs) Then
                 ' A failing deletion must not stop the remaining temporary job files from being
                 ' removed.
@@ -472,7 +472,7 @@ Partial Public Class clsZahlungsverkehr
                     ' Cancelling or saving an existing record closes the dialog; saving a new
                     ' record only clears the fields for the next entry.
                     If e.ID = 1 OrElse Not mNeu Then
-                        mRegister = CType(0, eSperren)
+                        mRegister = eSperren.Undefined
                         DatenAusAkteGelesen = False
                         mNeu = False
                         mEditActive = False
@@ -485,7 +485,7 @@ Partial Public Class clsZahlungsverkehr
                 Case 2
                     Dim AktenNr As String
                     Dim Reg As eSperren
-                    Reg = CType(0, eSperren)
+                    Reg = eSperren.Undefined
                     With frmEingabe
                         ' Transfers and open items always belong to register 2 with the case
                         ' number in field 1; the other lists take the register from field 1 and
@@ -495,14 +495,14 @@ Partial Public Class clsZahlungsverkehr
                             Reg = CType(clsRtm.IntVal(.Text(1)), eSperren)
                         Else
                             AktenNr = .Text(1)
-                            Reg = CType(2, eSperren)
+                            Reg = eSperren.DR2
                         End If
                     End With
                     If Reg > 0 AndAlso Len(AktenNr) > 0 Then
                         Akte = New DRAkte
                         With Akte
                             .Lesen(Reg, AktenNr, True, False)
-                            If .Fehler = CType(0, AktenFehler) Then
+                            If .Fehler = AktenFehler.keinFehler Then
                                 Allgemein.Erledigung(Akte, 0, Nothing)
                             End If
                         End With
@@ -569,7 +569,7 @@ Partial Public Class clsZahlungsverkehr
                     If Not e.Shift Then
                         Select Case mListenTyp
                             Case eZahlVerkTyp.zUeberweisung, eZahlVerkTyp.zOffenePosten
-                                mRegister = CType(2, eSperren)
+                                mRegister = eSperren.DR2
                             Case Else
                                 mRegister = CType(clsRtm.IntVal(.Text(1)), eSperren)
                         End Select
