@@ -294,7 +294,7 @@ Public Class AbrechnungsMonat
 
     Public ReadOnly Property LfdNr() As Integer
         Get
-            Return CInt(mLfdNr)
+            Return mLfdNr
         End Get
     End Property
 

@@ -163,7 +163,7 @@ Partial Public Class clsZahlungsverkehr
             ' mSummen(1).
             If mListenTyp = eZahlVerkTyp.zUeberweisung Then
               .mm(Zeile, 55, CStr(Me.BelegTabelle.Count), Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
-              .mm(Zeile + SchriftSmall, 55, clsRtm.WSStr(CDbl(Me.SumBetrag), 2, False, False), Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
+              .mm(Zeile + SchriftSmall, 55, clsRtm.WSStr(Me.SumBetrag, 2, False, False), Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
             ElseIf mListenTyp = eZahlVerkTyp.zLastSchrift Then
               .mm(Zeile, 55, CStr(Allgemein.Lastschriften.Count), Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)
               .mm(Zeile + SchriftSmall, 55, clsRtm.WSStr(mSummen(1), 2, False, False), Fontgröße, Druck.eWSDruckKonstantenVB6.wsNormal)

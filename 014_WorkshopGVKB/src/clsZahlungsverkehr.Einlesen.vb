@@ -578,7 +578,7 @@ Partial Public Class clsZahlungsverkehr
                     Daten = .GibDatensatz(.Row())
                     ' The first edited row is remembered. Later calls keep that value until
                     ' mActiveRow is reset to 0.
-                    If mActiveRow = 0 Then mActiveRow = CInt(.Row())
+                    If mActiveRow = 0 Then mActiveRow = .Row()
                 End With
             Else
                 Daten = frmZahlVerk.GibDatensatz(frmZahlVerk.Row())

@@ -293,7 +293,7 @@ Partial Public Class clsZahlungsverkehr
                             ' If the file cannot be read, the name column stays empty, but the
                             ' row is still printed and counted.
                             If .Fehler = 0 Then
-                                KString = CStr(.KostenSchuldner.Name1 & " ./. " & .Schuldner(1).Name1)
+                                KString = .KostenSchuldner.Name1 & " ./. " & .Schuldner(1).Name1
                             End If
                         End With
                         .mm(RunningZeile, RandLinks, Satz(0), 8, 0)

@@ -828,7 +828,7 @@ Public Class frmListen
 
         ' The page number is aligned to LinieWaagerechtRechts, so the tilde line must have been
         ' parsed before this.
-        drucker?.mm(35, LinieWaagerechtRechts, CInt(mAktuelleSeite) & " von " & CInt(maKt), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+        drucker?.mm(35, LinieWaagerechtRechts, mAktuelleSeite & " von " & maKt, 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
         If clsRtm.IsBound(mSpaltenPos) Then
             'Die untere Druckgrenze steht in der letzten Stelle der Spalten-Positionen

@@ -575,7 +575,7 @@ Partial Public Class frmQuotelung
                         End If
                     Next
 
-                    ErloesGesamt = (CDbl(mErloes) - CDbl(restErloes))
+                    ErloesGesamt = (mErloes - restErloes)
                     For I = 0 To count
                         If Not mUserErloesChanged(I) Then
                             With .Item(I)
@@ -631,7 +631,7 @@ Partial Public Class frmQuotelung
                 For I = 0 To count
                     ErloesGesamt += WSVal(.Items(I).SubItems(5).Text)
                 Next I
-                SaldoGesamt = CDbl(mErloes) - CDbl(ErloesGesamt)
+                SaldoGesamt = mErloes - ErloesGesamt
                 SaldoGesamt = Runden(Curr_Digits, SaldoGesamt)
                 If SaldoGesamt <> 0 Then
                     I = FindFirstUnchangedRow()
@@ -911,7 +911,7 @@ Partial Public Class frmQuotelung
                 Else
                     ' Only the final totals show the unassigned rest, which is the proceeds minus
                     ' the printed shares.
-                    Rest = CDbl(mErloes) - CDbl(SumErloes)
+                    Rest = mErloes - SumErloes
                     Rest = Runden(Curr_Digits, Rest)
                     TxtUebertrag = "Summen: "
                 End If
