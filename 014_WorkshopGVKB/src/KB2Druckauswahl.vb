@@ -58,7 +58,7 @@ Public Class KB2Druckauswahl : Inherits WSRtmNet.WSClass
   End Sub
 
   Public Overrides Function Go(ByVal GoParams As GoParams) As DialogResult
-    Dim BUI As Integer
+    Dim AnzahlBuchungen As Integer
     Dim intNulldarstellung As Integer
 
     MyBase.Go(GoParams)
@@ -69,7 +69,7 @@ Public Class KB2Druckauswahl : Inherits WSRtmNet.WSClass
 
       'Anzahl der Buchungen ermitteln
       Using KB2 As New clsKB2
-        BUI = KB2.DruckBuchungen.Count()
+        AnzahlBuchungen = KB2.DruckBuchungen.Count()
       End Using
 
       mDruckername = RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
@@ -87,8 +87,8 @@ Public Class KB2Druckauswahl : Inherits WSRtmNet.WSClass
       mDuplex = BoolOption(REGKEY, "Duplex")
       ' The page count assumes 26 bookings per page, e.g. 60 bookings give 2 full pages and 8
       ' lines.
-      mSeiten = BUI \ 26
-      mZeilen = BUI Mod 26
+      mSeiten = AnzahlBuchungen \ 26
+      mZeilen = AnzahlBuchungen Mod 26
 
       ' The triple-print checkbox only exists in the IDE, so outside it this stays False.
       mDreifachdruck = WSStart.IstIde 'bei Ausdruck Gekürzte Fassung

@@ -203,18 +203,18 @@ Partial Public Class frmKB2
 	End Sub
 
 	Private d As Boolean
-	Private g As Boolean
+	Private mStornoLKLaeuft As Boolean
 	''' <summary>
-	''' g blocks re-entry while the selection box is open; it is reset at bye on every path.
+	''' mStornoLKLaeuft blocks re-entry while the selection box is open; it is reset at bye on every path.
 	''' </summary>
 	Private Sub cmdStornoLK_Click(sender As Object, e As EventArgs) Handles cmdStornoLK.Click
-		If g Then Exit Sub
-		g = True
+		If mStornoLKLaeuft Then Exit Sub
+		mStornoLKLaeuft = True
 		Dim I As Int32
 		Dim Wo As String
 		Dim wsBuch As KB2Buchung
 		Dim Betrag As Double
-		Dim irg As Int32
+		Dim Auswahl As Int32
 		Dim Jahr As Int32
 
 		If mBuchungen Is Nothing Then GoTo bye
@@ -229,16 +229,16 @@ Partial Public Class frmKB2
 
 			Next I
 
-			' SelectBox numbers the choices from 1, so irg - 1 indexes mBuchungen, and 0 or less
+			' SelectBox numbers the choices from 1, so Auswahl - 1 indexes mBuchungen, and 0 or less
 			' means nothing was chosen.
-			irg = clsRtm.SelectBox(clsRtm.SelectboxConvertTextToItemHelper(Wo),
+			Auswahl = clsRtm.SelectBox(clsRtm.SelectboxConvertTextToItemHelper(Wo),
 			  False, -1, eStartPosition.Letzter, 0, False, eSelectboxStyle.Liste)
 		Else
-			irg = 1
+			Auswahl = 1
 		End If
 
-		If irg <= 0 Then GoTo bye
-		wsBuch = mBuchungen(irg - 1)
+		If Auswahl <= 0 Then GoTo bye
+		wsBuch = mBuchungen(Auswahl - 1)
 
 		If wsBuch Is Nothing Then GoTo bye
 		' The PKH outlay goes in with its sign flipped so the new booking reverses the chosen one.
@@ -254,7 +254,7 @@ Partial Public Class frmKB2
 
 bye:
 		clsRtm.WSSetFocus(LastControl)
-		g = False
+		mStornoLKLaeuft = False
 	End Sub
 	Private Sub frmKB2_Activated(sender As Object, e As EventArgs) Handles Me.Activated
 		clsRtm.WSSetFocus(ActiveControl)

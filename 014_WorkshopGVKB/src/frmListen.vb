@@ -814,21 +814,21 @@ Public Class frmListen
             Next
         End If
 
-        Dim maKt As Integer
+        Dim AnzahlSeiten As Integer
         ' The page count is the ceiling of all list rows / MAXBUCHUNGEN. Example: 50 rows give 50 \
         ' 24 = 2 with remainder 2, so 3 pages. Zero rows still give 1 page.
         If lstView.Items.Count > MAXBUCHUNGEN Then
-            maKt = lstView.Items.Count \ MAXBUCHUNGEN
-            If lstView.Items.Count Mod MAXBUCHUNGEN <> 0 Then maKt += 1
+            AnzahlSeiten = lstView.Items.Count \ MAXBUCHUNGEN
+            If lstView.Items.Count Mod MAXBUCHUNGEN <> 0 Then AnzahlSeiten += 1
         Else
-            maKt = 1
+            AnzahlSeiten = 1
         End If
 
         mAktuelleSeite += 1
 
         ' The page number is aligned to LinieWaagerechtRechts, so the tilde line must have been
         ' parsed before this.
-        drucker?.mm(35, LinieWaagerechtRechts, mAktuelleSeite & " von " & maKt, 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+        drucker?.mm(35, LinieWaagerechtRechts, mAktuelleSeite & " von " & AnzahlSeiten, 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
         If clsRtm.IsBound(mSpaltenPos) Then
             'Die untere Druckgrenze steht in der letzten Stelle der Spalten-Positionen
