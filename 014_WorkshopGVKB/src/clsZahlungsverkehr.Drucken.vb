@@ -345,7 +345,7 @@ Partial Public Class clsZahlungsverkehr
             .Add(CStr(Me.SumBLZ), "SUMMEBLZ")
             .Add(CStr(Me.SumKonto), "SUMMEKONTO")
             ' The DTAZV value is "2" for procedure 3 and "0" for all others.
-            If CInt(mListenTyp) = 0 OrElse mListenTyp = eZahlVerkTyp.zLastSchrift Then
+            If mListenTyp = eZahlVerkTyp.zUeberweisung OrElse mListenTyp = eZahlVerkTyp.zLastSchrift Then
               Select Case mDTAVerfahren
                 Case 3 : .Add("2", "DTAZV")
                 Case Else : .Add("0", "DTAZV")

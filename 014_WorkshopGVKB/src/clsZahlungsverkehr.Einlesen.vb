@@ -44,7 +44,7 @@ Partial Public Class clsZahlungsverkehr
         End If
         mSortOrder = SortOrder.Ascending
         mDirty = False
-        mRegister = 0
+        mRegister = eSperren.Undefined
         mActiveRow = 0
         mSecureFileName = Nothing
         DatenAusAkteGelesen = False
@@ -391,7 +391,7 @@ Partial Public Class clsZahlungsverkehr
                 Next
                 ' For every type except 0 and open items, field 1 holds the register. It is
                 ' refilled after clearing, and the cursor starts at field 2.
-                If mListenTyp = 0 OrElse mListenTyp = eZahlVerkTyp.zOffenePosten Then
+                If mListenTyp = eZahlVerkTyp.zUeberweisung OrElse mListenTyp = eZahlVerkTyp.zOffenePosten Then
                     .SetFocusField(1)
                 Else
                     .Text(1) = CStr(mRegister)
@@ -427,7 +427,7 @@ Partial Public Class clsZahlungsverkehr
         Dim Altregister As eSperren
         Dim lblInfo As Label = Nothing
 
-        If mListenTyp = 0 OrElse mListenTyp = eZahlVerkTyp.zLastSchrift Then
+        If mListenTyp = eZahlVerkTyp.zUeberweisung OrElse mListenTyp = eZahlVerkTyp.zLastSchrift Then
             ' im Falle von Lastschriften auch prüfen, wenn diese im Falle einer Lastschriftenliste
             ' auch Rubrum 7 sein können
             If frmZahlVerk IsNot Nothing Then
@@ -551,7 +551,7 @@ Partial Public Class clsZahlungsverkehr
         Dim Daten() As String = Nothing
         Dim I, Z As Integer
 
-        If (mListenTyp = 0 AndAlso Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV) AndAlso Erfassen Then
+        If (mListenTyp = eZahlVerkTyp.zUeberweisung AndAlso Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV) AndAlso Erfassen Then
             Beep()
         ElseIf ((frmZahlVerk.Row() < 0 OrElse frmZahlVerk.Row() > frmZahlVerk.AnzahlEintraege) AndAlso Not Erfassen) Then
             Beep()
@@ -608,7 +608,7 @@ Partial Public Class clsZahlungsverkehr
                 If IsBound(Daten) Then
                     ' For the register-based lists, field 0 holds the register and field 1 the DR
                     ' number. For open items and type 0, field 0 holds the DR number.
-                    If mListenTyp <> eZahlVerkTyp.zOffenePosten AndAlso mListenTyp <> 0 Then
+                    If mListenTyp <> eZahlVerkTyp.zOffenePosten AndAlso mListenTyp <> eZahlVerkTyp.zUeberweisung Then
                         If Akte IsNot Nothing Then
                             Daten(0) = CStr(Akte.Register)
                             Daten(1) = Akte.DRNr
@@ -665,7 +665,7 @@ Partial Public Class clsZahlungsverkehr
                             End If
                         End With
                     End If
-                    If mListenTyp <> 0 AndAlso mListenTyp <> eZahlVerkTyp.zOffenePosten Then
+                    If mListenTyp <> eZahlVerkTyp.zUeberweisung AndAlso mListenTyp <> eZahlVerkTyp.zOffenePosten Then
                         With frmEingabe
                             Select Case mListenTyp
                                 Case eZahlVerkTyp.zLastSchrift

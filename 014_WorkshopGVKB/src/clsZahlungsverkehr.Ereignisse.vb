@@ -144,7 +144,7 @@ Partial Public Class clsZahlungsverkehr
                 End If
 
                 '' zuletzt aktueller Register holen
-                mRegister = 0
+                mRegister = eSperren.Undefined
                 If mListenTyp = eZahlVerkTyp.zUeberweisung OrElse mListenTyp = eZahlVerkTyp.zOffenePosten Then
                     mRegister = GVDaten.Enums.eSperren.DR2
                 Else

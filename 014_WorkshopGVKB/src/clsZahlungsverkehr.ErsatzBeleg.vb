@@ -254,7 +254,7 @@ Partial Public Class clsZahlungsverkehr
         Nachricht = ""
         DR = ""
         ' For list type 0 with this Aussendienst value, deletion is refused with a beep.
-        If mListenTyp = 0 Then
+        If mListenTyp = eZahlVerkTyp.zUeberweisung Then
             If Aussendienst.Lormeza = Aussendienst.eAD.adAKTIV Then
                 Beep()
                 Exit Sub
@@ -269,7 +269,7 @@ Partial Public Class clsZahlungsverkehr
                     Satz = 1
                     ' The DR number sits in grid column 1 for open items and list type 0,
                     ' otherwise in column 2.
-                    If mListenTyp <> eZahlVerkTyp.zOffenePosten AndAlso mListenTyp <> 0 Then
+                    If mListenTyp <> eZahlVerkTyp.zOffenePosten AndAlso mListenTyp <> eZahlVerkTyp.zUeberweisung Then
                         Satz = 2
                     End If
                     DR = Allgemein.MachDRNr6st(.CellText(.Row(), Satz), True)

@@ -520,7 +520,7 @@ Partial Public Class clsZahlungsverkehr
         With frmZahlVerk
             ' The DR number is in column 1 for an unset list type and for the open-items list,
             ' and in column 2 for the others.
-            If Me.mListenTyp = 0 OrElse mListenTyp = eZahlVerkTyp.zOffenePosten Then
+            If Me.mListenTyp = eZahlVerkTyp.zUeberweisung OrElse mListenTyp = eZahlVerkTyp.zOffenePosten Then
                 AktenZeichen = MachDRNr6st(.CellText(.Row(Nothing), 1), False)
             Else
                 AktenZeichen = MachDRNr6st(.CellText(.Row(Nothing), 2), False)
