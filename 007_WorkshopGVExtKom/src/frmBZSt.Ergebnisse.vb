@@ -571,7 +571,7 @@ Partial Public Class frmBZSt
         Dim ActBZStFile As String
 
         ActBZStFile = "DRII-" & SchoenDR(DRNr)
-        'GIFS-240 Kann es zum Problem werden, wenn einmal mehr als eine Datei im BZSt zur Abholung bereitstehen und den gleichen Dateinamen haben?
+        'Kann es zum Problem werden, wenn einmal mehr als eine Datei im BZSt zur Abholung bereitstehen und den gleichen Dateinamen haben?
         ActBZStFile = PathCleanup(ActBZStFile) & " BZSt Ergebnis " & SchuldnerNr & ".pdf"
         Return ActBZStFile
     End Function
