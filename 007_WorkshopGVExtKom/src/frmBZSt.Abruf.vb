@@ -36,7 +36,7 @@ Partial Public Class frmBZSt
                     BrowserEnabled = False
                     Hinweis = "Posteingang wird geöffnet"
 
-                    Suchen = WSSetting(SECTION, "TabellenSpalte", "Ordnungskriterium@" & 4)
+                    Suchen = WSSetting(SECTION, "TabellenSpalte", "Ordnungskriterium@" & eFindObject.eFOText)
 
                     If TestIntern Then
                         ' In test mode the inbox is loaded from a saved page numbered by
@@ -80,7 +80,7 @@ Partial Public Class frmBZSt
                                         Hinweis = "Ergebnis(se) speichern..."
                                     End If
                                 End If
-                                ClickandWaitForComplete(obj, WSSetting("BZSt", "PopUpHerunterladen", "Postfachnachrichten herunterladen@" & 4))
+                                ClickandWaitForComplete(obj, WSSetting("BZSt", "PopUpHerunterladen", "Postfachnachrichten herunterladen@" & eFindObject.eFOText))
                             End If
                             obj = Nothing
 
@@ -199,7 +199,7 @@ Partial Public Class frmBZSt
             ' The page counter persists between calls and only starts at 1 if it is unset.
             If mTableActiveSite = 0 Then mTableActiveSite = 1
             Do
-                WaitForComplete(WSSetting(SECTION, "TabellenSpalte", "Ordnungskriterium@" & 4))
+                WaitForComplete(WSSetting(SECTION, "TabellenSpalte", "Ordnungskriterium@" & eFindObject.eFOText))
                 Try
                     bt2 = Browser.GetElementByClassName(WSSetting(SECTION, "TableAllSites", "pagination__allpages"), 0)
                     If bt2 IsNot Nothing Then

@@ -290,8 +290,8 @@ Partial Class frmBZSt : Inherits WSRtmNet.WSForm
 
                                     ' If the confirmation text is already on the page, closing
                                     ' goes ahead without asking. The default setting is
-                                    ' "Versandbestätigung@4", where 4 is the Posteingang index.
-                                    If Not CheckWaittextInPage(WSStart.WSSetting(SECTION, "Versandbestaetigung", "Versandbestätigung@" + CStr(eSeitenSchluesselIndizes.SeitenSchluesselPosteingang))) Then
+                                    ' "Versandbestätigung@4", where 4 is eFOText, a text search.
+                                    If Not CheckWaittextInPage(WSStart.WSSetting(SECTION, "Versandbestaetigung", "Versandbestätigung@" + CStr(eFindObject.eFOText))) Then
                                         If WSRtmNet.clsRtm.WSMsgBox("Bitte prüfen Sie Ihre Daten und bestätigen Sie mit Ihrer PIN..." + vbCr + vbCr + "Wollen Sie den Zugriff auf das Portal wirklich beenden?",
                                                        "Portal schließen", WSRtmNet.Declarations.WSMsgBoxButtons.OKCancel, WSRtmNet.Declarations.TDStandardIcon.warning, MessageBoxDefaultButton.Button2) = WSRtmNet.TaskDialogResult.Cancel Then
                                             Quit = False

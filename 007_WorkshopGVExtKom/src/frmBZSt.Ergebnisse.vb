@@ -454,7 +454,7 @@ Partial Public Class frmBZSt
                 If Browser.FindText(WSSetting(SECTION, "KennungLoginErfolgreich", KENNUNGLOGINERFOLGREICH)) Then
                     BrowserEnabled = False
                     Hinweis = "Versuche Einträge zu löschen..."
-                    Tabellenname = WSSetting(SECTION, "TabellenSpalte", "Ordnungskriterium@" & CStr(4))
+                    Tabellenname = WSSetting(SECTION, "TabellenSpalte", "Ordnungskriterium@" & CStr(eFindObject.eFOText))
                     If mAufStartseiteLoeschen = False Then
                         HTMLele = FindObject(WSSetting(SECTION, "ZumAnfang", "MeinPosteingangTable_pagination_first_page@3"))
                         If HTMLele IsNot Nothing Then
@@ -521,7 +521,7 @@ Partial Public Class frmBZSt
                                         ' confirmation arrives.
                                         mWarteaufDocument = eBZStDocument.eBZSTDocDateienLoeschen
                                         HTMLele.Click(False)
-                                        WaitForComplete(WSSetting(SECTION, "TabellenSpalte", "Ordnungskriterium@" & CStr(4)))
+                                        WaitForComplete(WSSetting(SECTION, "TabellenSpalte", "Ordnungskriterium@" & CStr(eFindObject.eFOText)))
                                     End If
                                 Else
                                     ' Stop only breaks into the debugger when running in the

@@ -32,16 +32,16 @@ Partial Public Class frmBZSt
                 OK = False
                 Select Case mLoginWith
                     Case eLoginWith.eLoginElsterStick
-                        BuildList = WSSetting(SECTION, "LoginStick", "buttonZumStartenElsterAuthenticator" & "@" & 1)
+                        BuildList = WSSetting(SECTION, "LoginStick", "buttonZumStartenElsterAuthenticator" & "@" & eFindObject.eFOLink)
                     Case eLoginWith.eLoginZertifikatsdatei
-                        BuildList = WSSetting(SECTION, "LoginZert", "Login" & "@" & 3)
+                        BuildList = WSSetting(SECTION, "LoginZert", "Login" & "@" & eFindObject.eFOButton)
                 End Select
                 ' These entries are always appended, so the wait also ends when the portal shows
                 ' an update or maintenance page. Entries use "text@n" form and are separated by
                 ' "|".
-                BuildList = BuildList & "|" & WSSetting(SECTION, "AlleFormulare", "Alle Formulare" & "@" & 4)
-                BuildList = BuildList & "|" & WSSetting(SECTION, "Aktualisierung", "Aktualisierung" & "@" & 4)
-                BuildList = BuildList & "|" & WSSetting(SECTION, "Wartung", "Wartung" & "@" & 4)
+                BuildList = BuildList & "|" & WSSetting(SECTION, "AlleFormulare", "Alle Formulare" & "@" & eFindObject.eFOText)
+                BuildList = BuildList & "|" & WSSetting(SECTION, "Aktualisierung", "Aktualisierung" & "@" & eFindObject.eFOText)
+                BuildList = BuildList & "|" & WSSetting(SECTION, "Wartung", "Wartung" & "@" & eFindObject.eFOText)
 
                 BrowseandWaitForComplete(mPortal, BuildList)
 
@@ -58,9 +58,9 @@ Partial Public Class frmBZSt
                     Case SeitenIndex(eSeitenSchluesselIndizes.SeitenSchluesselKonfigAssistent), SeitenIndex(eSeitenSchluesselIndizes.SeitenSchluesselMeinBOP)
                         ' In der Regel bei wieder aufgesetztem Browser, vermutlich noch eingeloggt
                         If Portal = SeitenIndex(eSeitenSchluesselIndizes.SeitenSchluesselMeinBOP) Then
-                            AdminObj = FindObject(WSSetting(SECTION, "KennungLoginErfolgreichObj", "Abmelden" & "@" & 3))
+                            AdminObj = FindObject(WSSetting(SECTION, "KennungLoginErfolgreichObj", "Abmelden" & "@" & eFindObject.eFOButton))
                             If AdminObj IsNot Nothing Then     ' Warum auch immer: weg mit dem alten Login
-                                BuildList = BuildList & "|" & WSSetting(SECTION, "BestaetigungLogout", "Bestätigung Logout" & "@" & 4)
+                                BuildList = BuildList & "|" & WSSetting(SECTION, "BestaetigungLogout", "Bestätigung Logout" & "@" & eFindObject.eFOText)
                                 ClickandWaitForComplete(AdminObj, BuildList)
                             End If
                         End If
@@ -76,8 +76,8 @@ Partial Public Class frmBZSt
 
                         ' An empty page index means no known page was recognised. The only case
                         ' reported here is update or maintenance, which ends the login with False.
-                        If FindObject(WSSetting(SECTION, "Aktualisierung", "Aktualisierung" & "@" & 4)) IsNot Nothing OrElse
-                           FindObject(WSSetting(SECTION, "Wartung", "Wartung" & "@" & 4)) IsNot Nothing Then
+                        If FindObject(WSSetting(SECTION, "Aktualisierung", "Aktualisierung" & "@" & eFindObject.eFOText)) IsNot Nothing OrElse
+                           FindObject(WSSetting(SECTION, "Wartung", "Wartung" & "@" & eFindObject.eFOText)) IsNot Nothing Then
                             Hinweis = "Aktualisierung / Wartung"
                             WSMsgBox("Momentan findet eine Aktualisierung / Wartung des Portals statt. " &
                                      "Bitte beachten Sie die Meldung im Hintergrund im Browser.", "Aktualisierung / Wartung", , 106)
@@ -90,8 +90,8 @@ Partial Public Class frmBZSt
                 ' Vermutlich bereits angemeldet
                 If Len(Browser.Document) > 0 Then
 
-                    BuildList = WSSetting(SECTION, "Eingeloggt", "Erfolgreich eingeloggt" & "@" & 4 &
-                                          "|" & "Alle Formulare" & "@" & 4)
+                    BuildList = WSSetting(SECTION, "Eingeloggt", "Erfolgreich eingeloggt" & "@" & eFindObject.eFOText &
+                                          "|" & "Alle Formulare" & "@" & eFindObject.eFOText)
                     ' The presence of the logout text is taken as proof of an active session, so
                     ' no new login is started.
                     If Browser.FindText(WSSetting(SECTION, "KennungLoginErfolgreich", KENNUNGLOGINERFOLGREICH)) Then
@@ -125,8 +125,8 @@ Partial Public Class frmBZSt
                                     End If
                                 End If
 
-                                BuildList = WSSetting(SECTION, "Eingeloggt", "Erfolgreich eingeloggt" & "@" & 4 &
-                                                      "|" & "Alle Formulare" & "@" & 4)
+                                BuildList = WSSetting(SECTION, "Eingeloggt", "Erfolgreich eingeloggt" & "@" & eFindObject.eFOText &
+                                                      "|" & "Alle Formulare" & "@" & eFindObject.eFOText)
 
                                 If OK Then
                                     OK = False
@@ -134,14 +134,14 @@ Partial Public Class frmBZSt
                                         Case eLoginWith.eLoginElsterStick
 
                                             mWarteaufDocument = eBZStDocument.eBZSTDocElsterAuthenticatorLogin
-                                            BuildList = BuildList & "|" & WSSetting(SECTION, "StickVorgangAbgebrochen", "Vorgang abgebrochen" & "@" & 4) &
-                                                                "|" & WSSetting(SECTION, "Fehlertext", "Fehler" & "@" & 4)
+                                            BuildList = BuildList & "|" & WSSetting(SECTION, "StickVorgangAbgebrochen", "Vorgang abgebrochen" & "@" & eFindObject.eFOText) &
+                                                                "|" & WSSetting(SECTION, "Fehlertext", "Fehler" & "@" & eFindObject.eFOText)
 
                                             ' Inside this stick branch mLoginWith is always the
                                             ' stick, so only TestIntern decides between the real
                                             ' authenticator button and the local test page.
                                             If Not TestIntern OrElse mLoginWith = eLoginWith.eLoginZertifikatsdatei Then
-                                                AdminObj = FindObject(WSSetting(SECTION, "LoginStick", "buttonZumStartenElsterAuthenticator" & "@" & 1))
+                                                AdminObj = FindObject(WSSetting(SECTION, "LoginStick", "buttonZumStartenElsterAuthenticator" & "@" & eFindObject.eFOLink))
                                                 If AdminObj IsNot Nothing Then
                                                     Hinweis = "ElsterAuthenticator-Login wird gestartet. Bitte beachten Sie die Meldungen im Browser."
                                                     ' While the authenticator runs the browser stays
@@ -244,7 +244,7 @@ Partial Public Class frmBZSt
                                                 End If
 
                                                 If Me.OK Then
-                                                    AdminObj = FindObject(WSSetting(SECTION, "ZertifikatSuchen", "durchsuchen" & "@" & 3))
+                                                    AdminObj = FindObject(WSSetting(SECTION, "ZertifikatSuchen", "durchsuchen" & "@" & eFindObject.eFOButton))
                                                     If AdminObj IsNot Nothing Then
                                                         ' The expected document is set before the click, so
                                                         ' the state is already in place when the file dialog

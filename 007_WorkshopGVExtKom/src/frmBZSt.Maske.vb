@@ -73,7 +73,7 @@ Partial Public Class frmBZSt
             Else
                 Button = Element(WSSetting(SECTION, "NextPage", "NextPage"))
             End If
-            ClickandWaitForComplete(Button, WSSetting(SECTION, "FormularSeite1", "Telefon@" & 4))
+            ClickandWaitForComplete(Button, WSSetting(SECTION, "FormularSeite1", "Telefon@" & eFindObject.eFOText))
 
             If Not (Browser.Document Is Nothing) Then
                 DebugHinweis = "Loading: " & mLoading & ", SeitenID= " & GibAktuellenSeitenIndex()
@@ -86,7 +86,7 @@ Partial Public Class frmBZSt
                         Else
                             Button = Element(WSSetting(SECTION, "NextPage", "NextPage"))
                         End If
-                        ClickandWaitForComplete(Button, WSSetting(SECTION, "FormularSeite2", "Art der Abfrage@" & 4))
+                        ClickandWaitForComplete(Button, WSSetting(SECTION, "FormularSeite2", "Art der Abfrage@" & eFindObject.eFOText))
                         If Not (Browser.Document Is Nothing) Then
                             Select Case GibAktuellenSeitenIndex()
                                 Case SeitenIndex(eSeitenSchluesselIndizes.SeitenSchluesselBeschreibungderAnhaltsdaten)
@@ -189,7 +189,7 @@ Partial Public Class frmBZSt
                                     Else
                                         Call Navigate(clsRtm.MakePath(TESTURL, "06_2 Privater Bereich.mht"))
                                     End If
-                                    ClickandWaitForComplete(Button, WSSetting(SECTION, "AnschriftVorhanden", "Weitere Daten hinzufügen@" & 3))
+                                    ClickandWaitForComplete(Button, WSSetting(SECTION, "AnschriftVorhanden", "Weitere Daten hinzufügen@" & eFindObject.eFOButton))
                                     ' Checks that the address was accepted. A missing element,
                                     ' including one whose lookup throws, is retried once after
                                     ' 2000 ms. After the second miss the flow continues without
@@ -217,7 +217,7 @@ Partial Public Class frmBZSt
                                     End If
                                     ' Either text ends the wait: the following page, or the
                                     ' portal's in-page error message.
-                                    ClickandWaitForComplete(Button, WSSetting(SECTION, "FormularSeite3", "Das Ersuchen ist@" & 4 & "|Fehler innerhalb der Seite@" & 4))
+                                    ClickandWaitForComplete(Button, WSSetting(SECTION, "FormularSeite3", "Das Ersuchen ist@" & eFindObject.eFOText & "|Fehler innerhalb der Seite@" & eFindObject.eFOText))
                                     If Not (Browser.Document Is Nothing) Then
                                         ' Still being on the Anhaltsdaten page means the portal
                                         ' rejected the input. The user corrects it in the browser,
@@ -354,7 +354,7 @@ Err_:
                     Else
                         Button = Element(WSSetting(SECTION, "Pruefen", "SwitchModusPruefen"))
                     End If
-                    ClickandWaitForComplete(Button, WSSetting(SECTION, "Pruefungsmodus", "Prüfungsmodus@" & 4))
+                    ClickandWaitForComplete(Button, WSSetting(SECTION, "Pruefungsmodus", "Prüfungsmodus@" & eFindObject.eFOText))
 
                     If Not Browser.Document Is Nothing Then
                         ' After a cancel the page is not evaluated and the result stays False.
@@ -432,7 +432,7 @@ Err_:
         mWarteaufDocument = eBZStDocument.eBZStPruefeDaten
         HinweisPin()
 
-        Aktion = WSSetting(SECTION, "FormularAbsenden", "Formular absenden@" & 4)
+        Aktion = WSSetting(SECTION, "FormularAbsenden", "Formular absenden@" & eFindObject.eFOText)
 
         ' The history and statistics entry is written before the submit click. It is therefore
         ' recorded even if the send confirmation never appears.
@@ -444,7 +444,7 @@ Err_:
             ClickandWaitForComplete(Element(WSSetting(SECTION, "Fertigstellen", "defaultbutton")), Aktion)
         End If
 
-        SetWaitText(WSSetting(SECTION, "Versandbestaetigung", "Versandbestätigung@" & 4))
+        SetWaitText(WSSetting(SECTION, "Versandbestaetigung", "Versandbestätigung@" & eFindObject.eFOText))
 
     End Sub
 
