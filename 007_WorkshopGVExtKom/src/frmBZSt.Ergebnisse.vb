@@ -338,10 +338,10 @@ Partial Public Class frmBZSt
                             ' The dialog returns the DontAskAgain choice as bit 2048 on top of
                             ' the button. That bit must be masked off before the compare with
                             ' Yes. The stored value has it removed.
-                            If (PNr And 2048) <> 0 Then
-                                clsRtm.RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "NoAutoPrintNet", CStr(PNr And Not 2048))
+                            If (PNr And TaskDialogResult.tdcVerificationFlagChecked) <> 0 Then
+                                clsRtm.RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "NoAutoPrintNet", CStr(PNr And Not TaskDialogResult.tdcVerificationFlagChecked))
                             End If
-                            PNr = PNr And Not 2048
+                            PNr = PNr And Not TaskDialogResult.tdcVerificationFlagChecked
                         End If
                         If PNr = TaskDialogResult.Yes Then
                             ' Huhl stays True while printing works. After the first failure

@@ -80,7 +80,7 @@ Partial Public Class frmBZSt
                            FindObject(WSSetting(SECTION, "Wartung", "Wartung" & "@" & eFindObject.eFOText)) IsNot Nothing Then
                             Hinweis = "Aktualisierung / Wartung"
                             WSMsgBox("Momentan findet eine Aktualisierung / Wartung des Portals statt. " &
-                                     "Bitte beachten Sie die Meldung im Hintergrund im Browser.", "Aktualisierung / Wartung", , 106)
+                                     "Bitte beachten Sie die Meldung im Hintergrund im Browser.", "Aktualisierung / Wartung", , TDStandardIcon.Information)
                             Return False
                         End If
 
@@ -103,7 +103,7 @@ Partial Public Class frmBZSt
                         ' returns False, because OK was reset above.
                         If Browser.DocumentFormsLength = 0 Then
                             WSMsgBox("Die Anmeldeseite konnte nicht geladen werden." & vbCr &
-                                     "Es besteht ein Problem beim Starten des BZSt-Portal. Bitte wenden Sie sich direkt an das BZSt.", "BZSt-Portal",, 65529)
+                                     "Es besteht ein Problem beim Starten des BZSt-Portal. Bitte wenden Sie sich direkt an das BZSt.", "BZSt-Portal",, TDStandardIcon.Critical)
                         Else
                             ' den Login vorbereiten
 
@@ -239,7 +239,7 @@ Partial Public Class frmBZSt
                                                     End If
                                                 End If
                                                 If Len(auto_login_error) > 0 Then
-                                                    WSMsgBox(auto_login_error, "Stammdaten - Zugangsdaten", , 106)
+                                                    WSMsgBox(auto_login_error, "Stammdaten - Zugangsdaten", , TDStandardIcon.Information)
                                                     Me.OK = False
                                                 End If
 
@@ -271,7 +271,7 @@ Partial Public Class frmBZSt
                                         Case eLoginWith.eLoginElsterStick
                                             WSMsgBox("Der Elster-Authenticator konnte nicht automatisch gestartet werden. " &
                                                      "Bitte klicken Sie auf die entsprechende Schaltfläche auf der Seite. " &
-                                                     "Danach geht es automatisch weiter.", SECTION, , 106)
+                                                     "Danach geht es automatisch weiter.", SECTION, , TDStandardIcon.Information)
                                             BrowserEnabled = True
                                             mWarteaufDocument = eBZStDocument.eBZSTDocElsterAuthenticatorLogin
                                             SetWaitText(BuildList)
@@ -288,7 +288,7 @@ Partial Public Class frmBZSt
                                     Hinweis = "Anmeldeseite konnte nicht geladen werden."
                                 End If
                                 WSMsgBox("Die Anmeldeseite konnte nicht geladen werden." & vbCr &
-                                         "Bitte lesen Sie den Text im Internet Browser.", SECTION, , 106)
+                                         "Bitte lesen Sie den Text im Internet Browser.", SECTION, , TDStandardIcon.Information)
                             End If
                         End If
                     End If
