@@ -118,7 +118,7 @@ Partial Public Class frmBZSt
                                     If Len(VorVorname) + Len(VorNachname) = 0 Then
                                         Vorname = mSchuldner.NameKomplett
                                         Call FindeVornamen(Vorname, VorVorname, VorNachname, Nothing, Nothing, Nothing, Geschlecht)
-                                        VorNachname = NamensbestandteileAnpassen(mSchuldner.Name1, 4)
+                                        VorNachname = NamensbestandteileAnpassen(mSchuldner.Name1, ANZAHLBESTANDTEILENACHNAME)
                                     End If
                                     Buchstaben1 = Tally(VorVorname, " ")
                                     Buchstaben2 = Tally(VorNachname, " ")
@@ -131,7 +131,7 @@ Partial Public Class frmBZSt
                                             VorFirmenname = VorVorname & " " & VorNachname
                                         End If
                                     Else
-                                        VorVorname = NamensbestandteileAnpassen(VorVorname, 4)
+                                        VorVorname = NamensbestandteileAnpassen(VorVorname, ANZAHLBESTANDTEILEVORNAME)
                                         Buchstaben1 = Tally(VorVorname, " ")
                                         ' After first names are limited to 4, a sum still above 8
                                         ' limits the surname by its own count. Otherwise the parts
@@ -167,7 +167,7 @@ Partial Public Class frmBZSt
                                     If mBeteiligter = eBeteiligter.JuristischePerson Then
                                         ' Name1 and Name2 are joined with a space and limited to 8
                                         ' parts.
-                                        Element(WSSetting(SECTION, "Firmenname", "firmenname")).Value = NamensbestandteileAnpassen(mSchuldner.Name1 & " " & mSchuldner.Name2, 8)
+                                        Element(WSSetting(SECTION, "Firmenname", "firmenname")).Value = NamensbestandteileAnpassen(mSchuldner.Name1 & " " & mSchuldner.Name2, ANZAHLBESTANDTEILEJURISTISCHEPERSON)
                                     Else
                                         Element(WSSetting(SECTION, "Firmenname", "firmenname")).Value = VorFirmenname
                                         Element(WSSetting(SECTION, "Nachname", "natNachname")).Value = VorNachname
