@@ -6,7 +6,7 @@ Partial Public Class frmBZSt
 
     'Ausgefüllte und akzeptierte Eingaben aus Eingabe-Fenster
 
-    Private c As String
+    Private mProzessID As String
     Private d As String
 
     Public Overrides Function Go(GoParams As WSRtmNet.GoParams) As DialogResult
@@ -520,12 +520,12 @@ Partial Public Class frmBZSt
         Dim komplett As Boolean
         Dim i As Integer, pp As Integer
         Dim suchText As String, FindObj As eFindObject
-        Dim obj As wsHTMLElement, fehler As String, h As Dictionary(Of String, String) = Nothing
+        Dim obj As wsHTMLElement, fehler As String, GesicherteWaitTexte As Dictionary(Of String, String) = Nothing
 
-        ' A given Checktext is checked in place of the stored wait texts. The copy in h is put
-        ' back at the end. SetWaitText also sets mLoading.
+        ' A given Checktext is checked in place of the stored wait texts. The copy in
+        ' GesicherteWaitTexte is put back at the end. SetWaitText also sets mLoading.
         If Not Checktext Is Nothing Then
-            h = New Dictionary(Of String, String)(WaitTexte)
+            GesicherteWaitTexte = New Dictionary(Of String, String)(WaitTexte)
             WaitTexte.Clear()
             SetWaitText(Checktext)
         End If
@@ -577,9 +577,9 @@ Partial Public Class frmBZSt
                 komplett = True
             End If
         End If
-        If Not h Is Nothing Then
+        If Not GesicherteWaitTexte Is Nothing Then
             WaitTexte.Clear()
-            WaitTexte = h
+            WaitTexte = GesicherteWaitTexte
         End If
 
         Return komplett
@@ -593,12 +593,12 @@ Partial Public Class frmBZSt
 
         ' The process ID is read until the page shows it. After that it is added to the title
         ' once.
-        If Len(c) = 0 Then
-            c = GibAktuelleProzessID()
-            If Len(c) > 0 Then
-                Me.Text &= " (" & c & ")" & If(WSDebug, " ->DebugMode<-", String.Empty)
+        If Len(mProzessID) = 0 Then
+            mProzessID = GibAktuelleProzessID()
+            If Len(mProzessID) > 0 Then
+                Me.Text &= " (" & mProzessID & ")" & If(WSDebug, " ->DebugMode<-", String.Empty)
                 If WSDebug Then
-                    WriteInDebugfile("Prozess-ID = " & c)
+                    WriteInDebugfile("Prozess-ID = " & mProzessID)
                 End If
             End If
         End If

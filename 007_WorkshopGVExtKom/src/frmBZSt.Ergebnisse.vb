@@ -48,7 +48,7 @@ Partial Public Class frmBZSt
         Dim LoeschVormerkungen As String = String.Empty
         Dim akt As DRAkte
 
-        Dim oDRAbfrage As New Scripting.FileSystemObject
+        Dim FSO As New Scripting.FileSystemObject
         Dim FilesNotDeleted As String = String.Empty
         Dim ArrIdx As Integer
         Dim ErrStr1 As String
@@ -83,7 +83,7 @@ Partial Public Class frmBZSt
                             If Exist(ZIPPfad) Then
                                 IsOK = WSZipExtractToDirectory(ZIPPfad, mDownloadPathes(ArrIdx), False)
                                 If IsOK Then
-                                    oDRAbfrage.DeleteFile(ZIPPfad, True)
+                                    FSO.DeleteFile(ZIPPfad, True)
                                 End If
                             Else
                                 WSMsgBox("Die Datei """ & ZIPPfad & """ wurde nicht gefunden.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error_Red, Nothing)
@@ -158,7 +158,7 @@ Partial Public Class frmBZSt
 
                                         TableDRNr = TableDRNr & mTableDRNRPrefix & " " & SchoenDR(drnr) & vbCr
                                         vDocPath = MakeDocPath(drnr)
-                                        With oDRAbfrage
+                                        With FSO
                                             vDocName = MakePath(vDocPath, GibNewPDFName(drnr, PNr))
                                             If IsBound(mDRNr) Then
                                                 If DRNrVorhanden(TestDRNr, ptnr2, True) Then
@@ -235,7 +235,7 @@ Partial Public Class frmBZSt
                                 End If
                                 If Len(drnr) > 0 AndAlso PNr > 0 Then
                                     vLoeschVorgemerkt = True
-                                    With oDRAbfrage
+                                    With FSO
                                         vDocName = MakePath(vDocPath, GibNewPDFName(drnr, PNr))
                                         If IsBound(mDRNr) Then
                                             If DRNrVorhanden(drnr, ptnr, True) Then
@@ -344,24 +344,24 @@ Partial Public Class frmBZSt
                             PNr = PNr And Not TaskDialogResult.tdcVerificationFlagChecked
                         End If
                         If PNr = TaskDialogResult.Yes Then
-                            ' Huhl stays True while printing works. After the first failure
+                            ' DruckOK stays True while printing works. After the first failure
                             ' nothing more is printed. If the user agrees, the failed file and
                             ' all following ones are opened instead; otherwise the loop ends.
-                            Dim Huhl As Boolean = True
+                            Dim DruckOK As Boolean = True
 
                             For result = LBound(filesex) To UBound(filesex)
                                 If Exist(filesex(result)) Then
-                                    If Huhl Then
-                                        Huhl = WSPrintPDF(filesex(result), Allgemein.Options.EinstellungenNachrichten.Drucker, 1, Allgemein.Options.EinstellungenNachrichten.Duplex, True)
+                                    If DruckOK Then
+                                        DruckOK = WSPrintPDF(filesex(result), Allgemein.Options.EinstellungenNachrichten.Drucker, 1, Allgemein.Options.EinstellungenNachrichten.Duplex, True)
                                         'Neuaufbau 25.01.24 
-                                        If Huhl = False Then
+                                        If DruckOK = False Then
                                             If WSMsgBox("Die PDF-Dateien konnten nicht automatisch gedruckt werden." & vbCrLf &
                                                    "Sollen die PDF-Dateien stattdessen geöffnet werden?", "PDF öffnen", WSMsgBoxButtons.YesNo, TDStandardIcon.Question, Nothing) = TaskDialogResult.No Then
                                                 Exit For
                                             End If
                                         End If
                                     End If
-                                    If Huhl = False Then ShellExecute(filesex(result))
+                                    If DruckOK = False Then ShellExecute(filesex(result))
                                 End If
                             Next
                         End If
@@ -440,7 +440,7 @@ Partial Public Class frmBZSt
     ''' </summary>
     Private Function DoErgebnisseLoeschen() As Boolean
         Dim Fehler As String = String.Empty
-        Dim sqr As Integer
+        Dim AnzahlMarkiert As Integer
         Dim HTMLele As wsHTMLElement
         Dim Tabellenname As String
         Dim PathVerschieben As String = String.Empty
@@ -491,11 +491,11 @@ Partial Public Class frmBZSt
                     Wait(500)
                     ' The returned count decides the rest: zero ends the pass with "Fertig.",
                     ' and one or more leads to the delete button.
-                    sqr = SearchInTable(Nothing, False, True) ' Wird zu einem neuen Durchlauf aufgerufen, also kein Modui
-                    If sqr > 0 Then
+                    AnzahlMarkiert = SearchInTable(Nothing, False, True) ' Wird zu einem neuen Durchlauf aufgerufen, also kein Modui
+                    If AnzahlMarkiert > 0 Then
                         'DR müssen gemerkt werden
                         Wait(500)
-                        mFilesToDelete = sqr
+                        mFilesToDelete = AnzahlMarkiert
                         HTMLele = FindObject(WSSetting(SECTION, "Loeschen", "Ausgewählte löschen@3"))
                         If HTMLele IsNot Nothing Then
                             result = True
@@ -512,9 +512,9 @@ Partial Public Class frmBZSt
                                 ' One row uses the single-delete dialog and confirm button,
                                 ' more rows use the multi-selection ones. All names can be
                                 ' overridden in the settings.
-                                If WaitForDialogShown(WSSetting(SECTION, If(sqr > 1, "Loeschen2", "Loeschen1"), If(sqr > 1, "modal.confirmSelectionDelete", "modal.confirmDelete"))) Then
+                                If WaitForDialogShown(WSSetting(SECTION, If(AnzahlMarkiert > 1, "Loeschen2", "Loeschen1"), If(AnzahlMarkiert > 1, "modal.confirmSelectionDelete", "modal.confirmDelete"))) Then
                                     Wait(1000)
-                                    HTMLele = FindObject(WSSetting(SECTION, If(sqr > 1, "ConfirmJa2", "ConfirmJa1"), If(sqr > 1, "Ja|modal.multiSelection@3", "Ja|modal.singleSelection@3")))
+                                    HTMLele = FindObject(WSSetting(SECTION, If(AnzahlMarkiert > 1, "ConfirmJa2", "ConfirmJa1"), If(AnzahlMarkiert > 1, "Ja|modal.multiSelection@3", "Ja|modal.singleSelection@3")))
                                     If HTMLele IsNot Nothing Then
                                         ' This is set before the click, so it is already in
                                         ' place when the page load triggered by the

@@ -397,22 +397,22 @@ Partial Public Class frmBZSt
 
                 If Len(Browser.Document) > 0 Then
 
-                    Dim hc As String = Nothing
+                    Dim HtmlCode As String = Nothing
 
                     ' Reading the page source may fail. In that case no text file is attached and
                     ' a note is added to the report instead.
                     On Error Resume Next
 
-                    hc = Browser.Document
+                    HtmlCode = Browser.Document
 
                     If Err.Number Then
-                        hc = Nothing
+                        HtmlCode = Nothing
                     End If
                     On Error GoTo 0
-                    If Len(hc) > 0 Then
+                    If Len(HtmlCode) > 0 Then
                         FehlerStrom = New StreamWriter(clsRtm.MakePath(clsCommon.TempDir, "bzst_error.txt"))
                         If FehlerStrom IsNot Nothing Then
-                            FehlerStrom.Write(hc)
+                            FehlerStrom.Write(HtmlCode)
                             FehlerStrom.Flush()
                             FehlerStrom.Dispose()
                             FehlerStrom = Nothing

@@ -26,8 +26,8 @@ Partial Public Class frmBZSt
         On Error GoTo Err_
 
         Dim Vorname As String
-        Dim Buchstaben1 As Integer
-        Dim Buchstaben2 As Integer
+        Dim LeerzeichenVorname As Integer
+        Dim LeerzeichenNachname As Integer
         Dim Ret As Integer
         Dim VorVorname As String = String.Empty
         Dim VorNachname As String = String.Empty
@@ -120,28 +120,28 @@ Partial Public Class frmBZSt
                                         Call FindeVornamen(Vorname, VorVorname, VorNachname, Nothing, Nothing, Nothing, Geschlecht)
                                         VorNachname = NamensbestandteileAnpassen(mSchuldner.Name1, ANZAHLBESTANDTEILENACHNAME)
                                     End If
-                                    Buchstaben1 = Tally(VorVorname, " ")
-                                    Buchstaben2 = Tally(VorNachname, " ")
+                                    LeerzeichenVorname = Tally(VorVorname, " ")
+                                    LeerzeichenNachname = Tally(VorNachname, " ")
                                     ' Name sizing rule. If the two Tally values sum to at most 8
                                     ' and either is 4 or more, both parts go into the company
                                     ' name. Example: 5 and 2 give 7, and 5 >= 4, so VorFirmenname
                                     ' becomes VorVorname & " " & VorNachname.
-                                    If (Buchstaben1 + Buchstaben2) <= 8 Then
-                                        If Buchstaben1 >= 4 Or Buchstaben2 >= 4 Then
+                                    If (LeerzeichenVorname + LeerzeichenNachname) <= 8 Then
+                                        If LeerzeichenVorname >= 4 Or LeerzeichenNachname >= 4 Then
                                             VorFirmenname = VorVorname & " " & VorNachname
                                         End If
                                     Else
                                         VorVorname = NamensbestandteileAnpassen(VorVorname, ANZAHLBESTANDTEILEVORNAME)
-                                        Buchstaben1 = Tally(VorVorname, " ")
+                                        LeerzeichenVorname = Tally(VorVorname, " ")
                                         ' After first names are limited to 4, a sum still above 8
                                         ' limits the surname by its own count. Otherwise the parts
                                         ' move into the company name only when the surname count
                                         ' exceeds 4.
-                                        If Buchstaben1 + Buchstaben2 > 8 Then
-                                            VorNachname = NamensbestandteileAnpassen(VorNachname, Buchstaben2)
+                                        If LeerzeichenVorname + LeerzeichenNachname > 8 Then
+                                            VorNachname = NamensbestandteileAnpassen(VorNachname, LeerzeichenNachname)
                                         Else
 
-                                            If Buchstaben2 > 4 Then VorFirmenname = VorVorname & " " & VorNachname
+                                            If LeerzeichenNachname > 4 Then VorFirmenname = VorVorname & " " & VorNachname
                                         End If
                                     End If
                                     ' A company name replaces the personal name, so first and last
