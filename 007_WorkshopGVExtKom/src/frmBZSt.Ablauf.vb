@@ -534,7 +534,7 @@ Partial Public Class frmBZSt
             If WaitTexte.Count > 0 Then
                 komplett = False
                 For i = 0 To WaitTexte.Count - 1
-                    suchText = CStr(WaitTexte.ElementAt(i).Value)
+                    suchText = WaitTexte.ElementAt(i).Value
                     ' Each entry has the form "text@kind", where kind is an eFindObject value. An
                     ' entry without a kind or with empty text never matches, and inside the IDE it
                     ' shows a message.
