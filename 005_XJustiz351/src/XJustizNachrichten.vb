@@ -188,7 +188,7 @@ Public Class XJustizNachrichten
             With .xjustizfachspezifischeDaten
                 .dokumentklasse = New CodeGDSDokumentklasseTyp3
                 With .dokumentklasse
-                    .listVersionID = CodeListe_Version(30)
+                    .listVersionID = CodeListe_Version(eCodeliste.DokumentKlasse)
                     .code = "001"
                 End With
                 .akteneinsicht = False
@@ -199,7 +199,7 @@ Public Class XJustizNachrichten
                     .bestandteil = New CodeGDSBestandteiltyp
                 }
                 With mDatei.bestandteil
-                    .listVersionID = CodeListe_Version(32)
+                    .listVersionID = CodeListe_Version(eCodeliste.Bestandteil)
                     .code = "001"
                 End With
                 mDateien.Add(mDatei)
@@ -216,7 +216,7 @@ Public Class XJustizNachrichten
         With mInstanz
             .sachgebiet = New CodeGDSSachgebietTyp3
             With .sachgebiet
-                .listVersionID = CodeListe_Version(3)
+                .listVersionID = CodeListe_Version(eCodeliste.Sachgebiet)
                 .code = "034"
             End With
             ' Built as Dienstkurz, a space and AnwenderName; with both empty it is a single
@@ -644,7 +644,7 @@ Public Class XJustizNachrichten
             Else
                 ' With no files, only a message box is shown. fachdaten stays unset,
                 ' mBeteiligungen is not replaced, and the caller still saves the message.
-                clsRtm.WSMsgBox("Es wurden keine DR-II-Akten zur Übergabe ausgewählt", "Datenübergabe", WSMsgBoxButtons.OKOnly, CType(65530, TDStandardIcon), Nothing)
+                clsRtm.WSMsgBox("Es wurden keine DR-II-Akten zur Übergabe ausgewählt", "Datenübergabe", WSMsgBoxButtons.OKOnly, TDStandardIcon.Warning_Orange, Nothing)
             End If
         End If
     End Sub
@@ -681,7 +681,7 @@ Public Class XJustizNachrichten
                 .ort = str
                 If Len(Partei.Land) > 0 Then
                     If LandOK(Partei.Land) Then
-                        .staat = New CodeGDSStaatenTyp3 With {.listVersionID = CodeListe_Version(6), .code = Partei.Land}
+                        .staat = New CodeGDSStaatenTyp3 With {.listVersionID = CodeListe_Version(eCodeliste.Staaten), .code = Partei.Land}
                     End If
                 End If
             End With
