@@ -313,7 +313,7 @@ Public Module ModXN2500
     Dim LastIndex As Integer
     Dim DR As String = String.Empty
     ' The internal district number is read from registry key GV\DR2 and stamped on every new case.
-    Dim InternBez As String = WSRtmNet.clsRtm.RegLesen(2, "GV\DR2", "Bezirksnummer")
+    Dim InternBez As String = WSRtmNet.clsRtm.RegLesen(WSRtmNet.clsRtm.HKeys.HKEY_CURRENT_USER, "GV\DR2", "Bezirksnummer")
     Dim AuftragsArt As List(Of TypeGVZSonderakteAuftragsart)
     Dim AltDR As New GVDaten.Gemeinsam.tUebernahmeDR
 
