@@ -119,10 +119,10 @@ Public Class TypeGDSTerminsdatenAuswahl_terminsortGerichtsort
     ''' </summary>
     Public Overridable Function Serialize() As String
         Dim xmlString As String
-        Dim subReq As StreamReader = Nothing
-        Dim subMem As MemoryStream = Nothing
+        Dim streamReader As StreamReader = Nothing
+        Dim memoryStream As MemoryStream = Nothing
         Try 
-            subMem = New MemoryStream
+            memoryStream = New MemoryStream
             Dim xmlSettings As System.Xml.XmlWriterSettings = New System.Xml.XmlWriterSettings
             ' Two-space indent, with each attribute on its own line. This changes only
             ' whitespace, not the data read back.
@@ -130,22 +130,22 @@ Public Class TypeGDSTerminsdatenAuswahl_terminsortGerichtsort
             xmlSettings.IndentChars = ChrW(32)&ChrW(32)
             xmlSettings.NewLineOnAttributes = true
             ' With no Encoding set, the writer uses UTF-8 for the bytes in the memory stream.
-            Dim xmlTextWriter As XmlWriter = XmlWriter.Create(subMem, xmlSettings)
+            Dim xmlTextWriter As XmlWriter = XmlWriter.Create(memoryStream, xmlSettings)
             SerializerXml.Serialize(xmlTextWriter, Me)
             ' The writer leaves the position at the end of the stream. Without rewinding,
             ' ReadToEnd would return an empty string.
-            subMem.Seek(0, System.IO.SeekOrigin.Begin)
-            subReq = New StreamReader(subMem)
+            memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
+            streamReader = New StreamReader(memoryStream)
             ' StreamReader detects the UTF-8 byte order mark and drops it, so the string
             ' starts at the XML declaration.
-            xmlString = subReq.ReadToEnd
+            xmlString = streamReader.ReadToEnd
         Finally
-            If (Not (subReq) Is Nothing)  Then
-                subReq.Dispose
+            If (Not (streamReader) Is Nothing)  Then
+                streamReader.Dispose
             End If
             
-            If (Not (subMem) Is Nothing)  Then
-                subMem.Dispose
+            If (Not (memoryStream) Is Nothing)  Then
+                memoryStream.Dispose
             End If
             
         End Try
@@ -656,26 +656,26 @@ Public Class TypeGDSAnschrift
     ''' </summary>
     Public Overridable Function Serialize() As String
         Dim xmlString As String
-        Dim subReq As StreamReader = Nothing
-        Dim subMem As MemoryStream = Nothing
+        Dim streamReader As StreamReader = Nothing
+        Dim memoryStream As MemoryStream = Nothing
         Try 
-            subMem = New MemoryStream
+            memoryStream = New MemoryStream
             Dim xmlSettings As System.Xml.XmlWriterSettings = New System.Xml.XmlWriterSettings
             xmlSettings.Indent = true
             xmlSettings.IndentChars = ChrW(32)&ChrW(32)
             xmlSettings.NewLineOnAttributes = true
-            Dim xmlTextWriter As XmlWriter = XmlWriter.Create(subMem, xmlSettings)
+            Dim xmlTextWriter As XmlWriter = XmlWriter.Create(memoryStream, xmlSettings)
             SerializerXml.Serialize(xmlTextWriter, Me)
-            subMem.Seek(0, System.IO.SeekOrigin.Begin)
-            subReq = New StreamReader(subMem)
-            xmlString = subReq.ReadToEnd
+            memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
+            streamReader = New StreamReader(memoryStream)
+            xmlString = streamReader.ReadToEnd
         Finally
-            If (Not (subReq) Is Nothing)  Then
-                subReq.Dispose
+            If (Not (streamReader) Is Nothing)  Then
+                streamReader.Dispose
             End If
             
-            If (Not (subMem) Is Nothing)  Then
-                subMem.Dispose
+            If (Not (memoryStream) Is Nothing)  Then
+                memoryStream.Dispose
             End If
             
         End Try
@@ -855,26 +855,26 @@ Public Class TypeGDSAnschriftAuswahl_bundesland
     ''' </summary>
     Public Overridable Function Serialize() As String
         Dim xmlString As String
-        Dim subReq As StreamReader = Nothing
-        Dim subMem As MemoryStream = Nothing
+        Dim streamReader As StreamReader = Nothing
+        Dim memoryStream As MemoryStream = Nothing
         Try 
-            subMem = New MemoryStream
+            memoryStream = New MemoryStream
             Dim xmlSettings As System.Xml.XmlWriterSettings = New System.Xml.XmlWriterSettings
             xmlSettings.Indent = true
             xmlSettings.IndentChars = ChrW(32)&ChrW(32)
             xmlSettings.NewLineOnAttributes = true
-            Dim xmlTextWriter As XmlWriter = XmlWriter.Create(subMem, xmlSettings)
+            Dim xmlTextWriter As XmlWriter = XmlWriter.Create(memoryStream, xmlSettings)
             SerializerXml.Serialize(xmlTextWriter, Me)
-            subMem.Seek(0, System.IO.SeekOrigin.Begin)
-            subReq = New StreamReader(subMem)
-            xmlString = subReq.ReadToEnd
+            memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
+            streamReader = New StreamReader(memoryStream)
+            xmlString = streamReader.ReadToEnd
         Finally
-            If (Not (subReq) Is Nothing)  Then
-                subReq.Dispose
+            If (Not (streamReader) Is Nothing)  Then
+                streamReader.Dispose
             End If
             
-            If (Not (subMem) Is Nothing)  Then
-                subMem.Dispose
+            If (Not (memoryStream) Is Nothing)  Then
+                memoryStream.Dispose
             End If
             
         End Try
@@ -1061,26 +1061,26 @@ Public Class TypeGDSTerminsdatenAuswahl_terminsortLokaltermin
     ''' </summary>
     Public Overridable Function Serialize() As String
         Dim xmlString As String
-        Dim subReq As StreamReader = Nothing
-        Dim subMem As MemoryStream = Nothing
+        Dim streamReader As StreamReader = Nothing
+        Dim memoryStream As MemoryStream = Nothing
         Try 
-            subMem = New MemoryStream
+            memoryStream = New MemoryStream
             Dim xmlSettings As System.Xml.XmlWriterSettings = New System.Xml.XmlWriterSettings
             xmlSettings.Indent = true
             xmlSettings.IndentChars = ChrW(32)&ChrW(32)
             xmlSettings.NewLineOnAttributes = true
-            Dim xmlTextWriter As XmlWriter = XmlWriter.Create(subMem, xmlSettings)
+            Dim xmlTextWriter As XmlWriter = XmlWriter.Create(memoryStream, xmlSettings)
             SerializerXml.Serialize(xmlTextWriter, Me)
-            subMem.Seek(0, System.IO.SeekOrigin.Begin)
-            subReq = New StreamReader(subMem)
-            xmlString = subReq.ReadToEnd
+            memoryStream.Seek(0, System.IO.SeekOrigin.Begin)
+            streamReader = New StreamReader(memoryStream)
+            xmlString = streamReader.ReadToEnd
         Finally
-            If (Not (subReq) Is Nothing)  Then
-                subReq.Dispose
+            If (Not (streamReader) Is Nothing)  Then
+                streamReader.Dispose
             End If
             
-            If (Not (subMem) Is Nothing)  Then
-                subMem.Dispose
+            If (Not (memoryStream) Is Nothing)  Then
+                memoryStream.Dispose
             End If
             
         End Try

@@ -30,9 +30,9 @@ Partial Public Class CodeVSTRSchuldnerverzeichnisLoeschungsgruende
     
     Public Overridable Overloads Function Serialize() As String
         Dim reader As StreamReader = Nothing
-        Dim clsStream As MemoryStream = Nothing
+        Dim memoryStream As MemoryStream = Nothing
         Try
-            clsStream = New MemoryStream
+            memoryStream = New MemoryStream
             ' Writer für die Serialisierung parametrisieren
             Dim writerSettings As New XmlWriterSettings
             writerSettings.Indent = True
@@ -40,20 +40,20 @@ Partial Public Class CodeVSTRSchuldnerverzeichnisLoeschungsgruende
             ' With two-space indentation and one attribute per line, the string is meant for
             ' reading and diffing rather than compactness.
             writerSettings.NewLineOnAttributes = True
-            Dim xmlWriter As XmlWriter = XmlWriter.Create(clsStream, writerSettings)
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(memoryStream, writerSettings)
             SerializerXml.Serialize(xmlWriter, Me)
             ' The writer has left the position after the last byte. Seeking back to zero is
             ' what lets ReadToEnd see the XML.
-            clsStream.Seek(0, SeekOrigin.Begin)
+            memoryStream.Seek(0, SeekOrigin.Begin)
             ' Ergebnisstring erstellen
-            reader = New StreamReader(clsStream)
+            reader = New StreamReader(memoryStream)
             Serialize = reader.ReadToEnd()
         Finally
             If Not reader Is Nothing Then
                 reader.Dispose()
             End If
-            If Not clsStream Is Nothing Then
-                clsStream.Dispose()
+            If Not memoryStream Is Nothing Then
+                memoryStream.Dispose()
             End If
         End Try
     End Function

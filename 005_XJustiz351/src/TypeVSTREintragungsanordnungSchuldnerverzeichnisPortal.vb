@@ -53,28 +53,28 @@ Partial Public Class TypeVSTREintragungsanordnungSchuldnerverzeichnisPortal
     
     Public Overridable Overloads Function Serialize() As String
         Dim reader As StreamReader = Nothing
-        Dim clsStream As MemoryStream = Nothing
+        Dim memoryStream As MemoryStream = Nothing
         Try
-            clsStream = New MemoryStream
+            memoryStream = New MemoryStream
             ' Writer für die Serialisierung parametrisieren
             Dim writerSettings As New XmlWriterSettings
             writerSettings.Indent = True
             writerSettings.IndentChars = "  "
             writerSettings.NewLineOnAttributes = True
-            Dim xmlWriter As XmlWriter = XmlWriter.Create(clsStream, writerSettings)
+            Dim xmlWriter As XmlWriter = XmlWriter.Create(memoryStream, writerSettings)
             SerializerXml.Serialize(xmlWriter, Me)
             ' Without this rewind the reader would start at the end of the written XML and
             ' return an empty string.
-            clsStream.Seek(0, SeekOrigin.Begin)
+            memoryStream.Seek(0, SeekOrigin.Begin)
             ' Ergebnisstring erstellen
-            reader = New StreamReader(clsStream)
+            reader = New StreamReader(memoryStream)
             Serialize = reader.ReadToEnd()
         Finally
             If Not reader Is Nothing Then
                 reader.Dispose()
             End If
-            If Not clsStream Is Nothing Then
-                clsStream.Dispose()
+            If Not memoryStream Is Nothing Then
+                memoryStream.Dispose()
             End If
         End Try
     End Function
