@@ -278,7 +278,7 @@ Public Class XJustizNachrichten
 
   ''' <summary>
   ''' One confirmation entry per taken-over case: entry i of Bestaetigungen.UebernehmenderGV (new
-  ''' number) pairs with entry i of AbgebenderGV (old number), each split by Split. An empty list
+  ''' number) pairs with entry i of AbgebenderGV (old number), each split by ZerlegeDRNr. An empty list
   ''' writes a message with no entries.
   ''' </summary>
   Public Function CreateNachricht2500002(Parameter As XJustizParameterGVZ, Optional ByVal Args As Dictionary(Of String, Object) = Nothing) As XJustizResult Implements IXJustizNachrichten.CreateNachricht2500002
@@ -306,14 +306,14 @@ Public Class XJustizNachrichten
             .azuebernehmenderGV = New nachrichtgvzuebernahmebestaetigung2500002UebernahmebestaetigungAzuebernehmenderGV}
 
           With Parameter.Bestaetigungen.AbgebenderGV(i)
-            AZ = Split(.DRNummer & Right(.DRJahr, 2))
+            AZ = ZerlegeDRNr(.DRNummer & Right(.DRJahr, 2))
           End With
           UEB.azabgebenderGV.drregister = AZ.Register
           UEB.azabgebenderGV.drjahrgang = AZ.Jahrgang
           UEB.azabgebenderGV.drnummer = AZ.Nummer
 
           With Parameter.Bestaetigungen.UebernehmenderGV(i)
-            AZ = Split(.DRNummer & Right(.DRJahr, 2))
+            AZ = ZerlegeDRNr(.DRNummer & Right(.DRJahr, 2))
           End With
           UEB.azuebernehmenderGV.drregister = AZ.Register
           UEB.azuebernehmenderGV.drjahrgang = AZ.Jahrgang
@@ -374,7 +374,7 @@ Public Class XJustizNachrichten
   ''' or fewer, Nummer stays Nothing and Jahrgang is the whole input; Nothing gives an empty
   ''' Jahrgang.
   ''' </summary>
-  Private Function Split(DRNr As String) As GVZAZ
+  Private Function ZerlegeDRNr(DRNr As String) As GVZAZ
 
     Dim Ret As GVZAZ = New GVZAZ With {.Register = "2", .Jahrgang = Right(DRNr, 2)}
     If Len(DRNr) > 2 Then
