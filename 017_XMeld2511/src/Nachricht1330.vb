@@ -202,8 +202,8 @@ Public Class XMeldNachrichten
             End Using
 
             ' FileMode.Create creates the file or truncates an existing one.
-            Using myPath = New FileStream(mRes.XMLDateiName, FileMode.Create)
-                Using xmlWriter As XmlWriter = XmlWriter.Create(myPath, mSettings)
+            Using fileStream = New FileStream(mRes.XMLDateiName, FileMode.Create)
+                Using xmlWriter As XmlWriter = XmlWriter.Create(fileStream, mSettings)
                     ' Serialisieren der Nachricht in XML und Schreiben in den Stream
                     s.Serialize(xmlWriter, mNachr, mNachr.Namespaces)
                 End Using
