@@ -185,7 +185,7 @@ Public Class clsMRA
     End Function
     Private Sub AnalyseData()
 
-        Dim com As String
+        Dim GlaeubigerZeile As String
         Dim Akte As DRAkte
 
         If mAkte IsNot Nothing Then
@@ -203,14 +203,14 @@ Public Class clsMRA
             ' Creditor line reads "Name1, Name2, PLZOrt"; an empty Name2 is left out together with
             ' its comma.
             With Akte.Glaeubiger
-                com = .Name1
-                If Len(.Name2) > 0 Then com = com & ", " & .Name2
-                com = com & ", " & .PLZOrt
+                GlaeubigerZeile = .Name1
+                If Len(.Name2) > 0 Then GlaeubigerZeile = GlaeubigerZeile & ", " & .Name2
+                GlaeubigerZeile = GlaeubigerZeile & ", " & .PLZOrt
             End With
 
             clsRtm.InsertMsg(mInfoText, 1, GVDaten.Allgemein.MachDRNr6st(Akte.DRNr, True))
             clsRtm.InsertMsg(mInfoText, 2, Akte.ArtAuftrag)
-            clsRtm.InsertMsg(mInfoText, 3, com)
+            clsRtm.InsertMsg(mInfoText, 3, GlaeubigerZeile)
             clsRtm.InsertMsgNr(mInfoText, 4, Akte.AnzahlSchuldner)
 
         End If
@@ -219,7 +219,7 @@ Public Class clsMRA
     Private Function InitAssi() As Boolean
         Dim rc As Boolean
         Dim Form As Form = Nothing
-        Dim com As String, AnzSchuldner As Integer
+        Dim SchuldnerName As String, AnzSchuldner As Integer
 
         If mBeteiligter < eBeteiligter.NatuerlichePerson Then
             mBeteiligter = If(mAkte.Juristisch, eBeteiligter.JuristischePerson, eBeteiligter.NatuerlichePerson)
@@ -248,9 +248,9 @@ Public Class clsMRA
                 ' Debtors are numbered from 1 in the case file; list position 0 holds debtor 1,
                 ' which is why mSchuldnerNr starts at 1.
                 For AnzSchuldner = 1 To .AnzahlSchuldner
-                    com = .Schuldner(AnzSchuldner).Name1
-                    If Len(.Schuldner(AnzSchuldner).Name2) > 0 Then com = com & " " & .Schuldner(AnzSchuldner).Name2
-                    mSchuldner.Add(com)
+                    SchuldnerName = .Schuldner(AnzSchuldner).Name1
+                    If Len(.Schuldner(AnzSchuldner).Name2) > 0 Then SchuldnerName = SchuldnerName & " " & .Schuldner(AnzSchuldner).Name2
+                    mSchuldner.Add(SchuldnerName)
                 Next
                 mSchuldnerNr = 1
             End With
@@ -389,7 +389,7 @@ Public Class clsMRA
     Private Function CreateKommunikation(Adr As Workshop.WSRtmNet.Adresse) As XMeld.XMeld33.Kommunikation
         Dim rc As XMeld.XMeld33.Kommunikation = Nothing
         Dim art As String = String.Empty
-        Dim VorwahlName As String = String.Empty
+        Dim Kontakt As String = String.Empty
 
         If Adr IsNot Nothing Then
             rc = New XMeld.XMeld33.Kommunikation
@@ -404,20 +404,20 @@ Public Class clsMRA
                 ' the three, code and kennung stay empty strings.
                 If Len(Adr.Email) > 0 Then
                     art = "01"
-                    VorwahlName = Adr.Email
+                    Kontakt = Adr.Email
 
                 ElseIf Len(Adr.Telefon) > 0 Then
                     art = "02"
-                    VorwahlName = Adr.Telefon
+                    Kontakt = Adr.Telefon
 
                 ElseIf Len(Adr.Mobil) > 0 Then
                     art = "03"
-                    VorwahlName = Adr.Mobil
+                    Kontakt = Adr.Mobil
 
                 End If
 
                 .kanal.code = art
-                .kennung = VorwahlName
+                .kennung = Kontakt
             End With
 
         End If
@@ -633,7 +633,7 @@ Public Class clsMRA
 
     End Sub
     Private Sub Assi_AssValidate(Page As Integer, ByRef Cancel As Boolean, ByRef Msg As String, ByRef ErrObjNr As Integer) Handles Assi.AssValidate
-        Dim com As String
+        Dim Eingabe As String
         Dim Gemeindeschluessel As String = String.Empty
         Dim ZPLZ As String = String.Empty
         Dim ZOrt As String = String.Empty
@@ -644,25 +644,25 @@ Public Class clsMRA
             If Page < .NextPageNr Then
                 Select Case Page
                     Case eCtrls.apgAllgemein
-                        com = .Result(eCtrls.ctGVNachname)
-                        If Len(com) = 0 Then
+                        Eingabe = .Result(eCtrls.ctGVNachname)
+                        If Len(Eingabe) = 0 Then
                             Cancel = True
                             Msg = "Für die Einlieferung muss Ihr GV-Nachname angegeben werden"
                             ErrObjNr = eCtrls.ctGVNachname
 
-                        ElseIf com = UCase(com) Then
+                        ElseIf Eingabe = UCase(Eingabe) Then
                             Cancel = True
                             Msg = "Bitte den Namen von Großbuchstaben in normale Schreibweise korrigieren (wird gespeichert)" & vbCr &
                                   "(Vorgabe von einigen ZenVGs)"
                             ErrObjNr = eCtrls.ctGVNachname
 
                         Else
-                            com = .Result(eCtrls.ctGVVorname)
-                            If Len(com) = 0 Then
+                            Eingabe = .Result(eCtrls.ctGVVorname)
+                            If Len(Eingabe) = 0 Then
                                 Cancel = True
                                 Msg = "Für die Einlieferung muss Ihr GV-Vorname angegeben werden"
                                 ErrObjNr = eCtrls.ctGVVorname
-                            ElseIf com = UCase(com) Then
+                            ElseIf Eingabe = UCase(Eingabe) Then
                                 Cancel = True
                                 Msg = "Bitte den Namen von Großbuchstaben in normale Schreibweise korrigieren (wird gespeichert)" & vbCr &
                                       "(Vorgabe von einigen ZenVGs)"
@@ -701,9 +701,9 @@ Public Class clsMRA
 
                                     ' b) Angabe des Orts
 
-                                    com = Trim(.Result(eCtrls.ctPLZOrt))
+                                    Eingabe = Trim(.Result(eCtrls.ctPLZOrt))
 
-                                    If Len(com) = 0 Then
+                                    If Len(Eingabe) = 0 Then
                                         Cancel = True
                                         Msg = "Sie müssen einen Ort angeben"
                                         ErrObjNr = eCtrls.ctPLZOrt
@@ -713,7 +713,7 @@ Public Class clsMRA
                                         ' the message header sends it as the reader's municipality
                                         ' key, so the message can only be built after page 2 has
                                         ' passed this check.
-                                        clsPlzOrt.PLZOrt(com, Nothing, ZPLZ, ZOrt, Gemeindeschluessel, False)
+                                        clsPlzOrt.PLZOrt(Eingabe, Nothing, ZPLZ, ZOrt, Gemeindeschluessel, False)
                                         If Len(Gemeindeschluessel) > 0 Then
                                             ' On success the field is rewritten to the resolved
                                             ' "PLZ Ort", so the saved search place is the
