@@ -43,8 +43,7 @@ Public Class CodeGDSVerweistyp
             ' return an empty string.
             memstr.Seek(0, SeekOrigin.Begin)
             srOut = New StreamReader(memstr)
-            Dim sXml = srOut.ReadToEnd()
-            Return sXml
+            Return srOut.ReadToEnd()
 
         Finally
             If srOut IsNot Nothing Then srOut.Dispose()

@@ -83,8 +83,7 @@
             ' Nothing as input makes the StringReader constructor throw, so this overload raises
             ' instead of returning Nothing.
             stringReader = New System.IO.StringReader(input)
-            Dim obj As CodeDVDVBehoerdenschluessel = CType(SerializerXml.Deserialize(System.Xml.XmlReader.Create(stringReader)), CodeDVDVBehoerdenschluessel)
-            Return obj
+            Return CType(SerializerXml.Deserialize(System.Xml.XmlReader.Create(stringReader)), CodeDVDVBehoerdenschluessel)
         Finally
             If Not stringReader Is Nothing Then stringReader.Dispose()
         End Try

@@ -81,8 +81,7 @@
         Dim stringReader As System.IO.StringReader = Nothing
         Try
             stringReader = New System.IO.StringReader(input)
-            Dim obj As CodeNachrichtentypTyp4 = CType(SerializerXml.Deserialize(System.Xml.XmlReader.Create(stringReader)), CodeNachrichtentypTyp4)
-            Return obj
+            Return CType(SerializerXml.Deserialize(System.Xml.XmlReader.Create(stringReader)), CodeNachrichtentypTyp4)
         Finally
             If Not stringReader Is Nothing Then stringReader.Dispose()
         End Try

@@ -83,8 +83,7 @@
         Dim stringReader As System.IO.StringReader = Nothing
         Try
             stringReader = New System.IO.StringReader(input)
-            Dim obj As CodeZielstaat = CType(SerializerXml.Deserialize(System.Xml.XmlReader.Create(stringReader)), CodeZielstaat)
-            Return obj
+            Return CType(SerializerXml.Deserialize(System.Xml.XmlReader.Create(stringReader)), CodeZielstaat)
         Finally
             If Not stringReader Is Nothing Then stringReader.Dispose()
         End Try

@@ -83,8 +83,7 @@
             ' Nothing as input makes the StringReader constructor throw, so this overload does not
             ' return Nothing for it.
             stringReader = New System.IO.StringReader(input)
-            Dim obj As CodeXMeldITUebermittlungsanlassLandesspezifisch = CType(SerializerXml.Deserialize(System.Xml.XmlReader.Create(stringReader)), CodeXMeldITUebermittlungsanlassLandesspezifisch)
-            Return obj
+            Return CType(SerializerXml.Deserialize(System.Xml.XmlReader.Create(stringReader)), CodeXMeldITUebermittlungsanlassLandesspezifisch)
         Finally
             If Not stringReader Is Nothing Then stringReader.Dispose()
         End Try

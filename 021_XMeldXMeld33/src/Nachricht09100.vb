@@ -81,8 +81,7 @@
         Dim stringReader As System.IO.StringReader = Nothing
         Try
             stringReader = New System.IO.StringReader(input)
-            Dim obj As CodeXMeldITKonsequenzFehler = CType(SerializerXml.Deserialize(System.Xml.XmlReader.Create(stringReader)), CodeXMeldITKonsequenzFehler)
-            Return obj
+            Return CType(SerializerXml.Deserialize(System.Xml.XmlReader.Create(stringReader)), CodeXMeldITKonsequenzFehler)
         Finally
             If Not stringReader Is Nothing Then stringReader.Dispose()
         End Try

@@ -80,8 +80,7 @@
         Try
             ' Passing Nothing throws here, before any XML is read.
             stringReader = New System.IO.StringReader(input)
-            Dim obj As CodeGeschlecht = CType(SerializerXml.Deserialize(System.Xml.XmlReader.Create(stringReader)), CodeGeschlecht)
-            Return obj
+            Return CType(SerializerXml.Deserialize(System.Xml.XmlReader.Create(stringReader)), CodeGeschlecht)
         Finally
             If Not stringReader Is Nothing Then stringReader.Dispose()
         End Try

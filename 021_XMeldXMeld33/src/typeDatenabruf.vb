@@ -154,9 +154,7 @@ Public Class datenabrufpersonensuchesuchanfrage1330
             ' text.
             sr = New StreamReader(ms)
 
-            Dim output As String = sr.ReadToEnd()
-
-            Return output
+            Return sr.ReadToEnd()
         Finally
             ' Disposing sr also closes ms. The second Dispose on ms is harmless and covers the
             ' case where sr was never created.
@@ -466,9 +464,7 @@ Public Class typeDatenabrufDatenAbrufendeStelle
             ms.Seek(0, SeekOrigin.Begin)
             sr = New StreamReader(ms)
 
-            Dim output As String = sr.ReadToEnd()
-
-            Return output
+            Return sr.ReadToEnd()
         Finally
             If (Not (sr) Is Nothing) Then
                 sr.Dispose()
@@ -708,9 +704,7 @@ Public Class typeDatenabrufBehoerde
             ms.Seek(0, SeekOrigin.Begin)
             sr = New StreamReader(ms)
 
-            Dim output As String = sr.ReadToEnd()
-
-            Return output
+            Return sr.ReadToEnd()
         Finally
             If (Not (sr) Is Nothing) Then
                 sr.Dispose()

@@ -93,9 +93,7 @@ Public Class typePersonensucheSuchprofil
             ms.Seek(0, SeekOrigin.Begin)
             sr = New StreamReader(ms)
 
-            Dim output As String = sr.ReadToEnd()
-
-            Return output
+            Return sr.ReadToEnd()
         Finally
             If (Not (sr) Is Nothing) Then
                 sr.Dispose()
