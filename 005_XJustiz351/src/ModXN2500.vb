@@ -193,7 +193,7 @@ Public Module ModXN2500
             EmpfaengerSafe = .aktenzeichenempfaenger(0)
             Info = Info & "~fÜbergabe der Akten an:~f " & vbTab & EmpfaengerSafe & vbNewLine
           End If
-          Info = Info & "~fÜbergabe wurde erstellt am:~f " & vbTab & CDate(.erstellungszeitpunkt) & vbNewLine & vbNewLine
+          Info = Info & "~fÜbergabe wurde erstellt am:~f " & vbTab & .erstellungszeitpunkt & vbNewLine & vbNewLine
           With .herstellerinformation
             Info = Info & "Übergabe erzeugt mit ~f" & .nameDesProdukts & "~f von ~f" & .herstellerDesProdukts & "~f."
           End With
