@@ -91,7 +91,7 @@ Public Class TypeVSTRGerichtsvollzieher
         ' XmlSerializer finds this method by the name ShouldSerialize plus the property name
         ' and asks it before writing the element. If the property is renamed without this
         ' method, it is silently no longer consulted.
-        Return Not Object.Equals(Me.mdienstbezeichnung, CType(Nothing, Object))
+        Return Not Object.Equals(Me.mdienstbezeichnung, Nothing)
     End Function
     '''---------------------------------------------------------------------------------------
     ''' <summary>
@@ -101,7 +101,7 @@ Public Class TypeVSTRGerichtsvollzieher
     '''---------------------------------------------------------------------------------------
     Public Overridable Function ShouldSerializeamtsgericht() As Boolean
         ' Nothing returns False, so no amtsgericht element is written.
-        Return Not Object.Equals(Me.mamtsgericht, CType(Nothing, Object))
+        Return Not Object.Equals(Me.mamtsgericht, Nothing)
     End Function
     '''---------------------------------------------------------------------------------------
     ''' <summary>
@@ -617,7 +617,7 @@ Public Class TypeVSTREintragungsanordnungAllgemein
         ' Date is a value type, and a boxed Date never equals Nothing, so this returns True
         ' for every instance. The date element is always written, and an unset date goes out
         ' as 0001-01-01.
-        Return Not Object.Equals(Me.mdatumDerEintragungsanordnung, CType(Nothing, Object))
+        Return Not Object.Equals(Me.mdatumDerEintragungsanordnung, Nothing)
     End Function
     '''---------------------------------------------------------------------------------------
     ''' <summary>
@@ -627,7 +627,7 @@ Public Class TypeVSTREintragungsanordnungAllgemein
     '''---------------------------------------------------------------------------------------
     Public Overridable Function ShouldSerializeauswahl_anordnungsbehoerdeeintragungsgrund() As Boolean
         ' Nothing returns False and the choice element is omitted.
-        Return Not Object.Equals(Me.mauswahl_anordnungsbehoerdeeintragungsgrund, CType(Nothing, Object))
+        Return Not Object.Equals(Me.mauswahl_anordnungsbehoerdeeintragungsgrund, Nothing)
     End Function
     '''---------------------------------------------------------------------------------------
     ''' <summary>
@@ -637,7 +637,7 @@ Public Class TypeVSTREintragungsanordnungAllgemein
     '''---------------------------------------------------------------------------------------
     Public Overridable Function ShouldSerializeaktenzeicheneintragungsanordnung() As Boolean
         ' Nothing returns False and no aktenzeichen.eintragungsanordnung element is written.
-        Return Not Object.Equals(Me.maktenzeicheneintragungsanordnung, CType(Nothing, Object))
+        Return Not Object.Equals(Me.maktenzeicheneintragungsanordnung, Nothing)
     End Function
     '''---------------------------------------------------------------------------------------
     ''' <summary>
@@ -863,7 +863,7 @@ Public Class TypeVSTREintragungsanordnungAllgemeinAuswahl_anordnungsbehoerdeeint
     '''---------------------------------------------------------------------------------------
     Public Overridable Function ShouldSerializeItem() As Boolean
         ' Nothing returns False, and neither alternative element is written.
-        Return Not Object.Equals(mitem, CType(Nothing, Object))
+        Return Not Object.Equals(mitem, Nothing)
     End Function
     '''---------------------------------------------------------------------------------------
     ''' <summary>

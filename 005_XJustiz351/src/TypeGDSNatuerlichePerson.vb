@@ -312,7 +312,7 @@ Imports System.Xml
       ' The serializer leaves the stream at its end. Rewinding to the start lets the reader return
       ' the whole document instead of an empty string.
       ms.Seek(0, SeekOrigin.Begin)
-      sreader = New StreamReader(CType(ms, Stream))
+      sreader = New StreamReader(ms)
       Return sreader.ReadToEnd
 
     Finally

@@ -57,7 +57,7 @@ Public Class TypeGDSNatuerlichePersonAuswahl_auskunftssperre
 
             ' Rewind so the reader starts at the first byte written rather than at the end.
             ms.Seek(0, SeekOrigin.Begin)
-            sreader = New StreamReader(CType(ms, Stream))
+            sreader = New StreamReader(ms)
             Return sreader.ReadToEnd
 
         Finally

@@ -80,7 +80,7 @@ Public Class TypeGDSNatuerlichePersonAuswahl_auskunftssperreAuskunftssperredetai
             ' The serializer leaves the position at the end. Without rewinding, ReadToEnd would
             ' return an empty string.
             ms.Seek(0, SeekOrigin.Begin)
-            sreader = New StreamReader(CType(ms, Stream))
+            sreader = New StreamReader(ms)
             Return sreader.ReadToEnd
 
         Finally

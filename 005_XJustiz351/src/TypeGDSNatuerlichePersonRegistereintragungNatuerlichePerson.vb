@@ -75,7 +75,7 @@ Public Class TypeGDSNatuerlichePersonRegistereintragungNatuerlichePerson
 
       ' Rewind after writing so ReadToEnd sees the whole document.
       ms.Seek(0, SeekOrigin.Begin)
-      sreader = New StreamReader(CType(ms, Stream))
+      sreader = New StreamReader(ms)
       Return sreader.ReadToEnd
 
     Finally

@@ -113,10 +113,10 @@ Public Class TypeZVSTRKostenforderung
             ' Disposing the reader also disposes the stream under it. Disposing the MemoryStream a
             ' second time does no harm.
             If (Not (r) Is Nothing) Then
-                CType(r,IDisposable).Dispose
+                r.Dispose
             End If
             If (Not (m) Is Nothing) Then
-                CType(m,IDisposable).Dispose
+                m.Dispose
             End If
         End Try
     End Function
@@ -159,7 +159,7 @@ Public Class TypeZVSTRKostenforderung
             Deserialize = CType(SerializerXml.Deserialize(XmlReader.Create(r)),TypeZVSTRKostenforderung)
         Finally
             If (Not (r) Is Nothing) Then
-                CType(r,IDisposable).Dispose
+                r.Dispose
             End If
         End Try
     End Function
@@ -206,7 +206,7 @@ Public Class TypeZVSTRKostenforderung
             sw.Close
         Finally
             If (Not (sw) Is Nothing) Then
-                CType(sw,IDisposable).Dispose
+                sw.Dispose
             End If
         End Try
     End Sub
@@ -252,10 +252,10 @@ Public Class TypeZVSTRKostenforderung
             LoadFromFile = Deserialize(xmlString)
         Finally
             If (Not (file) Is Nothing) Then
-                CType(file,IDisposable).Dispose
+                file.Dispose
             End If
             If (Not (sr) Is Nothing) Then
-                CType(sr,IDisposable).Dispose
+                sr.Dispose
             End If
         End Try
     End Function
@@ -331,10 +331,10 @@ Public Class TypeZVSTRGesamtkosten
             Serialize = r.ReadToEnd
         Finally
             If (Not (r) Is Nothing) Then
-                CType(r,IDisposable).Dispose
+                r.Dispose
             End If
             If (Not (m) Is Nothing) Then
-                CType(m,IDisposable).Dispose
+                m.Dispose
             End If
         End Try
     End Function
@@ -363,7 +363,7 @@ Public Class TypeZVSTRGesamtkosten
             Deserialize = CType(SerializerXml.Deserialize(XmlReader.Create(r)),TypeZVSTRGesamtkosten)
         Finally
             If (Not (r) Is Nothing) Then
-                CType(r,IDisposable).Dispose
+                r.Dispose
             End If
         End Try
     End Function
@@ -396,7 +396,7 @@ Public Class TypeZVSTRGesamtkosten
             sw.Close
         Finally
             If (Not (sw) Is Nothing) Then
-                CType(sw,IDisposable).Dispose
+                sw.Dispose
             End If
         End Try
     End Sub
@@ -433,10 +433,10 @@ Public Class TypeZVSTRGesamtkosten
             LoadFromFile = Deserialize(xmlString)
         Finally
             If (Not (file) Is Nothing) Then
-                CType(file,IDisposable).Dispose
+                file.Dispose
             End If
             If (Not (sr) Is Nothing) Then
-                CType(sr,IDisposable).Dispose
+                sr.Dispose
             End If
         End Try
     End Function
@@ -506,10 +506,10 @@ Public Class TypeZVSTRGesamtkostenGesamtkosten
             Serialize = r.ReadToEnd
         Finally
             If (Not (r) Is Nothing) Then
-                CType(r,IDisposable).Dispose
+                r.Dispose
             End If
             If (Not (m) Is Nothing) Then
-                CType(m,IDisposable).Dispose
+                m.Dispose
             End If
         End Try
     End Function
@@ -538,7 +538,7 @@ Public Class TypeZVSTRGesamtkostenGesamtkosten
             Deserialize = CType(SerializerXml.Deserialize(XmlReader.Create(r)),TypeZVSTRGesamtkostenGesamtkosten)
         Finally
             If (Not (r) Is Nothing) Then
-                CType(r,IDisposable).Dispose
+                r.Dispose
             End If
         End Try
     End Function
@@ -570,7 +570,7 @@ Public Class TypeZVSTRGesamtkostenGesamtkosten
             sw.Close
         Finally
             If (Not (sw) Is Nothing) Then
-                CType(sw,IDisposable).Dispose
+                sw.Dispose
             End If
         End Try
     End Sub
@@ -607,10 +607,10 @@ Public Class TypeZVSTRGesamtkostenGesamtkosten
             LoadFromFile = Deserialize(xmlString)
         Finally
             If (Not (file) Is Nothing) Then
-                CType(file,IDisposable).Dispose
+                file.Dispose
             End If
             If (Not (sr) Is Nothing) Then
-                CType(sr,IDisposable).Dispose
+                sr.Dispose
             End If
         End Try
     End Function
@@ -696,10 +696,10 @@ Public Class TypeZVSTRGesamtkostenRestkostenAusGesamtkosten
             Serialize = r.ReadToEnd
         Finally
             If (Not (r) Is Nothing) Then
-                CType(r,IDisposable).Dispose
+                r.Dispose
             End If
             If (Not (m) Is Nothing) Then
-                CType(m,IDisposable).Dispose
+                m.Dispose
             End If
         End Try
     End Function
@@ -728,7 +728,7 @@ Public Class TypeZVSTRGesamtkostenRestkostenAusGesamtkosten
             Deserialize = CType(SerializerXml.Deserialize(XmlReader.Create(r)),TypeZVSTRGesamtkostenRestkostenAusGesamtkosten)
         Finally
             If (Not (r) Is Nothing) Then
-                CType(r,IDisposable).Dispose
+                r.Dispose
             End If
         End Try
     End Function
@@ -760,7 +760,7 @@ Public Class TypeZVSTRGesamtkostenRestkostenAusGesamtkosten
             sw.Close
         Finally
             If (Not (sw) Is Nothing) Then
-                CType(sw,IDisposable).Dispose
+                sw.Dispose
             End If
         End Try
     End Sub
@@ -797,10 +797,10 @@ Public Class TypeZVSTRGesamtkostenRestkostenAusGesamtkosten
             LoadFromFile = Deserialize(xmlString)
         Finally
             If (Not (file) Is Nothing) Then
-                CType(file,IDisposable).Dispose
+                file.Dispose
             End If
             If (Not (sr) Is Nothing) Then
-                CType(sr,IDisposable).Dispose
+                sr.Dispose
             End If
         End Try
     End Function
@@ -887,10 +887,10 @@ Public Class TypeZVSTRGesamtkostenTeilkostenAusGesamtkosten
             Serialize = r.ReadToEnd
         Finally
             If (Not (r) Is Nothing) Then
-                CType(r,IDisposable).Dispose
+                r.Dispose
             End If
             If (Not (m) Is Nothing) Then
-                CType(m,IDisposable).Dispose
+                m.Dispose
             End If
         End Try
     End Function
@@ -919,7 +919,7 @@ Public Class TypeZVSTRGesamtkostenTeilkostenAusGesamtkosten
             Deserialize = CType(SerializerXml.Deserialize(XmlReader.Create(r)),TypeZVSTRGesamtkostenTeilkostenAusGesamtkosten)
         Finally
             If (Not (r) Is Nothing) Then
-                CType(r,IDisposable).Dispose
+                r.Dispose
             End If
         End Try
     End Function
@@ -951,7 +951,7 @@ Public Class TypeZVSTRGesamtkostenTeilkostenAusGesamtkosten
             sw.Close
         Finally
             If (Not (sw) Is Nothing) Then
-                CType(sw,IDisposable).Dispose
+                sw.Dispose
             End If
         End Try
     End Sub
@@ -988,10 +988,10 @@ Public Class TypeZVSTRGesamtkostenTeilkostenAusGesamtkosten
             LoadFromFile = Deserialize(xmlString)
         Finally
             If (Not (file) Is Nothing) Then
-                CType(file,IDisposable).Dispose
+                file.Dispose
             End If
             If (Not (sr) Is Nothing) Then
-                CType(sr,IDisposable).Dispose
+                sr.Dispose
             End If
         End Try
     End Function

@@ -321,7 +321,7 @@ Public Class nachrichtzvstrvollstreckungsauftrag2600003FachdatenAuftraegeAbnahme
     Public Overridable Function ShouldSerializeItem() As Boolean
         ' Nothing writes no choice element at all. A Boolean False is still a value and is
         ' written.
-        Return Not Object.Equals(Item, CType(Nothing,Object))
+        Return Not Object.Equals(Item, Nothing)
     End Function
     
     '''<summary>

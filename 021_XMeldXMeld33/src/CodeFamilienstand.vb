@@ -215,14 +215,14 @@ Public Class typeFamilienstandOhnePflichtangaben
             settings.Indent = True
             settings.IndentChars = "  "
             settings.NewLineOnAttributes = True
-            writer = XmlWriter.Create(CType(memStream, Stream), settings)
+            writer = XmlWriter.Create(memStream, settings)
             SerializerXml.Serialize(writer, Me)
             ' Rewinds the buffer the writer has just filled. Without this, ReadToEnd starts at
             ' the end and returns an empty string.
             memStream.Seek(0, SeekOrigin.Begin)
             ' StreamReader detects the encoding from the byte order mark the writer puts out,
             ' so the returned string holds decoded characters without the mark.
-            reader = New StreamReader(CType(memStream, Stream))
+            reader = New StreamReader(memStream)
             Serialize = reader.ReadToEnd()
         Finally
             If Not reader Is Nothing Then
@@ -461,10 +461,10 @@ Public Class typeFamilienstandNurBegruendungOhnePflichtangaben
             settings.Indent = True
             settings.IndentChars = "  "
             settings.NewLineOnAttributes = True
-            writer = XmlWriter.Create(CType(memStream, Stream), settings)
+            writer = XmlWriter.Create(memStream, settings)
             SerializerXml.Serialize(writer, Me)
             memStream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(CType(memStream, Stream))
+            reader = New StreamReader(memStream)
             Serialize = reader.ReadToEnd()
         Finally
             If Not reader Is Nothing Then
@@ -733,11 +733,11 @@ Public Class typePersonensucheAbrufdatenPassversagung
             settings.Indent = True
             settings.IndentChars = "  "
             settings.NewLineOnAttributes = True
-            writer = XmlWriter.Create(CType(memStream, Stream), settings)
+            writer = XmlWriter.Create(memStream, settings)
             SerializerXml.Serialize(writer, Me)
             ' Rewind before reading; otherwise the result is an empty string.
             memStream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(CType(memStream, Stream))
+            reader = New StreamReader(memStream)
             Serialize = reader.ReadToEnd()
         Finally
             If Not reader Is Nothing Then
@@ -967,11 +967,11 @@ Public Class typePassversagung
             settings.Indent = True
             settings.IndentChars = "  "
             settings.NewLineOnAttributes = True
-            writer = XmlWriter.Create(CType(memStream, Stream), settings)
+            writer = XmlWriter.Create(memStream, settings)
             SerializerXml.Serialize(writer, Me)
             ' Rewind before reading, or the returned string is empty.
             memStream.Seek(0, SeekOrigin.Begin)
-            reader = New StreamReader(CType(memStream, Stream))
+            reader = New StreamReader(memStream)
             Serialize = reader.ReadToEnd()
         Finally
             If Not reader Is Nothing Then
