@@ -1,4 +1,0 @@
-Partial Class frmPostZU
-  Inherits Workshop.WSRtmNet.WSFormUC
-
-End Class
