@@ -131,7 +131,7 @@ Public Class frmDRNr
             Case Keys.F10
                 e.Handled = True
                 PerformButtonClick(0)
-            Case Keys.Enter '#5639
+            Case Keys.Enter
                 e.Handled = True
                 wsSendKeys(Keys.Tab)
         End Select
