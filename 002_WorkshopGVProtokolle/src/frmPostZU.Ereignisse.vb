@@ -33,7 +33,7 @@ Partial Public Class frmPostZU
         ' prints, not to the preview.
         If mIstVordruck And Not mVordruckMitBlankoUebergabe Then
             If VorblattDrucken Then
-                Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, CType(-1, Druck.eWSDruckKonstantenVB6)))
+                Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, Druck.eWSDruckKonstantenVB6.NotDefined))
                 With Druck
                     If Not mPreview Then
                         .OffSetX = mOffsetX
@@ -48,7 +48,7 @@ Partial Public Class frmPostZU
             Druck = Nothing
 
             If UebergabeID > 0 And UebergabenDrucken Then
-                Druck = New Druck(Me, "Übergabe", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, CType(-1, Druck.eWSDruckKonstantenVB6)))
+                Druck = New Druck(Me, "Übergabe", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, Druck.eWSDruckKonstantenVB6.NotDefined))
                 With Druck
                     If Not mPreview Then
                         .OffSetX = mOffsetX
@@ -63,7 +63,7 @@ Partial Public Class frmPostZU
                 Druck = Nothing
             End If
         Else
-            Druck = New Druck(Me, "Übergabe", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, CType(-1, Druck.eWSDruckKonstantenVB6)))
+            Druck = New Druck(Me, "Übergabe", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, Druck.eWSDruckKonstantenVB6.NotDefined))
 
             If VorblattDrucken And UebergabenDrucken Then
                 If clsRtm.IntVal(mUebergabe) = 1 Then
@@ -77,7 +77,7 @@ Partial Public Class frmPostZU
                         If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
                         Druck = Nothing
 
-                        Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, CType(-1, Druck.eWSDruckKonstantenVB6)))
+                        Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, Druck.eWSDruckKonstantenVB6.NotDefined))
                         DruckeSeiten(IDVORBLATT, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, , , , , 1, , mSchachtRest, "Vorblatt zur Post-ZU")
                         Druck.Print(mPreview)
                         If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
@@ -90,7 +90,7 @@ Partial Public Class frmPostZU
                         Druck = Nothing
 
 
-                        Druck = New Druck(Me, "Übergabe", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, CType(-1, Druck.eWSDruckKonstantenVB6)))
+                        Druck = New Druck(Me, "Übergabe", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, Druck.eWSDruckKonstantenVB6.NotDefined))
                         DruckeSeiten(IDVORBLATTPLUSUEBERGABEURKUNDE, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, mDuplexRest, , , , AnzahlExemplare, , mSchachtRest, "Postübergabeurkunde + Vorblatt")
 
                         Druck.Print(mPreview)
@@ -107,7 +107,7 @@ Partial Public Class frmPostZU
                         Druck = Nothing
 
                         AnzahlExemplare = 1
-                        Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, CType(-1, Druck.eWSDruckKonstantenVB6)))
+                        Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, Druck.eWSDruckKonstantenVB6.NotDefined))
                         DruckeSeiten(IDVORBLATT, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, , , , , AnzahlExemplare, , mSchachtRest, "Vorblatt zur Post-ZU")
                         Druck.Print(mPreview)
                         If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
