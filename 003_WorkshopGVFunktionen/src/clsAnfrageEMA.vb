@@ -532,7 +532,7 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
     End With
 
     ' -1 means no statistic is recorded. §882 never records one.
-    mStatNeu = CType(-1, Enums.eStatistikNeu)
+    mStatNeu = Enums.eStatistikNeu.sKeine
 
     Select Case mGrund
 
@@ -540,7 +540,7 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
         mStatNeu = Enums.eStatistikNeu.sErmittlung_Einwohnermeldeamt
 
       Case eGrund.g882
-        mStatNeu = CType(-1, Enums.eStatistikNeu)
+        mStatNeu = Enums.eStatistikNeu.sKeine
 
     End Select
 

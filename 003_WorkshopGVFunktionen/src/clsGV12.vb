@@ -1060,7 +1060,7 @@ Public Class clsGV12
                 ' Every ZUStatistik entry must be a clsZUStatEintrag, otherwise DirectCast throws
                 ' and stops the scan.
                 With DirectCast(Eintrag, GVDaten.clsZUStatEintrag)
-                    mSZustellKZ = CType(-1, eStatistikNeu)
+                    mSZustellKZ = eStatistikNeu.sKeine
                     ' Types below MAXCOUNT are mapped onto statistic codes. Any other mapped type
                     ' stays -1 and is skipped. Types from MAXCOUNT up are taken directly as
                     ' eStatistikNeu values.
@@ -1099,7 +1099,7 @@ Public Class clsGV12
                         End If
                     End If
 
-                    If (mSZustellKZ > CType(-1, eStatistikNeu)) Then
+                    If (mSZustellKZ > eStatistikNeu.sKeine) Then
                         mKennz = GVDaten.Allgemein.GibStatistikKennziffer(mSZustellKZ)
                         AddValueToKennziffer(UseBezirk, mKennz, clsCommon.JulianDay(.Datum), mDRNR)
                     End If
