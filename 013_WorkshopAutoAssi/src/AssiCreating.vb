@@ -430,7 +430,7 @@ Public Module AssiCreating
 
     If Len(S) > 0 Then
 
-      para(0) = New GoParams(New Workshop.WSRtmNet.ProgItem(1), Nothing, Workshop.WSRtmNet.Declarations.MDITypes.NoMDICHild, Nothing, CType(-1, Workshop.WSRtmNet.wsIcons.eIcons), Nothing)
+      para(0) = New GoParams(New Workshop.WSRtmNet.ProgItem(1), Nothing, Workshop.WSRtmNet.Declarations.MDITypes.NoMDICHild, Nothing, Workshop.WSRtmNet.wsIcons.eIcons.NOICON, Nothing)
 
       altObj = New AutoSubs
       altObj.GetType.InvokeMember(S, System.Reflection.BindingFlags.InvokeMethod, Nothing, altObj, para)
