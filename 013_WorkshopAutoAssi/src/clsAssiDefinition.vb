@@ -343,9 +343,8 @@ Public Class clsAssiDefinition
     Dim mMinHeight As Integer
     Dim mMinwidth As Integer
 
-    ' This local hides the field mIcon. It carries the icon number as text until it is assigned
-    ' through Me.mIcon.
-    Dim mIcon As String = String.Empty
+    ' The icon number as text until it is assigned to the field mIcon.
+    Dim IconNr As String = String.Empty
 
     ' An empty Kennung skips all database access and leaves every value at its default.
     If Len(Kennung) > 0 Then
@@ -379,12 +378,12 @@ Public Class clsAssiDefinition
           End If
           If Not IsDBNull(.Item("Icon")) Then
             Dim i As Integer = IntVal(.Item("Icon"))
-            mIcon = i.ToString
+            IconNr = i.ToString
           End If
           ' Only a NULL in column Icon leaves the property unchanged. A stored 0 still sets it
           ' to enum value 0.
-          If Len(mIcon) > 0 Then
-            Me.mIcon = mIcon
+          If Len(IconNr) > 0 Then
+            Me.mIcon = IconNr
           End If
           If Not IsDBNull(.Item("KeepColorSettings")) Then mKeepColorSettings = .Item("KeepColorSettings")
           If Not IsDBNull(.Item("Modal")) Then mModal = .Item("Modal")

@@ -259,9 +259,8 @@ Public Class clsAssiSteps
           ' AssiData is only assigned when the step has elements, so a step without elements
           ' gives Nothing rather than an empty list.
           If mElemente > 0 Then
-            Dim mAssiData As New clsAssiData(mSeite, mMustValidate)
-            ' Me. is needed because the local mAssiData above hides the field of the same name.
-            Me.mAssiData = mAssiData.AssData
+            Dim AssiDaten As New clsAssiData(mSeite, mMustValidate)
+            Me.mAssiData = AssiDaten.AssData
           End If
         End With
       End If
