@@ -662,7 +662,7 @@ Public Class wsDR
 
                     ' mRegister stays switched to the other register whether or not the file is
                     ' found there, and the loop ends after this single try.
-                    If mViewError = 5 Then
+                    If mViewError = GVDaten.Enums.AktenFehler.AnderesDR Then
                         'Akte in anderem Register checken!
                         If mRegister = GVDaten.Enums.eSperren.DR2 Then
                             mRegister = GVDaten.Enums.eSperren.DR1
