@@ -69,7 +69,7 @@ Public Class frmDRNr
             mAkte = Akte
             If Not Akte Is Nothing Then
                 With Akte
-                    If .Fehler = 0 Then
+                    If .Fehler = Enums.AktenFehler.keinFehler Then
                         AnzSchuldner = .AnzahlSchuldner
                         lstSchuldner.Items.Clear()
                         For AktenNr = 1 To AnzSchuldner
