@@ -128,7 +128,7 @@ Public Class clsGV10
     Public Overrides Function Go(GoParams As GoParams) As System.Windows.Forms.DialogResult
         MyBase.Go(GoParams)
 
-        Dim StartRegister As eSperren = 1
+        Dim StartRegister As eSperren = eSperren.DR1
         Dim i As Integer
         Dim KeyDR As String
 
