@@ -44,7 +44,7 @@ Partial Public Class frmPostZU
                 Druck.Print(mPreview)
             End If
             ' Druck is still Nothing here when no cover sheet was requested.
-            If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
+            If Not Druck Is Nothing Then Druck.Dispose()
             Druck = Nothing
 
             If UebergabeID > 0 And UebergabenDrucken Then
@@ -59,7 +59,7 @@ Partial Public Class frmPostZU
                 ' index must be valid in mFormulare.
                 DruckeSeiten(UebergabeID, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, , mFormulare(mSelectedListIndex).Endlos, , , 1, , mSchachtRest)
                 Druck.Print(mPreview)
-                If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
+                If Not Druck Is Nothing Then Druck.Dispose()
                 Druck = Nothing
             End If
         Else
@@ -74,19 +74,19 @@ Partial Public Class frmPostZU
 
                         DruckeSeiten(IDUEBERGABEURKUNDE, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, , , , , AnzahlExemplare, , mSchachtRest, "Postübergabeurkunden")
                         Druck.Print(mPreview)
-                        If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
+                        If Not Druck Is Nothing Then Druck.Dispose()
                         Druck = Nothing
 
                         Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, Druck.eWSDruckKonstantenVB6.NotDefined))
                         DruckeSeiten(IDVORBLATT, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, , , , , 1, , mSchachtRest, "Vorblatt zur Post-ZU")
                         Druck.Print(mPreview)
-                        If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
+                        If Not Druck Is Nothing Then Druck.Dispose()
                         Druck = Nothing
                     Else
                         AnzahlExemplare = 1
                         DruckeSeiten(IDUEBERGABEURKUNDE, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, , , , , AnzahlExemplare, , mSchachtRest, "Postübergabeurkunden")
                         Druck.Print(mPreview)
-                        If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
+                        If Not Druck Is Nothing Then Druck.Dispose()
                         Druck = Nothing
 
 
@@ -94,7 +94,7 @@ Partial Public Class frmPostZU
                         DruckeSeiten(IDVORBLATTPLUSUEBERGABEURKUNDE, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, mDuplexRest, , , , AnzahlExemplare, , mSchachtRest, "Postübergabeurkunde + Vorblatt")
 
                         Druck.Print(mPreview)
-                        If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
+                        If Not Druck Is Nothing Then Druck.Dispose()
                         Druck = Nothing
                     End If
                 Else
@@ -103,14 +103,14 @@ Partial Public Class frmPostZU
 
                         DruckeSeiten(IDUEBERGABEURKUNDE, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, , , , , AnzahlExemplare, , mSchachtRest, "Postübergabeurkunden")
                         Druck.Print(mPreview)
-                        If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
+                        If Not Druck Is Nothing Then Druck.Dispose()
                         Druck = Nothing
 
                         AnzahlExemplare = 1
                         Druck = New Druck(Me, "Vorblatt", 1, mPreview, mDruckerRest, mSchachtRest, If(mDuplexRest = Duplex.Vertical, Druck.eWSDruckKonstantenVB6.wsDuplexVertikal, Druck.eWSDruckKonstantenVB6.NotDefined))
                         DruckeSeiten(IDVORBLATT, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, , , , , AnzahlExemplare, , mSchachtRest, "Vorblatt zur Post-ZU")
                         Druck.Print(mPreview)
-                        If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
+                        If Not Druck Is Nothing Then Druck.Dispose()
                         Druck = Nothing
                     Else
                         ' Errors are suppressed because the key may already exist in CVars.
@@ -121,7 +121,7 @@ Partial Public Class frmPostZU
                         AnzahlExemplare = 1
                         DruckeSeiten(IDVORBLATTPLUSUEBERGABEURKUNDE, mPreview, Druck, Nothing, mAkte, , , mZustellAdresse, mDuplexRest, , , , AnzahlExemplare, , mSchachtRest, "Vorblatt zur Post-ZU")
                         Druck.Print(mPreview)
-                        If Not Druck Is Nothing Then DirectCast(Druck, WSDispose).Dispose()
+                        If Not Druck Is Nothing Then Druck.Dispose()
                         Druck = Nothing
                     End If
                 End If
@@ -149,7 +149,7 @@ Partial Public Class frmPostZU
         ' printed yet is printed and disposed here.
         If Not Druck Is Nothing Then
             Druck.Print(mPreview)
-            DirectCast(Druck, WSDispose).Dispose()
+            Druck.Dispose()
         End If
         Druck = Nothing
 
