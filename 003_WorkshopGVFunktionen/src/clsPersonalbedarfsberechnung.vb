@@ -238,7 +238,7 @@ Public Class clsPersonalbedarfsberechnung
     End Sub
 
     Private Sub DruckerDispose()
-        CType(mDrucker, WSDispose)?.Dispose()
+        mDrucker?.Dispose()
         mDrucker = Nothing
     End Sub
 
@@ -256,7 +256,7 @@ Public Class clsPersonalbedarfsberechnung
 
         ' Results and district names are taken into fields before the calculator is disposed.
         ' After this point only those fields are used.
-        CType(mBerechneAuftraege, WSDispose).Dispose()
+        mBerechneAuftraege.Dispose()
         mBerechneAuftraege = Nothing
 
 
@@ -274,7 +274,7 @@ Public Class clsPersonalbedarfsberechnung
             Else
                 clsRtm.WSMsgBox("Es sind keine Daten zum Drucken aus den bereinigten Akten vorhanden.", "Keine Daten vorhanden")
                 ' The printer is cleared so that DruckBeenden prints nothing.
-                CType(mDrucker, WSDispose).Dispose()
+                mDrucker.Dispose()
                 mDrucker = Nothing
             End If
 
