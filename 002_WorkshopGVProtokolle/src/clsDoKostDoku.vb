@@ -229,7 +229,7 @@ Public Class clsDoKostDoku
             On Error Resume Next
             ' The count of cases in the chosen year. It becomes the upper limit and the default
             ' for Bis-DR on the next page.
-            mLetzte = Allgemein.DR(mRegister, IntVal(DirectCast(.Data(eAssi.ctJahrgang), AssData).Result)).Count
+            mLetzte = Allgemein.DR(mRegister, IntVal(.Data(eAssi.ctJahrgang).Result)).Count
             On Error GoTo 0
             If mLetzte <= 0 Then
               Cancel = True

@@ -527,9 +527,9 @@ Public Class clsZU840
                     Else
                         ' Data(1) is the year control. ReadLast may prompt and switch to the
                         ' previous year here.
-                        mJahr = CType(.Data(1), AssData).Result
+                        mJahr = .Data(1).Result
                         ReadLast()
-                        CType(.Data(1), AssData).Result = mJahr
+                        .Data(1).Result = mJahr
                         If mLetzte = 0 Then
                             Cancel = True
                             Msg = "Für diesen Jahrgang sind (noch) keine Akten gespeichert"
@@ -578,7 +578,7 @@ Public Class clsZU840
                         End If
 
                         If mGleicheDrittSchuldner Then
-                            If Len(CType(.Data(eassCtrls.ctDrittschuldner), AssData).Result) = 0 Then
+                            If Len(.Data(eassCtrls.ctDrittschuldner).Result) = 0 Then
                                 Cancel = True
                                 Msg = "Sie müssen einen Drittschuldner auswählen"
                                 ErrObjNr = eassCtrls.ctDrittschuldner
@@ -644,7 +644,7 @@ Public Class clsZU840
                                 ' The list is written to the registry immediately rather than on
                                 ' finish, so a deletion survives a cancelled wizard.
                                 clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "ListOfPersons", mListOfPersons)
-                                CType(Assi.Data(5), AssData).Data = mListOfPersons
+                                Assi.Data(5).Data = mListOfPersons
                             End If
                         End If
                     End If
@@ -833,22 +833,22 @@ Public Class clsZU840
         With Assi
             Select Case Page
                 Case 1
-                    mJahr = CType(.Data(eassCtrls.ctJahrgang), AssData).Result
-                    mGleicheDrittSchuldner = clsRtm.IntVal(CType(.Data(eassCtrls.ctDrittschWie1Akte), AssData).Result) = 1
-                    mDruckPZU = CType(.Data(eassCtrls.ctOptPostZU), AssData).Result
-                    mPerson = Trim(CType(.Data(eassCtrls.ctUebergabePerson), AssData).Result2)
-                    mListOfPersons = CType(.Data(eassCtrls.ctUebergabePerson), AssData).Data
+                    mJahr = .Data(eassCtrls.ctJahrgang).Result
+                    mGleicheDrittSchuldner = clsRtm.IntVal(.Data(eassCtrls.ctDrittschWie1Akte).Result) = 1
+                    mDruckPZU = .Data(eassCtrls.ctOptPostZU).Result
+                    mPerson = Trim(.Data(eassCtrls.ctUebergabePerson).Result2)
+                    mListOfPersons = .Data(eassCtrls.ctUebergabePerson).Data
                     ' A person typed in who is not yet in the list is appended, so it is offered
                     ' next time.
                     If Len(mPerson) > 0 Then
-                        i = clsRtm.FindStringinListControl(CType(.Data(eassCtrls.ctUebergabePerson), AssData).Ctrl, mPerson)
+                        i = clsRtm.FindStringinListControl(.Data(eassCtrls.ctUebergabePerson).Ctrl, mPerson)
                         If i < 0 Then
                             If Len(mListOfPersons) = 0 Then
                                 mListOfPersons = mPerson
                             Else
                                 mListOfPersons = mListOfPersons & "|" & mPerson
                             End If
-                            CType(.Data(eassCtrls.ctUebergabePerson), AssData).Data = mListOfPersons
+                            .Data(eassCtrls.ctUebergabePerson).Data = mListOfPersons
                         End If
                     End If
 
@@ -856,10 +856,10 @@ Public Class clsZU840
                     mVon = .ResultValue(eassCtrls.ctVonDR)
                     mBis = .ResultValue(eassCtrls.ctBisDR)
                     If mGleicheDrittSchuldner Then
-                        mGewaehlteDrittschuldner = CType(.Data(eassCtrls.ctDrittschuldner), AssData).Result
+                        mGewaehlteDrittschuldner = .Data(eassCtrls.ctDrittschuldner).Result
                         ' The control's count is stored minus one as the loop upper bound. For
                         ' example, 2 selected gives 1.
-                        mAnzahlGewaehlteDrittschuldner = clsRtm.IntVal(CType(.Data(eassCtrls.ctDrittschuldner), AssData).Result2) - 1
+                        mAnzahlGewaehlteDrittschuldner = clsRtm.IntVal(.Data(eassCtrls.ctDrittschuldner).Result2) - 1
                     End If
 
                     mDevice(0) = .Data(eassCtrls.ctDrucker).Druckername
@@ -943,8 +943,8 @@ Public Class clsZU840
                                                 Next
                                             End With
                                             If Len(key) >= 1 Then key = Left(key, Len(key) - 1)
-                                            CType(.Data(eassCtrls.ctDrittschuldner), AssData).Data = mDrittschuldner
-                                            CType(.Data(eassCtrls.ctDrittschuldner), AssData).Result = key
+                                            .Data(eassCtrls.ctDrittschuldner).Data = mDrittschuldner
+                                            .Data(eassCtrls.ctDrittschuldner).Result = key
                                             .RefreshListControl(eassCtrls.ctDrittschuldner)
                                         Else
                                             ' The placeholder entry and flag make Drucken print

@@ -426,12 +426,12 @@ Public Class clsEinlieferungsliste
         With Assi
             Select Case Page
                 Case 1
-                    If Len(CType(.Data(eAssi.ctKundenNr), AssData).Result) > 0 Then
+                    If Len(.Data(eAssi.ctKundenNr).Result) > 0 Then
 
                         ' A number that is present must have exactly 10 digits (customer
                         ' number) or 17 digits (Postcard number). The field's MaxLength of 17
                         ' caps longer input.
-                        If Len(CType(.Data(eAssi.ctKundenNr), AssData).Result) <> 10 And Len(CType(.Data(eAssi.ctKundenNr), AssData).Result) <> 17 Then
+                        If Len(.Data(eAssi.ctKundenNr).Result) <> 10 And Len(.Data(eAssi.ctKundenNr).Result) <> 17 Then
                             Msg = "Die Kundennummer muss 10 stellig sein, die Postcardnummer muss 17-stellig sein."
                             Cancel = True
                             ErrObjNr = CInt(eAssi.ctKundenNr)
@@ -441,8 +441,8 @@ Public Class clsEinlieferungsliste
 
                     ' Any payment other than cash or electronic cash requires a number. An
                     ' empty field is otherwise allowed by the length check above.
-                    If clsRtm.IntVal(CType(.Data(eAssi.ctZahlweise), AssData).Result) <> CInt(eZahlweise.ezBar_Elektronisch) Then
-                        If Len(CType(.Data(eAssi.ctKundenNr), AssData).Result) = 0 Then
+                    If clsRtm.IntVal(.Data(eAssi.ctZahlweise).Result) <> CInt(eZahlweise.ezBar_Elektronisch) Then
+                        If Len(.Data(eAssi.ctKundenNr).Result) = 0 Then
                             Msg = "Sie müssen Ihre Postcard-Nummer angeben"
                             Cancel = True
                             ErrObjNr = CInt(eAssi.ctKundenNr)
@@ -450,14 +450,14 @@ Public Class clsEinlieferungsliste
                         End If
                     End If
 
-                    If clsRtm.IntVal(CType(.Data(eAssi.ctAnzahlPostZU), AssData).Result) < 1 Then
+                    If clsRtm.IntVal(.Data(eAssi.ctAnzahlPostZU).Result) < 1 Then
                         Msg = "Sie müssen die Anzahl der Post-ZU's angeben"
                         Cancel = True
                         ErrObjNr = CInt(eAssi.ctAnzahlPostZU)
                         Exit Sub
                     End If
 
-                    If Len(CType(.Data(eAssi.ctEinlieferungsdDatum), AssData).Result) = 0 Then
+                    If Len(.Data(eAssi.ctEinlieferungsdDatum).Result) = 0 Then
                         Msg = "Sie müssen ein Einlieferungsdatum angeben"
                         Cancel = True
                         ErrObjNr = CInt(eAssi.ctEinlieferungsdDatum)
@@ -630,28 +630,28 @@ Public Class clsEinlieferungsliste
                         mSplitterDistance = .SplitterDistance
                         mAnzahlDrucke = .AnzahlDrucke
                     End With
-                    mVorname = CType(.Data(eAssi.ctVorname), AssData).Result
-                    mNachname = CType(.Data(eAssi.ctNachname), AssData).Result
-                    mTypZustellung = clsRtm.IntVal(CType(.Data(eAssi.ctWert), AssData).Result)
+                    mVorname = .Data(eAssi.ctVorname).Result
+                    mNachname = .Data(eAssi.ctNachname).Result
+                    mTypZustellung = clsRtm.IntVal(.Data(eAssi.ctWert).Result)
 
-                    mZahlungsweise = CType(clsRtm.IntVal(CType(.Data(eAssi.ctZahlweise), AssData).Result), eZahlweise)
-                    mKontoDrucken = clsRtm.IntVal(CType(.Data(eAssi.ctKontoDrucken), AssData).Result) <> 0
+                    mZahlungsweise = CType(clsRtm.IntVal(.Data(eAssi.ctZahlweise).Result), eZahlweise)
+                    mKontoDrucken = clsRtm.IntVal(.Data(eAssi.ctKontoDrucken).Result) <> 0
                     ' The account choice becomes option buttons only when a second IBAN
                     ' exists. Otherwise the result is ignored and account 1 is used.
-                    If CType(.Data(eAssi.ctKonto), AssData).TypeOfControl = assControlType.eOptionButton Then
-                        mKontoID = clsRtm.IntVal(CType(.Data(eAssi.ctKonto), AssData).Result)
+                    If .Data(eAssi.ctKonto).TypeOfControl = assControlType.eOptionButton Then
+                        mKontoID = clsRtm.IntVal(.Data(eAssi.ctKonto).Result)
                     Else
                         mKontoID = 1
                     End If
-                    mFrankierungsArt = CType(clsRtm.IntVal(CType(.Data(eAssi.ctFrankierung), AssData).Result), eFrankierungsArt)
-                    mKundennr = CType(.Data(eAssi.ctKundenNr), AssData).Result
-                    mAnzahlPostZU = clsRtm.IntVal(CType(.Data(eAssi.ctAnzahlPostZU), AssData).Result)
-                    mAnzahlBehaelter = clsRtm.IntVal(CType(.Data(eAssi.ctAnzahlBehaelter), AssData).Result)
+                    mFrankierungsArt = CType(clsRtm.IntVal(.Data(eAssi.ctFrankierung).Result), eFrankierungsArt)
+                    mKundennr = .Data(eAssi.ctKundenNr).Result
+                    mAnzahlPostZU = clsRtm.IntVal(.Data(eAssi.ctAnzahlPostZU).Result)
+                    mAnzahlBehaelter = clsRtm.IntVal(.Data(eAssi.ctAnzahlBehaelter).Result)
                     ' The date field's text is turned back into the stored eight-character
                     ' form before printing.
-                    mEinlieferungsdatum = clsCommon.DateTo8(CType(.Data(eAssi.ctEinlieferungsdDatum), AssData).Result)
-                    mMitUnterschrift = clsRtm.IntVal(CType(.Data(eAssi.ctUnterschrift), AssData).Result) <> 0
-                    mMitMwst = clsRtm.IntVal(CType(.Data(eAssi.ctMwSt), AssData).Result) <> 0
+                    mEinlieferungsdatum = clsCommon.DateTo8(.Data(eAssi.ctEinlieferungsdDatum).Result)
+                    mMitUnterschrift = clsRtm.IntVal(.Data(eAssi.ctUnterschrift).Result) <> 0
+                    mMitMwst = clsRtm.IntVal(.Data(eAssi.ctMwSt).Result) <> 0
             End Select
         End With
     End Sub
