@@ -231,7 +231,7 @@ Public Class clsKostenDoku
                 j = i
             End If
             For k = 1 To j
-                .SetzTextMM(CType(mAkte.Schuldner(k), Adresse).Adr1Zeile, mZeile, Spalte2, RR - Spalte2, mLetzte, Druck.eWSDruckKonstantenVB6.wsLinksbuendig, Zeilenabstand)
+                .SetzTextMM(mAkte.Schuldner(k).Adr1Zeile, mZeile, Spalte2, RR - Spalte2, mLetzte, Druck.eWSDruckKonstantenVB6.wsLinksbuendig, Zeilenabstand)
                 If k < j Then PrintShortLine(Spalte2, mZeile)
                 mZeile += 1
             Next

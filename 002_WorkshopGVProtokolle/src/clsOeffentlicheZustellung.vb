@@ -361,7 +361,7 @@ Public Class clsOeffentlicheZustellung
                 .Add(Rubrum, "RUBRUMGL")
                 ' mSchuldnerNr indexes the file's debtors from 1 and must lie within
                 ' 1..AnzahlSchuldner.
-                .Add(CType(mAkte.Schuldner(mSchuldnerNr), Adresse).Adr1Zeile, "RUBRUMSCH")
+                .Add(mAkte.Schuldner(mSchuldnerNr).Adr1Zeile, "RUBRUMSCH")
             End If
             .Add(DateTo8(GVDatum), "DATUM")
             .Add(IntVal(mTyp), "VAK")

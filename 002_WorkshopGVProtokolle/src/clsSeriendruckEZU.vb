@@ -416,7 +416,7 @@ Partial Public Class clsSeriendruckEZU
                   GVDaten.Allgemein.CVars.Add(.Strasse, "ZUSTSTRASSE")
                   GVDaten.Allgemein.CVars.Add(.PLZOrt, "ZUSTORT")
                 End With
-                GVDaten.Allgemein.CVars.Add(CType(.Schuldner(-1), WSRtmNet.Adresse).Adr1Zeile, "DERSCHULDNER")
+                GVDaten.Allgemein.CVars.Add(.Schuldner(-1).Adr1Zeile, "DERSCHULDNER")
               End If
               ' With result documentation on, an archive copy is produced along with the print.
               ' Otherwise no copy is made.

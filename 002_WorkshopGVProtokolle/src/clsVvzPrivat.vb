@@ -242,7 +242,7 @@ Public Class clsVvzPrivat
             ' The address record is used only for debtor numbers within AnzahlSchuldner. The entry
             ' must be an AdresseMitDB.
             If mSchuldnerNr <= mAkte.AnzahlSchuldner Then
-                mRec = CType(mAkte.Schuldner(mSchuldnerNr), AdresseMitDB).AdressSatz
+                mRec = mAkte.Schuldner(mSchuldnerNr).AdressSatz
             End If
             mDataVvz = New clsDataVvzPrivat
             mDataVvz.DRNr = mAkte.DRNr

@@ -484,10 +484,10 @@ Public Class clsZU840
                     If Not da Is Nothing Then
                         With da
                             For Schuldner = 1 To .AnzahlSchuldner
-                                If clsRtm.IntVal(CType(.Schuldner(Schuldner), Adresse).Property("ZU")) = 1 Then
+                                If clsRtm.IntVal(.Schuldner(Schuldner).Property("ZU")) = 1 Then
                                     For zb = 1 To .Titel.Count
                                         Title = .Titel.Titel(zb).Name
-                                        Allgemein.PostZUSpeicher.VarAdd(Daten(index) & "|", Title, Nothing, Allgemein.GVDatum, CType(.Schuldner(Schuldner), Adresse).Name1, CType(.Schuldner(Schuldner), Adresse).Name2, CType(.Schuldner(Schuldner), Adresse).Strasse, CType(.Schuldner(Schuldner), Adresse).PLZOrt)
+                                        Allgemein.PostZUSpeicher.VarAdd(Daten(index) & "|", Title, Nothing, Allgemein.GVDatum, .Schuldner(Schuldner).Name1, .Schuldner(Schuldner).Name2, .Schuldner(Schuldner).Strasse, .Schuldner(Schuldner).PLZOrt)
                                     Next
                                 End If
                             Next

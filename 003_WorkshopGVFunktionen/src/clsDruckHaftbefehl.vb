@@ -245,11 +245,11 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                 mInfo &= ", " & .Glaeubiger.Strasse & ", " & .Glaeubiger.PLZOrt & vbCrLf
                 ' When the file came from the Go arguments, mSchuldnerNr is still 0, so debtor 0
                 ' is shown and printed.
-                mInfo &= "~fSchuldner:~f " & CType(.Schuldner(mSchuldnerNr), Adresse).Name1
-                If Len(CType(.Schuldner(mSchuldnerNr), Adresse).Name2) > 0 Then
-                    mInfo &= ", " & CType(.Schuldner(mSchuldnerNr), Adresse).Name2
+                mInfo &= "~fSchuldner:~f " & .Schuldner(mSchuldnerNr).Name1
+                If Len(.Schuldner(mSchuldnerNr).Name2) > 0 Then
+                    mInfo &= ", " & .Schuldner(mSchuldnerNr).Name2
                 End If
-                mInfo &= ", " & CType(.Schuldner(mSchuldnerNr), Adresse).Strasse & ", " & CType(.Schuldner(mSchuldnerNr), Adresse).PLZOrt
+                mInfo &= ", " & .Schuldner(mSchuldnerNr).Strasse & ", " & .Schuldner(mSchuldnerNr).PLZOrt
             End With
         End If
         ' Without a wizard definition of this name nothing is shown.
@@ -639,9 +639,9 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
 			Exit Sub
 		End If
 		With CVars
-			.Add(CType(mAkte.Schuldner(SchuldnerNr), Adresse).Name1 & " " & CType(mAkte.Schuldner(SchuldnerNr), Adresse).Name2, "ADRESSAT")
-			.Add(CType(mAkte.Schuldner(SchuldnerNr), Adresse).Strasse, "STRASSE")
-			.Add(CType(mAkte.Schuldner(SchuldnerNr), Adresse).PLZOrt, "PLZORT")
+			.Add(mAkte.Schuldner(SchuldnerNr).Name1 & " " & mAkte.Schuldner(SchuldnerNr).Name2, "ADRESSAT")
+			.Add(mAkte.Schuldner(SchuldnerNr).Strasse, "STRASSE")
+			.Add(mAkte.Schuldner(SchuldnerNr).PLZOrt, "PLZORT")
 			' The debtor's address fills no "BUERO" entry.
 			.Add("In der Wohnung d. Schuldn.", "WOHNUNGSCHULDNER")
 		End With
@@ -741,10 +741,10 @@ Public Class clsDruckHaftbefehl : Inherits WSClass
                 .Add(mAkte.SchVertreter.PLZOrt, "ZUSTORT")
             Else
                 .Add("0", "KEINVERTRETER")
-                .Add(CType(mAkte.Schuldner(mSchuldnerNr), Adresse).Name1, "ZUSTNAME1")
-                .Add(CType(mAkte.Schuldner(mSchuldnerNr), Adresse).Name2, "ZUSTNAME2")
-                .Add(CType(mAkte.Schuldner(mSchuldnerNr), Adresse).Strasse, "ZUSTSTRASSE")
-                .Add(CType(mAkte.Schuldner(mSchuldnerNr), Adresse).PLZOrt, "ZUSTORT")
+                .Add(mAkte.Schuldner(mSchuldnerNr).Name1, "ZUSTNAME1")
+                .Add(mAkte.Schuldner(mSchuldnerNr).Name2, "ZUSTNAME2")
+                .Add(mAkte.Schuldner(mSchuldnerNr).Strasse, "ZUSTSTRASSE")
+                .Add(mAkte.Schuldner(mSchuldnerNr).PLZOrt, "ZUSTORT")
             End If
             If mErmaechtigung Then
                 .Add("1", "ERMAECHTIGT")
