@@ -127,7 +127,7 @@ Public Class frmEB2Overview
 
         StartPosition = FormStartPosition.CenterScreen
 
-        ChangeButton(CInt(myButtons.btnOK), clsRtm.StandardText(CType(802, StringIDs)), "Bearbeiten des EB-II abbrechen")
+        ChangeButton(CInt(myButtons.btnOK), clsRtm.StandardText(StringIDs.Cancel), "Bearbeiten des EB-II abbrechen")
 
         AddCommand(CInt(myButtons.btnNewAbschnittA), "&Neuer Abschnitt A", "Erfasst einen neuen Abschnitt A", False, True, Nothing, Nothing, 2, False)
         AddCommand(CInt(myButtons.btnEditAbschnittA), "Abschnitt A &bearbeiten", "Den gewählten Abschnitt A bearbeiten", False, False, Nothing, Nothing, 2, False)
@@ -210,7 +210,7 @@ Public Class frmEB2Overview
             If i < Me.lstView.Columns.Count - 1 Then sbuf = sbuf & "|"
         Next i
 
-        RegSchreiben(CType(2, clsRtm.HKeys), REGKEY, "pxSpaltenbreite", sbuf)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "pxSpaltenbreite", sbuf)
 
     End Sub
 
