@@ -350,11 +350,11 @@ Public Class clsEinlieferungsliste
                     ' 1 prints at 104 mm and type 6 at 129 mm.
                     Left = 99 + 5 * mTypZustellung
                     Top = 115
-                    Call .mm(Left, Top, CStr(mAnzahlPostZU), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                    Call .mm(Left, Top, CStr(mAnzahlPostZU), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                     Top = 154
-                    Call .mm(Left, Top, clsRtm.WSStr(Porto, clsCommon.Curr_Digits, False, False), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                    Call .mm(Left, Top, clsRtm.WSStr(Porto, clsCommon.Curr_Digits, False, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                     Top = 199
-                    Call .mm(Left, Top, clsRtm.WSStr(xNetto, clsCommon.Curr_Digits, True, False), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                    Call .mm(Left, Top, clsRtm.WSStr(xNetto, clsCommon.Curr_Digits, True, False), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                     Left = 134.5
                     Top = 115
                     Call .mm(Left, Top, CStr(mAnzahlPostZU), 8, CType(129, Druck.eWSDruckKonstantenVB6))
@@ -393,7 +393,7 @@ Public Class clsEinlieferungsliste
 
                     Left = 283
                     Top = 100
-                    Call .mm(Left, Top, mEinlieferungsdatum, 10, CType(128, Druck.eWSDruckKonstantenVB6))
+                    Call .mm(Left, Top, mEinlieferungsdatum, 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                     ' The container count is printed only when greater than 0.
                     If mAnzahlBehaelter > 0 Then
                         Top = 110.5
