@@ -59,7 +59,7 @@ Public Class clsAnfrageEMA : Inherits WSRtmNet.WSClass
 
     Dim mDRNR As String = String.Empty
 
-    Dim mErrStat As AktenFehler = CType(0, AktenFehler)
+    Dim mErrStat As AktenFehler = AktenFehler.keinFehler
 
     MyBase.Go(GoParams)
 
