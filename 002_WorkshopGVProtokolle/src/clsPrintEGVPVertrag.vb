@@ -133,7 +133,7 @@ Public Class clsPrintEGVPVertrag
          .Schritt(2) = "Weitere Angaben"
          .Schritt(3) = "Fertigstellen"
          ' Command ID 99 is btnVorschau; Assi_CommandClick matches on this value.
-         .AddCommand(99, StandardText(101), "Zeigt eine Vorschau an", True, False, Nothing, Nothing, 0, False)
+         .AddCommand(99, StandardText(StringIDs.Preview), "Zeigt eine Vorschau an", True, False, Nothing, Nothing, 0, False)
          .Go(GoParams)
       End With
    End Sub
@@ -228,7 +228,7 @@ Public Class clsPrintEGVPVertrag
             Case eAssCtrls.pgFertigStellen
                Titel = "Zusammenfassung"
                .Elemente = 3
-               A = "Klicken Sie auf den Button """ & StandardText(101) & """ um eine Vorschau des" & vbNewLine &
+               A = "Klicken Sie auf den Button """ & StandardText(StringIDs.Preview) & """ um eine Vorschau des" & vbNewLine &
                    "erzeugten Nutzungsvertrages zu sehen."
                A &= vbNewLine & "Wenn alles korrekt ist klicken Sie bitte den Button ""Fertigstellen"" um den" & vbNewLine &
                    "Assistenten abzuschließen."
