@@ -347,7 +347,7 @@ Public Class clsZahlungsverbot
             .AnzahlSchritte = 2
 
             .Schritt(eAssi.pgEinstellungen) = "Einstellungen"
-            .Schritt(eAssi.pgDrucken) = clsRtm.OptText(clsRtm.StandardText(100))
+            .Schritt(eAssi.pgDrucken) = clsRtm.OptText(clsRtm.StandardText(StringIDs.Print))
 
         End With
 
