@@ -226,9 +226,7 @@ Public Class clsEGVPWeiterleiten
         Return Ok
     End Function
     Private Function StartForwarding() As Boolean
-        Dim Ok As Boolean = True
-
-        Return Ok
+        Return True
     End Function
 #Region "Assi"
     '''--------------------------------------------------------------------------------------------------------
