@@ -384,19 +384,19 @@ Public Class clsVermoegenEB
 
             If Len(DruckDRNr) = 0 Then
                 ' Wenn in Protokollliste kein DRNr eingetragen, dann auf dem Aktendeckel drucken
-                .mm(DruckZeile, DRLINKS, "DR II - Nr.", CInt(SCHRIFTGROESSE), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+                .mm(DruckZeile, DRLINKS, "DR II - Nr.", SCHRIFTGROESSE, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
             End If
             ' Vertical divider from 12 to 19 mm left of the DR number field, drawn whether or not
             ' a number is set.
             .LinieMM(DruckZeile - 3, 172, DruckZeile + 4, 172, LINIENDICKE)
             DruckZeile += 3
-            .mm(DruckZeile, DRLINKS, DruckDRNr, CInt(SCHRIFTGROESSE), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+            .mm(DruckZeile, DRLINKS, DruckDRNr, SCHRIFTGROESSE, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
             .LinieMM(DruckZeile + 1, 172, DruckZeile + 1, RR, LINIENDICKE)
             DruckZeile = LR
             .SetzTextMM(Ueberschrift, DruckZeile, LR, 151, CInt(12), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
             .mm(DruckZeile, LR, EBText, CInt(12), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
             DruckZeile += 4
-            .mm(DruckZeile, LR, "Name d. Schuldnerin/Schuldners:", CInt(SCHRIFTGROESSE), Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+            .mm(DruckZeile, LR, "Name d. Schuldnerin/Schuldners:", SCHRIFTGROESSE, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
             SchuldnerNam = SchuldnerName()
             .SetzTextMM(SchuldnerNam, DruckZeile, 73, 120, 10, Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
             DruckZeile += 1
