@@ -598,7 +598,7 @@ Public Class clsEZustellung
                             mWelcherDrittschuldner = IntVal(.Data(eAssi.ctDrittschuldner).Result)
                             ' Switching the third debtor overwrites the ID field with that
                             ' debtor's stored ID, discarding any manual edit.
-                            .Text(eAssi.ctSafeID) = mSafeIDs(CInt(mWelcherDrittschuldner) - 1)
+                            .Text(eAssi.ctSafeID) = mSafeIDs(mWelcherDrittschuldner - 1)
 
                         Case eAssi.ctTextkuerzel
                             If GibText(.Text(eAssi.ctTextkuerzel), mNachrichtenText, mKurzbezeichnung, 0, False, False, Nothing, 0, False) Then
