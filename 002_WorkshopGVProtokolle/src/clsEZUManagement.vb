@@ -403,11 +403,11 @@ Public Class clsEZUManagement
       Case myButtons.btnPostZU
         MachPostZU(Liste.Row(Nothing))
       Case myButtons.btnPostZUSpeicher
-        CallProgID(93070)
+        CallProgID(ProgIDs.FormularPostZU)
       Case myButtons.btnStatistik
-        CallProgID(96724)
+        CallProgID(ProgIDs.StatistikEZUs)
       Case myButtons.btnSeriendruckEZU
-        CallProgID(96726)
+        CallProgID(ProgIDs.SeriendruckEZustellungen)
     End Select
   End Sub
   Private Sub DeleteAll()
@@ -424,7 +424,7 @@ Public Class clsEZUManagement
       If Akt IsNot Nothing Then
         args = New Dictionary(Of String, Object)
         args.Add("Akte", Akt)
-        WSStart.CallProgID(91120, args) 'Akte History
+        WSStart.CallProgID(ProgIDs.DRHistory, args) 'Akte History
       End If
     End If
   End Sub
@@ -480,7 +480,7 @@ Public Class clsEZUManagement
         .Add("DRNR", Akt.DRNr)
         .Add("Register", Akt.Register)
       End With
-      CallProgID(93090, args)
+      CallProgID(ProgIDs.FormularDruckPostZU, args)
       Akt = Nothing
     End If
   End Sub
