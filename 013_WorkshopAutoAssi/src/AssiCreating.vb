@@ -420,7 +420,7 @@ Public Module AssiCreating
 
   Private Sub Assi_AssControlClick(Page As Integer, Index As Integer) Handles Assi.AssControlClick
 
-    Dim altObj As Object
+    Dim Subs As Object
     Dim S As String
     Dim para(0) As Object
 
@@ -432,8 +432,8 @@ Public Module AssiCreating
 
       para(0) = New GoParams(New Workshop.WSRtmNet.ProgItem(1), Nothing, Workshop.WSRtmNet.Declarations.MDITypes.NoMDICHild, Nothing, Workshop.WSRtmNet.wsIcons.eIcons.NOICON, Nothing)
 
-      altObj = New AutoSubs
-      altObj.GetType.InvokeMember(S, System.Reflection.BindingFlags.InvokeMethod, Nothing, altObj, para)
+      Subs = New AutoSubs
+      Subs.GetType.InvokeMember(S, System.Reflection.BindingFlags.InvokeMethod, Nothing, Subs, para)
 
     End If
 
