@@ -134,7 +134,6 @@ ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean, Optional ByVal DRRegis
 
          SumDI = Register.LetzteAkte(DRRegister, Jahr)
          If mDruckHessen Then
-			'31. BW-Aenderung 11.08.2008
 			'Die Fkt. KopfDR2Hessen wurde komplett herausgenommen, dafür Einzelvariablen eingefügt
 	   		WertFuerGuetliche = Register.ZaehlAkten(Jahr, eSperren.DR1, 0, Integer.MaxValue)
 			WertFuerVerstehigung = Register.ZaehlAkten(Jahr, eSperren.DR2, 0, Integer.MaxValue)
@@ -156,7 +155,6 @@ ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean, Optional ByVal DRRegis
 			   	mSumme4bVorherigeSeiten = mSumme4bVorherigeSeiten + mAnzahlProtesteVorherigeSeiten
 			   End If
 	   		End If
-   			'31. BW-Aenderung 11.08.2008 Ende
       	   End If
       	   RegisterAbgeschlossen = Register.RegisterAbgeschlossen(DRRegister, Jahr)      ' Register abgeschlossen?
       ' Numbers past the register's last case are never fetched.
@@ -436,20 +434,17 @@ End Sub
          VZeile(Stamm) = .Vermerk(Stamm)
       Next
       If Schalter.ErledigungDrucken Then
-         '29.07.10 bugID8495
          If Len(.Vermerk(5)) > 0 Then
             AnztVm = AnztVm + 1
             VZeile(AnztVm) = .Vermerk(5)
             'Wenn der Vermerk länger als 1 Zeile ist, auf zwei Zeilen aufteilen
             If Len(VZeile(AnztVm)) > 32 Then
                Stamm = InStr(2 + 29, VZeile(AnztVm), " ")
-               '29.07.10 bugID8495
                If Stamm > 30 AndAlso Stamm < 40 Then
                   Stamm = Stamm + 1
                Else
                   Stamm = 2 + 31
                End If
-               '29.07.10 bugID8495 ende
                VZeile(AnztVm + 1) = Mid(VZeile(AnztVm), Stamm)
                VZeile(AnztVm) = Left(VZeile(AnztVm), Stamm - 1)
                AnztVm = AnztVm + 1
@@ -477,7 +472,6 @@ End Sub
          VZeile(1) = .Vermerke_8(eSpalte.LinkeSpalte)
          VZeile(2) = .Vermerke_8(eSpalte.RechteSpalte)
          VZeile(3) = .Vermerk(1)
-      '7. BW-Aenderung 20.10.2006
          If InStr(.ArtAuftrag, "P") = 0 Then
             If .Titel.Count > 0 Then
                With .Titel.Titel(1)
@@ -517,11 +511,9 @@ End Sub
       WSErase(VTitel)
       VTitel(0) = .ArtAuftrag
       For Stamm = 5 To 7
-         If Not AnztVm > 4 Then            'BW-Aenderung 13.11.2006
+         If Not AnztVm > 4 Then
          If Stamm = 6 AndAlso .Register = eSperren.DR1 Then
-            '29.07.10
             If (Len(Rechtspfleger) + Len(VollstreckungsBeamter)) > 0 Then VZeile(Stamm - 3) = Rechtspfleger & " " & VollstreckungsBeamter : If AnztVm < (Stamm - 3) Then AnztVm = (Stamm - 3)
-            '29.07.10 ende
          End If
          End If
       Next
@@ -566,7 +558,6 @@ Neunz:
 	End If
 	  With mDrucker
          .mm(mDruckZeile + 5, mPos(AnzGlW) - 2, DI, 8, eWSDruckKonstantenVB6.wsRechtsbuendig Or eWSDruckKonstantenVB6.wsFett, 0)
-         'Fehler 42552
          If Akte.LeereAkte = False Then
 			.mm(mDruckZeile + 5, mPos(AnzScW), ArtAuftragltString, 8)
 			If InterpretierteDatumsSpalte <> Jahr Then
@@ -610,7 +601,6 @@ Neunz:
                   ' slot left. Example: count 8 lands at mPos(4) + 50 instead of + 57. Zero counts
                   ' print nothing.
                   xLaenge = -7
-						' 31. BW-Aenderung 10.07.2008
                Else
                   If VAnz(Stamm) > 0 Then .mm(mDruckZeile + 5, mPos(mDruckStartBay) + (Stamm * 7) + 1 + xLaenge, CStr(VAnz(Stamm)), 8, eWSDruckKonstantenVB6.wsRechtsbuendig)
                End If
@@ -628,7 +618,6 @@ Neunz:
 			               .mm(mDruckZeile + 5 + (Stamm * 5), mPos(mDruckStart), ZT, 8)
 			         End If
                	If Len(VTitel(Stamm)) > 0 Then
-                     '31. BW-Aenderung 06.08.2008
                      If IsFirstNr AndAlso mDruckHessen Then
                      	'Seite wird das erste Mal gedruckt: Anzahl der Einträge der vorherigen Seiten mit den Vormerkungen 4.: Protest und zwangsweise Vollstreckung übernehmen. Diese müssen anschließend wieder 0 gesetzt werden
                      	mSummen(4) = mSumme4aVorherigeSeiten
@@ -771,9 +760,8 @@ End Sub
          Select Case Schalter.Bundesland
             Case eBundeslaender.Sachsen : KopfOverlay = "KopfDR2Sachsen"
             Case eBundeslaender.BAYERN : KopfOverlay = "KopfDR2Bayern"
-            '31. BW-Aenderung 08.08.2008: Hessen-Layout wegen Textdatei KopfDR2 und Maske 4
+            'Hessen-Layout wegen Textdatei KopfDR2 und Maske 4
 			Case eBundeslaender.Hessen, eBundeslaender.Saarland, eBundeslaender.Thueringen, eBundeslaender.SCHLESWIG, eBundeslaender.RHEINLANDPFALZ, eBundeslaender.BADENW : KopfOverlay = "KopfDR2Hessen"
-					'31. BW-Aenderung Ende
             Case Else : KopfOverlay = "KopfDR2"
          End Select
 		If Len(KopfOverlay) > 0 Then
