@@ -1128,7 +1128,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 				End Select
 
 				' Dirty-Hack damit mit dem TabStrip der Maskenwechsel bei Laendern funktioniert
-				' (siehe Kundensupport 6470: AdressValidierung fehlschlaegt)
+				' (sonst schlaegt die AdressValidierung fehl)
 				Application.DoEvents()
 
 				' If the dialog cannot be set up, the form is disposed and the field is
