@@ -140,7 +140,7 @@ Public Class clsShowHistory
 		Dim DS As Integer
 		Dim akt As Integer
 		Dim Zeile As Double
-		Dim like_war_mal As Boolean
+		Dim MitUhrzeit As Boolean
 		Dim akt_Seite As Integer
 		Dim AnzahlSeite As Integer
 		Dim Anzahl As Integer
@@ -148,7 +148,7 @@ Public Class clsShowHistory
 		If FrmHistory IsNot Nothing Then
 			' The time column is printed only if it is visible in the grid. Go hides it (column
 			' 2), so it is printed only after the user has shown it again.
-			like_war_mal = (FrmHistory.ColumnWidth(eGridSpalte.grdUhrzeit) > 0)
+			MitUhrzeit = (FrmHistory.ColumnWidth(eGridSpalte.grdUhrzeit) > 0)
 		End If
 		DruckerName = GVDaten.Allgemein.Options.EinstellungenNachrichten.Drucker
 		DS = GVDaten.Allgemein.Options.EinstellungenNachrichten.Schacht
@@ -167,13 +167,13 @@ Public Class clsShowHistory
 			Else
 				AnzahlSeite = (Anzahl \ 30) + 1
 			End If
-			DruckekopfDRI(Zeile, akt_Seite, AnzahlSeite, like_war_mal)
+			DruckekopfDRI(Zeile, akt_Seite, AnzahlSeite, MitUhrzeit)
 			For akt = 1 To Anzahl
 				' Numbers count down. With 5 entries, the first entry is numbered 5 and the last
 				' is numbered 1.
 				.mm(Zeile, 20, CStr(Anzahl + 1 - akt), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 				.mm(Zeile, 25, WSRtmNet.clsCommon.DateTo8(mAkte.History.Eintrag(akt).Datum), 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
-				If like_war_mal Then .mm(Zeile, 45, mAkte.History.Eintrag(akt).Uhrzeit, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
+				If MitUhrzeit Then .mm(Zeile, 45, mAkte.History.Eintrag(akt).Uhrzeit, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
 				.mm(Zeile, 64, mAkte.History.Eintrag(akt).Typ, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
 				.mmExt(Zeile, 72, mAkte.History.Eintrag(akt).Vorgang, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig, 0, 110)
 				.mm(Zeile, 210, mAkte.History.Eintrag(akt).Object, 10, WSRtmNet.Druck.eWSDruckKonstantenVB6.wsLinksbuendig)
@@ -184,7 +184,7 @@ Public Class clsShowHistory
 					.AddPage()
 					Zeile = 25
 					akt_Seite = akt_Seite + 1
-					DruckekopfDRI(Zeile, akt_Seite, AnzahlSeite, like_war_mal)
+					DruckekopfDRI(Zeile, akt_Seite, AnzahlSeite, MitUhrzeit)
 				End If
 			Next
 			GVDaten.Allgemein.CopyRightDruck(mDrucker, True, 0, Nothing, False, 13)
