@@ -35,7 +35,7 @@ Public Class clsShowHistory
 #End Region
 
 	''' <summary>
-	''' These values must match the literal IDs passed to AddCommand in Go and tested in
+	''' These are the IDs passed to AddCommand in Go and tested in
 	''' FrmHistory_CommandClick. The ebtnNa* values belong to the message form FrmNach, so
 	''' overlapping numbers there do not collide.
 	''' </summary>
@@ -102,18 +102,18 @@ Public Class clsShowHistory
 			With FrmHistory
 				.RegistryName = "frmHistory"
 				.HinweisText = mAkte.Glaeubiger.Name1 + " ./. " + CType(mAkte.Schuldner(1), WSRtmNet.Adresse).Name1
-				.ChangeButton(0, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Preview), "Vorschau anzeigen")
-				.AddCommand(2, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Print), "Liste drucken", False, True, Nothing, Nothing, 0, False)
-				.AddCommand(1000, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.[New]), "Neuen Eintrag in der History erzeugen", False, True, Nothing, Nothing, 0, False)
-				.AddCommand(1001, "Zeile &löschen", "Diese Zeile aus der History löschen", False, True, Nothing, Nothing, 0, False)
-				.AddCommand(1003, "Alles lös&chen", "Löscht die gesamte History zu dieser Akte", False, True, Nothing, Nothing, 0, False)
+				.ChangeButton(myButtons.btnVorschau, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Preview), "Vorschau anzeigen")
+				.AddCommand(myButtons.btnDrucken, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Print), "Liste drucken", False, True, Nothing, Nothing, 0, False)
+				.AddCommand(myButtons.btnNeu, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.[New]), "Neuen Eintrag in der History erzeugen", False, True, Nothing, Nothing, 0, False)
+				.AddCommand(myButtons.btnLoeschen, "Zeile &löschen", "Diese Zeile aus der History löschen", False, True, Nothing, Nothing, 0, False)
+				.AddCommand(myButtons.btnAlleLoeschen, "Alles lös&chen", "Löscht die gesamte History zu dieser Akte", False, True, Nothing, Nothing, 0, False)
 				If mOpenObjects Then
-					.AddCommand(1002, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Show), "Zeigt den Eintrag der History im entsprechenden Programm an", False, True, Nothing, Nothing, 0, False)
+					.AddCommand(myButtons.btnZeigen, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Show), "Zeigt den Eintrag der History im entsprechenden Programm an", False, True, Nothing, Nothing, 0, False)
 				End If
 				.MitSuchen = True
 				GetData()
 				' Column 2 is grdUhrzeit. It is hidden after the rows are loaded.
-				.HideColumn(2)
+				.HideColumn(eGridSpalte.grdUhrzeit)
 				.Go(GoParams)
 			End With
 		End If
@@ -284,22 +284,22 @@ Public Class clsShowHistory
 				Typ = UCase(.CellText(Row, eGridSpalte.grdTyp))
 				' Column 6 is grdObjekt. Its text is the key used to open the record behind the
 				' entry.
-				Vorgang = .CellText(Row, 6)
+				Vorgang = .CellText(Row, eGridSpalte.grdObjekt)
 				.SetFocusToListView()
 			End With
 			Select Case Typ
 				Case "B1"
-					ProgID = 92110
+					ProgID = GVDaten.Enums.ProgIDs.KB1Erfassen
 					param = New Dictionary(Of String, Object)
 					param.Add("KBNr", Vorgang)
 				Case "B2"
 					If mAkte IsNot Nothing Then
-						ProgID = 92240
+						ProgID = GVDaten.Enums.ProgIDs.KB2InfoDB
 						param = New Dictionary(Of String, Object)
 						param.Add("KBNr", Vorgang)
 						param.Add("DRNr", mAkte.DRNr)
 					End If
-				Case "D2" : If mAkte IsNot Nothing Then WSRtmNet.WSStart.CallProgID(91221, "DRNr:" + Vorgang)
+				Case "D2" : If mAkte IsNot Nothing Then WSRtmNet.WSStart.CallProgID(GVDaten.Enums.ProgIDs.DR2BearbeitenAkte, "DRNr:" + Vorgang)
 				' ShowNachricht reads mMemo and mSatz, so it must run only after ReadRecord
 				' succeeded.
 				Case "N", "Z", "V" : If ReadRecord(Vorgang) Then ShowNachricht()
@@ -309,7 +309,7 @@ Public Class clsShowHistory
 						With GVDaten.Allgemein.OffenePosten
 							' An open item is opened only if its field 1 holds this file's DRNr.
 							If .Item(WSRtmNet.clsRtm.IntVal(Vorgang), 1) = mAkte.DRNr Then
-								ProgID = 92500
+								ProgID = GVDaten.Enums.ProgIDs.KBZahlVerk
 								param = New Dictionary(Of String, Object)
 								param.Add("Record", Vorgang)
 								param.Add("DRNr", mAkte.DRNr)
@@ -418,7 +418,7 @@ Public Class clsShowHistory
 				' Show is True only for the edit button. Print and preview pass False.
 				.Add("Show", ID = clsShowHistory.myButtons.ebtnNaBearbeiten)
 			End With
-			WSRtmNet.WSStart.CallProgID(94060, param)
+			WSRtmNet.WSStart.CallProgID(GVDaten.Enums.ProgIDs.NachrSeitenSpeicher, param)
 		End If
 		Drucker = Nothing
 	End Sub
@@ -468,16 +468,16 @@ Public Class clsShowHistory
 			With FrmHistory
 				n = .AnzahlEintraege
 				Select Case e.ID
-					Case 0, 2
-						If n > 0 Then Drucken(FrmHistory, e.ID = 0, False)
-					Case 1001
+					Case myButtons.btnVorschau, myButtons.btnDrucken
+						If n > 0 Then Drucken(FrmHistory, e.ID = myButtons.btnVorschau, False)
+					Case myButtons.btnLoeschen
 						If n > 0 Then
 							DeleteRow(.Row(Nothing) + 1)
 						End If
-					Case 1003 : If n > 0 Then DeleteAll()
-					Case 1000 : ShowMask(False)
-					Case 1002 : If n > 0 Then ShowData(.Row(Nothing))
-					Case -1 : .Suchen(True, Nothing)
+					Case myButtons.btnAlleLoeschen : If n > 0 Then DeleteAll()
+					Case myButtons.btnNeu : ShowMask(False)
+					Case myButtons.btnZeigen : If n > 0 Then ShowData(.Row(Nothing))
+					Case myButtons.btnSuchen : .Suchen(True, Nothing)
 					Case 1	'Uebersteuern der Grundfunktion
 				End Select
 				AlreadyInUse = False
