@@ -311,7 +311,7 @@ End Sub
 		Dim VTitel(3) As String
 		Dim ZT As String
 		Dim AnzGlT As Integer, AnzScT As Integer
-		Dim MonCent As eWSDruckKonstantenVB6
+		Dim Attr As eWSDruckKonstantenVB6
 		Dim ErledigungDrucken As Boolean
 		Dim AbtauschMoeglich As Integer
 		Dim Adr As Adresse
@@ -658,14 +658,14 @@ Neunz:
             End If
             If InStr(ZT, Chr(1)) > 0 Then
                ZT = Replace(ZT, Chr(1), vbNullString)
-					MonCent = 1
+					Attr = 1
             Else
-					MonCent = 0
+					Attr = 0
             End If
 				TextBreite = mPos(SpwP + 1) - mPos(SpwP) - 2
 					' Superseded original lines get flag 8 added, and lines that carried Chr(1)
 					' get flag 1.
-					.mmExt(mZeile + (Stamm * B), mPos(SpwP), ZT, A, If(InBetween = 2, MonCent Or 8, MonCent), TextBreite)
+					.mmExt(mZeile + (Stamm * B), mPos(SpwP), ZT, A, If(InBetween = 2, Attr Or 8, Attr), TextBreite)
          Next
          mZeile = mDruckZeile
          If mDruckBaySac Then
@@ -683,18 +683,18 @@ Neunz:
          ZT = STitel(Stamm)
          If Left(ZT, 1) = Chr(0) Then
             ZT = Mid(ZT, 2)
-            MonCent = 8
+            Attr = 8
          Else
-            MonCent = 0
+            Attr = 0
          End If
          If InStr(ZT, Chr(1)) > 0 Then
             ZT = Replace(ZT, Chr(1), vbNullString)
-            MonCent = MonCent Or 1
+            Attr = Attr Or 1
          Else
-            MonCent = MonCent Or 0
+            Attr = Attr Or 0
          End If
          TextBreite = mPos(CpwP + 1) - mPos(CpwP) - 2
-				.mmExt(mZeile + (Stamm * B), mPos(CpwP), ZT, A, MonCent, TextBreite)
+				.mmExt(mZeile + (Stamm * B), mPos(CpwP), ZT, A, Attr, TextBreite)
       Next
       If mDruckBaySac Then
          If AnztVm > 0 Then B = CInt(mZeilenHoehe) / AnztVm - 0.5
