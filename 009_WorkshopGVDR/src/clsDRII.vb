@@ -658,14 +658,14 @@ Neunz:
             End If
             If InStr(ZT, Chr(1)) > 0 Then
                ZT = Replace(ZT, Chr(1), vbNullString)
-					Attr = 1
+					Attr = eWSDruckKonstantenVB6.wsFett
             Else
-					Attr = 0
+					Attr = eWSDruckKonstantenVB6.wsNormal
             End If
 				TextBreite = mPos(SpwP + 1) - mPos(SpwP) - 2
 					' Superseded original lines get flag 8 added, and lines that carried Chr(1)
 					' get flag 1.
-					.mmExt(mZeile + (Stamm * B), mPos(SpwP), ZT, A, If(InBetween = 2, Attr Or 8, Attr), TextBreite)
+					.mmExt(mZeile + (Stamm * B), mPos(SpwP), ZT, A, If(InBetween = 2, Attr Or eWSDruckKonstantenVB6.wsDurchgestrichen, Attr), TextBreite)
          Next
          mZeile = mDruckZeile
          If mDruckBaySac Then
@@ -683,15 +683,15 @@ Neunz:
          ZT = STitel(Stamm)
          If Left(ZT, 1) = Chr(0) Then
             ZT = Mid(ZT, 2)
-            Attr = 8
+            Attr = eWSDruckKonstantenVB6.wsDurchgestrichen
          Else
-            Attr = 0
+            Attr = eWSDruckKonstantenVB6.wsNormal
          End If
          If InStr(ZT, Chr(1)) > 0 Then
             ZT = Replace(ZT, Chr(1), vbNullString)
-            Attr = Attr Or 1
+            Attr = Attr Or eWSDruckKonstantenVB6.wsFett
          Else
-            Attr = Attr Or 0
+            Attr = Attr Or eWSDruckKonstantenVB6.wsNormal
          End If
          TextBreite = mPos(CpwP + 1) - mPos(CpwP) - 2
 				.mmExt(mZeile + (Stamm * B), mPos(CpwP), ZT, A, Attr, TextBreite)
