@@ -374,16 +374,16 @@ Public Class clsADSeite
 				F = Split(DruckZeile, ",", 6)
 				If UBound(F) >= 1 Then
 					X1 = Val(F(0))
-					' 56.69291338582678 is twips per millimetre (1440 / 25.4). A leading "+" or a
+					' FaktorMMTwips is twips per millimetre (1440 / 25.4). A leading "+" or a
 					' negative value is relative to the current position, e.g. "+5" at CurrentY
 					' 1134 twips (20 mm) gives 25 mm.
-					If Left(F(0), 1) = "+" Or X1 < 0 Then X1 = X1 + CurrentY / 56.69291338582678
+					If Left(F(0), 1) = "+" Or X1 < 0 Then X1 = X1 + CurrentY / FaktorMMTwips
 					Y1 = Val(F(1))
-					If Left(F(1), 1) = "+" Or Y1 < 0 Then Y1 = Y1 + CurrentX / 56.69291338582678
+					If Left(F(1), 1) = "+" Or Y1 < 0 Then Y1 = Y1 + CurrentX / FaktorMMTwips
 					If UBound(F) >= 5 Then
 						ag = F(5)
 						If ag = "<SIGNATURE>" Then
-							Unterschrift(Drucker, CInt((X1 + PageOffsetY) * 56.69291338582678), CInt((Y1 + PageOffsetX) * 56.69291338582678))
+							Unterschrift(Drucker, CInt((X1 + PageOffsetY) * FaktorMMTwips), CInt((Y1 + PageOffsetX) * FaktorMMTwips))
 						ElseIf ag <> Space(Len(ag)) Then
 							SaveName = .FontName
 							.FontName = FontName
@@ -394,8 +394,8 @@ Public Class clsADSeite
 						End If
 						.Winkel = 0
 					Else
-						.CurrentX = (Y1 + PageOffsetX) * 56.69291338582678
-						.CurrentY = (X1 + PageOffsetY) * 56.69291338582678
+						.CurrentX = (Y1 + PageOffsetX) * FaktorMMTwips
+						.CurrentY = (X1 + PageOffsetY) * FaktorMMTwips
 						If UBound(F) = 4 Then
 							.Winkel = clsRtm.IntVal(F(4))
 						End If
@@ -424,9 +424,9 @@ Public Class clsADSeite
 						' Relative vertical values here subtract 240 twips from the current Y
 						' first, e.g. CurrentY 1374 gives (1374 - 240) / 56.69 = 20 mm as the
 						' base.
-						If Left(F(1), 1) = "+" Or Y1 < 0 Then Y1 = Y1 + (CurrentY - 240) / 56.69291338582678
+						If Left(F(1), 1) = "+" Or Y1 < 0 Then Y1 = Y1 + (CurrentY - 240) / FaktorMMTwips
 						X1 = Val(F(2))
-						If Left(F(2), 1) = "+" Or X1 < 0 Then X1 = X1 + CurrentX / 56.69291338582678
+						If Left(F(2), 1) = "+" Or X1 < 0 Then X1 = X1 + CurrentX / FaktorMMTwips
 						' The origin is added to every later coordinate on this page.
 						PageOffsetX = X1
 						PageOffsetY = Y1
@@ -464,25 +464,25 @@ Public Class clsADSeite
 
 						If UBound(F) < 4 Then Exit Sub
 						Y1 = Val(F(1))
-						If Left(F(1), 1) = "+" Or Y1 < 0 Then Y1 = Y1 + (CurrentY - 240) / 56.69291338582678
+						If Left(F(1), 1) = "+" Or Y1 < 0 Then Y1 = Y1 + (CurrentY - 240) / FaktorMMTwips
 						X1 = Val(F(2))
-						If Left(F(2), 1) = "+" Or X1 < 0 Then X1 = X1 + CurrentX / 56.69291338582678
+						If Left(F(2), 1) = "+" Or X1 < 0 Then X1 = X1 + CurrentX / FaktorMMTwips
 						Y2 = Val(F(3))
-						If Left(F(3), 1) = "+" Or Y2 < 0 Then Y2 = Y2 + (CurrentY - 240) / 56.69291338582678
+						If Left(F(3), 1) = "+" Or Y2 < 0 Then Y2 = Y2 + (CurrentY - 240) / FaktorMMTwips
 						X2 = Val(F(4))
-						If Left(F(4), 1) = "+" Or X2 < 0 Then X2 = X2 + CurrentX / 56.69291338582678
+						If Left(F(4), 1) = "+" Or X2 < 0 Then X2 = X2 + CurrentX / FaktorMMTwips
 						Drucker.LinieMM(Y1 + PageOffsetY, X1 + PageOffsetX, Y2 + PageOffsetY, X2 + PageOffsetX, False, CType(-1, DashStyle), 10)
 					Case "R", "RECHTECK", "RECT"
 
 						If UBound(F) < 4 Then Exit Sub
 						Y1 = Val(F(1))
-						If Left(F(1), 1) = "+" Or Y1 < 0 Then Y1 = Y1 + (CurrentY - 240) / 56.69291338582678
+						If Left(F(1), 1) = "+" Or Y1 < 0 Then Y1 = Y1 + (CurrentY - 240) / FaktorMMTwips
 						X1 = Val(F(2))
-						If Left(F(2), 1) = "+" Or X1 < 0 Then X1 = X1 + CurrentX / 56.69291338582678
+						If Left(F(2), 1) = "+" Or X1 < 0 Then X1 = X1 + CurrentX / FaktorMMTwips
 						Y2 = Val(F(3))
-						If Left(F(3), 1) = "+" Or Y2 < 0 Then Y2 = Y2 + (CurrentY - 240) / 56.69291338582678
+						If Left(F(3), 1) = "+" Or Y2 < 0 Then Y2 = Y2 + (CurrentY - 240) / FaktorMMTwips
 						X2 = Val(F(4))
-						If Left(F(4), 1) = "+" Or X2 < 0 Then X2 = X2 + CurrentX / 56.69291338582678
+						If Left(F(4), 1) = "+" Or X2 < 0 Then X2 = X2 + CurrentX / FaktorMMTwips
 						Drucker.LinieMM(Y1 + PageOffsetY, X1 + PageOffsetX, Y2 + PageOffsetY, X2 + PageOffsetX, True, CType(-1, DashStyle), 10)
 					Case "T", "TEXT", "RTF"
 						' The text block is read before the field count is checked, so its lines
@@ -492,9 +492,9 @@ Public Class clsADSeite
 							SaveName = .FontName
 							.FontName = FontName
 							Y1 = Val(F(1))
-							If Left(F(1), 1) = "+" Or Y1 < 0 Then Y1 = Y1 + (CurrentY - 240) / 56.69291338582678
+							If Left(F(1), 1) = "+" Or Y1 < 0 Then Y1 = Y1 + (CurrentY - 240) / FaktorMMTwips
 							X1 = Val(F(2))
-							If Left(F(2), 1) = "+" Or X1 < 0 Then X1 = X1 + CurrentX / 56.69291338582678
+							If Left(F(2), 1) = "+" Or X1 < 0 Then X1 = X1 + CurrentX / FaktorMMTwips
 							' RTF output is used for the RTF command or for any text containing
 							' "~". "~k" becomes "~E" only when the text is not already RTF
 							' (starting with "{").
@@ -627,8 +627,8 @@ Public Class clsADSeite
         If b Then
             Datei = Allgemein.Options.GrafikNachrichten.Unterschrift
             ' Width and height are set in millimetres and converted to twips.
-            Dim mx = CInt(Allgemein.Options.GrafikNachrichten.UnterschriftBreite * 56.69291338582678)
-            Dim my = CInt(Allgemein.Options.GrafikNachrichten.UnterschriftHoehe * 56.69291338582678)
+            Dim mx = CInt(Allgemein.Options.GrafikNachrichten.UnterschriftBreite * FaktorMMTwips)
+            Dim my = CInt(Allgemein.Options.GrafikNachrichten.UnterschriftHoehe * FaktorMMTwips)
             On Error GoTo fehler
             Dim DateiSich = Datei
             Dim uImage As Image
