@@ -281,13 +281,13 @@ Public Class clsADSeite
 							If Len(.Adresse.Zusatz) = 0 Then
 								.Adresse.Zusatz = "- Vollstreckungsgericht -"
 							End If
-							Adr = CType(0, Enums.eAdresse)
+							Adr = Enums.eAdresse.Kein
                         Case "E"
                             .Adresse = Allgemein.Anwender.Adresse
-                            Adr = 0
+                            Adr = Enums.eAdresse.Kein
 						Case Else
 							.Verfuegung = True
-							Adr = CType(0, Enums.eAdresse)
+							Adr = Enums.eAdresse.Kein
 					End Select
 
 					If WSRtmNet.clsRtm.GetParamFromArgs(Params, "Sch", CTemp) Then
@@ -295,9 +295,9 @@ Public Class clsADSeite
 					Else
 						Sch = -1
 					End If
-					' Adr = 0 (court, user or internal order) selects the third variant of the
+					' Adr = Kein (court, user or internal order) selects the third variant of the
 					' long caption.
-					.Rubrum = .Akte.RubrumLang(Adr = Enums.eAdresse.Schldner, Adr = Enums.eAdresse.SchVertr, Adr = 0, Sch)
+					.Rubrum = .Akte.RubrumLang(Adr = Enums.eAdresse.Schldner, Adr = Enums.eAdresse.SchVertr, Adr = Enums.eAdresse.Kein, Sch)
 				End If
 			End If
 
