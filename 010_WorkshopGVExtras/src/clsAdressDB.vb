@@ -481,7 +481,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 						Ergebnis = "Schuldnerauswahl|"
 						Zahl = .AnzahlSchuldner
 						For i = 1 To Zahl
-							Ergebnis &= CType(.Schuldner(i), Adresse).Name1 & " " & CType(.Schuldner(i), Adresse).Name2 & " (Schuldner)|"
+							Ergebnis &= .Schuldner(i).Name1 & " " & .Schuldner(i).Name2 & " (Schuldner)|"
 							Zusatz += 1
 						Next i
 						If MitDrittSch Then
@@ -499,15 +499,15 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 								' higher ones pick a third-party debtor. Example: two debtors
 								' and one third party, choice 3 gives DrittSchuldner(1).
 								If Auswahl <= Zahl Then
-									mAdr = CType(.Schuldner(Auswahl), Adresse)
+									mAdr = .Schuldner(Auswahl)
 								Else
-									mAdr = CType(.DrittSchuldner(Auswahl - Zahl), Adresse)
+									mAdr = .DrittSchuldner(Auswahl - Zahl)
 									mDritt = True
 									mNurSchuldner = False
 								End If
 							End If
 						Else
-							mAdr = CType(.Schuldner(1), Adresse)
+							mAdr = .Schuldner(1)
 							mNurSchuldner = True
 						End If
 					End With
@@ -747,8 +747,8 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 
 		' The settings are saved before the loop runs, so they persist even if the cleanup is
 		' cut short.
-		RegSchreiben(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "AbJahr", CStr(mAbJahr))
-		RegSchreiben(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "SuchTyp", mSuchTyp)
+		RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEYADR, "AbJahr", CStr(mAbJahr))
+		RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEYADR, "SuchTyp", mSuchTyp)
 		BoolOption(REGKEYADR, "SofortReorg") = mSofortReorg
 
 		DoTheLoop()
@@ -1205,7 +1205,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 					With Akte
 						For x = 1 To .AnzahlSchuldner
 							Suchstring = Nothing
-							SchldnRecord = CType(.Schuldner(x), AdresseMitDB).AdressSatz
+							SchldnRecord = .Schuldner(x).AdressSatz
 							If Not SchldnRecord Is Nothing Then
 								' Kette gefüllt ?
 								RecSet = SchldnRecord.Kette(DBs.fAdrKetteDrittansprueche)
@@ -1472,7 +1472,7 @@ End Sub
 
 							' The payee is stored as a second account only when its Name1 is
 							' empty or equals the cost debtor's name, and it has an IBAN.
-							If Not Zahlung Is Nothing AndAlso CType(DBs.fAdrKonto1, Integer) > 0 Then
+							If Not Zahlung Is Nothing AndAlso DBs.fAdrKonto1 > 0 Then
 								If IsNumeric(Zahlung.IBAN) Then
 									ZSatz.Fields(DBs.fAdrKonto1) = Zahlung.IBAN
 									ZSatz.Fields(DBs.fAdrBank1) = Zahlung.Bank
@@ -1723,7 +1723,7 @@ End Sub
 
 		With frmList
 			x = .GridRows
-			If x > 0 Then Drucker = RegLesen(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEY, "Drucker")
+			If x > 0 Then Drucker = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker")
 		End With
 	End Sub
 
@@ -1786,9 +1786,9 @@ End Sub
 #Region "Aufräumen der Adress-DB"
 
 	Private Sub Aufraeumen()
-		mSuchTyp = RegLesen(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "SuchTyp")
+		mSuchTyp = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEYADR, "SuchTyp")
 		If Len(mSuchTyp) = 0 Then mSuchTyp = "13"
-		mAbJahr = IntVal(Left(RegLesen(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "AbJahr"), 4))
+		mAbJahr = IntVal(Left(RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEYADR, "AbJahr"), 4))
 		' With no stored start year, the default is five years before the current year.
 		If mAbJahr <= 0 Then mAbJahr = IntVal(Right(GVDatum, 4)) - 5
 
@@ -1892,8 +1892,8 @@ End Sub
 	''' overwrites a focus field set earlier.
 	''' </summary>
 	Private Function MaskenName(AdrTyp As Enums.eAdresse) As String
-		Dim S As String = RegLesen(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "Maske" & CStr(AdrTyp))
-		mFocusField = RegLesen(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "FocusField" &
+		Dim S As String = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEYADR, "Maske" & CStr(AdrTyp))
+		mFocusField = RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEYADR, "FocusField" &
 													 CStr(AdrTyp))
 
 		If Len(S) = 0 Then
@@ -1933,7 +1933,7 @@ End Sub
 			' effect the next time an address is opened.
 			If x > 0 AndAlso x <> Lage Then
 				S = BaseName(.Maske(x).Name)
-				RegSchreiben(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "Maske" & CStr(AdrTyp), S)
+				RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEYADR, "Maske" & CStr(AdrTyp), S)
 				WSMsgBox("Beim nächsten Öffnen einer Adresse wird die Maske """ & S & """ verwendet.",
 								 "Maskenwahl")
 				Return True
@@ -1988,7 +1988,7 @@ End Sub
 				mFocusField = Trim(mFocusField)
 				' The registry ignores case in value names, so "Focusfield" here is the same
 				' value that MaskenName reads as "FocusField".
-				RegSchreiben(CType(clsRtm.HKeys.HKEY_CURRENT_USER, clsRtm.HKeys), REGKEYADR, "Focusfield" & CStr(AdrTyp), mFocusField)
+				RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEYADR, "Focusfield" & CStr(AdrTyp), mFocusField)
 				On Error Resume Next
 				frmExtended.SetFocusField(frmExtended.Maske.FeldNummer(mFocusField))
 				On Error GoTo 0
