@@ -546,7 +546,7 @@ Public Event Ready(ByVal R As clsWSRecord, ByVal Typ As Enums.eAdresse)
 		End If
 
 		EditDB = DBs.Adressen
-		mMaske = DBs.Adressen.Masken.Maske(MaskenName(CType(0, Enums.eAdresse)))
+		mMaske = DBs.Adressen.Masken.Maske(MaskenName(Enums.eAdresse.Kein))
 
 		If Not Edit Then
 			AdressdatenbankAnzeigen()
