@@ -310,7 +310,7 @@ Public Class clsSearchEVInso
                 Zeile = SP1
                 mAktuelleSeite += 1
                 .mm(Zeile, SP1, frmGrid.Text, 12, Druck.eWSDruckKonstantenVB6.wsZentriert)
-                .mm(Zeile, mRechts, "Seite " & mAktuelleSeite & " von " & mSeiten, 10, CType(128, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, mRechts, "Seite " & mAktuelleSeite & " von " & mSeiten, 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 Zeile += 1
                 .LinieMM(Zeile, SP1, Zeile, mRechts, 10)
                 ' mOben marks the top rule, so the vertical separators on this page start
