@@ -101,7 +101,7 @@ Public Class clsShowHistory
 			FrmHistory = New WSRtmNet.frmList(Me, FORMATHISTORY, "History " + mAkte.SchoenDRNr(False), True, False, True)
 			With FrmHistory
 				.RegistryName = "frmHistory"
-				.HinweisText = mAkte.Glaeubiger.Name1 + " ./. " + CType(mAkte.Schuldner(1), WSRtmNet.Adresse).Name1
+				.HinweisText = mAkte.Glaeubiger.Name1 + " ./. " + mAkte.Schuldner(1).Name1
 				.ChangeButton(myButtons.btnVorschau, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Preview), "Vorschau anzeigen")
 				.AddCommand(myButtons.btnDrucken, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.Print), "Liste drucken", False, True, Nothing, Nothing, 0, False)
 				.AddCommand(myButtons.btnNeu, WSRtmNet.clsRtm.StandardText(WSRtmNet.Declarations.StringIDs.[New]), "Neuen Eintrag in der History erzeugen", False, True, Nothing, Nothing, 0, False)
@@ -263,7 +263,7 @@ Public Class clsShowHistory
 			FrmHistory.Clear(True)
 
 			For Each histItem As GVDaten.clsHistItem In mAkte.History
-				satz = CType(histItem, GVDaten.BasisErwSatz).Inhalt
+				satz = histItem.Inhalt
 				satz(0) = WSRtmNet.clsCommon.DateTo8(satz(0))
 				' The last field of the stored record is dropped, so it never reaches the grid.
 				ReDim Preserve satz(UBound(satz) - 1)
