@@ -335,7 +335,7 @@ Public Class clsADSeite
 					' Falls back to the case's cost debtor when none was set or its Name1 is
 					' empty.
 					.KostenSchuldner = .Akte.KostenSchuldner
-				ElseIf Len(CType(.KostenSchuldner, Adresse).Name1) = 0 Then
+				ElseIf Len(.KostenSchuldner.Name1) = 0 Then
 					.KostenSchuldner = .Akte.KostenSchuldner
 				End If
 			End If
