@@ -1289,7 +1289,7 @@ Fehler:
 
         With mAssistant
             If Page = eAssi.apgModus Then
-                mMode = CType(IntVal(CType(.Data(eAssi.ctOptionModus), AssData).Result), DatensicherungMode)
+                mMode = CType(IntVal(.Data(eAssi.ctOptionModus).Result), DatensicherungMode)
                 ' Catches mode 0, which is left when Go received an unknown program ID and nothing
                 ' was selected.
                 If mMode < DatensicherungMode.dmSicherung Or mMode > DatensicherungMode.dmRueckspeicherung Then
@@ -1325,7 +1325,7 @@ Fehler:
                                 If Page < .NextPageNr Then
                                     Select Case mMethode
                                         Case SicherungMethode.smUser
-                                            If Len(CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result) = 0 Then
+                                            If Len(.Data(eAssi.ctEingabeSpeicherort).Result) = 0 Then
                                                 Msg = "Sie müssen einen Ort zur Speicherung der Daten angeben"
                                                 ErrObjNr = eAssi.ctEingabeSpeicherort
                                                 Cancel = True
@@ -1335,21 +1335,21 @@ Fehler:
                                                 ' character not Sep_Drive) nor UNC ("\\") is made
                                                 ' absolute against CurDir, for example "Backup"
                                                 ' becomes CurDir\Backup.
-                                                If Mid(CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result, 2, 1) <> Sep_Drive And Left(CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result, 2) <> "\\" Then
-                                                    CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result = MakePath(CurDir(), CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result)
+                                                If Mid(.Data(eAssi.ctEingabeSpeicherort).Result, 2, 1) <> Sep_Drive And Left(.Data(eAssi.ctEingabeSpeicherort).Result, 2) <> "\\" Then
+                                                    .Data(eAssi.ctEingabeSpeicherort).Result = MakePath(CurDir(), .Data(eAssi.ctEingabeSpeicherort).Result)
                                                 End If
                                             End If
-                                            If Not Directory.Exists((CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result)) Then
-                                                Select Case WSMsgBox("Der Pfad " & CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result & " existiert nicht. Soll er angelegt werden?", "Hinweis",
+                                            If Not Directory.Exists((.Data(eAssi.ctEingabeSpeicherort).Result)) Then
+                                                Select Case WSMsgBox("Der Pfad " & .Data(eAssi.ctEingabeSpeicherort).Result & " existiert nicht. Soll er angelegt werden?", "Hinweis",
                                                                      WSMsgBoxButtons.YesNo, TDStandardIcon.Question)
                                                     Case TaskDialogResult.Yes
-                                                        Directory.CreateDirectory(MakePath(CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result))
+                                                        Directory.CreateDirectory(MakePath(.Data(eAssi.ctEingabeSpeicherort).Result))
                                                     Case TaskDialogResult.No
                                                 End Select
                                                 ' Checked again because the user may have declined
                                                 ' the creation.
-                                                If Not Directory.Exists((CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result)) Then
-                                                    Msg = "Der Pfad " & CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result & " existiert nicht"
+                                                If Not Directory.Exists((.Data(eAssi.ctEingabeSpeicherort).Result)) Then
+                                                    Msg = "Der Pfad " & .Data(eAssi.ctEingabeSpeicherort).Result & " existiert nicht"
                                                     ErrObjNr = eAssi.ctEingabeSpeicherort
                                                     Cancel = True
                                                     Exit Sub
@@ -1366,22 +1366,22 @@ Fehler:
                                             ' Writes and deletes a test.tst in the target folder.
                                             ' It proves write access, which Directory.Exists does
                                             ' not.
-                                            fFile = DB_Open(MakePath(CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result, "test.tst"), FileModes.FILEMODE_RANDOM, True)
+                                            fFile = DB_Open(MakePath(.Data(eAssi.ctEingabeSpeicherort).Result, "test.tst"), FileModes.FILEMODE_RANDOM, True)
                                             WS_Close(fFile)
-                                            WSKill(MakePath(CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result, "test.tst"))
+                                            WSKill(MakePath(.Data(eAssi.ctEingabeSpeicherort).Result, "test.tst"))
                                             On Error GoTo 0
 
                                             If Not bOK Then
-                                                Msg = "Auf Pfad " & CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result & " kann nicht geschrieben werden"
+                                                Msg = "Auf Pfad " & .Data(eAssi.ctEingabeSpeicherort).Result & " kann nicht geschrieben werden"
                                                 ErrObjNr = eAssi.ctEingabeSpeicherort
                                                 Cancel = True
                                                 Exit Sub
                                             End If
                                             'Prüfen, ob genügend Platz vorhanden ist:
-                                            If CLng(mFileSystem.GetFolder(CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result).Drive.AvailableSpace) < MINIMAL_SPACE Then
+                                            If CLng(mFileSystem.GetFolder(.Data(eAssi.ctEingabeSpeicherort).Result).Drive.AvailableSpace) < MINIMAL_SPACE Then
                                                 ' The 100 written here has to match MINIMAL_SPACE
                                                 ' (102400 bytes).
-                                                Msg = "Auf Pfad " & CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result & " können nur weniger als " & 100 & " KB geschrieben werden."
+                                                Msg = "Auf Pfad " & .Data(eAssi.ctEingabeSpeicherort).Result & " können nur weniger als " & 100 & " KB geschrieben werden."
                                                 ErrObjNr = eAssi.ctEingabeSpeicherort
                                                 Cancel = True
                                                 Exit Sub
@@ -1405,7 +1405,7 @@ Fehler:
                                         Else
                                             If Mid(tmp, 2, 1) <> Sep_Drive And Left(tmp, 2) <> "\\" Then
                                                 tmp = MakePath(CurDir(), tmp)
-                                                CType(.Data(eAssi.ctEingabeQuelle), AssData).Result = tmp
+                                                .Data(eAssi.ctEingabeQuelle).Result = tmp
                                             End If
                                             If Not Directory.Exists(tmp) Then
                                                 Msg = "Der Pfad " & tmp & " existiert nicht"
@@ -1478,7 +1478,7 @@ HINWEIS2FEHLER:
             If Page = eAssi.apgModus Then
                 ' When the mode is fixed by the program ID, the option is not read back.
                 If Not mNoChoosing Then
-                    mMode = CType(IntVal(CType(.Data(eAssi.ctOptionModus), AssData).Result), DatensicherungMode)
+                    mMode = CType(IntVal(.Data(eAssi.ctOptionModus).Result), DatensicherungMode)
                 End If
             Else
                 Select Case mMode
@@ -1486,7 +1486,7 @@ HINWEIS2FEHLER:
                     Case DatensicherungMode.dmSicherung
                         Select Case Page
                             Case eAssi.apgHinweis
-                                mSaveDok = Val(CType(.Data(eAssi.ctDokuSicherungHinweis), AssData).Result) <> 0
+                                mSaveDok = Val(.Data(eAssi.ctDokuSicherungHinweis).Result) <> 0
                                 ' Sets the step count to 5 (apgFertig).
                                 .AnzahlSchritte = eAssi.apgFertig
                                 .Schritt(eAssi.apgFertig) = "Zusammengefasste Ergebnisse"
@@ -1499,7 +1499,7 @@ HINWEIS2FEHLER:
                             Case eAssi.apgSpeicherort
                                 Select Case mMethode
                                     Case SicherungMethode.smUser
-                                        mTemp = CStr(CType(.Data(eAssi.ctEingabeSpeicherort), AssData).Result)
+                                        mTemp = .Data(eAssi.ctEingabeSpeicherort).Result
                                         RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "UserBackupPath", mTemp)
 
                                         On Error Resume Next
@@ -1559,7 +1559,7 @@ HINWEIS2FEHLER:
                         Select Case Page
                             Case eAssi.apgHinweis
                                 ' Read here and saved to the registry in AssTerminate.
-                                mSaveRegistry = CType(IntVal(CType(.Data(eAssi.ctOptionRueckspeicherung), AssData).Result), eRegSaveMode)
+                                mSaveRegistry = CType(IntVal(.Data(eAssi.ctOptionRueckspeicherung).Result), eRegSaveMode)
                                 Select Case mMethode
                                     Case SicherungMethode.smUser
                                         .AnzahlSchritte = eAssi.apgFertig
@@ -1656,7 +1656,7 @@ HINWEIS2FEHLER:
                                             ' and the input unchanged.
                                             If Len(tmp) Then
                                                 mTemp = tmp
-                                                CType(mAssistant.Data(eAssi.ctEingabeSpeicherort), AssData).Result = mTemp
+                                                mAssistant.Data(eAssi.ctEingabeSpeicherort).Result = mTemp
                                             End If
                                     End Select
 
@@ -1674,7 +1674,7 @@ HINWEIS2FEHLER:
                                             tmp = DirBox(mAssistant.Handle, "Bitte wählen Sie den Quellort der Datenrückspeicherung")
                                             If Len(tmp) Then
                                                 mSource = tmp
-                                                CType(mAssistant.Data(eAssi.ctEingabeQuelle), AssData).Result = mSource
+                                                mAssistant.Data(eAssi.ctEingabeQuelle).Result = mSource
                                             End If
                                     End Select
 
