@@ -241,8 +241,8 @@ Public Class clsAdressSupplement
         With Assi
             ' Data(2) is the register combo. Result holds the selected index and Result2 the file
             ' name.
-            mRegister = IntVal(CType(.Data(2), AssData).Result)
-            mDatei = CType(.Data(2), AssData).Result2
+            mRegister = IntVal(.Data(2).Result)
+            mDatei = .Data(2).Result2
         End With
     End Sub
 
@@ -268,7 +268,7 @@ Public Class clsAdressSupplement
 
             Titel = "Adressen aus den Dienstregistern zur Datenbank hinzufügen"
 
-            With CType(.Data(1), AssData)
+            With .Data(1)
                 .TypeOfControl = Declarations.assControlType.eMehrzeiligesTextfeld
                 .IconID = wsIcons.eIcons.QUESTION
                 Dim s As String
@@ -280,7 +280,7 @@ Public Class clsAdressSupplement
                 .Caption = s
             End With
 
-            With CType(.Data(2), AssData)
+            With .Data(2)
                 .TypeOfControl = Declarations.assControlType.eComboBox
                 .Hilfe = "Verfügbare Dienstregister:"
                 .Data = mDR
@@ -293,7 +293,7 @@ Public Class clsAdressSupplement
     Private Sub Assi_AssValidate(Page As Int32, ByRef Cancel As Boolean, ByRef Msg As String, ByRef ErrObjNr As Int32) Handles Assi.AssValidate
         With Assi
             ' A result of 0 means no register has been chosen.
-            If IntVal(CType(.Data(2), AssData).Result) = 0 Then
+            If IntVal(.Data(2).Result) = 0 Then
                 Cancel = True
                 Msg = "Sie müssen ein Register wählen"
                 ErrObjNr = 2
