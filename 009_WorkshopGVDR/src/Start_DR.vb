@@ -46,22 +46,22 @@ Public Class Start_DR
     ''' </summary>
     Public Function GetMenuComponent(ProgItem As Workshop.WSRtmNet.ProgItem, Args As System.Collections.Generic.Dictionary(Of String, Object)) As Workshop.WSRtmNet.iWSComponent Implements Workshop.WSRtmNet.Plugins.iWSVB6UseablePlugin.GetMenuComponent
         Select Case ProgItem.ID
-            Case 91202
+            Case ProgIDs.DR2Druck
                 ' The print for register II runs on register DR2.
                 Return New clsDRDrucken(ProgIDs.DR2Druck, eSperren.DR2, False)
-            Case 91105
+            Case ProgIDs.DR1Druck
                 Return New clsDRDrucken(ProgIDs.DR1Druck, eSperren.DR1, False)
-            Case 91120
+            Case ProgIDs.DRHistory
                 Return New clsShowHistory
-            Case 91007
+            Case ProgIDs.SaldenListeSchuldner
                 Return New frmSchuldnerSuche(frmSchuldnerSuche.eAnfrageTyp.tpSchuldnerSuche)
-            Case 91008
+            Case ProgIDs.AnfrageStaatsanwalt
                 Return New frmSchuldnerSuche(frmSchuldnerSuche.eAnfrageTyp.tpAnfrageStaatsanwalt)
-            Case 91006
+            Case ProgIDs.UeberGabeVerhandlung
                 Return New frmDRList(frmDRList.eDRListTyp.elstUebergabe)
-            Case 91010
+            Case ProgIDs.SammelEintragung
                 Return New frmDRList(frmDRList.eDRListTyp.elstSammelEintrag)
-            Case 97402
+            Case ProgIDs.DruckGV20
                 Return New clsGV20
         End Select
         Return Nothing
