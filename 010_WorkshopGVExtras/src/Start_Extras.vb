@@ -47,31 +47,31 @@ Public Class Start_Extras
 	Public Function GetMenuComponent(ByVal ProgItem As WSRtmNet.ProgItem, ByVal Args As System.Collections.Generic.Dictionary(Of String, Object)) As WSRtmNet.iWSComponent Implements WSRtmNet.Plugins.iWSApplicationPlugin.GetMenuComponent
 
 		Select Case ProgItem.ID
-			Case 99016
+			Case Enums.ProgIDs.ExtrasLagerbuch
 				Return New clsLagerbuch
-			Case 99017
+			Case Enums.ProgIDs.ExtrasNummernAnpassung
 				Return New clsNummernAnpassung
 			' 99010 (backup) and 99011 (restore), which 014 and clsCleanUp call, run the same wizard.
-			Case 99021, 99010, 99011
+			Case Enums.ProgIDs.ExtrasBackupRestore, Enums.ProgIDs.ExtrasSicherung, Enums.ProgIDs.ExtrasRueckSpeicherung
 				Return New clsDatensicherung
-			Case 99020
+			Case Enums.ProgIDs.ExtrasDokuSicherung
 				Return New clsDokuSicherung
-			Case 99007
+			Case Enums.ProgIDs.ExtrasGerichte
 				Return New frmGerichtsAdresse
-			Case 99114
+			Case Enums.ProgIDs.ExtrasAufraeumen
 				Return New clsCleanUp
-			Case 99106
+			Case Enums.ProgIDs.ExtrasAdressenHinzu
 				Return New clsAdressSupplement
-			Case 99110
+			Case Enums.ProgIDs.ExtrasSucheEVInso
 				Return New clsSearchEVInso
-			Case 99299
+			Case Enums.ProgIDs.ExtrasTest
 				Return New frmTest
-			Case 99202
+			Case Enums.ProgIDs.ExtrasGerichtsAZBearbeiten
 				Return New clsEditGerichtsAZ
 			' 99203 has no menu entry in GUI_Init but still returns a clsMapAdress. Only 99200
 			' gets the Start argument.
-			Case 99200, 99201, 99203
-				If ProgItem.ID = 99200 Then
+			Case Enums.ProgIDs.ExtrasMapAdress, Enums.ProgIDs.ExtrasFindTelephone, Enums.ProgIDs.ExtrasGeoPosition
+				If ProgItem.ID = Enums.ProgIDs.ExtrasMapAdress Then
 					' Dictionary.Add throws an ArgumentException if Args already holds a Start
 					' key.
 					Args.Add("Start", GVDaten.Allgemein.Anwender.Adresse)
