@@ -2301,27 +2301,27 @@ End Sub
 
 	Public Function WGStufe(ByVal Schuldner As clsWSRecord) As Integer
 		Dim Betrag As Integer
-		Dim Blank As Boolean
+		Dim InStufe As Boolean
 
 		Betrag = GVDistance(Schuldner)
 
 		' Distance bands: 1..10000 is stage 1, 10001..20000 is stage 2, and so on, with
 		' anything above 40000 being stage 5. Example: 25000 gives 3. Zero or a negative
 		' distance falls through to 1.
-		Blank = Betrag >= 1 AndAlso Betrag <= 10000
-		If Blank Then Return 1
+		InStufe = Betrag >= 1 AndAlso Betrag <= 10000
+		If InStufe Then Return 1
 
-		Blank = Betrag >= 10001 AndAlso Betrag <= 20000
-		If Blank Then Return 2
+		InStufe = Betrag >= 10001 AndAlso Betrag <= 20000
+		If InStufe Then Return 2
 
-		Blank = Betrag >= 20001 AndAlso Betrag <= 30000
-		If Blank Then Return 3
+		InStufe = Betrag >= 20001 AndAlso Betrag <= 30000
+		If InStufe Then Return 3
 
-		Blank = Betrag >= 30001 AndAlso Betrag <= 40000
-		If Blank Then Return 4
+		InStufe = Betrag >= 30001 AndAlso Betrag <= 40000
+		If InStufe Then Return 4
 
-		Blank = Betrag > 40000
-		If Blank Then Return 5
+		InStufe = Betrag > 40000
+		If InStufe Then Return 5
 
 		Return 1
 	End Function
