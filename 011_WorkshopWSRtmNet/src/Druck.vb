@@ -1005,10 +1005,10 @@ Public Class Druck
                        Optional ByVal Dicke As Integer = -1)
         ' Start and end coordinates use different factors. A start of 100 gives 105.83 mm, and
         ' an end of 100 gives 254.0 mm.
-        Dim vonymm As Double = AnfangY * 60 / 56.69291338582678
-        Dim vonxmm As Double = AnfangX * 60 / 56.69291338582678
-        Dim bisymm As Double = EndeY * 144 / 56.69291338582678
-        Dim bisxmm As Double = EndeX * 144 / 56.69291338582678
+        Dim vonymm As Double = AnfangY * 60 / FaktorMMTwips
+        Dim vonxmm As Double = AnfangX * 60 / FaktorMMTwips
+        Dim bisymm As Double = EndeY * 144 / FaktorMMTwips
+        Dim bisxmm As Double = EndeX * 144 / FaktorMMTwips
         Dim myDashStyle As Drawing2D.DashStyle
 
 #Disable Warning IDE0010 ' Add missing cases
@@ -2528,12 +2528,12 @@ Public Class Druck
 
         'Ränder abziehen
         With PrintAreaRECT
-            ' The print area is in twips, while mOffset is in mm. 56.69291338582678 is
+            ' The print area is in twips, while mOffset is in mm. FaktorMMTwips is
             ' TWIPSPERINCH / 25.4, so an offset of 4.2333 mm removes 240 twips.
-            .Top = .Top - CInt(mOffset.Y * 56.69291338582678)
-            .Left = .Left - CInt(mOffset.X * 56.69291338582678)
-            .Bottom = .Bottom - CInt(mOffset.Y * 56.69291338582678)
-            .Right = .Right - CInt(mOffset.X * 56.69291338582678)
+            .Top = .Top - CInt(mOffset.Y * FaktorMMTwips)
+            .Left = .Left - CInt(mOffset.X * FaktorMMTwips)
+            .Bottom = .Bottom - CInt(mOffset.Y * FaktorMMTwips)
+            .Right = .Right - CInt(mOffset.X * FaktorMMTwips)
         End With
 
         With myCharRange

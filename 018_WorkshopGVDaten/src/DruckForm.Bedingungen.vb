@@ -495,12 +495,12 @@ L0:
                                     istestdruck As Boolean, Optional mitaktenzeichen As Boolean = False) As Double
         Dim h As Integer
         If (Not drucker Is Nothing) AndAlso (Not akte Is Nothing) Then
-            ' 56.69291338582678 is 1440 / 25.4, the number of twips per millimetre. For
+            ' FaktorMMTwips is 1440 / 25.4, the number of twips per millimetre. For
             ' example, 10 mm becomes 567 twips.
-            Dim xx As Integer = CInt(zeile * 56.69291338582678)
-            Dim yy As Integer = CInt(spalte * 56.69291338582678)
-            Dim bb As Integer = CInt(breite * 56.69291338582678)
-            h = CInt(hoehe * 56.69291338582678)
+            Dim xx As Integer = CInt(zeile * FaktorMMTwips)
+            Dim yy As Integer = CInt(spalte * FaktorMMTwips)
+            Dim bb As Integer = CInt(breite * FaktorMMTwips)
+            h = CInt(hoehe * FaktorMMTwips)
 
             Dim akt As Adresse
             Dim txt As String
@@ -540,7 +540,7 @@ L0:
         End If
         ' Returns the height converted to whole twips and back to millimetres, or 0 when the
         ' printer or case file is missing.
-        Return h / 56.69291338582678
+        Return h / FaktorMMTwips
     End Function
 
 #Region "Variable Suchen"

@@ -195,7 +195,7 @@ Weiter:
         Else
             Hoehe = Platz
             ' Position is scaled by 1440 / 25.4, the twips per millimetre.
-            Number = Drucker.PrintRTF(Workshop.WSRtmNet.clsRtm.ConvertTextToRTF(Ende & Daalles), Startspalte * 56.69291338582678, Startzeile * 56.69291338582678, Breite, Hoehe, Number, True, True)
+            Number = Drucker.PrintRTF(Workshop.WSRtmNet.clsRtm.ConvertTextToRTF(Ende & Daalles), Startspalte * FaktorMMTwips, Startzeile * FaktorMMTwips, Breite, Hoehe, Number, True, True)
             MacheTitel = (Startzeile + Hoehe)
         End If
         mErstelleTitel = False
