@@ -371,7 +371,7 @@ Public Module ModXN2500
     With Result.AktenInfo
       .AltDR = mAltDR
       .NeuDR = mNeuDR
-      .j = mAktenInfo
+      .Zusammenfassung = mAktenInfo
       .Aktenliste = mAktenListe
     End With
 

@@ -172,7 +172,7 @@ End Class
 Public Class AktenInfo
     Public Aktenliste As List(Of String)
     Public AbsenderInfo As String
-    Public j As String
+    Public Zusammenfassung As String
     Public AltDR As List(Of Gemeinsam.tUebernahmeDR)
     Public NeuDR As List(Of Gemeinsam.tUebernahmeDR)
 End Class

@@ -273,7 +273,7 @@ Public Class clsDatenTransfer
 
                         mAbsenderInfo = .AbsenderInfo
                         mAktenListe = .Aktenliste
-                        mAktenInfo = .j
+                        mAktenInfo = .Zusammenfassung
                     End With
 
                     mEmpfAdr = .Empfaenger
