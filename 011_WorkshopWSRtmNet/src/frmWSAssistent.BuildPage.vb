@@ -1719,7 +1719,7 @@ Partial Public Class frmWSAssistent
         ctrlLast = Nothing
         ' The dialog buttons come after all page controls in tab order, in the order 3, 2, 1.
         Me.CommandButton(WSButtons.ZurueckKnopf).TabIndex = mTabCounter
-        Me.CommandButton(WSButtons.WegKnopf).TabIndex = mTabCounter + 1
+        Me.CommandButton(WSButtons.WeiterKnopf).TabIndex = mTabCounter + 1
         Me.CommandButton(WSButtons.CancelButton).TabIndex = mTabCounter + 2
     End Sub
 

@@ -75,7 +75,7 @@ Partial Public Class frmWSAssistent
     Public Enum WSButtons
         ReadyButton = 0
         CancelButton = 1
-        WegKnopf = 2
+        WeiterKnopf = 2
         ZurueckKnopf = 3
     End Enum
 
@@ -462,10 +462,10 @@ Partial Public Class frmWSAssistent
                 ' Shift+PageDown and Shift+F10 go back, like PageUp.
                 If Not e.Shift Then
                     'NEXT
-                    With CommandButton(WSButtons.WegKnopf)
+                    With CommandButton(WSButtons.WeiterKnopf)
                         If .Visible AndAlso .Enabled Then
                             e.Handled = True
-                            CommandButton(WSButtons.WegKnopf).PerformClick()
+                            CommandButton(WSButtons.WeiterKnopf).PerformClick()
                         End If
                     End With
                 Else
@@ -559,7 +559,7 @@ Partial Public Class frmWSAssistent
                 ' With a report as the last page, Fertigstellen on the page before it goes on to
                 ' the report as Weiter does (AssReady, then the report page); the form stays open.
                 If LastPageIsReport AndAlso mAktuelleSeite = mAnzahlSchritte - 1 Then
-                    frmWSAssistent_CommandClick(sender, New WSCommandClickEventArgs(WSButtons.WegKnopf))
+                    frmWSAssistent_CommandClick(sender, New WSCommandClickEventArgs(WSButtons.WeiterKnopf))
                     e.Cancel = True
                     Exit Sub
                 End If
@@ -624,7 +624,7 @@ Partial Public Class frmWSAssistent
                     mAktuelleSeite = mNaechsteSeite
                     StartSeite()
                 End If
-            Case WSButtons.WegKnopf          'Weiter Next>>
+            Case WSButtons.WeiterKnopf          'Weiter Next>>
                 'Zur nächsten, sichtbaren Seite springen
                 If mAktuelleSeite > 0 Then
                     'Schritt-Nr.

@@ -980,7 +980,7 @@ Partial Public Class frmWSAssistent
 		ChangeButton(WSButtons.CancelButton, "#2", "Bearbeitung abbrechen")
 
 
-		AddCommand(WSButtons.WegKnopf, "#112", TOOLTIPWEITER)
+		AddCommand(WSButtons.WeiterKnopf, "#112", TOOLTIPWEITER)
 		AddCommand(WSButtons.ZurueckKnopf, "#111", TOOLTIPZURUECK)
 
 		' The inner integer division must not give 0, so ABSTAND * 24 may be at most 1440. For

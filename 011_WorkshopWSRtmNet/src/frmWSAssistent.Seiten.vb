@@ -476,7 +476,7 @@ Partial Public Class frmWSAssistent
     End Property
 
     ''' <summary>
-    ''' Shows, hides, relabels and enables WegKnopf, ReadyButton, ZurueckKnopf and CancelButton for
+    ''' Shows, hides, relabels and enables WeiterKnopf, ReadyButton, ZurueckKnopf and CancelButton for
     ''' the given one-based page.
     ''' </summary>
     Private Sub ChangeButtonStatus(ByVal Page As Integer)
@@ -484,7 +484,7 @@ Partial Public Class frmWSAssistent
         ' A single-step wizard has no Next. Ready gets the standard OK text unless mOkayText is
         ' set, and Cancel is relabelled Close.
         If mAnzahlSchritte = 1 Then
-            HideButton(WSButtons.WegKnopf)
+            HideButton(WSButtons.WeiterKnopf)
             If Not mNoOKFertigstellen Then
                 ShowButton(WSButtons.ReadyButton)
             End If
@@ -497,15 +497,15 @@ Partial Public Class frmWSAssistent
         ElseIf Page = mAnzahlSchritte Then
             If Not mSofortFertig Then
                 If LastPageIsReport Then
-                    HideButton(WSButtons.WegKnopf)
+                    HideButton(WSButtons.WeiterKnopf)
                     ChangeButton(WSButtons.CancelButton, StandardText(Declarations.StringIDs.Close), TOOLTIPREADY)
                 Else
-                    HideButton(WSButtons.WegKnopf)
+                    HideButton(WSButtons.WeiterKnopf)
                     ShowButton(WSButtons.ReadyButton)
                 End If
             End If
         ElseIf Page = mAnzahlSchritte - 1 AndAlso Not mSofortFertig AndAlso LastPageIsReport Then
-            HideButton(WSButtons.WegKnopf)
+            HideButton(WSButtons.WeiterKnopf)
             ShowButton(WSButtons.ReadyButton)
             ChangeButton(WSButtons.ReadyButton, Nothing, TOOLTIPOK)
             If Page > 1 Then
@@ -514,19 +514,19 @@ Partial Public Class frmWSAssistent
                 HideButton(WSButtons.ZurueckKnopf)
             End If
         Else
-            ShowButton(WSButtons.WegKnopf)
-            ChangeButton(WSButtons.WegKnopf, StandardText(Declarations.StringIDs.[Next]), TOOLTIPWEITER)
+            ShowButton(WSButtons.WeiterKnopf)
+            ChangeButton(WSButtons.WeiterKnopf, StandardText(Declarations.StringIDs.[Next]), TOOLTIPWEITER)
             If Not mSofortFertig Then
                 HideButton(WSButtons.ReadyButton)
             End If
         End If
         picControls.Enabled = True
-        ' A report-only last page has nothing left to cancel, so Cancel is hidden and WegKnopf
+        ' A report-only last page has nothing left to cancel, so Cancel is hidden and WeiterKnopf
         ' stays enabled.
         If LastPageIsReport AndAlso Page = mAnzahlSchritte Then
             HideButton(WSButtons.CancelButton)
             CommandButton(WSButtons.ZurueckKnopf).Enabled = False
-            CommandButton(WSButtons.WegKnopf).Enabled = True
+            CommandButton(WSButtons.WeiterKnopf).Enabled = True
         Else
             If Not mNoCancel Then
                 CommandButton(WSButtons.CancelButton).Enabled = True
@@ -542,9 +542,9 @@ Partial Public Class frmWSAssistent
                     ' button show the elevation shield.
                     NativeMethods.SendMessage(CommandButton(WSButtons.ReadyButton).Handle, &H1600 + &HC, UIntPtr.Zero, CType(1, System.IntPtr))
                 End If
-                CommandButton(WSButtons.WegKnopf).Enabled = (Page < mAnzahlSchritte)
+                CommandButton(WSButtons.WeiterKnopf).Enabled = (Page < mAnzahlSchritte)
             Else
-                CommandButton(WSButtons.WegKnopf).Enabled = True
+                CommandButton(WSButtons.WeiterKnopf).Enabled = True
             End If
         End If
         Me.ResumeLayout()

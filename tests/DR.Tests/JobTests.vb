@@ -218,7 +218,7 @@ Public Class JobTests
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(New Start_DR, 97402)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)    ' Einstellungen: Weiter
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)    ' Einstellungen: Weiter
                 B.Klick(101)                                    ' Ergebnis: Vorschau
                 Seiten = B.Vorschauseiten()
             End Sub)

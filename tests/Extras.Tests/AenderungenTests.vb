@@ -114,10 +114,10 @@ Public Class AenderungenTests
                 ' The running program holds its seat in Licence.dat, as after the logon (on its thread).
                 Assert.True(InitLicence() > 0)
                 B.Starte(99010)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Modus
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Hinweis
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Modus
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Hinweis
                 B.Fenster(Of frmWSAssistent)().Text(4) = Ziel     ' Speicherort
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                 ' The free space of the drive, in any unit but not as 0.
                 Assert.Matches("Dort sind ca\. [1-9]\d* (Meg|Gig|Ter)abyte verfügbar", B.Fenster(Of frmWSAssistent)().Data(1).Caption)
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' Einpacken
@@ -125,10 +125,10 @@ Public Class AenderungenTests
                 B.Schliesse()
 
                 B.Starte(99011)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Modus
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Hinweis
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Modus
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Hinweis
                 B.Fenster(Of frmWSAssistent)().Text(4) = Ziel     ' Quelle
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' Auspacken, "wirklich?" - Ja
                 Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                 Assert.True(A.Titeltext = "Datenrückspeicherung fertig", A.Titeltext & ": " & If(A.Elemente > 1, String.Join(", ", CType(A.Data(2).Data, String())), A.Data(1).Caption))

@@ -79,8 +79,8 @@ Public Class JobTests
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(99114)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Hinweis: Daten suchen
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' gefundene Daten
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Hinweis: Daten suchen
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' gefundene Daten
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' Ergebnis: löschen
             End Sub)
         Assert.False(File.Exists(Alt))
@@ -301,10 +301,10 @@ Public Class JobTests
             Bedienung.ImUI(
                 Sub(B)
                     B.Starte(99020, New Dictionary(Of String, Object) From {{"Modus", Modus}})
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Modus
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Modus
                     ' The backup goes to <Ziel>\Dok; the restore is pointed at that folder.
                     B.Fenster(Of frmWSAssistent)().Text(3) = If(Modus = 1, Ziel, Path.Combine(Ziel, "Dok"))
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                     B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' Fertigstellen
                     Assert.Contains(B.Meldungen, Function(M) M.Contains("Es wurden insgesamt 1 Dateien"))
                 End Sub)

@@ -21,10 +21,10 @@ Public Class RegelTests
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(99010)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Modus
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Hinweis
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Modus
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Hinweis
                 B.Fenster(Of frmWSAssistent)().Text(4) = Ziel     ' Speicherort
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' Einpacken
                 Assert.Contains("Datensicherung fertig", B.Fenster(Of frmWSAssistent)().Titeltext)
                 B.Schliesse()
@@ -46,10 +46,10 @@ Public Class RegelTests
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(99011)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Modus
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Hinweis
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Modus
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Hinweis
                 B.Fenster(Of frmWSAssistent)().Text(4) = Ziel     ' Quelle
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' Auspacken, "wirklich?" - Ja
                 Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                 ' With errors, the second element lists the files that were not restored.
@@ -75,12 +75,12 @@ Public Class RegelTests
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(99017)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Warnung
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Warnung
                 Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                 Assert.Contains("Lastschriftenliste auf Nr. 1 zurücksetzen (Aktuell: 7)", A.Data(5).Caption)
                 A.Text(1) = "1"                                   ' DR-II
                 A.Text(5) = "1"                                   ' Lastschriftenliste
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' Zusammenfassung
                 Assert.Null(B.Fenster(Of frmWSAssistent)())
             End Sub)

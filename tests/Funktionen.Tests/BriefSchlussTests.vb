@@ -18,8 +18,8 @@ Partial Public Class JobTests
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(New Start_Funktionen, 910080, Args)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                 B.Fenster(Of frmWSAssistent)().Text(5) = String.Concat(Enumerable.Repeat("Ich bitte um Mitteilung des Aktenzeichens, sobald das Verfahren gegen den Schuldner abgeschlossen ist. ", 8)) & "Ende des Schlussworts."
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)     ' Drucken
             End Sub)

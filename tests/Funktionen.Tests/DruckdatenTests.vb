@@ -22,7 +22,7 @@ Public Class DruckdatenTests
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(New Start_Funktionen, 96730)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Einstellungen: Weiter
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Einstellungen: Weiter
                 B.Klick(101)                                    ' Auswahl: Vorschau
                 Seiten.AddRange(B.Vorschauseiten())
             End Sub)

@@ -85,7 +85,7 @@ Partial Public Class JobTests
             Bedienung.ImUI(
                 Sub(B)
                     B.Starte(New Start_Funktionen, 91218, New Dictionary(Of String, Object) From {{"DRNR", A.DRNr}})
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                     Alle(B.Fenster(Of frmWSAssistent)()).OfType(Of RadioButton).Single(Function(x) x.Text.Replace("&", "") = "weiblich").PerformClick()
                     B.Klick(frmWSAssistent.WSButtons.ReadyButton)
                 End Sub)

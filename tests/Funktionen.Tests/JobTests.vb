@@ -128,7 +128,7 @@ Public Class JobTests
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(New Start_Funktionen, 96730)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Einstellungen: Weiter
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Einstellungen: Weiter
                 B.Klick(101)                                    ' Auswahl: Vorschau
                 Seiten.AddRange(B.Vorschauseiten())
             End Sub)
@@ -160,7 +160,7 @@ Public Class JobTests
             Sub(B)
                 B.Starte(New Start_Funktionen, 96716)
                 B.Fenster(Of frmWSAssistent)().Text(1) = Right(Allgemein.GVDatum, 4)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Jahrgang: Weiter
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Jahrgang: Weiter
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' DR-Nummern: Fertigstellen
                 Dim L As frmList = B.Fenster(Of frmList)()
                 For i As Integer = 0 To L.GridRows - 1
@@ -264,7 +264,7 @@ Public Class JobTests
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(New Start_Funktionen, 93118, New Dictionary(Of String, Object) From {{"Ordner", Ordner}, {"DRNr", A.DRNr}, {"Register", 2}})
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Einstellungen: sucht und macht das PDF
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Einstellungen: sucht und macht das PDF
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)
             End Sub)
         Dim PDF As String = Path.Combine(A.DocPath, "Eingangsbestätigung.pdf")
@@ -299,7 +299,7 @@ Public Class JobTests
                 B.Danach(Function() Application.OpenForms.Cast(Of Form).Any(Function(x) x.Visible AndAlso x.Text = "Ergebnis"),
                          Sub() Application.OpenForms.Cast(Of Form).Last(Function(x) x.Visible AndAlso x.Text = "Ergebnis").Controls.OfType(Of frmWSAssistent).Single.PerformButtonClick(frmWSAssistent.WSButtons.ReadyButton))
                 B.Starte(New Start_Funktionen, 93118, New Dictionary(Of String, Object) From {{"SerialUse", True}, {"Ordner", Ordner}})
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Einstellungen: sucht und macht das PDF
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Einstellungen: sucht und macht das PDF
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)
             End Sub)
         Assert.NotNull(Zeilen)
@@ -436,8 +436,8 @@ Public Class JobTests
                     ' ... the taking-over GV reads it from his mailbox (911131) and numbers the case in his register;
                     ' Fertigstellen sends the confirmation 2500002 (as 911141).
                     B.Starte(New Start_Funktionen, 911131, New Dictionary(Of String, Object) From {{"NachrichtenOrdner", Posteingang(Import, "Uebernahme", "safe-gv-muster")}})
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                     B.Klick(frmWSAssistent.WSButtons.ReadyButton)
                     ' ... and the handing-over GV reads the confirmation (911151).
                     B.Starte(New Start_Funktionen, 911151, New Dictionary(Of String, Object) From {{"NachrichtenOrdner", Posteingang(Import, "Bestaetigung", "safe-gv-schulz")}})
@@ -543,7 +543,7 @@ Public Class JobTests
                 Sub(B)
                     ' A case screen passes the case number.
                     B.Starte(New Start_Funktionen, 91218, New Dictionary(Of String, Object) From {{"DRNR", A.DRNr}})
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Allgemein: Schuldner 1, § 755 ZPO
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Allgemein: Schuldner 1, § 755 ZPO
                     B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' Name: aus der Akte
                     Meldungen.AddRange(B.Meldungen)
                 End Sub)
@@ -582,8 +582,8 @@ Public Class JobTests
         Bedienung.ImUI(
             Sub(B)
                 B.Starte(New Start_Funktionen, 910080, Args)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Parteien / Titel
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Forderung / Vermerke
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Parteien / Titel
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Forderung / Vermerke
                 B.Fenster(Of frmWSAssistent)().Text(5) = "Ich bitte um Mitteilung des Aktenzeichens."
                 B.Klick(101)                                    ' Fertigstellen: Vorschau
                 Seiten.AddRange(B.Vorschauseiten())

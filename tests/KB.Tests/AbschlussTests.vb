@@ -152,7 +152,7 @@ Public Class AbschlussTests
         Dim Zusammenfassung As String = Frueh(3, Land, G, Vorschau, Felder,
             Sub(A)
                 A.Text(3) = ""
-                A.Command(frmWSAssistent.WSButtons.WegKnopf).PerformClick()
+                A.Command(frmWSAssistent.WSButtons.WeiterKnopf).PerformClick()
                 Assert.Equal("Sie müssen eine Bemessungsgrenze angeben", A.Controls.Find("lblHilfe", True).Single.Text)
                 Assert.Same(A.Data(3).Ctrl, A.ActiveControl)
                 A.Text(2) = "10"
@@ -238,10 +238,10 @@ Public Class AbschlussTests
                         Assert.Contains(B.Meldungen, Function(M) M.Contains("muss eine aktuelle Datensicherung vorhanden sein"))
                         B.Antwort = "&Ja"
                         B.Starte(99010, Plugin:=New Workshop.GV.Extras.Start_Extras)
-                        B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Modus
-                        B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Hinweis
+                        B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Modus
+                        B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Hinweis
                         B.Fenster(Of frmWSAssistent)().Text(4) = Path.Combine(D.Ordner, "Sicherung")
-                        B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                        B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                         B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' Einpacken
                         Assert.True(Allgemein.SicherungOK)
                         B.Fenster(Of frmWSAssistent)().ParentForm.Close()
@@ -257,8 +257,8 @@ Public Class AbschlussTests
                     B.Starte(ID)
                     CType(B.Fenster(Of frmWSAssistent)().Controls.Find("1-" & (Monat - 1), True).Single, RadioButton).Checked = True ' Abrechnungsmonat
                     Seite1?.Invoke(B.Fenster(Of frmWSAssistent)())
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Grunddaten (NRW: 61 % bis 15.000 €)
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Einstellungen; "im Vormonat kein Abschluss": Ja
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Grunddaten (NRW: 61 % bis 15.000 €)
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Einstellungen; "im Vormonat kein Abschluss": Ja
                     Zusammenfassung = B.Fenster(Of frmWSAssistent)().Text(1)
                     If Vorschau IsNot Nothing Then
                         B.KlickID(30)                               ' Vorschau: each page job in a preview of its own

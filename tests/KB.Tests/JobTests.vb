@@ -258,15 +258,15 @@ Public Class JobTests
                 ' The notice shows all its lines.
                 Dim Hinweis As Control = B.Fenster(Of frmWSAssistent)().Controls.Find("wsLabel", True).First(Function(L) L.Text.Contains("in das neue Jahr übernommen"))
                 Assert.True(Hinweis.Height >= TextRenderer.MeasureText(Hinweis.Text, Hinweis.Font, New Drawing.Size(Hinweis.Width, Integer.MaxValue), TextFormatFlags.WordBreak).Height)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Hinweise
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Hinweise
                 ' A second workstation holds a seat: the closing is refused.
                 Using Platz As Process = D.ZweiterArbeitsplatz()
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)  ' Einstellungen
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)  ' Einstellungen
                     Assert.Contains(B.Meldungen, Function(M) M.Contains("nur ein Arbeitsplatz"))
                     Platz.Kill() : Platz.WaitForExit()
                 End Using
                 B.Meldungen.Clear()
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Einstellungen: the old book is printed
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Einstellungen: the old book is printed
                 Assert.Contains("Buchung", B.Fenster(Of frmWSAssistent)().Data(1).Caption)
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' the new book
                 Assert.Empty(B.Meldungen)
@@ -364,7 +364,7 @@ Public Class JobTests
                 B.Starte(92238)
                 Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                 Waehle(A, 2, 3)                                 ' nur drucken
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                 Assert.Contains("Es wurden 1 passende", A.Data(1).Caption)
                 B.KlickID(99)                                   ' Vorschau
                 Seiten = B.Vorschauseiten()
@@ -470,9 +470,9 @@ Public Class JobTests
                 B.Warte()
                 L.PerformButtonClick(2)                         ' Ausgabe
                 B.Warte(800)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Konto und Speicherort
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Drucker
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)      ' Datei erstellen, Liste drucken
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Konto und Speicherort
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Drucker
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)      ' Datei erstellen, Liste drucken
                 B.Warte(1000)
                 Assert.Contains("Löschen", B.Fenster(Of frmWSAssistent)().Titeltext)
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)   ' die ausgegebenen Überweisungen löschen
@@ -565,7 +565,7 @@ Public Class JobTests
                     L.PerformButtonClick(2)                     ' Ausgabe
                     B.Warte(800)
                     For i As Integer = 1 To 3                   ' Konto und Speicherort, Drucker, Datei erstellen
-                        B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                        B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                     Next
                     B.Warte(1000)
                     B.Klick(frmWSAssistent.WSButtons.ReadyButton)
@@ -650,7 +650,7 @@ Public Class JobTests
                 L.PerformButtonClick(2)                         ' Ausgabe
                 B.Warte(800)
                 For i As Integer = 1 To 3                       ' Konto und Speicherort, Drucker, Datei erstellen
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                 Next
                 B.Warte(1000)
                 B.Klick(frmWSAssistent.WSButtons.ReadyButton)
@@ -708,7 +708,7 @@ Public Class JobTests
                         For i As Integer = 1 To A.Elemente         ' the first form of cash on delivery
                             If A.Data(i).TypeOfControl = Declarations.assControlType.eComboBox AndAlso CType(A.Data(i).Ctrl, ComboBox).SelectedIndex < 0 Then CType(A.Data(i).Ctrl, ComboBox).SelectedIndex = 0
                         Next
-                        B.Klick(If(A.PageNr = A.AnzahlSchritte, frmWSAssistent.WSButtons.ReadyButton, frmWSAssistent.WSButtons.WegKnopf))
+                        B.Klick(If(A.PageNr = A.AnzahlSchritte, frmWSAssistent.WSButtons.ReadyButton, frmWSAssistent.WSButtons.WeiterKnopf))
                         A = B.Fenster(Of frmWSAssistent)()
                     Loop
                     Assert.Single(B.Meldungen)

@@ -184,7 +184,7 @@ Public Class MaskenTests
                 ' IBAN and BIC don't fit: the file is to be made all the same.
                 B.Dialoge("frmWSAssistent") = Sub(C) If C IsNot A Then Alle(Of Button)(C).First(Function(K) K.Text = "&Ja").PerformClick()
                 For i As Integer = 1 To 3                       ' Konto und Speicherort, Drucker, Datei erstellen
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                 Next
                 B.Warte(1000)
                 Seite = String.Join("|", Alle(Of Control)(A).Select(Function(C) C.Text))

@@ -41,7 +41,7 @@ Public Class JobTests
                 Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                 A.Text(3) = CStr(CInt(Left(A1.DRNr, 4)))        ' von Nr.
                 A.Text(4) = CStr(CInt(Left(A2.DRNr, 4)))        ' bis Nr.
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Einstellungen: Weiter
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Einstellungen: Weiter
                 Assert.True(A.PageNr = 2, String.Join(" | ", B.Meldungen))
                 B.Klick(99)                                     ' Ergebnis: Vorschau
                 Seiten = B.Vorschauseiten()
@@ -80,10 +80,10 @@ Public Class JobTests
                 Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                 Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
                 Titel = F.FindForm.Text
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Typ: Weiter
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Typ: Weiter
                 Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
                 Empfaenger = F.Text(1)
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Angaben: Weiter
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Angaben: Weiter
                 Assert.True(F.PageNr = 3, String.Join(" | ", B.Meldungen))
                 F.Text(1) = "12,50"
                 F.Text(2) = "3,00"
@@ -115,7 +115,7 @@ Public Class JobTests
                 Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                 Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
                 F.Text(4) = "Herr Kassierer"                   ' Übergabeperson
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                 Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
                 F.Text(1) = Nr
                 F.Text(2) = Nr
@@ -144,7 +144,7 @@ Public Class JobTests
                     Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
                     F.Text(1) = Jahr                               ' the year without cases: Weiter asks again, Ja
                     F.Text(4) = "Herr Kassierer"
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                     Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
                     F.Text(1) = Nr
                     F.Text(2) = Nr
@@ -209,10 +209,10 @@ Public Class JobTests
                 B.Starte(New Start_Protokolle, 93117)
                 Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                 Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Einstellungen: Weiter
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Einstellungen: Weiter
                 Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
                 F.Text(4) = "max.muster@example.org"
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Weitere Angaben: Weiter
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Weitere Angaben: Weiter
                 Assert.True(F.PageNr = 3, String.Join(" | ", B.Meldungen))
                 Zusammenfassung = F.Data(2).Caption
                 B.Klick(99)                                     ' Vorschau
@@ -251,7 +251,7 @@ Public Class JobTests
                 B.Starte(New Start_Protokolle, 93022)
                 Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                 Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Einstellungen: Weiter
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Einstellungen: Weiter
                 Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
                 F.Text(1) = Nr
                 F.Text(2) = Nr
@@ -271,7 +271,7 @@ Public Class JobTests
                 Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                 Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
                 Titel = F.FindForm.Text
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)     ' Einstellungen: Weiter
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Einstellungen: Weiter
                 Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
                 F.Text(4) = "Zimmer 12"                        ' Zimmer / Raum
                 B.Klick(99)                                     ' Vorschau
@@ -296,7 +296,7 @@ Public Class JobTests
                 Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                 Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
                 F.Text(5) = "Herr Pförtner"                     ' Übergabeperson
-                B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                 Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
                 F.Text(1) = Nr
                 F.Text(2) = Nr
@@ -325,7 +325,7 @@ Public Class JobTests
                     Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
                     Steuerelemente(F).OfType(Of CheckBox).First(Function(x) x.Name = "2").Checked = True  ' Drittschuldner wie in der ersten Akte
                     F.Text(5) = "Herr Pförtner"
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                     Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
                     F.Text(1) = Nr
                     Steuerelemente(F).First(Function(x) x.Name = "1").Focus()
@@ -458,7 +458,7 @@ Public Class JobTests
                 Schritte = F.AnzahlSchritte
                 F.Text(2) = "Köln"                              ' Sitz
                 Do While F.PageNr < Schritte                    ' the question pages from the table VvzJuristisch
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                 Loop
                 Steuerelemente(F).OfType(Of CheckBox).First(Function(x) x.Name = "9").Checked = True   ' Belehrung drucken
                 B.Klick(103)                                    ' Vorschau
@@ -543,7 +543,7 @@ Public Class JobTests
                                                                      End Sub)
                         B.Klick(101)
                         Assert.True(Vorschau)
-                        B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                        B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                         Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
                         ' Signieren in the PDF view (007 frmShowURL)
                         B.Danach(Function() Ansicht() IsNot Nothing, Sub() Ansicht().PerformButtonClick(102))

@@ -234,7 +234,7 @@ Public Class ZustellungTests
                 Assert.True(W IsNot Nothing, String.Join(" | ", B.Meldungen))
                 W.Text(2) = "Köln"                              ' Sitz
                 Do While W.PageNr < W.AnzahlSchritte
-                    B.Klick(frmWSAssistent.WSButtons.WegKnopf)
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                 Loop
                 B.Klick(103)                                    ' Vorschau, with the certificate
                 Seiten = B.Vorschauseiten()
