@@ -1,5 +1,5 @@
 ' Stands in for CefSharp (packages CefSharp.Common and CefSharp.WinForms: Chromium embedded through the
-' native libcef, Windows only), which 007's wsWebBrowser wraps. Only the members 007 calls. It is a
+' native libcef, Windows only), which Workshop.GV.ExtKom's wsWebBrowser wraps. Only the members Workshop.GV.ExtKom calls. It is a
 ' plain renderer: ChromiumWebBrowser is a Control that keeps its Address and raises the load events in
 ' CefSharp's order (loading, OnBeforeBrowse of the RequestHandler, address, error or done). A local
 ' file is shown as plain text (a PDF by its name, pages and size); web pages are not fetched and show

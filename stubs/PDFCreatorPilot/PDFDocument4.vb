@@ -1,5 +1,5 @@
 ' Stand-in for PDFCreatorPilotLib.PDFDocument4 (the COM library PDFCreatorPilot 4), with the members
-' that 011's clsPDF calls. As there, the caller draws with GDI on the device context that GetDC hands
+' that Workshop.WSRtmNet's clsPDF calls. As there, the caller draws with GDI on the device context that GetDC hands
 ' out; here each page is a bitmap at the DC resolution, and SaveToFile writes the pages with PDFsharp
 ' as a PDF (one page image per page). The licence data is kept and not checked.
 Imports System.Collections.Generic

@@ -1,4 +1,4 @@
-' Stand-in for the local HTTP service of the signing program "Sign Life CC", which 016's
+' Stand-in for the local HTTP service of the signing program "Sign Life CC", which Signing's
 ' wsSigning.SignLocalhost calls (POST of JSON to /smartcardsession/smartcardsession, or
 ' /bnotksession/bnotksession for a BNotK card). There is no card and no qualified signature here:
 ' a PDF comes back as the same PDF with a visible signature box drawn on its first page (PDFsharp);

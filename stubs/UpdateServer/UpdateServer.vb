@@ -1,4 +1,4 @@
-' Stand-in for the vendor's update server and homepage that 011's clsInternet and WSStart ask
+' Stand-in for the vendor's update server and homepage that Workshop.WSRtmNet's clsInternet and WSStart ask
 ' (FindHomePage: redirect.txt, support.ini; CheckWSSettings: <prog_id>/wssettings.ini; the update
 ' wizard: the files support.ini names; TouchCountFile: <PROG_ID>.count; <PROG_ID>.demo). It answers
 ' GET with the file of that path from its folder (200 with Content-Length and Date, as wininet

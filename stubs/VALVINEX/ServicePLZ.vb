@@ -1,6 +1,6 @@
 ' Stands in for the VALVINEX address-validation web service of IT.NRW
-' (https://www.valvinex.nrw.de/WcfPLZ.ServicePLZ.svc) that 015's PLZClient calls: the two
-' operations the client uses, ping and ValidateAdress, on the service's contract (015's message and
+' (https://www.valvinex.nrw.de/WcfPLZ.ServicePLZ.svc) that WSAdrValid's PLZClient calls: the two
+' operations the client uses, ping and ValidateAdress, on the service's contract (WSAdrValid's message and
 ' data contracts), hosted with Mono's WCF on WSHttpBinding without transport security (SOAP 1.2 +
 ' WS-Addressing). The answers come from the postcode/town/street table PLZDaten.csv beside the
 ' program. Start:  mono VALVINEX.exe [http://127.0.0.1:8733/WcfPLZ.ServicePLZ.svc]

@@ -1,4 +1,4 @@
-' Stands in for the zip tool of WorkshopZIP.dll / WSHelper (Workshop.WSHelper.Zip), with which 010
+' Stands in for the zip tool of WorkshopZIP.dll / WSHelper (Workshop.WSHelper.Zip), with which Workshop.GV.Extras
 ' packs and unpacks the data backup (clsDatensicherung) and the document backup (clsDokuSicherung).
 ' The members are the ones those call; packing and unpacking hand on to System.IO.Compression.
 Imports System.IO

@@ -1,7 +1,7 @@
 /* Stands in for kernel32.dll: FindFirstFileW/FindNextFileW/FindClose (file listing with Windows
  * wildcards, names compared without regard to case), GetPrivateProfileStringW (ini files),
  * GetLocaleInfoA (LOCALE_IDATE), MulDiv and GetModuleHandleW.
- * FindFirstFileU8/FindNextFileU8 serve 001_WSRegister (mapped there by dllentry), whose
+ * FindFirstFileU8/FindNextFileU8 serve WSRegister (mapped there by dllentry), whose
  * WIN32_FIND_DATA is marked CharSet.Auto and so is marshalled by Mono with 1-byte (UTF-8) names. */
 #define _GNU_SOURCE
 #include "w32.h"

@@ -1,8 +1,8 @@
 Imports System.Runtime.ExceptionServices
 
 ''' <summary>
-''' Wizards from the tables of workshop.mdb: the definition "Seriendruck E-ZU" (002, menu 96726),
-''' built by clsAssiDefinition as 002 builds it, shown by AutoSubs under Xvfb, filled and finished.
+''' Wizards from the tables of workshop.mdb: the definition "Seriendruck E-ZU" (Workshop.GV.Protokolle, menu 96726),
+''' built by clsAssiDefinition as Workshop.GV.Protokolle builds it, shown by AutoSubs under Xvfb, filled and finished.
 ''' </summary>
 Public Class AutoAssiTests
     Implements IClassFixture(Of Datenbereich)

@@ -332,7 +332,7 @@ Public Class JobTests
         Directory.CreateDirectory(Import)
         File.WriteAllText(Path.Combine(Postfach, "pobox.preferences"), "NAME=GV Max Muster" & vbCrLf & "IMPORT_OUTBOX_FOLDER=" & Import & vbCrLf)
         File.WriteAllText(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties"), "osci.folder=" & Client & vbCrLf)
-        ' The versions of the message libraries, as the vendor's wssettings.ini names them (018 clsXMLVersion).
+        ' The versions of the message libraries, as the vendor's wssettings.ini names them (Workshop.GVDaten clsXMLVersion).
         File.WriteAllText(Path.Combine(clsCommon.RuntimeDataDir, "GV", "wssettings.ini"),
                           "[XJustiz]" & vbCrLf & "VersionVesuv=3.5.1" & vbCrLf & "VersionForumstar=3.5.1" & vbCrLf & "[XMeld]" & vbCrLf & "VersionMRA=25.11a" & vbCrLf)
         Return Import

@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-''' <summary>The head of the GV program (018 Anwendung) as frmMain, the logon and the update wizard call it.</summary>
+''' <summary>The head of the GV program (Workshop.GVDaten Anwendung) as frmMain, the logon and the update wizard call it.</summary>
 Public Class AnwendungTests
 
     <Fact>

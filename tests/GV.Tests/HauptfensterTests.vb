@@ -29,7 +29,7 @@ Public Class HauptfensterTests
         If Fehler IsNot Nothing Then Throw New Exception(Fehler.Message, Fehler)
     End Sub
 
-    ''' <summary>ID 90001 (idCloseAll), as 010's document backup calls it: the open windows are closed.</summary>
+    ''' <summary>ID 90001 (idCloseAll), as Workshop.GV.Extras's document backup calls it: the open windows are closed.</summary>
     <Fact>
     Public Sub Id90001_SchliesstAlleFenster()
         ImHauptfenster(

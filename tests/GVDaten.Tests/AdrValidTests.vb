@@ -1,7 +1,7 @@
 Imports WSAdrValid.VALVINEX_PLZService
 
 ''' <summary>
-''' The job of 015: an address checked by the address service VALVINEX through the COM class AdrValid
+''' The job of WSAdrValid: an address checked by the address service VALVINEX through the COM class AdrValid
 ''' (PLZClient), here against its stand-in stubs/VALVINEX, found by the setting [URL] AdrValid.
 ''' </summary>
 <Collection("GV")>

@@ -1,6 +1,6 @@
 ''' <summary>
-''' The job of 016: a PDF signed through the local service of the signing software (Sign Life CC),
-''' here its stand-in stubs/SignLifeCC, as 018's SignThis calls it (Copy:=True).
+''' The job of Signing: a PDF signed through the local service of the signing software (Sign Life CC),
+''' here its stand-in stubs/SignLifeCC, as Workshop.GVDaten's SignThis calls it (Copy:=True).
 ''' </summary>
 <Collection("GV")>
 Public Class SigningTests
@@ -15,7 +15,7 @@ Public Class SigningTests
         Dim Port As Integer = StandIn.FreierPort()
         Using Dienst As New StandIn("SignLifeCC", CStr(Port))
             D.SetzeURL("SignLifeCC", "http://127.0.0.1:" & Port)
-            ' A PDF as the program makes one from a record (011 HtmlToPDF).
+            ' A PDF as the program makes one from a record (Workshop.WSRtmNet HtmlToPDF).
             Dim Ordner As String = Path.Combine(WSStart.App_DataDir, "Dok", "Signieren")
             Directory.CreateDirectory(Ordner)
             Dim Html As String = Path.Combine(Ordner, "Protokoll.html")

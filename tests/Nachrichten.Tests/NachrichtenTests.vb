@@ -47,7 +47,7 @@ Public Class NachrichtenTests
         File.WriteAllText(Protokoll, "%PDF-1.4 Protokoll")
         File.WriteAllText(Verzeichnis, "%PDF-1.4 Verzeichnis")
 
-        ' As 018's clsEGVPNachricht (and 002's electronic service) sends a message to a court.
+        ' As Workshop.GVDaten's clsEGVPNachricht (and Workshop.GV.Protokolle's electronic service) sends a message to a court.
         Dim N As New clsEGVPNachricht With {
             .FachdatenImportPfad = D.NeuerOrdner("EGVPAusgang"),
             .Empfaenger = "Amtsgericht Düsseldorf",
@@ -235,7 +235,7 @@ Public Class NachrichtenTests
     <Fact>
     Public Sub Nachricht1330_AnfrageMelderegister()
         Dim Akte As DRAkte = NeueAkte("Else Müßig")
-        ' As 003's clsAnfrageEMA (menu 91218) asks the population register.
+        ' As Workshop.GV.Funktionen's clsAnfrageEMA (menu 91218) asks the population register.
         Dim P As New XMeldParameter With {
             .Absender = New Adresse With {.Name1 = "Obergerichtsvollzieher", .Name2 = "Meier", .Strasse = "Werdener Str. 1", .PLZOrt = "40227 Düsseldorf", .Email = "meier@gv.example", .OSCI = "safe-gv-meier"},
             .Empfaenger = New Adresse With {.Name1 = "Meldebehörde"},

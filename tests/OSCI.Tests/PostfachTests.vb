@@ -1,4 +1,4 @@
-''' <summary>019: an EGVP account's mailbox folders, as the client leaves them, read through wsOSCIKonto.</summary>
+''' <summary>Workshop.WSOSCI: an EGVP account's mailbox folders, as the client leaves them, read through wsOSCIKonto.</summary>
 Public Class PostfachTests
 
     <Fact>

@@ -3,8 +3,8 @@ Imports System.Threading
 Imports Workshop.WSRtmNet.Declarations
 
 ''' <summary>
-''' 020's XJustizAllgemein (Friend module): the recipient addresses and the federal-state lock, asked
-''' in the shapes of 018's Gemeinsam.GibSafeID(eTabs) and 021's clsEGVP.CheckEGVPLandGesperrt(Typ).
+''' Workshop.XJustiz's XJustizAllgemein (Friend module): the recipient addresses and the federal-state lock, asked
+''' in the shapes of Workshop.GVDaten's Gemeinsam.GibSafeID(eTabs) and XMeld.XMeld33's clsEGVP.CheckEGVPLandGesperrt(Typ).
 ''' </summary>
 Public Class XJustizTests
 

@@ -376,7 +376,7 @@ Public Class JobTests
         Next
     End Function
 
-    ''' <summary>Answers the case-number dialog (003 frmDRNr) with the case file and OK.</summary>
+    ''' <summary>Answers the case-number dialog (Workshop.GV.Funktionen frmDRNr) with the case file and OK.</summary>
     Private Shared Sub AkteWaehlen(B As Bedienung, A As DRAkte)
         B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing,
                  Sub()
@@ -534,7 +534,7 @@ Public Class JobTests
                         Steuerelemente(F).OfType(Of CheckBox).First(Function(x) x.Name = "8").Checked = True   ' signieren
                         F.Text(4) = "safe-sp-1234567890"                ' Safe-ID of the third-party debtor
                         F.Text(9) = "EZU"                               ' Textkürzel
-                        ' "Schriftstück..." (once the page is complete): the document in 007's PDF view, without Signieren.
+                        ' "Schriftstück..." (once the page is complete): the document in Workshop.GV.ExtKom's PDF view, without Signieren.
                         Dim Ansicht As Func(Of WSFormUC) = Function() Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).SelectMany(Function(x) x.Controls.OfType(Of WSFormUC)).FirstOrDefault(Function(u) u.GetType.Name = "frmShowURL")
                         Dim Vorschau As Boolean
                         B.Danach(Function() Ansicht() IsNot Nothing, Sub()
@@ -545,7 +545,7 @@ Public Class JobTests
                         Assert.True(Vorschau)
                         B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
                         Assert.True(F.PageNr = 2, String.Join(" | ", B.Meldungen))
-                        ' Signieren in the PDF view (007 frmShowURL)
+                        ' Signieren in the PDF view (Workshop.GV.ExtKom frmShowURL)
                         B.Danach(Function() Ansicht() IsNot Nothing, Sub() Ansicht().PerformButtonClick(102))
                         B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: signs, writes the notice, hands the message to EGVP
                         B.Warte(1000)

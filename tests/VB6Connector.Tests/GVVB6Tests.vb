@@ -1,7 +1,7 @@
 Imports System.Threading
 
 ''' <summary>
-''' The VB6 host's side of GVVB6 (006): HelperClassVB6 with VB6AppPath, the KB and Extras plug-ins in the host's
+''' The VB6 host's side of GVVB6 (Workshop.GVVB6Connector): HelperClassVB6 with VB6AppPath, the KB and Extras plug-ins in the host's
 ''' Plugins folder, GVVB6 with the GV date and user, on a data area of its own (behind the logon).
 ''' </summary>
 Public Class Host

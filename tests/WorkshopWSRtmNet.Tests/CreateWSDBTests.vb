@@ -1,4 +1,4 @@
-''' <summary>clsRtm.OpenWSDB as 018 (DBs, clsUpdate, clsDatenkontrolle) calls it.</summary>
+''' <summary>clsRtm.OpenWSDB as Workshop.GVDaten (DBs, clsUpdate, clsDatenkontrolle) calls it.</summary>
 Public Class CreateWSDBTests
 
     <Fact>
@@ -9,7 +9,7 @@ Public Class CreateWSDBTests
 End Class
 
 ''' <summary>
-''' clsRtm.CreateWSDB as 018 DBs calls it: a missing database made from its mask in workshop.mdb,
+''' clsRtm.CreateWSDB as Workshop.GVDaten DBs calls it: a missing database made from its mask in workshop.mdb,
 ''' then opened with OpenWSDB. In the class of the workshop.mdb tests, whose data folder it uses.
 ''' </summary>
 Partial Public Class WorkshopMDBTests

@@ -23,7 +23,7 @@ Public Class WorkshopMDBTests
     <Fact>
     Public Sub OpenWorkshopMDB_HoltDieDatenbankUndLiestDieDruckvorlage()
         Dim Anzahl As Integer
-        ' DruckeSeiten's queries for layout 411 (002 Seriendruck E-ZU).
+        ' DruckeSeiten's queries for layout 411 (Workshop.GV.Protokolle Seriendruck E-ZU).
         Dim R As WSDatareader = OpenWorkshopMDB("SELECT * FROM Protokoll WHERE ID = 411", Nothing, Nothing, Nothing, False, Anzahl)
         Assert.True(File.Exists(Path.Combine(Ordner, "GV", "workshop.mdb")))
         Assert.NotNull(R)
@@ -36,7 +36,7 @@ Public Class WorkshopMDBTests
         Assert.Equal(2, Anzahl)
         Assert.Equal("1", R.StringItem("Seite"))
         Assert.Contains("«PRTNAME»", R.Item("Textbaustein").ToString)
-        ' 013 clsAssiDefinition: the wizard of the job, found by its Kennung in any case.
+        ' Workshop.AutoAssi clsAssiDefinition: the wizard of the job, found by its Kennung in any case.
         R = OpenWorkshopMDB("SELECT * FROM Assistenten WHERE Kennung = 'SERIENDRUCK E-ZU'", Nothing, Nothing, Nothing, False, Anzahl)
         Assert.Equal(1, Anzahl)
         Assert.Equal("SeriendruckEZU", R.Item("RegKey"))
@@ -59,7 +59,7 @@ Public Class WorkshopMDBTests
     Public Sub ReadCTLFromDB_MaskeAdrNeuLegtDieAdressdatenbankAn()
         Dim Felder() As WSIO = Nothing, AnzahlDS As Integer, Index As String = Nothing
         Dim DBName As String = Path.Combine(Ordner, "Daten", "Adressen")
-        ' As 018 DBs.Adressen creates a missing address database from the mask "AdrNeu".
+        ' As Workshop.GVDaten DBs.Adressen creates a missing address database from the mask "AdrNeu".
         Assert.Equal(84, ReadCTLFromDB("AdrNeu", Felder, AnzahlDS, Index))
         Assert.True(clsRtm.DB_Create(DBName, Felder, AnzahlDS, Index))
         Dim DB As New clsWSDB(DBName)
