@@ -198,13 +198,13 @@ Module Kassenbuch
 
         With drucker
 
-            .mm(LineNr, 78, WSStr(uebertrag(0), , , False), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-            .mm(LineNr, 97, WSStr(uebertrag(1), , , False), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-            .mm(LineNr, 129, WSStr(uebertrag(2), , , False), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-            .mm(LineNr, SP4 + 57, WSStr(uebertrag(3), , , False), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-            .mm(LineNr, 193, WSStr(uebertrag(4), , , False), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-            .mm(LineNr, SP5 + 116, WSStr(uebertrag(5), , , False), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-            .mm(LineNr, SP6 + 118, WSStr(uebertrag(6), , , False), 7, CType(128, Druck.eWSDruckKonstantenVB6))
+            .mm(LineNr, 78, WSStr(uebertrag(0), , , False), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(LineNr, 97, WSStr(uebertrag(1), , , False), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(LineNr, 129, WSStr(uebertrag(2), , , False), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(LineNr, SP4 + 57, WSStr(uebertrag(3), , , False), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(LineNr, 193, WSStr(uebertrag(4), , , False), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(LineNr, SP5 + 116, WSStr(uebertrag(5), , , False), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+            .mm(LineNr, SP6 + 118, WSStr(uebertrag(6), , , False), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
         End With
     End Sub
@@ -441,7 +441,7 @@ Module Kassenbuch
                     Else
                         Text = WSStr(Buchung.Eingang, , , False)
                     End If
-                    Drucker.mm(mDruckZeile + 3, LR + 58, Text, 7, CType(128, Druck.eWSDruckKonstantenVB6))
+                    Drucker.mm(mDruckZeile + 3, LR + 58, Text, 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                     If Buchung.VonKB1 > 0 Then
                         Drucker.mm(mDruckZeile + 3, SP6 + 82, "aus Nr. " & Buchung.VonKB1 & ": " & WSStr(Buchung.UeberTrag, , , False), 7)
@@ -456,7 +456,7 @@ Module Kassenbuch
                         Drucker.mm(mDruckZeile + 21, SP6 + 82, "Forts. bei KB-I " & Buchung.NachKB1, 7)
                     End If
 
-                    Drucker.mm(mDruckZeile + 21, SP5 + 116, WSStr(Buchung.Vortrag, , , False), 7, CType(128, Druck.eWSDruckKonstantenVB6))
+                    Drucker.mm(mDruckZeile + 21, SP5 + 116, WSStr(Buchung.Vortrag, , , False), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                     Drucker.mm(mDruckZeile + 21, 245, CStr(Buchung.VortragKB1), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                     For Loop_y = 1 To 5
@@ -491,11 +491,11 @@ Module Kassenbuch
                                             TabTmp2 = 166 - 1
                                     End Select
                                     Drucker.mm(mDruckZeile + 6 + ZeileEinTrag, SP6 + 82, "Rest: ", 7)
-                                    Drucker.mm(mDruckZeile + 6 + ZeileEinTrag, SP6 + 118, WSStr(.Rest, , , False), 7, CType(128, Druck.eWSDruckKonstantenVB6))
+                                    Drucker.mm(mDruckZeile + 6 + ZeileEinTrag, SP6 + 118, WSStr(.Rest, , , False), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                     Drucker.mm(mDruckZeile + 6 + ZeileEinTrag, SSTARTSPALTE + TabTmp, CStr(.KBNr), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
-                                    Drucker.mm(mDruckZeile + 6 + ZeileEinTrag, SSTARTSPALTE + TabTmp2, WSStr(.Betrag, , , False), 7, CType(128, Druck.eWSDruckKonstantenVB6))
+                                    Drucker.mm(mDruckZeile + 6 + ZeileEinTrag, SSTARTSPALTE + TabTmp2, WSStr(.Betrag, , , False), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                 Else
-                                    Drucker.mm(mDruckZeile + 6, LR + 58, WSStr(-.Betrag, , , False), 7, CType(128, Druck.eWSDruckKonstantenVB6))
+                                    Drucker.mm(mDruckZeile + 6, LR + 58, WSStr(-.Betrag, , , False), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                                     Drucker.mm(mDruckZeile + 6, SP6 + 82, "Storno am " & DateTo8(.Datum), 7)
                                 End If
 
@@ -1097,12 +1097,12 @@ Module Kassenbuch
 
                     If Drucker IsNot Nothing Then
                         With Drucker
-                            .mm(mDruckZeile, mPos(1), Buchung.Nummer.ToString, 7, CType(128, Druck.eWSDruckKonstantenVB6))
+                            .mm(mDruckZeile, mPos(1), Buchung.Nummer.ToString, 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                             If Not mAufTeil Then
-                                .mm(mDruckZeile, mPos(2), Datum, 7, CType(128, Druck.eWSDruckKonstantenVB6))
+                                .mm(mDruckZeile, mPos(2), Datum, 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             End If
-                            .mm(mDruckZeile, mPos(3), DRNummer, 7, CType(128, Druck.eWSDruckKonstantenVB6))
+                            .mm(mDruckZeile, mPos(3), DRNummer, 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                             ' On a continued booking a zero payment is left blank.
                             If Not mAufTeil Or Buchung.Eingezahlt <> 0 Then
@@ -1369,7 +1369,7 @@ Module Kassenbuch
         If Not Drucker Is Nothing Then
             Dim Text As String
             Text = WSStr(wert, mNulldarstellung, Curr_Digits, True)
-            Drucker.mm(zeile, spalte, Text, schrift, CType(128, Druck.eWSDruckKonstantenVB6))
+            Drucker.mm(zeile, spalte, Text, schrift, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
         End If
     End Sub
 
@@ -1486,7 +1486,7 @@ Module Kassenbuch
 
 
         With Drucker
-            .mm(mDruckZeile, mPos(3), Text, 7, CType(128, Druck.eWSDruckKonstantenVB6))
+            .mm(mDruckZeile, mPos(3), Text, 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             DruckWert(Drucker, mDruckZeile, mPos(4), mKBSum(4), 7)
             DruckWert(Drucker, mDruckZeile, mPos(5), mKBSum(5), 7)
             DruckWert(Drucker, mDruckZeile, mPos(6), mKBSum(6), 7)
@@ -1511,7 +1511,7 @@ Module Kassenbuch
                 'Neue Abrechnung SH > Verschiebung dann auf eine freie Zeile + LinkSpalte
 
                 DruckWert(Drucker, mDruckZeile, 281 + SpalteKBShiftEinsMehr, mKBSum(DRUCKSTARTZEILE), 7)
-                .mm(mDruckZeile, 284 + SpalteKBShiftEinsMehr, "®", 7, CType(128, Druck.eWSDruckKonstantenVB6))
+                .mm(mDruckZeile, 284 + SpalteKBShiftEinsMehr, "®", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 ' Affects only the BKE positions below; the Schleswig-Holstein total above was
                 ' already placed without it.
                 SpalteKBShiftEinsMehr = -15 'Angepasst auf Neue Felder GoApp-1674
@@ -1529,40 +1529,40 @@ Module Kassenbuch
                         pResult = HessischeVerguetung + mKBSum(7) + mKBSum(8) + mKBSum(9) + mKBSum(10) + mKBSum(11) + mKBSum(13) + mKBSum(14) - mKBSum(23) - KontoFuehrungsGebuehr
                         pResult = WSRtmNet.clsRtm.Runden(Curr_Digits, pResult)
 
-                        .mm(mDruckZeile, mPos(16), WSStr(pResult, , , True) & " " & "Entnahmen", 7, CType(128, Druck.eWSDruckKonstantenVB6))
+                        .mm(mDruckZeile, mPos(16), WSStr(pResult, , , True) & " " & "Entnahmen", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         'Bemerkung: erst Verguetung /Kontofuehrungs- und Inkassogebuehr (für auszahlende Stelle)
                         ' Dann eventuelle hessischer Landeskasse und Auszahlungen auf Verschiebung (ist aber der Gegenposten zu den 3 Ausgabensummen, 
                         ' würde also Null ergeben)
 
-                        .mm(mDruckZeile + 8, mPos(DRUCKSTARTSPALTE), "errechnete Gebührenanteile:", 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 8, mPos(16), WSStr(HessischeVerguetung, , , True), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 11, mPos(DRUCKSTARTSPALTE), "Doku-Pauschale:", 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 11, mPos(16), WSStr(mKBSum(7), , , True), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 14, mPos(DRUCKSTARTSPALTE), "Wegegeld KV 711:", 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 14, mPos(16), WSStr(mKBSum(8), , , True), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 17, mPos(DRUCKSTARTSPALTE), "Reisekosten KV 712:", 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 17, mPos(16), WSStr(mKBSum(9), , , True), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 20, mPos(DRUCKSTARTSPALTE), "Pauschale KV 716:", 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 20, mPos(16), WSStr(mKBSum(10), , , True), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 23, mPos(DRUCKSTARTSPALTE), "Auslagen KV701-710, 713-715:", 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 23, mPos(16), WSStr(mKBSum(11), , , True), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 26, mPos(DRUCKSTARTSPALTE), "PKH-Wegegeld:", 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 26, mPos(16), WSStr(mKBSum(13), , , True), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 29, mPos(DRUCKSTARTSPALTE), "PKH-Auslagen:", 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 29, mPos(16), WSStr(mKBSum(14), , , True), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 33, mPos(DRUCKSTARTSPALTE), "Kontoführungsgebühren:", 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 33, mPos(16), WSStr(-KontoFuehrungsGebuehr, , , True), 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 36, mPos(DRUCKSTARTSPALTE), "getätigte Entnahmen:", 7, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(mDruckZeile + 36, mPos(16), WSStr(-mKBSum(23), , , True), 7, CType(128, Druck.eWSDruckKonstantenVB6))
+                        .mm(mDruckZeile + 8, mPos(DRUCKSTARTSPALTE), "errechnete Gebührenanteile:", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 8, mPos(16), WSStr(HessischeVerguetung, , , True), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 11, mPos(DRUCKSTARTSPALTE), "Doku-Pauschale:", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 11, mPos(16), WSStr(mKBSum(7), , , True), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 14, mPos(DRUCKSTARTSPALTE), "Wegegeld KV 711:", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 14, mPos(16), WSStr(mKBSum(8), , , True), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 17, mPos(DRUCKSTARTSPALTE), "Reisekosten KV 712:", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 17, mPos(16), WSStr(mKBSum(9), , , True), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 20, mPos(DRUCKSTARTSPALTE), "Pauschale KV 716:", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 20, mPos(16), WSStr(mKBSum(10), , , True), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 23, mPos(DRUCKSTARTSPALTE), "Auslagen KV701-710, 713-715:", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 23, mPos(16), WSStr(mKBSum(11), , , True), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 26, mPos(DRUCKSTARTSPALTE), "PKH-Wegegeld:", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 26, mPos(16), WSStr(mKBSum(13), , , True), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 29, mPos(DRUCKSTARTSPALTE), "PKH-Auslagen:", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 29, mPos(16), WSStr(mKBSum(14), , , True), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 33, mPos(DRUCKSTARTSPALTE), "Kontoführungsgebühren:", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 33, mPos(16), WSStr(-KontoFuehrungsGebuehr, , , True), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 36, mPos(DRUCKSTARTSPALTE), "getätigte Entnahmen:", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(mDruckZeile + 36, mPos(16), WSStr(-mKBSum(23), , , True), 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                     End If
                 Else
                     ' Old fees and old Doku-Pauschale totals with their ªG and ªD marks.
                     DruckWert(Drucker, mDruckZeile, 266 + SpalteKBShiftEinsMehr, mKBSum(19), 7)
-                    .mm(mDruckZeile, 270 + SpalteKBShiftEinsMehr, "ªG", 7, CType(128, Druck.eWSDruckKonstantenVB6))
+                    .mm(mDruckZeile, 270 + SpalteKBShiftEinsMehr, "ªG", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                     DruckWert(Drucker, mDruckZeile, 281 + SpalteKBShiftEinsMehr, mKBSum(20), 7)
-                    .mm(mDruckZeile, 280 + 5 + SpalteKBShiftEinsMehr, "ªD", 7, CType(128, Druck.eWSDruckKonstantenVB6))
+                    .mm(mDruckZeile, 280 + 5 + SpalteKBShiftEinsMehr, "ªD", 7, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
 
                 End If
             End If

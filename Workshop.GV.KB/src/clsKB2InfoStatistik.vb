@@ -528,7 +528,7 @@ Public Class clsKB2InfoStatistik : Inherits WSClass : Implements iSortHelper
             Zeile = 18
             mSeite += 1
             .mm(Zeile, SP1, "Statistik der KB-II-Info-Datenbank " & mSearchKB & ", ausgedruckt am " & DateTo8(DA8), 14, CType(1, Druck.eWSDruckKonstantenVB6))
-            .mm(Zeile, RR, "Seite " & mSeite, 8, CType(128, Druck.eWSDruckKonstantenVB6))
+            .mm(Zeile, RR, "Seite " & mSeite, 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             Zeile += 1
             .LinieMM(Zeile, SP1, Zeile, RR, False, System.Drawing.Drawing2D.DashStyle.Solid, 10)
             Zeile += 5

@@ -495,8 +495,8 @@ Public Class clsKassensturzBKE : Inherits WSClass
                                 dX = 150
                             End If
                             .mm(y, 25, OptText(mIOFeld(i).Caption), 12, CType(0, Druck.eWSDruckKonstantenVB6))
-                            .mm(y, dX - 25, If(i < 6, "+", "-"), 12, CType(128, Druck.eWSDruckKonstantenVB6))
-                            .mm(y, dX, FormatCurrency(WSVal(frmKassensturzNeu.Text(i))), 12, CType(128, Druck.eWSDruckKonstantenVB6))
+                            .mm(y, dX - 25, If(i < 6, "+", "-"), 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            .mm(y, dX, FormatCurrency(WSVal(frmKassensturzNeu.Text(i))), 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             y += 6
                         Next
                         y += 2
@@ -516,8 +516,8 @@ Public Class clsKassensturzBKE : Inherits WSClass
                                 dX = 150
                             End If
                             .mm(y, 25, OptText(mIOFeld(i).Caption), 12, CType(0, Druck.eWSDruckKonstantenVB6), 0)
-                            .mm(y, dX - 25, If(i < 17, "+", "-"), 12, CType(128, Druck.eWSDruckKonstantenVB6))
-                            .mm(y, dX, FormatCurrency(WSVal(frmKassensturzNeu.Text(i))), 12, CType(128, Druck.eWSDruckKonstantenVB6))
+                            .mm(y, dX - 25, If(i < 17, "+", "-"), 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                            .mm(y, dX, FormatCurrency(WSVal(frmKassensturzNeu.Text(i))), 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             y += 6
                         Next
                         y += 2
@@ -546,7 +546,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
                             Else
                                 .mm(y, 25, OptText(mIOFeld(i).Caption), 12, CType(0, Druck.eWSDruckKonstantenVB6))
                             End If
-                            .mm(y, 180, FormatCurrency(WSVal(frmKassensturzNeu.Text(i))), 12, CType(128, Druck.eWSDruckKonstantenVB6))
+                            .mm(y, 180, FormatCurrency(WSVal(frmKassensturzNeu.Text(i))), 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             y += 6
                         Next
                         y += 2
@@ -559,7 +559,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
                         dTop = y
                         For i = 7 To 8
                             .mm(y, 25, OptText(mIOFeld(i).Caption), 12, CType(0, Druck.eWSDruckKonstantenVB6), 0)
-                            .mm(y, 150, FormatCurrency(WSVal(frmKassensturzNeu.Text(i))), 12, CType(128, Druck.eWSDruckKonstantenVB6))
+                            .mm(y, 150, FormatCurrency(WSVal(frmKassensturzNeu.Text(i))), 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             y += 6
                         Next
                         y += 2
@@ -575,7 +575,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
                                     dX = 150
                             End Select
                             .mm(y, 25, OptText(mIOFeld(i).Caption), 12, CType(0, Druck.eWSDruckKonstantenVB6), 0)
-                            .mm(y, dX, FormatCurrency(WSVal(frmKassensturzNeu.Text(i))), 12, CType(128, Druck.eWSDruckKonstantenVB6))
+                            .mm(y, dX, FormatCurrency(WSVal(frmKassensturzNeu.Text(i))), 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             y += 6
                         Next
                         y += 2
@@ -586,7 +586,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
                         .mm(dTop + (y - dTop) / 2, 20, "Kassen-Soll-Bestand", 12, CType(256, Druck.eWSDruckKonstantenVB6), 90)
                         y += 6
                         .mm(y, 25, Trim(TrimMinus(OptText(mIOFeld(24).Caption))), 12, CType(0, Druck.eWSDruckKonstantenVB6), 0)
-                        .mm(y, 180, FormatCurrency(WSVal(frmKassensturzNeu.Text(24))), 12, CType(128, Druck.eWSDruckKonstantenVB6))
+                        .mm(y, 180, FormatCurrency(WSVal(frmKassensturzNeu.Text(24))), 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         y += 6
                         .mm(y, 25, Trim(TrimMinus(OptText(mIOFeld(25).Caption))), 12, CType(1, Druck.eWSDruckKonstantenVB6), 0)
                         .mm(y, 180, FormatCurrency(WSVal(frmKassensturzNeu.Text(25))), 12, CType(129, Druck.eWSDruckKonstantenVB6))
@@ -612,7 +612,7 @@ Public Class clsKassensturzBKE : Inherits WSClass
                         y += 8
                         For i = 27 To 30
                             .mm(y, 25, OptText(mIOFeld(i).Caption), 12, CType(0, Druck.eWSDruckKonstantenVB6))
-                            .mm(y, 180, FormatCurrency(WSVal(frmKassensturzNeu.Text(i))), 12, CType(128, Druck.eWSDruckKonstantenVB6))
+                            .mm(y, 180, FormatCurrency(WSVal(frmKassensturzNeu.Text(i))), 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             y += 6
                         Next
                     End If

@@ -156,12 +156,12 @@ Partial Public Class clsZahlungsverkehr
                 y = 20
                 x = 20
                 .mm(y, x, "Summen im Zahlungsverkehr", 12, CType(1, Druck.eWSDruckKonstantenVB6), 0)
-                .mm(y, 195, clsCommon.DateTo8(Allgemein.GVDatum), 10, CType(128, Druck.eWSDruckKonstantenVB6))
+                .mm(y, 195, clsCommon.DateTo8(Allgemein.GVDatum), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 y += 1
                 .LinieMM(y, x, y, 195, 10)
                 y += 5
                 .mm(y, x, "Rubrik", 10, CType(0, Druck.eWSDruckKonstantenVB6))
-                .mm(y, x + 80, "Summe", 10, CType(128, Druck.eWSDruckKonstantenVB6))
+                .mm(y, x + 80, "Summe", 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 y += 1
                 .LinieMM(y, x, y, x + 80, 10)
                 y += 5
@@ -169,7 +169,7 @@ Partial Public Class clsZahlungsverkehr
                     Datensatz = frmZahlVerk.GibDatensatz(i)
                     If clsRtm.IsBound(Datensatz) Then
                         .mm(y, x, Datensatz(0), 10, CType(0, Druck.eWSDruckKonstantenVB6))
-                        .mm(y, x + 80, clsRtm.WSStr(clsRtm.WSVal(Datensatz(1)), 2, False, False), 10, CType(128, Druck.eWSDruckKonstantenVB6))
+                        .mm(y, x + 80, clsRtm.WSStr(clsRtm.WSVal(Datensatz(1)), 2, False, False), 10, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         y += 4
                     End If
                 Next

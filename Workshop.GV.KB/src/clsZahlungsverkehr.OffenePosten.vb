@@ -278,7 +278,7 @@ Partial Public Class clsZahlungsverkehr
                             'Neue Seite
                             PrintLinesOffene(mDrucker, Zeile, RunningZeile)
                             RunningZeile = RunningZeile + 4
-                            .mm(RunningZeile, 73, "Zwischensummen:", 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                            .mm(RunningZeile, 73, "Zwischensummen:", 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                             PrintSummeOffene(mDrucker, RunningZeile)
                             CopyRightDruck(mDrucker, False, RunningZeile, Nothing, False, 13)
                             .AddPage()
@@ -298,13 +298,13 @@ Partial Public Class clsZahlungsverkehr
                         End With
                         .mm(RunningZeile, RandLinks, Satz(0), 8, 0)
                         .mmExt(RunningZeile, 27, KString, 8, 0, 47)
-                        .mm(RunningZeile, 91, Format$(Gebühr, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(RunningZeile, 108, Format$(Dokumentenpauschale, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(RunningZeile, 125, Format$(KV711, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(RunningZeile, 142, Format$(KV712, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(RunningZeile, 159, Format$(Auslagen, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(RunningZeile, 176, Format$(Pfand, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
-                        .mm(RunningZeile, 194, Format$(Summe, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                        .mm(RunningZeile, 91, Format$(Gebühr, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(RunningZeile, 108, Format$(Dokumentenpauschale, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(RunningZeile, 125, Format$(KV711, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(RunningZeile, 142, Format$(KV712, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(RunningZeile, 159, Format$(Auslagen, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(RunningZeile, 176, Format$(Pfand, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                        .mm(RunningZeile, 194, Format$(Summe, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                         RunningZeile += 1
 
                         .LinieMM(RunningZeile, RandLinks, RunningZeile, RandRechts, 10)
@@ -314,7 +314,7 @@ Partial Public Class clsZahlungsverkehr
             Next
             PrintLinesOffene(mDrucker, Zeile, RunningZeile)
             RunningZeile += 4
-            mDrucker.mm(RunningZeile, 73, "Gesamtsummen:", 8, CType(128, Druck.eWSDruckKonstantenVB6))
+            mDrucker.mm(RunningZeile, 73, "Gesamtsummen:", 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             PrintSummeOffene(mDrucker, RunningZeile)
             CopyRightDruck(mDrucker, False, RunningZeile, Nothing, False, 13)
             mDrucker.Print(-1)
@@ -328,13 +328,13 @@ Partial Public Class clsZahlungsverkehr
     Private Sub PrintSummeOffene(Drucker As WSRtmNet.Druck, Zeile As Double)
         If Not Drucker Is Nothing Then
             With Drucker
-                .mm(Zeile, 91, Format$(SumGeb, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
-                .mm(Zeile, 108, Format$(SumDoku, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
-                .mm(Zeile, 125, Format$(Sum711, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
-                .mm(Zeile, 142, Format$(Sum712, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
-                .mm(Zeile, 159, Format$(SumAusl, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
-                .mm(Zeile, 176, Format$(SumPfand, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
-                .mm(Zeile, 195, Format$(SumGeb + SumDoku + Sum711 + Sum712 + SumAusl + SumPfand, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, 91, Format$(SumGeb, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(Zeile, 108, Format$(SumDoku, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(Zeile, 125, Format$(Sum711, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(Zeile, 142, Format$(Sum712, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(Zeile, 159, Format$(SumAusl, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(Zeile, 176, Format$(SumPfand, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
+                .mm(Zeile, 195, Format$(SumGeb + SumDoku + Sum711 + Sum712 + SumAusl + SumPfand, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             End With
         End If
     End Sub
@@ -374,7 +374,7 @@ Partial Public Class clsZahlungsverkehr
                 .mm(Zeile, RandLinks, Anwender.Strasse & " * " & Anwender.PLZOrt, 10)
                 Zeile = Zeile + 6
                 .mm(Zeile, RandLinks, "Offene Posten vom " & GVDatum, 12)
-                .mm(Zeile, RandRechts, "Seite " & Seite, 12, CType(128, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, RandRechts, "Seite " & Seite, 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                 Zeile = Zeile + 1
                 .LinieMM(Zeile, RandLinks, Zeile, RandRechts, 10)
                 Start = Zeile
@@ -395,7 +395,7 @@ Partial Public Class clsZahlungsverkehr
                 ' column titles.
                 If Seite > 1 Then
                     Zeile = Zeile + 5
-                    .mm(Zeile, 73, "Übertrag:", 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                    .mm(Zeile, 73, "Übertrag:", 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                     PrintSummeOffene(Drucker, Zeile)
                     Zeile = Zeile + 1
                     .LinieMM(Zeile, RandLinks, Zeile, RandRechts, 10)
@@ -436,13 +436,13 @@ Partial Public Class clsZahlungsverkehr
                     .mm(Zeile, RandLinks, Anwender.Name, 12, 0)
                     .mm(Zeile + 6, RandLinks, Anwender.Strasse & " * " & Anwender.PLZOrt, 10)
                     .mm(Zeile + 12, RandLinks, Titel & " vom " & GVDatum & ", Konto " & Anwender.Konto(GewaehltesKonto) & " bei " & Anwender.Bank(GewaehltesKonto), 12)
-                    .mm(Zeile + 12, RandRechts, "Seite " & (Anzahl \ 40 + 1), 12, CType(128, Druck.eWSDruckKonstantenVB6))
+                    .mm(Zeile + 12, RandRechts, "Seite " & (Anzahl \ 40 + 1), 12, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                     Zeile += 19
                     .mm(Zeile, RandLinks, "Nr.", 8)
                     .mm(Zeile, 20, "DR-Nr.")
                     .mm(Zeile, 45, "Name")
                     .mm(Zeile, 125, "AZ")
-                    .mm(Zeile, RandRechts, "Betrag", 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                    .mm(Zeile, RandRechts, "Betrag", 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
                     .LinieMM(Zeile + 1, RandLinks, Zeile + 1, RandRechts, 10)
                 End If
                 Betrag = WSVal(Satz(UBound(Satz)))
@@ -453,7 +453,7 @@ Partial Public Class clsZahlungsverkehr
                 .mm(Zeile, 20, "DR-" & New String("I"c, Len(Satz(0))) & " " & Satz(1))
                 .mmExt(Zeile, 45, Satz(2) & ", " & Satz(5), 8, 0, 78)
                 .mmExt(Zeile, 125, Satz(6), 8, 0, 45)
-                .mm(Zeile, RandRechts, Format$(Betrag, "#,##0.00"), 8, CType(128, Druck.eWSDruckKonstantenVB6))
+                .mm(Zeile, RandRechts, Format$(Betrag, "#,##0.00"), 8, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
             Next
             .LinieMM(Zeile + 1, RandLinks, Zeile + 1, RandRechts, 10)
             Zeile += 6

@@ -463,7 +463,7 @@ Partial Public Module DruckForm
         Zeile += s1
         KRZeile = KostenRechnung.Position(i)
         .mm(Zeile, Spalte, "KV " & KRZeile.KVNr & " " & KRZeile.Bezeichnung, FontSize, 0)
-        .mm(Zeile, KRSpalte, WSStr(KRZeile.Betrag, Curr_Digits, True, False), FontSize, CType(128, Druck.eWSDruckKonstantenVB6))
+        .mm(Zeile, KRSpalte, WSStr(KRZeile.Betrag, Curr_Digits, True, False), FontSize, Druck.eWSDruckKonstantenVB6.wsRechtsbuendig)
       Next
       ' The rule sits 1 below the last item, and the total one line spacing below the rule.
       .LinieMM(Zeile + 1.0, Spalte, Zeile + 1.0, KRSpalte)
