@@ -102,8 +102,8 @@ Partial Public Class clsNummernAnpassung
 
         ' Register entries are the last number plus one; the KB-II value and the two list numbers
         ' are taken as stored.
-        mNew(2) = Allgemein.Register.LetzteAkte(1, CInt(mJahr)) + 1
-        mNew(1) = Allgemein.Register.LetzteAkte(2, CInt(mJahr)) + 1
+        mNew(2) = Allgemein.Register.LetzteAkte(eSperren.DR1, CInt(mJahr)) + 1
+        mNew(1) = Allgemein.Register.LetzteAkte(eSperren.DR2, CInt(mJahr)) + 1
         mNew(4) = Allgemein.KB1.Count + 1
         mNew(3) = Allgemein.KB2.Nummer
         mNew(5) = Allgemein.KB2.ListNrLastschriften

@@ -173,7 +173,7 @@ Public Class clsErledigteZVs
         ' within the chosen months of mJahr.
         For Register = mJahr To mJahr - mZeitraum Step -1
             With GVDaten.Allgemein.Register
-                RegCounts = .LetzteAkte(2, Register)
+                RegCounts = .LetzteAkte(GVDaten.Enums.eSperren.DR2, Register)
             End With
             ' One DRAkte object is reused for every read in a register.
             Akte = New GVDaten.DRAkte

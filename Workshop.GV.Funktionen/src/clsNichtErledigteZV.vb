@@ -358,12 +358,12 @@ Public Class clsNichtErledigteZV
         ' Example: a GVDatum year of 2024 reads the registers 2021 to 2024. The sum of their
         ' last case numbers is the progress bar maximum.
         For lYear = intJahr - ZEITRAUMJAHRE To intJahr
-            zStapelNr += Allgemein.Register.LetzteAkte(2, lYear)
+            zStapelNr += Allgemein.Register.LetzteAkte(eSperren.DR2, lYear)
         Next
         Progress = New clsProgress
         Progress.Go(Nothing, clsProgress.ProgressDialogTyp.ProgressBar, "Auswertung läuft...", , zStapelNr)
         For lYear = intJahr - ZEITRAUMJAHRE To intJahr
-            StapelTyp = Allgemein.Register.LetzteAkte(2, lYear)
+            StapelTyp = Allgemein.Register.LetzteAkte(eSperren.DR2, lYear)
             ' ZaehlerS counts every case visited, including skipped ones, so the bar ends at
             ' zStapelNr.
             For lAkte = 1 To StapelTyp

@@ -697,7 +697,7 @@ Public Class clsKassensturz
 				' The file number is joined with the last two digits of the year.
 				A = Right(MvD + i, 2)
 				
-				ObersterZweig = Allgemein.Register.LetzteAkte(1, MvD + i)
+				ObersterZweig = Allgemein.Register.LetzteAkte(eSperren.DR1, MvD + i)
  				' Files above the last full group of eight are read one by one. Example: last file
  				' 27 gives 27 mod 8 = 3, so files 25 to 27 are read singly and blocks end at 8, 16
  				' and 24.

@@ -133,9 +133,9 @@ Public Class clsEingangsstatistik
         ' The year is the last four characters of GVDatum, so this relies on the date string
         ' ending in a four-digit year.
         mJahr = clsRtm.IntVal(Right(Allgemein.GVDatum, 4))      'Das aktuelle Jahr
-        ' The upper bound defaults to LetzteAkte(2, year), whichever register is chosen later.
+        ' The upper bound defaults to LetzteAkte(eSperren.DR2, year), whichever register is chosen later.
         ' The lower bound starts at 0 and is shown as an empty field.
-        mBisNr = Allgemein.Register.LetzteAkte(2, mJahr)
+        mBisNr = Allgemein.Register.LetzteAkte(eSperren.DR2, mJahr)
 
         Assi = New frmWSAssistent(Me, FRMCAPTION, "regEingangsstatistik")
         With Assi
@@ -266,7 +266,7 @@ Public Class clsEingangsstatistik
                     End If
 
                     If mJahr <> AltJahr Then
-                        mBisNr = Allgemein.Register.LetzteAkte(2, clsRtm.IntVal(.Value(eAssCtrls.ctVonJahr)))
+                        mBisNr = Allgemein.Register.LetzteAkte(eSperren.DR2, clsRtm.IntVal(.Value(eAssCtrls.ctVonJahr)))
                         .Text(eAssCtrls.ctBisNr) = CStr(mBisNr)
                     End If
 
