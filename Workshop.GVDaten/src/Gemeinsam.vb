@@ -665,7 +665,7 @@ Public Module Gemeinsam
       End Select
       WSStart.ChangeMouse(False)
       ' The year is shown with two digits: 2023 gives "23".
-      WSMsgBox(DRTyp & " Jahrgang " & Right$(CStr(100 + Jahr), 2) & " nicht gefunden.", "Fehler", , 65530)
+      WSMsgBox(DRTyp & " Jahrgang " & Right$(CStr(100 + Jahr), 2) & " nicht gefunden.", "Fehler", , TDStandardIcon.Warning_Orange)
       DRNr = Nothing
     End If
 

@@ -292,7 +292,7 @@ Partial Public Class clsExpressAction
                                 WSRtmNet.WSStart.CallProgID(mProgID, Args)
                             End If
                         Else
-                            clsRtm.WSMsgBox("Der gewünschte Empfänger ist nicht in der Akte gespeichert.", "Fehler", , 106)
+                            clsRtm.WSMsgBox("Der gewünschte Empfänger ist nicht in der Akte gespeichert.", "Fehler", , TDStandardIcon.Information)
                         End If
                     Next iEmpfaenger
                     ' Null-conditional, because the printer is created only in the immediate-print
@@ -300,10 +300,10 @@ Partial Public Class clsExpressAction
                     mDrucker?.Dispose()
                     mDrucker = Nothing
                 Else
-                    clsRtm.WSMsgBox("Sie haben keinen Drucker ausgewählt.", "Drucker fehlt", , 65530)
+                    clsRtm.WSMsgBox("Sie haben keinen Drucker ausgewählt.", "Drucker fehlt", , TDStandardIcon.Warning_Orange)
                 End If
             ElseIf clsRtm.IntVal(cData) > 0 Then
-                clsRtm.WSMsgBox("Das Formular mit der ID " & cData & " wurde nicht in der Datenbank gefunden." & vbCr & "Bitte überprüfen Sie die Konfiguration des Buttons.", "Formular fehlt", , 106)
+                clsRtm.WSMsgBox("Das Formular mit der ID " & cData & " wurde nicht in der Datenbank gefunden." & vbCr & "Bitte überprüfen Sie die Konfiguration des Buttons.", "Formular fehlt", , TDStandardIcon.Information)
             Else
                 WSRtmNet.WSStart.CallProgID(mProgID, Args)
             End If
@@ -425,7 +425,7 @@ Partial Public Class clsExpressAction
                                 Else
                                     ' An unknown text code ends the action before any printer
                                     ' object is created.
-                                    WSRtmNet.clsRtm.WSMsgBox("Das Textkürzel """ & cData & """ kann nicht gefunden werden.", "Fehler", , 65530)
+                                    WSRtmNet.clsRtm.WSMsgBox("Das Textkürzel """ & cData & """ kann nicht gefunden werden.", "Fehler", , TDStandardIcon.Warning_Orange)
                                     mDrucker = Nothing
                                     Exit Sub
                                 End If
@@ -589,16 +589,16 @@ Partial Public Class clsExpressAction
                         Next
 
                     Else
-                        WSRtmNet.clsRtm.WSMsgBox("Sie haben keinen Drucker ausgewählt.", "Drucker fehlt", , 65530)
+                        WSRtmNet.clsRtm.WSMsgBox("Sie haben keinen Drucker ausgewählt.", "Drucker fehlt", , TDStandardIcon.Warning_Orange)
                     End If
                 End If
             Else
                 If Not (mAkte Is Nothing) Then
                     If Not (mCancel) Then
-                        WSRtmNet.clsRtm.WSMsgBox("Der gewünschte Empfänger ist nicht in der Akte gespeichert.", "Fehler", , 106)
+                        WSRtmNet.clsRtm.WSMsgBox("Der gewünschte Empfänger ist nicht in der Akte gespeichert.", "Fehler", , TDStandardIcon.Information)
                     End If
                 Else
-                    WSRtmNet.clsRtm.WSMsgBox("Es ist keine Akte geöffnet.", "Fehler", , 106)
+                    WSRtmNet.clsRtm.WSMsgBox("Es ist keine Akte geöffnet.", "Fehler", , TDStandardIcon.Information)
                 End If
             End If
         Else
