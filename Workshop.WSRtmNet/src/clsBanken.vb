@@ -192,8 +192,8 @@ Public Class clsBanken
     End Property
 
     ''' <summary>
-    ''' Accepts a bank code or a German IBAN. A one-character input makes Substring(0, 2) throw.
-    ''' So does a DE input shorter than 12 characters.
+    ''' Accepts a bank code or a German IBAN. An input that matches no bank, however short,
+    ''' gives an empty string.
     ''' </summary>
     Public ReadOnly Property BIC(ByVal BlzOrIBAN As String) As String
         Get
@@ -201,7 +201,7 @@ Public Class clsBanken
             If String.IsNullOrEmpty(BlzOrIBAN) Then
                 Return String.Empty
             Else
-                If BlzOrIBAN.Substring(0, 2).ToUpper = "DE" Then
+                If BlzOrIBAN.Length > 11 AndAlso BlzOrIBAN.Substring(0, 2).ToUpper = "DE" Then
                     BlzOrIBAN = BlzOrIBAN.Substring(4, 8)
                 End If
                 b = Record(BlzOrIBAN)

@@ -78,6 +78,19 @@ Public Class WorkshopMDBTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Banken_BIC_KurzeEingabeGibtLeer()
+        ' clsBanken makes the bank directory from table Banken; a code or DE input too short for a bank finds none.
+        Dim Banken As New clsBanken
+        Try
+            Assert.Equal("PBNKDEFFXXX", Banken.BIC("10010010"))
+            Assert.Equal(String.Empty, Banken.BIC("1"))
+            Assert.Equal(String.Empty, Banken.BIC("DE12"))
+        Finally
+            Banken.Dispose()
+        End Try
+    End Sub
+
     <Theory>
     <InlineData("Abschluesse", 25)>
     <InlineData("Vorsteuer", 7)>
