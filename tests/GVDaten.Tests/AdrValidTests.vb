@@ -67,4 +67,19 @@ Public Class AdrValidTests
         Assert.Equal("Aachener Straße", Gewaehlt.Strasse)
     End Sub
 
+    <Fact>
+    Public Sub AdrValid_DienstkontoAusDenEinstellungen()
+        ' The service account comes from the settings, section [AdrValid].
+        File.AppendAllText(Path.Combine(clsCommon.RuntimeDataDir, "GV", "wssettings.ini"),
+                           "[AdrValid]" & vbCrLf & "Zugangskennung=GV-Test" & vbCrLf & "Passwort=Geheim1" & vbCrLf)
+        Dim Client As New Global.WSAdrValid.WSAdrValid.PLZClient
+        Dim Adresse As New WSPostanschrift With {.Strasse = "Königsallee", .Hausnummer = "10", .PLZ = "40212", .Ort = "Düsseldorf"}
+        Dim Lauf = Dialoge.Ausfuehren(Function() Client.ValidateAdress(Adresse))
+        Assert.Empty(Lauf.Meldungen)
+        Assert.NotNull(Lauf.Ergebnis)
+        Assert.Equal("GV-Test", Client.SvcUser.Zugangskennung)
+        Assert.Equal("GV-Test", Client.SvcUser.Behoerdenkennung)
+        Assert.Equal("Geheim1", Client.SvcUser.Passwort)
+    End Sub
+
 End Class

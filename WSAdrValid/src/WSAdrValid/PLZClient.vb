@@ -26,8 +26,6 @@ Namespace WSAdrValid
         Private Const SERVICETITLE As String = "Adressvalidierung"
         'Produktivsystem
         Private Const SERVICELINK As String = "https://www.valvinex.nrw.de/WcfPLZ.ServicePLZ.svc"
-        Private Const SERVICEUSER As String = "<SERVICE_USER>"
-        Private Const SERVICEPW As String = "<SERVICE_PASSWORD>"
 
         Private mNoCertificate As Boolean
         Private mSvcUser As GUser
@@ -174,15 +172,16 @@ Namespace WSAdrValid
         End Function
 
         ''' <summary>
-        ''' These credentials go with every ValidateAdress request; the same value serves as both
+        ''' These credentials, keys Zugangskennung and Passwort in section [AdrValid] of
+        ''' wssettings.ini, go with every ValidateAdress request; the same value serves as both
         ''' access id and authority id.
         ''' </summary>
         Private Sub SetUser()
             mSvcUser = New GUser
             With mSvcUser
-                .Zugangskennung = SERVICEUSER
-                .Behoerdenkennung = SERVICEUSER
-                .Passwort = SERVICEPW
+                .Zugangskennung = WSStart.WSSetting("AdrValid", "Zugangskennung")
+                .Behoerdenkennung = .Zugangskennung
+                .Passwort = WSStart.WSSetting("AdrValid", "Passwort")
             End With
         End Sub
 
