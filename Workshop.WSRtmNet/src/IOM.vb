@@ -742,7 +742,7 @@ Public Class IOM
           ' With a mask, the first form field bound to DBFeld is compared. Without a mask, the
           ' database field number is used directly as the form field index. If no record exists or
           ' no field matches, the result is False.
-          For i As Integer = LBound(mFeld) To UBound(mFeld)
+          For i As Integer = 1 To UBound(mFeld)
             With mFeld(i)
               If .DBFeld = DBFeld Then
                 ThisIndex = i
