@@ -43,8 +43,8 @@ Option Explicit On
         End Get
         Set(ByVal value As Integer())
             mFeldNummern = value
-            ' fID is only refreshed here. The TerminKalender setter assigns the field array
-            ' directly, so it leaves fID unchanged.
+            ' fID is refreshed here and in the TerminKalender setter, which assigns the field
+            ' array directly.
             fID = mFeldNummern(4)
         End Set
     End Property
@@ -622,9 +622,10 @@ Option Explicit On
         Set(ByVal Value As Workshop.WSRtmNet.clsTerminKalender)
             mKalender = Value
             If Not mKalender Is Nothing Then
-                ' The field positions are taken from the calendar, but fID is not updated (see
+                ' The field positions are taken from the calendar, and fID with them (see
                 ' FeldNummern).
                 mFeldNummern = mKalender.FeldNummern
+                fID = mKalender.FeldNummer(eFeldNummern.fTerminID)
             End If
         End Set
     End Property

@@ -73,6 +73,31 @@ Public Class WSDBTests
     End Sub
 
     <Fact>
+    Public Sub TerminKalender_TerminIDKommtAusDemIDFeld()
+        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "Kalender" & Guid.NewGuid.ToString("N"))
+        Dim Kalender As New clsTerminKalender
+        Try
+            Assert.True(Kalender.Init(Path.Combine(Ordner, "Termine")))
+            For Each Text As String In {"Besprechung", "Ortstermin"}
+                Kalender.Add(Nothing, "15032024", "10:00", "1", Text).Record.Update()
+            Next
+            ' Once the first is deleted and packed away, the second is record 1 but keeps its ID 2.
+            Kalender.DB.Record(1).Deleted = True
+            Assert.True(Kalender.DB.Pack())
+            Kalender.Dispose()
+            Kalender = New clsTerminKalender
+            Assert.True(Kalender.Init(Path.Combine(Ordner, "Termine")))
+            Dim T As clsTermin = Kalender.TerminAusSatz(1)
+            Assert.Equal("Ortstermin", T.Betreff)
+            Assert.Equal("2", T.ID)
+            Assert.Equal("Ortstermin", Kalender.Termin(T.ID).Betreff)
+        Finally
+            Kalender.Dispose()
+            If Directory.Exists(Ordner) Then Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DatenTab_ZeilenOhneSyncKommenMitDerNaechstenSynchronisiertenInDieDatei()
         Dim Datei As String = Path.Combine(Path.GetTempPath(), "DatenTab" & Guid.NewGuid.ToString("N") & ".dat")
         Try
