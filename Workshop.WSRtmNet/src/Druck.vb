@@ -940,11 +940,12 @@ Public Class Druck
     ''' Entfernt ALLE leeren Seiten
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub RemoveEmptyPages(Optional PageToPrint As Integer = -1)
+    Private Sub RemoveEmptyPages(Optional PageToPrint As Integer = -1, Optional KeepParkedPages As Boolean = False)
 
         ' PageToPrint is a zero-based page index, and -1 means all pages. For a single page,
         ' the full page list is parked in mSinglePagePrintCopy and the job keeps only that
-        ' page until Print puts the list back.
+        ' page until Print puts the list back. KeepParkedPages leaves a parked list in place for
+        ' the calls that only drop empty pages (the PDF copy and the rescan below).
         If PageToPrint <> -1 Then
             'Nur eine einzelne Seite drucken
             mSinglePagePrintCopy.Clear()
@@ -956,7 +957,7 @@ Public Class Druck
             ThisPrintJob.PrintPages.Clear()
             ThisPrintJob.PrintPages.Add(singlepage(0))
 
-        Else
+        ElseIf Not KeepParkedPages Then
             mSinglePagePrintCopy.Clear()
         End If
 
@@ -965,7 +966,7 @@ Public Class Druck
                 ' Removing an item ends the running For Each, so each removal starts the scan
                 ' again in a new call. n empty pages give n nested calls.
                 ThisPrintJob.PrintPages.Remove(p)  'Liste hat sich verändert, daher rekursiv weiter
-                RemoveEmptyPages(-1)
+                RemoveEmptyPages(-1, True)
                 Exit For
             End If
         Next
@@ -2249,7 +2250,7 @@ Public Class Druck
     Public Sub PrintToPDF(docpath As String,
                           Optional ByVal ProducePDFA As Boolean = False)
         ' Empty pages are dropped before saving, as they are for printing.
-        RemoveEmptyPages(-1)
+        RemoveEmptyPages(-1, True)
 
         ' mPDF stays set while saving, so DrawRTF takes the PDF's device context instead of a
         ' Graphics handle.

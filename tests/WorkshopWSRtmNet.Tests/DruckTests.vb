@@ -1,0 +1,26 @@
+Imports System.Drawing.Printing
+
+''' <summary>Druck as the preview's "print this page" uses it: one page to the default printer, with its PDF copy.</summary>
+Public Class DruckTests
+
+    <Fact>
+    Public Sub Print_EineSeiteMitPDFKopie_BehaeltAlleSeiten()
+        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "DruckTest" & Guid.NewGuid.ToString("N"))
+        Try
+            Dim Brief As New Druck(Nothing, "Drei Seiten", 1, False, New PrinterSettings().PrinterName, 0)
+            Brief.mm(20, 20, "Seite 1")
+            Brief.AddPage()
+            Brief.mm(20, 20, "Seite 2")
+            Brief.AddPage()
+            Brief.mm(20, 20, "Seite 3")
+            Brief.DocPath = Ordner
+            Brief.Copytype = Druck.eCopyTypes.CopyToPDF
+            Brief.Print(False, 1)
+            Assert.Equal(1, Directory.GetFiles(Ordner, "*.pdf").Length)
+            Assert.Equal({"Seite 1", "Seite 2", "Seite 3"}, Brief.PrintJob.PrintPages.Select(Function(P) P.PrintCommands.Single.Text))
+        Finally
+            If Directory.Exists(Ordner) Then Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
+End Class
