@@ -1251,7 +1251,7 @@ Public Class clsVvzBearbeiten
 
 							'Akte, alle Daten
 							mWithSavedData = True
-							mAkte = Register.Akte(eSperren.DR2, mDRNr & mJahr)
+							mAkte = Register.Akte(eSperren.DR2, mDRNr)
 							mVvzDataJuristisch = NeuerText
 						End If
 
@@ -1265,7 +1265,7 @@ Public Class clsVvzBearbeiten
 							Obj = NeuerTextPrivat.Schuldner
 						Else
 							mWithSavedData = True
-							mAkte = Register.Akte(eSperren.DR2, mDRNr & mJahr)
+							mAkte = Register.Akte(eSperren.DR2, mDRNr)
 						End If
 					End If
 				End If

@@ -479,6 +479,42 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub VvzJuristisch_95300_BearbeitetDenGespeichertenEntwurf()
+        Dim A As DRAkte = D.NeueAkte("Finanzamt Köln", "Entwurf Bau GmbH")
+        ' Another case held open, whose number is this case's number followed by its year (1/26 and 126/26).
+        Dim Jahr As String = Right(A.DRNr, 2)
+        Dim Andere As New DRAkte With {.Register = eSperren.DR2, .AuftragsEingang = Allgemein.GVDatum, .DRNr = CStr(CInt(Left(A.DRNr, Len(A.DRNr) - 2)) * 100 + CInt(Jahr)) & Jahr}
+        Andere.Schuldner(1) = New clsSchuldner With {.Name1 = "Andere GmbH"}
+        Assert.True(Andere.Schreiben())
+        Dim Datei As String = Path.Combine(WSStart.App_DataDir, "vvj" & A.Ordinal & ".xml")
+        Assert.True(clsRtm.WSXMLSerialize(Datei, New clsDataVvzJuristisch With {.Schuldner = "Entwurf Bau GmbH", .Sitz = "Bonn"}, GetType(clsDataVvzJuristisch), Nothing))
+        Dim Titel As String = Nothing
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Protokolle, 95300)
+                    Dim L As frmList = B.Fenster(Of frmList)()
+                    Assert.True(L IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    L.SelectListItem(L.ListView.Items.Cast(Of ListViewItem).ToList.FindIndex(Function(x) x.SubItems(2).Text.EndsWith(Path.GetFileName(Datei))))
+                    L.PerformButtonClick(4)                     ' Bearbeiten
+                    Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    Titel = F.FindForm.Text
+                    F.Text(2) = "Köln"                          ' Sitz
+                    Do While F.PageNr < F.AnzahlSchritte
+                        B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
+                    Loop
+                    Steuerelemente(F).OfType(Of Button).First(Function(x) x.Name = "2").PerformClick()    ' Entwurf speichern
+                    B.Warte()
+                End Sub)
+            Assert.Equal("Vvz juristische Personen (" & A.SchoenDRNr(False) & " - Entwurf Bau GmbH)", Titel)
+            Assert.Contains("<Sitz>Köln</Sitz>", File.ReadAllText(Datei))
+        Finally
+            File.Delete(Datei)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub EZustellung_93116_SigniertUndLegtDieNachrichtInsEGVPPostfach()
         Dim A As DRAkte = D.NeueAkte("Amtsgericht Köln", "Egon Zustell", eSperren.DR1)
         A.DrittSchuldner(1) = New Adresse With {.Name1 = "Sparkasse KölnBonn", .Strasse = "Hahnenstraße 57", .PLZOrt = "50667 Köln"}
