@@ -1634,7 +1634,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
 
         End If
 
-        If vvvz IsNot Nothing Then
+        If vvvz IsNot Nothing AndAlso ReturnData Then
             vvvz.Dispose()
             vvvz = Nothing
         End If
