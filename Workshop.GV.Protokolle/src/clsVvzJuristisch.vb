@@ -1623,7 +1623,7 @@ Public Class clsVvzJuristisch : Inherits WSClass
                         lfrage = vvvz.Schuldner
                     Else
                         mWithSavedData = True
-                        mAkte = Register.Akte(eSperren.DR2, String.Concat(mDRNr, mJahr), , , False)
+                        mAkte = Register.Akte(eSperren.DR2, mDRNr, , , False)
                         mVvzData = vvvz
 
                     End If
