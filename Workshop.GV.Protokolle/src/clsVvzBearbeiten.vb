@@ -1271,7 +1271,7 @@ Public Class clsVvzBearbeiten
 				End If
 			End If
 		End If
-		If Not NeuerText Is Nothing Then
+		If Not NeuerText Is Nothing AndAlso ReturnData Then
 			NeuerText.Dispose()
 			NeuerText = Nothing
 		End If
