@@ -172,7 +172,7 @@ Public Class clsProgress
   Public WriteOnly Property Caption As String
     Set(value As String)
       If Not Progress Is Nothing AndAlso Not Break Then
-        Progress.Text = value
+        Progress.Caption = value
         clsRtm.DoEvents
       Else
         ' With no dialog, or after a cancel, the text is kept for the next Go.

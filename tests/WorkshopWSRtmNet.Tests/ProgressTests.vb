@@ -42,4 +42,24 @@ Public Class ProgressTests
         Assert.False(Offen, "Der Fortschrittsdialog ist offen geblieben.")
     End Sub
 
+    <Fact>
+    Public Sub Progress_CaptionNachGo_SetztDenFenstertitel()
+        ' frmSchuldnerSuche names each year in the title of the dialog it showed with Go.
+        Dim P As New clsProgress
+        Dim Titel As Boolean
+        Try
+            P.Go(Nothing, clsProgress.ProgressDialogTyp.ProgressBar, "Durchsuche Register", Nothing, 10, True, Nothing)
+            P.Caption = "Suche im Jahrgang 2024"
+            Dim Ende As Date = Now.AddSeconds(5)
+            Do Until Titel OrElse Now > Ende
+                Application.DoEvents()
+                Thread.Sleep(10)
+                Titel = Application.OpenForms.Cast(Of Form).Any(Function(F) F.Text = "Suche im Jahrgang 2024")
+            Loop
+        Finally
+            P.Dispose()
+        End Try
+        Assert.True(Titel, "Der Titel des Fortschrittsdialogs ist nicht geändert worden.")
+    End Sub
+
 End Class
