@@ -64,10 +64,10 @@ Public Class clsDayInfoCol
                         Optional lBackColor As System.Drawing.Color = Nothing, Optional lForeColor As System.Drawing.Color = Nothing,
                         Optional lRectColor As System.Drawing.Color = Nothing, Optional bBold As Boolean = False) As clsDayInfo
         ' An omitted Color is Color.Empty and is replaced here. An explicitly passed Color.Empty
-        ' is replaced as well.
+        ' is replaced as well; the rectangle then takes the colour that Selected gives it.
         If lBackColor = Nothing Then lBackColor = Color.White
         If lForeColor = Nothing Then lForeColor = Color.Black
-        If lRectColor = Nothing Then lRectColor = Color.White
+        If lRectColor = Nothing Then lRectColor = If(bSelected, Color.Black, Color.White)
         Dim mdayInfo As New clsDayInfo
         With mdayInfo
             .DateTime = dtDateTime

@@ -82,4 +82,12 @@ Public Class RtmTests
         Assert.Equal(Tag + 1, clsCommon.JulianDay(clsCommon.LokalDatum("01032024")))
     End Sub
 
+    <Fact>
+    Public Sub DayInfoCol_Add_AusgewaehlterTagBehaeltSeinenRahmen()
+        ' wsCalendar marks the selected day with a black rectangle, the others with a white one.
+        Dim Tage As New clsDayInfoCol
+        Assert.Equal(Drawing.Color.Black, Tage.Add("15032024", True).RectColor)
+        Assert.Equal(Drawing.Color.White, Tage.Add("16032024").RectColor)
+    End Sub
+
 End Class
