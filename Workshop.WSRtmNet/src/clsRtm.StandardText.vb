@@ -2,6 +2,7 @@ Imports System.Windows.Forms
 Imports System.Text
 Imports System.IO
 Imports System.Reflection
+Imports System.Runtime.Serialization
 Imports System.Runtime.Serialization.Formatters.Binary
 
 
@@ -748,7 +749,7 @@ Fehler:
             Try
 
                 Stream = New FileStream(File, FileMode.Open)
-                Dim Formatter As New BinaryFormatter
+                Dim Formatter As New BinaryFormatter With {.Binder = New ExceptionBinder}
                 LoadObjectFromFile = Formatter.Deserialize(Stream)
 
             Catch ex As Exception
@@ -763,6 +764,22 @@ Fehler:
         End If
 
     End Function
+
+    ''' <summary>
+    ''' Lässt beim Laden nur Ausnahmen zu, wie LoadFromFile sie liest, samt den Hilfstypen, die eine
+    ''' Ausnahme für ihre Data-Einträge und Zusatzdaten mitschreibt. Jeder andere Typ bricht das Laden ab.
+    ''' </summary>
+    Private Class ExceptionBinder
+        Inherits SerializationBinder
+
+        Private Shared ReadOnly Begleittypen As String() = {"System.Collections.ListDictionaryInternal", "System.Collections.ListDictionaryInternal+DictionaryNode", "System.Runtime.Serialization.SafeSerializationManager"}
+
+        Public Overrides Function BindToType(assemblyName As String, typeName As String) As Type
+            Dim T As Type = Type.GetType(typeName & ", " & assemblyName)
+            If T IsNot Nothing AndAlso (GetType(Exception).IsAssignableFrom(T) OrElse Begleittypen.Contains(T.FullName)) Then Return T
+            Throw New SerializationException("Typ " & typeName & " wird nicht geladen.")
+        End Function
+    End Class
 
     Public Function SaveObjectToFile(ByVal Obj As Object, ByVal File As String) As Boolean
 

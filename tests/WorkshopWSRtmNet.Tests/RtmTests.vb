@@ -90,4 +90,31 @@ Public Class RtmTests
         Assert.Equal(Drawing.Color.White, Tage.Add("16032024").RectColor)
     End Sub
 
+    <Fact>
+    Public Sub SaveToFile_LoadFromFile_LiestDieAusnahmeWiederUndSonstNichts()
+        Dim Datei As String = Path.GetTempFileName()
+        Try
+            Dim Fehler As Exception = Nothing
+            Try
+                Throw New InvalidOperationException("Satz fehlt", New IOException("Datei gesperrt"))
+            Catch ex As Exception
+                ex.Data("Akte") = "DR II 12/24"
+                Fehler = ex
+            End Try
+            Fehler.SaveToFile(Datei)
+            Dim Gelesen As Exception = Nothing
+            Gelesen.LoadFromFile(Datei)
+            Assert.IsType(Of InvalidOperationException)(Gelesen)
+            Assert.Equal("Satz fehlt", Gelesen.Message)
+            Assert.Equal("Datei gesperrt", Gelesen.InnerException.Message)
+            Assert.Equal("DR II 12/24", Gelesen.Data("Akte"))
+            Assert.Equal(Fehler.StackTrace, Gelesen.StackTrace)
+            ' LoadFromFile reads exceptions: a file holding another object gives none.
+            Assert.True(clsRtm.SaveObjectToFile(New ArrayList From {"Schulz"}, Datei))
+            Assert.Null(clsRtm.LoadObjectFromFile(Datei))
+        Finally
+            File.Delete(Datei)
+        End Try
+    End Sub
+
 End Class
