@@ -82,4 +82,15 @@ Public Class AdrValidTests
         Assert.Equal("Geheim1", Client.SvcUser.Passwort)
     End Sub
 
+    <Fact>
+    Public Sub AdrValid_DienstNichtErreichbarGibtKeineAdresse()
+        ' Nothing listens on the address: the check ends without an address instead of failing.
+        File.WriteAllText(Path.Combine(clsCommon.RuntimeDataDir, "GV", "wssettings.ini"),
+                          "[URL]" & vbCrLf & "AdrValid=http://127.0.0.1:" & StandIn.FreierPort() & "/WcfPLZ.ServicePLZ.svc" & vbCrLf)
+        Dim Pruefer As New WSAdrValid.AdrValid
+        Dim Lauf = Dialoge.Ausfuehren(Function() Pruefer.AdrValid(New WSPostanschrift With {.Strasse = "Königsallee", .Hausnummer = "10"}))
+        Assert.Empty(Lauf.Meldungen)
+        Assert.Null(Lauf.Ergebnis)
+    End Sub
+
 End Class

@@ -208,12 +208,14 @@ Namespace WSAdrValid
                     'ValviNex.nrw sagt:
                     'Verbindung zum Demoserver prüfen
                     'Link zum Dienst absetzen mit Abfrage: vPing = PLZSVC.ping()
+                    On Error Resume Next
                     vPing = mPLZSVC.ping()
-                    ' An empty ping reply discards the client, so no validation request is sent.
+                    ' A failed ping or an empty reply discards the client, so no validation request is sent.
                     If Err.Number <> 0 OrElse Len(vPing) = 0 Then
                         mPLZSVC.Abort()
                         mPLZSVC = Nothing
                     End If
+                    On Error GoTo 0
                 End If
 
                 If Not mSvcUser Is Nothing AndAlso Not mPLZSVC Is Nothing Then
