@@ -662,7 +662,7 @@ Partial Class frmPostZU
       Me.txtUhrzeitVAK.Changed = False
       Me.txtUhrzeitVAK.ClearOnClick = False
       Me.txtUhrzeitVAK.CueBanner = Nothing
-      Me.txtUhrzeitVAK.Decimals = 0
+      Me.txtUhrzeitVAK.Decimals = 2
       Me.txtUhrzeitVAK.Dock = System.Windows.Forms.DockStyle.Fill
       Me.txtUhrzeitVAK.InhaltAlign = System.Windows.Forms.HorizontalAlignment.Left
       Me.txtUhrzeitVAK.InhaltWidth = 85
@@ -670,7 +670,7 @@ Partial Class frmPostZU
       Me.txtUhrzeitVAK.Margin = New System.Windows.Forms.Padding(0, 3, 0, 0)
       Me.txtUhrzeitVAK.Max = 0R
       Me.txtUhrzeitVAK.MaximumSize = New System.Drawing.Size(0, 20)
-      Me.txtUhrzeitVAK.MaxLength = 4
+      Me.txtUhrzeitVAK.MaxLength = 5
       Me.txtUhrzeitVAK.Message = Nothing
       Me.txtUhrzeitVAK.Min = 0R
       Me.txtUhrzeitVAK.MinimumSize = New System.Drawing.Size(0, 20)

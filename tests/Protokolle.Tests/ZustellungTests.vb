@@ -88,6 +88,25 @@ Public Class ZustellungTests
     End Sub
 
     <Fact>
+    Public Sub PostZU_93090_NimmtDieUhrzeitDerVAKAlsUhrzeitAn()
+        Dim Angenommen As Boolean, Uhrzeit As String = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93090)
+                Dim F As frmPostZU = B.Fenster(Of frmPostZU)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                Dim T As Editfield = JobTests.Steuerelemente(F).OfType(Of Editfield).First(Function(x) x.Name = "txtUhrzeitVAK")
+                T.Text = "14:45"
+                Angenommen = T.EingabeChecken()                 ' as leaving the field checks it
+                Uhrzeit = T.Text
+                F.PerformButtonClick(2)                         ' Schließen
+                B.Warte()
+            End Sub)
+        Assert.True(Angenommen)
+        Assert.Equal("14:45", Uhrzeit)
+    End Sub
+
+    <Fact>
     Public Sub OeffentlicheZustellung_93115_FragtDieAkteAbUndOeffnetDenAssistenten()
         Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Olga Unbekannt", eSperren.DR2)
         Dim Titel As String = Nothing
