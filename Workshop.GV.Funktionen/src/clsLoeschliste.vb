@@ -426,9 +426,8 @@ Public Class clsLoeschliste
                         ' entry.
                         If WSMsgBox(String.Format(MSG_DEL1, FileName(frmList.CellText(iListe, 2), False)), "Entfernen eines Listeneintrages", WSMsgBoxButtons.YesNo,, MessageBoxDefaultButton.Button2) = TaskDialogResult.Yes Then
                             With LoeschListe
-                                ' Converts the 0-based list row to the 1-based LoeschListe
-                                ' position.
-                                .Remove(iListe + 1)
+                                ' The row's tag holds its 1-based LoeschListe position.
+                                .Remove(IntVal(frmList.LVItem(iListe).Tag))
 
                                 .Commit
                             End With

@@ -33,6 +33,32 @@ Partial Public Class JobTests
         Assert.False(File.Exists(Weg))
     End Sub
 
+    ''' <summary>With a cut-off date the entry not yet due is hidden: Entfernen takes the shown row's entry.</summary>
+    <Fact>
+    Public Sub Loeschliste_91009_EntferntMitStichtagDenGezeigtenEintrag()
+        Dim Spaeter As String = Path.Combine(D.Ordner, "Spaeter.txt"), Faellig As String = Path.Combine(D.Ordner, "Faellig.txt")
+        Allgemein.LoeschListe.Add(MakeArrayStr(Spaeter, clsDatum.AddMonth(Allgemein.GVDatum, 3)), True)
+        Allgemein.LoeschListe.Add(MakeArrayStr(Faellig, Allgemein.GVDatum), True)
+        Dim Bleibt As String = Nothing
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Funktionen, 91009, New Dictionary(Of String, Object) From {{"Datum", Allgemein.GVDatum}})
+                    Dim L As frmList = B.Fenster(Of frmList)()
+                    L.LVItem(0).Selected = True
+                    L.PerformButtonClick(4)     ' Entfernen
+                    B.Warte()
+                End Sub)
+            Bleibt = Allgemein.LoeschListe.Item(1, 1)
+        Finally
+            Do While Allgemein.LoeschListe.Count > 0
+                Allgemein.LoeschListe.Remove(1)
+            Loop
+            Allgemein.LoeschListe.Commit()
+        End Try
+        Assert.Equal(Spaeter, Bleibt)
+    End Sub
+
     ''' <summary>Nothing stores a printer under the job's key: the preview takes the default printer.</summary>
     <Fact>
     Public Sub Loeschliste_91009_VorschauOhneGespeichertenDrucker()
