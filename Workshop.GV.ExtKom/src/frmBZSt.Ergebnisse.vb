@@ -114,6 +114,7 @@ Partial Public Class frmBZSt
                                     If vLoeschVorgemerkt Then
                                         Dim PrefixPos As Integer
                                         vLoeschVorgemerkt = False
+                                        drnr = Nothing
                                         'kann sein, daß ein Prefix fest vor dem DR steht, Testansatz 3
                                         If Len(FileName) > 0 Then
                                             If Not FileName.StartsWith(mPDFPrefix) Then
