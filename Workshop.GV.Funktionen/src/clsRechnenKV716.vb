@@ -155,9 +155,6 @@ Public Class clsRechnenKV716
                     End If
                 End With
 
-                ' Totals are copied back once only, and the reference is then released.
-                mIOM = Nothing
-
                 Exit Select
         End Select
 

@@ -62,6 +62,42 @@ Public Class JobTests
         Assert.Equal({"12,00", "6,00", "9,10", "157,50", "27,10"}, Werte)
     End Sub
 
+    ''' <summary>A calling screen that hands the mask its fee and allowance fields and is disabled while the mask is open.</summary>
+    Private Class Aufrufer
+        Inherits WSForm
+        Public ReadOnly Gebuehr As New Editfield, Auslagen As New Editfield
+        Public Overrides ReadOnly Property [Object](ObjType As String) As Object
+            Get
+                Return If(ObjType = "GEBUEHR", Gebuehr, If(ObjType = "AUSLAGEN", CObj(Auslagen), Nothing))
+            End Get
+        End Property
+    End Class
+
+    <Fact>
+    Public Sub Auslagenpauschale_96600_UebernehmenGibtDenAufruferFrei()
+        Dim KV As String = Path.Combine(clsCommon.RuntimeDataDir, "GV", "KV2022.DBD")
+        If Not Directory.Exists(KV) Then IO.Compression.ZipFile.ExtractToDirectory(Path.Combine(Path.GetDirectoryName(GetType(JobTests).Assembly.Location), "KV2022.zip"), KV)
+        Dim Auslagen As String = Nothing, Frei As Boolean
+        Bedienung.ImUI(
+            Sub(B)
+                Dim A As New Aufrufer
+                Dim Item As New ProgItem(96600)
+                Dim Args As New Dictionary(Of String, Object) From {{"Owner", A}}
+                Dim K As iWSComponent = New Start_Funktionen().GetMenuComponent(Item, Args)
+                B.Danach(Function() Feld(Of IOM)(K, "_mIOM") IsNot Nothing AndAlso B.Fenster(Of frmIOM)() IsNot Nothing,
+                         Sub()
+                             Feld(Of IOM)(K, "_mIOM").Text(1) = "100"
+                             B.Fenster(Of frmIOM)().PerformButtonClick(0)     ' Übernehmen
+                         End Sub)
+                K.Go(New GoParams(Item, Args, Item.MDIChild, Item.Owner, Item.Icon, Nothing))
+                B.Warte()
+                Auslagen = A.Auslagen.Text
+                Frei = A.Enabled
+            End Sub)
+        Assert.Equal("12,00", Auslagen)
+        Assert.True(Frei)
+    End Sub
+
     Private Shared Function Zeilen(L As frmList, Spalte As Integer) As List(Of String)
         Dim Z As New List(Of String)
         For i As Integer = 0 To L.GridRows - 1
