@@ -101,7 +101,7 @@ ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean, Optional ByVal DRRegis
 	   mIsBusy = True
 
       If Akte Is Nothing Then Akte = New DRAkte
-      If mDrucker Is Nothing Then mDrucker = New Druck(OwnerObject, "DR2 drucken", AnzahlDrucke, Preview, mDevName, Schacht)
+      mDrucker = New Druck(OwnerObject, "DR2 drucken", AnzahlDrucke, Preview, mDevName, Schacht)
    If Not mDrucker Is Nothing Then
 		mAnzahlSpalten = 0
       mZweitschrift = vbNullString
@@ -274,8 +274,8 @@ ByVal PDFKopie As Boolean, ByVal DRNrOhneJahr As Boolean, Optional ByVal DRRegis
       mDrucker.Print(-1)
       SchreibeLogBuch("DR-II gedruckt" & TextStv & ".", Nothing, 0)
    End If
-   ' In preview the printer object stays alive for the preview and is reused by the next call. It
-   ' is disposed only after real printing.
+   ' In preview the printer object stays alive for the preview; the next call makes its own. It is
+   ' disposed only after real printing.
    If Not mDrucker.Preview Then
    	CType(mDrucker, WSDispose).Dispose()
    	mDrucker = Nothing

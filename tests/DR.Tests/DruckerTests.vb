@@ -64,6 +64,23 @@ Public Class DruckerTests
         Assert.Matches("Page rot:\s+0\s", Brief)
     End Sub
 
+    ''' <summary>A preview, then a print on the same engine: the printer gets the one register page, not the preview's too.</summary>
+    <Fact>
+    Public Sub DR2Drucken_NachDerVorschauKommtNurDieSeiteAusDemDrucker()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Paula Zweimal")
+        Dim Nr As Integer = CInt(Left(A.DRNr, 4)), Seit As Date = Now
+        Bedienung.ImUI(
+            Sub(B)
+                Using DRII As New clsDRII
+                    For Each Vorschau As Boolean In {True, False}
+                        DRII.DR2Drucken(Nothing, Nr, Nr, Right(Allgemein.GVDatum, 2), "CUPS-PDF", 0, 1, False, Vorschau, False, False)
+                        B.Warte()
+                    Next
+                End Using
+            End Sub)
+        Assert.Matches("Pages:\s+1\s", Gedruckt(Seit, "Paula Zweimal"))
+    End Sub
+
     <Fact>
     Public Sub History_91120_DieListeKommtQuerAusDemDrucker()
         Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Hedwig Querformat")
