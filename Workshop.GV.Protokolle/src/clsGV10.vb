@@ -763,7 +763,7 @@ Public Class clsGV10
                         If mAnzahlOP = 1 Then s = s & "r"
                         s = s & " Posten vorhanden."
                         With .CreateData(eCtrls.ctOPAuswahl, assControlType.eOptionButton, Nothing, eEditfieldTypen.typALLES, Nothing, s, Nothing)
-                            .Data = mListeOP
+                            .Caption = Join(mListeOP, "|")
                             .Result = CStr(mIndexOP)
                             .UseHeight = -1
                             .UseWidth = -1

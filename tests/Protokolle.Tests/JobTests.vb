@@ -98,6 +98,28 @@ Public Class JobTests
         Assert.Contains("GV 10", Assert.Single(Seiten))
     End Sub
 
+    <Fact>
+    Public Sub GV10_93101_BietetDenOffenenPostenDerAkteAn()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Petra Posten")
+        DirectCast(Allgemein.OffenePosten, DatenTab).Add({A.DRNr, clsCommon.DateTo6(Allgemein.GVDatum), "12.00", "12.00", "0.00", "0.00", "0.00", "0.00", "0.00", "0.00", "", "", "", "", "", "", "", ""}, False)
+        Allgemein.OffenePosten.Commit()
+        Dim Posten As String = Nothing
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Protokolle, 93101, New Dictionary(Of String, Object) From {{"Akte", A}})
+                    Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    Assert.Empty(B.Meldungen)
+                    Posten = F.Controls.Find("2-1", True).Single.Text    ' Typ: der offene Posten
+                End Sub)
+        Finally
+            Allgemein.OffenePosten.Remove(Allgemein.OffenePosten.Count)     ' the other tests' lists stay as they were
+            Allgemein.OffenePosten.Commit()
+        End Try
+        Assert.StartsWith("offener Posten", Posten)
+    End Sub
+
     Friend Shared Function Vorgaenge(A As DRAkte) As List(Of String)
         Dim Neu As DRAkte = Allgemein.Register.Akte(A.Register, A.DRNr, False)
         Return Enumerable.Range(1, Neu.History.Count).Select(Function(i) Neu.History.Eintrag(i).Vorgang).ToList
