@@ -636,6 +636,9 @@ Public Class clsGV10
                     End With
                 End If
             End If
+            ' DruckGV10 has saved the file before this booking, so the history entry and the
+            ' claims are saved here.
+            mAkte?.Schreiben(False)
             SchreibeLogBuch(n, Nothing, 0)
         End If
     End Sub

@@ -120,6 +120,31 @@ Public Class JobTests
         Assert.StartsWith("offener Posten", Posten)
     End Sub
 
+    <Fact>
+    Public Sub GV10_93101_BuchtDenOffenenPostenInDieForderungsaufstellungDerAkte()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Paul Posten")
+        DirectCast(Allgemein.OffenePosten, DatenTab).Add({A.DRNr, clsCommon.DateTo6(Allgemein.GVDatum), "12.00", "12.00", "0.00", "0.00", "0.00", "0.00", "0.00", "0.00", "", "", "", "", "", "", "", ""}, False)
+        Allgemein.OffenePosten.Commit()
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Protokolle, 93101, New Dictionary(Of String, Object) From {{"Akte", A}})
+                    Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    CType(F.Controls.Find("2-1", True).Single, RadioButton).Checked = True   ' der offene Posten
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Typ: Weiter
+                    B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Angaben: Weiter
+                    Assert.True(F.PageNr = 3, String.Join(" | ", B.Meldungen))
+                    F.Text(F.Elemente) = "1"                        ' In die Forderungsaufstellung der Akte buchen
+                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: druckt und bucht
+                End Sub)
+        Finally
+            Allgemein.OffenePosten.Remove(Allgemein.OffenePosten.Count)     ' the other tests' lists stay as they were
+            Allgemein.OffenePosten.Commit()
+        End Try
+        Assert.Equal(12.0#, Allgemein.Register.Akte(A.Register, A.DRNr, True).SonstZVKosten)     ' as stored
+    End Sub
+
     Friend Shared Function Vorgaenge(A As DRAkte) As List(Of String)
         Dim Neu As DRAkte = Allgemein.Register.Akte(A.Register, A.DRNr, False)
         Return Enumerable.Range(1, Neu.History.Count).Select(Function(i) Neu.History.Eintrag(i).Vorgang).ToList
