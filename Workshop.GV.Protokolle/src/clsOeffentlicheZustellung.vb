@@ -594,9 +594,9 @@ Public Class clsOeffentlicheZustellung
                             End If
                             mSchuldner.Add(NameSch)
                         Next
-                        ' Filling the list selects the first debtor, whatever index the arguments
-                        ' supplied.
-                        mSchuldnerNr = 1
+                        ' The list preselects the debtor index from the arguments, or the first
+                        ' debtor when none or none within the list was supplied.
+                        If mSchuldnerNr < 1 OrElse mSchuldnerNr > mAnzahlSchuldner Then mSchuldnerNr = 1
                     End With
                 End If
             End If

@@ -330,6 +330,23 @@ Public Class JobTests
         Assert.Contains("öffentliche Zustellung erzeugt", Vorgaenge(A))
     End Sub
     <Fact>
+    Public Sub OeffentlicheZustellung_93115_WaehltDenSchuldnerDerNummer()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Otto Erster")
+        A.Schuldner(2) = New clsSchuldner With {.Name1 = "Olga Zweite", .Strasse = "Breite Straße 3", .PLZOrt = "50667 Köln"}
+        Assert.True(A.Schreiben())
+        Dim Schuldner As String = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                ' As a caller passes it: case number, hyphen, debtor index.
+                B.Starte(New Start_Protokolle, 93115, New Dictionary(Of String, Object) From {{"DRNR", A.DRNr & "-2"}})
+                Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                Schuldner = F.Text(3)                           ' Schuldner?
+            End Sub)
+        Assert.Equal("Olga Zweite", Schuldner)
+    End Sub
+
+    <Fact>
     Public Sub Seriendruck840_93040_DrucktDieZUFuerDenDrittschuldner()
         Dim A As DRAkte = D.NeueAkte("Finanzamt Bonn", "Sven Serie", eSperren.DR1)
         Dim DS As New Adresse With {.Name1 = "Kreissparkasse Köln", .Strasse = "Neumarkt 18", .PLZOrt = "50667 Köln"}
