@@ -568,8 +568,6 @@ Public Class clsKostenDoku
 
         If mAkte IsNot Nothing Then
             DruckeKostZU()
-            mAkte.History.Add("P", MYCAPTION)
-            mAkte.Schreiben()
         End If
     End Sub
 

@@ -290,6 +290,22 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub KostenDoku_91151_TraegtDenDruckAusDemAssistentenEinmalEin()
+        Dim A As DRAkte = D.NeueAkte("Amtsgericht Köln", "Erna Einmal", eSperren.DR1)
+        Bedienung.ImUI(
+            Sub(B)
+                ' Without a printer from the caller or the settings the wizard asks for one.
+                B.Starte(New Start_Protokolle, 91151, New Dictionary(Of String, Object) From {{"Akte", A}})
+                Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                F.Text(1) = clsRtm.GetDefaultPrinter()
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: druckt
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        Assert.Single(Vorgaenge(A), "Kosten- und Zustellungsdokumentation")
+    End Sub
+
+    <Fact>
     Public Sub KostenDokuSeriendruck_93022_DrucktDieDokumentationDerZustellungenImBereich()
         Dim A As DRAkte = D.NeueAkte("Amtsgericht Köln", "Doris Doku", eSperren.DR1)
         Dim Nr As String = CStr(CInt(Left(A.DRNr, 4)))
