@@ -32,8 +32,6 @@ cp -r "$packages/xunit.runner.console/2.9.3/tools/net48/." out/runner/
 export MONO_IOMAP=all
 # The program reads the German date order and number format from the locale, as on the machines it is made for.
 export LANG=de_DE.UTF-8
-# The tests get a home of their own: the program keeps its settings in ~/.mono/registry.
-rm -rf out/testhome && mkdir -p out/testhome
 # One runner a test project, each with a time limit (20 minutes): a window left open by a failed test can keep the
 # runner from ending, and must not cost the other projects their results (out/tests-<project>.xml).
 # Where Mono's Windows Forms fails while the test domain is unloaded (a finalizer), the runner ends
@@ -48,6 +46,9 @@ display=99
 for dll in tests/*/bin/*.Tests.dll; do
   xml="out/tests-$(basename "$dll" .dll).xml"
   for domains in ifavailable denied denied; do
+    # Each run gets a home of its own (the program keeps its settings in ~/.mono/registry): a run again starts from
+    # the settings that the first one found, not from those that its tests stored.
+    rm -rf out/testhome && mkdir -p out/testhome
     # A runner that hangs after its tests (Mono's Windows Forms threads, the test domain's unload) or in Mono's
     # crash report after a native crash is ended a minute later, with its X server and all its processes.
     log="${xml%.xml}.log"

@@ -6,6 +6,8 @@ Public Class DruckTests
     <Fact>
     Public Sub Print_EineSeiteMitPDFKopie_BehaeltAlleSeiten()
         Dim Ordner As String = Path.Combine(Path.GetTempPath(), "DruckTest" & Guid.NewGuid.ToString("N"))
+        ' The program assembly, as GV.exe is to the running program (the version that Druck puts in the document).
+        GetType(Plugins.PluginModule).GetField("mProgrammAssembly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, GetType(DruckTests).Assembly)
         Try
             Dim Brief As New Druck(Nothing, "Drei Seiten", 1, False, New PrinterSettings().PrinterName, 0)
             Brief.mm(20, 20, "Seite 1")
