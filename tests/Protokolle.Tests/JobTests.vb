@@ -99,8 +99,8 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub GV10_93101_BietetDenOffenenPostenDerAkteAn()
-        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Petra Posten")
+    Public Sub GV10_93101_BuchtDenOffenenPostenInDieForderungsaufstellungDerAkte()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Paul Posten")
         DirectCast(Allgemein.OffenePosten, DatenTab).Add({A.DRNr, clsCommon.DateTo6(Allgemein.GVDatum), "12.00", "12.00", "0.00", "0.00", "0.00", "0.00", "0.00", "0.00", "", "", "", "", "", "", "", ""}, False)
         Allgemein.OffenePosten.Commit()
         Dim Posten As String = Nothing
@@ -111,27 +111,9 @@ Public Class JobTests
                     Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
                     Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
                     Assert.Empty(B.Meldungen)
-                    Posten = F.Controls.Find("2-1", True).Single.Text    ' Typ: der offene Posten
-                End Sub)
-        Finally
-            Allgemein.OffenePosten.Remove(Allgemein.OffenePosten.Count)     ' the other tests' lists stay as they were
-            Allgemein.OffenePosten.Commit()
-        End Try
-        Assert.StartsWith("offener Posten", Posten)
-    End Sub
-
-    <Fact>
-    Public Sub GV10_93101_BuchtDenOffenenPostenInDieForderungsaufstellungDerAkte()
-        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Paul Posten")
-        DirectCast(Allgemein.OffenePosten, DatenTab).Add({A.DRNr, clsCommon.DateTo6(Allgemein.GVDatum), "12.00", "12.00", "0.00", "0.00", "0.00", "0.00", "0.00", "0.00", "", "", "", "", "", "", "", ""}, False)
-        Allgemein.OffenePosten.Commit()
-        Try
-            Bedienung.ImUI(
-                Sub(B)
-                    B.Starte(New Start_Protokolle, 93101, New Dictionary(Of String, Object) From {{"Akte", A}})
-                    Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
-                    Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
-                    CType(F.Controls.Find("2-1", True).Single, RadioButton).Checked = True   ' der offene Posten
+                    Dim Option2 As RadioButton = CType(F.Controls.Find("2-1", True).Single, RadioButton)
+                    Posten = Option2.Text
+                    Option2.Checked = True                          ' der offene Posten
                     B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Typ: Weiter
                     B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Angaben: Weiter
                     Assert.True(F.PageNr = 3, String.Join(" | ", B.Meldungen))
@@ -142,6 +124,7 @@ Public Class JobTests
             Allgemein.OffenePosten.Remove(Allgemein.OffenePosten.Count)     ' the other tests' lists stay as they were
             Allgemein.OffenePosten.Commit()
         End Try
+        Assert.StartsWith("offener Posten", Posten)                 ' Typ: the case's open item is offered
         Assert.Equal(12.0#, Allgemein.Register.Akte(A.Register, A.DRNr, True).SonstZVKosten)     ' as stored
     End Sub
 
