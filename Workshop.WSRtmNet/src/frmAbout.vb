@@ -18,7 +18,7 @@ Public Class frmAbout
     Private Const FRMERSTELLTVON = "Erika Beispiel"
 
 #Region " Class statement "
-    Private ReadOnly SysInfoPáth As String
+    Private ReadOnly SysInfoPáth As String = If(CStr(Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\" & gREGKEYSSYSINFO, gREGVALSYSINFO, Nothing)), "")
 #End Region
 
 #Region " Modul statement "
@@ -63,7 +63,7 @@ Public Class frmAbout
         'starten die Windows Systeminfo
         Try
             ' Execute SysInfo
-            Shell("SysInfoPath", AppWinStyle.NormalFocus)
+            Shell(SysInfoPáth, AppWinStyle.NormalFocus)
 
         Catch ex As System.IO.FileNotFoundException
             'Check if an error occured (RTM does not exist)
