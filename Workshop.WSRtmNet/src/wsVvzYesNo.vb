@@ -201,7 +201,6 @@ Public Class wsVvzYesNo
 	End Property
 
 	Private Sub wsVvzYesNo_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
-		MyBase.OnMouseDown(e)
 	End Sub
 	''' <summary>
 	''' Clicking any option moves the focus to the explanation field.
