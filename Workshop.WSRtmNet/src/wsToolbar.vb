@@ -1105,22 +1105,24 @@ Partial Public Class wsToolbar
     End Sub
 
     ''' <summary>
-    ''' When name is already in the list it stays unchanged. Otherwise "%" is stripped, the number
-    ''' is increased by Increment and wrapped in Prefix and Suffix, then the check repeats. With
-    ''' Suffix "%", Increment 10 and items "50%" and "100%", the name "30%" becomes "40%" and then
-    ''' "50%".
+    ''' When name is already in the list it stays unchanged. Otherwise Prefix, Suffix and "%" are
+    ''' stripped, the number is increased by Increment and wrapped in Prefix and Suffix, then the
+    ''' check repeats. With Suffix "%", Increment 10 and items "50%" and "100%", the name "30%"
+    ''' becomes "40%" and then "50%". A number not below the highest one in the list stays as it is.
     ''' </summary>
     Private Sub GetNextValidNumber(ByRef name As String, ByVal items As ComboBox.ObjectCollection, Optional ByVal Increment As Integer = 1, Optional ByVal Prefix As String = "", Optional ByVal Suffix As String = "")
-        Dim f As String = String.Empty
+        Dim f As String = String.Empty, Hoechste As Integer = Integer.MinValue
+        Dim Zahl = Function(s As String) CInt(Val(Replace(Replace(Replace(s, Prefix, ""), Suffix, ""), "%", "")))
         For Each obj As Object In items
             If obj.ToString = name Then
                 f = obj.ToString
             End If
+            Hoechste = Math.Max(Hoechste, Zahl(obj.ToString))
         Next
-        If f = String.Empty Then
+        ' Past the highest number in the list no next value can be found.
+        If f = String.Empty AndAlso Zahl(name) < Hoechste Then
             ' + binds tighter than &, so the number is incremented before the strings are joined.
-            ' Only "%" is removed before CInt parses the name.
-            name = Prefix & CInt(name.Replace("%", "")) + Increment & Suffix
+            name = Prefix & Zahl(name) + Increment & Suffix
             GetNextValidNumber(name, items, Increment, Prefix, Suffix)
         End If
     End Sub
