@@ -274,14 +274,14 @@ Public Class ExtendedRichTextBox
 
   ''' <summary>
   ''' Moves the caret from its place up to the next of the characters in Chars: backwards (Direction
-  ''' below 0) it stops just behind that character, forwards just before it. With SelectText the
-  ''' passed text is selected. False, with the caret unmoved, when none is found.
+  ''' below 0) it stops just behind that character, or at the start of the text when there is none,
+  ''' forwards just before it. With SelectText the passed text is selected. False, with the caret
+  ''' unmoved, when none is found forwards.
   ''' </summary>
   Public Function UpTo(ByVal Chars As String, ByVal Direction As Integer, ByVal SelectText As Boolean) As Boolean
     Dim Start As Integer = SelectionStart, Pos As Integer
     If Direction < 0 Then
       Pos = If(Start > 0, Text.LastIndexOfAny(Chars.ToCharArray(), Start - 1), -1)
-      If Pos < 0 Then Return False
       [Select](Pos + 1, If(SelectText, Start - Pos - 1, 0))
     Else
       Pos = Text.IndexOfAny(Chars.ToCharArray(), Start + SelectionLength)

@@ -338,7 +338,7 @@ Public Class wsRTF
               ' the word before the caret.
               sLen = Selstart1 - ExtendedRTFBox.SelectionStart
               If ExtendedRTFBox.SelectionStart = 0 Then
-                Selstart1 = 1
+                Selstart1 = 0
               Else
                 Selstart1 = ExtendedRTFBox.SelectionStart
               End If

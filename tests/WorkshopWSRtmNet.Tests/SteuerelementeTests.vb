@@ -2,6 +2,26 @@
 Public Class SteuerelementeTests
 
     <Fact>
+    Public Sub WsRTF_F3NachKuerzelAmTextanfang_SetztDenLangtextEin()
+        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "TabelleTest" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Ordner)
+        File.WriteAllText(Path.Combine(Ordner, "Tabelle.iom"), "mfg" & vbCrLf & "Mit freundlichen Gruessen" & vbCrLf)
+        Try
+            clsRtm.TablePath = Ordner
+            Using Feld As New wsRTF
+                Dim Box As ExtendedRichTextBox = Feld.Controls.OfType(Of ExtendedRichTextBox)().First
+                Box.Text = "mfg"
+                Box.SelectionStart = 3
+                Taste(Box, Keys.F3)
+                Assert.Equal("Mit freundlichen Gruessen", Box.Text)
+            End Using
+        Finally
+            clsRtm.TablePath = String.Empty
+            Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WsToolbar_ZahlUeberDerListe_LaesstDieAuswahlStehen()
         Using Leiste As New wsToolbar
             Leiste.CreateToolbarItem(New WSToolbarItem With {.Style = wsToolbar.eItemStyle.tbrComboBox, .ID = 7})
@@ -29,6 +49,11 @@ Public Class SteuerelementeTests
             GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Frage, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
             Assert.Equal(1, Anzahl)
         End Using
+    End Sub
+
+    ''' <summary>The key as the control's window hands it on.</summary>
+    Private Shared Sub Taste(Ziel As Control, Key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ziel, {New KeyEventArgs(Key)})
     End Sub
 
 End Class
