@@ -150,7 +150,7 @@ Public Module AssiCreating
 
     End If
 
-    RS1.Dispose()
+    If RS1 IsNot Nothing Then RS1.Dispose()
     RS1 = Nothing
 
     Return function_result

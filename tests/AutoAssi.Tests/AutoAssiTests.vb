@@ -106,6 +106,38 @@ Public Class AutoAssiTests
         Assert.Equal(FormName, AssiCreating.GetFormName(New AssDataExt With {.EmbeddedAssi = Kennung}))
     End Sub
 
+    <Fact>
+    Public Sub ReadPopupMenu_OhneWorkshopMDB_GibtEineLeereListe()
+        Dim Pfad As String = Nothing
+        WSAllgemeinCode.OpenWorkshopMDB("SELECT * FROM AssiContextMenus", Nothing, Nothing, Pfad).Dispose()
+        Dim Mdb As String = Path.Combine(Pfad, WSStart.WORKSHOPMDB)
+        Dim Menue As List(Of frmWSAssistent.tContextMenu) = Nothing
+        File.Move(Mdb, Mdb & ".weg")
+        Try
+            ImUIThread(
+                Sub()
+                    ' The message that the file is missing is answered with OK.
+                    Dim Uhr As New Windows.Forms.Timer With {.Interval = 200}
+                    AddHandler Uhr.Tick,
+                        Sub()
+                            For Each F As Form In Application.OpenForms
+                                For Each B As Button In F.Controls.OfType(Of Button)()
+                                    Uhr.Stop()
+                                    B.PerformClick()
+                                    Exit Sub
+                                Next
+                            Next
+                        End Sub
+                    Uhr.Start()
+                    Menue = AssiCreating.ReadPopupMenu(1)
+                    Uhr.Dispose()
+                End Sub)
+        Finally
+            File.Move(Mdb & ".weg", Mdb)
+        End Try
+        Assert.Empty(Menue)
+    End Sub
+
     Private Shared Sub ImUIThread(Aktion As Action)
         Dim Fehler As ExceptionDispatchInfo = Nothing
         Dim UI As New Thread(
