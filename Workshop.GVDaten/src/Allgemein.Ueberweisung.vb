@@ -48,6 +48,13 @@ Partial Public Module Allgemein
                 S2Druck = If(Len(sTmp) > 0, IntVal(sTmp), DuplexWert)
             End If
 
+            ' The rows come sorted by Seite, so the last one holds the highest page. The reader is
+            ' then run again from its first row for the print.
+            Do
+                MaxS = IntVal(RS.Item("Seite").ToString)
+            Loop While RS.Read
+            RS.ReInit()
+
             If Len(SQLSeitenbereich) > 0 Then
                 ' Takes the text after the first "(", drops its last character, then reads the
                 ' number after each "=". A range "(Seite = 1 OR Seite = 3)" gives S = {1, 3}.
