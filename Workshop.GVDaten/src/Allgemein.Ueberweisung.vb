@@ -48,12 +48,10 @@ Partial Public Module Allgemein
                 S2Druck = If(Len(sTmp) > 0, IntVal(sTmp), DuplexWert)
             End If
 
-            ' The rows come sorted by Seite, so the last one holds the highest page. The reader is
-            ' then run again from its first row for the print.
+            ' The rows come sorted by Seite, so the last one holds the highest page.
             Do
                 MaxS = IntVal(RS.Item("Seite").ToString)
             Loop While RS.Read
-            RS.ReInit()
 
             If Len(SQLSeitenbereich) > 0 Then
                 ' Takes the text after the first "(", drops its last character, then reads the
@@ -156,9 +154,10 @@ Partial Public Module Allgemein
                 X = Seitennummern(SeiteNr - 1)
                 If X > 0 Then
                     With RS
-                        ' The reader is shared by all slots and only moves forward, so rows must
-                        ' come sorted by Seite. Exit Do leaves the row of a later page current, so
-                        ' the next slot starts on it.
+                        ' The slots come in booklet order (8, 1, 2, 7, ...), so each slot runs the
+                        ' reader again from its first row. Rows come sorted by Seite, so Exit Do
+                        ' ends the scan at the first row of a later page.
+                        .ReInit()
                         Do
                             If Not IsDBNull(.Item("Seite")) Then
                                 If Not IsDBNull(.Item("Textbaustein")) Then

@@ -14,6 +14,18 @@ Public Class SeitendruckTests
         Return Drucker.PrintJob.PrintPages.Select(Function(P) String.Join(" ", P.PrintCommands.Select(Function(C) C.Text))).ToArray
     End Function
 
+    ''' <summary>
+    ''' A layout of its own in workshop.mdb, as an update of the database brings one: each page holds
+    ''' one text block "Heft Seite n".
+    ''' </summary>
+    Private Shared Sub NeuesProtokoll(ID As Integer, Seiten As Integer)
+        WSAllgemeinCode.OpenWorkshopMDB("INSERT INTO Protokoll (ID, ProtokollName, Beschreibung, Gruppe, Zustellung) VALUES (" & ID & ", 'Heft', 'Heft', 0, 0)")
+        For Seite As Integer = 1 To Seiten
+            WSAllgemeinCode.OpenWorkshopMDB("INSERT INTO Textbausteine (ID, Beschreibung, Textbaustein) VALUES (" & ID * 10 + Seite & ", 'Heft', '+000+000012001Heft Seite " & Seite & "')")
+            WSAllgemeinCode.OpenWorkshopMDB("INSERT INTO Overlay (ID, ProtokollID, BausteinID, Seite, Zeile, Spalte) VALUES (" & ID * 10 + Seite & ", " & ID & ", " & ID * 10 + Seite & ", " & Seite & ", 20, 20)")
+        Next
+    End Sub
+
     ''' <summary>In DIN A3 (clsGV13's option) the pages of the layout go onto the halves of the sheet.</summary>
     <Fact>
     Public Sub DruckeSeiten_DINA3_DrucktBeideSeitenDesProtokolls()
@@ -21,6 +33,18 @@ Public Class SeitendruckTests
         ' Layout 321 (Dauerauftrag): its name on page 1 and on page 2.
         Allgemein.DruckeSeiten(321, False, Drucker, Nothing, DIN_A3:=True)
         Assert.Equal(2, String.Join(" ", Texte(Drucker)).Split({"Dauerauftrag"}, StringSplitOptions.None).Length - 1)
+    End Sub
+
+    ''' <summary>Four pages make one sheet in booklet order: pages 4 and 1 on its front, 2 and 3 on its back.</summary>
+    <Fact>
+    Public Sub DruckeSeiten_DINA3_VierSeitenKommenAlleAufDenBogen()
+        NeuesProtokoll(9401, 4)
+        Dim Drucker As New Druck(Nothing, "Heft", 1, False, New PrinterSettings().PrinterName, 0)
+        Allgemein.DruckeSeiten(9401, False, Drucker, Nothing, DIN_A3:=True)
+        Dim Alle As String = String.Join(" ", Texte(Drucker))
+        For Seite As Integer = 1 To 4
+            Assert.Contains("Heft Seite " & Seite, Alle)
+        Next
     End Sub
 
 End Class
