@@ -179,11 +179,12 @@ Partial Public Module Allgemein
                         Loop While .Read
                     End With
                 End If
-                ' One print call per A3 side, after every second slot or after the last one. With
-                ' duplex, empty sides are still sent so fronts and backs stay paired.
+                ' One page per A3 side, closed after every second slot or after the last one; the
+                ' caller prints the job. With duplex an empty side is closed too, though Print drops
+                ' empty pages.
                 If (SeiteNr Mod 2) = 0 OrElse SeiteNr = MaxS Then
                     If (S2Druck <> 0) OrElse HatDrucke Then
-                        .Print(-1)
+                        .AddPage()
                         HatDrucke = False
                     End If
                 End If

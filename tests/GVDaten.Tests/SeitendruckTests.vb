@@ -47,4 +47,14 @@ Public Class SeitendruckTests
         Next
     End Sub
 
+    ''' <summary>Each side of the sheet is a page of its own, printed once by the caller (as clsGV13 prints the job).</summary>
+    <Fact>
+    Public Sub DruckeSeiten_DINA3_VorderUndRueckseiteAufEigenenSeiten()
+        NeuesProtokoll(9402, 4)
+        Dim Drucker As New Druck(Nothing, "Heft", 1, False, New PrinterSettings().PrinterName, 0)
+        Allgemein.DruckeSeiten(9402, False, Drucker, Nothing, DIN_A3:=True)
+        Drucker.Print(False)
+        Assert.Equal({"Heft Seite 4 Heft Seite 1", "Heft Seite 2 Heft Seite 3"}, Texte(Drucker))
+    End Sub
+
 End Class
