@@ -81,10 +81,10 @@ Public Class clsDatenKontrolleFord367
 									Exit For
 								End If
 							Next j
-							' A short name with no match ends the scan, so later bookings are
-							' neither resolved nor cleaned.
-							If Not OK Then Exit For
 						End If
+						' An empty short name or one with no match ends the scan, so later
+						' bookings are neither resolved nor cleaned and cannot set OK again.
+						If Not OK Then Exit For
 					Else
 						' Type mismatch (error 13) sets CodeFehler and resumes at the next line,
 						' which replaces the code by its WSVal value. Any other error leaves the

@@ -24,4 +24,25 @@ Public Class FordDBTests
         Assert.Equal(1, Anzahl)
         Assert.StartsWith("WS1,23", R.Item("Dateiinhalt").ToString)
     End Sub
+
+    ''' <summary>
+    ''' The check of a claim statement's bookings (clsFordAkte.KetteLesen, KetteSchreiben): a booking with
+    ''' neither code nor short name fails it, also when a later booking's code is found from its short name.
+    ''' </summary>
+    <Fact>
+    Public Sub KetteChecken_BuchungOhneCodeUndKurznameBleibtEinFehler()
+        Using New clsFordOeffnen()
+        End Using
+        ' The process definitions (label "Vorgaenge"), as an update of the database brings them: short
+        ' name, name, two weightings.
+        FordGemeinsam.OpenFordDB("INSERT INTO IDStrings (ID, IDString, Typ) VALUES (9001, 'Vorgaenge', 1)")
+        FordGemeinsam.OpenFordDB("INSERT INTO Texte (StringID, Text) VALUES (9001, 'ZA,Zahlung,1,1')")
+        ' One column per booking; row 1 holds the code, row 2 the short name.
+        Dim Kette(2, 1) As String
+        Kette(0, 0) = "15.01.2026" : Kette(1, 0) = "" : Kette(2, 0) = ""
+        Kette(0, 1) = "01.02.2026" : Kette(1, 1) = "" : Kette(2, 1) = "ZA"
+        Dim Lauf = Dialoge.Ausfuehren(Function() New clsDatenKontrolleFord367().KetteChecken(Kette))
+        Assert.False(Lauf.Ergebnis)
+        Assert.Contains(Lauf.Meldungen, Function(M) M.StartsWith("Fehler in Buchungen"))
+    End Sub
 End Class
