@@ -24,6 +24,8 @@ Public Class Datenbereich
         WSStart.App_DataDir = Path.Combine(Ordner, "GVDat")
         Directory.CreateDirectory(Path.Combine(clsCommon.RuntimeDataDir, "GV"))
         Directory.CreateDirectory(WSStart.App_DataDir)
+        ' The program assembly, as GV.exe is to the running program (the version that Druck puts in the document).
+        GetType(Plugins.PluginModule).GetField("mProgrammAssembly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, GetType(Datenbereich).Assembly)
         Allgemein.GVDatum = clsCommon.Kalenderday(clsCommon.JulianDay(clsCommon.DA8))
     End Sub
 
