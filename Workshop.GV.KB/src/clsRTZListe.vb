@@ -256,6 +256,10 @@ Public Class clsRTZListe
 
                                 If .Ratenzahlung.Aktiv Then
 
+                                    ' Date of the last balance and the next payment date.
+                                    hilf(7) = .Ratenzahlung.ZahlungsDatum
+                                    hilf(8) = .Ratenzahlung.ZahlungsDatum2
+
 
                                     ' Open agreements need a positive SummeHF and, when minSaldo
                                     ' is above zero, a total claim above minSaldo. Settled ones

@@ -446,6 +446,41 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub ListeRatenzahlungen_NaechsterZahlungsterminImZeitraum_92420()
+        ' An agreement whose next payment date lies in the range asked for is listed with its last balance date and that date.
+        Dim Naechster As String = clsCommon.DateTo8(clsCommon.Kalenderday(clsCommon.JulianDay(Allgemein.GVDatum) + 30))
+        Dim Akte As DRAkte = D.NeueAkte("Postbank AG", "Tim Termin", "Ringstraße 7", "50996 Köln")
+        With Akte.Ratenzahlung
+            .ZahlungsDatum = Allgemein.GVDatum
+            .ZahlungsDatum2 = Naechster
+            .SummeHF = 300
+        End With
+        Assert.True(Akte.Schreiben())
+        Dim Zeilen As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92420)
+                Dim A As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Waehle(A, 1, 3)                                 ' alle Ratenzahlungen
+                A.Text(2) = Right(Allgemein.GVDatum, 4)
+                A.Text(3) = Right(Allgemein.GVDatum, 4)
+                A.Text(4) = "Termin"
+                A.Text(5) = Naechster
+                A.Text(6) = Naechster
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                B.Warte(1000)
+                Dim Liste As frmList = B.Fenster(Of frmList)()
+                Assert.True(Liste IsNot Nothing, String.Join(" / ", B.Meldungen))
+                For Z As Integer = 0 To Liste.AnzahlEintraege - 1
+                    Zeilen.Add(String.Join(";", Liste.GibDatensatz(Z)))
+                Next
+            End Sub)
+        Dim Zeile As String = Assert.Single(Zeilen)
+        Assert.StartsWith(Allgemein.MachDRNr6st(Akte.DRNr, True), Zeile)
+        Assert.EndsWith(";" & clsCommon.DateTo8(Allgemein.GVDatum) & ";" & Naechster, Zeile)
+    End Sub
+
+    <Fact>
     Public Sub Zahlungsverkehr_SEPAUeberweisung_92500()
         Dim Ziel As String = D.SEPAEinrichten()
         Dim Akte As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Erika Musterfrau", "Hohe Straße 12", "50667 Köln", MitKostenschuldner:=True)
