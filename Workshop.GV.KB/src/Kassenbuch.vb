@@ -1014,6 +1014,9 @@ Module Kassenbuch
                     mDuplexDruck = System.Drawing.Printing.Duplex.Simplex
                 End If
 
+                ' Full pages only with no full page, or no booking at all, leaves nothing to print.
+                If LastNummer = 0 Or (NurVolleSeiten And UeberlaufLoop = 0) Then Weiter = False
+
                 'Verriegelt den KB-Bereich
                 If Not Weiter Then
                     Allgemein.Bereich_Freigeben(GVDaten.Enums.eSperren.KASSENBUCH2)
