@@ -303,7 +303,7 @@ ErrorHandler:
             End While
             oIdx = Nothing
         End If
-        oDB.Dispose()
+        If Not oDB Is Nothing Then oDB.Dispose()
         oDB = Nothing
 
         Return Ergebnis

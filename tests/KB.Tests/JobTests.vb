@@ -101,6 +101,22 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub KB2InfoDatenbank_BuchungEinesJahresOhneDatenbank_92240()
+        ' A booking of a year whose info database is not there (as the case history opens it, with KB number/year and DRNr):
+        ' nothing is found, and no error is shown.
+        Dim Akte As DRAkte = D.NeueAkte("Rheinenergie AG", "Olaf Ohnejahr", "Domkloster 6", "50667 Köln")
+        D.BucheKB2(Akte, 20, 20, 0)
+        Dim Jahr As String = Format(CInt(Right(Allgemein.GVDatum, 2)) - 5, "00")
+        Assert.False(Directory.Exists(Path.Combine(WSStart.App_DataDir, "KB2" & Jahr & ".DBD")))
+        Bedienung.ImUI(
+            Sub(B)
+                B.Antwort = "&Schließen"
+                B.Starte(92240, New Dictionary(Of String, Object) From {{"KBNr", "1/" & Jahr}, {"DRNr", Akte.DRNr}})
+                Assert.Empty(B.Meldungen)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub KB2Suche_92245()
         Dim Akte As DRAkte = D.NeueAkte("Kreissparkasse Köln", "Jens Becker", "Neumarkt 1", "50667 Köln")
         Dim Nummer As Integer = D.BucheKB2(Akte, 33, 13, 20)
