@@ -122,7 +122,7 @@ Partial Public Class clsAbschluss
 						Case 1, 4, 5, 7, 8, 9, 11, 12, 16
 							'Zeile 2
 							With .Data(2)
-								If Not (Schalter.Bundesland = eBundeslaender.NRW) Or Not (Schalter.Bundesland = eBundeslaender.RHEINLANDPFALZ) Then
+								If Not (Schalter.Bundesland = eBundeslaender.NRW) And Not (Schalter.Bundesland = eBundeslaender.RHEINLANDPFALZ) Then
 									' The additional compensation field appears only when
 									' mMonat Mod 3 = 0, which is March, June, September and
 									' December. For example, 6 Mod 3 = 0 shows it, while 5 Mod
@@ -151,9 +151,9 @@ Partial Public Class clsAbschluss
 
 							'Zeile 3
 							With .Data(3)
-								' In months where field 2 is not shown, row 3 must take focus
-								' instead. For May, 5 Mod 3 = 2 > 0, so the limit field
-								' becomes first.
+								' Outside quarter-end months field 2 is never shown, so row 3
+								' must take focus instead. For May, 5 Mod 3 = 2 > 0, so the
+								' limit field becomes first.
 								If mMonat Mod 3 > 0 Then .FirstControl = True
 								.TypeOfControl = WSRtmNet.assControlType.eEditField
 								.Typ = eEditfieldTypen.typWERT

@@ -146,8 +146,9 @@ Public Class AbschlussTests
 
     <Theory, InlineData(Declarations.eBundeslaender.RHEINLANDPFALZ), InlineData(Declarations.eBundeslaender.BRANDENBURG)>
     Public Sub Monatsabschluss_gestaffelt_82101(Land As Declarations.eBundeslaender)
-        ' An empty limit is refused on its field; the graded limits and shares and the extra Vergütung typed
-        ' reach the calculation, and the limits and shares are offered again at the next closing.
+        ' An empty limit is refused on its field; the graded limits and shares and the extra Vergütung typed (offered
+        ' in Brandenburg, not in Rheinland-Pfalz) reach the calculation, and the limits and shares are offered again at
+        ' the next closing.
         Dim G As Double, Vorschau As List(Of String) = Nothing, Felder As String() = {"10", "60", "20", "50", "30", "40", "30", "30"}
         Dim Zusammenfassung As String = Frueh(3, Land, G, Vorschau, Felder,
             Sub(A)
@@ -155,11 +156,18 @@ Public Class AbschlussTests
                 A.Command(frmWSAssistent.WSButtons.WeiterKnopf).PerformClick()
                 Assert.Equal("Sie müssen eine Bemessungsgrenze angeben", A.Controls.Find("lblHilfe", True).Single.Text)
                 Assert.Same(A.Data(3).Ctrl, A.ActiveControl)
-                A.Text(2) = "10"
+                If Land = Declarations.eBundeslaender.BRANDENBURG Then A.Text(2) = "10"
             End Sub)
         Verguetung(Zusammenfassung, Vorschau, G, Math.Round(6 + 5 + 4 + (G - 30) * 0.3, 2))
-        Assert.Contains("Zusätzl. Vergütung (§§ 4 Abs. 1 o. Abs. 3, § 5 GVVergVO): 10,00 €", Zusammenfassung)
+        If Land = Declarations.eBundeslaender.BRANDENBURG Then Assert.Contains("Zusätzl. Vergütung (§§ 4 Abs. 1 o. Abs. 3, § 5 GVVergVO): 10,00 €", Zusammenfassung)
         Frueh(4, Land, G, Vorschau, Nothing, Sub(A) Assert.Equal(Felder.Select(Function(F) F & ",00"), Enumerable.Range(3, 8).Select(Function(i) A.Text(i))))
+    End Sub
+
+    <Fact>
+    Public Sub Monatsabschluss_NRW_Quartalsende_ohneZusaetzlicheVerguetung_82101()
+        ' Page 1 in a quarter's last month offers the extra Vergütung (field 2), but not under North Rhine-Westphalia.
+        Dim G As Double, Vorschau As List(Of String) = Nothing
+        Frueh(3, Declarations.eBundeslaender.NRW, G, Vorschau, Nothing, Sub(A) Assert.Null(A.Data(2).Ctrl))
     End Sub
 
     ''' <summary>The summary, GV 5 and the Schlusszusammenstellung (its bare figures) carry the Vergütung V of the fees G and the rest to deliver.</summary>
