@@ -987,7 +987,7 @@ Public Class clsSearchInKB2IIInfo : Inherits WSClass
                 With mDrucker
                     CreateArrays()
                     .JobName = LISTCAPTION
-                    .PageOrientation = ePageOrientation.Portrait
+                    .PageOrientation = ePageOrientation.Landscape
                     If Len(mDokuPfad) > 0 Then
                         .Copytype = Druck.eCopyTypes.CopyToPDF
                         .DocPath = mDokuPfad

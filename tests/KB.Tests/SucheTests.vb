@@ -36,4 +36,27 @@ Public Class SucheTests
         Assert.StartsWith(DRNr & ";", Treffer(1))
         Assert.Contains(clsRtm.WSStr(47.11, 2, False, False), Treffer(1))
     End Sub
+    <Fact>
+    Public Sub KB2Suche_VorschauDerListe_LiegtAufDerSeite_92245()
+        Dim Akte As DRAkte = D.NeueAkte("Volksbank Bonn", "Olga Quer", "Markt 2", "53111 Bonn")
+        D.BucheKB2(Akte, 21, 11, 10)
+        Dim Seiten As List(Of clsPrintPage) = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92245, New Dictionary(Of String, Object) From {{"KBNAME", D.KBInfoName}})
+                B.Fenster(Of frmWSAssistent)().Text(4) = Akte.DRNr        ' Suche nach DR-Nummer
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                B.Fenster(Of frmList)().PerformButtonClick(101)           ' Vorschau
+                B.Warte()
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)             ' the print wizard as it stands
+                Seiten = B.Fenster(Of frmPreview)().ThisDruck.PrintJob.PrintPages.ToList
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        ' The page number stands at the table's right edge (280 mm); it has to lie within the page's width.
+        For Each Seite As clsPrintPage In Seiten
+            Dim Breite As Double = If(Seite.PageOrientation = Druck.ePageOrientation.Landscape, 297, 210)
+            Dim Nummer As clsPrintCommand = Seite.PrintCommands.First(Function(C) Left(C.Text, 6) = "Seite ")
+            Assert.True(Nummer.PrintArea.Right <= Breite, "Seitenzahl bis " & Nummer.PrintArea.Right & " mm auf einer Seite von " & Breite & " mm")
+        Next
+    End Sub
 End Class
