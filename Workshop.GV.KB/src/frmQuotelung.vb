@@ -1697,7 +1697,7 @@ Partial Public Class frmQuotelung
                                 End If
                             End If
                         End If
-                        FuelleListe(Akte.DRNr)
+                        If Not DRVorhanden(Akte.DRNr) Then FuelleListe(Akte.DRNr)
                         If IntVal(tmpMasterDRNr) > 0 Then
                             Akte.LinkDRNr(tmpMasterDRNr)
                         End If

@@ -815,6 +815,37 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Quotelung_AkteZuEinemMasterInDerListe_92105()
+        ' A second screen links the second file to the first; the first screen, which lists the first file
+        ' already, is then given the second: the first file is not listed again.
+        Dim Erste As DRAkte = D.NeueAkte("Autohaus Dom GmbH", "Carla Kette", "Domstraße 8", "50668 Köln")
+        Dim Zweite As DRAkte = D.NeueAkte("Elektro Nord KG", "Carla Kette", "Domstraße 8", "50668 Köln")
+        Dim Zeilen As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                Dim Gib = Sub(F As frmQuotelung, Akte As DRAkte)
+                              Dim DR = B.Feld(Of wsGVControls.wsDR)(F, "wsDR")
+                              DR.DRNr = Akte.DRNr
+                              DR.ReadData()
+                              B.Warte()
+                          End Sub
+                B.Starte(92105)
+                Dim Eins As frmQuotelung = B.Fenster(Of frmQuotelung)()
+                Gib(Eins, Erste)
+                B.Starte(92105)
+                Dim Zwei As frmQuotelung = B.Fenster(Of frmQuotelung)()
+                Gib(Zwei, Erste)
+                Gib(Zwei, Zweite)                               ' linked to the selected first file
+                Gib(Eins, Zweite)
+                For Each Z As ListViewItem In B.Feld(Of ListView)(Eins, "lstView").Items
+                    Zeilen.Add(Z.Text)
+                Next
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        Assert.Equal({Erste.DRNr, Zweite.DRNr}.Select(Function(N) Allgemein.MachDRNr6st(N)), Zeilen)
+    End Sub
+
+    <Fact>
     Public Sub Kassensturz_92600()
         Dim Akte As DRAkte = D.NeueAkte("Gas AG", "Ina Sturz", "Ebertplatz 2", "50668 Köln")
         D.BucheKB2(Akte, 90, 30, 60)
