@@ -70,7 +70,7 @@ Partial Public Class clsZahlungsverkehr
                 ElseIf UCase(Left$(Anwender.GlaeubigerID, 2)) <> "DE" Then
                   Msg = "Sie haben ungültige Gläubiger-ID in den Stammdaten eingetragen, sie muss mit ""DE"" beginnen"
                   ErrObjNr = 1
-                ElseIf Len(.Data(4).Result) = 0 Then
+                ElseIf Len(.Data(6).Result) = 0 Then
                   Msg = "Für SEPA-Lastschriften ist eine Referenz-ID zwingend erforderlich"
                   ErrObjNr = 4
                 End If
