@@ -1692,13 +1692,13 @@ Partial Public Class frmQuotelung
                             If lstView.SelectedItems IsNot Nothing Then
                                 If lstView.SelectedItems.Count > 0 Then
                                     ' The row selected before the add becomes the master that the
-                                    ' new file is linked to.
+                                    ' new file is linked to, when it is in no chain yet.
                                     tmpMasterDRNr = Allgemein.MachDRNr6st(lstView.SelectedItems.Item(0).Text, False)
                                 End If
                             End If
                         End If
                         If Not DRVorhanden(Akte.DRNr) Then FuelleListe(Akte.DRNr)
-                        If IntVal(tmpMasterDRNr) > 0 Then
+                        If IntVal(tmpMasterDRNr) > 0 AndAlso IntVal(MasterDRNr) = 0 Then
                             Akte.LinkDRNr(tmpMasterDRNr)
                         End If
                         If IntVal(MasterDRNr) > 0 Then

@@ -846,6 +846,39 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Quotelung_AkteEinerGruppeNebenAndererZeile_92105()
+        ' Two files linked on one screen; on a second one, with another file listed and selected, the second
+        ' of them is given: it is listed with its group, and its group stays linked.
+        Dim Erste As DRAkte = D.NeueAkte("Bauhaus Süd GmbH", "Dora Gruppe", "Hansaring 4", "50670 Köln")
+        Dim Zweite As DRAkte = D.NeueAkte("Getränke West KG", "Dora Gruppe", "Hansaring 4", "50670 Köln")
+        Dim Andere As DRAkte = D.NeueAkte("Optik Ost OHG", "Emil Einzeln", "Hansaring 6", "50670 Köln")
+        Dim Zeilen As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                Dim Gib = Sub(F As frmQuotelung, Akte As DRAkte)
+                              Dim DR = B.Feld(Of wsGVControls.wsDR)(F, "wsDR")
+                              DR.DRNr = Akte.DRNr
+                              DR.ReadData()
+                              B.Warte()
+                          End Sub
+                B.Starte(92105)
+                Dim Eins As frmQuotelung = B.Fenster(Of frmQuotelung)()
+                Gib(Eins, Erste)
+                Gib(Eins, Zweite)                               ' linked to the selected first file
+                B.Starte(92105)
+                Dim Zwei As frmQuotelung = B.Fenster(Of frmQuotelung)()
+                Gib(Zwei, Andere)
+                Gib(Zwei, Zweite)
+                For Each Z As ListViewItem In B.Feld(Of ListView)(Zwei, "lstView").Items
+                    Zeilen.Add(Z.Text)
+                Next
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        Assert.Equal({Erste.DRNr, Zweite.DRNr, Andere.DRNr}.Select(Function(N) Allgemein.MachDRNr6st(N)), Zeilen)
+        Assert.Equal(Erste.DRNr, Allgemein.Register.Akte(Enums.eSperren.DR2, Zweite.DRNr).MasterDRNr)
+    End Sub
+
+    <Fact>
     Public Sub Kassensturz_92600()
         Dim Akte As DRAkte = D.NeueAkte("Gas AG", "Ina Sturz", "Ebertplatz 2", "50668 Köln")
         D.BucheKB2(Akte, 90, 30, 60)
