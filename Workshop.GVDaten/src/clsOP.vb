@@ -67,7 +67,9 @@ Public Class clsNamenEintrag
     Private WithEvents mNamenVerzeichnis As clsNamenverzeichnIs
 
     Sub New(NamenVerzeichnis As clsNamenverzeichnIs, Index As Integer)
+        MyBase.New(NamenVerzeichnis)
         mNamenVerzeichnis = NamenVerzeichnis
+        SetSatznummer = Index
     End Sub
 
     Private Sub mNamenVerzeichnis_Hallo(Sender As Object, e As HalloEventArgs) Handles mNamenVerzeichnis.Hallo
