@@ -66,9 +66,10 @@ Public Class clsFordOeffnen
                     .Args.Add("GVAkte", DRAkte)
                     .Args.Add("Par497", DRAkte.RechneNach497)
                 End With
+                ImWrong = .Go(GoParams)
             End With
 
-            Return DialogResult.OK
+            Return ImWrong
         End If
     End Function
 

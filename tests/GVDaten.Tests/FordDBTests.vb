@@ -45,4 +45,28 @@ Public Class FordDBTests
         Assert.False(Lauf.Ergebnis)
         Assert.Contains(Lauf.Meldungen, Function(M) M.StartsWith("Fehler in Buchungen"))
     End Sub
+
+    <Fact>
+    Public Sub Go_OeffnetDieForderungsakteDerAkte()
+        Dim Akte As DRAkte = Datenbereich.NeueAkte("Jürgen Müßig", "Königsallee 12", "40212 Düsseldorf")
+        Dim Geoeffnet As String = Nothing
+        ' FORD367.DBD in the data area with the claim record of the file, found by its number with the slash.
+        Dim Felder() As WSIO = Nothing, AnzahlDS As Integer, Index As String = Nothing
+        CreateIO(String.Join(vbCrLf, "Ford367,2", "0,1,1,7,1,""Aktenzeichen@@7AZ""", "0,2,1,60,1,""Überschrift@@7UEBERSCHRIFT""", "1,100,1", "1,0,0"), Felder, AnzahlDS, Index)
+        FordGemeinsam.CloseFordDB()
+        Assert.True(clsRtm.DB_Create(Path.Combine(WSStart.App_DataDir, "FORD367"), Felder, AnzahlDS, Index))
+        ' Opening the claim database shows a message (clsFord367Code.New), which Dialoge closes.
+        Dim Lauf = Dialoge.Ausfuehren(
+            Function()
+                Using FO As New clsFordOeffnen()
+                    Dim Rec As clsWSRecord = Allgemein.Ford367DB.Add()
+                    Rec.Fields(clsAkteStamm.FIELD_AZ) = MachDRNr6st(Akte.DRNr, True)
+                    Rec.Update()
+                    AddHandler FO.FordFertig, Sub(A As clsFordAkte) Geoeffnet = A.Record.Fields(clsAkteStamm.FIELD_AZ)
+                    Return FO.Go(New GoParams(New ProgItem(1), New Dictionary(Of String, Object) From {{"Akte", Akte}}, Declarations.MDITypes.NoMDICHild))
+                End Using
+            End Function)
+        Assert.Equal(DialogResult.OK, Lauf.Ergebnis)
+        Assert.Equal(MachDRNr6st(Akte.DRNr, True), Geoeffnet)
+    End Sub
 End Class
