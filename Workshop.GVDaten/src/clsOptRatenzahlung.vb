@@ -184,17 +184,17 @@ Public Class clsOptRatenzahlung
 
     Public Property SchachtQuotelung As Integer
         Get
-            ' Shares the "Schacht" value under REGKEY with the Schacht property, so setting
-            ' either changes both. Unlike Schacht, no Left cut is applied here.
-            Return IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht"))
+            ' Kept under the Quotelung key, apart from the Schacht property under REGKEY.
+            ' Unlike Schacht, no Left cut is applied here.
+            Return IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYQUOTELUNG, "Schacht"))
         End Get
         Set(value As Integer)
-            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYQUOTELUNG, "Schacht", value)
         End Set
     End Property
     Public Property AnzahldruckeQuotelung As Integer
         Get
-            Dim res As Integer = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahldrucke"))
+            Dim res As Integer = IntVal(RegLesen(HKeys.HKEY_CURRENT_USER, REGKEYQUOTELUNG, "Anzahldrucke"))
             ' A missing, zero or negative value reads as 1, so at least one copy is always
             ' returned.
             If res < 1 Then
@@ -208,17 +208,17 @@ Public Class clsOptRatenzahlung
             If value < 1 Then
                 value = 1
             End If
-            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEY, "Anzahldrucke", value)
+            RegSchreiben(HKeys.HKEY_CURRENT_USER, REGKEYQUOTELUNG, "Anzahldrucke", value)
         End Set
     End Property
     Public Property DuplexQuotelung As Boolean
         Get
-            ' DuplexQuotelung and DuplexNachrichten both read and write the same "Duplex"
-            ' value.
-            Return BoolOption(REGKEY, "Duplex")
+            ' Kept under the Quotelung key, apart from DuplexNachrichten's "Duplex" under
+            ' REGKEY.
+            Return BoolOption(REGKEYQUOTELUNG, "Duplex")
         End Get
         Set(value As Boolean)
-            BoolOption(REGKEY, "Duplex") = value
+            BoolOption(REGKEYQUOTELUNG, "Duplex") = value
         End Set
     End Property
     Public Property DuplexNachrichten As Boolean
