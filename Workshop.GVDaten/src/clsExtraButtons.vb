@@ -272,7 +272,8 @@ Public Class clsExtraButtons
                         ' the next index, and the count is written to the registry only after Init
                         ' succeeds.
                         If mButtons < mMaxButtons Then
-                            If Col.Count > 0 Then LastButton = CType(Col(Col.Count), Button)
+                            If Col.Count > 0 Then LastButton = CType(Col(Col.Count), clsExtraButton).Button
+                            ThisButton = New clsExtraButton
                             If ThisButton.Init(Me, Signals, MyForm, TheContainer, mButtons + 1, _
                                                LastButton, "(frei)", mCanConfigure) Then
                                 LastButton = Nothing
