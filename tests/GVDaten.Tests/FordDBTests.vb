@@ -35,7 +35,7 @@ Public Class FordDBTests
         End Using
         ' The process definitions (label "Vorgaenge"), as an update of the database brings them: short
         ' name, name, two weightings.
-        FordGemeinsam.OpenFordDB("INSERT INTO IDStrings (ID, IDString, Typ) VALUES (9001, 'Vorgaenge', 1)")
+        FordGemeinsam.OpenFordDB("INSERT OR IGNORE INTO IDStrings (ID, IDString, Typ) VALUES (9001, 'Vorgaenge', 1)")
         FordGemeinsam.OpenFordDB("INSERT INTO Texte (StringID, Text) VALUES (9001, 'ZA,Zahlung,1,1')")
         ' One column per booking; row 1 holds the code, row 2 the short name.
         Dim Kette(2, 1) As String
@@ -59,6 +59,9 @@ Public Class FordDBTests
         Dim Lauf = Dialoge.Ausfuehren(
             Function()
                 Using FO As New clsFordOeffnen()
+                    ' The claim statement reads the process definitions (label "Vorgaenge").
+                    FordGemeinsam.OpenFordDB("INSERT OR IGNORE INTO IDStrings (ID, IDString, Typ) VALUES (9001, 'Vorgaenge', 1)")
+                    FordGemeinsam.OpenFordDB("INSERT INTO Texte (StringID, Text) VALUES (9001, 'ZA,Zahlung,1,1')")
                     Dim Rec As clsWSRecord = Allgemein.Ford367DB.Add()
                     Rec.Fields(clsAkteStamm.FIELD_AZ) = MachDRNr6st(Akte.DRNr, True)
                     Rec.Update()
