@@ -436,8 +436,8 @@ Public Class clsEGVPWeiterleiten
     '''--------------------------------------------------------------------------------------------------------
     Private Sub Assi_AssReady() Handles Assi.AssReady
         ' The order matters. Attachments are copied first, so the text file added later by
-        ' CreateMessage is not copied. The folder is marked as forwarded before sending, so it
-        ' stays marked even if sending fails.
+        ' CreateMessage is not copied. The folder is marked as forwarded only once the message
+        ' was handed to EGVP.
         Dim Daten As String()
 
         ' Drops the "Neuer Eintrag@" placeholder added in InitAssi, so it is never written back.
@@ -465,9 +465,8 @@ Public Class clsEGVPWeiterleiten
 
         'Enthaltene ".msg"-Dateien in Anlagen in den TempOrdner kopieren
         CopyOldMsgFiles()
-        CreateStatus()
         CreateMessage()
-        ErzeugeNachricht()
+        If ErzeugeNachricht() Then CreateStatus()
 
     End Sub
 
@@ -618,9 +617,9 @@ Public Class clsEGVPWeiterleiten
                         clsRtm.WSMsgBox("Das Erzeugen der EGVP-Nachricht scheint nicht funktioniert zu haben.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
                     End If
                 End If
+            Else
+                clsRtm.WSMsgBox("EGVP scheint nicht sauber installiert zu sein.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
             End If
-        Else
-            clsRtm.WSMsgBox("EGVP scheint nicht sauber installiert zu sein.", "Hinweis", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
         End If
 
         Return Ok

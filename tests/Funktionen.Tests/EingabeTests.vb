@@ -199,6 +199,24 @@ Partial Public Class JobTests
         End Try
     End Sub
 
+    ''' <summary>Without an EGVP client (no govello20.properties) the user is told so, and the message is not marked as forwarded.</summary>
+    <Fact>
+    Public Sub EGVPWeiterleiten_911161_MeldetDasFehlendeEGVP()
+        File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "govello20.properties"))
+        Dim Nachricht As String = Path.Combine(D.Ordner, "Posteingang", "OhneEGVP"), Meldungen As New List(Of String)
+        Directory.CreateDirectory(Nachricht)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 911161, New Dictionary(Of String, Object) From {
+                         {"Verzeichnis", Nachricht}, {"SafeID", "safe-gv-schulz"}, {"Betreff", "Zustellungsauftrag"}})
+                B.Fenster(Of frmWSAssistent)().Text(3) = "GV Schulz"
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)
+                Meldungen.AddRange(B.Meldungen)
+            End Sub)
+        Assert.StartsWith("EGVP scheint nicht sauber installiert zu sein.", Meldungen.Single)
+        Assert.False(File.Exists(Path.Combine(Nachricht, "WSStatus.Inbox")))
+    End Sub
+
     <Fact>
     Public Sub Einlieferungsliste_97901_FelderUeberdeckenSichNicht()
         ' The scanned form of the Deutsche Post, without which the list does not start: a blank page stands in for it.
