@@ -480,7 +480,7 @@ Public Class clsLoeschliste
         Select Case e.KeyCode
             Case Keys.Delete
                 ' Shift+Delete is passed through; plain Delete acts like the remove button.
-                If Not e.Shift Then
+                If Not e.Shift And Not (PruefGruppenLand(eBundeslaender.KEIN) And mAutomatik) Then
                     e.Handled = True
                     frmList_CommandClick(Nothing, New WSCommandClickEventArgs(eButtons.btnEntfernen))
                 End If

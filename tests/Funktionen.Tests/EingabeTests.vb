@@ -59,6 +59,36 @@ Partial Public Class JobTests
         Assert.Equal(Spaeter, Bleibt)
     End Sub
 
+    ''' <summary>In the forced mode of a state that demands the deletion (Auto) no remove button is offered: Delete drops no entry either.</summary>
+    <Fact>
+    Public Sub Loeschliste_91009_EntfImZwangsbetriebEntferntNichts()
+        Dim Datei As String = Path.Combine(D.Ordner, "Pflicht.txt")
+        File.WriteAllText(Datei, "1")
+        Allgemein.LoeschListe.Add(MakeArrayStr(Datei, Allgemein.GVDatum), True)
+        Dim Land As Declarations.eBundeslaender = Allgemein.Schalter.Bundesland, NoStart As Boolean = WSStart.MyApplication.NoStart
+        Dim Anzahl As Integer = -1
+        Allgemein.Schalter.Bundesland = Declarations.eBundeslaender.Bayern
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Funktionen, 91009, New Dictionary(Of String, Object) From {{"Auto", True}})
+                    Dim L As frmList = B.Fenster(Of frmList)()
+                    L.LVItem(0).Selected = True
+                    L.PerformKeydown(L, New KeyEventArgs(Keys.Delete))
+                    B.Warte()
+                End Sub)
+            Anzahl = Allgemein.LoeschListe.Count
+        Finally
+            Allgemein.Schalter.Bundesland = Land
+            WSStart.MyApplication.NoStart = NoStart
+            Do While Allgemein.LoeschListe.Count > 0
+                Allgemein.LoeschListe.Remove(1)
+            Loop
+            Allgemein.LoeschListe.Commit()
+        End Try
+        Assert.Equal(1, Anzahl)
+    End Sub
+
     ''' <summary>Nothing stores a printer under the job's key: the preview takes the default printer.</summary>
     <Fact>
     Public Sub Loeschliste_91009_VorschauOhneGespeichertenDrucker()
