@@ -243,21 +243,20 @@ Partial Public Class frmBZSt
                                                 mDRNr(ptnr, 1) = "Ergebnis geholt"
                                                 mDRNr(ptnr, 2) = vDocName
                                             End If
-                                        Else
-                                            'nach wegen + : replace
-                                            FileName = MachDRNr6st(drnr, True)
-                                            ptnr = InStr(FileName, "/")
-                                            FileName = Val(Strings.Left(FileName, ptnr - 1)) & "_" & Mid(FileName, ptnr + 1)
-                                            ' ptnr2 stays -1 when no file matches, which leads
-                                            ' to the not-found message instead of a move.
-                                            ptnr2 = -1
-                                            For ptnr = LBound(filesel) To UBound(filesel)
-                                                If InStr(filesel(ptnr), FileName) > 0 Then 'sonst kommt durch das + eine falsche Ausgabe, wenn DR verschoben wurde
-                                                    ptnr2 = ptnr
-                                                    Exit For
-                                                End If
-                                            Next
                                         End If
+                                        'nach wegen + : replace
+                                        FileName = MachDRNr6st(drnr, True)
+                                        ptnr = InStr(FileName, "/")
+                                        FileName = Val(Strings.Left(FileName, ptnr - 1)) & "_" & Mid(FileName, ptnr + 1)
+                                        ' ptnr2 stays -1 when no file matches, which leads
+                                        ' to the not-found message instead of a move.
+                                        ptnr2 = -1
+                                        For ptnr = LBound(filesel) To UBound(filesel)
+                                            If InStr(filesel(ptnr), FileName) > 0 Then 'sonst kommt durch das + eine falsche Ausgabe, wenn DR verschoben wurde
+                                                ptnr2 = ptnr
+                                                Exit For
+                                            End If
+                                        Next
                                         Try
                                             If ptnr2 > -1 Then
                                                 CreatePath(vDocPath)
@@ -266,18 +265,18 @@ Partial Public Class frmBZSt
                                                 Catch ex As Exception
                                                 End Try
                                                 .MoveFile(filesel(ptnr2), CreateUniqueFileName(vDocName))
-                                                filesel(ptnr) = vDocName
+                                                filesel(ptnr2) = vDocName
 
                                                 Vormerkung = clsDatum.AddMonth(DA8, 3)
                                                 With Allgemein.LoeschListe
-                                                    .Add(MakeArrayStr(InsertMacros(filesel(0)), Vormerkung), True)
+                                                    .Add(MakeArrayStr(InsertMacros(filesel(ptnr2)), Vormerkung), True)
                                                 End With
-                                                LoeschVormerkungen = filesel(0) & " - " & DateTo8(Vormerkung) & vbCr
+                                                LoeschVormerkungen = filesel(ptnr2) & " - " & DateTo8(Vormerkung) & vbCr
                                                 akt = Register.Akte(eSperren.DR2, drnr, False, AktenFehler.KeinFehler, False)
                                                 If Not akt Is Nothing Then
                                                     With akt
                                                         .History.Add("LV", "Löschvormerkung zum " & DateTo8(Vormerkung) &
-                                                             " für BZSt-Datei """ & filesel(0) & """", Nothing, Nothing, Nothing)
+                                                             " für BZSt-Datei """ & filesel(ptnr2) & """", Nothing, Nothing, Nothing)
                                                         .Schreiben(False)
                                                     End With
                                                     Vorgaenge.MachVorgang(eVorgaenge.BZStErgebnis, akt, "BZSt-Ergebnis eingegangen")
