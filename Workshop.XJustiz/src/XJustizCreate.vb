@@ -29,11 +29,11 @@ Module XJustizCreate
     With Daten(0)
       If Len(Abteilung) > 0 Then
         .abteilung = Abteilung
-        If Len(Az) > 0 Then
-          .aktenzeichen = New XJustiz351.TypeGDSAktenzeichen
-          .aktenzeichen.auswahl_aktenzeichen = New XJustiz351.TypeGDSAktenzeichenAuswahl_aktenzeichen
-          .aktenzeichen.auswahl_aktenzeichen.Item = Az
-        End If
+      End If
+      If Len(Az) > 0 Then
+        .aktenzeichen = New XJustiz351.TypeGDSAktenzeichen
+        .aktenzeichen.auswahl_aktenzeichen = New XJustiz351.TypeGDSAktenzeichenAuswahl_aktenzeichen
+        .aktenzeichen.auswahl_aktenzeichen.Item = Az
       End If
       If Len(AuswInstBehoerde) > 0 Then
         .auswahl_instanzbehoerde = New XJustiz351.TypeGDSBehoerde

@@ -14,6 +14,15 @@ Public Class XJustizTests
     End Function
 
     <Fact>
+    Public Sub Instanzdaten_AktenzeichenOhneAbteilung()
+        ' As clsRegistrierenKBA's registration message gives them: no department, the user's number as file number.
+        Dim Daten = CType(GetType(Workshop.XJustiz.clsRegistrierenKBA).Assembly.GetType("Workshop.XJustiz.XJustizCreate").
+            GetMethod("CreateInstanzdaten").Invoke(Nothing, {Nothing, "4711", Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing}), TypeGDSInstanzdaten())
+        Assert.NotNull(Daten(0).aktenzeichen)
+        Assert.Equal("4711", Daten(0).aktenzeichen.auswahl_aktenzeichen.Item)
+    End Sub
+
+    <Fact>
     Public Sub Empfaenger_Und_LandSperre_AusDenEinstellungen()
         Dim Ordner As String = Path.Combine(Path.GetTempPath(), "XJustiz" & Guid.NewGuid.ToString("N"))
         Try
