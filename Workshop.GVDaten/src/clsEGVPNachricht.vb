@@ -269,10 +269,10 @@ Public Class clsEGVPNachricht
             Exit Function
         End If
         ' Clears files left from an earlier run in the same folder; Kill raises an error when
-        ' nothing matches. Resume Next stays in effect until the next On Error GoTo 0, so errors
-        ' while building and saving the XML are skipped as well.
+        ' nothing matches.
         On Error Resume Next
         Kill(clsRtm.MakePath(strNachrichtOrdner, "*.*"))
+        On Error GoTo 0
 
         xDocument = New System.Xml.XmlDocument
 

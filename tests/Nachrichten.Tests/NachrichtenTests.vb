@@ -75,6 +75,23 @@ Public Class NachrichtenTests
     End Sub
 
     <Fact>
+    Public Sub Nachricht0005005_NachrichtXMLNichtGespeichert_KeinErfolg()
+        Dim Ausgang As String = D.NeuerOrdner("EGVPAusgangBelegt")
+        ' Where the message folder's nachricht.xml is to go stands a folder of that name, for each second of the call,
+        ' so nachricht.xml cannot be saved.
+        For s As Integer = -5 To 60
+            Directory.CreateDirectory(Path.Combine(Ausgang, "Nachrichten", "Nachricht_Belegt_" & clsCommon.JulianDay(clsCommon.DA8) &
+                                                   Now.AddSeconds(s).ToString("HHmmss"), "nachricht.xml"))
+        Next
+        Dim N As New clsEGVPNachricht With {.FachdatenImportPfad = Ausgang, .Empfaenger = "Amtsgericht Düsseldorf",
+            .Empfaenger_ID = "safe-st1-amtsgericht-duesseldorf", .AZAbsender = "Belegt", .Betreff = "Zustellungsurkunde", .Text = "Anbei die Urkunde."}
+        Dim Erfolg As Boolean
+        Dim Fehler As Exception = Record.Exception(Sub() Erfolg = N.Speichern())
+        Assert.False(Erfolg)
+        Assert.NotNull(Fehler)
+    End Sub
+
+    <Fact>
     Public Sub Nachricht0005005_XJustiz362_NummeriertDieAnhaenge()
         D.SetzeXJustizVersion("3.6.2")
         Dim Anlagen As String = D.NeuerOrdner("Anlagen362")
