@@ -358,9 +358,10 @@ Partial Public Class frmQuotelung
                 Schuldner = .Schuldner(1).Name1 & " " & .Schuldner(1).Name2
                 strFord = clsRtm.WSStr(.GesamtForderung, Curr_Digits)
                 mGesamtFord += .GesamtForderung
-                ' Side effect: the Forderung field shows the claim of the file read last, which
-                ' during NeuEinlesen is the last row.
-                wsTxt1.Text = clsRtm.WSStr(strFord, Curr_Digits, , True)
+                ' Side effect in automatic mode: the Forderung field shows the claim of the file
+                ' read last, which during NeuEinlesen is the last row. In manual mode the field
+                ' writes into the selected row, so it is left as it is.
+                If mAuto Then wsTxt1.Text = clsRtm.WSStr(strFord, Curr_Digits, , True)
             End With
             With lstView
                 If NeuEinlesen Then

@@ -815,6 +815,39 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Quotelung_AkteNebenHandeingabe_92105()
+        ' In manual mode a claim is typed for the selected row; a file given then is listed with its own claim
+        ' and leaves the typed one as it is.
+        Dim Erste As DRAkte = D.NeueAkte("Kaufhaus Ring GmbH", "Fritz Hand", "Ringstraße 9", "50672 Köln")
+        Dim Zweite As DRAkte = D.NeueAkte("Bäckerei Lind KG", "Gerd Neben", "Lindenstraße 2", "50674 Köln")
+        Dim Forderungen As New List(Of Double)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(92105)
+                Dim F As frmQuotelung = B.Fenster(Of frmQuotelung)()
+                Dim Liste As ListView = B.Feld(Of ListView)(F, "lstView")
+                Dim DR = B.Feld(Of wsGVControls.wsDR)(F, "wsDR")
+                DR.DRNr = Erste.DRNr
+                DR.ReadData()
+                B.Warte()
+                Klicke(B.Feld(Of CheckBox)(F, "chkEinstellungen"))  ' manuell
+                Liste.Items(0).Selected = True
+                B.Warte()
+                Dim Forderung As Editfield = B.Feld(Of Editfield)(F, "wsTxt1")
+                Forderung.Text = clsRtm.WSStr(300, 2)
+                Verlasse(Forderung)
+                DR.DRNr = Zweite.DRNr
+                DR.ReadData()
+                B.Warte()
+                For Each Z As ListViewItem In Liste.Items
+                    Forderungen.Add(clsRtm.WSVal(Z.SubItems(3).Text))
+                Next
+                Assert.Empty(B.Meldungen)
+            End Sub)
+        Assert.Equal({300.0, 0.0}, Forderungen)
+    End Sub
+
+    <Fact>
     Public Sub Quotelung_AkteZuEinemMasterInDerListe_92105()
         ' A second screen links the second file to the first; the first screen, which lists the first file
         ' already, is then given the second: the first file is not listed again.
