@@ -76,6 +76,7 @@ Public Class RegelTests
         Assert.Contains("Seite " & (Erste \ 10 + 2), Seiten(1))
         Assert.Contains("Gläubiger", Seiten(1))
         Assert.DoesNotContain("Spalten:", Seiten(1))
+        Assert.DoesNotContain("|", Seiten(1))                 ' the column line's text from its 13th character
     End Sub
 
     <Fact>
