@@ -1019,8 +1019,7 @@ Public Class clsGV10
                         If i <= MaxGebuehren Then
                             If Not .Data(i).Locked Then
                                 V = .ResultValue(i)
-                                ' A value of 0 leaves the stored amount unchanged.
-                                If Not V = 0 Then Gebuehren(i) = V
+                                Gebuehren(i) = V
                             End If
                         End If
                     Next

@@ -99,6 +99,30 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub GV10_93101_DrucktEinGeleertesBetragsfeldOhneSeinenBetrag()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Lea Leer")
+        Dim Seiten As List(Of String) = Nothing, Summe As String = Nothing
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Protokolle, 93101, New Dictionary(Of String, Object) From {{"Akte", A}, {"GEBUEHR1", "Gebühren|10,00"}})
+                Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Typ: Weiter
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Angaben: Weiter
+                Assert.True(F.PageNr = 3, String.Join(" | ", B.Meldungen))
+                Assert.Equal("10,00", F.Text(1))                    ' the amount passed in
+                F.Text(1) = ""
+                F.Text(2) = "3,00"
+                B.Warte()
+                Summe = F.Text(F.Elemente)
+                B.Klick(101)                                    ' Vorschau
+                Seiten = B.Vorschauseiten()
+            End Sub)
+        Assert.Equal("3,00", Summe)
+        Assert.Contains("Summe: 3,00", Assert.Single(Seiten))      ' as the wizard shows it
+    End Sub
+
+    <Fact>
     Public Sub GV10_93101_BuchtDenOffenenPostenInDieForderungsaufstellungDerAkte()
         Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Paul Posten")
         DirectCast(Allgemein.OffenePosten, DatenTab).Add({A.DRNr, clsCommon.DateTo6(Allgemein.GVDatum), "12.00", "12.00", "0.00", "0.00", "0.00", "0.00", "0.00", "0.00", "", "", "", "", "", "", "", ""}, False)
