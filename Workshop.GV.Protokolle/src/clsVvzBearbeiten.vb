@@ -410,7 +410,6 @@ Public Class clsVvzBearbeiten
 				mDaten(2) = FullFileName
 				data = MachVVZDrNr(FullFileName)
 				lighter = (Len(mDaten(1)) > 0)				'Sonst bleibt alles stehen
-				mSchuldnerNr = 1
 			End If
 
 			' mDaten is reused for every file, so a row is added only when this file supplied
@@ -1212,7 +1211,7 @@ Public Class clsVvzBearbeiten
 	''' <summary>
 	''' With ReturnData True, only the debtor name is returned for the list and no case is
 	''' opened. With False, the declaration is loaded, mWithSavedData is set and the case is
-	''' opened. DR number, year and debtor number always come from the file name.
+	''' opened; DR number, year and debtor number then come from the file name.
 	''' </summary>
 	Private Function ReadXML(Dateiname As String, ReturnData As Boolean) As String
 
@@ -1226,10 +1225,10 @@ Public Class clsVvzBearbeiten
 			If Exist(Dateiname) Then
 
 				LastDRNr = MachVVZDrNr(Dateiname)
-				mSchuldnerNr = 1
+				If Not ReturnData Then mSchuldnerNr = 1
 				' Example: "0012324-2" gives mSchuldnerNr 2, mDRNr "0012324" and mJahr "24".
 				' Names of two characters or fewer leave mDRNr and mJahr unchanged.
-				If Len(LastDRNr) > 2 Then
+				If Len(LastDRNr) > 2 AndAlso Not ReturnData Then
 					iPunkt = InStr(LastDRNr, "-")
 					If iPunkt > 0 Then
 						mSchuldnerNr = IntVal(Mid(LastDRNr, iPunkt + 1))

@@ -393,15 +393,11 @@ Public Class clsVvzJuristisch : Inherits WSClass
                End If
             End If
          Else
-            ' ReadXML also overwrites mDRNr, mJahr and mSchuldnerNr; the debtor number is reset to
-            ' 1 below.
             mDaten(1) = ReadXML(FullFileName, True)
             mDaten(2) = FullFileName
             LStr = MachVVZDrNr(FullFileName)
             ' Drafts with an empty debtor name are not listed.
             lok = Len(mDaten(1)) > 0
-
-            mSchuldnerNr = 1
          End If
 
          If lok Then
@@ -1582,8 +1578,8 @@ Public Class clsVvzJuristisch : Inherits WSClass
     ''' <summary>
     ''' Reads a saved XML draft. With ReturnData, only the debtor name is returned and mVvzData is
     ''' left alone. Otherwise the draft becomes mVvzData, mAkte is opened, and mWithSavedData is
-    ''' set; LoadData uses that flag to detect success. For an existing file, both modes set
-    ''' mSchuldnerNr to 1. For names longer than two characters, both also take mDRNr, mJahr and the
+    ''' set; LoadData uses that flag to detect success. For an existing file, this mode sets
+    ''' mSchuldnerNr to 1. For names longer than two characters, it also takes mDRNr, mJahr and the
     ''' debtor number from the file name.
     ''' </summary>
     Private Function ReadXML(Dateiname As String, ReturnData As Boolean) As String
@@ -1599,9 +1595,9 @@ Public Class clsVvzJuristisch : Inherits WSClass
             If clsRtm.Exist(Dateiname) Then
                 lSchuldnerNr = MachVVZDrNr(Dateiname)
 
-                mSchuldnerNr = 1
+                If Not ReturnData Then mSchuldnerNr = 1
 
-                If Len(lSchuldnerNr) > 2 Then
+                If Len(lSchuldnerNr) > 2 AndAlso Not ReturnData Then
 
                     lpos = InStr(lSchuldnerNr, "-")
 

@@ -602,6 +602,45 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub VvzJuristisch_95300_SpeichertDenEntwurfDesZweitenSchuldnersImmerInSeineDatei()
+        Dim A As DRAkte = D.NeueAkte("Finanzamt Köln", "Erste Bau GmbH")
+        A.Schuldner(2) = New clsSchuldner With {.Name1 = "Zweite Bau GmbH"}
+        Assert.True(A.Schreiben())
+        Dim Datei As String = Path.Combine(WSStart.App_DataDir, "vvj" & A.Ordinal & ".xml")
+        Dim Datei2 As String = Path.Combine(WSStart.App_DataDir, "vvj" & A.Ordinal & "-2.xml")
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Protokolle, 95300)
+                    Dim L As frmList = B.Fenster(Of frmList)()
+                    Assert.True(L IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    B.Danach(Function() B.Fenster(Of GV.Funktionen.frmDRNr)() IsNot Nothing,
+                             Sub()
+                                 Dim F As GV.Funktionen.frmDRNr = B.Fenster(Of GV.Funktionen.frmDRNr)()
+                                 Steuerelemente(F).OfType(Of GV.wsGVControls.wsDR).Single.DRNr = A.DRNr
+                                 Steuerelemente(F).OfType(Of ListBox).Single.SelectedIndex = 1     ' der zweite Schuldner
+                                 F.PerformButtonClick(0)
+                             End Sub)
+                    L.PerformButtonClick(5)                     ' Neu: the case file, then "mark as legal person?" Ja
+                    Dim W As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    Assert.True(W IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    Do While W.PageNr < W.AnzahlSchritte
+                        B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)
+                    Loop
+                    For i As Integer = 1 To 2                   ' Entwurf speichern, twice
+                        Steuerelemente(W).OfType(Of Button).First(Function(x) x.Name = "2").PerformClick()
+                        B.Warte()
+                    Next
+                End Sub)
+            Assert.True(File.Exists(Datei2))
+            Assert.False(File.Exists(Datei))                    ' the first debtor's draft is not written
+        Finally
+            File.Delete(Datei)
+            File.Delete(Datei2)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub EZustellung_93116_SigniertUndLegtDieNachrichtInsEGVPPostfach()
         Dim A As DRAkte = D.NeueAkte("Amtsgericht Köln", "Egon Zustell", eSperren.DR1)
         A.DrittSchuldner(1) = New Adresse With {.Name1 = "Sparkasse KölnBonn", .Strasse = "Hahnenstraße 57", .PLZOrt = "50667 Köln"}
