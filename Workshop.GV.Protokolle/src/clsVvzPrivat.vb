@@ -755,9 +755,6 @@ Public Class clsVvzPrivat
 
         If mThisAssi IsNot Nothing Then
             With mThisAssi
-                ' REGKEY is an instance field and gets the definition's subkey appended here.
-                ' Every later registry read and write in this instance uses the extended key.
-                REGKEY &= "\" & .RegKey
                 For Each Schritt As Autoassi.clsAssiSteps In mThisAssi.AssiSteps
                     With Schritt
                         For Each Element As AssDataExt In .AssiData

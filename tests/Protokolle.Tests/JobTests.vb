@@ -510,6 +510,48 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub VvzPrivat_95111_BehaeltDieDruckeinstellungenFuerDenNaechstenDruck()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Bernd Belehrt")
+        Dim Belehrung As Boolean
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Protokolle, 95111)
+                    Dim L As frmList = B.Fenster(Of frmList)()
+                    Assert.True(L IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    AkteWaehlen(B, A)
+                    L.PerformButtonClick(5)                     ' Neu: the case file, then the wizard «VVzNeu»
+                    Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: saves
+                    Dim Zeile As Integer = L.ListView.Items.Cast(Of ListViewItem).ToList.FindIndex(Function(x) x.SubItems(2).Text.EndsWith("vvz" & A.Ordinal & ".xml"))
+                    B.Danach(Function() B.Fenster(Of frmWSAssistent)()?.FindForm.Text = "Druckeinstellungen",
+                             Sub()
+                                 Dim W As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                                 Steuerelemente(W).OfType(Of CheckBox).First(Function(x) x.Name = "12").Checked = True     ' Belehrung drucken
+                                 W.PerformButtonClick(frmWSAssistent.WSButtons.ReadyButton)
+                             End Sub)
+                    L.SelectListItem(Zeile)
+                    L.PerformButtonClick(99)                    ' Vorschau, with the instruction
+                    B.Warte(1000)
+                    B.Danach(Function() B.Fenster(Of frmWSAssistent)()?.FindForm.Text = "Druckeinstellungen",
+                             Sub()
+                                 Dim W As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                                 Belehrung = Steuerelemente(W).OfType(Of CheckBox).First(Function(x) x.Name = "12").Checked
+                                 W.PerformButtonClick(frmWSAssistent.WSButtons.CancelButton)
+                             End Sub)
+                    L.SelectListItem(Zeile)
+                    L.PerformButtonClick(99)                    ' Vorschau again: the print settings as chosen before
+                    B.Warte(1000)
+                End Sub)
+        Finally
+            clsRtm.BoolOption(clsRtm.HKeys.HKEY_CURRENT_USER, clsCommon.PROG_ID & "\VVz", "Belehrung") = False
+            File.Delete(Path.Combine(WSStart.App_DataDir, "vvz" & A.Ordinal & ".xml"))
+        End Try
+        Assert.True(Belehrung)
+    End Sub
+
+    <Fact>
     Public Sub EB2Uebersicht_GibtDasLoeschenEinesAbschnittsABeimSchliessenZurueck()
         Dim Daten As New clsEB2Data With {.AbschnitteA = New List(Of clsEB2AbschnittA) From {New clsEB2AbschnittA With {.GrundStueck = "Wohnhaus"}}}
         Dim Ergebnis As clsEB2Data = Nothing
