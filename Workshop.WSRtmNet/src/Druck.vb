@@ -944,8 +944,9 @@ Public Class Druck
 
         ' PageToPrint is a zero-based page index, and -1 means all pages. For a single page,
         ' the full page list is parked in mSinglePagePrintCopy and the job keeps only that
-        ' page until Print puts the list back. KeepParkedPages leaves a parked list in place for
-        ' the calls that only drop empty pages (the PDF copy and the rescan below).
+        ' page until Print, or the closed preview, puts the list back. KeepParkedPages leaves
+        ' a parked list in place for the calls that only drop empty pages (the PDF copy and
+        ' the rescan below).
         If PageToPrint <> -1 Then
             'Nur eine einzelne Seite drucken
             mSinglePagePrintCopy.Clear()
@@ -3934,6 +3935,13 @@ Public Class Druck
     End Sub
 
     Private Sub mPre_Disposed(sender As Object, e As EventArgs) Handles mPre.Disposed
+        ' The preview of a single page is over: the full page list parked by RemoveEmptyPages
+        ' goes back to the job.
+        If mSinglePagePrintCopy.Count > 0 Then
+            ThisPrintJob.PrintPages.Clear()
+            ThisPrintJob.PrintPages.AddRange(mSinglePagePrintCopy)
+            mSinglePagePrintCopy.Clear()
+        End If
         ' Here the deferred dispose is finished: mPreviewDispose lets Druck_DisposeWS pass its
         ' check.
         If mPre.ThisDruck IsNot Nothing Then

@@ -1,6 +1,6 @@
 Imports System.Drawing.Printing
 
-''' <summary>Druck as the preview's "print this page" uses it: one page to the default printer, with its PDF copy.</summary>
+''' <summary>Druck with one page of a job: to the default printer with its PDF copy, as the preview's "print this page" uses it, and in the preview.</summary>
 Public Class DruckTests
 
     <Fact>
@@ -23,6 +23,22 @@ Public Class DruckTests
         Finally
             If Directory.Exists(Ordner) Then Directory.Delete(Ordner, True)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub Print_VorschauEinerSeite_GibtNachDemSchliessenAlleSeitenZurueck()
+        GetType(Plugins.PluginModule).GetField("mProgrammAssembly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, GetType(DruckTests).Assembly)
+        Dim Brief As New Druck(Nothing, "Drei Seiten", 1, False, New PrinterSettings().PrinterName, 0)
+        Brief.mm(20, 20, "Seite 1")
+        Brief.AddPage()
+        Brief.mm(20, 20, "Seite 2")
+        Brief.AddPage()
+        Brief.mm(20, 20, "Seite 3")
+        Brief.Print(True, 1)
+        Dim Vorschau As frmPreview = Application.OpenForms.OfType(Of frmPreview).Single
+        Application.DoEvents()
+        Vorschau.Close()
+        Assert.Equal({"Seite 1", "Seite 2", "Seite 3"}, Brief.PrintJob.PrintPages.Select(Function(P) P.PrintCommands.Single.Text))
     End Sub
 
 End Class
