@@ -1265,7 +1265,7 @@ Public Class IOM
 
   End Sub
 
-  Private Sub mIOM_OLEStartDrag(ByVal Index As Integer, ByVal Data As DataObject, ByRef AllowedEffects As System.Windows.Forms.DragDropEffects) Handles mIOM.OLEStartDrag
+  Private Sub mIOM_OLEStartDrag(ByVal Index As Integer, ByRef Data As DataObject, ByRef AllowedEffects As System.Windows.Forms.DragDropEffects) Handles mIOM.OLEStartDrag
     Dim i As Integer
     Dim DBFeld As Integer
 

@@ -117,7 +117,7 @@ Partial Public Class frmIOM
    Public Event MemoKetteClick(ByVal Index As Integer, ByVal Typ As ButtonTyp)   'Memo
    Public Event RecordClick(ByVal Index As Integer)                             'Auswahl Artikel / Etikett bzw BE
    '-------------------------------------------------------------------------------
-   Public Event OLEStartDrag(ByVal Index As Integer, ByVal Data As DataObject, ByRef AllowedEffects As DragDropEffects) 'Icon Textschnipsel bzw Begleitschein
+   Public Event OLEStartDrag(ByVal Index As Integer, ByRef Data As DataObject, ByRef AllowedEffects As DragDropEffects) 'Icon Textschnipsel bzw Begleitschein
 
    Public Shadows Event GotFocus(ByVal Index As Integer)
    Public Shadows Event KeyDown(ByVal e As KeyEventArgs)
