@@ -822,7 +822,7 @@ Partial Public Module clsRtm
         GetErrorNumber = Err.Number
         If ex Is Nothing Then
             Message = Err.Description
-            ErrorType = TypeName(Err.GetType)
+            ErrorType = TypeName(Err.GetException)
         Else
             Message = ex.Message
             ErrorType = TypeName(ex)
@@ -830,9 +830,9 @@ Partial Public Module clsRtm
 
         Try
             ' For a failure HResult, the rethrown exception is caught here, which makes VB set Err
-            ' from it, so Err.Number is read again. Message and ErrorType keep the values from ex
-            ' when ex is given.
-            System.Runtime.InteropServices.Marshal.ThrowExceptionForHR(ex.HResult)
+            ' from it, so Err.Number is read again. Message and ErrorType keep the values from ex.
+            ' Without ex, Err is reported as it stands.
+            If ex IsNot Nothing Then System.Runtime.InteropServices.Marshal.ThrowExceptionForHR(ex.HResult)
         Catch e As System.Exception
             mEx = e
             GetErrorNumber = Err.Number

@@ -117,4 +117,17 @@ Public Class RtmTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub GetErrorNumber_OhneException_MeldetDenFehlerAusErr()
+        ' WSErrPtnr passes Nothing when there is no exception, and reports what Err holds.
+        Dim Meldung As String = Nothing, Typ As String = Nothing
+        Try
+            Throw New FileNotFoundException("Akte.dat fehlt")
+        Catch
+            Assert.Equal(53, clsRtm.GetErrorNumber(Nothing, Meldung, Typ))
+        End Try
+        Assert.Equal("Akte.dat fehlt", Meldung)
+        Assert.Equal("FileNotFoundException", Typ)
+    End Sub
+
 End Class
