@@ -802,7 +802,9 @@ Public Class clsTerminKalender
 
 
                 If R Is Nothing Then
-                    R = T
+                    ' A copy (0 to 0 is the whole set): the cached set of this key must not take
+                    ' the records added below.
+                    R = T.GetRange(0, "0", "0")
                 ElseIf T.Count > 0 Then
                     R.AddRecords(T)
                 End If

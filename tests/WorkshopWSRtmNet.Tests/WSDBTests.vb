@@ -115,4 +115,24 @@ Public Class WSDBTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TerminKalender_Termine_GeloeschterTerminFehltBeimNaechstenAbrufAusDemCache()
+        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "Kalender" & Guid.NewGuid.ToString("N"))
+        Dim Kalender As New clsTerminKalender
+        Try
+            Assert.True(Kalender.Init(Path.Combine(Ordner, "Termine")))
+            Kalender.Add(Nothing, "15032024", "10:00", "1", "Ortstermin").Record.Update()
+            Dim Taeglich As clsTermin = Kalender.Add("++++++++", "15032024", "08:00", "1", "Post")
+            Taeglich.Record.Update()
+            Assert.Equal(2, Kalender.Termine("15032024").Count)
+            Taeglich.Record.Deleted = True
+            Dim Termine As clsTermine = Kalender.Termine("15032024")
+            Assert.Equal(1, Termine.Count)
+            Assert.Equal("Ortstermin", Termine.Item(1).Betreff)
+        Finally
+            Kalender.Dispose()
+            If Directory.Exists(Ordner) Then Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
 End Class
