@@ -134,12 +134,12 @@ Option Explicit On
     End Property
 
     ''' <summary>
-    ''' A read-only calendar wins. The extension is only consulted when the calendar itself
-    ''' allows writing.
+    ''' A read-only calendar wins; after DBChange there is no calendar to ask. The extension is
+    ''' only consulted when the calendar itself allows writing.
     ''' </summary>
     Public ReadOnly Property [ReadOnly]() As Boolean
         Get
-            [ReadOnly] = mKalender.IsReadOnly
+            If Not mKalender Is Nothing Then [ReadOnly] = mKalender.IsReadOnly
             If [ReadOnly] = False Then
                 If Not mExtension Is Nothing Then
                     [ReadOnly] = mExtension.ReadOnly

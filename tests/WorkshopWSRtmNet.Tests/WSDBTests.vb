@@ -135,4 +135,21 @@ Public Class WSDBTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TerminKalender_DBChange_TerminBleibtLesbar()
+        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "Kalender" & Guid.NewGuid.ToString("N"))
+        Dim Kalender As New clsTerminKalender
+        Try
+            Assert.True(Kalender.Init(Path.Combine(Ordner, "Termine")))
+            Dim T As clsTermin = Kalender.Add(Nothing, "15032024", "10:00", "1", "Ortstermin")
+            T.Record.Update()
+            ' The calendar tells its appointments that its database has changed.
+            CType(GetType(clsTerminKalender).GetField("DBChangeEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Kalender), [Delegate]).DynamicInvoke()
+            Assert.False(T.ReadOnly)
+        Finally
+            Kalender.Dispose()
+            If Directory.Exists(Ordner) Then Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
 End Class
