@@ -551,7 +551,7 @@ Public Class clsWSRecordSet
 		mKetteFeldNr = FeldNummer
 		mDB = mParent.DB
 		m_WorkCopy = mParent.Work
-		m_ReadOnly = m_WorkCopy OrElse mParent.ReadOnly
+		m_ReadOnly = Not m_WorkCopy AndAlso mParent.ReadOnly
 		mControl = mParent.Control.Kette(mKetteFeldNr)
 		Laenge = mControl.PointerLaenge
 		' The pointer is the leading Laenge characters of the parent field. A length of 5 is

@@ -79,6 +79,33 @@ Public Class WorkshopMDBTests
     End Sub
 
     <Fact>
+    Public Sub Kette_EinerArbeitskopie_NimmtDasLoeschkennzeichenAn()
+        ' The address database with its EV chain (field 83), made from the mask "AdrNeu" as DBs.Adressen makes it.
+        Dim DBName As String = Path.Combine(Ordner, "Arbeitskopie", "Adressen")
+        Assert.True(clsRtm.CreateWSDB("AdrNeu", DBName))
+        Dim DB As clsWSDB = clsRtm.OpenWSDB(DBName)
+        Dim Rec As clsWSRecord = DB.Add()
+        Rec.Fields(2) = "Paul Pfandlos"
+        Rec.Update()
+        Dim EV As clsWSRecord = Rec.Kette(83).Add()
+        EV.Fields(2) = "01022025"
+        EV.Update()
+        Rec.Kette(83).Update()
+        Rec.Update()
+        DB.Dispose()
+        DB = clsRtm.OpenWSDB(DBName)
+        Try
+            ' In a work copy of the address the chain's entry can be marked deleted.
+            Dim Kopie As clsWSRecord = DB.Record(1)
+            Kopie.Work = True
+            Kopie.Kette(83).Deleted(1) = True
+            Assert.True(Kopie.Kette(83).Deleted(1))
+        Finally
+            DB.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Banken_BIC_KurzeEingabeGibtLeer()
         ' clsBanken makes the bank directory from table Banken; a code or DE input too short for a bank finds none.
         Dim Banken As New clsBanken
