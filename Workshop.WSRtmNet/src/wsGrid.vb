@@ -1018,7 +1018,7 @@ Public Class wsGrid
     End Sub
 
     Private Sub DeleteAllRecords()
-        If mSource Is Nothing Then Exit Sub
+        If mSource Is Nothing OrElse mSource.ReadOnly Then Exit Sub
         ' Positions run from 1 to mCount in the record set's own order, independent of the active
         ' index.
         For i As Int32 = 1 To mCount

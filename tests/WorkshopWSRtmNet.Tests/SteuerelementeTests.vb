@@ -42,6 +42,51 @@ Public Class SteuerelementeTests
     End Sub
 
     <Fact>
+    Public Sub WsGrid_AlleLoeschenInEinerSchreibgeschuetztenDatenbank_MarkiertKeineZeile()
+        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "GridTest" & Guid.NewGuid.ToString("N"))
+        Dim DBName As String = Path.Combine(Ordner, "Orte")
+        Dim Felder() As WSIO = Nothing, AnzahlDS As Integer, Index As String = Nothing
+        CreateIO(String.Join(vbCrLf, "Orte,2", "0,1,1,5,1,""PLZ@@7PLZ""", "0,2,1,30,1,""Ort@@7ORT""", "1,100,1", "1,2,0"), Felder, AnzahlDS, Index)
+        Assert.True(clsRtm.DB_Create(DBName, Felder, AnzahlDS, Index))
+        Dim DB As clsWSDB = clsRtm.OpenWSDB(DBName)
+        For Each Satz As String() In {({"53111", "Bonn"}), ({"50667", "Köln"})}
+            Dim Rec As clsWSRecord = DB.Add()
+            Rec.Fields(1) = Satz(0)
+            Rec.Fields(2) = Satz(1)
+            Rec.Update()
+        Next
+        DB.Dispose()
+        ' Opened read-only, as clsPlzOrt opens the places for its choice; the user clicks the row header label and says Yes.
+        DB = clsRtm.OpenWSDB(DBName, True)
+        Try
+            Using F As New Form, G As New wsGrid With {.Dock = DockStyle.Fill, .Font = New Drawing.Font("DejaVu Sans", 10)}
+                F.Controls.Add(G)
+                F.Show()
+                G.Init(DB.Records.Index(1))
+                Dim Uhr As New Windows.Forms.Timer With {.Interval = 200}
+                AddHandler Uhr.Tick,
+                    Sub()
+                        For Each Frage As Form In Application.OpenForms
+                            For Each B As Button In Frage.Controls.OfType(Of Button)().Where(Function(K) K.Text = "Yes")
+                                Uhr.Stop()
+                                B.PerformClick()
+                                Exit Sub
+                            Next
+                        Next
+                    End Sub
+                Uhr.Start()
+                GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(G.Controls.Find("lblRowHeader", True).First, {EventArgs.Empty})
+                Uhr.Dispose()
+                Application.DoEvents()
+                Assert.All(G.Controls.OfType(Of DataGridView)().First.Rows.Cast(Of DataGridViewRow), Sub(Zeile) Assert.Null(Zeile.HeaderCell.Value))
+            End Using
+        Finally
+            DB.Dispose()
+            Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WsVvzYesNo_Mausklick_MeldetEinMouseDown()
         Using Frage As New wsVvzYesNo
             Dim Anzahl As Integer
