@@ -270,15 +270,15 @@ Public Class wsRTF
             With ExtendedRTFBox
               Select Case e.KeyCode
                 Case Keys.F
-                  .SelectionFont = New Font(.SelectionFont, If(.SelectionFont.Bold, .SelectionFont.Style And Not FontStyle.Bold, .SelectionFont.Style Or FontStyle.Bold))
+                  If .SelectionFont IsNot Nothing Then .SelectionFont = New Font(.SelectionFont, If(.SelectionFont.Bold, .SelectionFont.Style And Not FontStyle.Bold, .SelectionFont.Style Or FontStyle.Bold))
                   e.Handled = True
                   InFontSizeBereich = True
                 Case Keys.K
-                  .SelectionFont = New Font(.SelectionFont, If(.SelectionFont.Italic, .SelectionFont.Style And Not FontStyle.Italic, .SelectionFont.Style Or FontStyle.Italic))
+                  If .SelectionFont IsNot Nothing Then .SelectionFont = New Font(.SelectionFont, If(.SelectionFont.Italic, .SelectionFont.Style And Not FontStyle.Italic, .SelectionFont.Style Or FontStyle.Italic))
                   e.Handled = True
                   InFontSizeBereich = True
                 Case Keys.U
-                  .SelectionFont = New Font(.SelectionFont, If(.SelectionFont.Underline, .SelectionFont.Style And Not FontStyle.Underline, .SelectionFont.Style Or FontStyle.Underline))
+                  If .SelectionFont IsNot Nothing Then .SelectionFont = New Font(.SelectionFont, If(.SelectionFont.Underline, .SelectionFont.Style And Not FontStyle.Underline, .SelectionFont.Style Or FontStyle.Underline))
                   e.Handled = True
                   InFontSizeBereich = True
                 Case Keys.A

@@ -22,6 +22,33 @@ Public Class SteuerelementeTests
     End Sub
 
     <Fact>
+    Public Sub WsRTF_StrgUmschaltFUeberZweiSchriften_LaeuftOhneFehler()
+        Dim Fehler As Exception = Nothing
+        Dim Melden As New Threading.ThreadExceptionEventHandler(Sub(s, e) Fehler = e.Exception)
+        AddHandler Application.ThreadException, Melden
+        Try
+            Using F As New Form, Feld As New wsRTF With {.Dock = DockStyle.Fill}
+                F.Controls.Add(Feld)
+                F.Show()
+                Dim Box As ExtendedRichTextBox = Feld.Controls.OfType(Of ExtendedRichTextBox)().First
+                Box.Rtf = "{\rtf1{\fonttbl{\f0 Arial;}{\f1 Courier New;}}\f0 Guten \f1 Tag}"
+                Box.Select(2, 7)
+                Box.Focus()
+                ' Bold for "ten Tag" in two fonts, with the real keys (xdotool; Xvfb has no window manager).
+                Process.Start("xdotool", "windowfocus --sync " & F.Handle.ToInt64 & " key ctrl+shift+f").WaitForExit()
+                Dim Ende As Date = Now.AddSeconds(2)
+                Do While Now < Ende
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(10)
+                Loop
+            End Using
+        Finally
+            RemoveHandler Application.ThreadException, Melden
+        End Try
+        Assert.Null(Fehler)
+    End Sub
+
+    <Fact>
     Public Sub WsToolbar_ZahlUeberDerListe_LaesstDieAuswahlStehen()
         Using Leiste As New wsToolbar
             Leiste.CreateToolbarItem(New WSToolbarItem With {.Style = wsToolbar.eItemStyle.tbrComboBox, .ID = 7})
