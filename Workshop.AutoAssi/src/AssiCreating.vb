@@ -238,7 +238,7 @@ Public Module AssiCreating
           If Len(S) > 0 AndAlso Not IsNumeric(S) Then
             ThisD.Ankreuzfrage = S
             Arr = Split(S, "|")
-            If IsBound(Arr) Then
+            If IsBound(Arr) AndAlso UBound(Arr) >= 1 Then
               Dim I As Integer
 
               I = Arr.Count - 1

@@ -99,6 +99,15 @@ Public Class AutoAssiTests
         Assert.False(Subs.Okay)
     End Sub
 
+    <Fact>
+    Public Sub AnkreuzFrageOhneTrenner_GibtDasElementMitDerFrage()
+        ' A Yes/No element whose question names no own answers (no "|"), on a page of its own.
+        WSAllgemeinCode.OpenWorkshopMDB("INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Caption, AnkreuzFrage, Enabled) VALUES (9001, 9001, 1, 21, 'Zahlung', 'Zahlt der Schuldner?', 1)")
+        Dim Elemente As List(Of AssDataExt) = New clsAssiData(9001, False).AssData
+        Assert.Equal("Zahlt der Schuldner?", Elemente(0).Ankreuzfrage)
+        Assert.Null(Elemente(0).VvzJaText)
+    End Sub
+
     <Theory>
     <InlineData("AssiEB5", "frmEB5")>
     <InlineData("VVzKind", "VVzKind")>
