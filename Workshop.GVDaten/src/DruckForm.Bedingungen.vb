@@ -257,7 +257,17 @@ Partial Public Module DruckForm
                     ergebnis = (WSVal(g) < WSVal(h))
                 End If
             Case eBedingung.GroesserGleich
+                If Not mUseDouble Then
+                    ergebnis = (g >= h)
+                Else
+                    ergebnis = (WSVal(g) >= WSVal(h))
+                End If
             Case eBedingung.KleinerGleich
+                If Not mUseDouble Then
+                    ergebnis = (g <= h)
+                Else
+                    ergebnis = (WSVal(g) <= WSVal(h))
+                End If
         End Select
         mUseDouble = False
         Return ergebnis

@@ -57,4 +57,14 @@ Public Class SeitendruckTests
         Assert.Equal({"Heft Seite 4 Heft Seite 1", "Heft Seite 2 Heft Seite 3"}, Texte(Drucker))
     End Sub
 
+    ''' <summary>Conditions with &gt;= and &lt;= in a layout's text compare their two sides as the other operators do.</summary>
+    <Fact>
+    Public Sub FormDruck_BedingungMitGroesserGleichUndKleinerGleich()
+        Dim Drucker As New Druck(Nothing, "Bedingung", 1, False, New PrinterSettings().PrinterName, 0)
+        DruckForm.FormDruck(Drucker, String.Join(vbCrLf, "IF B >= ""A"" THEN", "+000+000012001Groesser", "ENDIF",
+                                                 "IF A <= ""A"" THEN", "+000+000012001Gleich", "ENDIF",
+                                                 "IF B <= ""A"" THEN", "+000+000012001Falsch", "ENDIF"), Nothing, 20, 20, Nothing, Nothing)
+        Assert.Equal("Groesser Gleich", String.Join(" ", Texte(Drucker)).Trim)
+    End Sub
+
 End Class
