@@ -94,10 +94,13 @@ Public Class clsDruckFord
                     If Druckerwahl() Then PrintTitel(20)
                 End If
                 WSStart.ChangeMouse(False)
-                If mDruckEnde Then
-                    mDrucker.Print()
-                Else
-                    mDrucker.AddPage()
+                ' PrintTitel finishes the job itself, as in PrintFord.
+                If Not mTitelDrucken Then
+                    If mDruckEnde Then
+                        mDrucker.Print()
+                    Else
+                        mDrucker.AddPage()
+                    End If
                 End If
 
             End If
