@@ -487,7 +487,7 @@ L0:
                     x1 = PrintRTFRubrum(drucker, akte, yy, xx, width, height, mitvertreter, False, mitaz) 'Adresse einschl. GL oder Vertreter
                     yy = yy + x1
                     x2 = MacheTitel(drucker, yy, xx, akte, height, True, False, False, False, True, False)
-                    yy = x2 + x1 - 5
+                    yy = x2 - 5
                     x3 = MacheForderung(drucker, yy, xx, akte, mPrtTyp, False, False, False, mitwaehrung, height, True, False)   'ausgeglichen mit Vertreter
                 Else
                     MacheForderung(drucker, yy + height - x3 + 5, xx, akte, mPrtTyp, False, False, False, mitwaehrung, x3, True, False)
