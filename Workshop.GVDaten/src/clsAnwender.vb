@@ -862,10 +862,10 @@ Public Class clsAnwender
 
     Public Property UStEMail_SafeID As String
         Get
-            Return Me(76)
+            Return Me(78)
         End Get
         Set(ByVal value As String)
-            Me(76) = value
+            Me(78) = value
         End Set
     End Property
 

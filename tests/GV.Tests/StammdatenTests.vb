@@ -45,9 +45,33 @@ Public Class StammdatenTests
         End Try
     End Sub
 
+    ''' <summary>The tax number and the sales-tax e-mail/SAFE-ID are two fields of the user master: both keep their own value on OK.</summary>
+    <Fact>
+    Public Sub Anwenderstamm_98001_BehaeltSteuernummerUndSafeID()
+        Dim Alt As String = WSStart.App_DataDir
+        WSStart.App_DataDir = Path.Combine(Path.GetTempPath(), "GVAnwender" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(WSStart.App_DataDir)
+        clsCommon.RuntimeDataDir = Path.GetDirectoryName(GetType(StammdatenTests).Assembly.Location)
+        Try
+            HauptfensterTests.ImHauptfenster(
+                Sub()
+                    WSStart.CallProgID(Enums.ProgIDs.StammAnwender)
+                    Application.DoEvents()
+                    Dim F As frmIOM = Maske()
+                    F.IO(76).Text = "214/5678/9012"
+                    F.IO(78).Text = "DE.Justiz.gv-musterfrau"
+                    F.PerformButtonClick(0)     ' OK
+                    Application.DoEvents()
+                End Sub)
+            Assert.Equal({"214/5678/9012", "DE.Justiz.gv-musterfrau"}, {Allgemein.Anwender.UStSteuerNummer, Allgemein.Anwender.UStEMail_SafeID})
+        Finally
+            WSStart.App_DataDir = Alt
+        End Try
+    End Sub
+
     ''' <summary>
-    ''' Datei - Vorschau (the same print as Drucken) of the user master: the mask is one section of 77 rows, the rows
-    ''' that no longer fit above the footer go on on page 2, the last field among them.
+    ''' Datei - Vorschau (the same print as Drucken) of the user master: the mask is one section of 78 rows, the rows
+    ''' that no longer fit above the footer go on on page 2, the Wirtschafts-ID among them.
     ''' </summary>
     <Fact>
     Public Sub Anwenderstamm_98001_DruckBringtAlleFelderUeberDerFusszeile()

@@ -557,7 +557,7 @@ INSERT INTO Masken (ID, Name, IO) VALUES (22, 'Kassensturz HS', 'Kassensturz HS,
 2,45,5,12,37,"Monatsabrechnung Ergebnis@@7MONATSABRECHNUNGERGEBNIS"
 1,1,0');
 -- 018 98001 Anwenderstamm: the mask of the user master AWStammNeu (clsAnwender; field n is line n of the file, as its properties read and write them)
-INSERT INTO Masken (ID, Name, IO) VALUES (1801, 'AWStammNeu', 'AWStammNeu,77
+INSERT INTO Masken (ID, Name, IO) VALUES (1801, 'AWStammNeu', 'AWStammNeu,78
 0,1,5,40,0,"Name@@3Anwender@7NAME"
 0,2,5,40,0,"Name kurz@@7NAMEKURZ"
 0,3,5,40,0,"Dienstbezeichnung@@7DIENSTBEZEICHNUNG"
@@ -635,6 +635,7 @@ INSERT INTO Masken (ID, Name, IO) VALUES (1801, 'AWStammNeu', 'AWStammNeu,77
 0,75,5,40,0,"Personalnummer GV@@7PERSONALNUMMERGV"
 0,76,5,40,0,"Steuernummer@@7STEUERNUMMER"
 0,77,5,40,0,"Wirtschafts-ID@@7WIRTSCHAFTSID"
+0,78,5,40,0,"E-Mail/SAFE-ID@@7EMAILSAFEID"
 1,1,0');
 INSERT INTO Masken (ID, Name, IO) VALUES (23, 'History', 'History,2
 0,1,5,2,0,"Typ@@7TYP"
