@@ -70,6 +70,8 @@ Public Class clsWSCrypt : Inherits WSDispose
         ' NOCRLF and makes the trailing "=" padding get removed.
         If (Method And CryptStringFlags.CRYPT_STRING_SHORT) <> 0 Then Method = Method Or CryptStringFlags.CRYPT_STRING_NOCRLF
         InputByte = System.Text.Encoding.GetEncoding(1252).GetBytes(InputStr)
+        ' An empty text has no first byte to pass and gives an empty string.
+        If InputByte.Length = 0 Then Exit Function
         ' The first call passes no buffer and only receives the required length in pcchString,
         ' including the terminating null; the second call reuses that length.
         CryptBinaryToString(InputByte(0), Len(InputStr), Method And (Not CryptStringFlags.CRYPT_STRING_SHORT), vbNullString, pcchString) ' Puffergröße ermitteln

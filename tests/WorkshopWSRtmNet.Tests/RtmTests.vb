@@ -118,6 +118,14 @@ Public Class RtmTests
     End Sub
 
     <Fact>
+    Public Sub Base64_LeererTextGibtLeer()
+        Using Crypt As New clsWSCrypt
+            Assert.Equal(String.Empty, Crypt.Base64(String.Empty))
+            Assert.Equal("YWI=", Crypt.Base64("ab", CryptStringFlags.CRYPT_STRING_BASE64 Or CryptStringFlags.CRYPT_STRING_NOCRLF))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GetErrorNumber_OhneException_MeldetDenFehlerAusErr()
         ' WSErrPtnr passes Nothing when there is no exception, and reports what Err holds.
         Dim Meldung As String = Nothing, Typ As String = Nothing
