@@ -165,6 +165,8 @@ Public Class clsWSCrypt : Inherits WSDispose
                 If Hash = IntPtr.Zero = False Then
                     On Error Resume Next
                     FS = clsRtm.DB_Open(Datei, clsRtm.FileModes.FILEMODE_BINARY_RO, True, 0, -1)
+                    ' Only the open may fail quietly; a failed read or API call below raises.
+                    On Error GoTo 0
                     If FS IsNot Nothing Then
                         DateiLänge = CInt(FS.Length)
                         ' Hash-Value berechnen 65536-er Blöcke (64 KB) einlesen
