@@ -962,15 +962,15 @@ Public Class clsWSRecordSet
 					StartNr = IntVal(Start)
 					EndNr = IntVal(Ende)
 					' A start beyond the set returns the new, still empty selection.
-					If StartNr > Me.mCount Then Exit Function
+					If StartNr > Me.Count Then Exit Function
 					If StartNr <= 0 Then
 						StartNr = 1
-					ElseIf StartNr > Me.mCount Then
-						StartNr = Me.mCount + 1
+					ElseIf StartNr > Me.Count Then
+						StartNr = Me.Count + 1
 					End If
 					' An end of 0 or less, or beyond the set, means up to the last position.
 					' Start "0" with Ende "0" selects everything.
-					If EndNr <= 0 OrElse EndNr > Me.mCount Then EndNr = Me.mCount
+					If EndNr <= 0 OrElse EndNr > Me.Count Then EndNr = Me.Count
 					For lCount = StartNr To EndNr
 						'gibt es  bereits einen Satz an der Position lCount im Index des Recordsets? Dann holen
 						'Ansonsten erzeugt der Recordset den Satz

@@ -73,6 +73,29 @@ Public Class WSDBTests
     End Sub
 
     <Fact>
+    Public Sub GetRange_Feld0_WaehltDiePositionenDerGanzenTabelle()
+        Dim Ordner As String = Path.Combine(Path.GetTempPath(), "WSDBTest" & Guid.NewGuid.ToString("N"))
+        Dim DBName As String = Path.Combine(Ordner, "Adressen")
+        Dim Felder() As WSIO = Nothing, AnzahlDS As Integer, Index As String = Nothing
+        Try
+            CreateIO(String.Join(vbCrLf, "Adressen,1", "0,1,1,30,1,""Name@@7NAME""", "1,100,1", "1,0,0"), Felder, AnzahlDS, Index)
+            Assert.True(clsRtm.DB_Create(DBName, Felder, AnzahlDS, Index))
+            Dim DB As clsWSDB = clsRtm.OpenWSDB(DBName)
+            For Each Name As String In {"Schulz", "Müller", "Adam"}
+                Dim Rec As clsWSRecord = DB.Add()
+                Rec.Fields(1) = Name
+                Rec.Update()
+            Next
+            Dim Auswahl As clsWSRecordSet = DB.Records.GetRange(0, "2", "3")
+            Assert.Equal(2, Auswahl.Count)
+            Assert.Equal("Müller", Auswahl.Record(1).Fields(1))
+            DB.Dispose()
+        Finally
+            If Directory.Exists(Ordner) Then Directory.Delete(Ordner, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TerminKalender_TerminIDKommtAusDemIDFeld()
         Dim Ordner As String = Path.Combine(Path.GetTempPath(), "Kalender" & Guid.NewGuid.ToString("N"))
         Dim Kalender As New clsTerminKalender
