@@ -478,8 +478,8 @@ Public Sub wsSendKeys(ByVal Keys As System.Windows.Forms.Keys)
 
     End Sub
     ''' <summary>
-    ''' FindString matches a prefix, ignoring case. It returns -1 when nothing is found or the
-    ''' control is Nothing.
+    ''' FindExact matches the whole text, else a prefix, both ignoring case. It returns -1 when
+    ''' nothing is found or the control is Nothing.
     ''' </summary>
     Public Function FindStringinListControl(ByVal ListControl As System.Windows.Forms.Control, ByVal SearchText As String, Optional ByVal FindExact As Boolean = True, Optional ByVal DoSelect As Boolean = True) As Integer
 
@@ -494,7 +494,7 @@ Public Sub wsSendKeys(ByVal Keys As System.Windows.Forms.Keys)
 
                 With DirectCast(ListControl, System.Windows.Forms.ListBox)
 
-                    FoundIndex = .FindString(SearchText)
+                    FoundIndex = If(FindExact, .FindStringExact(SearchText), .FindString(SearchText))
 
                     If DoSelect = True Then
                         If FoundIndex >= 0 Then
@@ -511,7 +511,7 @@ Public Sub wsSendKeys(ByVal Keys As System.Windows.Forms.Keys)
                 ' swallowed by On Error and -1 is returned.
                 With DirectCast(ListControl, System.Windows.Forms.ComboBox)
 
-                    FoundIndex = .FindString(SearchText)
+                    FoundIndex = If(FindExact, .FindStringExact(SearchText), .FindString(SearchText))
 
                     If DoSelect = True Then
                         If FoundIndex >= 0 Then

@@ -126,6 +126,15 @@ Public Class RtmTests
     End Sub
 
     <Fact>
+    Public Sub FindStringinListControl_SuchtOhneAngabeDenGanzenText()
+        ' clsZU840 asks so whether a typed-in person is already in the list.
+        Using Liste As New ListBox
+            Liste.Items.AddRange({"Meierhof", "Meier"})
+            Assert.Equal(1, clsRtm.FindStringinListControl(Liste, "meier"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GetErrorNumber_OhneException_MeldetDenFehlerAusErr()
         ' WSErrPtnr passes Nothing when there is no exception, and reports what Err holds.
         Dim Meldung As String = Nothing, Typ As String = Nothing
