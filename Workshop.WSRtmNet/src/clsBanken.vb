@@ -47,8 +47,9 @@ Public Class clsBanken
                         If rec Is Nothing = False Then
                             'Im MoveTo kann bei mehreren Treffern irgendein Beleg zurückgegeben werden.
                             'Daher wird geprüft, ob der gefundene Satz mit dem Suchbegriff beginnt.
+                            ' Like the index search, this check ignores case.
 
-                            If Left(rec.Fields(IndexIndex), Len(Suchbegriff)) <> Suchbegriff Then
+                            If StrComp(Left(rec.Fields(IndexIndex), Len(Suchbegriff)), Suchbegriff, CompareMethod.Text) <> 0 Then
                                 rec = Nothing
                             End If
                             If Not rec Is Nothing Then

@@ -118,6 +118,16 @@ Public Class WorkshopMDBTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Banken_Bank_FindetDenNamenInAndererSchreibweise()
+        Dim Banken As New clsBanken
+        Try
+            Assert.Equal("20050550", Banken.Bank("HAMBURGER SPARKASSE").BLZ)
+        Finally
+            Banken.Dispose()
+        End Try
+    End Sub
+
     <Theory>
     <InlineData("Abschluesse", 25)>
     <InlineData("Vorsteuer", 7)>
