@@ -346,6 +346,10 @@ Public Class clsNichtErledigteZV
         frmGrid.Clear(True)
 
         mCount = 0
+        ' The registers are read in ascending DR number order, so a header click after a reload
+        ' starts from that order.
+        mSortColumn = eSortFelder.fDRNr
+        mSortOrder = eSortOrder.sAufwaerts
 
         AnzahlGroesser6Monate = 0
         AnzahlGroesser14Monate = 0

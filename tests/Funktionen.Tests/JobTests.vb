@@ -213,6 +213,33 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub NichtErledigteZVs_96716_SortiertNachDemNeuEinlesenWiederNachDerSpalte()
+        D.NeueAkte("Stadtwerke Köln GmbH", "Anton Aaron")
+        D.NeueAkte("Stadtwerke Köln GmbH", "Zora Zander")
+        Dim Reihenfolge As New List(Of String)
+        Bedienung.ImUI(
+            Sub(B)
+                B.Starte(New Start_Funktionen, 96716)
+                B.Fenster(Of frmWSAssistent)().Text(1) = Right(Allgemein.GVDatum, 4)
+                B.Klick(frmWSAssistent.WSButtons.WeiterKnopf)     ' Jahrgang: Weiter
+                B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' DR-Nummern: Fertigstellen
+                Dim L As frmList = B.Fenster(Of frmList)()
+                Dim Liste As ListView = CType(L.Controls.Find("lstView", True)(0), ListView)
+                Dim Kopf As Reflection.MethodInfo = GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                ' Header "Schuldner" (column 5), "Neu einlesen", then "Schuldner" once more.
+                Kopf.Invoke(Liste, {New ColumnClickEventArgs(5)})
+                L.PerformButtonClick(7)
+                B.Warte()
+                Kopf.Invoke(Liste, {New ColumnClickEventArgs(5)})
+                For i As Integer = 0 To L.GridRows - 1
+                    Reihenfolge.Add(L.CellText(i, 6))
+                Next
+            End Sub)
+        Assert.Contains("Anton Aaron", Reihenfolge)
+        Assert.Equal(Reihenfolge.OrderBy(Function(x) x, StringComparer.Ordinal), Reihenfolge)
+    End Sub
+
+    <Fact>
     Public Sub Tourenplan_93075_DrucktDieAktenInTourfolge()
         Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Toni Tour")
         Dim Seiten As New List(Of String), Zeilen As Integer
