@@ -557,6 +557,7 @@ Public Class clsKostenDoku
 
     Private Sub Assi_AssReady() Handles Assi.AssReady
         RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Drucker", mDevName)
+        RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "Schacht", mSchacht)
         RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "SplitterDistance", mSplitterDistance)
 
         BoolOption(clsRtm.HKeys.HKEY_CURRENT_USER, REGKEY, "NurPDF") = mNurPDF

@@ -313,6 +313,31 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub KostenDoku_91151_SpeichertDenSchachtAusDemAssistenten()
+        Dim A As DRAkte = D.NeueAkte("Amtsgericht Köln", "Sigrid Schacht", eSperren.DR1)
+        Dim Schluessel As String = clsCommon.PROG_ID & "\KostenzustellungsDoku"
+        Dim Drucker As String = clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Schluessel, "Drucker")
+        ' Printer and tray of an earlier run; that printer is gone, so the wizard asks again.
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Schluessel, "Drucker", "Alter Drucker")
+        clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Schluessel, "Schacht", 7)
+        Dim Schacht As Integer = -1
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Protokolle, 91151, New Dictionary(Of String, Object) From {{"Akte", A}})
+                    Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    F.Text(1) = clsRtm.GetDefaultPrinter()
+                    Schacht = Steuerelemente(F).OfType(Of WsPrinter).Single.Schacht   ' the tray chosen in the printer panel
+                    B.Klick(frmWSAssistent.WSButtons.ReadyButton)  ' Fertigstellen: druckt
+                End Sub)
+            Assert.Equal(CStr(Schacht), clsRtm.RegLesen(clsRtm.HKeys.HKEY_CURRENT_USER, Schluessel, "Schacht"))
+        Finally
+            clsRtm.RegSchreiben(clsRtm.HKeys.HKEY_CURRENT_USER, Schluessel, "Drucker", Drucker)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub KostenDokuSeriendruck_93022_DrucktDieDokumentationDerZustellungenImBereich()
         Dim A As DRAkte = D.NeueAkte("Amtsgericht Köln", "Doris Doku", eSperren.DR1)
         Dim Nr As String = CStr(CInt(Left(A.DRNr, 4)))
