@@ -2461,10 +2461,10 @@ Public Class clsVvzBearbeiten
 								ReadDB()
 								mVvzDataJuristisch = New clsDataVvzJuristisch
 								mDocPath = mAkte.DocPath
-								FillData()
-								' mWithSavedData is cleared unless a file was found, so the
-								' wizard starts with default place and date.
+								' mWithSavedData is cleared unless a file was found, so FillData
+								' prefills the debtor and the wizard starts with default place and date.
 								If Not mFileFound Then mWithSavedData = False
+								FillData()
 
 								mGespeichert = False
 								mAssiBusy = True

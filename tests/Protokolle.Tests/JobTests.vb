@@ -708,6 +708,39 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub VvzJuristisch_95300_FuelltDenNeuenEntwurfNachEinemAbgebrochenenAus()
+        Dim A As DRAkte = D.NeueAkte("Finanzamt Köln", "Offen Bau GmbH")
+        Dim Datei As String = Path.Combine(WSStart.App_DataDir, "vvj" & A.Ordinal & ".xml")
+        Assert.True(clsRtm.WSXMLSerialize(Datei, New clsDataVvzJuristisch With {.Schuldner = "Offen Bau GmbH", .Sitz = "Bonn"}, GetType(clsDataVvzJuristisch), Nothing))
+        Dim N As DRAkte = D.NeueAkte("Finanzamt Köln", "Neu Bau GmbH")
+        Dim Schuldner As String = Nothing
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Protokolle, 95300)
+                    Dim L As frmList = B.Fenster(Of frmList)()
+                    Assert.True(L IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    L.SelectListItem(L.ListView.Items.Cast(Of ListViewItem).ToList.FindIndex(Function(x) x.SubItems(2).Text.EndsWith(Path.GetFileName(Datei))))
+                    L.PerformButtonClick(4)                     ' Bearbeiten
+                    Assert.True(B.Fenster(Of frmWSAssistent)() IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    B.Antwort = "&Nein"
+                    B.Klick(frmWSAssistent.WSButtons.CancelButton)     ' Abbrechen, not saved
+                    B.Antwort = "&Ja"
+                    AkteWaehlen(B, N)
+                    L.PerformButtonClick(5)                     ' Neu: the other case file, then "mark as legal person?" Ja
+                    Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    Schuldner = F.Text(1)
+                    B.Antwort = "&Nein"
+                    B.Klick(frmWSAssistent.WSButtons.CancelButton)
+                End Sub)
+        Finally
+            File.Delete(Datei)
+        End Try
+        Assert.Equal("Neu Bau GmbH", Schuldner)
+    End Sub
+
+    <Fact>
     Public Sub EZustellung_93116_SigniertUndLegtDieNachrichtInsEGVPPostfach()
         Dim A As DRAkte = D.NeueAkte("Amtsgericht Köln", "Egon Zustell", eSperren.DR1)
         A.DrittSchuldner(1) = New Adresse With {.Name1 = "Sparkasse KölnBonn", .Strasse = "Hahnenstraße 57", .PLZOrt = "50667 Köln"}
