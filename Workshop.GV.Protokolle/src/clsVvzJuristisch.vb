@@ -2802,12 +2802,12 @@ Public Class clsVvzJuristisch : Inherits WSClass
 
                             Application.DoEvents()
 
-                            FillData()
-
                             If Not mFileFound Then
                                 mWithSavedData = False
 
                             End If
+
+                            FillData()
 
                             mGespeichert = False
 
