@@ -1985,11 +1985,11 @@ Public Class clsVvzJuristisch : Inherits WSClass
             Select Case Page
                 Case 4 To mLastPage
                     If Index > 1 Then
-                        If Page = mLastPage - 1 Then
+                        If Page >= mLastPage - 1 Then
                         Else
                             ' Control 2 or 3 shows its question's detail text in control 1 and its
                             ' caption as the title. Example: on page 5, control 3 uses slot (5 -
-                            ' 4) * 2 + 3 - 1 = 4. Page mLastPage - 1 is left out.
+                            ' 4) * 2 + 3 - 1 = 4. Page mLastPage - 1 and the print page are left out.
                             .Text(1) = clsRtm.ConvertTextToRTF(mDetails((Page - 4) * 2 + Index - 1))
                             .ChangeTitel(mCaptions((Page - 4) * 2 + Index - 1))
                         End If
