@@ -417,7 +417,7 @@ Public Class clsVvzPrivat
             I = 0
             Do While I <= Anz
                 If UCase(StrSplit(I)) = UCase(Inhalt) Then
-                    Familienstand = I
+                    Familienstand = I + 1
                     Exit Do
                 End If
                 I += 1

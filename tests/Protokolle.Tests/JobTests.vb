@@ -577,6 +577,39 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub VvzPrivat_95111_WaehltDenFamilienstandDesSchuldners()
+        Dim A As DRAkte = D.NeueAkte("Stadtwerke Köln GmbH", "Frieda Familie")
+        ' The debtor's address record with the marital status, and an option group for it in the wizard «VVzNeu».
+        Dim R As clsWSRecord = DBs.DBs.Adressen.Add()
+        R.Fields(DBs.DBs.fAdrName1) = "Frieda Familie"
+        R.Fields(DBs.DBs.fAdrStrasse) = "Hohe Straße 12"
+        R.Fields(DBs.DBs.fAdrPLZOrt) = "50667 Köln"
+        R.Fields(DBs.DBs.fAdrGeschlecht) = CStr(eGeschlecht.gsWeiblich)
+        R.Fields(DBs.DBs.fAdrFamStand) = "verheiratet"
+        R.Update()
+        WSAllgemeinCode.OpenWorkshopMDB("INSERT INTO AssiData (ID, SeiteID, [Index], TypeOfControl, Caption, XMLProperty, Columns, SameLine, Enabled) VALUES (216, 21, 7, 4, 'Familienstand~ledig|verheiratet|geschieden|verwitwet', 'Familienstand', 4, 0, 1)")
+        Dim Gewaehlt As String = Nothing
+        Try
+            Bedienung.ImUI(
+                Sub(B)
+                    B.Starte(New Start_Protokolle, 95111)
+                    Dim L As frmList = B.Fenster(Of frmList)()
+                    Assert.True(L IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    AkteWaehlen(B, A)
+                    L.PerformButtonClick(5)                         ' Neu: the case file, then the wizard «VVzNeu»
+                    Dim F As frmWSAssistent = B.Fenster(Of frmWSAssistent)()
+                    Assert.True(F IsNot Nothing, String.Join(" | ", B.Meldungen))
+                    Gewaehlt = Steuerelemente(F).OfType(Of RadioButton).FirstOrDefault(Function(x) x.Checked)?.Text
+                    B.Antwort = "&Nein"
+                    B.Klick(frmWSAssistent.WSButtons.CancelButton)
+                End Sub)
+        Finally
+            WSAllgemeinCode.OpenWorkshopMDB("DELETE FROM AssiData WHERE ID = 216")
+        End Try
+        Assert.Equal("verheiratet", Gewaehlt)
+    End Sub
+
+    <Fact>
     Public Sub EB2Uebersicht_GibtDasLoeschenEinesAbschnittsABeimSchliessenZurueck()
         Dim Daten As New clsEB2Data With {.AbschnitteA = New List(Of clsEB2AbschnittA) From {New clsEB2AbschnittA With {.GrundStueck = "Wohnhaus"}}}
         Dim Ergebnis As clsEB2Data = Nothing
