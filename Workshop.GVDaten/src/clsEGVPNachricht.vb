@@ -344,10 +344,12 @@ Public Class clsEGVPNachricht
                     DateiName = clsRtm.FileName(mAnhaenge(i), False)
                     On Error Resume Next
                     FileCopy(mAnhaenge(i), clsRtm.MakePath(AnhangOrdner, DateiName))
-                    ' A failed copy only shows a message; processing then continues.
+                    ' A failed copy shows a message and gets no slot; processing then continues.
                     If Err.Number <> 0 Then
                         Call clsRtm.WSMsgBox("Die Datei """ & DateiName & """ konnte nicht in die EGVP-Nachricht kopiert werden" & vbCr & "Bitte überprüfen Sie, ob im Nachrichtordner """ & strNachrichtOrdner & """ der Unterordner ""attachments"" vorhanden ist bzw. erzeugt werden kann/darf. Überprüfen Sie auch, ob die Datei im Ordner """ & clsRtm.PathName(mAnhaenge(i)) & """ vorhanden ist und von dort kopiert werden kann." & vbCr & "Prüfen Sie auch, ob eventuell ein Antivirenprogramm das Kopieren verhindert.",
                             "EGVP-Nachricht erstellen", WSMsgBoxButtons.OKOnly, TDStandardIcon.Error, Nothing)
+                        On Error GoTo 0
+                        Continue For
                     End If
                     On Error GoTo 0
                     ' Names that DateiOhneUmlaute changes are renamed inside the attachments

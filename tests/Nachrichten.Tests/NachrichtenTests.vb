@@ -92,6 +92,27 @@ Public Class NachrichtenTests
     End Sub
 
     <Fact>
+    Public Sub Nachricht0005005_AnhangNichtKopiert_NichtInDerNachricht()
+        Dim Anlagen As String = D.NeuerOrdner("AnlagenGesperrt")
+        Dim Dateien As String() = {Path.Combine(Anlagen, "Protokoll Müller.pdf"), Path.Combine(Anlagen, "Protokoll.pdf"), Path.Combine(Anlagen, "Verzeichnis.pdf")}
+        For Each Datei As String In Dateien
+            File.WriteAllText(Datei, "%PDF-1.4")
+        Next
+        ' The first two are held open by another program, so they cannot be copied into the message.
+        Using Gesperrt1 As New FileStream(Dateien(0), FileMode.Open, FileAccess.ReadWrite, FileShare.None),
+              Gesperrt2 As New FileStream(Dateien(1), FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Dim N As New clsEGVPNachricht With {.FachdatenImportPfad = D.NeuerOrdner("EGVPAusgangGesperrt"), .Empfaenger = "Amtsgericht Düsseldorf",
+                .Empfaenger_ID = "safe-st1-amtsgericht-duesseldorf", .Betreff = "Zustellungsurkunde", .Text = "Anbei die Urkunden.", .Anhaenge = Dateien}
+            Dim Ordner As String = Nothing
+            Dim Lauf = Dialoge.Ausfuehren(Function() N.Speichern(Ordner))
+            Assert.True(Lauf.Ergebnis)
+            Assert.Equal(2, Lauf.Meldungen.Count)
+            Dim X As XDocument = XDocument.Load(Path.Combine(Ordner, "attachments", "xjustiz_nachricht.xml"))
+            Assert.Equal({"Verzeichnis.pdf"}, Elemente(X, "dateiname").Select(Function(E) E.Value))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Nachricht0005005_XJustiz362_NummeriertDieAnhaenge()
         D.SetzeXJustizVersion("3.6.2")
         Dim Anlagen As String = D.NeuerOrdner("Anlagen362")
