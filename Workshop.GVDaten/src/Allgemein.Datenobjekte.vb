@@ -330,8 +330,10 @@ Partial Public Module Allgemein
 
                     Optionen = If(clsRtm.WSOptions.SignSilent, clsRtm.SigningOptions.soNothing, clsRtm.SigningOptions.soDialog)
 
-                    ' Errors from Signiere do not propagate. Only when an error occurred and
-                    ' the result is 3 is a message shown and the result turned into -1.
+                    ' Errors from Signiere do not propagate. The result is set to 3 first, so a
+                    ' call that raises an error keeps 3; then a message is shown and the result
+                    ' turned into -1.
+                    SignThis = 3
                     On Error Resume Next
                     ' The card type travels as text: "BNotK NEW" for a Bundesnotarkammer card,
                     ' otherwise "NEW".

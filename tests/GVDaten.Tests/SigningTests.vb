@@ -39,4 +39,26 @@ Public Class SigningTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SignThis_AufrufFehler_KeinErfolg()
+        Dim Ordner As String = Path.Combine(WSStart.App_DataDir, "Dok", "Signieren")
+        Directory.CreateDirectory(Ordner)
+        Dim Datei As String = Path.Combine(Ordner, "Gesperrt.pdf")
+        File.WriteAllText(Datei, "%PDF-1.4")
+        Dim Karte As clsSchalter.eKartentypen = Allgemein.Schalter.Signaturkarte
+        Allgemein.Schalter.Signaturkarte = clsSchalter.eKartentypen.ktAndere
+        Try
+            ' The PDF is held open by another program, so the call of the signing function fails.
+            Using Gesperrt As New FileStream(Datei, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                Dim Signiert As String = Nothing
+                Dim Lauf = Dialoge.Ausfuehren(Function() Allgemein.SignThis(Datei, Nothing, False, Signiert))
+                Assert.Equal(-1, Lauf.Ergebnis)
+                Assert.Null(Signiert)
+                Assert.Contains(Lauf.Meldungen, Function(M) M.Contains("beim Aufruf der Signierfunktion"))
+            End Using
+        Finally
+            Allgemein.Schalter.Signaturkarte = Karte
+        End Try
+    End Sub
+
 End Class
