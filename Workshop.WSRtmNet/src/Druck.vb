@@ -86,6 +86,10 @@ Public Class Druck
     Private mPreviewDispose As Boolean
     Private mIsPreview As Boolean
     ''' <summary>
+    ''' The index of the first margin mask on the page that the preview is drawing.
+    ''' </summary>
+    Private mPreviewMaskStart As Integer
+    ''' <summary>
     ''' This holds the angle used when a text call passes -1.
     ''' </summary>
     Private mLastAngle As Single
@@ -3566,6 +3570,9 @@ Public Class Druck
         ' QueryPageSettings runs before each PrintPage with the same index. mPrintPageIndex
         ' may only advance here, after the page is drawn.
         e.HasMorePages = PrintManagement(e, ThisPrintJob.PrintPages(mPrintPageIndex))
+        ' The preview's margin masks and duplex bars are drawn now and leave the page again, so
+        ' that printing or exporting the same job afterwards does not take them.
+        If mIsPreview Then ThisPrintJob.PrintPages(mPrintPageIndex).PrintCommands.RemoveRange(mPreviewMaskStart, ThisPrintJob.PrintPages(mPrintPageIndex).PrintCommands.Count - mPreviewMaskStart)
         mPrintPageIndex += 1
     End Sub
 
@@ -3596,6 +3603,7 @@ Public Class Druck
                     ' PrintableArea is in hundredths of an inch, and × 0.254 turns it into mm:
                     ' 25 gives 6.35 mm.
                     mNotPrintableArea = New PointF(CSng(pa.Left * 0.254), CSng(pa.Top * 0.254))
+                    mPreviewMaskStart = ThisPrintJob.PrintPages(mPrintPageIndex).PrintCommands.Count
                     InsertNotPrintableArea(e.PageSettings.Landscape, mPrintPageIndex)
                     InsertDuplexLine(e.PageSettings.Landscape, mPrintPageIndex)
                 End If

@@ -41,4 +41,20 @@ Public Class DruckTests
         Assert.Equal({"Seite 1", "Seite 2", "Seite 3"}, Brief.PrintJob.PrintPages.Select(Function(P) P.PrintCommands.Single.Text))
     End Sub
 
+    <Fact>
+    Public Sub Print_NachDerVorschau_DrucktDieSeiteOhneRandmaskenUndDuplexbalken()
+        GetType(Plugins.PluginModule).GetField("mProgrammAssembly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, GetType(DruckTests).Assembly)
+        Dim Brief As New Druck(Nothing, "Duplex", 1, True, New PrinterSettings().PrinterName, 0, Duplex.Vertical)
+        Brief.mm(20, 20, "Seite 1")
+        Brief.Print(True)
+        Dim Vorschau As frmPreview = Application.OpenForms.OfType(Of frmPreview).Single
+        Try
+            Application.DoEvents()
+            ' The page as the preview's print button hands it to the printer.
+            Assert.Equal({"Seite 1"}, Brief.PrintJob.PrintPages.Single.PrintCommands.Select(Function(C) C.Text))
+        Finally
+            Vorschau.Close()
+        End Try
+    End Sub
+
 End Class
