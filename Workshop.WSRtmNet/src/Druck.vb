@@ -2014,6 +2014,9 @@ Public Class Druck
                 ' Mono makes the printer's pages once for the whole job from DefaultPageSettings
                 ' and takes no orientation from QueryPageSettings: there the first page's counts.
                 WSPrintDocument.DefaultPageSettings.Landscape = GetBestPageOrientation(ThisPrintJob.PrintPages(0)) = ePageOrientation.Landscape
+                ' Mono's PrintPreviewControl leaves its preview controller on the document, so
+                ' the print button of the preview would only make preview pages again.
+                If WSPrintDocument.PrintController.IsPreview Then WSPrintDocument.PrintController = New Drawing.Printing.StandardPrintController
                 WSPrintDocument.Print()
                 Select Case Copytype
                     Case eCopyTypes.CopyToPDF, eCopyTypes.CopyToPrinterAndPDF

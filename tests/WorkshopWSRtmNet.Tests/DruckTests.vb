@@ -57,4 +57,33 @@ Public Class DruckTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Print_AusDerVorschau_KommtAusDemDrucker()
+        GetType(Plugins.PluginModule).GetField("mProgrammAssembly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, GetType(DruckTests).Assembly)
+        Dim Marke As String = "Vorschaubrief " & Guid.NewGuid.ToString("N")
+        Dim Brief As New Druck(Nothing, "Vorschaubrief", 1, True, New PrinterSettings().PrinterName, 0)
+        Brief.mm(20, 20, Marke)
+        Brief.Print(True)
+        Dim Vorschau As frmPreview = Application.OpenForms.OfType(Of frmPreview).Single
+        Dim Seit As Date = Now
+        Try
+            Application.DoEvents()
+            Brief.Print(-1)     ' the preview's "print all pages"
+        Finally
+            Vorschau.Close()
+        End Try
+        ' cups-pdf writes to ~/PDF of the user in /etc/passwd; pdftotext reads the page back.
+        Dim Ordner As String = Path.Combine(File.ReadAllLines("/etc/passwd").Select(Function(Z) Z.Split(":"c)).First(Function(F) F(0) = Environment.UserName)(5), "PDF")
+        Dim Gefunden As Boolean
+        Do Until Gefunden OrElse Now > Seit.AddSeconds(60)
+            Threading.Thread.Sleep(500)
+            For Each Datei As String In If(Directory.Exists(Ordner), Directory.GetFiles(Ordner, "*.pdf"), {}).Where(Function(F) File.GetLastWriteTime(F) >= Seit.AddSeconds(-1))
+                Using P As Process = Process.Start(New ProcessStartInfo("pdftotext", """" & Datei & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                    If P.StandardOutput.ReadToEnd.Contains(Marke) Then Gefunden = True
+                End Using
+            Next
+        Loop
+        Assert.True(Gefunden)
+    End Sub
+
 End Class
