@@ -3,11 +3,14 @@ Imports System.Drawing.Printing
 ''' <summary>Druck with one page of a job: to the default printer with its PDF copy, as the preview's "print this page" uses it, and in the preview.</summary>
 Public Class DruckTests
 
+    Public Sub New()
+        ' The program assembly, as GV.exe is to the running program (the version that Druck puts in the document).
+        GetType(Plugins.PluginModule).GetField("mProgrammAssembly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, GetType(DruckTests).Assembly)
+    End Sub
+
     <Fact>
     Public Sub Print_EineSeiteMitPDFKopie_BehaeltAlleSeiten()
         Dim Ordner As String = Path.Combine(Path.GetTempPath(), "DruckTest" & Guid.NewGuid.ToString("N"))
-        ' The program assembly, as GV.exe is to the running program (the version that Druck puts in the document).
-        GetType(Plugins.PluginModule).GetField("mProgrammAssembly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, GetType(DruckTests).Assembly)
         Try
             Dim Brief As New Druck(Nothing, "Drei Seiten", 1, False, New PrinterSettings().PrinterName, 0)
             Brief.mm(20, 20, "Seite 1")
@@ -27,7 +30,6 @@ Public Class DruckTests
 
     <Fact>
     Public Sub Print_VorschauEinerSeite_GibtNachDemSchliessenAlleSeitenZurueck()
-        GetType(Plugins.PluginModule).GetField("mProgrammAssembly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, GetType(DruckTests).Assembly)
         Dim Brief As New Druck(Nothing, "Drei Seiten", 1, False, New PrinterSettings().PrinterName, 0)
         Brief.mm(20, 20, "Seite 1")
         Brief.AddPage()
@@ -43,7 +45,6 @@ Public Class DruckTests
 
     <Fact>
     Public Sub Print_NachDerVorschau_DrucktDieSeiteOhneRandmaskenUndDuplexbalken()
-        GetType(Plugins.PluginModule).GetField("mProgrammAssembly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, GetType(DruckTests).Assembly)
         Dim Brief As New Druck(Nothing, "Duplex", 1, True, New PrinterSettings().PrinterName, 0, Duplex.Vertical)
         Brief.mm(20, 20, "Seite 1")
         Brief.Print(True)
@@ -59,7 +60,6 @@ Public Class DruckTests
 
     <Fact>
     Public Sub Print_AusDerVorschau_KommtAusDemDrucker()
-        GetType(Plugins.PluginModule).GetField("mProgrammAssembly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, GetType(DruckTests).Assembly)
         Dim Marke As String = "Vorschaubrief " & Guid.NewGuid.ToString("N")
         Dim Brief As New Druck(Nothing, "Vorschaubrief", 1, True, New PrinterSettings().PrinterName, 0)
         Brief.mm(20, 20, Marke)
